@@ -1,0 +1,4 @@
+Partial Class dlgGears
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,135 @@
+Imports System.Math
+Imports DordaTra
+Imports ICAOCommon.Utils
+Imports ICAOCommon
+
+
+Partial Public Class Grooves
+    Inherits IC2DProjectedThreads
+
+    Private Const CLASS_ID As String = "{3AB9A016-0B16-43c2-863C-B45E756743D7}"
+
+    ''' <summary>
+    ''' Finds the child of the shape to drill that a temporary cylinder at the selected edge
+    ''' touches, and whose X and Y position match the edge point. Returns that child's SystemID, or
+    ''' 0 if none matches.
+    ''' </summary>
+    Private Function GetIDAssociatedHollowCylinder(ByVal iDirection As Integer) As System.Int64
+        Dim x As Double, y As Double, z As Double
+
+        Dim clsUtils As New SceneUtils
+        Dim objTShapeToDrillComp As Object
+        Dim objTmoShapeCurveFrom As Object
+        Dim objTmoShape As Object
+        Dim objChildTmoShape As Object
+        Dim lIDToDrill As Int64
+        Dim objTmoChildItemComp As Object
+        Dim objVar As Object
+        Dim bFound As Boolean
+        Dim i As Integer
+        Dim bRet As Boolean
+
+
+        objTShapeToDrillComp = m_objTShapeToDrill.InstanceShape
+        objTShapeToDrillComp = objTShapeToDrillComp.Components(EyeShapeComponentTypes.eyePartComponent).Item(1)
+        objTmoShapeCurveFrom = objTShapeToDrillComp.Shapes(EyeShapeTypes.eyeCylinderShape).Add
+        SetShapeRotation(objTmoShapeCurveFrom, 0, 0, 0, 0)
+        SetShapePosition(objTmoShapeCurveFrom, m_cSelEdge.PointX, m_cSelEdge.PointY, m_cSelEdge.PointZ)
+        SetShapeAnchorPosition(objTmoShapeCurveFrom, 0, 0, 0)
+        ' Builds the temporary cylinder from m_D minus 10 in the given direction. It only serves
+        ' the interference test and is deleted before returning.
+        CreateTmpShape((objTmoShapeCurveFrom), (m_D - 10), iDirection)
+        objTmoShape = XFormShapeToTreeShape(objTmoShapeCurveFrom.Page.Shape.ChildShapes, objTmoShapeCurveFrom)
+        If Not (objTmoShape Is Nothing) Then
+            For i = 1 To m_objTShapeToDrill.ChildShapes.Count
+                objChildTmoShape = m_objTShapeToDrill.ChildShapes.Item(i)
+                Debug.Print(objChildTmoShape.InstanceShape.Name)
+                ' Children without a solid or variable component raise errors here. These are
+                ' ignored, so the component stays Nothing and the child is skipped. Error trapping
+                ' ends at the On Error GoTo 0 below.
+                On Error Resume Next
+                objTmoChildItemComp = Nothing
+                bFound = False
+                objTmoChildItemComp = objChildTmoShape.InstanceShape.Components(EyeShapeComponentTypes.eyeSolidComponent).Item(1)
+                objVar = objChildTmoShape.InstanceShape.Components(EyeShapeComponentTypes.eyeVariableComponent).Item(1)
+                If Not (objVar Is Nothing) Then
+                    ' Children tagged "Groove" in value slot 1 are skipped, so grooves already
+                    ' made are never returned.
+                    If objVar.Variable(EyeVariableComponentVariables.eyeVariableComponentVariable_Value, 1).Value = "Groove" Then bFound = True
+                End If
+                On Error GoTo 0
+                If Not (objTmoChildItemComp Is Nothing) And Not (bFound) Then
+                    ' Only Intersect children are tested. Each is switched to Union for the
+                    ' interference check and always set back to Intersect afterwards, whether it
+                    ' matches or not.
+                    If objTmoChildItemComp.Variable(EyeSolidComponentVariables.eyeSolidComponentVariable_Operation).value = EyeShapeOperationTypes.eyeShapeOperationIntersect Then
+                        objTmoChildItemComp.Variable(EyeSolidComponentVariables.eyeSolidComponentVariable_Operation).value = EyeShapeOperationTypes.eyeShapeOperationUnion
+                        bRet = objTmoShapeCurveFrom.Page.CheckInterference(objChildTmoShape, objTmoShape)
+                        If bRet Then
+                            objTmoChildItemComp.Variable(EyeSolidComponentVariables.eyeSolidComponentVariable_Operation).value = EyeShapeOperationTypes.eyeShapeOperationIntersect
+                            GetShapePosition(objChildTmoShape.InstanceShape, x, y, z)
+                            ' Only X and Y are compared, within 1e-9, so a child at any Z height
+                            ' can match.
+                            If Abs(x - m_cSelEdge.PointX) < 0.000000001 And Abs(y - m_cSelEdge.PointY) < 0.000000001 Then
+                                lIDToDrill = objChildTmoShape.InstanceShape.SystemID
+                                Exit For
+                            End If
+                        End If
+                        objTmoChildItemComp.Variable(EyeSolidComponentVariables.eyeSolidComponentVariable_Operation).value = EyeShapeOperationTypes.eyeShapeOperationIntersect
+                    End If
+                End If
+            Next
+        End If
+        ' The temporary cylinder is removed only after the loop, because the interference checks
+        ' use it.
+        clsUtils.DeleteShape(objTmoShapeCurveFrom)
+        clsUtils = Nothing
+        Return lIDToDrill
+    End Function
+
+    '--------------------------------------------------------------------------------------------
+    'SET BEHAVIOR TO HIDE THE TEMP CYLINDER WHEN THE SCENE REOPEN
+    'HIDE TRIGGERED BY THE BEHAVIOR
+    '--------------------------------------------------------------------------------------------
+    Private Sub SetShapeBehavior(ByVal objShape As Object)
+        Dim objScrollComp As Object
+        Dim objTmoBehComp As Object
+
+        ' Reuses the first behavior component if one exists, so repeated calls don't stack
+        ' components.
+        If objShape.Components(EyeShapeComponentTypes.eyeBehaviorComponent).Count = 0 Then
+            objTmoBehComp = objShape.Components(EyeShapeComponentTypes.eyeBehaviorComponent).Add
+        Else
+            objTmoBehComp = objShape.Components(EyeShapeComponentTypes.eyeBehaviorComponent).Item(1)
+        End If
+        objTmoBehComp.Variable(EyeBehaviorComponentVariables.eyeBehaviorComponentVariable_ScrollAction).Value = EyeEventActions.eyeShapeHide
+        objTmoBehComp.Variable(EyeBehaviorComponentVariables.eyeBehaviorComponentVariable_SearchAction).Value = EyeEventActions.eyeShapeHide
+        If objShape.Components(EyeShapeComponentTypes.eyeAddOnComponent).Count = 0 Then
+            objScrollComp = objShape.Components(EyeShapeComponentTypes.eyeAddOnComponent).Add
+        Else
+            objScrollComp = objShape.Components(EyeShapeComponentTypes.eyeAddOnComponent).Item(1)
+        End If
+        objScrollComp.Variable(EyeAddOnComponentVariables.eyeAddOnComponentVariable_SourceCLSID).Value = CLASS_ID
+    End Sub
+    '--------------------------------------------------------------------------------------------
+
+    'SET IPRO SM DATA
+    Private Sub SetSMData(ByVal objShape As Object)
+        Dim objTmoAddOnComp As Object
+
+        If objShape.Components(EyeShapeComponentTypes.eyeVariableComponent).Count = 0 Then
+            objTmoAddOnComp = objShape.Components(EyeShapeComponentTypes.eyeVariableComponent).Add
+        Else
+            objTmoAddOnComp = objShape.Components(EyeShapeComponentTypes.eyeVariableComponent).Item(1)
+        End If
+        'WRITE SM VARIABLE
+        objTmoAddOnComp.Variable(EyeVariableComponentVariables.eyeVariableComponentVariable_Value, 0).Value = "IronPRO"
+        ' This tag differs from "Groove", so these shapes are not skipped by the groove check when
+        ' searching.
+        objTmoAddOnComp.Variable(EyeVariableComponentVariables.eyeVariableComponentVariable_Value, 1).Value = "SM Cylinder"
+        ' Stores the associated cylinder ID in ID1 slot 3.
+        objTmoAddOnComp.Variable(EyeVariableComponentVariables.eyeVariableComponentVariable_ID1, 3).Value = m_lIDAssCylinder
+
+    End Sub
+
+End Class

@@ -1,0 +1,76 @@
+Namespace PROSprings
+Partial Class dlgSprings
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents btnTriBall As System.Windows.Forms.Button
+    Friend WithEvents btnApply As System.Windows.Forms.Button
+    Friend WithEvents btnOk As System.Windows.Forms.Button
+    Friend WithEvents btnCancel As System.Windows.Forms.Button
+    Friend WithEvents btnInfo As System.Windows.Forms.Button
+    Friend WithEvents TabData As System.Windows.Forms.TabControl
+    Friend WithEvents TabPageBOM As System.Windows.Forms.TabPage
+    Friend WithEvents TogglePartNameUsingDescr As System.Windows.Forms.CheckBox
+    Friend WithEvents txtDescr As System.Windows.Forms.TextBox
+    Friend WithEvents txtBOMPrefix As System.Windows.Forms.TextBox
+    Friend WithEvents txtPN As System.Windows.Forms.TextBox
+    Friend WithEvents lblDescription As System.Windows.Forms.Label
+    Friend WithEvents lblPN As System.Windows.Forms.Label
+    Friend WithEvents ComboPNMode As System.Windows.Forms.ComboBox
+    Friend WithEvents ToggleBOM As System.Windows.Forms.CheckBox
+    Friend WithEvents TogglePNPrefix As System.Windows.Forms.CheckBox
+    Friend WithEvents TabPageCustom As System.Windows.Forms.TabPage
+    Friend WithEvents TabTypes As Infragistics.Win.UltraWinTabControl.UltraTabControl
+    Friend WithEvents UltraTabSharedControlsPage1 As Infragistics.Win.UltraWinTabControl.UltraTabSharedControlsPage
+    Friend WithEvents UltraTabPageControl1 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents UltraTabPageControl2 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents UltraTabPageControl3 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents PicPreviewTorsion As System.Windows.Forms.PictureBox
+    Friend WithEvents TabTypeTorsion As Infragistics.Win.UltraWinTabControl.UltraTabControl
+    Friend WithEvents UltraTabSharedControlsPage2 As Infragistics.Win.UltraWinTabControl.UltraTabSharedControlsPage
+    Friend WithEvents ComboTypeTorsion As System.Windows.Forms.ComboBox
+    Friend WithEvents ComboLSTorsion As System.Windows.Forms.ComboBox
+    Friend WithEvents ComboSTorsion As System.Windows.Forms.ComboBox
+    Friend WithEvents ComboDTorsion As System.Windows.Forms.ComboBox
+    Friend WithEvents ComboDWTorsion As System.Windows.Forms.ComboBox
+    Friend WithEvents ComboDirTorsion As System.Windows.Forms.ComboBox
+    Friend WithEvents txtDETorsion As System.Windows.Forms.TextBox
+    Friend WithEvents UltraTabPageControl4 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents UltraTabPageControl5 As Infragistics.Win.UltraWinTabControl.UltraTabPageControl
+    Friend WithEvents ToggleACISTorsion As System.Windows.Forms.CheckBox
+    Friend WithEvents ToggleAuthoredTorsion As System.Windows.Forms.CheckBox
+    Friend WithEvents ToggleFastTorsion As System.Windows.Forms.CheckBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents Label14 As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label15 As System.Windows.Forms.Label
+    Friend WithEvents ComboLk0Torsion As System.Windows.Forms.ComboBox
+    Friend WithEvents ComboLegRotTorsion As System.Windows.Forms.ComboBox
+    Friend WithEvents ComboLegRotAlfaNTorsion As System.Windows.Forms.ComboBox
+    Friend WithEvents PicPreviewCompression As System.Windows.Forms.PictureBox
+    Friend WithEvents TabTypeCompressed As Infragistics.Win.UltraWinTabControl.UltraTabControl
+    Friend WithEvents UltraTabSharedControlsPage3 As Infragistics.Win.UltraWinTabControl.UltraTabSharedControlsPage
+    Friend WithEvents Label16 As System.Windows.Forms.Label
+    Friend WithEvents Label17 As System.Windows.Forms.Label
+    Friend WithEvents Label18 As System.Windows.Forms.Label
+    Friend WithEvents Label19 As System.Windows.Forms.Label
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents Label21 As System.Windows.Forms.Label
+    Friend WithEvents Label22 As System.Windows.Forms.Label
+    Friend WithEvents Label24 As System.Windows.Forms.Label
+    Friend WithEvents Label25 As System.Windows.Forms.Label
+    Friend WithEvents Label26 As System.Windows.Forms.Label
+    Friend WithEvents ToggleACISCompression As System.Windows.Forms.CheckBox
+    Friend WithEvents ToggleAuthoredCompression As System.Windows.Forms.CheckBox
+End Class
+End Namespace

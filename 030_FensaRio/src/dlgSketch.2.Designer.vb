@@ -1,0 +1,49 @@
+Partial Class dlgSketch
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents OpenFileDialog As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents SaveFileDialog As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents ToolMain As System.Windows.Forms.ToolStrip
+    Friend WithEvents tsBtnNewFile As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsBtnFileOpen As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsBtnSaveFile As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsBtnOpenCADFile As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsBtnHideCADFile As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsBtnShowCADFile As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsBtnCADLevels As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsZoomWin As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsZoomFit As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsBtnZoomDown As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsBtnZoomUp As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsBtnCrea3D As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tsBtnSettings As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tsBtnSaveAs As System.Windows.Forms.ToolStripButton
+    Friend WithEvents PanelWall As System.Windows.Forms.Panel
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents PictureBox4 As System.Windows.Forms.PictureBox
+    Friend WithEvents lblAngle As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents PictureBox1 As System.Windows.Forms.PictureBox
+    Friend WithEvents GroupWallSmartPaint As System.Windows.Forms.GroupBox
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents OptWallInt As System.Windows.Forms.RadioButton
+    Friend WithEvents OptWallExt As System.Windows.Forms.RadioButton
+    Friend WithEvents btnWall As System.Windows.Forms.Button
+    Friend WithEvents PanelWallColors As System.Windows.Forms.Panel
+    Friend WithEvents PC1 As System.Windows.Forms.Panel
+    Friend WithEvents PC16 As System.Windows.Forms.Panel
+    Friend WithEvents PC18 As System.Windows.Forms.Panel
+    Friend WithEvents PC10 As System.Windows.Forms.Panel
+    Friend WithEvents PC3 As System.Windows.Forms.Panel
+    Friend WithEvents PC21 As System.Windows.Forms.Panel
+    Friend WithEvents PC25 As System.Windows.Forms.Panel
+    Friend WithEvents PC11 As System.Windows.Forms.Panel
+    Friend WithEvents PC9 As System.Windows.Forms.Panel
+    Friend WithEvents PC17 As System.Windows.Forms.Panel
+    Friend WithEvents PC6 As System.Windows.Forms.Panel
+    Friend WithEvents PC12 As System.Windows.Forms.Panel
+    Friend WithEvents PC20 As System.Windows.Forms.Panel
+End Class
