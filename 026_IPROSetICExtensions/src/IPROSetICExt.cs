@@ -16,7 +16,7 @@ namespace IPROSetICExtensions
 	internal static class IPROSetICExt
 	{
 		[STAThread]
-		public static int main(string[] cmdArgs)
+		public static int Main(string[] cmdArgs)
 		{
 			if (cmdArgs.Length > 0)
 			{

@@ -1,0 +1,35 @@
+Imports Microsoft.Win32
+Imports Xunit
+
+Public Class Part026_Tests
+
+    Private Shared Function RunMain(ParamArray args As String()) As Integer
+        Dim t = Reflection.Assembly.Load("IPROSetICExtensions").GetType("IPROSetICExtensions.IPROSetICExt")
+        Return CInt(t.GetMethod("Main").Invoke(Nothing, New Object() {args}))
+    End Function
+
+    <Fact>
+    Public Sub AssociatesTheListedExtensionsWithTheGivenExe()
+        Dim prefs = IO.Path.Combine(IO.Path.GetTempPath(), "p026_" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(prefs)
+        IO.File.WriteAllText(IO.Path.Combine(prefs, "ICExtensions.dat"), "# host files" & vbCrLf & ".t26a" & vbCrLf & ".t26b" & vbCrLf & vbCrLf & ".t26c" & vbCrLf)
+        Using key = Registry.CurrentUser.CreateSubKey("Software\Prirevo\IronPROXT")
+            key.SetValue("PrefsDir", prefs)
+            key.Flush()
+        End Using
+        Using closer As New ModalCloser()
+            Dim rc = RunMain("/opt/viewer/View.exe")
+            Assert.True(rc = 0, String.Join("|", closer.Texts))
+        End Using
+        For Each ext In {".t26a", ".t26b"}
+            Dim cls = CStr(Registry.ClassesRoot.OpenSubKey(ext).GetValue(""))
+            Assert.Equal("/opt/viewer/View.exe ""%1""", Registry.ClassesRoot.OpenSubKey(cls & "\Shell\Open\Command").GetValue(""))
+        Next
+        Assert.Null(Registry.ClassesRoot.OpenSubKey(".t26c"))
+    End Sub
+
+    <Fact>
+    Public Sub NoArgumentExitsWithMinusOne()
+        Assert.Equal(-1, RunMain())
+    End Sub
+End Class
