@@ -4,7 +4,7 @@ Imports interop.ICApiIronCAD
 
 Namespace interop.ICApiIronCAD
 
-<System.Runtime.InteropServices.Guid("200F17E5-1000-4A4E-8A9C-C089DA371A92"), Runtime.InteropServices.TypeIdentifier(), System.Runtime.InteropServices.ComImport()> _
+<System.Runtime.InteropServices.Guid("200F17E5-1000-4A4E-8A9C-C089DA371A92"), System.Runtime.InteropServices.ComImport()> _
 Public Interface IZAttributeSet
 
     ''' <summary>

@@ -3,7 +3,7 @@ Imports System.Runtime.InteropServices
 Imports interop.ICApiIronCAD
 
 Namespace interop.ICApiIronCAD
-<System.Runtime.InteropServices.Guid("A7C6ECCB-D616-45F4-8E79-AF5DE63D3895"), Runtime.InteropServices.TypeIdentifier(), System.Runtime.InteropServices.ComImport()> _
+<System.Runtime.InteropServices.Guid("A7C6ECCB-D616-45F4-8E79-AF5DE63D3895"), System.Runtime.InteropServices.ComImport()> _
 Public Interface IZDrawingDoc
 
     <DispId(2)> _

@@ -6,7 +6,7 @@ Namespace interop.ICApiIronCAD
 ''' The add-in implements this callback interface. It is IUnknown-only, so member order fixes the
 ''' vtable slots and must not change.
 ''' </summary>
-<System.Runtime.InteropServices.Guid("93DA42D2-9CC4-452C-BC75-FEDCF939C055"), Runtime.InteropServices.TypeIdentifier(), System.Runtime.InteropServices.InterfaceType(Runtime.InteropServices.ComInterfaceType.InterfaceIsIUnknown), System.Runtime.InteropServices.ComImport()> _
+<System.Runtime.InteropServices.Guid("93DA42D2-9CC4-452C-BC75-FEDCF939C055"), System.Runtime.InteropServices.InterfaceType(Runtime.InteropServices.ComInterfaceType.InterfaceIsIUnknown), System.Runtime.InteropServices.ComImport()> _
 Public Interface IZEDOInteractionCallback
 
     ''' <summary>

@@ -3,7 +3,7 @@ Imports System.Runtime.InteropServices
 Imports interop.ICApiIronCAD
 
 Namespace interop.ICApiIronCAD
-<System.Runtime.InteropServices.Guid("B39740AA-1CFF-4A98-944F-09496C11831E"), Runtime.InteropServices.TypeIdentifier(), System.Runtime.InteropServices.ComImport()> _
+<System.Runtime.InteropServices.Guid("B39740AA-1CFF-4A98-944F-09496C11831E"), System.Runtime.InteropServices.ComImport()> _
 Public Interface IZExtensibility
 
     ''' <summary>

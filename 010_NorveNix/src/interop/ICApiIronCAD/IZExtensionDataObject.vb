@@ -6,7 +6,7 @@ Namespace interop.ICApiIronCAD
 ''' IUnknown-only, so the host calls by vtable slot in declaration order and the DispId values are
 ''' not used. Keep the members in this order.
 ''' </summary>
-<System.Runtime.InteropServices.Guid("35884A4A-C212-4814-96D8-93F716DA4689"), System.Runtime.InteropServices.TypeIdentifier(), System.Runtime.InteropServices.InterfaceType(System.Runtime.InteropServices.ComInterfaceType.InterfaceIsIUnknown), System.Runtime.InteropServices.ComImport()>
+<System.Runtime.InteropServices.Guid("35884A4A-C212-4814-96D8-93F716DA4689"), System.Runtime.InteropServices.InterfaceType(System.Runtime.InteropServices.ComInterfaceType.InterfaceIsIUnknown), System.Runtime.InteropServices.ComImport()>
 Public Interface IZExtensionDataObject
 
     <DispId(1)> _

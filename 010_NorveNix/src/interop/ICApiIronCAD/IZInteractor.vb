@@ -2,7 +2,7 @@ Imports System.Runtime.InteropServices
 Imports interop.ICApiIronCAD
 
 Namespace interop.ICApiIronCAD
-<System.Runtime.InteropServices.Guid("7CEA6A6A-E451-4A65-849D-E4FEFC0B302D"), Runtime.InteropServices.TypeIdentifier(), System.Runtime.InteropServices.ComImport()> _
+<System.Runtime.InteropServices.Guid("7CEA6A6A-E451-4A65-849D-E4FEFC0B302D"), System.Runtime.InteropServices.ComImport()> _
 Public Interface IZInteractor
 
     <DispId(1)> _

@@ -2,7 +2,7 @@ Imports System.Runtime.InteropServices
 Imports interop.ICApiIronCAD
 
 Namespace interop.ICApiIronCAD
-<System.Runtime.InteropServices.Guid("89976196-72B2-4AB0-A1F3-A5408DCDED10"), Runtime.InteropServices.TypeIdentifier(), System.Runtime.InteropServices.ComImport()> _
+<System.Runtime.InteropServices.Guid("89976196-72B2-4AB0-A1F3-A5408DCDED10"), System.Runtime.InteropServices.ComImport()> _
 Public Interface IZMathUtility
 
     ''' <summary>

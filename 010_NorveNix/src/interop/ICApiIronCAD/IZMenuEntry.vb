@@ -7,7 +7,7 @@ Namespace interop.ICApiIronCAD
 ''' <summary>
 ''' Both properties are read-write, so assigning them changes the entry in the host.
 ''' </summary>
-<System.Runtime.InteropServices.Guid("634B8B2C-1171-43B3-A064-746B7FB003DC"), Runtime.InteropServices.TypeIdentifier(), System.Runtime.InteropServices.ComImport()> _
+<System.Runtime.InteropServices.Guid("634B8B2C-1171-43B3-A064-746B7FB003DC"), System.Runtime.InteropServices.ComImport()> _
 Public Interface IZMenuEntry
 
     <DispId(1)> _

@@ -5,7 +5,7 @@ Namespace interop.ICApiIronCAD
 ''' <summary>
 ''' Name and Type are read-only. Only Expression and Value can be assigned through this interface.
 ''' </summary>
-<System.Runtime.InteropServices.Guid("0DF45459-D493-4640-B12E-E63E092D6846"), Runtime.InteropServices.TypeIdentifier(), System.Runtime.InteropServices.ComImport()> _
+<System.Runtime.InteropServices.Guid("0DF45459-D493-4640-B12E-E63E092D6846"), System.Runtime.InteropServices.ComImport()> _
 Public Interface IZParameter
 
     <DispId(2)> _
@@ -26,7 +26,7 @@ Public Interface IZParameter
 
 End Interface
 
-<System.Runtime.InteropServices.Guid("8850BE90-208E-4607-98BE-A5071810AD18"), Runtime.InteropServices.TypeIdentifier(), System.Runtime.InteropServices.ComImport()> _
+<System.Runtime.InteropServices.Guid("8850BE90-208E-4607-98BE-A5071810AD18"), System.Runtime.InteropServices.ComImport()> _
 Public Interface IZParameterMgr
 
     <DispId(1)> _

@@ -7,7 +7,7 @@ Namespace interop.ICApiIronCAD
 ''' With no InterfaceType, this is dual. Early-bound calls use vtable slots in declaration order,
 ''' and DispIds matter only for late-bound calls.
 ''' </summary>
-<System.Runtime.InteropServices.Guid("F20F2411-05C4-4CA6-B2B4-5DB29531EDD7"), System.Runtime.InteropServices.TypeIdentifier(), System.Runtime.InteropServices.ComImport()> _
+<System.Runtime.InteropServices.Guid("F20F2411-05C4-4CA6-B2B4-5DB29531EDD7"), System.Runtime.InteropServices.ComImport()> _
 Public Interface IZPart
 
     <DispId(1)> _
@@ -31,7 +31,7 @@ Public Interface IZPart
 End Interface
 
 
-<System.Runtime.InteropServices.Guid("97DF72DC-6916-4C58-AF9D-0B927534818C"), System.Runtime.InteropServices.TypeIdentifier(), System.Runtime.InteropServices.ComImport()> _
+<System.Runtime.InteropServices.Guid("97DF72DC-6916-4C58-AF9D-0B927534818C"), System.Runtime.InteropServices.ComImport()> _
 Public Interface IZPartProperty
 
     <DispId(1)> _

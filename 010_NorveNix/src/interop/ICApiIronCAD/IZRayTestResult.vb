@@ -6,7 +6,7 @@ Namespace interop.ICApiIronCAD
 ''' This is a read-only result. HitPoint and NormalDirection come back as host math objects, not
 ''' managed structures.
 ''' </summary>
-<System.Runtime.InteropServices.Guid("F7A0E5CB-6742-4DE2-A177-F3D3DD4CBA31"), Runtime.InteropServices.TypeIdentifier(), System.Runtime.InteropServices.ComImport()> _
+<System.Runtime.InteropServices.Guid("F7A0E5CB-6742-4DE2-A177-F3D3DD4CBA31"), System.Runtime.InteropServices.ComImport()> _
 Public Interface IZRayTestResult
 
     <DispId(1)> _

@@ -2,7 +2,7 @@ Imports System.Runtime.InteropServices
 
 Namespace interop.ICApiIronCAD
 
-<System.Runtime.InteropServices.Guid("2ABEB1AE-964D-4259-AF70-2BC3E8E0AAB0"), Runtime.InteropServices.TypeIdentifier(), System.Runtime.InteropServices.ComImport()> _
+<System.Runtime.InteropServices.Guid("2ABEB1AE-964D-4259-AF70-2BC3E8E0AAB0"), System.Runtime.InteropServices.ComImport()> _
 Public Interface IZCustomPropMgr
 
     ''' <summary>

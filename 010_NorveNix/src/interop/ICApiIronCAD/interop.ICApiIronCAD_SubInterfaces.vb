@@ -6,7 +6,7 @@ Namespace interop.ICApiIronCAD
 ''' This is a type-identified ComImport, so it is matched to other declarations by this GUID rather
 ''' than by assembly. The GUID must stay exactly as written.
 ''' </summary>
-<Runtime.InteropServices.TypeIdentifier(), System.Runtime.InteropServices.Guid("69EF5583-A26D-4913-A2F6-DBFF73E1B8A3"), System.Runtime.InteropServices.ComImport()> _
+<System.Runtime.InteropServices.Guid("69EF5583-A26D-4913-A2F6-DBFF73E1B8A3"), System.Runtime.InteropServices.ComImport()> _
 Public Interface IZElement
 
     <DispId(1)> _
@@ -47,7 +47,7 @@ Public Interface IZElement
 End Interface
 
 
-<System.Runtime.InteropServices.Guid("408F2326-F171-443B-A9EF-4AB250A2B1A8"), Runtime.InteropServices.TypeIdentifier(), System.Runtime.InteropServices.ComImport()> _
+<System.Runtime.InteropServices.Guid("408F2326-F171-443B-A9EF-4AB250A2B1A8"), System.Runtime.InteropServices.ComImport()> _
 Public Interface IZDoc
 
     <DispId(5)> _
@@ -61,7 +61,7 @@ Public Interface IZDoc
 
 End Interface
 
-<System.Runtime.InteropServices.Guid("A5B9AF7D-228B-4ED1-BA42-D51318F7EA20"), System.Runtime.InteropServices.TypeIdentifier(), System.Runtime.InteropServices.ComImport()> _
+<System.Runtime.InteropServices.Guid("A5B9AF7D-228B-4ED1-BA42-D51318F7EA20"), System.Runtime.InteropServices.ComImport()> _
 Public Interface IZBaseApp
 
     <DispId(1)> _
@@ -89,7 +89,7 @@ Public Interface IZBaseApp
 End Interface
 
 
-<System.Runtime.InteropServices.TypeIdentifier(), System.Runtime.InteropServices.Guid("5822B56B-E1D2-4E8D-8F5D-DA0A3A5E7AD1"), System.Runtime.InteropServices.ComImport()> _
+<System.Runtime.InteropServices.Guid("5822B56B-E1D2-4E8D-8F5D-DA0A3A5E7AD1"), System.Runtime.InteropServices.ComImport()> _
 Public Interface IZBaseAppSetups
 
     <DispId(2)> _

@@ -1,0 +1,398 @@
+' CAD host stand-in: a scene element; the same object is the typed IZElement/IZPart/IZAssembly and the
+' late-bound shape (Components, Shapes, Variable, TSID, InstanceShape ... in Scene.vb).
+Imports interop.ICApiIronCAD
+
+Namespace IronCADStandIn
+
+    Partial Public Class Element
+        Inherits Node
+        Implements IZElement, IZPart, IZAssembly, IZSceneElement, IZPartProperty, IZExtensibility, IZSheetMetalPart, ZAttributeMgr, IZConnectorMgr, IZParameterMgr
+
+        Public ReadOnly Doc As SceneDoc
+        Public ReadOnly Children As New List(Of Element)
+        Public ParentElement As Element
+        Public Kind As eZElementType
+        Public ReadOnly Id As Integer
+        Public ReadOnly CustomProps As New CustomPropMgr()
+        Public ReadOnly AttributeSets As New List(Of AttributeSet)
+        Public ReadOnly Parameters As New List(Of Parameter)
+        Public ReadOnly Extensions As New Dictionary(Of String, Object)
+        Public ReadOnly Connectors As New List(Of KeyValuePair(Of String, MathMatrix))
+        Public Transform As New MathMatrix()
+        Public Property ExternalLink As String
+        Public Property Suppressed As Boolean
+        Public Property MaterialName As String = ""
+        Private m_walk As Integer
+
+        Public Sub New(doc As SceneDoc, parent As Element, kind As eZElementType, name As String)
+            MyBase.New(Nothing, 0)
+            Me.Doc = doc : Me.Kind = kind : Me.Name = name
+            Id = doc.NextId : doc.NextId += 1
+            doc.ById(Id) = Me
+            ParentElement = parent
+            If parent IsNot Nothing Then parent.Children.Add(Me)
+        End Sub
+
+        Public Property Name As String Implements IZElement.Name
+        Private ReadOnly Property ElementType As eZElementType Implements IZElement.Type
+            Get
+                Return Kind
+            End Get
+        End Property
+        Private ReadOnly Property ElementId As Integer Implements IZElement.Id
+            Get
+                Return Id
+            End Get
+        End Property
+        Public ReadOnly Property OwningDoc As IZDoc Implements IZElement.OwningDoc
+            Get
+                Return Doc
+            End Get
+        End Property
+        Public ReadOnly Property AttributeMgr As ZAttributeMgr Implements IZElement.AttributeMgr
+            Get
+                Return Me
+            End Get
+        End Property
+        Public Function GetFirstChild() As IZElement Implements IZElement.GetFirstChild
+            m_walk = 0 : Return GetNextChild()
+        End Function
+        Public Function GetNextChild() As IZElement Implements IZElement.GetNextChild
+            If m_walk >= Children.Count Then Return Nothing
+            m_walk += 1 : Return Children(m_walk - 1)
+        End Function
+        Public ReadOnly Property Application As IZBaseApp Implements IZElement.Application
+            Get
+                Return Doc.App
+            End Get
+        End Property
+        Default Public ReadOnly Property CustomPropMgr(vbShared As Boolean) As ZCustomPropMgr Implements IZElement.CustomPropMgr
+            Get
+                Return CustomProps
+            End Get
+        End Property
+        Public Function GetParent() As IZElement Implements IZElement.GetParent
+            Return ParentElement
+        End Function
+        Public Function GetChildrenCount() As Integer Implements IZElement.GetChildrenCount
+            Return Children.Count
+        End Function
+        Public Function GetChildren() As Object Implements IZElement.GetChildren
+            Return Children.Cast(Of IZElement).ToArray()
+        End Function
+        Public Function GetOwnerPart() As IZElement Implements IZElement.GetOwnerPart
+            Dim e = Me
+            While e IsNot Nothing AndAlso e.Kind = eZElementType.Z_ELEMENT_UNKNOWN
+                e = e.ParentElement
+            End While
+            Return e
+        End Function
+        Public Function GetStateStatus(state As eZElementState) As Boolean Implements IZElement.GetStateStatus
+            Return If(state = eZElementState.Z_SUPPRESSED, Suppressed, IsHidden)
+        End Function
+        Public Sub SetSuppressState(v As Boolean) Implements IZElement.SetSuppressState
+            Suppressed = v
+        End Sub
+        Public Sub SetDirtyFlag(f As eZDirtyFlag) Implements IZElement.SetDirtyFlag
+        End Sub
+        Public Sub Remove() Implements IZElement.Remove
+            If ParentElement IsNot Nothing Then ParentElement.Children.Remove(Me)
+            Doc.ById.Remove(Id) : Doc.Selection.Remove(Me)
+        End Sub
+        Public Sub RemoveEx(flag As Boolean) Implements IZElement.RemoveEx
+            Remove()
+        End Sub
+
+        ' ---- IZPart / IZAssembly (BOM fields) ----
+        Public Property BOMPartNumber As String = "" Implements IZPart.BOMPartNumber, IZAssembly.BOMPartNumber
+        Public Property BOMDescription As String = "" Implements IZPart.BOMDescription, IZAssembly.BOMDescription
+        Public Property IncludedInBOM As Boolean = True Implements IZPart.IncludedInBOM, IZAssembly.IncludedInBOM
+        Public Property IsHidden As Boolean Implements IZPart.IsHidden, IZAssembly.IsHidden
+        Public Property FacetSurfaceSmoothness As Integer Implements IZPart.FacetSurfaceSmoothness
+        Public Property ExpandedInBOM As Boolean
+        Private Sub UpdatePart() Implements IZPart.Update, IZAssembly.Update
+        End Sub
+        Public Sub Regenerate() Implements IZPart.Regenerate
+        End Sub
+        Public Sub RegenerateParts(flag As Boolean) Implements IZAssembly.RegenerateParts
+        End Sub
+        Public Sub SaveAs(fileName As String, linkToScene As Boolean) Implements IZPart.SaveAs, IZAssembly.SaveAs
+            Doc.App.FilesWritten.Add(fileName)
+            If linkToScene Then ExternalLink = fileName
+        End Sub
+        Public Sub Export(fileName As String, eType As Object) Implements IZPart.Export, IZAssembly.Export
+            Doc.App.FilesWritten.Add(fileName)
+        End Sub
+        Public Function GetExternallyLinkedInfo(flag As Boolean) As String Implements IZPart.GetExternallyLinkedInfo, IZAssembly.GetExternallyLinkedInfo
+            Return If(ExternalLink, "")
+        End Function
+        Public Function GetBody(Optional flag As Boolean = True) As IZBody Implements IZPart.GetBody
+            Return Nothing
+        End Function
+        Private Sub CheckInterferenceTyped(other As IZElement, ByRef interfere As Boolean, ByRef arr As Object) Implements IZPart.CheckInterference
+            interfere = Page.Overlap(Me, CType(other, Element))
+        End Sub
+        Private ReadOnly Property TypedSurfaceFinish As IZSurfaceFinish Implements IZPart.SurfaceFinish
+            Get
+                Return Nothing
+            End Get
+        End Property
+        Public Function AddChild(e As IZElement) As IZElement Implements IZAssembly.AddChild
+            Dim c = CType(e, Element)
+            If c.ParentElement IsNot Nothing Then c.ParentElement.Children.Remove(c)
+            c.ParentElement = Me : Children.Add(c)
+            Return c
+        End Function
+        Public Function AddChildFromExternalFile(fileName As String, asLinked As Boolean) As IZElement Implements IZAssembly.AddChildFromExternalFile
+            Dim c = Doc.AddElement(Me, eZElementType.Z_ELEMENT_PART, IO.Path.GetFileNameWithoutExtension(fileName))
+            c.ExternalLink = fileName
+            Return c
+        End Function
+        Public Sub Disassemble() Implements IZAssembly.Disassemble
+            For Each c In Children.ToList()
+                AddChildTo(ParentElement, c)
+            Next
+        End Sub
+        Private Shared Sub AddChildTo(p As Element, c As Element)
+            p.AddChild(c)
+        End Sub
+        Public Sub SetExpansionStateInBOM(expand As Boolean, flag As Boolean) Implements IZAssembly.SetExpansionStateInBOM
+            ExpandedInBOM = expand
+        End Sub
+        Public ReadOnly Property IsFolded As Boolean Implements IZSheetMetalPart.IsFolded
+            Get
+                Return True
+            End Get
+        End Property
+
+        ' ---- IZPartProperty (materials / mass density) ----
+        Public Property MassDensity As Double = 7850 Implements IZPartProperty.MassDensity
+        Public Sub GetMassProperties(density As Double, useLocal As Boolean, accuracy As Double, ByRef achieved As Double, ByRef mass As Double, ByRef center As Object, ByRef moments As Object) Implements IZPartProperty.GetMassProperties
+            achieved = accuracy
+            Dim b = Extents()
+            mass = density * (b(3) - b(0)) * (b(4) - b(1)) * (b(5) - b(2))
+            center = New Double() {(b(0) + b(3)) / 2, (b(1) + b(4)) / 2, (b(2) + b(5)) / 2}
+            moments = New Double() {0, 0, 0}
+        End Sub
+        Public Sub GetMaterialName(ByRef name As String, ByRef onlyThisPart As Boolean) Implements IZPartProperty.GetMaterialName
+            name = MaterialName : onlyThisPart = False
+        End Sub
+        Public Sub SetMaterialName(name As String, onlyThisPart As Boolean) Implements IZPartProperty.SetMaterialName
+            MaterialName = name
+        End Sub
+
+        ' ---- IZSceneElement (transforms, parameters, copies) ----
+        Public ReadOnly Property ParameterMgr As IZParameterMgr Implements IZSceneElement.ParameterMgr
+            Get
+                Return Me
+            End Get
+        End Property
+        Public Function GetTransformToParent() As ZMathMatrix Implements IZSceneElement.GetTransformToParent
+            Return Transform.Copy()
+        End Function
+        Public Function GetPositionTransform() As ZMathMatrix Implements IZSceneElement.GetPositionTransform
+            Return Transform.Copy()
+        End Function
+        Public Function GetTransformToGlobal() As ZMathMatrix Implements IZSceneElement.GetTransformToGlobal
+            Dim m = CType(Transform.Copy(), MathMatrix)
+            Dim p = ParentElement
+            While p IsNot Nothing
+                m.MultiplyBy(p.Transform) : p = p.ParentElement
+            End While
+            Return m
+        End Function
+        Public Sub SetTransformToParent(m As IZMathMatrix) Implements IZSceneElement.SetTransformToParent, IZSceneElement.SetPositionTransform
+            Transform = New MathMatrix(m.Data)
+        End Sub
+        Public Sub SetAnchorTransform(m As IZMathMatrix) Implements IZSceneElement.SetAnchorTransform
+            Anchor = New MathMatrix(m.Data)
+        End Sub
+        Public Anchor As New MathMatrix()
+        Public Function CreateCopies(n As Integer, m As IZMathMatrix) As Object Implements IZSceneElement.CreateCopies
+            Dim r As New List(Of IZElement)
+            Dim t = CType(Transform.Copy(), MathMatrix)
+            For i = 1 To n
+                t.MultiplyBy(m)
+                Dim c = Doc.AddElement(ParentElement, Kind, Name)
+                c.Transform = CType(t.Copy(), MathMatrix)
+                r.Add(c)
+            Next
+            Return r.ToArray()
+        End Function
+        Public Function CreateLinks(n As Integer, m As IZMathMatrix) As Object Implements IZSceneElement.CreateLinks
+            Return CreateCopies(n, m)
+        End Function
+        Public Function GetInternallyLinkedElements() As Object Implements IZSceneElement.GetInternallyLinkedElements
+            Return New IZElement() {}
+        End Function
+        Public Sub Unlink() Implements IZSceneElement.Unlink
+        End Sub
+
+        ' ---- parameters (IZParameterMgr) ----
+        Private ReadOnly Property ParamCount As Integer Implements IZParameterMgr.Count
+            Get
+                Return Parameters.Count
+            End Get
+        End Property
+        Public Function GetParameter(i As Integer) As ZParameter Implements IZParameterMgr.GetParameter
+            Return Parameters(i)
+        End Function
+        Public Function GetParameterByName(name As String) As ZParameter Implements IZParameterMgr.GetParameterByName
+            Return Parameters.FirstOrDefault(Function(p) String.Equals(p.Name, name, StringComparison.OrdinalIgnoreCase))
+        End Function
+
+        ' ---- extension objects ----
+        Public Function AddExtensionObject(clsid As String, sharedLinks As Boolean) As Object Implements IZExtensibility.AddExtensionObject
+            If Not Extensions.ContainsKey(clsid) Then Extensions(clsid) = HostTypes.Create(clsid)
+            Return Extensions(clsid)
+        End Function
+        Public Sub RemoveExtensionObject(clsid As String, sharedLinks As Boolean) Implements IZExtensibility.RemoveExtensionObject
+            Extensions.Remove(clsid)
+        End Sub
+        Public Function GetExtensionObject(clsid As String, sharedLinks As Boolean) As Object Implements IZExtensibility.GetExtensionObject
+            Dim o As Object = Nothing
+            Extensions.TryGetValue(clsid, o)
+            Return o
+        End Function
+
+        ' ---- attributes (ZAttributeMgr) ----
+        Public Function CreateAttributeSet(name As String) As IZAttributeSet Implements IZAttributeMgr.CreateAttributeSet
+            Dim s As New AttributeSet(name)
+            AttributeSets.Add(s) : Return s
+        End Function
+        Public Function GetAttributeSet(name As String) As IZAttributeSet Implements IZAttributeMgr.GetAttributeSet
+            Return AttributeSets.FirstOrDefault(Function(s) s.SetName = name)
+        End Function
+        Public Sub RemoveAttributeSet(name As String) Implements IZAttributeMgr.RemoveAttributeSet
+            AttributeSets.RemoveAll(Function(s) s.SetName = name)
+        End Sub
+
+        ' ---- connectors (IZConnectorMgr) ----
+        Public Function GetConnectorsCount() As Integer Implements IZConnectorMgr.GetConnectorsCount
+            Return Connectors.Count
+        End Function
+        Public Function GetConnectorIdByIndex(i As Integer) As Integer Implements IZConnectorMgr.GetConnectorIdByIndex
+            Return i + 1
+        End Function
+        Public Function GetConnectorName(cid As Integer) As String Implements IZConnectorMgr.GetConnectorName
+            Return Connectors(cid - 1).Key
+        End Function
+        Public Function GetConnectorNameByIndex(i As Integer) As String Implements IZConnectorMgr.GetConnectorNameByIndex
+            Return Connectors(i).Key
+        End Function
+        Public Function CreateConnector(eType As eZConnectorType, name As String, m As IZMathMatrix) As Integer Implements IZConnectorMgr.CreateConnector
+            Connectors.Add(New KeyValuePair(Of String, MathMatrix)(name, New MathMatrix(m.Data)))
+            Return Connectors.Count
+        End Function
+        Public Function GetConnectorTransform(cid As Integer) As ZMathMatrix Implements IZConnectorMgr.GetConnectorTransform
+            Return Connectors(cid - 1).Value.Copy()
+        End Function
+        Public Function GetConnectorTransformByIndex(i As Integer) As ZMathMatrix Implements IZConnectorMgr.GetConnectorTransformByIndex
+            Return Connectors(i).Value.Copy()
+        End Function
+        Public Sub SetConnectorTransform(cid As Integer, m As IZMathMatrix) Implements IZConnectorMgr.SetConnectorTransform
+            SetConnectorTransformByIndex(cid - 1, m)
+        End Sub
+        Public Sub SetConnectorTransformByIndex(i As Integer, m As IZMathMatrix) Implements IZConnectorMgr.SetConnectorTransformByIndex
+            Connectors(i) = New KeyValuePair(Of String, MathMatrix)(Connectors(i).Key, New MathMatrix(m.Data))
+        End Sub
+        Public Function GetConnectorPosition(cid As Integer) As ZMathPoint Implements IZConnectorMgr.GetConnectorPosition
+            Dim m = Connectors(cid - 1).Value
+            Return New MathPoint(m.M(12), m.M(13), m.M(14))
+        End Function
+        Public Sub RemoveConnectorByIndex(i As Integer) Implements IZConnectorMgr.RemoveConnectorByIndex
+            Connectors.RemoveAt(i)
+        End Sub
+        Public Sub AttachToConnector(cid As Integer, e As IZElement) Implements IZConnectorMgr.AttachToConnector
+            Dim c = CType(e, Element)
+            c.Transform = CType(Connectors(cid - 1).Value.Copy(), MathMatrix)
+        End Sub
+    End Class
+
+    ''' <summary>Custom properties: ordered name/value pairs.</summary>
+    Public Class CustomPropMgr
+        Implements ZCustomPropMgr
+        Public ReadOnly Items As New List(Of KeyValuePair(Of String, Object))
+        Public Sub GetAt(i As Integer, ByRef name As String, ByRef value As Object) Implements IZCustomPropMgr.GetAt
+            name = Items(i).Key : value = Items(i).Value
+        End Sub
+        Public Function GetValueByName(name As String) As Object Implements IZCustomPropMgr.GetValueByName
+            Dim i = Items.FindIndex(Function(p) p.Key = name)
+            Return If(i < 0, Nothing, Items(i).Value)
+        End Function
+        Public Sub AddCustomProp(name As String, value As Object, replace As Boolean) Implements IZCustomPropMgr.AddCustomProp
+            Dim i = Items.FindIndex(Function(p) p.Key = name)
+            If i >= 0 Then
+                If replace Then Items(i) = New KeyValuePair(Of String, Object)(name, value)
+            Else
+                Items.Add(New KeyValuePair(Of String, Object)(name, value))
+            End If
+        End Sub
+        Public ReadOnly Property Count As Integer Implements IZCustomPropMgr.Count
+            Get
+                Return Items.Count
+            End Get
+        End Property
+        Public Sub RemoveAt(i As Integer) Implements IZCustomPropMgr.RemoveAt
+            Items.RemoveAt(i)
+        End Sub
+    End Class
+
+    ''' <summary>A named attribute set; Item/ByIndex are 1-based like the host's collections.</summary>
+    Public Class AttributeSet
+        Implements IZAttributeSet
+        Public ReadOnly SetName As String
+        Public ReadOnly Items As New List(Of Attribute)
+        Public Sub New(name As String)
+            SetName = name
+        End Sub
+        Public Sub Add(name As String, value As Object, isSet As Boolean) Implements IZAttributeSet.Add
+            Delete(name)
+            Items.Add(New Attribute(name, value, If(isSet, New AttributeSet(name), Nothing)))
+        End Sub
+        Public Sub Delete(name As String) Implements IZAttributeSet.Delete
+            Items.RemoveAll(Function(a) a.AttributeName = name)
+        End Sub
+        Public Function Item(index As Object) As ZAttribute Implements IZAttributeSet.Item
+            If TypeOf index Is String Then Return ByName(CStr(index))
+            Return ByIndex(CInt(index))
+        End Function
+        Public ReadOnly Property Count As Integer Implements IZAttributeSet.Count
+            Get
+                Return Items.Count
+            End Get
+        End Property
+        Public ReadOnly Property ByName(name As String) As ZAttribute Implements IZAttributeSet.ByName
+            Get
+                Return Items.FirstOrDefault(Function(a) a.AttributeName = name)
+            End Get
+        End Property
+        Default Public ReadOnly Property ByIndex(i As Integer) As ZAttribute Implements IZAttributeSet.ByIndex
+            Get
+                Return Items(i - 1)
+            End Get
+        End Property
+    End Class
+
+    Public Class Attribute
+        Implements ZAttribute
+        Public ReadOnly Property AttributeName As String Implements IZAttribute.AttributeName
+        Public Property AttributeValue As Object Implements IZAttribute.AttributeValue
+        Public ReadOnly Property AttributeSet As IZAttributeSet Implements IZAttribute.AttributeSet
+        Public Sub New(name As String, value As Object, subSet As AttributeSet)
+            AttributeName = name : AttributeValue = value : AttributeSet = subSet
+        End Sub
+    End Class
+
+    Public Class Parameter
+        Implements ZParameter
+        Public Sub New(name As String, kind As eZParamType, value As Double, Optional expression As String = "")
+            Me.Name = name : Me.Type = kind : Me.Value = value : Me.Expression = expression
+        End Sub
+        Public ReadOnly Property Name As String Implements IZParameter.Name
+        Public ReadOnly Property Type As eZParamType Implements IZParameter.Type
+        Public Property Expression As String Implements IZParameter.Expression
+        Public Property Value As Double Implements IZParameter.Value
+    End Class
+
+End Namespace

@@ -1,0 +1,368 @@
+' CAD host stand-in: the late-bound scene object model (shapes, components, variables, profiles, page,
+' drag-drop hook). Enum values are DordaTra's tri* numbers (triSizeBox=1, triPosition=4, triProfile=15 ...).
+Imports interop.ICApiIronCAD
+
+Namespace IronCADStandIn
+
+    ''' <summary>A shape or a component: typed component lists, variable slots, profile segments, child shapes.</summary>
+    Public Class Node
+        Public ReadOnly Owner As Node
+        ''' <summary>Shape type (EyeShapeTypes) for a shape, component type (EyeShapeComponentTypes) for a component.</summary>
+        Public Property Type As Integer
+        Public ReadOnly ComponentLists As New SortedDictionary(Of Integer, ItemList)
+        Public ReadOnly Variables As New SortedDictionary(Of String, VariableSlot)
+        Public ReadOnly Segments As New List(Of String)
+        Public ReadOnly Points As New List(Of Double())
+        Private m_profile As Node
+        Public Property ClassID As String
+
+        Public Sub New(owner As Node, type As Integer)
+            Me.Owner = owner : Me.Type = type
+        End Sub
+
+        Public Function Components(ByVal type As Integer) As ItemList
+            If Not ComponentLists.ContainsKey(type) Then ComponentLists(type) = New ItemList(Me, type, True)
+            Return ComponentLists(type)
+        End Function
+        Public Function Variable(ByVal kind As Integer, Optional ByVal index As Integer = 0) As VariableSlot
+            Dim k = kind & ":" & index
+            If Not Variables.ContainsKey(k) Then Variables(k) = New VariableSlot()
+            Return Variables(k)
+        End Function
+        Public ReadOnly Property Profile As Node
+            Get
+                If m_profile Is Nothing Then m_profile = New Node(Me, 15)
+                Return m_profile
+            End Get
+        End Property
+        Public Function Shapes(ByVal type As Integer) As ItemList
+            Return New ItemList(Me, type, False)
+        End Function
+        Friend ReadOnly Property OwnerElement As Element
+            Get
+                Dim n = Me
+                While n IsNot Nothing AndAlso Not TypeOf n Is Element
+                    n = n.Owner
+                End While
+                Return CType(n, Element)
+            End Get
+        End Property
+
+        ' ---- profile / path segments ----
+        Public Sub SetStartPoint(x As Double, y As Double)
+            Segments.Add(String.Format("Start({0},{1})", x, y)) : Points.Add({x, y})
+        End Sub
+        Public Sub AddLineTo(x As Double, y As Double)
+            Segments.Add(String.Format("Line({0},{1})", x, y)) : Points.Add({x, y})
+        End Sub
+        Public Sub AddArcTo(x As Double, y As Double, Optional bulge As Double = 0)
+            Segments.Add(String.Format("Arc({0},{1},{2})", x, y, bulge)) : Points.Add({x, y})
+        End Sub
+        Public Sub AddEllipse(x As Double, y As Double, r As Double, Optional r2 As Object = Nothing)
+            Segments.Add(String.Format("Ellipse({0},{1},{2})", x, y, r)) : Points.Add({x - r, y - If(r2, r)}) : Points.Add({x + r, y + If(r2, r)})
+        End Sub
+        Public Sub AddFilletAt(index As Integer, radius As Double)
+            Segments.Add(String.Format("Fillet({0},{1})", index, radius))
+        End Sub
+
+        Public Overridable Sub Update()
+        End Sub
+    End Class
+
+    ''' <summary>A 1-based host collection (components of one type, shapes, selections): Item/Add/Count/Remove.</summary>
+    Public Class ItemList
+        Implements IEnumerable
+        Private ReadOnly m_owner As Node
+        Private ReadOnly m_type As Integer
+        Private ReadOnly m_components As Boolean
+        Public ReadOnly Items As New List(Of Object)
+        Public Sub New(owner As Node, type As Integer, components As Boolean)
+            m_owner = owner : m_type = type : m_components = components
+        End Sub
+        Public Sub New(items As IEnumerable(Of Object))
+            Me.Items.AddRange(items)
+        End Sub
+        Private Function Current() As List(Of Object)
+            If m_components OrElse m_owner Is Nothing Then Return Items
+            Dim e = m_owner.OwnerElement
+            Return e.Children.Where(Function(c) m_type = 0 OrElse c.Type = m_type).Cast(Of Object).ToList()
+        End Function
+        Default Public ReadOnly Property Item(index As Object) As Object
+            Get
+                Dim i = CInt(index)
+                Dim l = Current()
+                If m_components Then
+                    While l.Count < i
+                        l.Add(New Node(m_owner, m_type))
+                    End While
+                End If
+                Return If(i >= 1 AndAlso i <= l.Count, l(i - 1), Nothing)
+            End Get
+        End Property
+        Public ReadOnly Property Count As Integer
+            Get
+                Return Current().Count
+            End Get
+        End Property
+        Public Function Add(Optional arg As Object = Nothing) As Object
+            If m_components Then
+                Dim n As New Node(m_owner, m_type)
+                If arg IsNot Nothing Then n.ClassID = CStr(arg)
+                Items.Add(n) : Return n
+            End If
+            Dim p = m_owner.OwnerElement
+            Return p.Doc.AddShape(p, m_type, If(arg Is Nothing, "Shape", CStr(arg)))
+        End Function
+        Public Sub Remove(item As Object)
+            If TypeOf item Is Element Then
+                CType(item, Element).Remove()
+            ElseIf TypeOf item Is Integer OrElse TypeOf item Is Short OrElse TypeOf item Is Long Then
+                Items.RemoveAt(CInt(item) - 1)
+            Else
+                Items.Remove(item)
+            End If
+        End Sub
+        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+            Return Current().GetEnumerator()
+        End Function
+    End Class
+
+    ''' <summary>A variable slot that keeps what is written.</summary>
+    Public Class VariableSlot
+        Public Property Value As Object
+        Public Property Expression As String = ""
+        Public Property Lock As Boolean
+        Public Overrides Function ToString() As String
+            Return If(Expression <> "", Expression, CStr(If(Value, "")))
+        End Function
+    End Class
+
+    Partial Public Class Element
+        ' ---- late-bound shape view ----
+        Public ReadOnly Property TSID As Integer
+            Get
+                Return If(ParentElement Is Nothing, 0, Id)
+            End Get
+        End Property
+        Public ReadOnly Property SystemID As Integer
+            Get
+                Return TSID
+            End Get
+        End Property
+        Public ReadOnly Property InstanceShape As Element
+            Get
+                Return Me
+            End Get
+        End Property
+        Public ReadOnly Property ChildShapes As ItemList
+            Get
+                Return New ItemList(Children.Cast(Of Object))
+            End Get
+        End Property
+        Public ReadOnly Property Links As ItemList
+            Get
+                Return New ItemList(New List(Of Object))
+            End Get
+        End Property
+        Public ReadOnly Property Page As Page
+            Get
+                Return Doc.Page
+            End Get
+        End Property
+        Public ReadOnly Property Parent As Element
+            Get
+                Return ParentElement
+            End Get
+        End Property
+        ''' <summary>Surface finish of the shape (late-bound: SurfaceColor, Transparency ... kept as written).</summary>
+        Public ReadOnly Property SurfaceFinish As Node
+            Get
+                Return Components(7).Item(1)
+            End Get
+        End Property
+        ''' <summary>Plain box extents [minX,minY,minZ,maxX,maxY,maxZ] in the shape's own frame, set by the host.</summary>
+        Public Box As Double() = {0, 0, 0, 0, 0, 0}
+        Public Sub ResetSizeBox()
+        End Sub
+        ''' <summary>Global axis-aligned extents: Box moved by the element's and its parents' translations.</summary>
+        Public Function Extents() As Double()
+            Dim m = CType(GetTransformToGlobal(), MathMatrix)
+            Dim dx = m.M(12), dy = m.M(13), dz = m.M(14)
+            Return {Box(0) + dx, Box(1) + dy, Box(2) + dz, Box(3) + dx, Box(4) + dy, Box(5) + dz}
+        End Function
+    End Class
+
+    Partial Public Class SceneDoc
+        ''' <summary>Creates a shape (element) of the given EyeShapeTypes value under parent.</summary>
+        Public Function AddShape(parent As Element, shapeType As Integer, name As String) As Element
+            Dim e = AddElement(parent, eZElementType.Z_ELEMENT_PART, name)
+            e.Type = shapeType
+            Return e
+        End Function
+    End Class
+
+    ''' <summary>The late-bound page of a scene: selection, update, interference.</summary>
+    Public Class Page
+        Public ReadOnly Doc As SceneDoc
+        Public Property UpdateCount As Integer
+        Public Sub New(doc As SceneDoc)
+            Me.Doc = doc
+        End Sub
+        Public ReadOnly Property Shape As Element
+            Get
+                Return Doc.Root
+            End Get
+        End Property
+        Public ReadOnly Property Application As StandInApp
+            Get
+                Return Doc.App
+            End Get
+        End Property
+        Public Function SelectedItems(Optional type As Integer = 0) As ItemList
+            Return New ItemList(Doc.Selection.Cast(Of Object))
+        End Function
+        ''' <summary>Selects a shape or a path of names joined by vbCr; action 1 adds, 2 removes, other values replace.</summary>
+        Public Sub SelectItem(item As Object, Optional action As Integer = 0)
+            Dim e = TryCast(item, Element)
+            If e Is Nothing AndAlso TypeOf item Is String Then e = FindPath(CStr(item))
+            If e Is Nothing Then Return
+            If action = 2 Then Doc.Selection.Remove(e) : Return
+            If action <> 1 Then Doc.Selection.Clear()
+            If Not Doc.Selection.Contains(e) Then Doc.Selection.Add(e)
+        End Sub
+        Public Function FindPath(path As String) As Element
+            Dim cur = Doc.Root
+            For Each n In path.Split(ChrW(13))
+                cur = cur.Children.FirstOrDefault(Function(c) c.Name = n)
+                If cur Is Nothing Then Return Nothing
+            Next
+            Return cur
+        End Function
+        Public Sub ClearSelectedItems()
+            Doc.Selection.Clear()
+        End Sub
+        Public Sub Update()
+            UpdateCount += 1
+        End Sub
+        ''' <summary>True when the two shapes' extents overlap.</summary>
+        Public Function CheckInterference(a As Object, b As Object) As Boolean
+            Return Overlap(CType(a, Element), CType(b, Element))
+        End Function
+        Friend Shared Function Overlap(a As Element, b As Element) As Boolean
+            Dim x = a.Extents(), y = b.Extents()
+            For i = 0 To 2
+                If x(i) >= y(i + 3) OrElse y(i) >= x(i + 3) Then Return False
+            Next
+            Return True
+        End Function
+    End Class
+
+    ''' <summary>What the user dropped on: nothing, a face or an edge of a shape.</summary>
+    Public Class HitElement
+        Public Property Shape As Element
+        ''' <summary>EyeGeometryTypes value (triSurfacePlane=1, triSurfaceCylinder=2, triCurveCircle=11 ...).</summary>
+        Public Property GeometryType As Integer
+        Public Property MajorRadius As Double
+        Public Property PointX As Double
+        Public Property PointY As Double
+        Public Property PointZ As Double
+        Public Property DirectionX As Double
+        Public Property DirectionY As Double
+        Public Property DirectionZ As Double = 1
+        Public Property NormalX As Double
+        Public Property NormalY As Double
+        Public Property NormalZ As Double = 1
+        Public Property PickPointX As Double
+        Public Property PickPointY As Double
+        Public Property PickPointZ As Double
+        Public Function Part(Optional topLevel As Boolean = True) As Element
+            Return Shape
+        End Function
+    End Class
+
+    ''' <summary>The drag-drop hook a catalogue drop hands to OnDragDrop.../DropHook.</summary>
+    Public Class DragDropHook
+        Public ReadOnly App As StandInApp
+        ''' <summary>EyeHitElementTypes value: 0 none, 2 edge, 3 face.</summary>
+        Public Property HitElementType As Integer
+        Private ReadOnly m_hit As HitElement
+        Public Property RightButtonDown As Boolean
+        Public Property HitPoint As Double() = {0, 0, 0}
+        Public Property HitNormal As Double() = {0, 0, 1}
+        ''' <summary>The shape the dropped item lands in (the hit shape's parent, or the scene).</summary>
+        Public Property FastenerParent As Element
+        Public ReadOnly ShapePath As ItemList
+
+        Public Sub New(app As StandInApp, hit As HitElement, hitType As Integer)
+            Me.App = app : m_hit = hit : HitElementType = hitType
+            Dim path As New List(Of Object)
+            If hit IsNot Nothing AndAlso hit.Shape IsNot Nothing Then
+                Dim e = hit.Shape
+                While e IsNot Nothing AndAlso e.ParentElement IsNot Nothing
+                    path.Insert(0, e) : e = e.ParentElement
+                End While
+                HitPoint = {hit.PickPointX, hit.PickPointY, hit.PickPointZ}
+                HitNormal = {hit.NormalX, hit.NormalY, hit.NormalZ}
+                FastenerParent = hit.Shape.ParentElement
+            End If
+            ShapePath = New ItemList(path)
+        End Sub
+        Public ReadOnly Property HitElement As HitElement
+            Get
+                Return m_hit
+            End Get
+        End Property
+        Public ReadOnly Property Application As StandInApp
+            Get
+                Return App
+            End Get
+        End Property
+        Public ReadOnly Property Page As Page
+            Get
+                Return App.ActiveScene.Page
+            End Get
+        End Property
+        Public ReadOnly Property hwnd As Integer
+            Get
+                Return 0
+            End Get
+        End Property
+        Public ReadOnly Property HitPointX(Optional level As Integer = 0) As Double
+            Get
+                Return HitPoint(0)
+            End Get
+        End Property
+        Public ReadOnly Property HitPointY(Optional level As Integer = 0) As Double
+            Get
+                Return HitPoint(1)
+            End Get
+        End Property
+        Public ReadOnly Property HitPointZ(Optional level As Integer = 0) As Double
+            Get
+                Return HitPoint(2)
+            End Get
+        End Property
+        Public ReadOnly Property HitNormalX(Optional level As Integer = 0) As Double
+            Get
+                Return HitNormal(0)
+            End Get
+        End Property
+        Public ReadOnly Property HitNormalY(Optional level As Integer = 0) As Double
+            Get
+                Return HitNormal(1)
+            End Get
+        End Property
+        Public ReadOnly Property HitNormalZ(Optional level As Integer = 0) As Double
+            Get
+                Return HitNormal(2)
+            End Get
+        End Property
+        ''' <summary>Returns the shape the drop lands in and its global matrix as 16 doubles.</summary>
+        Public Function GetFastenerParent(ByRef matrix As Object) As Element
+            Dim p = If(FastenerParent, App.ActiveScene.Root)
+            matrix = CType(p.GetTransformToGlobal(), MathMatrix).M.Clone()
+            Return If(p.ParentElement Is Nothing, Nothing, p)
+        End Function
+    End Class
+
+End Namespace

@@ -1,0 +1,288 @@
+' CAD host stand-in: one in-memory scene document (typed IZSceneDoc ... and the late-bound Page).
+Imports interop.ICApiIronCAD
+
+Namespace IronCADStandIn
+
+    Partial Public Class SceneDoc
+        Implements IZDoc, IZSceneDoc, IZSceneDocUtility, IZSceneDocProperty, IZDrawingDoc, ZSelectionMgr, IZConfigurationMgr
+
+        Public ReadOnly App As StandInApp
+        Public Property Name As String Implements IZDoc.Name
+        Public Property FullPath As String
+        Public Property DocType As eZDocType = eZDocType.Z_SCENE
+        Public Property Modified As Boolean
+        ''' <summary>The scene's root (the top element; late-bound: Page.Shape).</summary>
+        Public ReadOnly Root As Element
+        Public ReadOnly Page As Page
+        Public ReadOnly Selection As New List(Of Element)
+        Friend ReadOnly ById As New Dictionary(Of Integer, Element)
+        Friend NextId As Integer = 1
+        Private m_walk As Integer
+        Public Property LengthUnit As eZLengthUnit = eZLengthUnit.eZLengthUnit_mm Implements IZSceneDocProperty.LengthUnit
+        Public Property MassUnit As eZMassUnit = eZMassUnit.eZMassUnit_kg Implements IZSceneDocProperty.MassUnit
+        Public Property AngleUnit As eZAngleUnit = eZAngleUnit.eZAngleUnit_deg Implements IZSceneDocProperty.AngleUnit
+
+        Public Sub New(app As StandInApp, name As String)
+            Me.App = app : Me.Name = name
+            Root = New Element(Me, Nothing, eZElementType.Z_ELEMENT_ASSEMBLY, name)
+            Page = New Page(Me)
+        End Sub
+
+        ''' <summary>Adds a named part (IZElement/IZPart/IZPartProperty) under parent (the scene root when Nothing).</summary>
+        Public Function AddPart(name As String, Optional parent As Element = Nothing) As Element
+            Return AddElement(parent, eZElementType.Z_ELEMENT_PART, name)
+        End Function
+        ''' <summary>Adds a named assembly (IZElement/IZAssembly) under parent (the scene root when Nothing).</summary>
+        Public Function AddAssembly(name As String, Optional parent As Element = Nothing) As Element
+            Return AddElement(parent, eZElementType.Z_ELEMENT_ASSEMBLY, name)
+        End Function
+        ''' <summary>Adds an element under parent (the scene root when Nothing).</summary>
+        Public Function AddElement(parent As Element, kind As eZElementType, name As String) As Element
+            Return New Element(Me, If(parent, Root), kind, name)
+        End Function
+
+        Public Sub SetModifiedFlag(v As Boolean) Implements IZDoc.SetModifiedFlag
+            Modified = v
+        End Sub
+        Public Sub Close2(immediately As Boolean) Implements IZDoc.Close2
+            Close()
+        End Sub
+        Public Sub Close() Implements IZDoc.Close
+            App.Documents.Remove(Me)
+            If App.ActiveScene Is Me Then App.ActiveDoc = App.Documents.LastOrDefault()
+        End Sub
+        Public Sub Save() Implements IZDoc.Save
+            App.FilesWritten.Add(If(FullPath, Name))
+        End Sub
+        Public Sub SaveAs(fileName As String) Implements IZDoc.SaveAs
+            FullPath = fileName : App.FilesWritten.Add(fileName)
+        End Sub
+        Public ReadOnly Property PrintControl As IZPrintControl Implements IZDoc.PrintControl
+            Get
+                Return New PrintControl(Me)
+            End Get
+        End Property
+
+        ' ---- IZSceneDoc ----
+        Public ReadOnly Property SelectionMgr As ZSelectionMgr Implements IZSceneDoc.SelectionMgr
+            Get
+                Return Me
+            End Get
+        End Property
+        Public ReadOnly Property CameraMgr As IZCameraMgr Implements IZSceneDoc.CameraMgr
+            Get
+                Return Nothing
+            End Get
+        End Property
+        Public ReadOnly Property ConfigurationMgr As IZConfigurationMgr Implements IZSceneDoc.ConfigurationMgr
+            Get
+                Return Me
+            End Get
+        End Property
+        Public ReadOnly Property LightMgr As IZLightMgr Implements IZSceneDoc.LightMgr
+            Get
+                Return Nothing
+            End Get
+        End Property
+        Public ReadOnly Property WindowMgr As IZWindowMgr Implements IZSceneDoc.WindowMgr
+            Get
+                Return Nothing
+            End Get
+        End Property
+        Public Function CreateAssembly() As IZAssembly Implements IZSceneDoc.CreateAssembly
+            Return AddElement(Nothing, eZElementType.Z_ELEMENT_ASSEMBLY, "Assembly")
+        End Function
+        Public Function GetTopElement() As IZElement Implements IZSceneDoc.GetTopElement
+            Return Root
+        End Function
+        Public Function GetFirstChild() As IZElement Implements IZSceneDoc.GetFirstChild
+            m_walk = 0 : Return GetNextChild()
+        End Function
+        Public Function GetNextChild() As IZElement Implements IZSceneDoc.GetNextChild
+            If m_walk >= Root.Children.Count Then Return Nothing
+            m_walk += 1 : Return Root.Children(m_walk - 1)
+        End Function
+        Public Function ImportModel(fileName As String, linked As Boolean) As IZElement Implements IZSceneDoc.ImportModel
+            Dim e = AddElement(Nothing, eZElementType.Z_ELEMENT_PART, IO.Path.GetFileNameWithoutExtension(fileName))
+            e.ExternalLink = fileName
+            Return e
+        End Function
+        Public Sub ExportImage2(fileName As String, eFormat As eZImageFormat, w As Integer, h As Integer, flag As Boolean, extra As Object) Implements IZSceneDoc.ExportImage2
+            App.FilesWritten.Add(fileName)
+        End Sub
+        Public Sub ExportImageEx(fileName As String, eFormat As eZImageFormat, w As Integer, h As Integer, flag As Boolean, extra As Object) Implements IZSceneDoc.ExportImageEx
+            App.FilesWritten.Add(fileName)
+        End Sub
+        Public Function GetDirectLinksInfo() As Object Implements IZSceneDoc.GetDirectLinksInfo
+            Return Nothing
+        End Function
+        Public Sub Redraw() Implements IZSceneDoc.Redraw
+        End Sub
+        Public Sub Update() Implements IZSceneDoc.Update
+        End Sub
+
+        ' ---- IZSceneDocUtility ----
+        Public Function GetElementById(id As Integer) As IZElement Implements IZSceneDocUtility.GetElementById
+            Dim e As Element = Nothing
+            ById.TryGetValue(id, e)
+            Return e
+        End Function
+        Public Function RayTest(ctx As ZRayTestContext) As IZArray Implements IZSceneDocUtility.RayTest
+            Return New ZArrayList(New List(Of Object))
+        End Function
+
+        ' ---- selection ----
+        Public Function CreateInteractor() As CZInteractor Implements IZSelectionMgr.CreateInteractor
+            Return New Interactor()
+        End Function
+        Public Sub AddElementToSelection(e As IZElement, add As Boolean) Implements IZSelectionMgr.AddElementToSelection
+            If Not Selection.Contains(CType(e, Element)) Then Selection.Add(CType(e, Element))
+        End Sub
+        Public Sub RemoveAllFromSelection() Implements IZSelectionMgr.RemoveAllFromSelection
+            Selection.Clear()
+        End Sub
+        Public Function GetSelectedElements() As Object Implements IZSelectionMgr.GetSelectedElements
+            Return Selection.Cast(Of IZElement).ToArray()
+        End Function
+        Public Function GetSelectedElementsZArray() As ZArray Implements IZSelectionMgr.GetSelectedElementsZArray
+            Return New ZArrayList(Selection.Cast(Of Object).ToList())
+        End Function
+        Public ReadOnly Property SelectionsAvailable As Boolean Implements IZSelectionMgr.SelectionsAvailable
+            Get
+                Return Selection.Count > 0
+            End Get
+        End Property
+        Public Sub UnhideAllElements() Implements IZSelectionMgr.UnhideAllElements
+            For Each e In ById.Values
+                e.IsHidden = False
+            Next
+        End Sub
+
+        ' ---- configurations ----
+        Public ReadOnly Configurations As New List(Of Configuration)
+        Public ReadOnly Property ActiveConfiguration As ZConfiguration Implements IZConfigurationMgr.ActiveConfiguration
+            Get
+                Return Configurations.FirstOrDefault(Function(c) c.Active)
+            End Get
+        End Property
+        Public ReadOnly Property DefaultConfiguration As ZConfiguration Implements IZConfigurationMgr.DefaultConfiguration
+            Get
+                If Configurations.Count = 0 Then Configurations.Add(New Configuration(Me, "Default", 1))
+                Return Configurations(0)
+            End Get
+        End Property
+        Public Function CreateConfiguration(name As String, a As Boolean, b As Boolean, c As Boolean) As ZConfiguration Implements IZConfigurationMgr.CreateConfiguration
+            Dim cfg As New Configuration(Me, name, Configurations.Count + 1)
+            Configurations.Add(cfg) : Return cfg
+        End Function
+        Public Function GetConfigurationByName(name As String) As ZConfiguration Implements IZConfigurationMgr.GetConfigurationByName
+            Return Configurations.FirstOrDefault(Function(c) c.Name = name)
+        End Function
+        Public Sub RemoveConfiguration(id As Integer) Implements IZConfigurationMgr.Remove
+            Configurations.RemoveAll(Function(c) c.Id = id)
+        End Sub
+
+        ' ---- drawing (a scene has no sheets) ----
+        Public Function GetTDSheetsCount() As Integer Implements IZDrawingDoc.GetTDSheetsCount
+            Return 0
+        End Function
+        Public Function GetTDSheetsZArray() As ZArray Implements IZDrawingDoc.GetTDSheetsZArray
+            Return New ZArrayList(New List(Of Object))
+        End Function
+        Public Function GetTDSheets() As Object Implements IZDrawingDoc.GetTDSheets
+            Return New Object() {}
+        End Function
+        Public Function GetLinkedScenes() As Object Implements IZDrawingDoc.GetLinkedScenes
+            Return New Object() {}
+        End Function
+        Public Function GetLinkedScenesCount() As Integer Implements IZDrawingDoc.GetLinkedScenesCount
+            Return 0
+        End Function
+        Public ReadOnly Property ActiveSheet As IZTDSheet Implements IZDrawingDoc.ActiveSheet
+            Get
+                Return Nothing
+            End Get
+        End Property
+        Public ReadOnly Property TDExportControl As IZTDExportControl Implements IZDrawingDoc.TDExportControl
+            Get
+                Return Nothing
+            End Get
+        End Property
+        Public Sub UpdateAll() Implements IZDrawingDoc.UpdateAll
+        End Sub
+    End Class
+
+    Public Class Configuration
+        Implements ZConfiguration
+        Private ReadOnly m_doc As SceneDoc
+        Public ReadOnly Name As String
+        Public Property Active As Boolean
+        Public ReadOnly Property Id As Integer Implements IZConfiguration.Id
+        Public Sub New(doc As SceneDoc, name As String, id As Integer)
+            m_doc = doc : Me.Name = name : Me.Id = id
+        End Sub
+        Public Sub Activate(flag As Boolean) Implements IZConfiguration.Activate
+            For Each c In m_doc.Configurations
+                c.Active = c Is Me
+            Next
+        End Sub
+    End Class
+
+    Public Class Interactor
+        Implements CZInteractor
+        Public Property Running As Boolean
+        Public Sub Start() Implements IZInteractor.Start
+            Running = True
+        End Sub
+        Public Sub [Stop]() Implements IZInteractor.Stop
+            Running = False
+        End Sub
+    End Class
+
+    ''' <summary>A host array (ZArray): Count(ByRef n), Get(i, ByRef obj), 0-based.</summary>
+    Public Class ZArrayList
+        Implements ZArray
+        Public ReadOnly Items As List(Of Object)
+        Public Sub New(items As List(Of Object))
+            Me.Items = items
+        End Sub
+        Public Sub Count(ByRef n As Integer) Implements IZArray.Count
+            n = Items.Count
+        End Sub
+        Public Sub [Get](i As Integer, ByRef obj As Object) Implements IZArray.Get
+            obj = Items(i)
+        End Sub
+    End Class
+
+    ''' <summary>Printing records the request (the printed document counts as a written file).</summary>
+    Public Class PrintControl
+        Implements ZPrintControl
+        Private ReadOnly m_doc As SceneDoc
+        Public Sub New(doc As SceneDoc)
+            m_doc = doc
+        End Sub
+        Public Property Printer As Integer Implements IZPrintControl.Printer
+        Public Property Copies As Integer Implements IZPrintControl.Copies
+        Public Property PrintMethod As Integer Implements IZPrintControl.PrintMethod
+        Public Property PrintMode As Integer Implements IZPrintControl.PrintMode
+        Public Property PrintQuality As Integer Implements IZPrintControl.PrintQuality
+        Public Property PrintRangeString As String Implements IZPrintControl.PrintRangeString
+        Public Property PrintRangeType As eZPrintRange Implements IZPrintControl.PrintRangeType
+        Public Property ScaleToFitPage As Boolean Implements IZPrintControl.ScaleToFitPage
+        Public Property FittedPagePrint As Boolean Implements IZPrintControl.FittedPagePrint
+        Public Property UseZeroWidthLines As Boolean Implements IZPrintControl.UseZeroWidthLines
+        Public Sub PrintDocument() Implements IZPrintControl.PrintDocument
+            m_doc.App.FilesWritten.Add("print:" & m_doc.Name)
+        End Sub
+        Public Function GetAvailablePrintersZArray() As ZArray Implements IZPrintControl.GetAvailablePrintersZArray
+            Return New ZArrayList(New List(Of Object))
+        End Function
+        Public Function GetAvailablePrintersCount() As Integer Implements IZPrintControl.GetAvailablePrintersCount
+            Return 0
+        End Function
+        Public Function GetAvailablePrinters() As Object Implements IZPrintControl.GetAvailablePrinters
+            Return New Object() {}
+        End Function
+    End Class
+
+End Namespace
