@@ -54,7 +54,7 @@ Module IPROInstallation
                 Try
                     strICListSP = getSalesPointInstalled()
                     If Not strICListSP Is Nothing Then
-                        removeIronPRO(strICListSP, 1)
+                        removeIronPRO(strICListSP, 2)
                     End If
                 Catch ex As Exception
                 End Try
@@ -311,7 +311,7 @@ Module IPROInstallation
 
 
         iRet = 0
-
+        Return iRet
     End Function
 
     '=====================================
@@ -894,7 +894,7 @@ Module IPROInstallation
                         regKey.SetValue("Cat0002", strAppFolder & "IronPRO_XT Tools.icc", RegistryValueKind.String)
                         regKey.SetValue("Cat0003", strAppFolder & "IronPRO_XT Utils.icc", RegistryValueKind.String)
                         regKey.SetValue("Cat0004", strAppFolder & "IronPRO_XT Arch.icc", RegistryValueKind.String)
-                        Dim iCount As Integer = 4
+                        Dim iCount As Integer = 5
                         FileInfoArr = DirInfo.GetFiles("*.icc")
                         For j As Integer = 0 To FileInfoArr.Length - 1
                             If Not FileInfoArr(j).Name = "IronPRO_XT Mech.icc" And _
@@ -961,7 +961,7 @@ Module IPROInstallation
                         regKey.SetValue("Cat0003", strAppFolder & "IC-Dodatki.icc", RegistryValueKind.String)
                         regKey.SetValue("Cat0004", strAppFolder & "IC-Architektura.icc", RegistryValueKind.String)
 
-                        Dim iCount As Integer = 4
+                        Dim iCount As Integer = 5
                         FileInfoArr = DirInfo.GetFiles("*.icc")
                         For j As Integer = 0 To FileInfoArr.Length - 1
                             If Not FileInfoArr(j).Name = "IC-Mechanika.icc" And _
@@ -1027,7 +1027,7 @@ Module IPROInstallation
                         regKey.SetValue("Cat0002", strAppFolder & "ICMech Tools.icc", RegistryValueKind.String)
                         regKey.SetValue("Cat0003", strAppFolder & "ICMech Utils.icc", RegistryValueKind.String)
                         regKey.SetValue("Cat0004", strAppFolder & "ICMech Arch.icc", RegistryValueKind.String)
-                        Dim iCount As Integer = 4
+                        Dim iCount As Integer = 5
                         FileInfoArr = DirInfo.GetFiles("*.icc")
                         For j As Integer = 0 To FileInfoArr.Length - 1
                             If Not FileInfoArr(j).Name = "ICMech Mech.icc" And _
@@ -1957,7 +1957,7 @@ Module IPROInstallation
             If Not regCurrentUser Is Nothing Then
                 Dim strKeyNames() As String = regCurrentUser.GetSubKeyNames
                 For i As Integer = 0 To strKeyNames.Length - 1
-                    If strKeyNames(i).StartsWith("IronPRO") Then
+                    If strKeyNames(i).ToUpper.StartsWith("IRONPRO") Then
                         Try
                             regCurrentUser.DeleteSubKeyTree(strKeyNames(i))
                         Catch ex As Exception

@@ -1,0 +1,110 @@
+Imports Microsoft.Win32
+Imports Xunit
+
+<CollectionDefinition("Part021", DisableParallelization:=True)>
+Public Class Part021Collection
+End Class
+
+''' <summary>The jobs of the installer exe (021): install on the chosen host version, uninstall, clear settings.</summary>
+<Collection("Part021")>
+Public Class Part021_Tests
+    Implements IDisposable
+
+    Private Const NUS As String = "Software\IronCAD\New User Settings\"
+    Private Const CLSID As String = "CLSID\{407D716D-C16F-4FA7-8C5B-3AA8F26D9397}"
+    Private ReadOnly m_Versions As String() = {"IRONCAD T21A" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper, "IRONCAD T21B" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper}
+    Private ReadOnly m_bMadeClsid As Boolean = Registry.ClassesRoot.OpenSubKey(CLSID) Is Nothing
+    Private Shared ReadOnly m_Module As Type = Reflection.Assembly.Load("IPROInstallation").GetType("IPROInstallation.IPROInstallation")
+
+    Public Sub New()
+        ' A host version as its setup leaves it: machine defaults, user keys, and the add-in's COM class
+        For Each v In m_Versions
+            Registry.LocalMachine.CreateSubKey(NUS & v & "\Applications").Close()
+            Registry.CurrentUser.CreateSubKey("Software\IronCAD\" & v & "\Applications").Close()
+            Registry.CurrentUser.CreateSubKey("Software\IronCAD\" & v & "\LangDependent\En\CatalogSets").Close()
+        Next
+        Registry.ClassesRoot.CreateSubKey(CLSID & "\Implemented Categories").Close()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each v In m_Versions
+            Registry.LocalMachine.DeleteSubKeyTree(NUS & v, False)
+            Registry.CurrentUser.DeleteSubKeyTree("Software\IronCAD\" & v, False)
+        Next
+        If m_bMadeClsid Then Registry.ClassesRoot.DeleteSubKeyTree(CLSID, False)
+    End Sub
+
+    Private Shared Function RunMain(ParamArray args As String()) As Integer
+        Return CInt(m_Module.GetMethod("main").Invoke(Nothing, New Object() {args}))
+    End Function
+
+    ' Mono's registry writes a changed key to disk 3 s after the change: wait once, then read back what is on disk.
+    Private Shared Function ReadKey(hive As RegistryKey, path As String, name As String, Optional wait As Integer = 0) As Object
+        Threading.Thread.Sleep(wait)
+        Using k = hive.OpenSubKey(path)
+            Return If(k Is Nothing, Nothing, k.GetValue(name))
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub InstallRegistersTheAddInForTheChosenVersionOnly()
+        Dim chosen = m_Versions(1)
+        Dim tmr As New Timer With {.Interval = 50}
+        AddHandler tmr.Tick, Sub()
+                                 Dim dlg = Application.OpenForms.OfType(Of IPROInstallation.dlgICSelection).FirstOrDefault()
+                                 If dlg Is Nothing Then Return
+                                 tmr.Stop()
+                                 Dim lst = dlg.Controls.OfType(Of CheckedListBox).First()
+                                 For i = 0 To lst.Items.Count - 1
+                                     lst.SetItemChecked(i, lst.Items(i).ToString().ToUpper() = chosen)
+                                 Next
+                                 CType(dlg.AcceptButton, IButtonControl).PerformClick()
+                             End Sub
+        tmr.Start()
+        Assert.Equal(0, RunMain())
+        tmr.Dispose()
+        Assert.Equal("{407D716D-C16F-4FA7-8C5B-3AA8F26D9397}", ReadKey(Registry.LocalMachine, NUS & chosen & "\Applications\IronPROXT", "", 3500))
+        Assert.Equal(1, ReadKey(Registry.CurrentUser, "Software\IronCAD\" & chosen & "\Applications\IronPROXT", "LoadOnStartup"))
+        Assert.Null(ReadKey(Registry.LocalMachine, NUS & m_Versions(0) & "\Applications\IronPROXT", ""))
+    End Sub
+
+    <Fact>
+    Public Sub UninstallRemovesTheAddIn()
+        For Each v In m_Versions
+            Registry.LocalMachine.CreateSubKey(NUS & v & "\Applications\IronPROXT").Close()
+        Next
+        Assert.Equal(0, RunMain("Uninstall"))
+        For Each v In m_Versions
+            Assert.Null(Registry.LocalMachine.OpenSubKey(NUS & v & "\Applications\IronPROXT"))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ClearSettingsClearsTheVBSettings()
+        SaveSetting("IronPROT21", "Section", "Key", "Value")
+        Assert.Equal(0, RunMain("ClearSettings"))
+        Assert.Equal("", GetSetting("IronPROT21", "Section", "Key", ""))
+    End Sub
+
+    <Fact>
+    Public Sub CatalogSetKeepsTheFourthCatalogAndAddsTheNextAfterIt()
+        Dim appl = IO.Path.Combine(IO.Path.GetTempPath(), "p021_" & Guid.NewGuid().ToString("N")) & "/"
+        IO.Directory.CreateDirectory(appl & "Catalogs")
+        For Each name In {"Mech", "Tools", "Utils", "Arch", "Extra"}
+            IO.File.WriteAllText(appl & "Catalogs/IronPRO_XT " & name & ".icc", "")
+        Next
+        Using k = Registry.LocalMachine.CreateSubKey("Software\Prirevo\IronPROXT")
+            Dim oldAppl = k.GetValue("ApplDir")
+            k.SetValue("ApplDir", appl)
+            Try
+                m_Module.GetMethod("AddCatalogSet", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, New Object() {m_Versions(0), 0})
+            Finally
+                If oldAppl Is Nothing Then k.DeleteValue("ApplDir") Else k.SetValue("ApplDir", oldAppl)
+            End Try
+        End Using
+        Dim setKey = "Software\IronCAD\" & m_Versions(0) & "\LangDependent\En\CatalogSets\IronPRO"
+        Assert.EndsWith("IronPRO_XT Arch.icc", CStr(ReadKey(Registry.CurrentUser, setKey, "Cat0004", 3500)))
+        Assert.EndsWith("IronPRO_XT Extra.icc", CStr(ReadKey(Registry.CurrentUser, setKey, "Cat0005")))
+        IO.Directory.Delete(appl, True)
+    End Sub
+End Class
