@@ -8,7 +8,7 @@ namespace interop.ICApiDalraRel {
     [System.Runtime.InteropServices.TypeLibTypeAttribute(System.Runtime.InteropServices.TypeLibTypeFlags.FCanCreate)]
     [System.Runtime.InteropServices.GuidAttribute("F948D56D-A2F6-4A04-9616-F17CD0CCC16C")]
     [System.Runtime.InteropServices.ClassInterfaceAttribute(System.Runtime.InteropServices.ClassInterfaceType.None)]
-    public class ZPrintControlClass : IZPrintControl, ZPrintControl {
+    public partial class ZPrintControlClass : IZPrintControl, ZPrintControl {
 
         /// <summary>
         /// Body is supplied by the COM runtime through the coclass; DispId 7 must match the type
