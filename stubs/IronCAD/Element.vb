@@ -131,6 +131,7 @@ Namespace IronCADStandIn
         End Function
         Private Sub CheckInterferenceTyped(other As IZElement, ByRef interfere As Boolean, ByRef arr As Object) Implements IZPart.CheckInterference
             interfere = Page.Overlap(Me, CType(other, Element))
+            arr = If(interfere, New ZArrayList(New List(Of Object) From {other}), Nothing)
         End Sub
         Private ReadOnly Property TypedSurfaceFinish As IZSurfaceFinish Implements IZPart.SurfaceFinish
             Get

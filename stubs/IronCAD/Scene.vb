@@ -35,7 +35,7 @@ Namespace IronCADStandIn
                 Return m_profile
             End Get
         End Property
-        Public Function Shapes(ByVal type As Integer) As ItemList
+        Public Function Shapes(Optional ByVal type As Integer = 0) As ItemList
             Return New ItemList(Me, type, False)
         End Function
         Friend ReadOnly Property OwnerElement As Element
@@ -67,6 +67,17 @@ Namespace IronCADStandIn
 
         Public Overridable Sub Update()
         End Sub
+
+        ''' <summary>Adds a copy of shape (type, name, box, suppression) to the element that owns this component.</summary>
+        Public Function InsertShape(shape As Object) As Element
+            Dim src = CType(shape, Element)
+            Dim p = OwnerElement
+            Dim e = p.Doc.AddShape(p, src.Type, src.Name)
+            e.Box = CType(src.Box.Clone(), Double())
+            e.Transform = CType(src.Transform.Copy(), MathMatrix)
+            e.Suppressed = src.Suppressed
+            Return e
+        End Function
     End Class
 
     ''' <summary>A 1-based host collection (components of one type, shapes, selections): Item/Add/Count/Remove.</summary>
@@ -116,6 +127,8 @@ Namespace IronCADStandIn
         Public Sub Remove(item As Object)
             If TypeOf item Is Element Then
                 CType(item, Element).Remove()
+            ElseIf (TypeOf item Is Integer OrElse TypeOf item Is Short OrElse TypeOf item Is Long) AndAlso Not m_components AndAlso m_owner IsNot Nothing Then
+                CType(Current()(CInt(item) - 1), Element).Remove()
             ElseIf TypeOf item Is Integer OrElse TypeOf item Is Short OrElse TypeOf item Is Long Then
                 Items.RemoveAt(CInt(item) - 1)
             Else
@@ -183,6 +196,17 @@ Namespace IronCADStandIn
         ''' <summary>Plain box extents [minX,minY,minZ,maxX,maxY,maxZ] in the shape's own frame, set by the host.</summary>
         Public Box As Double() = {0, 0, 0, 0, 0, 0}
         Public Sub ResetSizeBox()
+        End Sub
+        ''' <summary>Shape kernel (EyeShapeKernelTypes: 1 Parasolid, 2 ACIS).</summary>
+        Public Property KernelType As Integer = 1
+        Public ReadOnly Property SystemName As String
+            Get
+                Return Name
+            End Get
+        End Property
+        ''' <summary>The 16 values of the transform to the parent, row by row, translation at 12..14.</summary>
+        Public Sub GetLocalToParentXform(ByRef values As Object)
+            values = CType(Transform.M.Clone(), Double())
         End Sub
         ''' <summary>Global axis-aligned extents: Box moved by the element's and its parents' translations.</summary>
         Public Function Extents() As Double()
