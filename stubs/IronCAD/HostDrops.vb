@@ -87,6 +87,17 @@ Namespace IronCADStandIn
             Return New DragDropHook(cyl.Doc.App, h, 2)
         End Function
 
+        ''' <summary>Drop target: the side (revolved) face of a cylinder made by AddCylinder: a point half way up
+        ''' on the +X side, radial normal, the axis as direction, the radius as MajorRadius.</summary>
+        Public Function CylinderFace(cyl As Element) As DragDropHook
+            Dim b = cyl.Extents()
+            Dim cx = (b(0) + b(3)) / 2, cy = (b(1) + b(4)) / 2, z = (b(2) + b(5)) / 2
+            Dim h As New HitElement With {.Shape = cyl, .GeometryType = 2, .MajorRadius = (b(3) - b(0)) / 2,
+                .PointX = cx, .PointY = cy, .PointZ = b(2), .DirectionX = 0, .DirectionY = 0, .DirectionZ = 1,
+                .NormalX = 1, .NormalY = 0, .NormalZ = 0, .PickPointX = b(3), .PickPointY = cy, .PickPointZ = z}
+            Return New DragDropHook(cyl.Doc.App, h, 3)
+        End Function
+
         ''' <summary>Drop target: the top planar face of a block (point = face centre, normal +Z).</summary>
         Public Function BlockTopFace(block As Element) As DragDropHook
             Dim b = block.Extents()

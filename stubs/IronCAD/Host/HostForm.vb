@@ -30,8 +30,8 @@ Public Class HostForm
         Scene = App.NewScene()
         Dim left As New Panel With {.Dock = DockStyle.Left, .Width = 380}
         Dim tools As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .AutoSize = True}
-        tools.Controls.Add(MakeButton("Add cylinder", Sub() AddTarget(HostDrops.AddCylinder(Scene, "Cylinder" & (Scene.Root.Children.Count + 1), 10, 40))))
-        tools.Controls.Add(MakeButton("Add block", Sub() AddTarget(HostDrops.AddBlock(Scene, "Block" & (Scene.Root.Children.Count + 1), 100, 60, 20))))
+        tools.Controls.Add(MakeButton("Add cylinder", AddressOf AddCylinder))
+        tools.Controls.Add(MakeButton("Add block", AddressOf AddBlock))
         tools.Controls.Add(MakeButton("Drop", AddressOf DropSelected))
         tools.Controls.Add(MakeButton("Refresh", AddressOf ListScene))
         left.Controls.Add(m_Catalogue)
@@ -93,9 +93,16 @@ Public Class HostForm
         Return b
     End Function
 
-    Private Sub AddTarget(e As Element)
-        m_Target.Items.Add(New TargetItem(e, True))
-        m_Target.Items.Add(New TargetItem(e, False))
+    Private Sub AddCylinder()
+        Dim e = HostDrops.AddCylinder(Scene, "Cylinder" & (Scene.Root.Children.Count + 1), 10, 40)
+        m_Target.Items.Add(New TargetItem(e.Name & ": top edge", Function() HostDrops.CylinderEdge(e)))
+        m_Target.Items.Add(New TargetItem(e.Name & ": side face", Function() HostDrops.CylinderFace(e)))
+        ListScene()
+    End Sub
+
+    Private Sub AddBlock()
+        Dim e = HostDrops.AddBlock(Scene, "Block" & (Scene.Root.Children.Count + 1), 100, 60, 20)
+        m_Target.Items.Add(New TargetItem(e.Name & ": top face", Function() HostDrops.BlockTopFace(e)))
         ListScene()
     End Sub
 
@@ -152,16 +159,13 @@ Public Class HostForm
     End Function
 
     Private Class TargetItem
-        Private ReadOnly m_Shape As Element
-        Private ReadOnly m_Edge As Boolean
-        Public Sub New(shape As Element, edge As Boolean)
-            m_Shape = shape : m_Edge = edge
+        Private ReadOnly m_Text As String
+        Public ReadOnly Hook As Func(Of DragDropHook)
+        Public Sub New(text As String, hook As Func(Of DragDropHook))
+            m_Text = text : Me.Hook = hook
         End Sub
-        Public Function Hook() As DragDropHook
-            Return If(m_Edge, HostDrops.CylinderEdge(m_Shape), HostDrops.BlockTopFace(m_Shape))
-        End Function
         Public Overrides Function ToString() As String
-            Return m_Shape.Name & If(m_Edge, ": top edge", ": top face")
+            Return m_Text
         End Function
     End Class
 End Class
