@@ -93,8 +93,8 @@ Public Class IPRODrill
         If IPROLicense.IsIronCADAddinVersion Then
             IPROLicense.SilentMode = False
             Select Case IPROLicense.VerifyIronCADAddInLicense(cIZBaseApp)
-                Case IPROLic.LicenseAddinType.IPRONET_PRODRILL, _
-                     IPROLic.LicenseAddinType.IPRONET_COMPLETE
+                Case IPROLic.LicenseAddinType.Network, _
+                     IPROLic.LicenseAddinType.Network
 
                     bRetVal = True
 
@@ -126,13 +126,13 @@ Public Class IPRODrill
 
 
         'Check if it is a PRODrill Part
-        If m_objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.eSceneContents).Count > 0 Then
+        If m_objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.triTreeShape).Count > 0 Then
             ' SelectedItems is 1-based. Only group items are processed, and other selected types
             ' are ignored silently.
-            For i As Integer = 1 To m_objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.eSceneContents).count
-                If m_objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.eSceneContents).item(i).instanceshape.type = DordaTra.EyeShapeTypes.eCompTypeGroup Then
+            For i As Integer = 1 To m_objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.triTreeShape).count
+                If m_objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.triTreeShape).item(i).instanceshape.type = DordaTra.EyeShapeTypes.triGroupShape Then
 
-                    Call RemoveDrillHoles(m_objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.eSceneContents).item(i))
+                    Call RemoveDrillHoles(m_objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.triTreeShape).item(i))
                 End If
             Next
         Else
@@ -195,17 +195,17 @@ Public Class IPRODrill
         If Not pChildShapes Is Nothing Then
             iTotChild = pChildShapes.Count
             For i As Integer = 1 To iTotChild
-                If pChildShapes.Item(i).InstanceShape.Type = DordaTra.EyeShapeTypes.eCompTypeGroup Then
+                If pChildShapes.Item(i).InstanceShape.Type = DordaTra.EyeShapeTypes.triGroupShape Then
                     Call getCollectionOfHolesUsingID(pChildShapes.Item(i).ChildShapes, lID, objHoleCollection)
                 Else
-                    If pChildShapes.Item(i).InstanceShape.Type = DordaTra.EyeShapeTypes.eCompTypeBoolean Then
+                    If pChildShapes.Item(i).InstanceShape.Type = DordaTra.EyeShapeTypes.triCompoundShape Then
                         Call getCollectionOfHolesUsingID(pChildShapes.Item(i).ChildShapes, lID, objHoleCollection)
                     Else
                         If pChildShapes.Item(i).InstanceShape.Type > 0 Then
 
-                            If pChildShapes.Item(i).InstanceShape.Components(DordaTra.EyeShapeComponentTypes.eCompClass).Count > 0 Then
-                                objHoleVariables = pChildShapes.Item(i).InstanceShape.Components(DordaTra.EyeShapeComponentTypes.eCompClass).Item(1)
-                                If objHoleVariables.Variable(DordaTra.EyeVariableComponentVariables.eComponentVariableDescriptionIDNumber, 1).Value = "PRODrillHole" Then
+                            If pChildShapes.Item(i).InstanceShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
+                                objHoleVariables = pChildShapes.Item(i).InstanceShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
+                                If objHoleVariables.Variable(DordaTra.EyeVariableComponentVariables.triName, 1).Value = "PRODrillHole" Then
 
                                     If objHoleVariables.Variable(CType(1, DordaTra.EyeVariableComponentVariables), 0).Value = lID Then
                                         objHoleCollection.Add(pChildShapes.Item(i).InstanceShape, Nothing, Nothing, Nothing)
@@ -270,8 +270,8 @@ Public Class IPRODrill
         If IPROLicense.IsIronCADAddinVersion Then
             IPROLicense.SilentMode = False
             Select Case IPROLicense.VerifyIronCADAddInLicense(m_cIZBaseApp)
-                Case IPROLic.LicenseAddinType.IPRONET_PRODRILL, _
-                     IPROLic.LicenseAddinType.IPRONET_COMPLETE
+                Case IPROLic.LicenseAddinType.Network, _
+                     IPROLic.LicenseAddinType.Network
 
                     bRetVal = True
 
@@ -326,12 +326,12 @@ Public Class IPRODrill
 
         If Not m_cIZBaseApp Is Nothing Then
             'Check if it is a PRODrill Part
-            If m_objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.eSceneContents).Count > 0 Then
+            If m_objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.triTreeShape).Count > 0 Then
                 m_dlgDrillStatus.Show(iWin32)
-                For i As Integer = 1 To m_objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.eSceneContents).count
-                    If m_objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.eSceneContents).item(i).instanceshape.type = DordaTra.EyeShapeTypes.eCompTypeGroup Then
+                For i As Integer = 1 To m_objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.triTreeShape).count
+                    If m_objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.triTreeShape).item(i).instanceshape.type = DordaTra.EyeShapeTypes.triGroupShape Then
 
-                        Call elaborateDrill(m_objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.eSceneContents).item(i))
+                        Call elaborateDrill(m_objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.triTreeShape).item(i))
                         If m_bInterruptRequest Then
                             m_dlgDrillStatus.Close()
                         End If
@@ -722,9 +722,9 @@ Public Class IPRODrill
 
             If m_objPage.CheckInterference(objTPartToDrill, objTreeShape) Then
 
-                If objTPartToDrill.InstanceShape.Components(DordaTra.EyeShapeComponentTypes.eCompBoolean).Count > 0 Then
+                If objTPartToDrill.InstanceShape.Components(DordaTra.EyeShapeComponentTypes.triHistory).Count > 0 Then
 
-                    Dim res_transform As Object = objTPartToDrill.InstanceShape.Components(DordaTra.EyeShapeComponentTypes.eCompBoolean).Item(1)
+                    Dim res_transform As Object = objTPartToDrill.InstanceShape.Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1)
                     pDrillPos = New ICAOCommon.ICPosition()
                     Call setDrillPosition(objTPartToDrill, objTreeShape, pDrillPos)
 
@@ -732,7 +732,7 @@ Public Class IPRODrill
                     Dim res_before As Object
                     res_before = objTreeShape.InstanceShape
 
-                    Dim newComponent As Integer = objTPartToDrill.InstanceShape.Components(DordaTra.EyeShapeComponentTypes.eCompBoolean).Count
+                    Dim newComponent As Integer = objTPartToDrill.InstanceShape.Components(DordaTra.EyeShapeComponentTypes.triHistory).Count
                     ' The drill shape is inserted into the part's boolean component. The returned
                     ' shape becomes the hole.
                     Result = res_transform.InsertShape(res_before)
@@ -751,19 +751,18 @@ Public Class IPRODrill
 
                     Utils.ClearShapeExpressionPosition(Result)
                     Dim objTVariable As Object = Nothing
-                    ' The component that holds the boolean operation depends on the shape type:
-                    ' position, anchor, center or wedge.
-                    If Result.Type = DordaTra.EyeShapeTypes.eCompTypeCylinder Or Result.Type = DordaTra.EyeShapeTypes.eCompTypeCone Or Result.Type = DordaTra.EyeShapeTypes.eCompTypeSphere Then
-                        objTVariable = Result.Components(DordaTra.EyeShapeComponentTypes.eCompPosition).Item(1)
-                    ElseIf Result.Type = DordaTra.EyeShapeTypes.eCompTypeBox Then
-                        objTVariable = Result.Components(DordaTra.EyeShapeComponentTypes.eCompAnchor).Item(1)
-                    ElseIf Result.Type = DordaTra.EyeShapeTypes.eCompTypeBoolean Then
-                        objTVariable = Result.Components(DordaTra.EyeShapeComponentTypes.eCompCenter).Item(1)
-                    ElseIf Result.Type = DordaTra.EyeShapeTypes.eCompTypeWedge Then
-                        objTVariable = Result.Components(DordaTra.EyeShapeComponentTypes.eCompWedge).Item(1)
+                    ' Each shape type keeps its boolean operation in its solid (sweep) component.
+                    If Result.Type = DordaTra.EyeShapeTypes.triExtrudeShape Or Result.Type = DordaTra.EyeShapeTypes.triTurnShape Or Result.Type = DordaTra.EyeShapeTypes.triTurnShape Then
+                        objTVariable = Result.Components(DordaTra.EyeShapeComponentTypes.triSweep).Item(1)
+                    ElseIf Result.Type = DordaTra.EyeShapeTypes.triExtrudeShape Then
+                        objTVariable = Result.Components(DordaTra.EyeShapeComponentTypes.triSweep).Item(1)
+                    ElseIf Result.Type = DordaTra.EyeShapeTypes.triCompoundShape Then
+                        objTVariable = Result.Components(DordaTra.EyeShapeComponentTypes.triSweep).Item(1)
+                    ElseIf Result.Type = DordaTra.EyeShapeTypes.triExtrudeShape Then
+                        objTVariable = Result.Components(DordaTra.EyeShapeComponentTypes.triSweep).Item(1)
                     End If
 
-                    objTVariable.Variable(DordaTra.EyeSolidComponentVariables.eSolidComponentVariableOperation) = DordaTra.EyeShapeOperationTypes.eShapeSubtract
+                    objTVariable.Variable(DordaTra.EyeSolidComponentVariables.triOperationType).Value = DordaTra.EyeShapeOperationTypes.triSubtract
 
                     ''Set ID Datas
                     Dim shapeSystemPath As String = Utils.GetShapeSystemPath(objTreeShape.InstanceShape)
@@ -779,16 +778,16 @@ Public Class IPRODrill
                     Dim bIsmirrored As Integer
                     Dim shapeUtils As ICAOCommon.ICShape
 
-                    objTransfVariable = Result.Components(DordaTra.EyeShapeComponentTypes.eCompMatrix).Item(1)
+                    objTransfVariable = Result.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
 
                     ' Copy the position computed by setDrillPosition into the hole's transform.
-                    objTransfVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eTransformComponentVariableRotAngle).Value = pDrillPos.RotX
-                    objTransfVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eTransformComponentVariableRotY).Value = pDrillPos.RotY
-                    objTransfVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eTransformComponentVariableRotZ).Value = pDrillPos.RotZ
-                    objTransfVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eTransformComponentVariableAngle).Value = pDrillPos.RotAngle
-                    objTransfVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eTransformComponentVariablePosX).Value = pDrillPos.PosX
-                    objTransfVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eTransformComponentVariablePosY).Value = pDrillPos.PosY
-                    objTransfVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eTransformComponentVariablePosZ).Value = pDrillPos.PosZ
+                    objTransfVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotX).Value = pDrillPos.RotX
+                    objTransfVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotY).Value = pDrillPos.RotY
+                    objTransfVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotZ).Value = pDrillPos.RotZ
+                    objTransfVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotAngle).Value = pDrillPos.RotAngle
+                    objTransfVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Value = pDrillPos.PosX
+                    objTransfVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).Value = pDrillPos.PosY
+                    objTransfVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Value = pDrillPos.PosZ
 
                     ' Mirroring is decided by XOR over each shape's ancestor chain. With a
                     ' mirrored part, the hole's transform is mirrored and rewritten. The mirror
@@ -813,21 +812,21 @@ Public Class IPRODrill
                         mirrorMatrix.GetTranslation(posx, posy, posz)
                         mirrorMatrix.GetAxisAndAngle(rx, ry, rz, rangle)
 
-                        objTransfVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eTransformComponentVariableRotAngle).Value = rx
-                        objTransfVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eTransformComponentVariableRotY).Value = ry
-                        objTransfVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eTransformComponentVariableRotZ).Value = rz
-                        objTransfVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eTransformComponentVariableAngle).Value = rangle
-                        objTransfVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eTransformComponentVariablePosX).Value = posx
-                        objTransfVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eTransformComponentVariablePosY).Value = posy
-                        objTransfVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eTransformComponentVariablePosZ).Value = posz
+                        objTransfVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotX).Value = rx
+                        objTransfVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotY).Value = ry
+                        objTransfVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotZ).Value = rz
+                        objTransfVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotAngle).Value = rangle
+                        objTransfVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Value = posx
+                        objTransfVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).Value = posy
+                        objTransfVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Value = posz
 
                         If isTShapeMirrored(objTreeShape) = 0 Then
-                            objTransfVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eTransformComponentVariableMirror).Value = bIsmirrored
+                            objTransfVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triMirror).Value = bIsmirrored
                         End If
                     Else
                         bIsmirrored = isTShapeMirrored(objTreeShape)
                         If bIsmirrored Then
-                            objTransfVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eTransformComponentVariableMirror).Value = bIsmirrored
+                            objTransfVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triMirror).Value = bIsmirrored
                         End If
                     End If
 
@@ -879,9 +878,9 @@ Public Class IPRODrill
     Private Function isShapeMirrored(ByVal ctShape As Object) As Long
         Dim pTransform As Object
         Try
-            pTransform = ctShape.Components(DordaTra.EyeShapeComponentTypes.eCompMatrix).Item(1)
+            pTransform = ctShape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
 
-            isShapeMirrored = pTransform.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eTransformComponentVariableMirror).Value
+            isShapeMirrored = pTransform.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triMirror).Value
         Catch ex As Exception
         End Try
     End Function
@@ -901,9 +900,9 @@ Public Class IPRODrill
 
             For intChild = 1 To iTotChilds
                 curChildShape = pChildShapes.Item(intChild)
-                If curChildShape.InstanceShape.Type = DordaTra.EyeShapeTypes.eCompTypeGroup Then
+                If curChildShape.InstanceShape.Type = DordaTra.EyeShapeTypes.triGroupShape Then
                     Call UnsuppressInvalidElements(pChildShapes.Item(intChild).ChildShapes)
-                ElseIf pChildShapes.Item(intChild).InstanceShape.Type = DordaTra.EyeShapeTypes.eCompTypeBoolean Then
+                ElseIf pChildShapes.Item(intChild).InstanceShape.Type = DordaTra.EyeShapeTypes.triCompoundShape Then
                     Call UnsuppressChildrenFeatures(pChildShapes.Item(intChild))
                 Else
 
@@ -1036,11 +1035,11 @@ Public Class IPRODrill
 
             For i = 1 To pChildShapes.Count
 
-                If pChildShapes.Item(i).InstanceShape.Type = DordaTra.EyeShapeTypes.eCompTypeGroup Then
+                If pChildShapes.Item(i).InstanceShape.Type = DordaTra.EyeShapeTypes.triGroupShape Then
                     Call getDrillHoles(pChildShapes.Item(i).ChildShapes, cArrayHoles)
                 Else
 
-                    If pChildShapes.Item(i).InstanceShape.Type = DordaTra.EyeShapeTypes.eCompTypeBoolean Then
+                    If pChildShapes.Item(i).InstanceShape.Type = DordaTra.EyeShapeTypes.triCompoundShape Then
                         Call getDrillHoles(pChildShapes.Item(i).ChildShapes, cArrayHoles)
                     Else
 
@@ -1078,11 +1077,11 @@ Public Class IPRODrill
     Public Function GetIDData(ByVal objShape As Object) As String
         Dim returnString As String = ""
 
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eCompClass).Count > 0 Then
-            Dim variables As Object = objShape.Components(DordaTra.EyeShapeComponentTypes.eCompClass).Item(1)
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
+            Dim variables As Object = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
             'Check for Haldrill tag
-            If variables.Variable(DordaTra.EyeVariableComponentVariables.eComponentVariableDescriptionIDNumber, 1).Value = "PRODrillHole" Or variables.Variable(DordaTra.EyeVariableComponentVariables.eComponentVariableDescriptionIDNumber, 1).Value = "HWDrillHole" Then
-                returnString = variables.Variable(DordaTra.EyeVariableComponentVariables.eComponentVariableDescriptionIDNumber, 2).Value
+            If variables.Variable(DordaTra.EyeVariableComponentVariables.triName, 1).Value = "PRODrillHole" Or variables.Variable(DordaTra.EyeVariableComponentVariables.triName, 1).Value = "HWDrillHole" Then
+                returnString = variables.Variable(DordaTra.EyeVariableComponentVariables.triName, 2).Value
             End If
         End If
 
@@ -1116,14 +1115,14 @@ Public Class IPRODrill
                 m_cLblDrillCount.Text = cTShapeColl.Count
                 m_cLblDrillCount.Refresh()
 
-                If pChildShapes.Item(i).InstanceShape.Type = DordaTra.EyeShapeTypes.eCompTypeGroup Then
+                If pChildShapes.Item(i).InstanceShape.Type = DordaTra.EyeShapeTypes.triGroupShape Then
                     Call getCollOfTShapesDrill(pChildShapes.Item(i).ChildShapes, cTShapeColl)
                 Else
 
-                    If pChildShapes.Item(i).InstanceShape.Type = DordaTra.EyeShapeTypes.eCompTypeBoolean Then
+                    If pChildShapes.Item(i).InstanceShape.Type = DordaTra.EyeShapeTypes.triCompoundShape Then
                         ' Parts on the ACIS kernel only raise a warning in the dialog; they are
                         ' still searched.
-                        If pChildShapes.Item(i).InstanceShape.kerneltype = DordaTra.EyeShapeKernelTypes.eAcisKernel Then
+                        If pChildShapes.Item(i).InstanceShape.kerneltype = DordaTra.EyeShapeKernelTypes.triACIS Then
 
                             m_cLblAcisWarning.Visible = True
 
@@ -1175,10 +1174,10 @@ Public Class IPRODrill
 
         If strShapeName.StartsWith("HWDRILL") Or strShapeName.StartsWith("DRILL") _
             Or strShapeName.StartsWith("#HWDRILL") Or strShapeName.StartsWith("#DRILL") Then
-            If objTreeShape.InstanceShape.Type = DordaTra.EyeShapeTypes.eCompTypeCylinder Or _
-               objTreeShape.InstanceShape.Type = DordaTra.EyeShapeTypes.eCompTypeCone Or _
-               objTreeShape.InstanceShape.Type = DordaTra.EyeShapeTypes.eCompTypeBox Or _
-               objTreeShape.InstanceShape.Type = DordaTra.EyeShapeTypes.eCompTypeSphere Then
+            If objTreeShape.InstanceShape.Type = DordaTra.EyeShapeTypes.triExtrudeShape Or _
+               objTreeShape.InstanceShape.Type = DordaTra.EyeShapeTypes.triTurnShape Or _
+               objTreeShape.InstanceShape.Type = DordaTra.EyeShapeTypes.triExtrudeShape Or _
+               objTreeShape.InstanceShape.Type = DordaTra.EyeShapeTypes.triTurnShape Then
                 bRetVal = True
             End If
         End If
@@ -1190,16 +1189,16 @@ Public Class IPRODrill
         Dim bRetVal As Boolean = False
 
         Dim variables As Object
-        If objTreeShape.InstanceShape.Components(DordaTra.EyeShapeComponentTypes.eCompClass).Count > 0 Then
-            variables = objTreeShape.InstanceShape.Components(DordaTra.EyeShapeComponentTypes.eCompClass).Item(1)
-            If variables.Variable(DordaTra.EyeVariableComponentVariables.eComponentVariableDescriptionIDNumber, 1).Value = "HWComponent" Then
+        If objTreeShape.InstanceShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
+            variables = objTreeShape.InstanceShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
+            If variables.Variable(DordaTra.EyeVariableComponentVariables.triName, 1).Value = "HWComponent" Then
                 bRetVal = True
 
             Else
                 'Check whether the parent is a hardware component
-                If objTreeShape.Parent.InstanceShape.Components(DordaTra.EyeShapeComponentTypes.eCompClass).Count > 0 Then
-                    variables = objTreeShape.Parent.InstanceShape.Components(DordaTra.EyeShapeComponentTypes.eCompClass).Item(1)
-                    If variables.Variable(DordaTra.EyeVariableComponentVariables.eComponentVariableDescriptionIDNumber, 1).Value = "HWComponent" Then
+                If objTreeShape.Parent.InstanceShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
+                    variables = objTreeShape.Parent.InstanceShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
+                    If variables.Variable(DordaTra.EyeVariableComponentVariables.triName, 1).Value = "HWComponent" Then
                         bRetVal = True
                     End If
                 End If
@@ -1230,7 +1229,7 @@ Public Class IPRODrill
                     Exit For
                 Else
                     If cRetObj Is Nothing Then
-                        If pChildShapes.Item(i).InstanceShape.Type = DordaTra.EyeShapeTypes.eCompTypeGroup Then
+                        If pChildShapes.Item(i).InstanceShape.Type = DordaTra.EyeShapeTypes.triGroupShape Then
                             cRetObj = findTShapeInScene(pChildShapes.Item(i).ChildShapes, lID)
                             If Not cRetObj Is Nothing Then
                                 Exit For

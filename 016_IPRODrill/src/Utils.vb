@@ -83,18 +83,18 @@ Module Utils
 
   Public Sub GetShapePosition(ByVal shape As Object, ByRef X As Double, ByRef Y As Double, ByRef Z As Double)
     ' Only the first position-and-anchor component is read.
-    Dim myPos As Object = shape.Components(DordaTra.EyeShapeComponentTypes.eyePositionAndAnchor).Item(1)
-    X = myPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorPositionX).Value ' Position X
-    Y = myPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorPositionY).Value ' Position Y
-    Z = myPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorPositionZ).Value ' Position Z
+    Dim myPos As Object = shape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
+    X = myPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Value ' Position X
+    Y = myPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).Value ' Position Y
+    Z = myPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Value ' Position Z
   End Sub
 
   Public Sub GetShapeRotation(ByVal shape As Object, ByRef RotX As Double, ByRef RotY As Double, ByRef RotZ As Double, ByRef RotAngle As Double)
-    Dim myPos As Object = shape.Components(DordaTra.EyeShapeComponentTypes.eyePositionAndAnchor).Item(1)
-    RotX = myPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorRotationX).Value ' Rotation X
-    RotY = myPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorRotationY).Value ' Rotation Y
-    RotZ = myPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorRotationZ).Value ' Rotation Z
-    RotAngle = myPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorRotationAngle).Value ' Rotation Angle
+    Dim myPos As Object = shape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
+    RotX = myPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotX).Value ' Rotation X
+    RotY = myPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotY).Value ' Rotation Y
+    RotZ = myPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotZ).Value ' Rotation Z
+    RotAngle = myPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotAngle).Value ' Rotation Angle
   End Sub
 
   Public Function GetGlobalMtrxOfShape1(ByVal objTreeShape) As CX.ICMatrix4d
@@ -191,9 +191,9 @@ Module Utils
     dmatrix(2, 3) = dManyValues(11)
     ' The translation comes back in meters and is converted to millimeters, so 0.025 becomes 25.
     ' The rotation part and element 15 are copied unchanged.
-    dmatrix(3, 0) = uuUnit.ConvertUnits(objPage, dManyValues(12), CX.UnitUtils.ICUnit.ICU_Meters, CX.UnitUtils.ICUnit.ICU_Millimeters)
-    dmatrix(3, 1) = uuUnit.ConvertUnits(objPage, dManyValues(13), CX.UnitUtils.ICUnit.ICU_Meters, CX.UnitUtils.ICUnit.ICU_Millimeters)
-    dmatrix(3, 2) = uuUnit.ConvertUnits(objPage, dManyValues(14), CX.UnitUtils.ICUnit.ICU_Meters, CX.UnitUtils.ICUnit.ICU_Millimeters)
+    dmatrix(3, 0) = uuUnit.ConvertUnits(objPage, dManyValues(12), CX.UnitUtils.ICUnit.UNIT_METERS, CX.UnitUtils.ICUnit.UNIT_MILLIMETERS)
+    dmatrix(3, 1) = uuUnit.ConvertUnits(objPage, dManyValues(13), CX.UnitUtils.ICUnit.UNIT_METERS, CX.UnitUtils.ICUnit.UNIT_MILLIMETERS)
+    dmatrix(3, 2) = uuUnit.ConvertUnits(objPage, dManyValues(14), CX.UnitUtils.ICUnit.UNIT_METERS, CX.UnitUtils.ICUnit.UNIT_MILLIMETERS)
     dmatrix(3, 3) = dManyValues(15)
 
     ICM.SetMatrix(dmatrix)
@@ -209,7 +209,7 @@ ERROR_IN_SIZEBOXTOPARENTTRANSFORM:
     Dim objVar As Object, uuUnit As CX.UnitUtils
 
 
-    objVar = objShape.Components(DordaTra.EyeShapeComponentTypes.eyePositionAndAnchor).Item(1)
+    objVar = objShape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
     If (objVar Is Nothing) Then
       'smart insert sections do not have eyePostionAndAnchor components
       PositionTransform = ICM
@@ -218,15 +218,15 @@ ERROR_IN_SIZEBOXTOPARENTTRANSFORM:
     uuUnit = New CX.UnitUtils
     uuUnit.Page = objShape.Page
 
-    dPositions(0) = objVar.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorPositionX).Value
-    dPositions(1) = objVar.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorPositionY).Value
-    dPositions(2) = objVar.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorPositionZ).Value
-    dPositions(3) = objVar.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorRotationX).Value
-    dPositions(4) = objVar.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorRotationY).Value
-    dPositions(5) = objVar.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorRotationZ).Value
+    dPositions(0) = objVar.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Value
+    dPositions(1) = objVar.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).Value
+    dPositions(2) = objVar.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Value
+    dPositions(3) = objVar.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotX).Value
+    dPositions(4) = objVar.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotY).Value
+    dPositions(5) = objVar.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotZ).Value
     ' The angle is stored in degrees but SetRotationFromPointAxisAndAngle is given radians, so 90
     ' becomes about 1.5708.
-    dPositions(6) = uuUnit.ConvertUnits(Nothing, objVar.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorRotationAngle).Value, CX.UnitUtils.ICUnit.ICU_Degrees, CX.UnitUtils.ICUnit.ICU_Radians)
+    dPositions(6) = uuUnit.ConvertUnits(Nothing, objVar.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotAngle).Value, CX.UnitUtils.ICUnit.UNIT_DEGREES, CX.UnitUtils.ICUnit.UNIT_RADIANS)
     vPos = New CX.ICVector4d
     vAxis = New CX.ICVector4d
     vPos.SetPosition(dPositions(0), dPositions(1), dPositions(2))
@@ -242,9 +242,9 @@ ERROR_IN_SIZEBOXTOPARENTTRANSFORM:
 
   Private Function isShapeMirrored(ctShape) As Long
     Dim objPS As Object
-    objPS = ctShape.InstanceShape.Components(DordaTra.EyeShapeComponentTypes.eyePositionAndAnchor).Item(1)
+    objPS = ctShape.InstanceShape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
     ' This returns the MirrorX value of the instance shape's position component.
-    isShapeMirrored = objPS.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorMirrorX).value
+    isShapeMirrored = objPS.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triMirror).value
   End Function
 
   Public Function GetAnchorMtrx(ByVal shape) As CX.ICMatrix4d
@@ -254,7 +254,7 @@ ERROR_IN_SIZEBOXTOPARENTTRANSFORM:
     GetAnchorMtrx = shapeEx.AnchorTransform
 
     Dim varAnchor As Object
-    varAnchor = shape.Components(DordaTra.EyeShapeComponentTypes.eyePositionAndAnchor).Item(1)
+    varAnchor = shape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
   End Function
 
   Public Function GetShapeMtrx(ByVal shape) As CX.ICMatrix4d
@@ -297,22 +297,22 @@ ERROR_IN_SIZEBOXTOPARENTTRANSFORM:
     ' The same seven variables are unlocked on two component types, type 5 and the
     ' position-and-anchor component.
     objVariable = shape.Components(CType(5, DordaTra.EyeShapeComponentTypes)).Item(1)
-    objVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorPositionX).Lock = False   ' Position X
-    objVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorPositionY).Lock = False   ' Position Y
-    objVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorPositionZ).Lock = False   ' Position Z
-    objVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorRotationX).Lock = False   ' Rotation X
-    objVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorRotationY).Lock = False   ' Rotation Y
-    objVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorRotationZ).Lock = False   ' Rotation Z
-    objVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorRotationAngle).Lock = False   ' Rotation Angle
+    objVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Lock = False   ' Position X
+    objVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).Lock = False   ' Position Y
+    objVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Lock = False   ' Position Z
+    objVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotX).Lock = False   ' Rotation X
+    objVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotY).Lock = False   ' Rotation Y
+    objVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotZ).Lock = False   ' Rotation Z
+    objVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotAngle).Lock = False   ' Rotation Angle
 
-    objVariable = shape.Components(DordaTra.EyeShapeComponentTypes.eyePositionAndAnchor).Item(1)
-    objVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorPositionX).Lock = False   ' Position X
-    objVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorPositionY).Lock = False   ' Position Y
-    objVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorPositionZ).Lock = False   ' Position Z
-    objVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorRotationX).Lock = False   ' Rotation X
-    objVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorRotationY).Lock = False   ' Rotation Y
-    objVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorRotationZ).Lock = False   ' Rotation Z
-    objVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorRotationAngle).Lock = False   ' Rotation Angle
+    objVariable = shape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
+    objVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Lock = False   ' Position X
+    objVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).Lock = False   ' Position Y
+    objVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Lock = False   ' Position Z
+    objVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotX).Lock = False   ' Rotation X
+    objVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotY).Lock = False   ' Rotation Y
+    objVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotZ).Lock = False   ' Rotation Z
+    objVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotAngle).Lock = False   ' Rotation Angle
 
   End Sub
 
@@ -337,10 +337,10 @@ ERROR_IN_SIZEBOXTOPARENTTRANSFORM:
     Dim objIDVariable As Object
     ' The first user component 34 is reused when present, so repeated calls overwrite the same
     ' entries rather than adding another component.
-    If (objShape.Components(DordaTra.EyeShapeComponentTypes.eyeUserComponent34).Count = 0) Then
-      objIDVariable = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeUserComponent34).Add
+    If (objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count = 0) Then
+      objIDVariable = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Add
     Else
-      objIDVariable = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeUserComponent34).Item(1)
+      objIDVariable = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
     End If
     ' Three string entries and one number entry are written; anything reading this tag must use
     ' the same slots.

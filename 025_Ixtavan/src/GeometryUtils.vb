@@ -41,8 +41,8 @@ Module GeometryUtils
 
         ' parent must already own a size-box component, and the new box shape is added under
         ' its first one.
-        shSizebox = parent.Components(EyeShapeComponentTypes.eyeSizeboxShapeComponents).Item(1)
-        shShape = shSizebox.Shapes(EyeShapeTypes.eyeBoxShape).Add()
+        shSizebox = parent.Components(EyeShapeComponentTypes.triHistory).Item(1)
+        shShape = shSizebox.Shapes(EyeShapeTypes.triExtrudeShape).Add()
         Call Ixtavan.Utils.InitializeSizebox(shShape, dblDExt / 2, dblDExt / 2, dblTh)
 
         ' dblZ is 0 for iDirection = 1 and -dblTh for any other value. The ring keeps its
@@ -54,7 +54,7 @@ Module GeometryUtils
         shShape.Name = "Body"
 
 
-        shProfile = shShape.Components(EyeShapeComponentTypes.eyeProfileShapeComponents).Item(1).Profile
+        shProfile = shShape.Components(EyeShapeComponentTypes.triProfile).Item(1).Profile
 
 
         ' The profile sits at the origin, and every point below is built about x = 0 and
@@ -66,7 +66,7 @@ Module GeometryUtils
 
         'Clean Profile
         '##################################################
-        L1 = shProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Add
+        L1 = shProfile.Components(EyeShapeComponentTypes.triPath).Add
 
         ' For this size range the lug holes are notches in the outline itself: semicircular
         ' arcs spanning dblY + dblExtHole / 2 ± dblDHole / 2. The larger sizes draw separate
@@ -92,12 +92,12 @@ Module GeometryUtils
         L1.AddLineTo(dblX, -dblY)
 
         '##################################################
-        Contorno = shShape.Components(EyeShapeComponentTypes.eyeSolidShapeComponents).Item(1)
+        Contorno = shShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
 
         ' Every builder in this module sets this same solid variable, taken by its integer
         ' value, to the same handle value.
         svar = Contorno.Variable(CType(62, EyeSolidComponentVariables))
-        svar.value = EyeActivatedEditHandles.eyeActivatedEditHandle_0
+        svar.value = EyeActivatedEditHandles.triNoEditHandles
 
         '##################################################
         shShape.Update()
@@ -137,8 +137,8 @@ Module GeometryUtils
         End If
 
 
-        shSizebox = parent.Components(EyeShapeComponentTypes.eyeSizeboxShapeComponents).Item(1)
-        shShape = shSizebox.Shapes(EyeShapeTypes.eyeBoxShape).Add()
+        shSizebox = parent.Components(EyeShapeComponentTypes.triHistory).Item(1)
+        shShape = shSizebox.Shapes(EyeShapeTypes.triExtrudeShape).Add()
         Call Ixtavan.Utils.InitializeSizebox(shShape, dblDExt / 2, dblDExt / 2, dblTh)
 
         Call SetShapePosition(shShape, 0, 0, dblZ)
@@ -148,7 +148,7 @@ Module GeometryUtils
         shShape.Name = "Body"
 
 
-        shProfile = shShape.Components(EyeShapeComponentTypes.eyeProfileShapeComponents).Item(1).Profile
+        shProfile = shShape.Components(EyeShapeComponentTypes.triProfile).Item(1).Profile
 
 
         Call SetShapePosition(shProfile, 0.0#, 0.0#, 0.0#)
@@ -158,7 +158,7 @@ Module GeometryUtils
 
         'Clean Profile
         '##################################################
-        L1 = shProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Add
+        L1 = shProfile.Components(EyeShapeComponentTypes.triPath).Add
 
         L1.SetStartPoint(dblX, -dblY)
         L1.AddArcTo(-dblX, -dblY, -dblDInt / dblOpenSpace)
@@ -175,7 +175,7 @@ Module GeometryUtils
         '##################################################
 
         '##################################################
-        L1 = shProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Add
+        L1 = shProfile.Components(EyeShapeComponentTypes.triPath).Add
         ' The two hole circles are extra closed loops in the same profile as the outline. They
         ' are centred at x = ±(dblDHole + dblX), halfway down the lug at dblDInt / 2 +
         ' dblExtHole / 2, with radius dblDHole / 2.
@@ -183,15 +183,15 @@ Module GeometryUtils
         L1.AddEllipse(-(dblDHole + dblX), -(dblDInt / 2 + dblExtHole / 2), dblDHole / 2)
 
         '##################################################
-        L1 = shProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Add
+        L1 = shProfile.Components(EyeShapeComponentTypes.triPath).Add
         L1.SetStartPoint((dblDHole + dblX), -(dblDInt / 2 + dblExtHole / 2))
         L1.AddEllipse((dblDHole + dblX), -(dblDInt / 2 + dblExtHole / 2), dblDHole / 2)
         '##################################################
 
-        Contorno = shShape.Components(EyeShapeComponentTypes.eyeSolidShapeComponents).Item(1)
+        Contorno = shShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
 
         svar = Contorno.Variable(CType(62, EyeSolidComponentVariables))
-        svar.value = EyeActivatedEditHandles.eyeActivatedEditHandle_0
+        svar.value = EyeActivatedEditHandles.triNoEditHandles
 
         '##################################################
         shShape.Update()
@@ -232,8 +232,8 @@ Module GeometryUtils
         End If
 
 
-        shSizebox = parent.Components(EyeShapeComponentTypes.eyeSizeboxShapeComponents).Item(1)
-        shShape = shSizebox.Shapes(EyeShapeTypes.eyeBoxShape).Add()
+        shSizebox = parent.Components(EyeShapeComponentTypes.triHistory).Item(1)
+        shShape = shSizebox.Shapes(EyeShapeTypes.triExtrudeShape).Add()
         Call Ixtavan.Utils.InitializeSizebox(shShape, dblDExt / 2, dblDExt / 2, dblTh)
 
         Call SetShapePosition(shShape, 0.0#, 0.0#, dblZ)
@@ -243,7 +243,7 @@ Module GeometryUtils
         shShape.Name = "Body"
 
 
-        shProfile = shShape.Components(EyeShapeComponentTypes.eyeProfileShapeComponents).Item(1).Profile
+        shProfile = shShape.Components(EyeShapeComponentTypes.triProfile).Item(1).Profile
 
 
         Call SetShapePosition(shProfile, 0.0#, 0.0#, 0.0#)
@@ -253,7 +253,7 @@ Module GeometryUtils
 
         'Clean Profile
         '##################################################
-        L1 = shProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Add
+        L1 = shProfile.Components(EyeShapeComponentTypes.triPath).Add
 
         L1.SetStartPoint(dblX, -dblY)
         L1.AddArcTo(-dblX, -dblY, -dblDInt / dblOpenSpace)
@@ -264,17 +264,17 @@ Module GeometryUtils
         L1.AddLineTo(dblX, -dblY)
         '##################################################
 
-        oLinee = shProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Add
+        oLinee = shProfile.Components(EyeShapeComponentTypes.triPath).Add
         oLinee.SetStartPoint(-(dblDHole + dblX), -(dblDInt / 2 + dblExtHole / 2))
         oLinee.AddEllipse(-(dblDHole + dblX), -(dblDInt / 2 + dblExtHole / 2), dblDHole / 2)
-        oLinee = shProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Add
+        oLinee = shProfile.Components(EyeShapeComponentTypes.triPath).Add
         oLinee.SetStartPoint((dblDHole + dblX), -(dblDInt / 2 + dblExtHole / 2))
         oLinee.AddEllipse((dblDHole + dblX), -(dblDInt / 2 + dblExtHole / 2), dblDHole / 2)
 
-        Contorno = shShape.Components(EyeShapeComponentTypes.eyeSolidShapeComponents).Item(1)
+        Contorno = shShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
 
         svar = Contorno.Variable(CType(62, EyeSolidComponentVariables))
-        svar.value = EyeActivatedEditHandles.eyeActivatedEditHandle_0
+        svar.value = EyeActivatedEditHandles.triNoEditHandles
 
         '##################################################
         shShape.Update()
@@ -312,7 +312,7 @@ Module GeometryUtils
         End If
 
 
-        shShape = parent.Components(EyeShapeComponentTypes.eyeSizeboxShapeComponents).Item(1).Shapes(EyeShapeTypes.eyeBoxShape).Add()
+        shShape = parent.Components(EyeShapeComponentTypes.triHistory).Item(1).Shapes(EyeShapeTypes.triExtrudeShape).Add()
         Call Ixtavan.Utils.InitializeSizebox(shShape, dblDExt / 2, dblDExt / 2, dblTh)
 
         Call SetShapePosition(shShape, 0.0#, 0.0#, dblZ)
@@ -322,7 +322,7 @@ Module GeometryUtils
         shShape.Name = "Body"
 
 
-        shProfile = shShape.Components(EyeShapeComponentTypes.eyeProfileShapeComponents).Item(1).Profile
+        shProfile = shShape.Components(EyeShapeComponentTypes.triProfile).Item(1).Profile
 
         Call SetShapePosition(shProfile, 0.0#, 0.0#, 0.0#)
 
@@ -342,7 +342,7 @@ Module GeometryUtils
 
         'Clean Profile
         '##################################################
-        shLine = shProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Add
+        shLine = shProfile.Components(EyeShapeComponentTypes.triPath).Add
         shLine.SetStartPoint(-dblXa, -dblYa)
         ' The outer arc value is (dblDExt / 2 + dblYa) / dblOpenSpace. With the numbers above:
         ' 19.887 / 3 = 6.629.
@@ -384,18 +384,18 @@ Module GeometryUtils
         shLine.AddFilletAt(9, arrot)
 
 
-        shLine = shProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Add
+        shLine = shProfile.Components(EyeShapeComponentTypes.triPath).Add
         ' Hole centres are at x = ±(dblDHole / 2 + dblXa), dblDHole above -dblDInt / 2, with
         ' radius dblDHole / 2. Example: (±2.5, -8), radius 1.
         shLine.SetStartPoint(-(dblDHole / 2 + dblXa), -dblDInt / 2 + dblDHole)
         shLine.AddEllipse(-(dblDHole / 2 + dblXa), -dblDInt / 2 + dblDHole, dblDHole / 2)
-        shLine = shProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Add
+        shLine = shProfile.Components(EyeShapeComponentTypes.triPath).Add
         shLine.SetStartPoint((dblDHole / 2 + dblXa), -dblDInt / 2 + dblDHole)
         shLine.AddEllipse((dblDHole / 2 + dblXa), -dblDInt / 2 + dblDHole, dblDHole / 2)
 
-        pommello = shShape.Components(EyeShapeComponentTypes.eyeSolidShapeComponents).Item(1)
+        pommello = shShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
         svar = pommello.Variable(CType(62, EyeSolidComponentVariables))
-        svar.value = EyeActivatedEditHandles.eyeActivatedEditHandle_0
+        svar.value = EyeActivatedEditHandles.triNoEditHandles
 
         shShape.Update()
         shShape.ResetSizeBox()
@@ -432,7 +432,7 @@ Module GeometryUtils
         End If
 
 
-        shShape = parent.Components(EyeShapeComponentTypes.eyeSizeboxShapeComponents).Item(1).Shapes(EyeShapeTypes.eyeBoxShape).Add()
+        shShape = parent.Components(EyeShapeComponentTypes.triHistory).Item(1).Shapes(EyeShapeTypes.triExtrudeShape).Add()
         Call Ixtavan.Utils.InitializeSizebox(shShape, dblDExt / 2, dblDExt / 2, dblTh)
 
         Call SetShapePosition(shShape, 0.0#, 0.0#, dblZ)
@@ -442,7 +442,7 @@ Module GeometryUtils
         shShape.Name = "Body"
 
 
-        shProfile = shShape.Components(EyeShapeComponentTypes.eyeProfileShapeComponents).Item(1).Profile
+        shProfile = shShape.Components(EyeShapeComponentTypes.triProfile).Item(1).Profile
 
         Call SetShapePosition(shProfile, 0.0#, 0.0#, 0.0#)
         dblX = dblOpenSpace / 2
@@ -452,7 +452,7 @@ Module GeometryUtils
 
         'Clean Profile
         '##################################################
-        shLine = shProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Add
+        shLine = shProfile.Components(EyeShapeComponentTypes.triPath).Add
         shLine.SetStartPoint(dblX, -dblY)
         ' This is a plain band between the outer and inner diameters, closed by two straight
         ' edges at x = ±dblOpenSpace / 2. The outer arc takes a negative value and the inner
@@ -464,19 +464,19 @@ Module GeometryUtils
         shLine.AddLineTo(dblX, -dblY)
 
 
-        shLine = shProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Add
+        shLine = shProfile.Components(EyeShapeComponentTypes.triPath).Add
         ' The circles are centred on y = -dblDInt / 2. Their start points lie dblDHole further
         ' down.
         shLine.SetStartPoint(-(dblDHole + dblXa), -(dblDInt / 2 + dblDHole))
         shLine.AddEllipse(-(dblDHole + dblXa), -dblDInt / 2, dblDHole / 2)
-        shLine = shProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Add
+        shLine = shProfile.Components(EyeShapeComponentTypes.triPath).Add
         shLine.SetStartPoint((dblDHole + dblXa), -(dblDInt / 2 + dblDHole))
         shLine.AddEllipse((dblDHole + dblXa), -dblDInt / 2, dblDHole / 2)
 
 
-        pommello = shShape.Components(EyeShapeComponentTypes.eyeSolidShapeComponents).Item(1)
+        pommello = shShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
         svar = pommello.Variable(CType(62, EyeSolidComponentVariables))
-        svar.value = EyeActivatedEditHandles.eyeActivatedEditHandle_0
+        svar.value = EyeActivatedEditHandles.triNoEditHandles
 
         '##################################################
         shShape.Update()
@@ -518,7 +518,7 @@ Module GeometryUtils
         End If
 
 
-        shShape = parent.Components(EyeShapeComponentTypes.eyeSizeboxShapeComponents).Item(1).Shapes(EyeShapeTypes.eyeBoxShape).Add()
+        shShape = parent.Components(EyeShapeComponentTypes.triHistory).Item(1).Shapes(EyeShapeTypes.triExtrudeShape).Add()
         Call Ixtavan.Utils.InitializeSizebox(shShape, dblDExt / 2, dblDExt / 2, dblTh)
 
         Call SetShapePosition(shShape, 0.0#, 0.0#, dblZ)
@@ -527,7 +527,7 @@ Module GeometryUtils
         'Assegna nome e variabile trattamento
         shShape.Name = "Body"
 
-        shProfile = shShape.Components(EyeShapeComponentTypes.eyeProfileShapeComponents).Item(1).Profile
+        shProfile = shShape.Components(EyeShapeComponentTypes.triProfile).Item(1).Profile
 
         Call SetShapePosition(shProfile, 0.0#, 0.0#, 0.0#)
 
@@ -550,7 +550,7 @@ Module GeometryUtils
 
         'Clean Profile
         '##################################################
-        shLine = shProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Add
+        shLine = shProfile.Components(EyeShapeComponentTypes.triPath).Add
         shLine.SetStartPoint(dblXa, -dblYa)
         shLine.AddArcTo(-dblXa, -dblYa, -dblDExt / dblOpenSpace)
 
@@ -579,16 +579,16 @@ Module GeometryUtils
             dblXep = dblDHole
         End If
 
-        shLine = shProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Add
+        shLine = shProfile.Components(EyeShapeComponentTypes.triPath).Add
         shLine.SetStartPoint(-(dblDHole + dblX), -(dblDInt / 2 + dblXep))
         shLine.AddEllipse(-(dblDHole + dblX), -dblDInt / 2, dblDHole / 2)
-        shLine = shProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Add
+        shLine = shProfile.Components(EyeShapeComponentTypes.triPath).Add
         shLine.SetStartPoint((dblDHole + dblX), -(dblDInt / 2 + dblXep))
         shLine.AddEllipse((dblDHole + dblX), -dblDInt / 2, dblDHole / 2)
 
-        pommello = shShape.Components(EyeShapeComponentTypes.eyeSolidShapeComponents).Item(1)
+        pommello = shShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
         svar = pommello.Variable(CType(62, EyeSolidComponentVariables))
-        svar.value = EyeActivatedEditHandles.eyeActivatedEditHandle_0
+        svar.value = EyeActivatedEditHandles.triNoEditHandles
 
         shShape.Update()
         shShape.ResetSizeBox()
@@ -630,7 +630,7 @@ Module GeometryUtils
         End If
 
 
-        shShape = parent.Components(EyeShapeComponentTypes.eyeSizeboxShapeComponents).Item(1).Shapes(EyeShapeTypes.eyeBoxShape).Add()
+        shShape = parent.Components(EyeShapeComponentTypes.triHistory).Item(1).Shapes(EyeShapeTypes.triExtrudeShape).Add()
         Call Ixtavan.Utils.InitializeSizebox(shShape, dblDExt / 2, dblDExt / 2, dblTh)
 
         Call SetShapePosition(shShape, 0.0#, 0.0#, dblZ)
@@ -639,7 +639,7 @@ Module GeometryUtils
         'Assegna nome e variabile trattamento
         shShape.Name = "Body"
 
-        shProfile = shShape.Components(EyeShapeComponentTypes.eyeProfileShapeComponents).Item(1).Profile
+        shProfile = shShape.Components(EyeShapeComponentTypes.triProfile).Item(1).Profile
 
         Call SetShapePosition(shProfile, 0.0#, 0.0#, 0.0#)
 
@@ -663,7 +663,7 @@ Module GeometryUtils
 
         'Clean Profile
         '##################################################
-        shLine = shProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Add
+        shLine = shProfile.Components(EyeShapeComponentTypes.triPath).Add
         shLine.SetStartPoint(dblX, -dblY)
         shLine.AddArcTo(-dblX, -dblY, -dblDInt / dblOpenSpace)
         shLine.AddLineTo(-dblX, -dblYa)
@@ -685,16 +685,16 @@ Module GeometryUtils
             dblXep = dblDHole
         End If
 
-        shLine = shProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Add
+        shLine = shProfile.Components(EyeShapeComponentTypes.triPath).Add
         shLine.SetStartPoint(-(dblDHole + dblX), -(dblDInt / 2 + dblXep))
         shLine.AddEllipse(-(dblDHole + dblX), -dblDInt / 2, dblDHole / 2)
-        shLine = shProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Add
+        shLine = shProfile.Components(EyeShapeComponentTypes.triPath).Add
         shLine.SetStartPoint((dblDHole + dblX), -(dblDInt / 2 + dblXep))
         shLine.AddEllipse((dblDHole + dblX), -dblDInt / 2, dblDHole / 2)
 
-        pommello = shShape.Components(EyeShapeComponentTypes.eyeSolidShapeComponents).Item(1)
+        pommello = shShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
         svar = pommello.Variable(CType(62, EyeSolidComponentVariables))
-        svar.value = EyeActivatedEditHandles.eyeActivatedEditHandle_0
+        svar.value = EyeActivatedEditHandles.triNoEditHandles
 
         shShape.Update()
         shShape.ResetSizeBox()
@@ -746,8 +746,8 @@ Module GeometryUtils
         End If
 
 
-        shSizebox = parent.Components(EyeShapeComponentTypes.eyeSizeboxShapeComponents).Item(1)
-        shShape = shSizebox.Shapes(EyeShapeTypes.eyeBoxShape).Add()
+        shSizebox = parent.Components(EyeShapeComponentTypes.triHistory).Item(1)
+        shShape = shSizebox.Shapes(EyeShapeTypes.triExtrudeShape).Add()
         Call Ixtavan.Utils.InitializeSizebox(shShape, dblDExt / 2, dblDExt / 2, dblTh)
 
         Call SetShapePosition(shShape, 0.0#, 0.0#, dblZ)
@@ -757,7 +757,7 @@ Module GeometryUtils
         shShape.Name = "Body"
 
 
-        shProfile = shShape.Components(EyeShapeComponentTypes.eyeProfileShapeComponents).Item(1).Profile
+        shProfile = shShape.Components(EyeShapeComponentTypes.triProfile).Item(1).Profile
 
 
         Call SetShapePosition(shProfile, 0.0#, 0.0#, 0.0#)
@@ -793,7 +793,7 @@ Module GeometryUtils
         'Clean Profile
         '##################################################
 
-        shLine = shProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Add
+        shLine = shProfile.Components(EyeShapeComponentTypes.triPath).Add
         shLine.SetStartPoint(dblX, -dblY)
         shLine.AddArcTo(-dblX, -dblY, -dblDInt / dblOpenSpace)
 
@@ -839,19 +839,19 @@ Module GeometryUtils
         '##################################################
 
         '##################################################
-        shLine = shProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Add
+        shLine = shProfile.Components(EyeShapeComponentTypes.triPath).Add
         shLine.SetStartPoint(-(dblDHole + dblX), -(dblDInt / 2 + dblExtHole / 2))
         shLine.AddEllipse(-(dblDHole + dblX), -(dblDInt / 2 + dblExtHole / 2), dblDHole / 2)
 
         '##################################################
-        shLine = shProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Add
+        shLine = shProfile.Components(EyeShapeComponentTypes.triPath).Add
         shLine.SetStartPoint((dblDHole + dblX), -(dblDInt / 2 + dblExtHole / 2))
         shLine.AddEllipse((dblDHole + dblX), -(dblDInt / 2 + dblExtHole / 2), dblDHole / 2)
         '##################################################
 
-        pommello = shShape.Components(EyeShapeComponentTypes.eyeSolidShapeComponents).Item(1)
+        pommello = shShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
         svar = pommello.Variable(CType(62, EyeSolidComponentVariables))
-        svar.value = EyeActivatedEditHandles.eyeActivatedEditHandle_0
+        svar.value = EyeActivatedEditHandles.triNoEditHandles
 
         '##################################################
         shShape.Update()
@@ -907,7 +907,7 @@ Module GeometryUtils
         End If
 
 
-        shShape = parent.Components(EyeShapeComponentTypes.eyeSizeboxShapeComponents).Item(1).Shapes(EyeShapeTypes.eyeBoxShape).Add()
+        shShape = parent.Components(EyeShapeComponentTypes.triHistory).Item(1).Shapes(EyeShapeTypes.triExtrudeShape).Add()
         Call Ixtavan.Utils.InitializeSizebox(shShape, dblDExt / 2, dblDExt / 2, dblTh)
 
         Call SetShapePosition(shShape, 0.0#, 0.0#, dblZ)
@@ -917,7 +917,7 @@ Module GeometryUtils
         shShape.Name = "Body"
 
 
-        shProfile = shShape.Components(EyeShapeComponentTypes.eyeProfileShapeComponents).Item(1).Profile
+        shProfile = shShape.Components(EyeShapeComponentTypes.triProfile).Item(1).Profile
 
         Call SetShapePosition(shProfile, 0.0#, 0.0#, 0.0#)
 
@@ -974,7 +974,7 @@ Module GeometryUtils
 
         'Clean Profile
         '##################################################
-        shLine = shProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Add
+        shLine = shProfile.Components(EyeShapeComponentTypes.triPath).Add
         shLine.SetStartPoint(-dblXa, -dblYa)
         shLine.AddArcTo(dblXa, -dblYa, ((dblDExt / 2) + dblYa) / dblOpenSpace)
 
@@ -1012,16 +1012,16 @@ Module GeometryUtils
         shLine.AddFilletAt(25, arrot)
 
 
-        shLine = shProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Add
+        shLine = shProfile.Components(EyeShapeComponentTypes.triPath).Add
         shLine.SetStartPoint(-(dblXa + dblDHole), -dblDInt / 2 + dblDHole)
         shLine.AddEllipse(-(dblXa + dblDHole), -dblDInt / 2 + dblDHole, dblDHole / 2)
-        shLine = shProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Add
+        shLine = shProfile.Components(EyeShapeComponentTypes.triPath).Add
         shLine.SetStartPoint((dblXa + dblDHole), -dblDInt / 2 + dblDHole)
         shLine.AddEllipse((dblXa + dblDHole), -dblDInt / 2 + dblDHole, dblDHole / 2)
 
-        pommello = shShape.Components(EyeShapeComponentTypes.eyeSolidShapeComponents).Item(1)
+        pommello = shShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
         svar = pommello.Variable(CType(62, EyeSolidComponentVariables))
-        svar.value = EyeActivatedEditHandles.eyeActivatedEditHandle_0
+        svar.value = EyeActivatedEditHandles.triNoEditHandles
 
         '##################################################
         shShape.Update()
@@ -1060,24 +1060,24 @@ Module GeometryUtils
         'Assegna nome e variabile trattamento
         objHole.Name = "HSeeger" & Str(dblDiam)
 
-        shpPomello = objHole.Components(EyeShapeComponentTypes.eyeProfileShapeComponents).Item(1)
+        shpPomello = objHole.Components(EyeShapeComponentTypes.triProfile).Item(1)
         shpProfile = shpPomello.Profile
 
-        If shpProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Count > 0 Then
+        If shpProfile.Components(EyeShapeComponentTypes.triPath).Count > 0 Then
             ' The For bound is read once, before any removal, so removing Item(1) that many
             ' times empties the collection. Indexing by nComp would run past the shrinking
             ' list. Every existing line is dropped, so a reused shape holds only the outline
             ' drawn below.
-            For nComp = 1 To shpProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Count()
-                oCavita = shpProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Item(1)
-                Call shpProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Remove(oCavita)
+            For nComp = 1 To shpProfile.Components(EyeShapeComponentTypes.triPath).Count()
+                oCavita = shpProfile.Components(EyeShapeComponentTypes.triPath).Item(1)
+                Call shpProfile.Components(EyeShapeComponentTypes.triPath).Remove(oCavita)
             Next nComp
         End If
 
         ' For grooves the profile, not the shape, is moved by dblZ, which is -dblLarg when
         ' iDirection is not 1.
         Call SetShapePosition(shpProfile, 0.0#, 0.0#, dblZ)
-        shpSetLine = shpProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Add
+        shpSetLine = shpProfile.Components(EyeShapeComponentTypes.triPath).Add
 
         shpSetLine.SetStartPoint(dblDiam / 2, dblLarg)
         shpSetLine.AddLineTo(dblDiam / 2 - dblAlt, dblLarg)
@@ -1085,11 +1085,11 @@ Module GeometryUtils
         shpSetLine.AddLineTo(dblDiam / 2, 0)
         shpSetLine.AddLineTo(dblDiam / 2, dblLarg)
 
-        svar = objHole.Components(EyeShapeComponentTypes.eyeSolidShapeComponents).Item(1)
-        svar.Variable(CType(62, EyeSolidComponentVariables)).value = EyeActivatedEditHandles.eyeActivatedEditHandle_0
+        svar = objHole.Components(EyeShapeComponentTypes.triSweep).Item(1)
+        svar.Variable(CType(62, EyeSolidComponentVariables)).value = EyeActivatedEditHandles.triNoEditHandles
 
         ' The cut operation makes the section remove material instead of adding a solid.
-        svar.Variable(EyeSolidComponentVariables.eyeSolidComponentVariable_1) = EyeShapeOperationTypes.eyeShapeOperationCut
+        svar.Variable(EyeSolidComponentVariables.triOperationType).Value = EyeShapeOperationTypes.triSubtract
 
         objHole.Update()
         objHole.ResetSizeBox()
@@ -1128,16 +1128,16 @@ Module GeometryUtils
         'Assegna nome e variabile trattamento
         objHole.Name = "HSeeger" & Str(dblDiam)
 
-        shpPomello = objHole.Components(EyeShapeComponentTypes.eyeProfileShapeComponents).Item(1)
+        shpPomello = objHole.Components(EyeShapeComponentTypes.triProfile).Item(1)
         shpProfile = shpPomello.Profile
 
 
-        If shpProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Count > 0 Then
+        If shpProfile.Components(EyeShapeComponentTypes.triPath).Count > 0 Then
             ' Same clearing as in CreateHShaftSimple: the bound is fixed at the start and
             ' Item(1) is always the next line left.
-            For nComp = 1 To shpProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Count()
-                oCavita = shpProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Item(1)
-                Call shpProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Remove(oCavita)
+            For nComp = 1 To shpProfile.Components(EyeShapeComponentTypes.triPath).Count()
+                oCavita = shpProfile.Components(EyeShapeComponentTypes.triPath).Item(1)
+                Call shpProfile.Components(EyeShapeComponentTypes.triPath).Remove(oCavita)
             Next nComp
         End If
 
@@ -1153,7 +1153,7 @@ Module GeometryUtils
         End If
 
         Call SetShapePosition(shpProfile, 0.0#, 0.0#, dblZ)
-        shpSetLine = shpProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Add
+        shpSetLine = shpProfile.Components(EyeShapeComponentTypes.triPath).Add
 
         shpSetLine.SetStartPoint(dblDiam / 2, 0)
         shpSetLine.AddLineTo(dblDiam / 2 - dblAlt, 0)
@@ -1163,10 +1163,10 @@ Module GeometryUtils
         shpSetLine.AddLineTo(dblDiam / 2, dblLarg + dblChamfer)
         shpSetLine.AddLineTo(dblDiam / 2, 0)
 
-        svar = objHole.Components(EyeShapeComponentTypes.eyeSolidShapeComponents).Item(1)
-        svar.Variable(CType(62, EyeSolidComponentVariables)).value = EyeActivatedEditHandles.eyeActivatedEditHandle_0
+        svar = objHole.Components(EyeShapeComponentTypes.triSweep).Item(1)
+        svar.Variable(CType(62, EyeSolidComponentVariables)).value = EyeActivatedEditHandles.triNoEditHandles
 
-        svar.Variable(EyeSolidComponentVariables.eyeSolidComponentVariable_1) = EyeShapeOperationTypes.eyeShapeOperationCut
+        svar.Variable(EyeSolidComponentVariables.triOperationType).Value = EyeShapeOperationTypes.triSubtract
 
         objHole.Update()
         objHole.ResetSizeBox()
@@ -1203,20 +1203,20 @@ Module GeometryUtils
         'Assegna nome e variabile trattamento
         objHole.Name = "HSeeger" & Str(dblDiam)
 
-        shpPomello = objHole.Components(EyeShapeComponentTypes.eyeProfileShapeComponents).Item(1)
+        shpPomello = objHole.Components(EyeShapeComponentTypes.triProfile).Item(1)
         shpProfile = shpPomello.Profile
 
-        If shpProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Count > 0 Then
+        If shpProfile.Components(EyeShapeComponentTypes.triPath).Count > 0 Then
             ' Same clearing as above: the bound is fixed before the first Remove, and Item(1)
             ' is taken each time.
-            For nComp = 1 To shpProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Count()
-                oCavita = shpProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Item(1)
-                Call shpProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Remove(oCavita)
+            For nComp = 1 To shpProfile.Components(EyeShapeComponentTypes.triPath).Count()
+                oCavita = shpProfile.Components(EyeShapeComponentTypes.triPath).Item(1)
+                Call shpProfile.Components(EyeShapeComponentTypes.triPath).Remove(oCavita)
             Next nComp
         End If
 
         Call SetShapePosition(shpProfile, 0.0#, 0.0#, dblZ)
-        shpSetLine = shpProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Add
+        shpSetLine = shpProfile.Components(EyeShapeComponentTypes.triPath).Add
 
         shpSetLine.SetStartPoint(dblDiam / 2, dblLarg)
         shpSetLine.AddLineTo(dblDiam / 2 + dblAlt, dblLarg)
@@ -1224,10 +1224,10 @@ Module GeometryUtils
         shpSetLine.AddLineTo(dblDiam / 2, 0)
         shpSetLine.AddLineTo(dblDiam / 2, dblLarg)
 
-        svar = objHole.Components(EyeShapeComponentTypes.eyeSolidShapeComponents).Item(1)
-        svar.Variable(CType(62, EyeSolidComponentVariables)).value = EyeActivatedEditHandles.eyeActivatedEditHandle_0
+        svar = objHole.Components(EyeShapeComponentTypes.triSweep).Item(1)
+        svar.Variable(CType(62, EyeSolidComponentVariables)).value = EyeActivatedEditHandles.triNoEditHandles
 
-        svar.Variable(EyeSolidComponentVariables.eyeSolidComponentVariable_1) = EyeShapeOperationTypes.eyeShapeOperationCut
+        svar.Variable(EyeSolidComponentVariables.triOperationType).Value = EyeShapeOperationTypes.triSubtract
 
         objHole.Update()
         objHole.ResetSizeBox()
@@ -1265,16 +1265,16 @@ Module GeometryUtils
         'Assegna nome e variabile trattamento
         objHole.Name = "HSeeger" & Str(dblDiam)
 
-        shpPomello = objHole.Components(EyeShapeComponentTypes.eyeProfileShapeComponents).Item(1)
+        shpPomello = objHole.Components(EyeShapeComponentTypes.triProfile).Item(1)
         shpProfile = shpPomello.Profile
 
 
-        If shpProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Count > 0 Then
+        If shpProfile.Components(EyeShapeComponentTypes.triPath).Count > 0 Then
             ' Same clearing as above: the bound is fixed before the first Remove, and Item(1)
             ' is taken each time.
-            For nComp = 1 To shpProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Count()
-                oCavita = shpProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Item(1)
-                Call shpProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Remove(oCavita)
+            For nComp = 1 To shpProfile.Components(EyeShapeComponentTypes.triPath).Count()
+                oCavita = shpProfile.Components(EyeShapeComponentTypes.triPath).Item(1)
+                Call shpProfile.Components(EyeShapeComponentTypes.triPath).Remove(oCavita)
             Next nComp
         End If
 
@@ -1289,7 +1289,7 @@ Module GeometryUtils
         End If
 
         Call SetShapePosition(shpProfile, 0.0#, 0.0#, dblZ)
-        shpSetLine = shpProfile.Components(EyeShapeComponentTypes.eyeLineShapeComponents).Add
+        shpSetLine = shpProfile.Components(EyeShapeComponentTypes.triPath).Add
 
         shpSetLine.SetStartPoint(dblDiam / 2, 0)
         shpSetLine.AddLineTo(dblDiam / 2 + dblAlt, 0)
@@ -1297,10 +1297,10 @@ Module GeometryUtils
         shpSetLine.AddLineTo(dblDiam / 2, dblLarg + dblChamfer)
         shpSetLine.AddLineTo(dblDiam / 2, 0)
 
-        svar = objHole.Components(EyeShapeComponentTypes.eyeSolidShapeComponents).Item(1)
-        svar.Variable(CType(62, EyeSolidComponentVariables)).value = EyeActivatedEditHandles.eyeActivatedEditHandle_0
+        svar = objHole.Components(EyeShapeComponentTypes.triSweep).Item(1)
+        svar.Variable(CType(62, EyeSolidComponentVariables)).value = EyeActivatedEditHandles.triNoEditHandles
 
-        svar.Variable(EyeSolidComponentVariables.eyeSolidComponentVariable_1) = EyeShapeOperationTypes.eyeShapeOperationCut
+        svar.Variable(EyeSolidComponentVariables.triOperationType).Value = EyeShapeOperationTypes.triSubtract
 
         objHole.Update()
         objHole.ResetSizeBox()

@@ -446,5 +446,13 @@ Module ParamUtils
         Next j
     End Sub
 
+    '--------------------------------------------------------------------------------------------------
+    '    Function: AreThereParameters
+    '       Input: pShape:   Part or Assembly object
+    '      Output: True when the shape holds parameters
+    '--------------------------------------------------------------------------------------------------
+    Public Function AreThereParameters(ByVal pShape As Object) As Boolean
+        Return GetParamsInShape(pShape, New ArrayList, False) > 0
+    End Function
 #End Region
 End Module
