@@ -84,7 +84,7 @@ Partial Class dlgSetPartNumber
         '
         resources.ApplyResources(Me.btnOk, "btnOk")
         Me.btnOk.FlatAppearance.BorderSize = 0
-        Me.btnOk.Image = My.Resources.Resources.IpMech_04
+        Me.btnOk.Image = My.Resources.Resources.LandeRel_04
         Me.btnOk.Name = "btnOk"
         Me.ToolTip.SetToolTip(Me.btnOk, resources.GetString("btnOk.ToolTip"))
         Me.btnOk.UseVisualStyleBackColor = True

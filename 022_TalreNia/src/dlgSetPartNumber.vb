@@ -33,8 +33,8 @@ Public Class dlgSetPartNumber
         Me.Left = Val(GetSetting("IronPROXT-TalreNia", "Dialog", "Left", Me.Left))
 
         'Populate the combo boxes
-        PopulateComboProject(Me.ComboProject)
-        PopulateComboSerials(Me.ComboSerial)
+        populateProjectNumberingCombo(Me.ComboProject)
+        populateSerialsNumberingCombo(Me.ComboSerial)
 
         'Get the Project and Serial Field's combo box last selection
         Dim projectIndex As Integer = Val(GetSetting("IronPROXT-TalreNia", "Dialog", "ProjectIndex", 0))
@@ -86,8 +86,8 @@ Public Class dlgSetPartNumber
             SetNumberingInformations()
 
             'Re-Populate the combo boxes
-            PopulateComboProject(Me.ComboProject)
-            PopulateComboSerials(Me.ComboSerial)
+            populateProjectNumberingCombo(Me.ComboProject)
+            populateSerialsNumberingCombo(Me.ComboSerial)
 
             'Get the Project and Serial Field's combo box last selection
             Dim projectIndex As Integer = Val(GetSetting("IronPROXT-TalreNia", "Dialog", "ProjectIndex", 0))
@@ -187,7 +187,7 @@ Public Class dlgSetPartNumber
                         Try
                             Dim ezElem As interop.ICApiIronCAD.IZElement = m_cElmArray(idx)
                             Dim catValue As String = ComboCategory.SelectedItem
-                            Dim cPropMgr As interop.ICApiIronCAD.IZCustomPropMgr = ezElem.GetAppCustomPropMgr(True)
+                            Dim cPropMgr As interop.ICApiIronCAD.IZCustomPropMgr = ezElem.CustomPropMgr(True)
                             cPropMgr.AddCustomProp(My.Resources.SN_CATEGORY, catValue, True)
                         Catch ex As Exception
                         End Try

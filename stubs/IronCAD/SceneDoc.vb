@@ -55,7 +55,7 @@ Namespace IronCADStandIn
             App.FilesWritten.Add(If(FullPath, Name))
         End Sub
         Public Sub SaveAs(fileName As String) Implements IZDoc.SaveAs
-            FullPath = fileName : App.FilesWritten.Add(fileName)
+            FullPath = fileName : Name = fileName : App.FilesWritten.Add(fileName)
         End Sub
         Public ReadOnly Property PrintControl As IZPrintControl Implements IZDoc.PrintControl
             Get
@@ -113,8 +113,15 @@ Namespace IronCADStandIn
         Public Sub ExportImageEx(fileName As String, eFormat As eZImageFormat, w As Integer, h As Integer, flag As Boolean, extra As Object) Implements IZSceneDoc.ExportImageEx
             App.FilesWritten.Add(fileName)
         End Sub
+        ''' <summary>The external files the scene's elements are linked to, or Nothing when there is none.</summary>
         Public Function GetDirectLinksInfo() As Object Implements IZSceneDoc.GetDirectLinksInfo
-            Return Nothing
+            Dim links As New List(Of String)
+            Dim walk As Action(Of Element) = Sub(e)
+                                                 If Not String.IsNullOrEmpty(e.ExternalLink) Then links.Add(e.ExternalLink)
+                                                 e.Children.ForEach(walk)
+                                             End Sub
+            walk(Root)
+            Return If(links.Count = 0, Nothing, links.ToArray())
         End Function
         Public Sub Redraw() Implements IZSceneDoc.Redraw
         End Sub

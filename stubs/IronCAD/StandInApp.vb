@@ -77,7 +77,7 @@ Namespace IronCADStandIn
         End Function
         Public Function OpenFile(fileName As String, asReadOnly As Boolean) As IZDoc Implements IZBaseApp.OpenFile
             Dim d = NewScene(IO.Path.GetFileNameWithoutExtension(fileName))
-            d.FullPath = fileName
+            d.FullPath = fileName : d.Name = fileName
             Return d
         End Function
         Public Function OpenFile2(fileName As String, a As Boolean, b As Boolean, asReadOnly As Boolean) As IZDoc Implements IZBaseApp.OpenFile2

@@ -100,6 +100,10 @@ Namespace interop.ICApiIronCAD
         Z_MODEL_WAVEFRONG_OBJ = 3
         Z_MODEL_CATPRODUCT = 4
         Z_MODEL_3DPDF = 5
+        Z_MODEL_ACIS = 6
+        Z_MODEL_PARASOLID = 7
+        Z_MODEL_STEP = 8
+        Z_MODEL_IGES = 9
     End Enum
     Public Enum eZEndOfLineType
         Z_PC = 0
