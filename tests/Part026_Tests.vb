@@ -13,7 +13,7 @@ Public Class Part026_Tests
         Dim prefs = IO.Path.Combine(IO.Path.GetTempPath(), "p026_" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(prefs)
         IO.File.WriteAllText(IO.Path.Combine(prefs, "ICExtensions.dat"), "# host files" & vbCrLf & ".t26a" & vbCrLf & ".t26b" & vbCrLf & vbCrLf & ".t26c" & vbCrLf)
-        Using key = Registry.CurrentUser.CreateSubKey("Software\Prirevo\IronPROXT")
+        Using key = Registry.CurrentUser.CreateSubKey("Software\\Prirevo\\IronPROXT\\") ' the spelling the code reads
             key.SetValue("PrefsDir", prefs)
             key.Flush()
         End Using
