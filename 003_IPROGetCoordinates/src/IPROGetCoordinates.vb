@@ -1,4 +1,4 @@
-Imports ICAPIIRONCADLib
+Imports interop.ICApiIronCAD
 Imports DordaTra
 Imports Infragistics.Win.UltraWinGrid
 Imports System.Windows.Forms
@@ -74,16 +74,16 @@ Public Class IPROGetCoordinates
 
         End Try
         Try
-            If pZApp Is Nothing Then pZApp = CType(pApplication.ZInovateApp, ICAPIIRONCADLib.IZBaseApp)
+            If pZApp Is Nothing Then pZApp = CType(pApplication.ZInovateApp, interop.ICApiIronCAD.IZBaseApp)
         Catch ex As Exception
 
         End Try
         If cLicenseUtils.IsIronCADAddinVersion() = True Then
             cLicenseUtils.SilentMode = False
             Select Case cLicenseUtils.VerifyIronCADAddInLicense(CType(pZApp, Object))
-                Case IPROMain.IPROLic.LicenseAddinType.LICENSE_VALID
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     bCanContinue = True
-                Case IPROMain.IPROLic.LicenseAddinType.LICENSE_TRIPLEM
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     bCanContinue = True
             End Select
         Else
@@ -106,7 +106,11 @@ Public Class IPROGetCoordinates
             Exit Sub
         End If
 
-        pApplication = pDragDropHook.application
+        AddPickedPoint(pDragDropHook, pZApp)
+    End Sub
+
+    Private Sub AddPickedPoint(ByVal pDragDropHook As Object, ByVal pZApp As IZBaseApp)
+        Dim pApplication As Object = pDragDropHook.application
         m_objPage = pDragDropHook.Page
         m_objPage.ClearSelectedItems()
 
@@ -203,7 +207,7 @@ Public Class IPROGetCoordinates
                     ' the position already set.
                     For i As Integer = 0 To UBound(laFaces)
                         If lID = laFaces(i) Then
-                            Dim icBody As ICAPIIRONCADLib.IZBodyFace = pBody
+                            Dim icBody As interop.ICApiIronCAD.IZBodyFace = pBody
 
                             If icBody.Type(laFaces(i)) = eZSurfaceType.Z_SURFACE_SPHERE Then
                                 icBody.GetSphereData(laFaces(i), bIsSphere, pMthPt, dRadius)
@@ -374,9 +378,9 @@ Public Class IPROGetCoordinates
         mtxResults(2, 3) = mtx(11)
         ' Only the translation row is converted from millimetres to metres, e.g. 250 becomes 0.25.
         ' The rotation terms and the last element are copied unchanged.
-        mtxResults(3, 0) = cUnit.ConvertUnits(Nothing, mtx(12), ICAOCommon.UnitUtils.ICUnit.icuMillimeters, ICAOCommon.UnitUtils.ICUnit.icuMeters)
-        mtxResults(3, 1) = cUnit.ConvertUnits(Nothing, mtx(13), ICAOCommon.UnitUtils.ICUnit.icuMillimeters, ICAOCommon.UnitUtils.ICUnit.icuMeters)
-        mtxResults(3, 2) = cUnit.ConvertUnits(Nothing, mtx(14), ICAOCommon.UnitUtils.ICUnit.icuMillimeters, ICAOCommon.UnitUtils.ICUnit.icuMeters)
+        mtxResults(3, 0) = cUnit.ConvertUnits(Nothing, mtx(12), ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
+        mtxResults(3, 1) = cUnit.ConvertUnits(Nothing, mtx(13), ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
+        mtxResults(3, 2) = cUnit.ConvertUnits(Nothing, mtx(14), ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
         mtxResults(3, 3) = mtx(15)
 
         cICMtr4d.SetMatrix(mtxResults)

@@ -108,13 +108,13 @@ Friend Module Utils
 
         ' Late bound through Option Strict Off, so a shape without a position component fails only
         ' at run time; Item(1) takes the first component of that type.
-        Dim EyeComp = shape.Components(DordaTra.EyeShapeComponentTypes.eComponentTypePosition).Item(1)
+        Dim EyeComp = shape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
 
         ' These are the rotated position values, the same ones SetShapePosition writes, so a read
         ' after a write returns what was set.
-        X = EyeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eRotatedPositionXVariable).Value
-        Y = EyeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eRotatedPositionYVariable).Value
-        Z = EyeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eRotatedPositionZVariable).Value
+        X = EyeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Value
+        Y = EyeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).Value
+        Z = EyeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Value
 
     End Sub
 
@@ -128,11 +128,11 @@ Friend Module Utils
     ''' <remarks></remarks>
     Public Sub SetShapePosition(ByVal shape As Object, ByVal X As Double, ByVal y As Double, ByVal z As Double)
 
-        Dim EyeComp = shape.Components(DordaTra.EyeShapeComponentTypes.eComponentTypePosition).Item(1)
+        Dim EyeComp = shape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
 
-        EyeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eRotatedPositionXVariable).Value = X
-        EyeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eRotatedPositionYVariable).Value = y
-        EyeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eRotatedPositionZVariable).Value = z
+        EyeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Value = X
+        EyeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).Value = y
+        EyeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Value = z
 
     End Sub
 
@@ -147,14 +147,14 @@ Friend Module Utils
     ''' <remarks></remarks>
     Public Sub SetShapeRotation(ByVal shape As Object, ByVal RotX As Double, ByVal RotY As Double, ByVal RotZ As Double, ByVal RotAngle As Double)
 
-        Dim EyeComp = shape.Components(DordaTra.EyeShapeComponentTypes.eComponentTypePosition).Item(1)
+        Dim EyeComp = shape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
 
         ' The rotation is written as an axis direction followed by an angle, one variable at a
         ' time.
-        EyeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eRotationXDirectionVariable).Value = RotX
-        EyeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eRotationYDirectionVariable).Value = RotY
-        EyeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eRotationZDirectionVariable).Value = RotZ
-        EyeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eRotationAngleVariable).Value = RotAngle
+        EyeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotX).Value = RotX
+        EyeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotY).Value = RotY
+        EyeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotZ).Value = RotZ
+        EyeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotAngle).Value = RotAngle
 
     End Sub
 
@@ -170,11 +170,11 @@ Friend Module Utils
 
         ' The anchor component is read with the same variable IDs as the position component, since
         ' one enumeration serves both.
-        Dim EyeComp = shape.Components(DordaTra.EyeShapeComponentTypes.eComponentTypeAnchor).Item(1)
+        Dim EyeComp = shape.Components(DordaTra.EyeShapeComponentTypes.triAnchor).Item(1)
 
-        EyeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eRotatedPositionXVariable).Value = X
-        EyeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eRotatedPositionYVariable).Value = y
-        EyeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eRotatedPositionZVariable).Value = z
+        EyeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Value = X
+        EyeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).Value = y
+        EyeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Value = z
 
     End Sub
 

@@ -127,7 +127,7 @@ Namespace IronCADStandIn
             Return If(ExternalLink, "")
         End Function
         Public Function GetBody(Optional flag As Boolean = True) As IZBody Implements IZPart.GetBody
-            Return Nothing
+            Return New Body(Me)
         End Function
         Private Sub CheckInterferenceTyped(other As IZElement, ByRef interfere As Boolean, ByRef arr As Object) Implements IZPart.CheckInterference
             interfere = Page.Overlap(Me, CType(other, Element))

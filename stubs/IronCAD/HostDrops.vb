@@ -66,7 +66,25 @@ Namespace IronCADStandIn
         Public Function AddCylinder(scene As SceneDoc, name As String, radius As Double, height As Double) As Element
             Dim e = scene.AddShape(Nothing, 6, name)
             e.Box = {-radius, -radius, 0, radius, radius, height}
+            e.FaceType = eZSurfaceType.Z_SURFACE_CYLINDER
             Return e
+        End Function
+
+        ''' <summary>A plain sphere part (radius, centre at the origin), as a drop target.</summary>
+        Public Function AddSphere(scene As SceneDoc, name As String, radius As Double) As Element
+            Dim e = scene.AddShape(Nothing, 6, name)
+            e.Box = {-radius, -radius, -radius, radius, radius, radius}
+            e.FaceType = eZSurfaceType.Z_SURFACE_SPHERE
+            Return e
+        End Function
+
+        ''' <summary>Drop target: the top of a sphere made by AddSphere (spherical face, normal +Z).</summary>
+        Public Function SphereFace(sphere As Element) As DragDropHook
+            Dim b = sphere.Extents()
+            Dim h As New HitElement With {.Shape = sphere, .GeometryType = 3, .MajorRadius = (b(3) - b(0)) / 2,
+                .PointX = (b(0) + b(3)) / 2, .PointY = (b(1) + b(4)) / 2, .PointZ = (b(2) + b(5)) / 2,
+                .NormalX = 0, .NormalY = 0, .NormalZ = 1, .PickPointX = (b(0) + b(3)) / 2, .PickPointY = (b(1) + b(4)) / 2, .PickPointZ = b(5)}
+            Return New DragDropHook(sphere.Doc.App, h, 3)
         End Function
 
         ''' <summary>Drop target: empty space at (x, y, z).</summary>

@@ -65,6 +65,14 @@ Namespace IronCADStandIn
             Segments.Add(String.Format("Fillet({0},{1})", index, radius))
         End Sub
 
+        ''' <summary>Shape finish component (type 7): its colour, kept as written.</summary>
+        Public Property SurfaceColor As Object
+        Public ReadOnly Property SurfaceFinish As Node
+            Get
+                Return Me
+            End Get
+        End Property
+
         Public Overridable Sub Update()
         End Sub
 
@@ -188,7 +196,7 @@ Namespace IronCADStandIn
             End Get
         End Property
         ''' <summary>Surface finish of the shape (late-bound: SurfaceColor, Transparency ... kept as written).</summary>
-        Public ReadOnly Property SurfaceFinish As Node
+        Public Shadows ReadOnly Property SurfaceFinish As Node
             Get
                 Return Components(7).Item(1)
             End Get
@@ -197,6 +205,15 @@ Namespace IronCADStandIn
         Public Box As Double() = {0, 0, 0, 0, 0, 0}
         Public Sub ResetSizeBox()
         End Sub
+        ''' <summary>The surface type (eZSurfaceType) of the shape's one face in the stand-in's body.</summary>
+        Public Property FaceType As eZSurfaceType = eZSurfaceType.Z_SURFACE_PLANE
+        ''' <summary>Mass analysis: the centre of gravity is the centre of the global extents.</summary>
+        Public ReadOnly Property AnalysisData As Object
+            Get
+                Dim x = Extents()
+                Return New With {.CenterOfGravityX = (x(0) + x(3)) / 2, .CenterOfGravityY = (x(1) + x(4)) / 2, .CenterOfGravityZ = (x(2) + x(5)) / 2}
+            End Get
+        End Property
         ''' <summary>Shape kernel (EyeShapeKernelTypes: 1 Parasolid, 2 ACIS).</summary>
         Public Property KernelType As Integer = 1
         Public ReadOnly Property SystemName As String
@@ -268,6 +285,8 @@ Namespace IronCADStandIn
         Public Sub Update()
             UpdateCount += 1
         End Sub
+        ''' <summary>The view pane: its camera keeps what is written.</summary>
+        Public ReadOnly Property ActivePane As Object = New With {.Camera = New Camera()}
         ''' <summary>True when the two shapes' extents overlap.</summary>
         Public Function CheckInterference(a As Object, b As Object) As Boolean
             Return Overlap(CType(a, Element), CType(b, Element))
@@ -279,6 +298,49 @@ Namespace IronCADStandIn
             Next
             Return True
         End Function
+    End Class
+
+    Public Class Camera
+        Public Property FieldOfView As Double = 0.5
+        Public Property Scale As Double = 1
+    End Class
+
+    ''' <summary>A shape's body with one face of the shape's FaceType; sphere and cylinder data from its extents, in metres.</summary>
+    Public Class Body
+        Implements IZBody, IZBodyFace
+        Private ReadOnly m_e As Element
+        Public Sub New(e As Element)
+            m_e = e
+        End Sub
+        Public Function GetBoundingBox() As Object Implements IZBody.GetBoundingBox
+            Return m_e.Extents()
+        End Function
+        Public Function GetEdges() As IZArray Implements IZBody.GetEdges
+            Return New ZArrayList(New List(Of Object))
+        End Function
+        Public Function GetFaceIds() As Object Implements IZBody.GetFaceIds
+            Return New Integer() {1}
+        End Function
+        Public Sub FindClosestToPoint(p As IZMathPoint, ByRef d As Double, ByRef pp As Object, ByRef t As Object, ByRef s As Integer, ByRef v As Object) Implements IZBody.FindClosestToPoint
+        End Sub
+        Public ReadOnly Property Type(id As Integer) As eZSurfaceType Implements IZBodyFace.Type
+            Get
+                Return m_e.FaceType
+            End Get
+        End Property
+        Public Sub GetCylinderData(id As Integer, ByRef isCylinder As Boolean, ByRef center As Object, ByRef axis As Object, ByRef radius As Double) Implements IZBodyFace.GetCylinderData
+            Dim x = m_e.Extents()
+            isCylinder = m_e.FaceType = eZSurfaceType.Z_SURFACE_CYLINDER
+            center = New MathPoint((x(0) + x(3)) / 2000, (x(1) + x(4)) / 2000, x(2) / 1000)
+            axis = New MathVector(0, 0, 1)
+            radius = (x(3) - x(0)) / 2000
+        End Sub
+        Public Sub GetSphereData(id As Integer, ByRef isSphere As Boolean, ByRef center As Object, ByRef radius As Double) Implements IZBodyFace.GetSphereData
+            Dim x = m_e.Extents()
+            isSphere = m_e.FaceType = eZSurfaceType.Z_SURFACE_SPHERE
+            center = New MathPoint((x(0) + x(3)) / 2000, (x(1) + x(4)) / 2000, (x(2) + x(5)) / 2000)
+            radius = (x(3) - x(0)) / 2000
+        End Sub
     End Class
 
     ''' <summary>What the user dropped on: nothing, a face or an edge of a shape.</summary>
@@ -299,6 +361,8 @@ Namespace IronCADStandIn
         Public Property PickPointX As Double
         Public Property PickPointY As Double
         Public Property PickPointZ As Double
+        ''' <summary>The id of the hit face in its shape's body.</summary>
+        Public Property PersID As Integer = 1
         Public Function Part(Optional topLevel As Boolean = True) As Element
             Return Shape
         End Function

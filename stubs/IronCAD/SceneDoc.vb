@@ -25,6 +25,7 @@ Namespace IronCADStandIn
         Public Sub New(app As StandInApp, name As String)
             Me.App = app : Me.Name = name
             Root = New Element(Me, Nothing, eZElementType.Z_ELEMENT_ASSEMBLY, name)
+            Root.Components(23).Add()
             Page = New Page(Me)
         End Sub
 

@@ -171,9 +171,12 @@ Namespace IronCADStandIn
                 Return Me
             End Get
         End Property
+        ''' <summary>The host's main window (the start sets it); dialogs the add-ins show are owned by it.</summary>
+        Public Property MainWindow As Form
         Public ReadOnly Property hwnd As Integer
             Get
-                Return 0
+                If MainWindow Is Nothing Then MainWindow = New Form()
+                Return CInt(MainWindow.Handle)
             End Get
         End Property
         Public ReadOnly Property activePage As Object

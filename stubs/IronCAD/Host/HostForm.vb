@@ -27,6 +27,7 @@ Public Class HostForm
     Public Sub New()
         Text = "CAD host stand-in"
         Size = New Drawing.Size(1000, 700)
+        App.MainWindow = Me
         Scene = App.NewScene()
         Dim left As New Panel With {.Dock = DockStyle.Left, .Width = 380}
         Dim tools As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .AutoSize = True}
