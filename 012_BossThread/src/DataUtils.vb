@@ -340,11 +340,11 @@ Module DataUtils
     ''' Lists the saved presets of the metric or imperial file as SettingInfo items, in file order.
     ''' </summary>
     Public Function populateComboSettings(ByVal cCombo As Windows.Forms.ComboBox, _
-                                           ByVal bEnglishUnit As Boolean) As Boolean
+                                           ByVal bEnglishUnit As Boolean, Optional ByVal strBase As String = "BossThreadSettings") As Boolean
         cCombo.Items.Clear()
-        Dim strPath As String = GetPrefsFolder() & "\BossThreadSettings.dat"
+        Dim strPath As String = GetPrefsFolder() & "\" & strBase & ".dat"
         If bEnglishUnit = True Then
-            strPath = GetPrefsFolder() & "\BossThreadSettings_ENG.dat"
+            strPath = GetPrefsFolder() & "\" & strBase & "_ENG.dat"
         End If
         If My.Computer.FileSystem.FileExists(strPath) Then
             Try
@@ -678,9 +678,10 @@ Module DataUtils
     ''' <summary>
     ''' Appends the current state of cDlg to BossThread1Settings.dat as a new preset named strName.
     ''' </summary>
-    Public Function SaveBossThread1Settings(ByVal strName As String, ByVal cDlg As dlgBossThread1) As Boolean
+    Public Function SaveBossThread1Settings(ByVal strName As String, ByVal cDlg As dlgBossThread1, Optional ByVal bEnglishUnit As Boolean = False) As Boolean
         Dim bAppend As Boolean
         Dim strPath As String = GetPrefsFolder() & "\BossThread1Settings.dat"
+        If bEnglishUnit Then strPath = GetPrefsFolder() & "\BossThread1Settings_ENG.dat"
         Dim sw As StreamWriter = Nothing
         If My.Computer.FileSystem.FileExists(strPath) = True Then
             bAppend = True

@@ -2,7 +2,7 @@ Imports DordaTra
 Imports ICAOCommon
 
 Partial Public Class PShape
-    Inherits ICAOCommon.IC2DProjectedThreads
+    Implements ICAOCommon.IC2DProjectedThreads
 
 #Region "Variables"
 
@@ -29,33 +29,33 @@ Partial Public Class PShape
         Dim intPos As Integer
         Dim pIShape As Object
 
-        If m_objIShape.Components(EyeShapeComponentTypes.eeSHAPEBODY_THREAD).Count > 0 Then
-            pThreadParts = m_objIShape.Components(EyeShapeComponentTypes.eeSHAPEBODY_THREAD)
+        If m_objIShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
+            pThreadParts = m_objIShape.Components(EyeShapeComponentTypes.triVariable)
             pMainThreadPart = pThreadParts.Item(1)
-            pVariablesRange = pMainThreadPart.Variable(EyeVariableComponentVariables.eeVARIABLES, 6)
+            pVariablesRange = pMainThreadPart.Variable(EyeVariableComponentVariables.triNumber, 6)
             m_bCallout = False
             m_lDwgTransferFlags = pVariablesRange.Value
             ' Flags of 0 or 1 leave the callout off. Any value above 1 turns it on.
             If m_lDwgTransferFlags > 1 Then
                 m_bCallout = True
             End If
-            m_bIsImperial = pMainThreadPart.Variable(EyeVariableComponentVariables.eeVARIABLES, 2).Value
-            m_iUnitLenght = pMainThreadPart.Variable(EyeVariableComponentVariables.eeVARIABLES, 3).Value
-            m_strCallout = pMainThreadPart.Variable(EyeVariableComponentVariables.eeSTRINGS, 6).Value
-            m_strThreadLabel = pMainThreadPart.Variable(EyeVariableComponentVariables.eeSTRINGS, 7).Value
-            m_dblD = pMainThreadPart.Variable(EyeVariableComponentVariables.eeVARIABLES, 10).Value
+            m_bIsImperial = pMainThreadPart.Variable(EyeVariableComponentVariables.triNumber, 2).Value
+            m_iUnitLenght = pMainThreadPart.Variable(EyeVariableComponentVariables.triNumber, 3).Value
+            m_strCallout = pMainThreadPart.Variable(EyeVariableComponentVariables.triName, 6).Value
+            m_strThreadLabel = pMainThreadPart.Variable(EyeVariableComponentVariables.triName, 7).Value
+            m_dblD = pMainThreadPart.Variable(EyeVariableComponentVariables.triNumber, 10).Value
 
             ' The sign of the stored thread type is dropped, so only its magnitude is kept.
-            m_iThreadType = Math.Abs(pMainThreadPart.Variable(EyeVariableComponentVariables.eeVARIABLES, 11).Value)
-            m_strThreadDiam = pMainThreadPart.Variable(EyeVariableComponentVariables.eeSTRINGS, 11).Value
-            m_dblP = pMainThreadPart.Variable(EyeVariableComponentVariables.eeVARIABLES, 12).Value
-            m_intSm = pMainThreadPart.Variable(EyeVariableComponentVariables.eeVARIABLES, 13).Value
-            m_bPInCallout = pMainThreadPart.Variable(EyeVariableComponentVariables.eeVARIABLES, 15).Value
-            m_bHInCallout = pMainThreadPart.Variable(EyeVariableComponentVariables.eeVARIABLES, 16).Value
-            m_bUserPitch = pMainThreadPart.Variable(EyeVariableComponentVariables.eeVARIABLES, 17).Value
-            m_iThreadMode = pMainThreadPart.Variable(EyeVariableComponentVariables.eeVARIABLES, 18).Value
+            m_iThreadType = Math.Abs(pMainThreadPart.Variable(EyeVariableComponentVariables.triNumber, 11).Value)
+            m_strThreadDiam = pMainThreadPart.Variable(EyeVariableComponentVariables.triName, 11).Value
+            m_dblP = pMainThreadPart.Variable(EyeVariableComponentVariables.triNumber, 12).Value
+            m_intSm = pMainThreadPart.Variable(EyeVariableComponentVariables.triNumber, 13).Value
+            m_bPInCallout = pMainThreadPart.Variable(EyeVariableComponentVariables.triNumber, 15).Value
+            m_bHInCallout = pMainThreadPart.Variable(EyeVariableComponentVariables.triNumber, 16).Value
+            m_bUserPitch = pMainThreadPart.Variable(EyeVariableComponentVariables.triNumber, 17).Value
+            m_iThreadMode = pMainThreadPart.Variable(EyeVariableComponentVariables.triNumber, 18).Value
 
-            m_iRunoutShapeID = pMainThreadPart.Variable(EyeVariableComponentVariables.eeVARIABLES, 20).Value
+            m_iRunoutShapeID = pMainThreadPart.Variable(EyeVariableComponentVariables.triNumber, 20).Value
 
             dblSizeBoxHeight = Me.GetSizeBoxHeight(m_objIShape)
             clsUnits = New UnitUtils
@@ -64,7 +64,7 @@ Partial Public Class PShape
             If m_iUnitLenght = 0 Then
                 m_dblL = dblSizeBoxHeight
             Else
-                m_dblL = clsUnits.ConvertUnits(m_objIShape.page, dblSizeBoxHeight, UnitUtils.ICUnit.ICU_INCHES, UnitUtils.ICUnit.ICU_MILLIMETERS)
+                m_dblL = clsUnits.ConvertUnits(m_objIShape.page, dblSizeBoxHeight, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_MILLIMETERS)
             End If
 
             If IsSizeBoxWidthParametric(m_objIShape) Then
@@ -76,7 +76,7 @@ Partial Public Class PShape
             dblTemp = 0.0#
 
             ' This expects the shape to have at least one cylinder component.
-            pCylinderProf = m_objIShape.Components(EyeShapeComponentTypes.eeSHAPEBODY_CYLINDER).Item(1).Profile
+            pCylinderProf = m_objIShape.Components(EyeShapeComponentTypes.triProfile).Item(1).Profile
 
             ' D can be set three times, and the last source wins. The order is variable 10, then
             ' the parametric size box width, then the cylinder radius. A radius of 5 gives D = 10.
@@ -94,10 +94,10 @@ Partial Public Class PShape
 
             ' Takes the first cylinder or cone in the parent's main body that is not itself a boss
             ' thread. The shape order in the body decides which one is used.
-            pMainBody = m_objIShape.parent.Components(EyeShapeComponentTypes.eeSHAPEBODY_MAIN).Item(1)
+            pMainBody = m_objIShape.parent.Components(EyeShapeComponentTypes.triHistory).Item(1)
             For intPos = 1 To pMainBody.Shapes.Count
                 pIShape = pMainBody.Shapes.Item(intPos)
-                If pIShape.type = DordaTra.EyeShapeTypes.eeSHAPETYPE_CYLINDER Or pIShape.type = DordaTra.EyeShapeTypes.eeSHAPETYPE_CONE Then
+                If pIShape.type = DordaTra.EyeShapeTypes.triExtrudeShape Or pIShape.type = DordaTra.EyeShapeTypes.triTurnShape Then
                     If Not IsBossThreadIShape(pIShape) Then
                         pFound = pIShape
                         Exit For
@@ -114,15 +114,15 @@ Partial Public Class PShape
             End If
 
 
-            iBossThreadType = pMainThreadPart.Variable(EyeVariableComponentVariables.eeVARIABLES, 21).Value
-            dblDiamCyl = pMainThreadPart.Variable(EyeVariableComponentVariables.eeVARIABLES, 22).Value
-            dblLenCyl = pMainThreadPart.Variable(EyeVariableComponentVariables.eeVARIABLES, 23).Value
-            dblDiamRout = pMainThreadPart.Variable(EyeVariableComponentVariables.eeVARIABLES, 24).Value
-            dblLenROut = pMainThreadPart.Variable(EyeVariableComponentVariables.eeVARIABLES, 25).Value
+            iBossThreadType = pMainThreadPart.Variable(EyeVariableComponentVariables.triNumber, 21).Value
+            dblDiamCyl = pMainThreadPart.Variable(EyeVariableComponentVariables.triNumber, 22).Value
+            dblLenCyl = pMainThreadPart.Variable(EyeVariableComponentVariables.triNumber, 23).Value
+            dblDiamRout = pMainThreadPart.Variable(EyeVariableComponentVariables.triNumber, 24).Value
+            dblLenROut = pMainThreadPart.Variable(EyeVariableComponentVariables.triNumber, 25).Value
             ' A positive boss thread type makes variable 26 the final length, overriding the size
             ' box and the "Length" parameter.
             If (iBossThreadType > 0) Then
-                m_dblL = pMainThreadPart.Variable(EyeVariableComponentVariables.eeVARIABLES, 26).Value
+                m_dblL = pMainThreadPart.Variable(EyeVariableComponentVariables.triNumber, 26).Value
             End If
 
             GetData = True
@@ -142,31 +142,31 @@ Partial Public Class PShape
 
         ' Reuses the first thread component when one exists, so repeated calls overwrite it rather
         ' than adding another.
-        If m_objRunOutIShape.Components(EyeShapeComponentTypes.eeSHAPEBODY_THREAD).Count = 0 Then
-            pThreadParts = m_objRunOutIShape.Components(EyeShapeComponentTypes.eeSHAPEBODY_THREAD).Add
+        If m_objRunOutIShape.Components(EyeShapeComponentTypes.triVariable).Count = 0 Then
+            pThreadParts = m_objRunOutIShape.Components(EyeShapeComponentTypes.triVariable).Add
         Else
-            pThreadParts = m_objRunOutIShape.Components(EyeShapeComponentTypes.eeSHAPEBODY_THREAD).Item(1)
+            pThreadParts = m_objRunOutIShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
         End If
 
-        pStringsRange = pThreadParts.Variable(EyeVariableComponentVariables.eeSTRINGS, 0)
+        pStringsRange = pThreadParts.Variable(EyeVariableComponentVariables.triName, 0)
         pStringsRange.value = "IronPRO"
 
-        pStringsRange = pThreadParts.Variable(EyeVariableComponentVariables.eeSTRINGS, 1)
+        pStringsRange = pThreadParts.Variable(EyeVariableComponentVariables.triName, 1)
         pStringsRange.value = "RunOut"
 
-        pVariablesRange = pThreadParts.Variable(EyeVariableComponentVariables.eeVARIABLES, 10)
+        pVariablesRange = pThreadParts.Variable(EyeVariableComponentVariables.triNumber, 10)
         pVariablesRange.Value = m_dDiamRunOut
 
-        pVariablesRange = pThreadParts.Variable(EyeVariableComponentVariables.eeVARIABLES, 11)
+        pVariablesRange = pThreadParts.Variable(EyeVariableComponentVariables.triNumber, 11)
         pVariablesRange.Value = m_dLenRunOut
 
         ' Variable 20 holds the boss shape's system id as a Double, or 0 when there is no boss
         ' shape.
         If Not m_objIShape Is Nothing Then
-            pVariablesRange = pThreadParts.Variable(EyeVariableComponentVariables.eeVARIABLES, 20)
+            pVariablesRange = pThreadParts.Variable(EyeVariableComponentVariables.triNumber, 20)
             pVariablesRange.Value = CDbl(m_objIShape.systemid)
         Else
-            pVariablesRange = pThreadParts.Variable(EyeVariableComponentVariables.eeVARIABLES, 20)
+            pVariablesRange = pThreadParts.Variable(EyeVariableComponentVariables.triNumber, 20)
             pVariablesRange.Value = 0
         End If
 

@@ -9,7 +9,7 @@ Imports Microsoft.VisualBasic
 Imports IPROMain
 
 Partial Public Class PShape
-    Inherits IC2DProjectedThreads
+    Implements IC2DProjectedThreads
 
 #Region "Boss Parameters"
 #End Region
@@ -24,18 +24,18 @@ Partial Public Class PShape
         objComps = Nothing
 
         ' Without variable components this returns False and leaves the run-out fields unchanged.
-        If m_objRunOutIShape.Components(EyeShapeComponentTypes.eeShapeVariableComponents).Count > 0 Then
-            objComps = m_objRunOutIShape.Components(EyeShapeComponentTypes.eeShapeVariableComponents).Item(1)
+        If m_objRunOutIShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
+            objComps = m_objRunOutIShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
 
             'RunOut
-            objComps.Variable(EyeVariableComponentVariables.eeVariableString, 0).Value = "IronPRO"
+            objComps.Variable(EyeVariableComponentVariables.triName, 0).Value = "IronPRO"
             ' Tags slot 1 with "RunOut", which is the value IsRunOutIShape tests for.
-            objComps.Variable(EyeVariableComponentVariables.eeVariableString, 1).Value = "RunOut"
+            objComps.Variable(EyeVariableComponentVariables.triName, 1).Value = "RunOut"
 
-            m_dDiamRunOut = objComps.Variable(EyeVariableComponentVariables.eeVariableDistance, 10).Value
-            m_dLenRunOut = objComps.Variable(EyeVariableComponentVariables.eeVariableDistance, 11).Value
+            m_dDiamRunOut = objComps.Variable(EyeVariableComponentVariables.triNumber, 10).Value
+            m_dLenRunOut = objComps.Variable(EyeVariableComponentVariables.triNumber, 11).Value
             ' A distance value converted to Integer, so a fractional stored value is rounded.
-            m_iBossShapeID = objComps.Variable(EyeVariableComponentVariables.eeVariableDistance, 20).Value
+            m_iBossShapeID = objComps.Variable(EyeVariableComponentVariables.triNumber, 20).Value
             GetRunOutData = True
         Else
             Return False
@@ -50,13 +50,13 @@ Partial Public Class PShape
         Dim objComps As Object
         objComps = Nothing
 
-        If objIShape.Components(EyeShapeComponentTypes.eeShapeVariableComponents).Count > 0 Then
+        If objIShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
 
-            objComps = objIShape.Components(EyeShapeComponentTypes.eeShapeVariableComponents).Item(1)
+            objComps = objIShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
 
             ' Only slot 1 is compared, case-sensitively; shapes without variable components stay
             ' False.
-            If objComps.Variable(EyeVariableComponentVariables.eeVariableString, 1).Value = "RunOut" Then
+            If objComps.Variable(EyeVariableComponentVariables.triName, 1).Value = "RunOut" Then
 
                 IsRunOutIShape = True
             Else
@@ -74,11 +74,11 @@ Partial Public Class PShape
         Dim objComps As Object
         objComps = Nothing
 
-        If objIShape.Components(EyeShapeComponentTypes.eeShapeVariableComponents).Count > 0 Then
+        If objIShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
 
-            objComps = objIShape.Components(EyeShapeComponentTypes.eeShapeVariableComponents).Item(1)
+            objComps = objIShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
 
-            If objComps.Variable(EyeVariableComponentVariables.eeVariableString, 1).Value = "BossThread" Then
+            If objComps.Variable(EyeVariableComponentVariables.triName, 1).Value = "BossThread" Then
 
                 IsBossThreadIShape = True
             Else
@@ -104,10 +104,10 @@ Partial Public Class PShape
         If Not My.Computer.FileSystem.FileExists(strFilename) Then Exit Sub
 
         ' Reuses the first texture component and adds one only when none exists.
-        If objIShape.Components(EyeShapeComponentTypes.eeShapeTextureComponents).Count = 0 Then
-            objPoints = objIShape.Components(EyeShapeComponentTypes.eeShapeTextureComponents).Add
+        If objIShape.Components(EyeShapeComponentTypes.triFaceFinish).Count = 0 Then
+            objPoints = objIShape.Components(EyeShapeComponentTypes.triFaceFinish).Add
         Else
-            objPoints = objIShape.Components(EyeShapeComponentTypes.eeShapeTextureComponents).Item(1)
+            objPoints = objIShape.Components(EyeShapeComponentTypes.triFaceFinish).Item(1)
         End If
         ' The shape normal becomes the texture's up direction in 129.
         objIShape.GetNormal(dNormalX, dNormalY, dNormalZ)
@@ -119,7 +119,7 @@ Partial Public Class PShape
         objSurface = objPoints.SurfaceFinish(dblXPoint, dblYPoint, dblZPoint, -1, -1, 0)
         If Err.Number = 0 Then
             objSurface.TextureFile = strFilename
-            objSurface.ProjectionType(1) = EyeTextureProjectionTypes.eeProjectFlat
+            objSurface.ProjectionType(1) = EyeTextureProjectionTypes.triSlideProjection
             objSurface.VerticalRatio(1) = 1
             objSurface.HorizontalRatio(1) = 1
             ' Width equals the circumference, so the image wraps once around the thread; a
@@ -139,24 +139,24 @@ Partial Public Class PShape
     Private Function GetSizeBoxHeight(ByVal objIShape As Object) As Double
         Dim objComps As Object
         ' Requires at least one size-box component; the count is not checked first.
-        objComps = objIShape.Components(EyeShapeComponentTypes.eeShapeSizeboxComponents).Item(1)
-        GetSizeBoxHeight = objComps.Variable(EyeSizeboxComponentVariables.eeSizeboxHeight).Value
+        objComps = objIShape.Components(EyeShapeComponentTypes.triSizeBox).Item(1)
+        GetSizeBoxHeight = objComps.Variable(EyeSizeboxComponentVariables.triHeight).Value
     End Function
 
     Private Function GetSizeBoxWidth(ByVal objIShape As Object) As Double
         Dim objComps As Object
-        objComps = objIShape.Components(EyeShapeComponentTypes.eeShapeSizeboxComponents).Item(1)
-        GetSizeBoxWidth = objComps.Variable(EyeSizeboxComponentVariables.eeSizeboxWidth).Value
+        objComps = objIShape.Components(EyeShapeComponentTypes.triSizeBox).Item(1)
+        GetSizeBoxWidth = objComps.Variable(EyeSizeboxComponentVariables.triWidth).Value
     End Function
 
 
     '********   Boss New   *********
     Private Function IsSizeBoxWidthParametric(ByVal objIShape As Object) As Boolean
         Dim objComps As Object
-        objComps = objIShape.Components(EyeShapeComponentTypes.eeShapeSizeboxComponents).Item(1)
+        objComps = objIShape.Components(EyeShapeComponentTypes.triSizeBox).Item(1)
 
         ' Goes by the length variable's expression; any non-empty expression counts as parametric.
-        If objComps.Variable(EyeSizeboxComponentVariables.eeSizeboxLength).Expression <> "" Then
+        If objComps.Variable(EyeSizeboxComponentVariables.triLength).Expression <> "" Then
             IsSizeBoxWidthParametric = True
         Else
             Return False
@@ -168,11 +168,11 @@ Partial Public Class PShape
         Dim objComps As Object
         objComps = Nothing
 
-        If objShape.Components(EyeShapeComponentTypes.eeShapeVariableComponents).Count > 0 Then
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
 
-            objComps = objShape.Components(EyeShapeComponentTypes.eeShapeVariableComponents).Item(1)
+            objComps = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
 
-            If objComps.Variable(EyeVariableComponentVariables.eeVariableString, 1).Value = "IPROLibrary" Then
+            If objComps.Variable(EyeVariableComponentVariables.triName, 1).Value = "IPROLibrary" Then
                 IsIPROLibraryPart = True
             Else
                 Return False

@@ -6,7 +6,7 @@ Partial Public Class PShape
 
     'parameters
 
-    Public Sub OnDragDropCreateBossThread(ByVal pDragDropHook As Object) Implements ICAOCommon.IC2DProjectedThreads.OnDragDropCreateBossThread
+    Public Sub OnDragDropCreateBossThread(ByVal pDragDropHook As Object)
         Dim IPROLic As New IPROMain.IPROLic
         Dim iterationNumber As Long = 0
         Dim appBuildNumber As Long = 0
@@ -44,17 +44,17 @@ Partial Public Class PShape
             Exit Sub
         End If
 
-        ' The add-in build asks the host for its licence with messages shown. Only ICTEMP and
-        ' ICXCC count as licensed; any other type leaves licensed False.
+        ' The add-in build asks the host for its licence with messages shown. Only Trial and
+        ' Full count as licensed; any other type leaves licensed False.
         If (IPROLic.IsIronCADAddinVersion() = True) Then
             IPROLic.SilentMode = False
             licenseType = IPROLic.VerifyIronCADAddInLicense(m_cIZBaseApp)
             Select Case licenseType
 
-                Case IPROMain.IPROLic.LicenseAddinType.ICTEMP
+                Case IPROMain.IPROLic.LicenseAddinType.Trial
                     licensed = True
 
-                Case IPROMain.IPROLic.LicenseAddinType.ICXCC
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     licensed = True
             End Select
 
@@ -82,14 +82,14 @@ Partial Public Class PShape
         icPage = pDragDropHook.page
         pageUnit = iCSketch.GetPageLengthUnits(icPage)
         ' Imperial inches, feet or rational feet set the flag; any other unit leaves it as it was.
-        If pageUnit = ICAOCommon.UnitUtils.ICUnit.igImperialInches Or pageUnit = ICAOCommon.UnitUtils.ICUnit.igImperialFeet Or pageUnit = ICAOCommon.UnitUtils.ICUnit.igRationalFeet Then
+        If pageUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES Or pageUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_FEET Or pageUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_FEET Then
             m_bIsEnglisUnit = True
         End If
 
 
         ' Anything other than circle geometry falls through to the modal bad selection dialog.
-        If pDragDropHook.HitElementType = DordaTra.EyeHitElementTypes.igHitElementTypeGeometry Then
-            If pDragDropHook.HitElement.GeometryType = DordaTra.EyeGeometryTypes.igGeometryTypeCircle Then
+        If pDragDropHook.HitElementType = DordaTra.EyeHitElementTypes.triElementHitTypeEdge Then
+            If pDragDropHook.HitElement.GeometryType = DordaTra.EyeGeometryTypes.triCurveCircle Then
                 m_dCenterX = pDragDropHook.HitElement.Pointx
                 m_dCenterY = pDragDropHook.HitElement.Pointy
                 m_dCenterZ = pDragDropHook.HitElement.PointZ
@@ -128,7 +128,7 @@ Partial Public Class PShape
     End Sub
 
 
-    Public Sub OnDragDropCreateBossThreadType1(ByVal pDragDropHook As Object) Implements ICAOCommon.IC2DProjectedThreads.OnDragDropCreateBossThreadType1
+    Public Sub OnDragDropCreateBossThreadType1(ByVal pDragDropHook As Object)
 
         Dim IPROLic As New IPROMain.IPROLic
         Dim icParentPtr As Integer
@@ -166,10 +166,10 @@ Partial Public Class PShape
             IPROLic.SilentMode = False
             licenseType = IPROLic.VerifyIronCADAddInLicense(m_cIZBaseApp)
             Select Case licenseType
-                Case IPROMain.IPROLic.LicenseAddinType.ICTEMP
+                Case IPROMain.IPROLic.LicenseAddinType.Trial
                     licensed = True
 
-                Case IPROMain.IPROLic.LicenseAddinType.ICXCC
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     licensed = True
             End Select
 
@@ -191,10 +191,10 @@ Partial Public Class PShape
         ' This is set before the selection is checked, so it is set even when the drop is then
         ' rejected.
         iBossThreadType = 1
-        If pDragDropHook.HitElementType = DordaTra.EyeHitElementTypes.igHitElementTypeGeometry Then
+        If pDragDropHook.HitElementType = DordaTra.EyeHitElementTypes.triElementHitTypeEdge Then
 
 
-            If pDragDropHook.HitElement.GeometryType = DordaTra.EyeGeometryTypes.igGeometryTypeCircle Then
+            If pDragDropHook.HitElement.GeometryType = DordaTra.EyeGeometryTypes.triCurveCircle Then
                 m_dCenterX = pDragDropHook.HitElement.Pointx
                 m_dCenterY = pDragDropHook.HitElement.Pointy
                 m_dCenterZ = pDragDropHook.HitElement.PointZ
@@ -210,6 +210,7 @@ Partial Public Class PShape
                 Dim objWin As New Win32HWNDWrapper(iWPtr)
 
 
+                dlg.LicenseExpired = Not licensed
                 dlg.OnEdit = False
                 dlg.Boss = Me
                 dlg.Show(objWin)

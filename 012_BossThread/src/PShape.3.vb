@@ -1,13 +1,13 @@
 Imports System.Runtime.InteropServices
 Imports System.Windows.Forms
-Imports GARSAVIKGetICOpenDialogs.GetICOpenWindows
-Imports GARSAVIKMain
+Imports IPROGetICOpenDialogs.GetICOpenWindows
+Imports IPROMain
 Imports Infragistics.Win.UltraWinGrid
 Imports ICAOCommon.SceneUtils
 
 
 Partial Public Class PShape
-    Inherits ICAOCommon.IC2DProjectedThreads
+    Implements ICAOCommon.IC2DProjectedThreads
 #Region "Member Variables"
 
     'Member variables for boss thread.
@@ -24,9 +24,9 @@ Partial Public Class PShape
 
 #Region "Class Helpers"
     Public Overloads Sub DblClick(ByVal objIShape As Object, ByVal x As Long, ByVal Y As Long)
-        Dim ipLic As GARSAVIKMain.GARSAVIKLic = New GARSAVIKMain.GARSAVIKLic
+        Dim ipLic As IPROMain.IPROLic = New IPROMain.IPROLic
         Dim hWndIC As Integer
-        Dim goICOpen As GARSAVIKGetICOpenDialogs.GetICOpenWindows
+        Dim goICOpen As IPROGetICOpenDialogs.GetICOpenWindows
         Dim lRetValue As Long = 0, lCheckValue As Long = 0
         Dim bAllowed As Boolean = False
         Dim objApplication As Object
@@ -51,7 +51,7 @@ Partial Public Class PShape
         End Try
         hWndIC = CInt(m_cIZBaseApp.GetProcessID)
 
-        goICOpen = New GARSAVIKGetICOpenDialogs.GetICOpenWindows
+        goICOpen = New IPROGetICOpenDialogs.GetICOpenWindows
         ' Stop here while another add-in dialog is open in this IronCAD process, so that only one
         ' editor runs at a time.
         If goICOpen.AreAllDialogsClosed(hWndIC) = False Then
@@ -63,9 +63,9 @@ Partial Public Class PShape
         If ipLic.IsIronCADAddinVersion() Then
             ipLic.SilentMode = False
             Select Case ipLic.VerifyIronCADAddInLicense(m_cIZBaseApp)
-                Case GARSAVIKMain.GARSAVIKLic.LicenseAddinType.VALID_LICENSE_ICAddIn_Full
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     bAllowed = True
-                Case GARSAVIKMain.GARSAVIKLic.LicenseAddinType.VALID_LICENSE_ICAddIn_eLicense
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     bAllowed = True
             End Select
         Else 'Use the old code for ivis licensing....
@@ -90,10 +90,6 @@ Partial Public Class PShape
         If IsRunOutIShape(objIShape) Then
             m_objRunOutIShape = objIShape
             GetRunOutData()
-        End If
-
-        If IsSizeBoxWidthParametric(m_objIShape) = True Then
-            Exit Sub
         End If
 
 
@@ -126,6 +122,9 @@ Partial Public Class PShape
             If m_objIShape Is Nothing Then
                 Exit Sub
             End If
+            If IsSizeBoxWidthParametric(m_objIShape) = True Then
+                Exit Sub
+            End If
 
             m_objIShape.getnormal(m_dDirX, m_dDirY, m_dDirZ)
 
@@ -154,6 +153,9 @@ Partial Public Class PShape
             dlg.LicenseExpired = Not bAllowed
             dlg.Show(win32Parent)
         Else
+            If IsSizeBoxWidthParametric(m_objIShape) = True Then
+                Exit Sub
+            End If
             m_objPage = m_objIShape.page
             Dim dlg As New dlgBossThread1
             objApplication = objIShape.application
@@ -161,6 +163,7 @@ Partial Public Class PShape
 
             dlg.Boss = Me
             dlg.OnEdit = True
+            dlg.LicenseExpired = Not bAllowed
             dlg.Show(win32Parent)
         End If
 

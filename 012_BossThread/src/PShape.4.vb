@@ -28,12 +28,12 @@ Partial Public Class PShape
         Try
             If Not (m_objIShape Is Nothing) Then
                 'get profile of the boss
-                objProfile = m_objIShape.Components(EyeShapeComponentTypes.eyeShapeComponentProfile).Item(1).profile
-                If objProfile.Components(EyeShapeComponentTypes.eyeShapeComponentArcOrCircle2D).Count > 0 Then
+                objProfile = m_objIShape.Components(EyeShapeComponentTypes.triProfile).Item(1).profile
+                If objProfile.Components(EyeShapeComponentTypes.triPath).Count > 0 Then
                     ' The loop count is read once at the start, and Item(1) is removed each pass,
                     ' so every arc or circle is removed without indices shifting.
-                    For i As Integer = 1 To objProfile.Components(EyeShapeComponentTypes.eyeShapeComponentArcOrCircle2D).Count
-                        objProfile.Components(EyeShapeComponentTypes.eyeShapeComponentArcOrCircle2D).Remove(objProfile.Components(EyeShapeComponentTypes.eyeShapeComponentArcOrCircle2D).Item(1))
+                    For i As Integer = 1 To objProfile.Components(EyeShapeComponentTypes.triPath).Count
+                        objProfile.Components(EyeShapeComponentTypes.triPath).Remove(objProfile.Components(EyeShapeComponentTypes.triPath).Item(1))
                     Next
                 End If
             End If
@@ -67,9 +67,9 @@ Partial Public Class PShape
                 m4.GetAxisAndAngle(dX, dY, dZ, dA)
 
                 Dim run
-                run = m_objPartSelected.Components(EyeShapeComponentTypes.eyeShapeComponentSubparts).Item(1)
+                run = m_objPartSelected.Components(EyeShapeComponentTypes.triHistory).Item(1)
                 ' The run-out goes into the first subpart of the selected part.
-                m_objRunOutIShape = run.Shapes(EyeShapeTypes.eyeShapeProfileSweep).Add
+                m_objRunOutIShape = run.Shapes(EyeShapeTypes.triTurnShape).Add
                 m_objRunOutIShape.name = "RunOut"
                 SetShapePosition(m_objRunOutIShape, m_dCenterX, m_dCenterY, m_dCenterZ)
                 SetShapeRotation(m_objRunOutIShape, dX, dY, dZ, dA)
@@ -83,7 +83,7 @@ Partial Public Class PShape
 
                 ' An existing thread shape is reused. A new one gets a zero anchor position.
                 If m_objIShape Is Nothing Then
-                    m_objIShape = run.Shapes(EyeShapeTypes.eyeShapeSweep).Add
+                    m_objIShape = run.Shapes(EyeShapeTypes.triExtrudeShape).Add
                     SetShapeAnchorPosition(m_objIShape, 0.0, 0.0, 0.0)
                 End If
                 ' The label and diameter are joined directly; for example, label "M" and diameter
@@ -225,8 +225,8 @@ Partial Public Class PShape
                     m4.GetAxisAndAngle(dX, dY, dZ, dA)
 
                     Dim run
-                    run = m_objPartSelected.Components(EyeShapeComponentTypes.eyeShapeComponentSubparts).Item(1)
-                    m_objIShape = run.Shapes(EyeShapeTypes.eyeShapeSweep).Add
+                    run = m_objPartSelected.Components(EyeShapeComponentTypes.triHistory).Item(1)
+                    m_objIShape = run.Shapes(EyeShapeTypes.triExtrudeShape).Add
                     SetShapePosition(m_objIShape, m_dCenterX, m_dCenterY, m_dCenterZ)
                     SetShapeRotation(m_objIShape, dX, dY, dZ, dA)
                     SetShapeAnchorRotation(m_objIShape, 0.0, 0.0, 0.0, 0.0)
@@ -253,12 +253,12 @@ Partial Public Class PShape
     Private Sub SetMoveBehavior(ByVal objShape As Object)
         Dim objBehavior As Object
         ' Reuses the first move behavior if present; otherwise one is added.
-        If objShape.Components(EyeShapeComponentTypes.eyeShapeComponentBehaviorMove).Count = 0 Then
-            objBehavior = objShape.Components(EyeShapeComponentTypes.eyeShapeComponentBehaviorMove).Add
+        If objShape.Components(EyeShapeComponentTypes.triUIBehavior).Count = 0 Then
+            objBehavior = objShape.Components(EyeShapeComponentTypes.triUIBehavior).Add
         Else
-            objBehavior = objShape.Components(EyeShapeComponentTypes.eyeShapeComponentBehaviorMove).Item(1)
+            objBehavior = objShape.Components(EyeShapeComponentTypes.triUIBehavior).Item(1)
         End If
-        objBehavior.Variable(EyeBehaviorComponentVariables.eyeBehaviorComponentVariableDirection).Value = 4
+        objBehavior.Variable(EyeBehaviorComponentVariables.triMoveControl).Value = 4
         ' Shifting by +1 and then -1 along X leaves a net displacement of zero.
         objShape.Shift(1, 0, 0, True)
         objShape.Shift(-1, 0, 0, True)
@@ -266,13 +266,13 @@ Partial Public Class PShape
 
     Private Sub ResetMoveBehavior(ByVal objShape As Object)
         Dim objBehavior As Object
-        If objShape.Components(EyeShapeComponentTypes.eyeShapeComponentBehaviorMove).Count = 0 Then
-            objBehavior = objShape.Components(EyeShapeComponentTypes.eyeShapeComponentBehaviorMove).Add
+        If objShape.Components(EyeShapeComponentTypes.triUIBehavior).Count = 0 Then
+            objBehavior = objShape.Components(EyeShapeComponentTypes.triUIBehavior).Add
         Else
-            objBehavior = objShape.Components(EyeShapeComponentTypes.eyeShapeComponentBehaviorMove).Item(1)
+            objBehavior = objShape.Components(EyeShapeComponentTypes.triUIBehavior).Item(1)
         End If
         ' Same steps as SetMoveBehavior, except the direction is set to no-operation.
-        objBehavior.Variable(EyeBehaviorComponentVariables.eyeBehaviorComponentVariableDirection).Value = EyeMoveBehaviorTypes.eyeMoveBehaviorNoOperation
+        objBehavior.Variable(EyeBehaviorComponentVariables.triMoveControl).Value = EyeMoveBehaviorTypes.triNoMove
         objShape.Shift(1, 0, 0, True)
         objShape.Shift(-1, 0, 0, True)
     End Sub

@@ -5,15 +5,8 @@ Imports ICAOCommon.ICUtilities
 Imports BossThread.ES
 Imports BossThread.PUtilities
 
-Partial Public Class PShape : Inherits ICAOCommon.IC2DProjectedThreads
+Partial Public Class PShape : Implements ICAOCommon.IC2DProjectedThreads
 
-    Private m_dblD As Double
-    Private m_dblL As Double
-    Private m_dblP As Double
-    Private m_intSm As Integer
-    Private m_objPartSelected As Object
-    Private m_objIShape As Object
-    Private m_objPage As Object
 
     ''' <summary>
     ''' Sets the boss profile sketch from cylinder, run-out and thread sizes, places the thread
@@ -26,17 +19,17 @@ Partial Public Class PShape : Inherits ICAOCommon.IC2DProjectedThreads
         Dim dblzCoord As Double
 
         objSketch = Nothing
-        objShapeComponents = m_objIShape.Components(DordaTra.EyeShapeComponentTypes.IronCADSketchComponent)
+        objShapeComponents = m_objIShape.Components(DordaTra.EyeShapeComponentTypes.triProfile)
         objShape = objShapeComponents.Item(1)
         objPosLeftMiddle = objShape.Profile
-        For intCunt = 1 To objPosLeftMiddle.Components(DordaTra.EyeShapeComponentTypes.IronCADCurveComponent).Count
-            objSketch = objPosLeftMiddle.Components(DordaTra.EyeShapeComponentTypes.IronCADCurveComponent).Item(intCunt)
+        For intCunt = 1 To objPosLeftMiddle.Components(DordaTra.EyeShapeComponentTypes.triPath).Count
+            objSketch = objPosLeftMiddle.Components(DordaTra.EyeShapeComponentTypes.triPath).Item(intCunt)
             ' And binds tighter than Or, so the loop stops at the first curve that has none of the
             ' three construction values, or that has more than six curves. If no curve matches,
             ' the last one is used.
-            If objSketch.Construction <> DordaTra.EyeScalarBTypes.eTrue And
-               objSketch.Construction <> DordaTra.EyeScalarBTypes.eOptimumAuto And
-               objSketch.Construction <> DordaTra.EyeScalarBTypes.eSelect Or
+            If objSketch.Construction <> DordaTra.EyeScalarBTypes.triConstructionGeometry And
+               objSketch.Construction <> DordaTra.EyeScalarBTypes.triInfiniteConstruction And
+               objSketch.Construction <> DordaTra.EyeScalarBTypes.triReferencePath Or
                objSketch.NumberOfCurves > 6 Then Exit For
         Next
 
@@ -134,20 +127,20 @@ Partial Public Class PShape : Inherits ICAOCommon.IC2DProjectedThreads
     Private Sub setTaperReshape(ByVal objShape As Object, dAngle As Double)
         Dim objTaperReshape As Object
 
-        objTaperReshape = objShape.Components(DordaTra.EyeShapeComponentTypes.IronCADTaperComponent).Item(1)
+        objTaperReshape = objShape.Components(DordaTra.EyeShapeComponentTypes.triSweep).Item(1)
 
-        objTaperReshape.Variable(DordaTra.EyeSolidComponentVariables.icTaperVariableAngle).Value = -dAngle
+        objTaperReshape.Variable(DordaTra.EyeSolidComponentVariables.triAngle).Value = -dAngle
 
     End Sub
 
     Private Function getTaperReshape(ByVal objShape As Object) As Double
         Dim objTaperReshape As Object, dAngle As Double
 
-        objTaperReshape = objShape.Components(DordaTra.EyeShapeComponentTypes.IronCADTaperComponent).Item(1)
+        objTaperReshape = objShape.Components(DordaTra.EyeShapeComponentTypes.triSweep).Item(1)
 
         ' The angle is stored negated, so only its magnitude is read back. A magnitude of 0.0001
         ' or less returns 0.
-        dAngle = System.Math.Abs(objTaperReshape.Variable(DordaTra.EyeSolidComponentVariables.icTaperVariableAngle).Value)
+        dAngle = System.Math.Abs(objTaperReshape.Variable(DordaTra.EyeSolidComponentVariables.triAngle).Value)
         If dAngle > 0.0001 Then
             getTaperReshape = dAngle
         Else

@@ -12,14 +12,14 @@ Partial Public Class PShape
     Private Function updateRunOutShape() As Boolean
         Try
             Dim objShape As Object
-            objShape = m_objRunOutIShape.Components(EyeShapeComponentTypes.eyeShapeProfileComponent).Item(1).profile
+            objShape = m_objRunOutIShape.Components(EyeShapeComponentTypes.triProfile).Item(1).profile
             'discard existing sections
-            If objShape.Components(EyeShapeComponentTypes.eyeShapeSectionComponent).Count > 0 Then
+            If objShape.Components(EyeShapeComponentTypes.triPath).Count > 0 Then
                 ' The count is read once when the loop starts, and Item(1) is removed each pass as
                 ' the rest shift down, so every old section is gone before CreaRunOut draws new
                 ' ones.
-                For i As Integer = 1 To objShape.Components(EyeShapeComponentTypes.eyeShapeSectionComponent).Count
-                    objShape.Components(EyeShapeComponentTypes.eyeShapeSectionComponent).Remove(objShape.Components(EyeShapeComponentTypes.eyeShapeSectionComponent).Item(1))
+                For i As Integer = 1 To objShape.Components(EyeShapeComponentTypes.triPath).Count
+                    objShape.Components(EyeShapeComponentTypes.triPath).Remove(objShape.Components(EyeShapeComponentTypes.triPath).Item(1))
                 Next
             End If
             'create new profile
@@ -40,7 +40,7 @@ Partial Public Class PShape
     Private Function getBossThreadShape(ByVal iID As Integer) As Object
         getBossThreadShape = Nothing
         Dim objShapeBase As Object
-        objShapeBase = m_objPartSelected.Components(EyeShapeComponentTypes.eyeShapeAssemblyComponent).Item(1)
+        objShapeBase = m_objPartSelected.Components(EyeShapeComponentTypes.triHistory).Item(1)
         For iIndex As Integer = 1 To objShapeBase.Shapes.count
             Dim objShapeGroove As Object
             objShapeGroove = objShapeBase.Shapes.item(iIndex)
@@ -59,7 +59,7 @@ Partial Public Class PShape
     Private Function getRunOutShape(ByVal iID As Integer) As Object
         getRunOutShape = Nothing
         Dim objShapeBase As Object
-        objShapeBase = m_objPartSelected.Components(EyeShapeComponentTypes.eyeShapeAssemblyComponent).Item(1)
+        objShapeBase = m_objPartSelected.Components(EyeShapeComponentTypes.triHistory).Item(1)
         For iIndex As Integer = 1 To objShapeBase.Shapes.count
             Dim objShapeGroove As Object
             objShapeGroove = objShapeBase.Shapes.item(iIndex)
@@ -104,32 +104,32 @@ Partial Public Class PShape
             End If
 
         Else
-            dd = objUnit.ConvertUnits(m_objPage, m_dblD, ICAOCommon.UnitUtils.ICUnit.IC_UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.IC_UNIT_INCHES)
-            dG2 = objUnit.ConvertUnits(m_objPage, m_dG2, ICAOCommon.UnitUtils.ICUnit.IC_UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.IC_UNIT_INCHES)
-            dp = objUnit.ConvertUnits(m_objPage, m_dblP, ICAOCommon.UnitUtils.ICUnit.IC_UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.IC_UNIT_INCHES)
-            dEdge = objUnit.ConvertUnits(m_objPage, m_dblEdge, ICAOCommon.UnitUtils.ICUnit.IC_UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.IC_UNIT_INCHES)
-            dRunOut = objUnit.ConvertUnits(m_objPage, m_dLenRunOut, ICAOCommon.UnitUtils.ICUnit.IC_UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.IC_UNIT_INCHES)
+            dd = objUnit.ConvertUnits(m_objPage, m_dblD, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES)
+            dG2 = objUnit.ConvertUnits(m_objPage, m_dG2, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES)
+            dp = objUnit.ConvertUnits(m_objPage, m_dblP, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES)
+            dEdge = objUnit.ConvertUnits(m_objPage, m_dblEdge, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES)
+            dRunOut = objUnit.ConvertUnits(m_objPage, m_dLenRunOut, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES)
 
 
         End If
         ' Length has its own unit flag, so it is converted even when the other sizes were not.
         If m_iUnitLenght = 1 Then
-            dL = objUnit.ConvertUnits(m_objPage, m_dblL, ICAOCommon.UnitUtils.ICUnit.IC_UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.IC_UNIT_INCHES)
+            dL = objUnit.ConvertUnits(m_objPage, m_dblL, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES)
         Else
             dL = m_dblL
         End If
 
         'initialize boxsize
         Utils.InitializeSizebox(m_objIShape, dd / 2, dd / 2, dL - dRunOut)
-        objShapeProfile = m_objIShape.Components(EyeShapeComponentTypes.eyeShapeProfileComponent).Item(1).profile
+        objShapeProfile = m_objIShape.Components(EyeShapeComponentTypes.triProfile).Item(1).profile
         Dim dTurn As Double
-        dTurn = objUnit.ConvertUnits(m_objPage, 0.1, ICAOCommon.UnitUtils.ICUnit.IC_UNIT_CENTIMETERS, ICAOCommon.UnitUtils.ICUnit.IC_UNIT_INCHES)
+        dTurn = objUnit.ConvertUnits(m_objPage, 0.1, ICAOCommon.UnitUtils.ICUnit.UNIT_CENTIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES)
         Dim dR As Double
         ' The circle diameter is the outer diameter less dTurn pitches. For example, dd = 10 and
         ' dTurn*dp = 1.5 give a radius of 4.25.
         dR = dd - dTurn * dp
         'draw profile
-        objShapeSection = objShapeProfile.Components(EyeShapeComponentTypes.eyeShapeSectionComponent).Add
+        objShapeSection = objShapeProfile.Components(EyeShapeComponentTypes.triPath).Add
         objShapeSection.SetStartPoint(0, 0)
         objShapeSection.AddEllipse(0, 0, dR / 2)
 
@@ -140,43 +140,43 @@ Partial Public Class PShape
         m_objIShape.Update()
         m_objIShape.ResetSizeBox()
 
-        objShapeSolid = m_objIShape.Components(EyeShapeComponentTypes.eyeShapeSolidComponent).Item(1)
+        objShapeSolid = m_objIShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
         ' The finish is cleared before SetSurfaceFinishThread applies the thread finish.
-        objShapeSolid.Variable(EyeSolidComponentVariables.eyeSurfaceFinish).Value() = CType(0, EyeActivatedEditHandles)
+        objShapeSolid.Variable(EyeSolidComponentVariables.triActivatedEditHandles).Value() = CType(0, EyeActivatedEditHandles)
 
         SetSurfaceFinishThread(m_objIShape, dx, dy, dz, dd, dp)
 
 
         Dim objBoxSize As Object
-        objBoxSize = m_objIShape.Components(EyeShapeComponentTypes.eyeShapeSizeboxComponent).Item(1)
-        objBoxSize.Variable(EyeSizeboxComponentVariables.eyeSizeboxDim1).Value() = 0
-        objBoxSize.Variable(EyeSizeboxComponentVariables.eyeSizeboxVisualStyle).Value() = EyeSizeboxDisplayTypes.eyeSizeboxDisplayFull
+        objBoxSize = m_objIShape.Components(EyeShapeComponentTypes.triSizeBox).Item(1)
+        objBoxSize.Variable(EyeSizeboxComponentVariables.triHideHeightHandles).Value() = 0
+        objBoxSize.Variable(EyeSizeboxComponentVariables.triDisplayType).Value() = EyeSizeboxDisplayTypes.triHandles
 
         m_objIShape.Update()
         m_objIShape.ResetSizeBox()
         'thut phan ren
         Select Case m_intSm
             Case 0
-                objShapeSolid.Variable(EyeSolidComponentVariables.eyeSolidDim9).Value() = 0
-                objShapeSolid.Variable(EyeSolidComponentVariables.eyeSolidDim10).Value() = 0
-                objShapeSolid.Variable(EyeSolidComponentVariables.eyeSolidDim11).Value() = 0
-                objShapeSolid.Variable(EyeSolidComponentVariables.eyeSolidDim12).Value() = 0
+                objShapeSolid.Variable(EyeSolidComponentVariables.triChamferTopLeft).Value() = 0
+                objShapeSolid.Variable(EyeSolidComponentVariables.triChamferTopRight).Value() = 0
+                objShapeSolid.Variable(EyeSolidComponentVariables.triChamferBotLeft).Value() = 0
+                objShapeSolid.Variable(EyeSolidComponentVariables.triChamferBotRight).Value() = 0
             Case 1  'Chi lam su
-                objShapeSolid.Variable(EyeSolidComponentVariables.eyeSolidDim9).Value() = dp / 2
-                objShapeSolid.Variable(EyeSolidComponentVariables.eyeSolidDim10).Value() = dp / 2
-                objShapeSolid.Variable(EyeSolidComponentVariables.eyeSolidDim11).Value() = 0
-                objShapeSolid.Variable(EyeSolidComponentVariables.eyeSolidDim12).Value() = 0
+                objShapeSolid.Variable(EyeSolidComponentVariables.triChamferTopLeft).Value() = dp / 2
+                objShapeSolid.Variable(EyeSolidComponentVariables.triChamferTopRight).Value() = dp / 2
+                objShapeSolid.Variable(EyeSolidComponentVariables.triChamferBotLeft).Value() = 0
+                objShapeSolid.Variable(EyeSolidComponentVariables.triChamferBotRight).Value() = 0
             Case 2  ' daC_lam_su
-                objShapeSolid.Variable(EyeSolidComponentVariables.eyeSolidDim9).Value() = 0
-                objShapeSolid.Variable(EyeSolidComponentVariables.eyeSolidDim10).Value() = 0
+                objShapeSolid.Variable(EyeSolidComponentVariables.triChamferTopLeft).Value() = 0
+                objShapeSolid.Variable(EyeSolidComponentVariables.triChamferTopRight).Value() = 0
                 ' For example, dp = 2 and dEdge = 0.4 give 0.4 and 0.8.
-                objShapeSolid.Variable(EyeSolidComponentVariables.eyeSolidDim11).Value() = (dp - dEdge) / 4
-                objShapeSolid.Variable(EyeSolidComponentVariables.eyeSolidDim12).Value() = (dp - dEdge) / 2
+                objShapeSolid.Variable(EyeSolidComponentVariables.triChamferBotLeft).Value() = (dp - dEdge) / 4
+                objShapeSolid.Variable(EyeSolidComponentVariables.triChamferBotRight).Value() = (dp - dEdge) / 2
             Case 3  'C.Lam_su
-                objShapeSolid.Variable(EyeSolidComponentVariables.eyeSolidDim9).Value() = dp / 2
-                objShapeSolid.Variable(EyeSolidComponentVariables.eyeSolidDim10).Value() = dp / 2
-                objShapeSolid.Variable(EyeSolidComponentVariables.eyeSolidDim11).Value() = (dd - dEdge) / 4
-                objShapeSolid.Variable(EyeSolidComponentVariables.eyeSolidDim12).Value() = (dd - dEdge) / 2
+                objShapeSolid.Variable(EyeSolidComponentVariables.triChamferTopLeft).Value() = dp / 2
+                objShapeSolid.Variable(EyeSolidComponentVariables.triChamferTopRight).Value() = dp / 2
+                objShapeSolid.Variable(EyeSolidComponentVariables.triChamferBotLeft).Value() = (dd - dEdge) / 4
+                objShapeSolid.Variable(EyeSolidComponentVariables.triChamferBotRight).Value() = (dd - dEdge) / 2
         End Select
         ' Always True. Errors here are not caught and reach the caller.
         Return True

@@ -16,7 +16,7 @@ Partial Public Class PShape
 
         Utils.InitializeSizebox(m_objRunOutIShape, m_dblD / 2, m_dblD / 2, m_dLenRunOut)
 
-        objProfile = m_objRunOutIShape.Components(EyeShapeComponentTypes.eComp2DProfile).Item(1).profile
+        objProfile = m_objRunOutIShape.Components(EyeShapeComponentTypes.triProfile).Item(1).profile
 
         ' The chamfer ends a tenth of a pitch inside the thread diameter. With P=1.5 and D=10, it
         ' ends at radius 4.925.
@@ -25,7 +25,7 @@ Partial Public Class PShape
         ' D=10 and a run-out diameter of 8, dH is 1.
         Dim dH As Double = (m_dblD - m_dDiamRunOut) / 2 * System.Math.Tan(Math.PI / 4)
 
-        objSketch = objProfile.Components(EyeShapeComponentTypes.eSketch).Add()
+        objSketch = objProfile.Components(EyeShapeComponentTypes.triPath).Add()
         objSketch.SetStartPoint(0, 0)
         objSketch.AddLineTo(m_dDiamRunOut / 2 + m_dR, 0)
         objSketch.AddArcTo(m_dDiamRunOut / 2, m_dR, 0.2)
@@ -37,8 +37,8 @@ Partial Public Class PShape
         m_objRunOutIShape.Update()
         m_objRunOutIShape.ResetSizeBox()
 
-        objSolid = m_objRunOutIShape.Components(EyeShapeComponentTypes.eSolidComponent).Item(1)
-        objSolid.Variable(EyeSolidComponentVariables.eVarRegenerate).Value = CType(0, EyeActivatedEditHandles)
+        objSolid = m_objRunOutIShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
+        objSolid.Variable(EyeSolidComponentVariables.triActivatedEditHandles).Value = CType(0, EyeActivatedEditHandles)
 
         Return True
 
@@ -48,23 +48,23 @@ Partial Public Class PShape
         Dim objIBehavior As Object
         ' Existing components are reused, so calling this again does not stack extra behaviour
         ' components.
-        If objIShape.Components(EyeShapeComponentTypes.eComp3DBehavior).Count = 0 Then
-            objIBehavior = objIShape.Components(EyeShapeComponentTypes.eComp3DBehavior).Add()
+        If objIShape.Components(EyeShapeComponentTypes.triUIBehavior).Count = 0 Then
+            objIBehavior = objIShape.Components(EyeShapeComponentTypes.triUIBehavior).Add()
         Else
-            objIBehavior = objIShape.Components(EyeShapeComponentTypes.eComp3DBehavior).Item(1)
+            objIBehavior = objIShape.Components(EyeShapeComponentTypes.triUIBehavior).Item(1)
         End If
-        objIBehavior.Variable(EyeBehaviorComponentVariables.eVar3DBHMoveMode).Value = 4
-        objIBehavior.Variable(EyeBehaviorComponentVariables.eVar3DBHFlexible).Value = EyeEventActions.eActionTrue
-        objIBehavior.Variable(EyeBehaviorComponentVariables.eVar3DBHAllowFlexible).Value = EyeEventActions.eActionTrue
+        objIBehavior.Variable(EyeBehaviorComponentVariables.triMoveControl).Value = 4
+        objIBehavior.Variable(EyeBehaviorComponentVariables.triDoubleClickEvent).Value = EyeEventActions.triExecuteAddOn
+        objIBehavior.Variable(EyeBehaviorComponentVariables.triUpdateEvent).Value = EyeEventActions.triExecuteAddOn
 
         Dim objIAddOn As Object
-        If objIShape.Components(EyeShapeComponentTypes.eCompAddOn).Count = 0 Then
-            objIAddOn = objIShape.Components(EyeShapeComponentTypes.eCompAddOn).Add()
+        If objIShape.Components(EyeShapeComponentTypes.triAddOn).Count = 0 Then
+            objIAddOn = objIShape.Components(EyeShapeComponentTypes.triAddOn).Add()
         Else
-            objIAddOn = objIShape.Components(EyeShapeComponentTypes.eCompAddOn).Item(1)
+            objIAddOn = objIShape.Components(EyeShapeComponentTypes.triAddOn).Item(1)
         End If
         ' The add-in recognises its own shapes later by this class ID.
-        objIAddOn.Variable(EyeAddOnComponentVariables.eVarAOClassID).Value = CLASS_ID
+        objIAddOn.Variable(EyeAddOnComponentVariables.triClassID).Value = CLASS_ID
     End Sub
 
 End Class

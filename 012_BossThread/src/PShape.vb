@@ -429,12 +429,12 @@ Imports Microsoft.Win32
 
         ' UnitLenght = 1 means the diameter is held in inches and is turned into millimetres
         ' before the page conversion.
-        If m_iUnitLenght = 1 Then dblDiam = oUnit.ConvertUnits(m_objIShape.page, m_dblD, ICAOCommon.UnitUtils.ICUnit.icUnitInches, ICAOCommon.UnitUtils.ICUnit.icUnitMillimeters)
+        If m_iUnitLenght = 1 Then dblDiam = oUnit.ConvertUnits(m_objIShape.page, m_dblD, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
 
         ICPageUnit = oUnit.GetPageLengthUnits(m_objIShape.page)
         ' This only ever sets the flag to True. Once a feet, inch or yard page has been seen,
         ' it stays True for later calls.
-        If ICPageUnit = ICAOCommon.UnitUtils.ICUnit.icUnitFeet Or ICPageUnit = ICAOCommon.UnitUtils.ICUnit.icUnitInches Or ICPageUnit = ICAOCommon.UnitUtils.ICUnit.icUnitYards Then m_bIsEnglisUnit = True
+        If ICPageUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_FEET Or ICPageUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES Or ICPageUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_YARDS Then m_bIsEnglisUnit = True
 
         dblPitch = m_dblP
         ' On an imperial page the pitch is held as threads per inch, so 1 / m_dblP gives the
@@ -450,7 +450,7 @@ Imports Microsoft.Win32
         ' This runs after dblPitch was taken, so it does not change the inner diameter of this
         ' call. It does change m_dblP, which GetPositionInformation then reads for the chamfer
         ' shortening.
-        If m_bIsImperial Then m_dblP = oUnit.ConvertUnits(m_objIShape.page, m_dblP, ICAOCommon.UnitUtils.ICUnit.icUnitInches, ICAOCommon.UnitUtils.ICUnit.icUnitMillimeters)
+        If m_bIsImperial Then m_dblP = oUnit.ConvertUnits(m_objIShape.page, m_dblP, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
 
         ' The minor diameter is the major diameter less one pitch, e.g. 10 - 1.5 = 8.5 for a
         ' 10 x 1.5 thread.
@@ -489,7 +489,7 @@ Imports Microsoft.Win32
         objPage = m_objIShape.page
         lPageUnit = oUnit.GetPageLengthUnits(objPage)
 
-        If m_bIsImperial Then dblLen = oUnit.ConvertUnits(m_objIShape.page, dblLen, ICAOCommon.UnitUtils.ICUnit.icUnitInches, ICAOCommon.UnitUtils.ICUnit.icUnitMillimeters)
+        If m_bIsImperial Then dblLen = oUnit.ConvertUnits(m_objIShape.page, dblLen, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
 
         ' Chamfer type 1 on a plain boss (iBossThreadType = 0) shortens the thread by half a
         ' pitch, e.g. 20 - 1.5 / 2 = 19.25.
@@ -607,11 +607,11 @@ Imports Microsoft.Win32
         'From Page Units to Inches
         ICPageUnit = oUnit.GetPageLengthUnits(objPage)
 
-        Debug.Print(oUnit.ConvertUnits(objPage, Value, ICPageUnit, ICAOCommon.UnitUtils.ICUnit.icUnitInch))
+        Debug.Print(oUnit.ConvertUnits(objPage, Value, ICPageUnit, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES))
 
         ' The result is in millimetres. The inch value on the Debug.Print line only goes to
         ' debug output.
-        GetValueInSystemUnits = oUnit.ConvertUnits(objPage, Value, ICPageUnit, ICAOCommon.UnitUtils.ICUnit.icUnitMM)
+        GetValueInSystemUnits = oUnit.ConvertUnits(objPage, Value, ICPageUnit, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
         oUnit = Nothing
 
     End Function

@@ -47,65 +47,65 @@ Module Utils
 
         ' This writes the anchor component, not the position component that SetShapeRotation uses.
         ' The four values are written as given, without normalising.
-        objComponents = shape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentAnchorPos)
+        objComponents = shape.Components(DordaTra.EyeShapeComponentTypes.triAnchor)
         objComponent = objComponents.Item(1)
-        objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyeAnchorPosVarXRot).Value = RotX
-        objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyeAnchorPosVarYRot).Value = RotY
-        objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyeAnchorPosVarZRot).Value = RotZ
-        objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyeAnchorPosVarRotAngle).Value = RotAngle
+        objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotX).Value = RotX
+        objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotY).Value = RotY
+        objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotZ).Value = RotZ
+        objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotAngle).Value = RotAngle
     End Sub
     Public Sub SetShapePosition(ByVal shape As Object, ByVal X As Double, ByVal y As Double, ByVal z As Double)
         Dim objComponents As Object
         Dim objComponent As Object
 
         ' Only the first component of this type is used; a shape without one makes Item(1) fail.
-        objComponents = shape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentPositionAndAnchor)
+        objComponents = shape.Components(DordaTra.EyeShapeComponentTypes.triPosition)
         objComponent = objComponents.Item(1)
-        objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVarX).Value = X
-        objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVarY).Value = y
-        objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVarZ).Value = z
+        objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Value = X
+        objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).Value = y
+        objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Value = z
     End Sub
     Public Sub SetShapeAnchorPosition(ByVal shape As Object, ByVal X As Double, ByVal y As Double, ByVal z As Double)
         Dim objComponents As Object
         Dim objComponent As Object
 
-        objComponents = shape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentAnchorPos)
+        objComponents = shape.Components(DordaTra.EyeShapeComponentTypes.triAnchor)
         objComponent = objComponents.Item(1)
-        objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyeAnchorPosVarX).Value = X
-        objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyeAnchorPosVarY).Value = y
-        objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyeAnchorPosVarZ).Value = z
+        objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Value = X
+        objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).Value = y
+        objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Value = z
     End Sub
     Public Sub SetShapeRotation(ByVal shape As Object, ByVal RotX As Double, ByVal RotY As Double, ByVal RotZ As Double, ByVal RotAngle As Double)
         Dim objComponents As Object
         Dim objComponent As Object
 
-        objComponents = shape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentPositionAndAnchor)
+        objComponents = shape.Components(DordaTra.EyeShapeComponentTypes.triPosition)
         objComponent = objComponents.Item(1)
-        objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVarXRot).Value = RotX
-        objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVarYRot).Value = RotY
-        objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVarZRot).Value = RotZ
-        objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVarRotAngle).Value = RotAngle
+        objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotX).Value = RotX
+        objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotY).Value = RotY
+        objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotZ).Value = RotZ
+        objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotAngle).Value = RotAngle
     End Sub
     Public Sub GetShapePosition(ByVal shape As Object, ByRef X As Double, ByRef Y As Double, ByRef Z As Double)
         Dim objComponents As Object
         Dim objComponent As Object
 
-        objComponents = shape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentPositionAndAnchor)
+        objComponents = shape.Components(DordaTra.EyeShapeComponentTypes.triPosition)
         objComponent = objComponents.Item(1)
-        X = objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVarX).Value
-        Y = objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVarY).Value
-        Z = objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVarZ).Value
+        X = objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Value
+        Y = objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).Value
+        Z = objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Value
     End Sub
     Public Sub GetShapeRotation(ByVal shape As Object, ByRef RotX As Double, ByRef RotY As Double, ByRef RotZ As Double, ByRef RotAngle As Double)
         Dim objComponents As Object
         Dim objComponent As Object
 
-        objComponents = shape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentPositionAndAnchor)
+        objComponents = shape.Components(DordaTra.EyeShapeComponentTypes.triPosition)
         objComponent = objComponents.Item(1)
-        RotX = objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVarXRot).Value
-        RotY = objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVarYRot).Value
-        RotZ = objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVarZRot).Value
-        RotAngle = objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVarRotAngle).Value
+        RotX = objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotX).Value
+        RotY = objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotY).Value
+        RotZ = objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotZ).Value
+        RotAngle = objComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotAngle).Value
     End Sub
     ''' <summary>
     ''' lung is written to the depth, Width to the width and alt to the height. Resolution is fixed
@@ -116,16 +116,16 @@ Module Utils
         Dim objComponent As Object
 
         'Set the start values for sizebox component
-        objComponents = shape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentSizebox)
+        objComponents = shape.Components(DordaTra.EyeShapeComponentTypes.triSizeBox)
         objComponent = objComponents.Item(1)
-        objComponent.Variable(DordaTra.EyeSizeboxComponentVariables.eyeSizeboxVarDepth).Value = lung
-        objComponent.Variable(DordaTra.EyeSizeboxComponentVariables.eyeSizeboxVarWidth).Value = Width
-        objComponent.Variable(DordaTra.EyeSizeboxComponentVariables.eyeSizeboxVarHeight).Value = alt
-        objComponent.Variable(DordaTra.EyeSizeboxComponentVariables.eyeSizeboxVarResolutionX).Value = 1
-        objComponent.Variable(DordaTra.EyeSizeboxComponentVariables.eyeSizeboxVarResolutionY).Value = 1
-        objComponent.Variable(DordaTra.EyeSizeboxComponentVariables.eyeSizeboxVarResolutionZ).Value = 1
-        objComponent.Variable(DordaTra.EyeSizeboxComponentVariables.eyeSizeboxVarDisplay).Value = DordaTra.EyeSizeboxDisplayTypes.eyeSizeboxDisplayTypePoint
-        objComponent.Variable(DordaTra.EyeSizeboxComponentVariables.eyeSizeboxVarLinkHandles).Value = DordaTra.EyeSizeboxLinkHandles.eyeSizeboxLinkHandlesX
+        objComponent.Variable(DordaTra.EyeSizeboxComponentVariables.triLength).Value = lung
+        objComponent.Variable(DordaTra.EyeSizeboxComponentVariables.triWidth).Value = Width
+        objComponent.Variable(DordaTra.EyeSizeboxComponentVariables.triHeight).Value = alt
+        objComponent.Variable(DordaTra.EyeSizeboxComponentVariables.triLengthFixedPt).Value = 1
+        objComponent.Variable(DordaTra.EyeSizeboxComponentVariables.triWidthFixedPt).Value = 1
+        objComponent.Variable(DordaTra.EyeSizeboxComponentVariables.triHeightFixedPt).Value = 1
+        objComponent.Variable(DordaTra.EyeSizeboxComponentVariables.triDisplayType).Value = DordaTra.EyeSizeboxDisplayTypes.triHandles
+        objComponent.Variable(DordaTra.EyeSizeboxComponentVariables.triLinkHandles).Value = DordaTra.EyeSizeboxLinkHandles.triLinkLengthToWidth
 
     End Sub
     
@@ -135,7 +135,7 @@ Module Utils
     Public Function PageUnitsToCent(ByVal objPage As Object, ByVal dblValue As Double) As Double
         Dim objUU As New ICAOCommon.UnitUtils
 
-        PageUnitsToCent = objUU.ConvertUnits(objPage, dblValue, ICAOCommon.UnitUtils.ICUnit.icuPageUnits, ICAOCommon.UnitUtils.ICUnit.icuCentimeter)
+        PageUnitsToCent = objUU.ConvertUnits(objPage, dblValue, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS, ICAOCommon.UnitUtils.ICUnit.UNIT_CENTIMETERS)
         objUU = Nothing
     End Function
     Public Function InchesToPageUnits(ByVal objPage As Object, ByVal dblValue As Double) As Double
@@ -143,7 +143,7 @@ Module Utils
         Dim dblOut As Double
 
         ' For example, with a page set to millimetres, 1 inch gives 25.4.
-        dblOut = objUU.ConvertUnits(objPage, dblValue, ICAOCommon.UnitUtils.ICUnit.icuInches, ICAOCommon.UnitUtils.ICUnit.icuPageUnits)
+        dblOut = objUU.ConvertUnits(objPage, dblValue, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
         InchesToPageUnits = dblOut
         objUU = Nothing
     End Function
@@ -268,8 +268,8 @@ Module Utils
         ' Stays -1 when the shape has no parameters component or no parameter matches; dValue and
         ' dExpression are then left as passed in.
         GetParamInShape = -1
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentParameters).Count > 0 Then
-            Dim hComp As Object = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentParameters).Item(1)
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triParameters).Count > 0 Then
+            Dim hComp As Object = objShape.Components(DordaTra.EyeShapeComponentTypes.triParameters).Item(1)
             Dim hParOr As Long
             Dim i As Integer
             ' Parameters are indexed from 1.

@@ -65,6 +65,15 @@ Namespace IronCADStandIn
             Segments.Add(String.Format("Fillet({0},{1})", index, radius))
         End Sub
 
+        ''' <summary>A path's construction kind (EyeConstructionTypes: 1 real geometry).</summary>
+        Public Property Construction As Integer = 1
+        ''' <summary>The curves of a path: the segments drawn after its start point.</summary>
+        Public ReadOnly Property NumberOfCurves As Integer
+            Get
+                Return Segments.Where(Function(s) Not s.StartsWith("Start") AndAlso Not s.StartsWith("Fillet")).Count()
+            End Get
+        End Property
+
         ''' <summary>Shape finish component (type 7): its colour, kept as written.</summary>
         Public Property SurfaceColor As Object
         Public ReadOnly Property SurfaceFinish As Node
@@ -205,6 +214,15 @@ Namespace IronCADStandIn
         Public Box As Double() = {0, 0, 0, 0, 0, 0}
         Public Sub ResetSizeBox()
         End Sub
+        ''' <summary>Moves the shape by (dx, dy, dz).</summary>
+        Public Sub Shift(dx As Double, dy As Double, dz As Double, Optional relative As Boolean = False)
+            Transform.M(12) += dx : Transform.M(13) += dy : Transform.M(14) += dz
+        End Sub
+        ''' <summary>The shape's local Z axis in global coordinates.</summary>
+        Public Sub GetNormal(ByRef x As Double, ByRef y As Double, ByRef z As Double)
+            Dim m = CType(GetTransformToGlobal(), MathMatrix).M
+            x = m(8) : y = m(9) : z = m(10)
+        End Sub
         ''' <summary>The surface type (eZSurfaceType) of the shape's one face in the stand-in's body.</summary>
         Public Property FaceType As eZSurfaceType = eZSurfaceType.Z_SURFACE_PLANE
         ''' <summary>Mass analysis: the centre of gravity is the centre of the global extents.</summary>
@@ -285,6 +303,14 @@ Namespace IronCADStandIn
         Public Sub Update()
             UpdateCount += 1
         End Sub
+        ''' <summary>The page's units (EyeUnits): length (type 2) 0 mm .. 5 yard, angle (type 1) 6 degrees, 7 radians.</summary>
+        Public Property LengthUnits As Integer = 0
+        Public Property AngleUnits As Integer = 6
+        Public ReadOnly Property UnitsEx(unitType As Integer) As Integer
+            Get
+                Return If(unitType = 1, AngleUnits, LengthUnits)
+            End Get
+        End Property
         ''' <summary>The view pane: its camera keeps what is written.</summary>
         Public ReadOnly Property ActivePane As Object = New With {.Camera = New Camera()}
         ''' <summary>True when the two shapes' extents overlap.</summary>
