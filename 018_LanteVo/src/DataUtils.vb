@@ -177,7 +177,7 @@ Module DataUtils
 
                             ' Empty fields are dropped here, so a blank column shifts the later
                             ' ones one place left.
-                            If parts.Length > 3 Then
+                            If parts.Length > 4 Then
                                 ' Val("12abc") is 12, so any text after the leading number is
                                 ' ignored.
                                 If iID = Val(parts(0)) Then

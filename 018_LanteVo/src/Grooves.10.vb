@@ -2,7 +2,7 @@ Option Strict Off
 Option Explicit On
 
 Partial Public Class Grooves
-    Inherits ICAOCommon.IC2DProjectedThreads
+    Implements ICAOCommon.IC2DProjectedThreads
 
 	Private Function CreateFormaAB(ByVal objHole As Object, ByVal dblDiam As Double, ByVal iDirection As Integer) As Boolean
         Dim oProfile As Object
@@ -21,14 +21,14 @@ Partial Public Class Grooves
         m_strCallout = m_strStandard & " " & m_strGrooveLabel & " " & m_r & "x" & m_t
         objHole.Name = "Groove " & m_strCallout
         'remove all existing components from the profile
-        oProfileOperator = objHole.Components(DordaTra.EyeShapeComponentTypes.eyeChildProfiles).Item(1)
+        oProfileOperator = objHole.Components(DordaTra.EyeShapeComponentTypes.triProfile).Item(1)
         oProfile = oProfileOperator.Profile
-        If oProfile.Components(DordaTra.EyeShapeComponentTypes.eyeComponentProfile).Count > 0 Then
+        If oProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Count > 0 Then
             ' Count is read once at loop start; Item(1) is removed each pass because the
             ' collection shrinks, so indexing by iIndex would skip entries.
-            For iIndex = 1 To oProfile.Components(DordaTra.EyeShapeComponentTypes.eyeComponentProfile).Count
-                oComp = oProfile.Components(DordaTra.EyeShapeComponentTypes.eyeComponentProfile).Item(1)
-                oProfile.Components(DordaTra.EyeShapeComponentTypes.eyeComponentProfile).Remove(oComp)
+            For iIndex = 1 To oProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Count
+                oComp = oProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Item(1)
+                oProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Remove(oComp)
             Next
         End If
         Utils.SetShapePosition(oProfile, 0, 0, 0)
@@ -36,7 +36,7 @@ Partial Public Class Grooves
         ' ≈ 0.173.
         dblTaper = (m_b - m_c) * Math.Tan(30 * (Math.PI / 180))
         'draw the profile depending on if its inner or outer
-        oComp = oProfile.Components(DordaTra.EyeShapeComponentTypes.eyeComponentProfile).Add()
+        oComp = oProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Add()
         ' Outer starts dblSafty past the radius and cuts inward by m_t; inner starts on the axis
         ' and reaches m_t past the radius. iDirection picks the side along the axis.
         If (m_bInner = False) Then
@@ -61,9 +61,9 @@ Partial Public Class Grooves
             oComp.AddFilletAt(4, m_r) 'fillet for R
         End If
 
-        oShapeOperator = objHole.Components(DordaTra.EyeShapeComponentTypes.eyeChildOperators).Item(1)
-        oShapeOperator.Variable(DordaTra.EyeSolidComponentVariables.eyeComponentProfileResized).Value = DordaTra.EyeActivatedEditHandles.eyeEmptyForResized
-        oShapeOperator.Variable(DordaTra.EyeSolidComponentVariables.eyeComponentOperationType).value = DordaTra.EyeShapeOperationTypes.eyeBoreOperation
+        oShapeOperator = objHole.Components(DordaTra.EyeShapeComponentTypes.triSweep).Item(1)
+        oShapeOperator.Variable(DordaTra.EyeSolidComponentVariables.triActivatedEditHandles).Value = DordaTra.EyeActivatedEditHandles.triNoEditHandles
+        oShapeOperator.Variable(DordaTra.EyeSolidComponentVariables.triOperationType).value = DordaTra.EyeShapeOperationTypes.triSubtract
 
 		' Rebuild before resetting the size box so it follows the new geometry.
 		objHole.Update()
@@ -73,7 +73,7 @@ Partial Public Class Grooves
     End Function
     Private Function GetValueInSystemUnits(ByVal Value As Double) As Double
         Dim m_oUnitUtils As ICAOCommon.UnitUtils = New ICAOCommon.UnitUtils
-        GetValueInSystemUnits = m_oUnitUtils.ConvertUnits(Nothing, Value, ICAOCommon.UnitUtils.ICUnit.icInch, ICAOCommon.UnitUtils.ICUnit.icSystem)
+        GetValueInSystemUnits = m_oUnitUtils.ConvertUnits(Nothing, Value, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
         m_oUnitUtils = Nothing
     End Function
 

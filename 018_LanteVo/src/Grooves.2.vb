@@ -11,24 +11,9 @@ Imports ICAOCOMMON
 Partial Public Class Grooves
     Implements IC2DProjectedThreads
 
-    Private m_objTShapeToDrill As Object
-    Private m_lStandardID As Integer
-    Private m_iDirection As Integer 'Letto da GetGrooveData ma non modificato da GetGrooveData
-    Private m_iGrooveType As Integer
-    Private m_D As Double
-    Private m_r As Double 'Letto da GetGrooveData ma non modificato da GetGrooveData
-    Private m_t As Double 'Letto da GetGrooveData ma non modificato da GetGrooveData
-    Private m_b As Double 'Letto da GetGrooveData ma non modificato da GetGrooveData
-    Private m_c As Double 'Letto da GetGrooveData ma non modificato da GetGrooveData
-    Private m_t1 As Double 'Letto da GetGrooveData ma non modificato da GetGrooveData
-    Private m_a As Double 'Letto da GetGrooveData ma non modificato da GetGrooveData
-    Private m_bInner As Boolean
-    Private m_bOnCounterPart As Boolean
-    Private m_objGrooveShape As Object
-    Private m_lIDAssCylinder As Object
 
 
-    Public Sub Update(ByVal objShape As Object) Implements IC2DProjectedThreads.Update
+    Public Sub Update(ByVal objShape As Object)
         'Sub per gestire il caso di Scanalature che grazie a questa sub possono diventare "Scanalature su Chiusura"
         Dim dPosX As Double
         Dim dPosY As Double

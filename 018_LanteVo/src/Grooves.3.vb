@@ -6,16 +6,10 @@ Imports ICAOCommon
 #End Region
 
 Partial Public Class Grooves
-    Inherits IC2DProjectedThreads
+    Implements IC2DProjectedThreads
 
 #Region "Private Members"
 
-    Private m_cSelEdge As Object
-    Private m_objSMShape As Object
-    Private m_drX As Double
-    Private m_drY As Double
-    Private m_drZ As Double
-    Private m_drAngle As Double
 
 #End Region 'Private Members
 
@@ -26,13 +20,13 @@ Partial Public Class Grooves
         Dim objShapes As Object
 
         ' Tool shapes go into the first shape component of the part's instance shape.
-        objShapes = m_objTShapeToDrill.InstanceShape.Components(EyeShapeComponentTypes.eiShapeComp).Item(1)
+        objShapes = m_objTShapeToDrill.InstanceShape.Components(EyeShapeComponentTypes.triHistory).Item(1)
 
         If m_bOnCounterPart = True Then
 
             ' Every tool shape is placed in the same order: rotation cleared, moved to the
             ' selected edge point, anchor reset, then turned by the stored axis and angle.
-            m_objGrooveShape = objShapes.Shapes(EyeShapeTypes.eiShapeBox).Add
+            m_objGrooveShape = objShapes.Shapes(EyeShapeTypes.triTurnShape).Add
             Utils.SetShapeRotation(m_objGrooveShape, 0, 0, 0, 0)
             Utils.SetShapePosition(m_objGrooveShape, m_cSelEdge.PointX, m_cSelEdge.PointY, m_cSelEdge.PointZ)
             Utils.SetShapeAnchorPosition(m_objGrooveShape, 0, 0, 0)
@@ -54,7 +48,7 @@ Partial Public Class Grooves
             ' The sheet-metal torus is made only when not cutting on the counterpart, and it is
             ' made before the groove type is checked, so an unknown type still leaves a torus with
             ' no groove shape.
-            m_objSMShape = objShapes.Shapes(EyeShapeTypes.eiShapeTorus).Add
+            m_objSMShape = objShapes.Shapes(EyeShapeTypes.triExtrudeShape).Add
             Utils.SetShapeRotation(m_objSMShape, 0, 0, 0, 0)
             Utils.SetShapePosition(m_objSMShape, m_cSelEdge.PointX, m_cSelEdge.PointY, m_cSelEdge.PointZ)
             Utils.SetShapeAnchorPosition(m_objSMShape, 0, 0, 0)
@@ -65,7 +59,7 @@ Partial Public Class Grooves
             Select Case m_iGrooveType
 
                 Case 1
-                    m_objGrooveShape = objShapes.Shapes(EyeShapeTypes.eiShapeBox).Add
+                    m_objGrooveShape = objShapes.Shapes(EyeShapeTypes.triTurnShape).Add
                     Utils.SetShapeRotation(m_objGrooveShape, 0, 0, 0, 0)
                     Utils.SetShapePosition(m_objGrooveShape, m_cSelEdge.PointX, m_cSelEdge.PointY, m_cSelEdge.PointZ)
                     Utils.SetShapeAnchorPosition(m_objGrooveShape, 0, 0, 0)
@@ -79,7 +73,7 @@ Partial Public Class Grooves
                     SetShapeBehavior(m_objGrooveShape)
                     SetGrooveData(m_objGrooveShape)
                 Case 2
-                    m_objGrooveShape = objShapes.Shapes(EyeShapeTypes.eiShapeBox).Add
+                    m_objGrooveShape = objShapes.Shapes(EyeShapeTypes.triTurnShape).Add
                     Utils.SetShapeRotation(m_objGrooveShape, 0, 0, 0, 0)
                     Utils.SetShapePosition(m_objGrooveShape, m_cSelEdge.PointX, m_cSelEdge.PointY, m_cSelEdge.PointZ)
                     Utils.SetShapeAnchorPosition(m_objGrooveShape, 0, 0, 0)
@@ -99,7 +93,7 @@ Partial Public Class Grooves
                     SetShapeBehavior(m_objGrooveShape)
                     SetGrooveData(m_objGrooveShape)
                 Case 3
-                    m_objGrooveShape = objShapes.Shapes(EyeShapeTypes.eiShapeBox).Add
+                    m_objGrooveShape = objShapes.Shapes(EyeShapeTypes.triTurnShape).Add
                     Utils.SetShapeRotation(m_objGrooveShape, 0, 0, 0, 0)
                     Utils.SetShapePosition(m_objGrooveShape, m_cSelEdge.PointX, m_cSelEdge.PointY, m_cSelEdge.PointZ)
                     Utils.SetShapeAnchorPosition(m_objGrooveShape, 0, 0, 0)
@@ -116,7 +110,7 @@ Partial Public Class Grooves
                     SetGrooveData(m_objGrooveShape)
 
                 Case 4
-                    m_objGrooveShape = objShapes.Shapes(EyeShapeTypes.eiShapeBox).Add
+                    m_objGrooveShape = objShapes.Shapes(EyeShapeTypes.triTurnShape).Add
                     Utils.SetShapeRotation(m_objGrooveShape, 0, 0, 0, 0)
                     Utils.SetShapePosition(m_objGrooveShape, m_cSelEdge.PointX, m_cSelEdge.PointY, m_cSelEdge.PointZ)
                     Utils.SetShapeAnchorPosition(m_objGrooveShape, 0, 0, 0)
@@ -133,7 +127,7 @@ Partial Public Class Grooves
                     SetShapeBehavior(m_objGrooveShape)
                     SetGrooveData(m_objGrooveShape)
                 Case 5
-                    m_objGrooveShape = objShapes.Shapes(EyeShapeTypes.eiShapeBox).Add
+                    m_objGrooveShape = objShapes.Shapes(EyeShapeTypes.triTurnShape).Add
                     Utils.SetShapeRotation(m_objGrooveShape, 0, 0, 0, 0)
                     Utils.SetShapePosition(m_objGrooveShape, m_cSelEdge.PointX, m_cSelEdge.PointY, m_cSelEdge.PointZ)
                     Utils.SetShapeAnchorPosition(m_objGrooveShape, 0, 0, 0)

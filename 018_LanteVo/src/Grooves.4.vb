@@ -9,7 +9,7 @@ Imports System.Linq
 Imports ICAOCommon
 
 Partial Public Class Grooves
-    Inherits ICAOCommon.IC2DProjectedThreads
+    Implements ICAOCommon.IC2DProjectedThreads
     ' define variables used to compute the tooling
     ' end of the definition of module variables
     Private Function verifyIntersectEdge() As Boolean
@@ -28,8 +28,8 @@ Partial Public Class Grooves
         iCpt = 0
         xTmpShape =
             m_objTShapeToDrill.InstanceShape.Components _
-            (DordaTra.EyeShapeComponentTypes.eyeTreeComponent).Item(1).Shapes _
-            (DordaTra.EyeShapeTypes.eyeCylinderShape).Add
+            (DordaTra.EyeShapeComponentTypes.triHistory).Item(1).Shapes _
+            (DordaTra.EyeShapeTypes.triTurnShape).Add
         ' Rotation is cleared before the position and anchor are set, so they are applied to an
         ' unrotated shape, and the edge orientation is applied afterwards.
         SetShapeRotation(xTmpShape, 0.0, 0.0, 0.0, 0.0)
@@ -127,8 +127,8 @@ Partial Public Class Grooves
         Dim xTmpTShape As Object
         m_iDirection = -1
         xTmpShape = _
-            m_objTShapeToDrill.InstanceShape.Components(DordaTra.EyeShapeComponentTypes.eyeTreeComponent).Item(1).Shapes _
-            (DordaTra.EyeShapeTypes.eyeCylinderShape).Add
+            m_objTShapeToDrill.InstanceShape.Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1).Shapes _
+            (DordaTra.EyeShapeTypes.triTurnShape).Add
         '                   .PointX    .PointY .PointZ
         SetShapePosition(xTmpShape, m_cSelEdge.PointX, m_cSelEdge.PointY, m_cSelEdge.PointZ)
         SetShapeAnchorPosition(xTmpShape, 0.0, 0.0, 0.0)

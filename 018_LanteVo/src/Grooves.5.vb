@@ -5,9 +5,8 @@ Imports ICAOCommon
 
 
 Partial Public Class Grooves
-    Inherits IC2DProjectedThreads
+    Implements IC2DProjectedThreads
 
-    Private Const CLASS_ID As String = "{3AB9A016-0B16-43c2-863C-B45E756743D7}"
 
     ''' <summary>
     ''' Finds the child of the shape to drill that a temporary cylinder at the selected edge
@@ -31,8 +30,8 @@ Partial Public Class Grooves
 
 
         objTShapeToDrillComp = m_objTShapeToDrill.InstanceShape
-        objTShapeToDrillComp = objTShapeToDrillComp.Components(EyeShapeComponentTypes.eyePartComponent).Item(1)
-        objTmoShapeCurveFrom = objTShapeToDrillComp.Shapes(EyeShapeTypes.eyeCylinderShape).Add
+        objTShapeToDrillComp = objTShapeToDrillComp.Components(EyeShapeComponentTypes.triHistory).Item(1)
+        objTmoShapeCurveFrom = objTShapeToDrillComp.Shapes(EyeShapeTypes.triTurnShape).Add
         SetShapeRotation(objTmoShapeCurveFrom, 0, 0, 0, 0)
         SetShapePosition(objTmoShapeCurveFrom, m_cSelEdge.PointX, m_cSelEdge.PointY, m_cSelEdge.PointZ)
         SetShapeAnchorPosition(objTmoShapeCurveFrom, 0, 0, 0)
@@ -50,23 +49,23 @@ Partial Public Class Grooves
                 On Error Resume Next
                 objTmoChildItemComp = Nothing
                 bFound = False
-                objTmoChildItemComp = objChildTmoShape.InstanceShape.Components(EyeShapeComponentTypes.eyeSolidComponent).Item(1)
-                objVar = objChildTmoShape.InstanceShape.Components(EyeShapeComponentTypes.eyeVariableComponent).Item(1)
+                objTmoChildItemComp = objChildTmoShape.InstanceShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
+                objVar = objChildTmoShape.InstanceShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
                 If Not (objVar Is Nothing) Then
                     ' Children tagged "Groove" in value slot 1 are skipped, so grooves already
                     ' made are never returned.
-                    If objVar.Variable(EyeVariableComponentVariables.eyeVariableComponentVariable_Value, 1).Value = "Groove" Then bFound = True
+                    If objVar.Variable(EyeVariableComponentVariables.triName, 1).Value = "Groove" Then bFound = True
                 End If
                 On Error GoTo 0
                 If Not (objTmoChildItemComp Is Nothing) And Not (bFound) Then
                     ' Only Intersect children are tested. Each is switched to Union for the
                     ' interference check and always set back to Intersect afterwards, whether it
                     ' matches or not.
-                    If objTmoChildItemComp.Variable(EyeSolidComponentVariables.eyeSolidComponentVariable_Operation).value = EyeShapeOperationTypes.eyeShapeOperationIntersect Then
-                        objTmoChildItemComp.Variable(EyeSolidComponentVariables.eyeSolidComponentVariable_Operation).value = EyeShapeOperationTypes.eyeShapeOperationUnion
+                    If objTmoChildItemComp.Variable(EyeSolidComponentVariables.triOperationType).value = EyeShapeOperationTypes.triIntersect Then
+                        objTmoChildItemComp.Variable(EyeSolidComponentVariables.triOperationType).value = EyeShapeOperationTypes.triUnite
                         bRet = objTmoShapeCurveFrom.Page.CheckInterference(objChildTmoShape, objTmoShape)
                         If bRet Then
-                            objTmoChildItemComp.Variable(EyeSolidComponentVariables.eyeSolidComponentVariable_Operation).value = EyeShapeOperationTypes.eyeShapeOperationIntersect
+                            objTmoChildItemComp.Variable(EyeSolidComponentVariables.triOperationType).value = EyeShapeOperationTypes.triIntersect
                             GetShapePosition(objChildTmoShape.InstanceShape, x, y, z)
                             ' Only X and Y are compared, within 1e-9, so a child at any Z height
                             ' can match.
@@ -75,7 +74,7 @@ Partial Public Class Grooves
                                 Exit For
                             End If
                         End If
-                        objTmoChildItemComp.Variable(EyeSolidComponentVariables.eyeSolidComponentVariable_Operation).value = EyeShapeOperationTypes.eyeShapeOperationIntersect
+                        objTmoChildItemComp.Variable(EyeSolidComponentVariables.triOperationType).value = EyeShapeOperationTypes.triIntersect
                     End If
                 End If
             Next
@@ -97,19 +96,19 @@ Partial Public Class Grooves
 
         ' Reuses the first behavior component if one exists, so repeated calls don't stack
         ' components.
-        If objShape.Components(EyeShapeComponentTypes.eyeBehaviorComponent).Count = 0 Then
-            objTmoBehComp = objShape.Components(EyeShapeComponentTypes.eyeBehaviorComponent).Add
+        If objShape.Components(EyeShapeComponentTypes.triUIBehavior).Count = 0 Then
+            objTmoBehComp = objShape.Components(EyeShapeComponentTypes.triUIBehavior).Add
         Else
-            objTmoBehComp = objShape.Components(EyeShapeComponentTypes.eyeBehaviorComponent).Item(1)
+            objTmoBehComp = objShape.Components(EyeShapeComponentTypes.triUIBehavior).Item(1)
         End If
-        objTmoBehComp.Variable(EyeBehaviorComponentVariables.eyeBehaviorComponentVariable_ScrollAction).Value = EyeEventActions.eyeShapeHide
-        objTmoBehComp.Variable(EyeBehaviorComponentVariables.eyeBehaviorComponentVariable_SearchAction).Value = EyeEventActions.eyeShapeHide
-        If objShape.Components(EyeShapeComponentTypes.eyeAddOnComponent).Count = 0 Then
-            objScrollComp = objShape.Components(EyeShapeComponentTypes.eyeAddOnComponent).Add
+        objTmoBehComp.Variable(EyeBehaviorComponentVariables.triDoubleClickEvent).Value = EyeEventActions.triExecuteAddOn
+        objTmoBehComp.Variable(EyeBehaviorComponentVariables.triUpdateEvent).Value = EyeEventActions.triExecuteAddOn
+        If objShape.Components(EyeShapeComponentTypes.triAddOn).Count = 0 Then
+            objScrollComp = objShape.Components(EyeShapeComponentTypes.triAddOn).Add
         Else
-            objScrollComp = objShape.Components(EyeShapeComponentTypes.eyeAddOnComponent).Item(1)
+            objScrollComp = objShape.Components(EyeShapeComponentTypes.triAddOn).Item(1)
         End If
-        objScrollComp.Variable(EyeAddOnComponentVariables.eyeAddOnComponentVariable_SourceCLSID).Value = CLASS_ID
+        objScrollComp.Variable(EyeAddOnComponentVariables.triClassID).Value = CLASS_ID
     End Sub
     '--------------------------------------------------------------------------------------------
 
@@ -117,18 +116,18 @@ Partial Public Class Grooves
     Private Sub SetSMData(ByVal objShape As Object)
         Dim objTmoAddOnComp As Object
 
-        If objShape.Components(EyeShapeComponentTypes.eyeVariableComponent).Count = 0 Then
-            objTmoAddOnComp = objShape.Components(EyeShapeComponentTypes.eyeVariableComponent).Add
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count = 0 Then
+            objTmoAddOnComp = objShape.Components(EyeShapeComponentTypes.triVariable).Add
         Else
-            objTmoAddOnComp = objShape.Components(EyeShapeComponentTypes.eyeVariableComponent).Item(1)
+            objTmoAddOnComp = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
         End If
         'WRITE SM VARIABLE
-        objTmoAddOnComp.Variable(EyeVariableComponentVariables.eyeVariableComponentVariable_Value, 0).Value = "IronPRO"
+        objTmoAddOnComp.Variable(EyeVariableComponentVariables.triName, 0).Value = "IronPRO"
         ' This tag differs from "Groove", so these shapes are not skipped by the groove check when
         ' searching.
-        objTmoAddOnComp.Variable(EyeVariableComponentVariables.eyeVariableComponentVariable_Value, 1).Value = "SM Cylinder"
+        objTmoAddOnComp.Variable(EyeVariableComponentVariables.triName, 1).Value = "SM Cylinder"
         ' Stores the associated cylinder ID in ID1 slot 3.
-        objTmoAddOnComp.Variable(EyeVariableComponentVariables.eyeVariableComponentVariable_ID1, 3).Value = m_lIDAssCylinder
+        objTmoAddOnComp.Variable(EyeVariableComponentVariables.triNumber, 3).Value = m_lIDAssCylinder
 
     End Sub
 

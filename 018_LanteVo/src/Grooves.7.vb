@@ -1,10 +1,10 @@
 Imports DordaTra
 Imports ICAOCommon
-Imports GARSAVIKMain
+Imports IPROMain
 Imports System.Windows.Forms
-Imports GARSAVIKGetICOpenDialogs
+Imports IPROGetICOpenDialogs
 
-Partial Public Class Grooves : Inherits IC2DProjectedThreads
+Partial Public Class Grooves : Implements IC2DProjectedThreads
 
 
     ''' <summary>
@@ -22,27 +22,27 @@ Partial Public Class Grooves : Inherits IC2DProjectedThreads
         objCyl.Name = "TMP_Cylinder"
         Call InitializeSizebox(objCyl, dblDiam / 2 + 5, dblDiam / 2 + 5, 5)
 
-        objComponent = objCyl.Components(eyeShapeComponentProfile).Item(1)
+        objComponent = objCyl.Components(EyeShapeComponentTypes.triProfile).Item(1)
         objProfileComponents = objComponent.Profile
-        If objProfileComponents.Components(eyeContourComponentArc).Count > 0 Then
+        If objProfileComponents.Components(EyeShapeComponentTypes.triPath).Count > 0 Then
             ' Count is read once when the loop starts, and Item(1) is removed on every pass, so
             ' the arc contours are cleared without skipping any as the indices shift.
-            For X = 1 To objProfileComponents.Components(eyeContourComponentArc).Count
-                objSketch = objProfileComponents.Components(eyeContourComponentArc).Item(1)
-                objProfileComponents.Components(eyeContourComponentArc).Remove(objSketch)
+            For X = 1 To objProfileComponents.Components(EyeShapeComponentTypes.triPath).Count
+                objSketch = objProfileComponents.Components(EyeShapeComponentTypes.triPath).Item(1)
+                objProfileComponents.Components(EyeShapeComponentTypes.triPath).Remove(objSketch)
             Next X
         End If
 
         Call SetShapePosition(objProfileComponents, 0, 0, 0)
-        objSketch = objProfileComponents.Components(eyeContourComponentArc).Add
+        objSketch = objProfileComponents.Components(EyeShapeComponentTypes.triPath).Add
         objSketch.SetStartPoint(dblDiam / 2 + 5, 0)
         objSketch.AddLineTo((dblDiam / 2), 0)
         objSketch.AddLineTo((dblDiam / 2), 5 * iDirection)
         objSketch.AddLineTo((dblDiam / 2 + 5), 5 * iDirection)
         ' Ending at the start point closes the profile.
         objSketch.AddLineTo((dblDiam / 2 + 5), 0)
-        objVar = objCyl.Components(eyeShapeComponentVariable).Item(1)
-        objVar.Variable(eyeVariableRadius1).Value = eyeActivatedEditHandlesShow
+        objVar = objCyl.Components(EyeShapeComponentTypes.triSweep).Item(1)
+        objVar.Variable(EyeSolidComponentVariables.triActivatedEditHandles).Value = EyeActivatedEditHandles.triProfileEditHandles
         objCyl.Update
         objCyl.ResetSizeBox
     End Sub
@@ -65,16 +65,16 @@ Partial Public Class Grooves : Inherits IC2DProjectedThreads
 
         objHole.Name = "Chamfer " & m_strStandard & " " & m_strGrooveLabel & " " & (m_a / 2) & "x" & (m_a / 2)
 
-        objComponent = objHole.Components(eyeShapeComponentProfile).Item(1)
+        objComponent = objHole.Components(EyeShapeComponentTypes.triProfile).Item(1)
         objProfileComponents = objComponent.Profile
-        If objProfileComponents.Components(eyeContourComponentArc).Count > 0 Then
-            For X = 1 To objProfileComponents.Components(eyeContourComponentArc).Count
-                objSketch = objProfileComponents.Components(eyeContourComponentArc).Item(1)
-                objProfileComponents.Components(eyeContourComponentArc).Remove(objSketch)
+        If objProfileComponents.Components(EyeShapeComponentTypes.triPath).Count > 0 Then
+            For X = 1 To objProfileComponents.Components(EyeShapeComponentTypes.triPath).Count
+                objSketch = objProfileComponents.Components(EyeShapeComponentTypes.triPath).Item(1)
+                objProfileComponents.Components(EyeShapeComponentTypes.triPath).Remove(objSketch)
             Next X
         End If
         Call SetShapePosition(objProfileComponents, 0, 0, 0)
-        objSketch = objProfileComponents.Components(eyeContourComponentArc).Add
+        objSketch = objProfileComponents.Components(EyeShapeComponentTypes.triPath).Add
 
         ' Outer chamfer: the triangle runs inward from radius dblDiam / 2. Inner chamfer: it runs
         ' outward from that radius.
@@ -91,9 +91,9 @@ Partial Public Class Grooves : Inherits IC2DProjectedThreads
             objSketch.AddLineTo((dblDiam / 2), 0)
         End If
 
-        objVar = objHole.Components(eyeShapeComponentVariable).Item(1)
-        objVar.Variable(eyeVariableRadius1).Value = eyeActivatedEditHandlesShow
-        objVar.Variable(eyeVariableShapeOperation).value = eyeShapeOperationCut
+        objVar = objHole.Components(EyeShapeComponentTypes.triSweep).Item(1)
+        objVar.Variable(EyeSolidComponentVariables.triActivatedEditHandles).Value = EyeActivatedEditHandles.triProfileEditHandles
+        objVar.Variable(EyeSolidComponentVariables.triOperationType).value = EyeShapeOperationTypes.triSubtract
         objHole.Update
         objHole.ResetSizeBox
 
@@ -122,21 +122,21 @@ Partial Public Class Grooves : Inherits IC2DProjectedThreads
             Call InitializeSizebox(objCyl, dblDiam / 1.5, dblDiam / 1.5, (2 * iDirection))
         End If
 
-        objComponent = objCyl.Components(eyeShapeComponentProfile).Item(1)
+        objComponent = objCyl.Components(EyeShapeComponentTypes.triProfile).Item(1)
         objProfileComponents = objComponent.Profile
-        If objProfileComponents.Components(eyeContourComponentArc).Count > 0 Then
-            For X = 1 To objProfileComponents.Components(eyeContourComponentArc).Count
-                objSketch = objProfileComponents.Components(eyeContourComponentArc).Item(1)
-                objProfileComponents.Components(eyeContourComponentArc).Remove(objSketch)
+        If objProfileComponents.Components(EyeShapeComponentTypes.triPath).Count > 0 Then
+            For X = 1 To objProfileComponents.Components(EyeShapeComponentTypes.triPath).Count
+                objSketch = objProfileComponents.Components(EyeShapeComponentTypes.triPath).Item(1)
+                objProfileComponents.Components(EyeShapeComponentTypes.triPath).Remove(objSketch)
             Next X
         End If
 
         Call SetShapePosition(objProfileComponents, 0, 0, 0)
-        objSketch = objProfileComponents.Components(eyeContourComponentArc).Add
+        objSketch = objProfileComponents.Components(EyeShapeComponentTypes.triPath).Add
         objSketch.SetStartPoint(0, 0)
         objSketch.AddEllipse(0, 0, dblDiam / 2 + (m_b * 3))
-        objVar = objCyl.Components(eyeShapeComponentVariable).Item(1)
-        objVar.Variable(eyeVariableRadius1).Value = eyeActivatedEditHandlesShow
+        objVar = objCyl.Components(EyeShapeComponentTypes.triSweep).Item(1)
+        objVar.Variable(EyeSolidComponentVariables.triActivatedEditHandles).Value = EyeActivatedEditHandles.triProfileEditHandles
         objCyl.Update
         objCyl.ResetSizeBox
         CreateSMetal = True

@@ -9,7 +9,7 @@ Imports CommonUtils
 Imports IRONCADLib = DordaTra
 
 Partial Public Class Grooves
-    Inherits IC2DProjectedThreads
+    Implements IC2DProjectedThreads
 
 
 #Region "Member Variables"
@@ -36,18 +36,18 @@ Partial Public Class Grooves
         objHole.Name = "Groove " & m_strCallout
 
         'Create the basic Form E groove callout
-        Dim objHoleProfile = objHole.Components(IRONCADLib.EyeShapeComponentTypes.eyeShapeProfile).Item(1)
+        Dim objHoleProfile = objHole.Components(IRONCADLib.EyeShapeComponentTypes.triProfile).Item(1)
         Dim oProfile = objHoleProfile.Profile
 
-        If oProfile.Components(IRONCADLib.EyeShapeComponentTypes.eyeShapeSketch).Count > 0 Then
+        If oProfile.Components(IRONCADLib.EyeShapeComponentTypes.triPath).Count > 0 Then
             Dim i As Integer
             Dim objSketch
 
             ' Always remove Item(1), because each removal shifts the rest down. The loop count is
             ' read once, so every old sketch goes before the new one is added.
-            For i = 1 To oProfile.Components(IRONCADLib.EyeShapeComponentTypes.eyeShapeSketch).Count
-                objSketch = oProfile.Components(IRONCADLib.EyeShapeComponentTypes.eyeShapeSketch).Item(1)
-                oProfile.Components(IRONCADLib.EyeShapeComponentTypes.eyeShapeSketch).Remove(objSketch)
+            For i = 1 To oProfile.Components(IRONCADLib.EyeShapeComponentTypes.triPath).Count
+                objSketch = oProfile.Components(IRONCADLib.EyeShapeComponentTypes.triPath).Item(1)
+                oProfile.Components(IRONCADLib.EyeShapeComponentTypes.triPath).Remove(objSketch)
             Next i
         End If
 
@@ -60,7 +60,7 @@ Partial Public Class Grooves
         ' it sits at 15° to the axis. m_b must be at least h to keep that point inside the width.
         h = m_t / Tan(15 * (PI / 180))
         'Create the new Form E groove shape
-        objLine = oProfile.Components(IRONCADLib.EyeShapeComponentTypes.eyeShapeSketch).Add
+        objLine = oProfile.Components(IRONCADLib.EyeShapeComponentTypes.triPath).Add
 
         If Not m_bInner Then
 
@@ -89,12 +89,12 @@ Partial Public Class Grooves
         End If
 
         'update the profile variable
-        Dim objpocket = objHole.Components(IRONCADLib.EyeShapeComponentTypes.eyeShapePocket).Item(1)
-        Dim objProfileVar = objpocket.Variable(IRONCADLib.EyeSolidComponentVariables.eyeScProfile)
-        objProfileVar.Value = IRONCADLib.EyeActivatedEditHandles.eyeAEHNone ' No Callouts for the profile
+        Dim objpocket = objHole.Components(IRONCADLib.EyeShapeComponentTypes.triSweep).Item(1)
+        Dim objProfileVar = objpocket.Variable(IRONCADLib.EyeSolidComponentVariables.triActivatedEditHandles)
+        objProfileVar.Value = IRONCADLib.EyeActivatedEditHandles.triNoEditHandles ' No Callouts for the profile
         'Return the operation to add
-        Dim objOpVar = objpocket.Variable(IRONCADLib.EyeSolidComponentVariables.eyeScOperation)
-        objOpVar.value = IRONCADLib.EyeShapeOperationTypes.eyeShapeOperationTypeAdd
+        Dim objOpVar = objpocket.Variable(IRONCADLib.EyeSolidComponentVariables.triOperationType)
+        objOpVar.value = IRONCADLib.EyeShapeOperationTypes.triUnite
 
         objHole.Update()
         objHole.ResetSizeBox()
@@ -118,16 +118,16 @@ Partial Public Class Grooves
         objHole.Name = "Groove " & m_strCallout
 
         'Create the basic Form F groove callout
-        Dim objHoleProfile = objHole.Components(IRONCADLib.EyeShapeComponentTypes.eyeShapeProfile).Item(1)
+        Dim objHoleProfile = objHole.Components(IRONCADLib.EyeShapeComponentTypes.triProfile).Item(1)
         Dim oProfile = objHoleProfile.Profile
 
-        If oProfile.Components(IRONCADLib.EyeShapeComponentTypes.eyeShapeSketch).Count > 0 Then
+        If oProfile.Components(IRONCADLib.EyeShapeComponentTypes.triPath).Count > 0 Then
             Dim i As Integer
             Dim objSketch
 
-            For i = 1 To oProfile.Components(IRONCADLib.EyeShapeComponentTypes.eyeShapeSketch).Count
-                objSketch = oProfile.Components(IRONCADLib.EyeShapeComponentTypes.eyeShapeSketch).Item(1)
-                oProfile.Components(IRONCADLib.EyeShapeComponentTypes.eyeShapeSketch).Remove(objSketch)
+            For i = 1 To oProfile.Components(IRONCADLib.EyeShapeComponentTypes.triPath).Count
+                objSketch = oProfile.Components(IRONCADLib.EyeShapeComponentTypes.triPath).Item(1)
+                oProfile.Components(IRONCADLib.EyeShapeComponentTypes.triPath).Remove(objSketch)
             Next i
         End If
 
@@ -142,7 +142,7 @@ Partial Public Class Grooves
         h1 = m_t1 / Tan(8 * (PI / 180))
 
         'Create the new Form F groove shape
-        objLine = oProfile.Components(IRONCADLib.EyeShapeComponentTypes.eyeShapeSketch).Add
+        objLine = oProfile.Components(IRONCADLib.EyeShapeComponentTypes.triPath).Add
 
         If Not m_bInner Then
 
@@ -176,12 +176,12 @@ Partial Public Class Grooves
         End If
 
         'update the profile variable
-        Dim objpocket = objHole.Components(IRONCADLib.EyeShapeComponentTypes.eyeShapePocket).Item(1)
-        Dim objProfileVar = objpocket.Variable(IRONCADLib.EyeSolidComponentVariables.eyeScProfile)
-        objProfileVar.Value = IRONCADLib.EyeActivatedEditHandles.eyeAEHNone ' No Callouts for the profile
+        Dim objpocket = objHole.Components(IRONCADLib.EyeShapeComponentTypes.triSweep).Item(1)
+        Dim objProfileVar = objpocket.Variable(IRONCADLib.EyeSolidComponentVariables.triActivatedEditHandles)
+        objProfileVar.Value = IRONCADLib.EyeActivatedEditHandles.triNoEditHandles ' No Callouts for the profile
         'Return the operation to add
-        Dim objOpVar = objpocket.Variable(IRONCADLib.EyeSolidComponentVariables.eyeScOperation)
-        objOpVar.value = IRONCADLib.EyeShapeOperationTypes.eyeShapeOperationTypeAdd
+        Dim objOpVar = objpocket.Variable(IRONCADLib.EyeSolidComponentVariables.triOperationType)
+        objOpVar.value = IRONCADLib.EyeShapeOperationTypes.triUnite
 
         objHole.Update()
         objHole.ResetSizeBox()

@@ -1,6 +1,6 @@
 Imports ICAOCommon
 Partial Public Class Grooves
-    Inherits ICAOCommon.IC2DProjectedThreads
+    Implements ICAOCommon.IC2DProjectedThreads
 
     ''' <summary>
     ''' This builds a Form G groove with 17.5 degree flanks as a closed half-section, which is then
@@ -36,19 +36,19 @@ Partial Public Class Grooves
         m_strCallout = m_strStandard & " " & m_strGrooveLabel & m_r & "x" & m_t
         objHole.Name = "Groove " & m_strCallout
         
-        objProfileComp = objHole.Components(DordaTra.EyeShapeComponentTypes.eyeProfileComp).Item(1)
+        objProfileComp = objHole.Components(DordaTra.EyeShapeComponentTypes.triProfile).Item(1)
         objProfile = objProfileComp.Profile
         ' Remove all existing segments because they are parameterised
         ' i.e. they are full circles
         '
-        If objProfile.Components(DordaTra.EyeShapeComponentTypes.eyeSegmentComp).Count > 0 Then
+        If objProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Count > 0 Then
             Dim lCount As Integer
             ' A VB For loop reads its upper bound once, so this runs the starting Count times.
             ' Each pass removes Item(1), which empties the collection. Indexing by lCount instead
             ' would skip items as the list shrinks.
-            For lCount = 1 To objProfile.Components(DordaTra.EyeShapeComponentTypes.eyeSegmentComp).Count
-                objClone = objProfile.Components(DordaTra.EyeShapeComponentTypes.eyeSegmentComp).Item(1)
-                objProfile.Components(DordaTra.EyeShapeComponentTypes.eyeSegmentComp).Remove(objClone)
+            For lCount = 1 To objProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Count
+                objClone = objProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Item(1)
+                objProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Remove(objClone)
             Next
         End If
         SetShapePosition(objProfile, 0, 0, 0)
@@ -57,7 +57,7 @@ Partial Public Class Grooves
         dblPib = m_t1 / System.Math.Tan(0.30543261909900765)
         ' All lines and the arc below are chained onto this one new segment, so they form a single
         ' profile.
-        objClone = objProfile.Components(DordaTra.EyeShapeComponentTypes.eyeSegmentComp).Add
+        objClone = objProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Add
 
         ' the second termination point must make an ellipse
         ' by experimentation I found that the ellipt parameters
@@ -105,13 +105,13 @@ Partial Public Class Grooves
         ' By default, groove depth is set to the rib depth + t1
         ' if user needs to set a variable then he/she must set the post command
         ' The last component in a solid is the depth
-        objRevolve = objHole.Components(DordaTra.EyeShapeComponentTypes.eyeSolidComp).Item(1)
-        With objRevolve.Variable(DordaTra.EyeSolidComponentVariables.eyeRevolveMaxAngle)
-            .Value = DordaTra.EyeActivatedEditHandles.eyeActivatedEdit
+        objRevolve = objHole.Components(DordaTra.EyeShapeComponentTypes.triSweep).Item(1)
+        With objRevolve.Variable(DordaTra.EyeSolidComponentVariables.triActivatedEditHandles)
+            .Value = DordaTra.EyeActivatedEditHandles.triProfileEditHandles
         End With
         ' Remove makes the revolved profile cut material instead of adding a solid.
-        With objRevolve.Variable(DordaTra.EyeSolidComponentVariables.eyeSolidOperation)
-            .value = DordaTra.EyeShapeOperationTypes.eyeShapeOpRemove ' remove
+        With objRevolve.Variable(DordaTra.EyeSolidComponentVariables.triOperationType)
+            .value = DordaTra.EyeShapeOperationTypes.triSubtract ' remove
         End With
         ' Update runs before ResetSizeBox, so the box is reset after the shape is rebuilt from the
         ' new profile.
@@ -149,23 +149,23 @@ Partial Public Class Grooves
         ' feature name
         m_strCallout = m_strStandard & " " & m_strGrooveLabel & m_r & "x" & m_t
         objHole.Name = "Groove " & m_strCallout
-        objProfileComp = objHole.Components(DordaTra.EyeShapeComponentTypes.eyeProfileComp).Item(1)
+        objProfileComp = objHole.Components(DordaTra.EyeShapeComponentTypes.triProfile).Item(1)
         objProfile = objProfileComp.Profile
         ' Remove all existing segments because they are parameterised
         ' i.e. they are full circles
         '
-        If objProfile.Components(DordaTra.EyeShapeComponentTypes.eyeSegmentComp).Count > 0 Then
+        If objProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Count > 0 Then
             Dim lCount As Integer
-            For lCount = 1 To objProfile.Components(DordaTra.EyeShapeComponentTypes.eyeSegmentComp).Count
-                objClone = objProfile.Components(DordaTra.EyeShapeComponentTypes.eyeSegmentComp).Item(1)
-                objProfile.Components(DordaTra.EyeShapeComponentTypes.eyeSegmentComp).Remove(objClone)
+            For lCount = 1 To objProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Count
+                objClone = objProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Item(1)
+                objProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Remove(objClone)
             Next
         End If
         SetShapePosition(objProfile, 0, 0, 0)
         ' 15 degrees in radians
         dblMJ = m_t / System.Math.Tan(0.2617993877991494)
         dblPib = m_t1 / System.Math.Tan(0.2617993877991494)
-        objClone = objProfile.Components(DordaTra.EyeShapeComponentTypes.eyeSegmentComp).Add
+        objClone = objProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Add
     
         ' the second termination point must make an ellipse
         ' by experimentation I found that the ellipt parameters
@@ -208,12 +208,12 @@ Partial Public Class Grooves
         ' By default, groove depth is set to the rib depth + t1
         ' if user needs to set a variable then he/she must set the post command
         ' The last component in a solid is the depth
-        objRevolve = objHole.Components(DordaTra.EyeShapeComponentTypes.eyeSolidComp).Item(1)
-        With objRevolve.Variable(DordaTra.EyeSolidComponentVariables.eyeRevolveMaxAngle)
-            .Value = DordaTra.EyeActivatedEditHandles.eyeActivatedEdit
+        objRevolve = objHole.Components(DordaTra.EyeShapeComponentTypes.triSweep).Item(1)
+        With objRevolve.Variable(DordaTra.EyeSolidComponentVariables.triActivatedEditHandles)
+            .Value = DordaTra.EyeActivatedEditHandles.triProfileEditHandles
         End With
-        With objRevolve.Variable(DordaTra.EyeSolidComponentVariables.eyeSolidOperation)
-            .value = DordaTra.EyeShapeOperationTypes.eyeShapeOpRemove ' remove
+        With objRevolve.Variable(DordaTra.EyeSolidComponentVariables.triOperationType)
+            .value = DordaTra.EyeShapeOperationTypes.triSubtract ' remove
         End With
         objHole.Update
         objHole.ResetSizeBox

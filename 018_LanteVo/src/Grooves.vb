@@ -10,7 +10,7 @@ Imports ICAOCommon
 <ProgId("LanteVo.Grooves")>
 <ClassInterface(ClassInterfaceType.None)>
 Partial Public Class Grooves
-    Inherits IC2DProjectedThreads
+    Implements IC2DProjectedThreads
 #Region "Class Private Variables"
     Private m_objTShapeToDrill As Object
     Private m_objPage As Object
@@ -181,13 +181,13 @@ Partial Public Class Grooves
 #Region "Class Subroutines and Methods"
 
 #Region "IC2DProjectedThreads Methods"
-    Public Overrides ReadOnly Property IC2DProjectedThreads_Callout As String
+    Public ReadOnly Property IC2DProjectedThreads_Callout As String Implements ICAOCommon.IC2DProjectedThreads.Callout
         Get
             Return m_strCallout
         End Get
     End Property
 
-    Public Overrides Function IC2DProjectedThreads_GetDiameters(ByRef InnerDiameter As Double, ByRef OuterDiameter As Double) As Boolean
+    Public Function IC2DProjectedThreads_GetDiameters(ByRef InnerDiameter As Double, ByRef OuterDiameter As Double) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetDiameters
         ' The outer and inner diameters are both read through GetValueInSystemUnits, so the
         ' values come back in the host's system units.
         OuterDiameter = GetValueInSystemUnits(40)
@@ -195,18 +195,18 @@ Partial Public Class Grooves
         Return True
     End Function
 
-    Public Overrides Function IC2DProjectedThreads_GetHoleInformation(ByVal bWantAnglesInDegrees As Boolean, ByRef bHoleDepthIsFinite As Boolean, ByRef dHoleDepth As Double, ByRef dCounterboreDepth As Double, ByRef dCounterboreDiameter As Double, ByRef dCountersinkDiameter As Double, ByRef dCountersinkAngle As Double, ByRef dBottomAngle As Double) As Boolean
+    Public Function IC2DProjectedThreads_GetHoleInformation(ByVal bWantAnglesInDegrees As Boolean, ByRef bHoleDepthIsFinite As Boolean, ByRef dHoleDepth As Double, ByRef dCounterboreDepth As Double, ByRef dCounterboreDiameter As Double, ByRef dCountersinkDiameter As Double, ByRef dCountersinkAngle As Double, ByRef dBottomAngle As Double) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetHoleInformation
         ' Returning False reports that no hole information is supplied. This matches
         ' GetIsHole, which always reports that the shape is not a hole.
         Return False
     End Function
 
-    Public Overrides Function IC2DProjectedThreads_GetIsHole(ByRef IsHole As Boolean) As Boolean
+    Public Function IC2DProjectedThreads_GetIsHole(ByRef IsHole As Boolean) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetIsHole
         IsHole = False
         Return True
     End Function
 
-    Public Overrides Function IC2DProjectedThreads_GetPositionInformation(ByRef Length As Double, ByRef OffsetDistance As Double) As Boolean
+    Public Function IC2DProjectedThreads_GetPositionInformation(ByRef Length As Double, ByRef OffsetDistance As Double) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetPositionInformation
         ' The thread length comes from the same conversion. The offset is always zero, so the
         ' projection starts at the groove's own origin.
         Length = GetValueInSystemUnits(0)
@@ -214,8 +214,8 @@ Partial Public Class Grooves
         Return True
     End Function
 
-    Public Overrides Function IC2DProjectedThreads_GetProjectedThreadInformation(ByRef Shape As Object, ByRef InnerDiameter As Double, ByRef OuterDiameter As Double, ByRef TaperAngle As Double, ByRef ThreadLength As Double, _
-                     ByRef OffsetDistance As Double, ByRef VecX As Double, ByRef VecY As Double, ByRef VecZ As Double, ByRef IsHole As Boolean, ByRef TaperProjection As Boolean) As Boolean
+    Public Function IC2DProjectedThreads_GetProjectedThreadInformation(ByRef Shape As Object, ByRef InnerDiameter As Double, ByRef OuterDiameter As Double, ByRef TaperAngle As Double, ByRef ThreadLength As Double, _
+                     ByRef OffsetDistance As Double, ByRef VecX As Double, ByRef VecY As Double, ByRef VecZ As Double, ByRef IsHole As Boolean, ByRef TaperProjection As Boolean) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetProjectedThreadInformation
 
         Dim bVal As Boolean = True
 
@@ -239,18 +239,18 @@ Partial Public Class Grooves
         Return bVal
     End Function
 
-    Public Overrides Function IC2DProjectedThreads_GetTaperFromMajorDiameter(ByRef Angle As Double) As Boolean
+    Public Function IC2DProjectedThreads_GetTaperFromMajorDiameter(ByRef Angle As Double) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetTaperFromMajorDiameter
         ' A groove is reported as untapered, with an angle of 0.
         Angle = 0.0
         Return True
     End Function
 
-    Public Overrides Function IC2DProjectedThreads_GetTaperProjection(ByRef TaperProjection As Boolean) As Boolean
+    Public Function IC2DProjectedThreads_GetTaperProjection(ByRef TaperProjection As Boolean) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetTaperProjection
         TaperProjection = False
         Return True
     End Function
 
-    Public Overrides Function IC2DProjectedThreads_GetThreadDirection(ByRef VecX As Double, ByRef VecY As Double, ByRef VecZ As Double) As Boolean
+    Public Function IC2DProjectedThreads_GetThreadDirection(ByRef VecX As Double, ByRef VecY As Double, ByRef VecZ As Double) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetThreadDirection
         VecX = 0.0
         VecY = 0.0
         ' The direction is fixed to the shape's local Z axis.
@@ -258,14 +258,14 @@ Partial Public Class Grooves
         Return True
     End Function
 
-    Public Overrides ReadOnly Property IC2DProjectedThreads_HoleInformationFlags As Integer
+    Public ReadOnly Property IC2DProjectedThreads_HoleInformationFlags As Integer Implements ICAOCommon.IC2DProjectedThreads.HoleInformationFlags
         Get
             Return 0
 
         End Get
     End Property
 
-    Public Overrides Function IC2DProjectedThreads_Initialize(ByRef Shape As Object) As Boolean
+    Public Function IC2DProjectedThreads_Initialize(ByRef Shape As Object) As Boolean Implements ICAOCommon.IC2DProjectedThreads.Initialize
         Dim bval As Boolean = True
 
         ' This always reports success, whatever GetGrooveData finds on the shape.
@@ -273,7 +273,7 @@ Partial Public Class Grooves
         Return bval
     End Function
 
-    Public Overrides ReadOnly Property IC2DProjectedThreads_ProjectionFlags As Integer
+    Public ReadOnly Property IC2DProjectedThreads_ProjectionFlags As Integer Implements ICAOCommon.IC2DProjectedThreads.ProjectionFlags
         Get
             ' An empty callout falls past the If and returns the Integer default of 0.
             If Not m_strCallout = "" Then
@@ -329,9 +329,9 @@ Partial Public Class Grooves
             licType = Lic.VerifyIronCADAddInLicense(m_cIZApp)
             ' Only IPRECC and IPROStandard licences pass. Any other type leaves bPassed False.
             Select Case licType
-                Case IPROMain.IPROLic.LicenseAddinType.IPRECC
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     bPassed = True
-                Case IPROMain.IPROLic.LicenseAddinType.IPROStandard
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     bPassed = True
             End Select
         Else
@@ -361,10 +361,10 @@ Partial Public Class Grooves
             ' itself.
             m_objTShapeToDrill = pDragDropHook.HitElement.part(True)
 
-            If pDragDropHook.HitElementType = DordaTra.EyeHitElementTypes.eyeHitBody Then
+            If pDragDropHook.HitElementType = DordaTra.EyeHitElementTypes.triElementHitTypeFace Then
                 ' Only a body hit on a revolved surface creates a groove. Every other drop
                 ' falls through to dlgBadSelection.
-                If pDragDropHook.HitElement.GeometryType = EyeGeometryTypes.eyeGeomRevolvedSurface Then
+                If pDragDropHook.HitElement.GeometryType = EyeGeometryTypes.triSurfaceCylinder Then
                     m_cSelEdge = pDragDropHook.HitElement
                     ' The diameter is twice the surface's major radius. For example, a radius
                     ' of 12.5 gives 25. This is the only place m_D is written.

@@ -64,19 +64,19 @@ Module Utils
     End Function
     Public Sub SetShapePosition(ByVal shape As Object, ByVal X As Double, ByVal y As Double, ByVal z As Double)
         ' Item(1): the component collection is 1-based and the first entry is used.
-        Dim anchorComp As Object = shape.Components(EyeShapeComponentTypes.eyePositionAndAnchor).Item(1)
+        Dim anchorComp As Object = shape.Components(EyeShapeComponentTypes.triPosition).Item(1)
 
-        anchorComp.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorPositionX).Value = X
-        anchorComp.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorPositionY).Value = y
-        anchorComp.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorPositionZ).Value = z
+        anchorComp.Variable(EyePositionAndAnchorComponentVariables.triX).Value = X
+        anchorComp.Variable(EyePositionAndAnchorComponentVariables.triY).Value = y
+        anchorComp.Variable(EyePositionAndAnchorComponentVariables.triZ).Value = z
     End Sub
 
     Public Sub GetShapePosition(ByVal shape As Object, ByRef X As Double, ByRef Y As Double, ByRef Z As Double)
-        Dim anchorComp As Object = shape.Components(EyeShapeComponentTypes.eyePositionAndAnchor).Item(1)
+        Dim anchorComp As Object = shape.Components(EyeShapeComponentTypes.triPosition).Item(1)
 
-        X = anchorComp.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorPositionX).Value
-        Y = anchorComp.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorPositionY).Value
-        Z = anchorComp.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorPositionZ).Value
+        X = anchorComp.Variable(EyePositionAndAnchorComponentVariables.triX).Value
+        Y = anchorComp.Variable(EyePositionAndAnchorComponentVariables.triY).Value
+        Z = anchorComp.Variable(EyePositionAndAnchorComponentVariables.triZ).Value
 
     End Sub
     ''' <summary>
@@ -84,31 +84,31 @@ Module Utils
     ''' which uses the eyePositionAndAnchor component.
     ''' </summary>
     Public Sub SetShapeAnchorPosition(ByVal shape As Object, ByVal X As Double, ByVal y As Double, ByVal z As Double)
-        Dim anchorComp As Object = shape.Components(EyeShapeComponentTypes.eyeAnchor).Item(1)
+        Dim anchorComp As Object = shape.Components(EyeShapeComponentTypes.triAnchor).Item(1)
 
-        anchorComp.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorPositionX).Value = X
-        anchorComp.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorPositionY).Value = y
-        anchorComp.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorPositionZ).Value = z
+        anchorComp.Variable(EyePositionAndAnchorComponentVariables.triX).Value = X
+        anchorComp.Variable(EyePositionAndAnchorComponentVariables.triY).Value = y
+        anchorComp.Variable(EyePositionAndAnchorComponentVariables.triZ).Value = z
     End Sub
     Public Sub SetShapeAnchorRotation(ByVal shape As Object, ByVal RotX As Double, ByVal RotY As Double, ByVal RotZ As Double, ByVal RotAngle As Double)
 
-        Dim anchorComp As Object = shape.Components(EyeShapeComponentTypes.eyeAnchor).Item(1)
+        Dim anchorComp As Object = shape.Components(EyeShapeComponentTypes.triAnchor).Item(1)
 
         ' Axis-angle form: the (I,J,K) axis plus the rotation angle about it.
-        anchorComp.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorAxisI).Value = RotX
-        anchorComp.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorAxisJ).Value = RotY
-        anchorComp.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorAxisK).Value = RotZ
-        anchorComp.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorAxisAngle).Value = RotAngle
+        anchorComp.Variable(EyePositionAndAnchorComponentVariables.triRotX).Value = RotX
+        anchorComp.Variable(EyePositionAndAnchorComponentVariables.triRotY).Value = RotY
+        anchorComp.Variable(EyePositionAndAnchorComponentVariables.triRotZ).Value = RotZ
+        anchorComp.Variable(EyePositionAndAnchorComponentVariables.triRotAngle).Value = RotAngle
 
     End Sub
     Public Sub SetShapeRotation(ByVal shape As Object, ByVal RotX As Double, ByVal RotY As Double, ByVal RotZ As Double, ByVal RotAngle As Double)
 
-        Dim anchorComp As Object = shape.Components(EyeShapeComponentTypes.eyePositionAndAnchor).Item(1)
+        Dim anchorComp As Object = shape.Components(EyeShapeComponentTypes.triPosition).Item(1)
 
-        anchorComp.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorAxisI).Value = RotX
-        anchorComp.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorAxisJ).Value = RotY
-        anchorComp.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorAxisK).Value = RotZ
-        anchorComp.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorAxisAngle).Value = RotAngle
+        anchorComp.Variable(EyePositionAndAnchorComponentVariables.triRotX).Value = RotX
+        anchorComp.Variable(EyePositionAndAnchorComponentVariables.triRotY).Value = RotY
+        anchorComp.Variable(EyePositionAndAnchorComponentVariables.triRotZ).Value = RotZ
+        anchorComp.Variable(EyePositionAndAnchorComponentVariables.triRotAngle).Value = RotAngle
 
     End Sub
     ''' <summary>
@@ -116,17 +116,17 @@ Module Utils
     ''' link handles.
     ''' </summary>
     Public Sub InitializeSizebox(ByVal shape As Object, ByVal lung As Double, ByVal Width As Double, ByVal alt As Double)
-        Dim outcomp As Object = shape.Components(EyeShapeComponentTypes.eyeSizebox).Item(1)
+        Dim outcomp As Object = shape.Components(EyeShapeComponentTypes.triSizeBox).Item(1)
 
-        outcomp.Variable(EyeSizeboxComponentVariables.eyeSizeboxLength).Value = lung    'Local X - length
-        outcomp.Variable(EyeSizeboxComponentVariables.eyeSizeboxWidth).Value = Width       'Local Y - width
-        outcomp.Variable(EyeSizeboxComponentVariables.eyeSizeboxHeight).Value = alt 'Local Z - height
+        outcomp.Variable(EyeSizeboxComponentVariables.triLength).Value = lung    'Local X - length
+        outcomp.Variable(EyeSizeboxComponentVariables.triWidth).Value = Width       'Local Y - width
+        outcomp.Variable(EyeSizeboxComponentVariables.triHeight).Value = alt 'Local Z - height
 
-        outcomp.Variable(EyeSizeboxComponentVariables.eyeSizeboxOffsetX).Value = 1
-        outcomp.Variable(EyeSizeboxComponentVariables.eyeSizeboxOffsetY).Value = 1
-        outcomp.Variable(EyeSizeboxComponentVariables.eyeSizeboxOffsetZ).Value = 1
-        outcomp.Variable(EyeSizeboxComponentVariables.eyeSizeboxDisplayType).Value = (EyeSizeboxDisplayTypes.eyeSizeboxDisplaySolid)
-        outcomp.Variable(EyeSizeboxComponentVariables.eyeSizeboxLinkHandleDisplayType).Value = (EyeSizeboxLinkHandles.eyeSizeboxLinkHandlesAlways)
+        outcomp.Variable(EyeSizeboxComponentVariables.triLengthFixedPt).Value = 1
+        outcomp.Variable(EyeSizeboxComponentVariables.triWidthFixedPt).Value = 1
+        outcomp.Variable(EyeSizeboxComponentVariables.triHeightFixedPt).Value = 1
+        outcomp.Variable(EyeSizeboxComponentVariables.triDisplayType).Value = (EyeSizeboxDisplayTypes.triBoxOnly)
+        outcomp.Variable(EyeSizeboxComponentVariables.triLinkHandles).Value = (EyeSizeboxLinkHandles.triLinkLengthToWidth)
 
     End Sub
 
@@ -150,7 +150,7 @@ Module Utils
                 Else
                     ' Only assembly and model shapes are descended into. The first match found
                     ' deeper in the tree stops the loop.
-                    If (pChildShapes.Item(indice).InstanceShape.Type = EyeShapeTypes.eyeAssemblyShape Or pChildShapes.Item(indice).InstanceShape.Type = EyeShapeTypes.eyeModelShape) Then
+                    If (pChildShapes.Item(indice).InstanceShape.Type = EyeShapeTypes.triGroupShape Or pChildShapes.Item(indice).InstanceShape.Type = EyeShapeTypes.triCompoundShape) Then
                         retChildShape = XFormShapeToTreeShape(pChildShapes.Item(indice).ChildShapes, pShape)
 
                         If retChildShape Is Nothing = False Then
@@ -202,44 +202,44 @@ Module Utils
     Public Sub SetShapeExpressionSizebox(ByVal Shape As Object, ByVal strX As String, ByVal strY As String, ByVal strZ As String)
 
 
-        Dim outcomp As Object = Shape.Components(EyeShapeComponentTypes.eyeSizebox).Item(1)
+        Dim outcomp As Object = Shape.Components(EyeShapeComponentTypes.triSizeBox).Item(1)
 
         ' An empty string keeps that dimension's current expression.
         If strX <> "" Then
 
             ' Each variable is unlocked just before its expression is written.
-            outcomp.Variable(EyeSizeboxComponentVariables.eyeSizeboxLength).Lock = False
-            outcomp.Variable(EyeSizeboxComponentVariables.eyeSizeboxLength).Expression = strX
+            outcomp.Variable(EyeSizeboxComponentVariables.triLength).Lock = False
+            outcomp.Variable(EyeSizeboxComponentVariables.triLength).Expression = strX
 
         End If
         If strY <> "" Then
-            outcomp.Variable(EyeSizeboxComponentVariables.eyeSizeboxWidth).Lock = False
-            outcomp.Variable(EyeSizeboxComponentVariables.eyeSizeboxWidth).Expression = strY
+            outcomp.Variable(EyeSizeboxComponentVariables.triWidth).Lock = False
+            outcomp.Variable(EyeSizeboxComponentVariables.triWidth).Expression = strY
         End If
         If strZ <> "" Then
-            outcomp.Variable(EyeSizeboxComponentVariables.eyeSizeboxHeight).Lock = False
-            outcomp.Variable(EyeSizeboxComponentVariables.eyeSizeboxHeight).Expression = strZ
+            outcomp.Variable(EyeSizeboxComponentVariables.triHeight).Lock = False
+            outcomp.Variable(EyeSizeboxComponentVariables.triHeight).Expression = strZ
         End If
 
         ' All three dimensions end up locked, including any whose string was empty.
-        outcomp.Variable(EyeSizeboxComponentVariables.eyeSizeboxLength).Lock = True
-        outcomp.Variable(EyeSizeboxComponentVariables.eyeSizeboxWidth).Lock = True
-        outcomp.Variable(EyeSizeboxComponentVariables.eyeSizeboxHeight).Lock = True
+        outcomp.Variable(EyeSizeboxComponentVariables.triLength).Lock = True
+        outcomp.Variable(EyeSizeboxComponentVariables.triWidth).Lock = True
+        outcomp.Variable(EyeSizeboxComponentVariables.triHeight).Lock = True
 
     End Sub
 
 
     Public Function GetSizeBoxWidth(ByVal IShape As Object) As Double
 
-        Dim outcomp As Object = IShape.Components(EyeShapeComponentTypes.eyeSizebox).Item(1)
+        Dim outcomp As Object = IShape.Components(EyeShapeComponentTypes.triSizeBox).Item(1)
 
-        GetSizeBoxWidth = outcomp.Variable(EyeSizeboxComponentVariables.eyeSizeboxWidth).Value
+        GetSizeBoxWidth = outcomp.Variable(EyeSizeboxComponentVariables.triWidth).Value
     End Function
     Public Function GetSizeBoxHeight(ByVal IShape As Object) As Double
 
-        Dim outcomp As Object = IShape.Components(EyeShapeComponentTypes.eyeSizebox).Item(1)
+        Dim outcomp As Object = IShape.Components(EyeShapeComponentTypes.triSizeBox).Item(1)
 
-        GetSizeBoxHeight = outcomp.Variable(EyeSizeboxComponentVariables.eyeSizeboxHeight).Value
+        GetSizeBoxHeight = outcomp.Variable(EyeSizeboxComponentVariables.triHeight).Value
     End Function
 
 End Module

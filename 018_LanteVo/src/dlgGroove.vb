@@ -204,6 +204,7 @@ Public Class dlgGroove
             ' standard from it through getNormaInfo and reselects the form by this ID.
             m_cGroove.StandardID = oData.ID
             oNorm = ComboNormative.SelectedItem
+            m_cGroove.StandardName = oNorm.Name
 
             '''''''''''''''''''' Gestisce il caso di CONTROPIASTRA ''''''''''''''''''''''
             If m_cGroove.OnCounterPart() = True Then

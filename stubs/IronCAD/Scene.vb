@@ -389,8 +389,13 @@ Namespace IronCADStandIn
         Public Property PickPointZ As Double
         ''' <summary>The id of the hit face in its shape's body.</summary>
         Public Property PersID As Integer = 1
+        ''' <summary>The part that owns the hit shape (the nearest part shape above it, else its top-level shape).</summary>
         Public Function Part(Optional topLevel As Boolean = True) As Element
-            Return Shape
+            Dim e = Shape
+            While e IsNot Nothing AndAlso e.Type <> 3 AndAlso e.ParentElement IsNot Nothing AndAlso e.ParentElement.ParentElement IsNot Nothing
+                e = e.ParentElement
+            End While
+            Return e
         End Function
     End Class
 
