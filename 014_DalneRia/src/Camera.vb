@@ -7,7 +7,7 @@ Imports WW.Cad.Base
 Imports WW.Cad.Drawing
 Imports WW.Math
 Imports System.Windows.Forms
-Imports GARSAVIKMain.SketcherCtrl
+Imports IPROMain.Utils
 Imports WW.Math.Geometry
 Imports System.Drawing.Drawing2D
 Imports WW.Cad.Actions
@@ -37,14 +37,14 @@ Public Class Camera
     Public Event UpdateCameraList()
 
     Public Sub New()
-        m_strKey = GARSAVIKMain.Utils.GenerateUniqueString
+        m_strKey = IPROMain.Utils.GenerateUniqueString
     End Sub
     Public Sub New(dHeight As Double, dAngle As Double)
         m_dHeight = dHeight
         ' The look-at height starts equal to the camera height.
         m_dLookAtZ = dHeight
         m_dAngle = dAngle
-        m_strKey = GARSAVIKMain.Utils.GenerateUniqueString
+        m_strKey = IPROMain.Utils.GenerateUniqueString
     End Sub
 
     Public Sub New(cCamera As Camera)
@@ -491,7 +491,7 @@ Public Class Camera
                     ' The copy takes the sketcher, height, colour, angle, distance and rotation.
                     ' It does not take the key, name or points, so a new key is set here.
                     Dim cCamera As Camera = New Camera(Me)
-                    cCamera.m_strKey = GARSAVIKMain.Utils.GenerateUniqueString
+                    cCamera.m_strKey = IPROMain.Utils.GenerateUniqueString
 
                     ' Compute CAMERA distance and rotation
                     cCamera.Distance = GetPointDistance(m_cPTD, m_cPT)

@@ -106,36 +106,36 @@ Public Class GARSAVIKElementBoundingBox
                 calcAssemblyBoundingBox(m_cIZElement)
 
                 'Now Convert the Units
-                Dim cGARSAVIKUnits As New GARSAVIKUnits(m_cIZElement)
+                Dim cIPROUnits As New IPROUnits(m_cIZElement)
                 ' Units are converted once, after all parts are merged, so every comparison runs
                 ' in system length units. All three coordinates of each extreme point are
                 ' converted in place. If no part yielded a body, m_cPXMin is still Nothing here,
                 ' the call throws and the function returns False.
                 m_cPXMin.SetPosition( _
-                        cGARSAVIKUnits.ConvertUnits(Nothing, m_cPXMin.X, GARSAVIKUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, GARSAVIKUnits.ICUnit.UNIT_PAGEUNITS), _
-                        cGARSAVIKUnits.ConvertUnits(Nothing, m_cPXMin.Y, GARSAVIKUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, GARSAVIKUnits.ICUnit.UNIT_PAGEUNITS), _
-                        cGARSAVIKUnits.ConvertUnits(Nothing, m_cPXMin.Z, GARSAVIKUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, GARSAVIKUnits.ICUnit.UNIT_PAGEUNITS))
+                        cIPROUnits.ConvertUnits(Nothing, m_cPXMin.X, IPROUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, IPROUnits.ICUnit.UNIT_PAGEUNITS), _
+                        cIPROUnits.ConvertUnits(Nothing, m_cPXMin.Y, IPROUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, IPROUnits.ICUnit.UNIT_PAGEUNITS), _
+                        cIPROUnits.ConvertUnits(Nothing, m_cPXMin.Z, IPROUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, IPROUnits.ICUnit.UNIT_PAGEUNITS))
                 m_cPYMin.SetPosition( _
-                        cGARSAVIKUnits.ConvertUnits(Nothing, m_cPYMin.X, GARSAVIKUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, GARSAVIKUnits.ICUnit.UNIT_PAGEUNITS), _
-                        cGARSAVIKUnits.ConvertUnits(Nothing, m_cPYMin.Y, GARSAVIKUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, GARSAVIKUnits.ICUnit.UNIT_PAGEUNITS), _
-                        cGARSAVIKUnits.ConvertUnits(Nothing, m_cPYMin.Z, GARSAVIKUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, GARSAVIKUnits.ICUnit.UNIT_PAGEUNITS))
+                        cIPROUnits.ConvertUnits(Nothing, m_cPYMin.X, IPROUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, IPROUnits.ICUnit.UNIT_PAGEUNITS), _
+                        cIPROUnits.ConvertUnits(Nothing, m_cPYMin.Y, IPROUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, IPROUnits.ICUnit.UNIT_PAGEUNITS), _
+                        cIPROUnits.ConvertUnits(Nothing, m_cPYMin.Z, IPROUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, IPROUnits.ICUnit.UNIT_PAGEUNITS))
                 m_cPZMin.SetPosition( _
-                        cGARSAVIKUnits.ConvertUnits(Nothing, m_cPZMin.X, GARSAVIKUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, GARSAVIKUnits.ICUnit.UNIT_PAGEUNITS), _
-                        cGARSAVIKUnits.ConvertUnits(Nothing, m_cPZMin.Y, GARSAVIKUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, GARSAVIKUnits.ICUnit.UNIT_PAGEUNITS), _
-                        cGARSAVIKUnits.ConvertUnits(Nothing, m_cPZMin.Z, GARSAVIKUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, GARSAVIKUnits.ICUnit.UNIT_PAGEUNITS))
+                        cIPROUnits.ConvertUnits(Nothing, m_cPZMin.X, IPROUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, IPROUnits.ICUnit.UNIT_PAGEUNITS), _
+                        cIPROUnits.ConvertUnits(Nothing, m_cPZMin.Y, IPROUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, IPROUnits.ICUnit.UNIT_PAGEUNITS), _
+                        cIPROUnits.ConvertUnits(Nothing, m_cPZMin.Z, IPROUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, IPROUnits.ICUnit.UNIT_PAGEUNITS))
 
                 m_cPXMax.SetPosition( _
-                            cGARSAVIKUnits.ConvertUnits(Nothing, m_cPXMax.X, GARSAVIKUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, GARSAVIKUnits.ICUnit.UNIT_PAGEUNITS), _
-                            cGARSAVIKUnits.ConvertUnits(Nothing, m_cPXMax.Y, GARSAVIKUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, GARSAVIKUnits.ICUnit.UNIT_PAGEUNITS), _
-                            cGARSAVIKUnits.ConvertUnits(Nothing, m_cPXMax.Z, GARSAVIKUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, GARSAVIKUnits.ICUnit.UNIT_PAGEUNITS))
+                            cIPROUnits.ConvertUnits(Nothing, m_cPXMax.X, IPROUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, IPROUnits.ICUnit.UNIT_PAGEUNITS), _
+                            cIPROUnits.ConvertUnits(Nothing, m_cPXMax.Y, IPROUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, IPROUnits.ICUnit.UNIT_PAGEUNITS), _
+                            cIPROUnits.ConvertUnits(Nothing, m_cPXMax.Z, IPROUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, IPROUnits.ICUnit.UNIT_PAGEUNITS))
                 m_cPYMax.SetPosition( _
-                            cGARSAVIKUnits.ConvertUnits(Nothing, m_cPYMax.X, GARSAVIKUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, GARSAVIKUnits.ICUnit.UNIT_PAGEUNITS), _
-                            cGARSAVIKUnits.ConvertUnits(Nothing, m_cPYMax.Y, GARSAVIKUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, GARSAVIKUnits.ICUnit.UNIT_PAGEUNITS), _
-                            cGARSAVIKUnits.ConvertUnits(Nothing, m_cPYMax.Z, GARSAVIKUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, GARSAVIKUnits.ICUnit.UNIT_PAGEUNITS))
+                            cIPROUnits.ConvertUnits(Nothing, m_cPYMax.X, IPROUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, IPROUnits.ICUnit.UNIT_PAGEUNITS), _
+                            cIPROUnits.ConvertUnits(Nothing, m_cPYMax.Y, IPROUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, IPROUnits.ICUnit.UNIT_PAGEUNITS), _
+                            cIPROUnits.ConvertUnits(Nothing, m_cPYMax.Z, IPROUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, IPROUnits.ICUnit.UNIT_PAGEUNITS))
                 m_cPZMax.SetPosition( _
-                            cGARSAVIKUnits.ConvertUnits(Nothing, m_cPZMax.X, GARSAVIKUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, GARSAVIKUnits.ICUnit.UNIT_PAGEUNITS), _
-                            cGARSAVIKUnits.ConvertUnits(Nothing, m_cPZMax.Y, GARSAVIKUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, GARSAVIKUnits.ICUnit.UNIT_PAGEUNITS), _
-                            cGARSAVIKUnits.ConvertUnits(Nothing, m_cPZMax.Z, GARSAVIKUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, GARSAVIKUnits.ICUnit.UNIT_PAGEUNITS))
+                            cIPROUnits.ConvertUnits(Nothing, m_cPZMax.X, IPROUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, IPROUnits.ICUnit.UNIT_PAGEUNITS), _
+                            cIPROUnits.ConvertUnits(Nothing, m_cPZMax.Y, IPROUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, IPROUnits.ICUnit.UNIT_PAGEUNITS), _
+                            cIPROUnits.ConvertUnits(Nothing, m_cPZMax.Z, IPROUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, IPROUnits.ICUnit.UNIT_PAGEUNITS))
 
                 ' Debug.Print writes only in builds with DEBUG defined and does not affect the
                 ' result.
@@ -166,7 +166,7 @@ Public Class GARSAVIKElementBoundingBox
                 m_cPYMax = New ICVector4d
                 m_cPZMax = New ICVector4d
 
-                Dim cGARSAVIKUnits_ As New GARSAVIKUnits(m_cIZElement)
+                Dim cIPROUnits_ As New IPROUnits(m_cIZElement)
                 ' Assigning an element that is not a part throws here, which lands in the Catch
                 ' and returns False.
                 Dim cIZPart As ICApiIronCAD.IZPart = m_cIZElement
@@ -175,12 +175,12 @@ Public Class GARSAVIKElementBoundingBox
                 ' indexes 3 to 5.
                 Dim cBoundingBox As Object = cIZBody.GetBoundingBox()
 
-                Dim dMinX As Double = cGARSAVIKUnits_.ConvertUnits(Nothing, cBoundingBox(0), GARSAVIKUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, GARSAVIKUnits.ICUnit.UNIT_PAGEUNITS)
-                Dim dMinY As Double = cGARSAVIKUnits_.ConvertUnits(Nothing, cBoundingBox(1), GARSAVIKUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, GARSAVIKUnits.ICUnit.UNIT_PAGEUNITS)
-                Dim dMinZ As Double = cGARSAVIKUnits_.ConvertUnits(Nothing, cBoundingBox(2), GARSAVIKUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, GARSAVIKUnits.ICUnit.UNIT_PAGEUNITS)
-                Dim dMaxX As Double = cGARSAVIKUnits_.ConvertUnits(Nothing, cBoundingBox(3), GARSAVIKUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, GARSAVIKUnits.ICUnit.UNIT_PAGEUNITS)
-                Dim dMaxY As Double = cGARSAVIKUnits_.ConvertUnits(Nothing, cBoundingBox(4), GARSAVIKUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, GARSAVIKUnits.ICUnit.UNIT_PAGEUNITS)
-                Dim dMaxZ As Double = cGARSAVIKUnits_.ConvertUnits(Nothing, cBoundingBox(5), GARSAVIKUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, GARSAVIKUnits.ICUnit.UNIT_PAGEUNITS)
+                Dim dMinX As Double = cIPROUnits_.ConvertUnits(Nothing, cBoundingBox(0), IPROUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, IPROUnits.ICUnit.UNIT_PAGEUNITS)
+                Dim dMinY As Double = cIPROUnits_.ConvertUnits(Nothing, cBoundingBox(1), IPROUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, IPROUnits.ICUnit.UNIT_PAGEUNITS)
+                Dim dMinZ As Double = cIPROUnits_.ConvertUnits(Nothing, cBoundingBox(2), IPROUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, IPROUnits.ICUnit.UNIT_PAGEUNITS)
+                Dim dMaxX As Double = cIPROUnits_.ConvertUnits(Nothing, cBoundingBox(3), IPROUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, IPROUnits.ICUnit.UNIT_PAGEUNITS)
+                Dim dMaxY As Double = cIPROUnits_.ConvertUnits(Nothing, cBoundingBox(4), IPROUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, IPROUnits.ICUnit.UNIT_PAGEUNITS)
+                Dim dMaxZ As Double = cIPROUnits_.ConvertUnits(Nothing, cBoundingBox(5), IPROUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, IPROUnits.ICUnit.UNIT_PAGEUNITS)
 
                 ' Each extreme point differs from the minimum corner only on its own axis, except
                 ' m_cPZMax, which is the full maximum corner. Only the axis each point stands for
@@ -468,13 +468,13 @@ Public Class GARSAVIKElementBoundingBox
     Private Function GetICMtrxTransformToGlobal(ByVal cIZElement As ICApiIronCAD.IZElement) As ICAOCommon.ICMatrix4d
         Dim cICTransMtrx As New ICAOCommon.ICMatrix4d()
         Dim cIZSceneElement As ICApiIronCAD.IZSceneElement
-        Dim cICVect3D As ICAOCommon.ICVector3D
+        Dim cICVect3D As ICAOCommon.ICVector4d
         Dim dLocArray(15) As Double, dtempX As Double, dtempY As Double, dtempZ As Double
 
         'Get Clsd Coordinates transform Matrix to Global
         cIZSceneElement = cIZElement
         Dim PMTX As ICApiIronCAD.ZMathMatrix = cIZSceneElement.GetTransformToGlobal()
-        Dim cGARSAVIKUnts As New GARSAVIKUnits(cIZElement)
+        Dim cGARSAVIKUnts As New IPROUnits(cIZElement)
 
         Dim cOArray As Object = PMTX.Data 'This should be a 4X4 Matrix array of doubles
         cICTransMtrx(0, 0) = cOArray(0)
@@ -507,13 +507,13 @@ Public Class GARSAVIKElementBoundingBox
     Private Function GetICMtrxTransformToParent(ByVal cIZElement As ICApiIronCAD.IZElement) As ICAOCommon.ICMatrix4d
         Dim cICTransMtrx As New ICAOCommon.ICMatrix4d()
         Dim cIZSceneElement As ICApiIronCAD.IZSceneElement
-        Dim cICVect3D As ICAOCommon.ICVector3D
+        Dim cICVect3D As ICAOCommon.ICVector4d
         Dim dLocArray(15) As Double, dtempX As Double, dtempY As Double, dtempZ As Double
 
         'Get Clearance Coordinates transform Matrix to Global
         cIZSceneElement = CType(cIZElement, ICApiIronCAD.IZSceneElement)
         Dim PMTX As ICApiIronCAD.ZMathMatrix = cIZSceneElement.GetTransformToParent()
-        Dim cGARSAVIKUnts As New GARSAVIKUnits(cIZElement)
+        Dim cGARSAVIKUnts As New IPROUnits(cIZElement)
 
         Dim cOArray As Object = PMTX.Data 'This should be a 4X4 Matrix array of Doubles
         cICTransMtrx(0, 0) = cOArray(0)
@@ -546,13 +546,13 @@ Public Class GARSAVIKElementBoundingBox
     Private Function GetICMtrxPositionTransform(ByVal cIZElement As ICApiIronCAD.IZElement) As ICAOCommon.ICMatrix4d
         Dim cICTransMtrx As New ICAOCommon.ICMatrix4d()
         Dim cIZSceneElement As ICApiIronCAD.IZSceneElement
-        Dim cICVect3D As ICAOCommon.ICVector3D
+        Dim cICVect3D As ICAOCommon.ICVector4d
         Dim dLocArray(15) As Double, dtempX As Double, dtempY As Double, dtempZ As Double
 
         'Get Clsd Coordinates transform Matrix to Global
         cIZSceneElement = cIZElement
         Dim PMTX As ICApiIronCAD.ZMathMatrix = cIZSceneElement.GetPositionTransform()
-        Dim cGARSAVIKUnts As New GARSAVIKUnits(cIZElement)
+        Dim cGARSAVIKUnts As New IPROUnits(cIZElement)
 
         Dim cOArray As Object = PMTX.Data 'This should be a 4X4 Matrix array of doubles
         cICTransMtrx(0, 0) = cOArray(0)

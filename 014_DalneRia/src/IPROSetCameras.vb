@@ -1,7 +1,7 @@
 Imports System
 Imports System.Runtime.InteropServices
 Imports interop.ICApiIronCAD
-Imports interop.ICApiIronCAD.IZBaseApp
+Imports IZBaseApp = interop.ICApiIronCAD.IZBaseApp
 Imports System.Math
 Imports ICAOCommon
 Imports IPROMain
@@ -168,8 +168,8 @@ Public Class IPROSetCameras
             Dim lType As IPROLic.LicenseAddinType = ipro.VerifyIronCADAddInLicense(m_cIZBaseApp)
             ' Any other licence type leaves bResult False, and the add-in exits below.
             Select Case lType
-                Case IPROLic.LicenseAddinType.ADDIN_IRONPRO_FULL : bResult = True
-                Case IPROLic.LicenseAddinType.ADDIN_TRIAL : bResult = True
+                Case IPROLic.LicenseAddinType.Full : bResult = True
+                Case IPROLic.LicenseAddinType.Trial : bResult = True
             End Select
 
         Else
@@ -196,6 +196,7 @@ Public Class IPROSetCameras
             ' Get the Scene images as a jpg file
             m_strImageFileTop = CreateSceneTopImage()
             m_strImageFileFront = CreateSceneFrontImage()
+            m_strImageFileRight = CreateSceneRigthImage()
 
             'Get the Scene LENGTH unit
             Dim oProperty As interop.ICApiIronCAD.IZSceneDocProperty
@@ -287,11 +288,11 @@ Public Class IPROSetCameras
             Dim dPosy As Double
             Dim dPosZ As Double
 
-            dPosX = iUnitsConversion.ConvertUnits(m_objPage, cCamera.Position.X, UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, UnitUtils.ICUnit.UNIT_PAGEUNITS)
-            dPosy = iUnitsConversion.ConvertUnits(m_objPage, cCamera.Position.Y, UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, UnitUtils.ICUnit.UNIT_PAGEUNITS)
+            dPosX = iUnitsConversion.ConvertUnits(m_objPage, cCamera.Position.X, UnitUtils.ICUnit.UNIT_PAGEUNITS, UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dPosy = iUnitsConversion.ConvertUnits(m_objPage, cCamera.Position.Y, UnitUtils.ICUnit.UNIT_PAGEUNITS, UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
             ' The camera's Z comes from Height, not from a 3D position. All values are converted
-            ' from system length units to page units.
-            dPosZ = iUnitsConversion.ConvertUnits(m_objPage, cCamera.Height, UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, UnitUtils.ICUnit.UNIT_PAGEUNITS)
+            ' from the sketch's page units to system length units.
+            dPosZ = iUnitsConversion.ConvertUnits(m_objPage, cCamera.Height, UnitUtils.ICUnit.UNIT_PAGEUNITS, UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
 
             objCamera.SetUpDirection(cUp.X, cUp.Y, cUp.Z)
             objCamera.SetPosition(dPosX, dPosy, dPosZ)
@@ -300,9 +301,9 @@ Public Class IPROSetCameras
             Dim dCOIy As Double
             Dim dCOIz As Double
 
-            dCOIx = iUnitsConversion.ConvertUnits(m_objPage, cCamera.LookAt.X, UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, UnitUtils.ICUnit.UNIT_PAGEUNITS)
-            dCOIy = iUnitsConversion.ConvertUnits(m_objPage, cCamera.LookAt.Y, UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, UnitUtils.ICUnit.UNIT_PAGEUNITS)
-            dCOIz = iUnitsConversion.ConvertUnits(m_objPage, cCamera.LookAtZ, UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, UnitUtils.ICUnit.UNIT_PAGEUNITS)
+            dCOIx = iUnitsConversion.ConvertUnits(m_objPage, cCamera.LookAt.X, UnitUtils.ICUnit.UNIT_PAGEUNITS, UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dCOIy = iUnitsConversion.ConvertUnits(m_objPage, cCamera.LookAt.Y, UnitUtils.ICUnit.UNIT_PAGEUNITS, UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dCOIz = iUnitsConversion.ConvertUnits(m_objPage, cCamera.LookAtZ, UnitUtils.ICUnit.UNIT_PAGEUNITS, UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
             ' One millimetre expressed in system length units. It is used only for the temporary
             ' look-at offset below.
             Dim dOne As Double = iUnitsConversion.ConvertUnits(m_objPage, 1, UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
@@ -479,7 +480,7 @@ Public Class IPROSetCameras
             'Get a temporary folder name and file name
             sTempFolder = My.Computer.FileSystem.SpecialDirectories.Temp
             ' A random name in the temp folder. Any existing file with that name is deleted first.
-            sCadViewFilename = sTempFolder & "\" & System.IO.Path.GetRandomFileName() & ".jpg"
+            sCadViewFilename = System.IO.Path.Combine(sTempFolder, System.IO.Path.GetRandomFileName() & ".jpg")
             If My.Computer.FileSystem.FileExists(sCadViewFilename) Then
                 My.Computer.FileSystem.DeleteFile(sCadViewFilename)
             End If
@@ -594,7 +595,7 @@ Public Class IPROSetCameras
 
             'Get a temporary folder name and file name
             sTempFolder = My.Computer.FileSystem.SpecialDirectories.Temp
-            sCadViewFilename = sTempFolder & "\" & System.IO.Path.GetRandomFileName() & ".jpg"
+            sCadViewFilename = System.IO.Path.Combine(sTempFolder, System.IO.Path.GetRandomFileName() & ".jpg")
             If My.Computer.FileSystem.FileExists(sCadViewFilename) Then
                 My.Computer.FileSystem.DeleteFile(sCadViewFilename)
             End If
@@ -673,7 +674,7 @@ Public Class IPROSetCameras
     End Function
 
     ''' <summary>
-    ''' Sets a view along Y with +Z up and reads its extents, then restores the camera. It records
+    ''' Sets a view along Y with +Z up, reads its extents, exports it as a JPG and restores the camera. It records
     ''' m_cPt0Front, m_dScaleFront, ZMin and ZMax.
     ''' </summary>
     Private Function CreateSceneFrontImage() As String
@@ -693,7 +694,7 @@ Public Class IPROSetCameras
 
             'Get a temporary folder name and file name
             sTempFolder = My.Computer.FileSystem.SpecialDirectories.Temp
-            sCadViewFilename = sTempFolder & "\" & System.IO.Path.GetRandomFileName() & ".jpg"
+            sCadViewFilename = System.IO.Path.Combine(sTempFolder, System.IO.Path.GetRandomFileName() & ".jpg")
             If My.Computer.FileSystem.FileExists(sCadViewFilename) Then
                 My.Computer.FileSystem.DeleteFile(sCadViewFilename)
             End If
@@ -735,6 +736,7 @@ Public Class IPROSetCameras
             zSceneDoc.WindowMgr.ActivePane.Render.XformViewToModel(0, 0, dX1, dY1, dZ1)
             zSceneDoc.WindowMgr.ActivePane.Render.XformViewToModel(iWidth, iHeight, dX2, dY2, dZ2)
             iScale = 1
+            zSceneDoc.WindowMgr.ActivePane.ExportImage(sCadViewFilename, eZImageFormat.Z_IMAGE_JPG, iWidth * iScale, iHeight * iScale)
 
             zSceneDoc.CameraMgr.ActiveCamera.Position = sCameraEye
             zSceneDoc.CameraMgr.ActiveCamera.CenterOfInterest = sCameraTarget

@@ -42,6 +42,24 @@ Public Class SketcherCtrl
 
 #End Region
 
+    ''' <summary>The standard view shown; the value is the index of its reference image in the model.</summary>
+    Public Enum DrawingView
+        Top = 0
+        Front = 1
+        Side = 2
+    End Enum
+
+    Public Sub New()
+        InitializeComponent()
+        m_cModel = New DxfModel
+        m_cModelTransform = WW.Math.Matrix4D.Identity
+        m_cTransform = New Drawing2D.Matrix()
+        m_cGDIGraphics3D = New WW.Cad.Drawing.GDI.GDIGraphics3D(WW.Cad.Drawing.GraphicsConfig.WhiteBackgroundCorrectForBackColor)
+        m_cCamerasArray = New ArrayList
+        m_cWinZoom = New WinZoom(Me)
+        m_dZoomFactor = 1.0
+    End Sub
+
 #Region "Property"
 
     Public Property Units() As WW.Cad.Model.DrawingUnits
@@ -688,7 +706,7 @@ Public Class SketcherCtrl
     ''' is skipped silently while the others are still tried. Only the top image is visible at
     ''' first, and SetView switches between them. The result is False on every path.
     ''' </summary>
-    Public Function OpenImageReferenceFiles(ByVal cSetCamera As GARSAVIKSetCameras) As Boolean
+    Public Function OpenImageReferenceFiles(ByVal cSetCamera As IPROSetCameras) As Boolean
         OpenImageReferenceFiles = False
 
         'File Top

@@ -496,7 +496,7 @@ Public Class dlgViewCameras
         ' The default new-camera angle is 45 when no value is stored.
         ComboNewCameraAngle.Text = Val(GetSetting("DalneRia", "Camera", "FocusAngle", CStr(45)))
         ' Saved heights are kept per drawing unit, so mm and inch values do not mix.
-        GetSetting("DalneRia", "Camera", "Height_" & CStr(Me.SketcherCtrl.Units), ComboNewCameraHeight.Text)
+        ComboNewCameraHeight.Text = GetSetting("DalneRia", "Camera", "Height_" & CStr(Me.SketcherCtrl.Units), ComboNewCameraHeight.Text)
 
         PanelCamera.Location = New Point(dx, dy)
         PanelCamera.Visible = True
@@ -586,15 +586,15 @@ Public Class dlgViewCameras
     End Sub
 
     Private Sub tsTop_Click(sender As Object, e As EventArgs) Handles tsTop.Click
-        SketcherCtrl.SetView(RenderView.TopView)
+        SketcherCtrl.SetView(SketcherCtrl.DrawingView.Top)
     End Sub
 
     Private Sub tsFront_Click(sender As Object, e As EventArgs) Handles tsFront.Click
-        SketcherCtrl.SetView(RenderView.FrontView)
+        SketcherCtrl.SetView(SketcherCtrl.DrawingView.Front)
     End Sub
 
     Private Sub tsRight_Click(sender As Object, e As EventArgs) Handles tsRight.Click
-        SketcherCtrl.SetView(RenderView.RightView)
+        SketcherCtrl.SetView(SketcherCtrl.DrawingView.Side)
     End Sub
 
     ''' <summary>

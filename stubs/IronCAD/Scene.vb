@@ -311,8 +311,11 @@ Namespace IronCADStandIn
                 Return If(unitType = 1, AngleUnits, LengthUnits)
             End Get
         End Property
-        ''' <summary>The view pane: its camera keeps what is written.</summary>
-        Public ReadOnly Property ActivePane As Object = New With {.Camera = New Camera()}
+        Public ReadOnly Property ActivePane As Pane
+            Get
+                Return Doc.View
+            End Get
+        End Property
         ''' <summary>True when the two shapes' extents overlap.</summary>
         Public Function CheckInterference(a As Object, b As Object) As Boolean
             Return Overlap(CType(a, Element), CType(b, Element))
@@ -326,10 +329,6 @@ Namespace IronCADStandIn
         End Function
     End Class
 
-    Public Class Camera
-        Public Property FieldOfView As Double = 0.5
-        Public Property Scale As Double = 1
-    End Class
 
     ''' <summary>A shape's body with one face of the shape's FaceType; sphere and cylinder data from its extents, in metres.</summary>
     Public Class Body

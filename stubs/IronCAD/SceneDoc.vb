@@ -70,9 +70,11 @@ Namespace IronCADStandIn
                 Return Me
             End Get
         End Property
+        ''' <summary>The scene's one view pane (camera and window manager).</summary>
+        Public ReadOnly Property View As New Pane(Me)
         Public ReadOnly Property CameraMgr As IZCameraMgr Implements IZSceneDoc.CameraMgr
             Get
-                Return Nothing
+                Return View
             End Get
         End Property
         Public ReadOnly Property ConfigurationMgr As IZConfigurationMgr Implements IZSceneDoc.ConfigurationMgr
@@ -87,7 +89,7 @@ Namespace IronCADStandIn
         End Property
         Public ReadOnly Property WindowMgr As IZWindowMgr Implements IZSceneDoc.WindowMgr
             Get
-                Return Nothing
+                Return View
             End Get
         End Property
         Public Function CreateAssembly() As IZAssembly Implements IZSceneDoc.CreateAssembly
@@ -109,10 +111,10 @@ Namespace IronCADStandIn
             Return e
         End Function
         Public Sub ExportImage2(fileName As String, eFormat As eZImageFormat, w As Integer, h As Integer, flag As Boolean, extra As Object) Implements IZSceneDoc.ExportImage2
-            App.FilesWritten.Add(fileName)
+            View.ExportImage(fileName, eFormat, w, h)
         End Sub
         Public Sub ExportImageEx(fileName As String, eFormat As eZImageFormat, w As Integer, h As Integer, flag As Boolean, extra As Object) Implements IZSceneDoc.ExportImageEx
-            App.FilesWritten.Add(fileName)
+            View.ExportImage(fileName, eFormat, w, h)
         End Sub
         ''' <summary>The external files the scene's elements are linked to, or Nothing when there is none.</summary>
         Public Function GetDirectLinksInfo() As Object Implements IZSceneDoc.GetDirectLinksInfo

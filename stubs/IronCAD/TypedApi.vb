@@ -475,6 +475,8 @@ Namespace interop.ICApiIronCAD
         Property Perspective() As Boolean
         Property Position() As Object
         Property CenterOfInterest() As Object
+        Property Up() As Object
+        Property FieldOfView() As Double
     End Interface
     Public Interface IZWindowMgr
         ReadOnly Property ActivePane() As Object
