@@ -64,8 +64,8 @@ Public Class Part014_Tests
             Mouse(Sk(dlg), "Up", p.Item1, p.Item2)
         Next
     End Sub
-    Private Shared Function Cam(dlg As dlgViewCameras, i As Integer) As Camera
-        Return CType(Sk(dlg).CamerasList(i), Camera)
+    Private Shared Function Cam(dlg As dlgViewCameras, i As Integer) As DalneRia.Camera
+        Return CType(Sk(dlg).CamerasList(i), DalneRia.Camera)
     End Function
 
     <Fact>
