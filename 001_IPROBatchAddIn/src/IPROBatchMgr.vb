@@ -46,7 +46,7 @@ Imports ICAPI = interop.ICApiIronCAD
 
 	End Sub
 
-	Public Sub DocumentWithFrameOpened(piNewDoc As ICApiIronCAD.IZDoc)
+	Public Sub DocumentWithFrameOpened(piNewDoc As ICApiIronCAD.IZDoc) Handles m_cAppEvents.DocumentWithFrameOpened
 		Try
 			Me.AddMessageToReport(CStr(Now) & "     IronCAD Started in Batch Mode in DocumentWithFrameOpened")
 
@@ -79,36 +79,36 @@ Imports ICAPI = interop.ICApiIronCAD
 		End Try
 	End Sub
 
-	Public Sub DocumentCreated(piNewDoc As ICApiIronCAD.IZDoc)
+	Public Sub DocumentCreated(piNewDoc As ICApiIronCAD.IZDoc) Handles m_cAppEvents.DocumentCreated
 
 	End Sub
 
-	Public Sub ActiveDocChanged(piNewDoc As ICApiIronCAD.IZDoc)
-
-
-	End Sub
-
-	Public Sub AppDestroyNotify()
+	Public Sub ActiveDocChanged(piNewDoc As ICApiIronCAD.IZDoc) Handles m_cAppEvents.ActiveDocChanged
 
 
 	End Sub
 
-	Public Sub DocumentClosed(strFileName As String)
+	Public Sub AppDestroyNotify() Handles m_cAppEvents.AppDestroyNotify
 
 
 	End Sub
 
-	Public Sub DocumentLoaded(strFileTitle As String, strFilePath As String)
+	Public Sub DocumentClosed(strFileName As String) Handles m_cAppEvents.DocumentClosed
 
 
 	End Sub
 
-	Public Sub DocumentOpened(piNewDoc As ICApiIronCAD.IZDoc)
+	Public Sub DocumentLoaded(strFileTitle As String, strFilePath As String) Handles m_cAppEvents.DocumentLoaded
 
 
 	End Sub
 
-	Public Sub DocumentPreClose(piNewDoc As ICApiIronCAD.IZDoc)
+	Public Sub DocumentOpened(piNewDoc As ICApiIronCAD.IZDoc) Handles m_cAppEvents.DocumentOpened
+
+
+	End Sub
+
+	Public Sub DocumentPreClose(piNewDoc As ICApiIronCAD.IZDoc) Handles m_cAppEvents.DocumentPreClose
 
 	End Sub
 
@@ -120,6 +120,7 @@ Imports ICAPI = interop.ICApiIronCAD
 			sRegLocation = "Software\\IronCAD\\" & strApp & "\\Applications\\IronPROXT_BAM"
 			Mykey = My.Computer.Registry.CurrentUser.OpenSubKey(sRegLocation, True)
 			Mykey.SetValue("LoadOnStartup", 1, Microsoft.Win32.RegistryValueKind.DWord)
+			Mykey.Close()
 		End If
 	End Sub
 
@@ -135,6 +136,7 @@ Imports ICAPI = interop.ICApiIronCAD
 			sRegLocation = "Software\\IronCAD\\" & strApp & "\\Applications\\IronPROXT_BAM"
 			Mykey = My.Computer.Registry.CurrentUser.OpenSubKey(sRegLocation, True)
 			Mykey.SetValue("LoadOnStartup", 0, Microsoft.Win32.RegistryValueKind.DWord)
+			Mykey.Close()
 		End If
 	End Sub
 
@@ -335,10 +337,9 @@ Imports ICAPI = interop.ICApiIronCAD
 			bZeroWidthPrint = CBool(cStreamReader.ReadLine())
 
 
-			' GetObject with no path attaches to the running instance registered under this
-			' ProgID, and throws if none is registered. The later steps use that late-bound object
-			' for ModelBooks and Sheets.
-			Dim iIronCadApp = GetObject(, "IronCAD.Application")
+			' The running instance is the application that loaded this add-in. The later steps use
+			' it late-bound for ModelBooks and Sheets.
+			Dim iIronCadApp As Object = m_cICapp
 
 			If iIronCadApp Is Nothing = False Then
 				Dim strFileName As String = ""
@@ -529,7 +530,7 @@ Imports ICAPI = interop.ICApiIronCAD
 
 			m_cICapp.Frame.Visible = False
 
-			Dim iIronCadApp = GetObject(, "IronCAD.Application")
+			Dim iIronCadApp As Object = m_cICapp
 
 			If iIronCadApp Is Nothing = False Then
 				Dim vBeh() As Char = {";"c}
@@ -1502,6 +1503,8 @@ Imports ICAPI = interop.ICApiIronCAD
 			Else
 				setting.IgesExportSetup.OutputFormat = eZIgesOutputFormat.Z_IGES_CURVE
 			End If
+			oIZType = eZModelType.Z_MODEL_IGES
+			strExtension = ".igs"
 
 
 			If ExportElement(cIZElm, strSceneName, stParamExport.bIGESKeepInNativeFolder, stParamExport.strIGESDir, oIZType, strExtension) = True Then

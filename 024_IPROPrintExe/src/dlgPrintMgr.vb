@@ -1,6 +1,5 @@
 Imports IPROMain
 Imports IPROPrintMgr
-Imports interop = WW.Cad.Interop
 Imports System.Drawing.Printing
 Imports IPROBatchAddIn
 Imports System.IO
@@ -24,14 +23,14 @@ Public Class dlgPrintMgr
     Private Const NUMFILES_FOR_EACH_SESSION As Integer = 5 'Used for IPROBatchAddIn.DLL usage
 
     'Windows API calls
-    Private Declare Function OpenPrinter Lib "winspool.drv" Alias "OpenPrinterA" (ByVal pPrinterName As String, ByRef phPrinter As Long, ByRef pDefault As PRINTER_DEFAULTS) As Long
-    Private Declare Function ClosePrinter Lib "winspool.drv" (ByVal hPrinter As Long) As Long
-    Declare Function PrinterProperties Lib "winspool.drv" Alias "PrinterProperties" (ByVal hwnd As Integer, ByVal hPrinter As Integer) As Integer
+    Private Declare Function OpenPrinter Lib "winspool.drv" Alias "OpenPrinterA" (ByVal pPrinterName As String, ByRef phPrinter As IntPtr, ByRef pDefault As PRINTER_DEFAULTS) As Integer
+    Private Declare Function ClosePrinter Lib "winspool.drv" (ByVal hPrinter As IntPtr) As Integer
+    Declare Function PrinterProperties Lib "winspool.drv" Alias "PrinterProperties" (ByVal hwnd As IntPtr, ByVal hPrinter As IntPtr) As Integer
     'Structure used by Win API
     Private Structure PRINTER_DEFAULTS
         Dim pDatatype As String
-        Dim pDevMode As Long
-        Dim pDesiredAccess As Long
+        Dim pDevMode As IntPtr
+        Dim pDesiredAccess As Integer
     End Structure
 
     Private Sub dlgPrintMgr_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
@@ -318,7 +317,7 @@ Public Class dlgPrintMgr
 
     'used on the printer properties button click
     Private Function ShowPrinterProperties(ByVal DeviceName As String, ByVal ParentHWnd As Long) As Long
-        Dim PrinterHandle As Long
+        Dim PrinterHandle As IntPtr
         Dim Defaults As PRINTER_DEFAULTS
         Dim w As Long
 
@@ -329,7 +328,7 @@ Public Class dlgPrintMgr
             ' The printer handle is closed only when OpenPrinter succeeds. On failure the function
             ' returns 0.
             If OpenPrinter(DeviceName, PrinterHandle, Defaults) <> 0 Then
-                w = PrinterProperties(CInt(ParentHWnd), CInt(PrinterHandle))
+                w = PrinterProperties(New IntPtr(ParentHWnd), PrinterHandle)
                 ClosePrinter(PrinterHandle)
             End If
         Catch ex As Exception
@@ -654,7 +653,7 @@ next_file:
         End If
 
         If (strAppName <> "" And strPathExeFile <> "") Then
-            strFileName = strPathExeFile + "Bin\IronCAD.exe"
+            strFileName = strPathExeFile
 
             Dim procCreate As New Process()
             procCreate.StartInfo.UseShellExecute = True
@@ -1021,7 +1020,7 @@ next_file:
                                 strUserValue = cRegUser.GetValue("Install")
                                 If (My.Computer.FileSystem.FileExists(strUserValue & "\Bin\IronCAD.exe")) Then
                                     strAppName = strAppNameFullPath
-                                    strPathExeFile = strUserValue
+                                    strPathExeFile = strUserValue & "\Bin\IronCAD.exe"
                                     bReturn = True
                                 End If
                             End If

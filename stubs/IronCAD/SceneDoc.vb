@@ -193,29 +193,36 @@ Namespace IronCADStandIn
         End Sub
 
         ' ---- drawing (a scene has no sheets) ----
+        Public ReadOnly Sheets As New List(Of TDSheet)
+        Public ReadOnly Linked As New List(Of LinkedScene)
         Public Function GetTDSheetsCount() As Integer Implements IZDrawingDoc.GetTDSheetsCount
-            Return 0
+            Return Sheets.Count
         End Function
         Public Function GetTDSheetsZArray() As ZArray Implements IZDrawingDoc.GetTDSheetsZArray
-            Return New ZArrayList(New List(Of Object))
+            Return New ZArrayList(Sheets.Cast(Of Object).ToList())
         End Function
         Public Function GetTDSheets() As Object Implements IZDrawingDoc.GetTDSheets
-            Return New Object() {}
+            Return Sheets.ToArray()
         End Function
         Public Function GetLinkedScenes() As Object Implements IZDrawingDoc.GetLinkedScenes
-            Return New Object() {}
+            Return Linked.ToArray()
         End Function
         Public Function GetLinkedScenesCount() As Integer Implements IZDrawingDoc.GetLinkedScenesCount
-            Return 0
+            Return Linked.Count
         End Function
         Public ReadOnly Property ActiveSheet As IZTDSheet Implements IZDrawingDoc.ActiveSheet
             Get
-                Return Nothing
+                Return Sheets.FirstOrDefault()
             End Get
         End Property
         Public ReadOnly Property TDExportControl As IZTDExportControl Implements IZDrawingDoc.TDExportControl
             Get
-                Return Nothing
+                Return If(Sheets.Count = 0, Nothing, Sheets(0).TDExportControl)
+            End Get
+        End Property
+        Public ReadOnly Property Application As StandInApp
+            Get
+                Return App
             End Get
         End Property
         Public Sub UpdateAll() Implements IZDrawingDoc.UpdateAll

@@ -78,6 +78,7 @@ Namespace IronCADStandIn
         Public Function OpenFile(fileName As String, asReadOnly As Boolean) As IZDoc Implements IZBaseApp.OpenFile
             Dim d = NewScene(IO.Path.GetFileNameWithoutExtension(fileName))
             d.FullPath = fileName : d.Name = fileName
+            If IO.Path.GetExtension(fileName).ToLower() = ".icd" Then TDSheet.ReadDrawing(d)
             Return d
         End Function
         Public Function OpenFile2(fileName As String, a As Boolean, b As Boolean, asReadOnly As Boolean) As IZDoc Implements IZBaseApp.OpenFile2
@@ -88,8 +89,10 @@ Namespace IronCADStandIn
             d.DocType = eType
             Return d
         End Function
+        Public Event Exited()
         Public Sub [Exit]() Implements IZBaseApp.Exit
             Documents.Clear() : m_active = Nothing
+            RaiseEvent Exited()
         End Sub
         Public ReadOnly Property EnvironmentMgr As ZEnvironmentMgr Implements IZBaseApp.EnvironmentMgr
             Get
@@ -118,6 +121,18 @@ Namespace IronCADStandIn
         End Property
         Public Property DialogPrecision As Integer = 3 Implements IZGeneralOptions.DialogPrecision
         Public Property SilentMode As Boolean Implements IZBaseAppSetups.SilentMode
+        Public Property Visible As Boolean Implements ZFrame.Visible
+        Public Event DocumentWithFrameOpened(piNewDoc As IZDoc) Implements ZAppEventsObj.DocumentWithFrameOpened
+        Public Event DocumentCreated(piNewDoc As IZDoc) Implements ZAppEventsObj.DocumentCreated
+        Public Event ActiveDocChanged(piNewDoc As IZDoc) Implements ZAppEventsObj.ActiveDocChanged
+        Public Event AppDestroyNotify() Implements ZAppEventsObj.AppDestroyNotify
+        Public Event DocumentClosed(strFileName As String) Implements ZAppEventsObj.DocumentClosed
+        Public Event DocumentLoaded(a As String, b As String) Implements ZAppEventsObj.DocumentLoaded
+        Public Event DocumentOpened(piNewDoc As IZDoc) Implements ZAppEventsObj.DocumentOpened
+        Public Event DocumentPreClose(piNewDoc As IZDoc) Implements ZAppEventsObj.DocumentPreClose
+        Public Sub RaiseDocumentWithFrameOpened(doc As IZDoc)
+            RaiseEvent DocumentWithFrameOpened(doc)
+        End Sub
         Public ReadOnly Property IgesExportSetup As Object = New ExportSetup() Implements IZBaseAppSetups.IgesExportSetup
         Public ReadOnly Property ObjExportSetup As Object = New ExportSetup() Implements IZBaseAppSetups.ObjExportSetup
         Public ReadOnly Property StepExportSetup As Object = New ExportSetup() Implements IZBaseAppSetups.StepExportSetup
@@ -179,6 +194,9 @@ Namespace IronCADStandIn
                 Return CInt(MainWindow.Handle)
             End Get
         End Property
+        Public Function ModelBooks() As ModelBookList
+            Return New ModelBookList(Me)
+        End Function
         Public ReadOnly Property activePage As Object
             Get
                 Return If(m_active Is Nothing, Nothing, m_active.Page)
@@ -190,6 +208,26 @@ Namespace IronCADStandIn
     Public Class ExportSetup
         Public ReadOnly Values As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)
         Public Property EndOfLine As Object
+        Public Property ConvertedImageType As Object
+        Public Property ExportGZIP As Object
+        Public Property GroupObjectsByMaterial As Object
+        Public Property JpegQuality As Object
+        Public Property MakeAllPolygonsVertex As Object
+        Public Property MaxPixelNumForResizeImage As Object
+        Public Property MinimizeFileSize As Object
+        Public Property OutputBackground As Object
+        Public Property OutputCamera As Object
+        Public Property OutputLights As Object
+        Public Property OutputTextureData As Object
+        Public Property OutputTextureImage As Object
+        Public Property OutputTextureManifest As Object
+        Public Property ResizeImage As Object
+        Public Property TextureConvertType As Object
+        Public Property VRML20 As Object
+        Public Property MaxVertexNumForTessellate As Object
+        Public Property OutputMaterialFile As Object
+        Public Property OutputTextureCoordinate As Object
+        Public Property Tessellate As Object
         Public Property Binary As Object
         Public Property AllSurfaceAsNurbs As Object
         Public Property CustomizationFavor As Object

@@ -345,6 +345,7 @@ Namespace interop.ICApiIronCAD
     End Interface
     Public Interface ZFrame
         Inherits IZFrame
+        Property Visible() As Boolean
     End Interface
     Public Interface ZMenu
     End Interface
@@ -613,6 +614,14 @@ Namespace interop.ICApiIronCAD
         Sub AddButton(ByVal varDescriptor As Object)
     End Interface
     Public Interface ZAppEventsObj
+        Event DocumentWithFrameOpened(ByVal piNewDoc As IZDoc)
+        Event DocumentCreated(ByVal piNewDoc As IZDoc)
+        Event ActiveDocChanged(ByVal piNewDoc As IZDoc)
+        Event AppDestroyNotify()
+        Event DocumentClosed(ByVal strFileName As String)
+        Event DocumentLoaded(ByVal strFileTitle As String, ByVal strFilePath As String)
+        Event DocumentOpened(ByVal piNewDoc As IZDoc)
+        Event DocumentPreClose(ByVal piNewDoc As IZDoc)
     End Interface
 
 End Namespace

@@ -28,7 +28,10 @@ Public Class HostForm
         Text = "CAD host stand-in"
         Size = New Drawing.Size(1000, 700)
         App.MainWindow = Me
-        Scene = App.NewScene()
+        Dim args = System.Environment.GetCommandLineArgs()
+        Scene = If(args.Length > 1, CType(App.OpenFile(args(1), False), SceneDoc), App.NewScene())
+        AddHandler App.Exited, Sub() BeginInvoke(New Action(AddressOf Close))
+        AddHandler Shown, Sub() App.RaiseDocumentWithFrameOpened(Scene)
         Dim left As New Panel With {.Dock = DockStyle.Left, .Width = 380}
         Dim tools As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .AutoSize = True}
         tools.Controls.Add(MakeButton("Add cylinder", AddressOf AddCylinder))
@@ -47,6 +50,7 @@ Public Class HostForm
         AddHandler m_Timer.Tick, Sub() UpdateCommands()
         For Each server In AddinServers
             If HostTypes.Find(server) Is Nothing Then Continue For
+            If server = "IPROBatchAddIn.IPROBatchMgr" AndAlso CInt(Microsoft.Win32.Registry.GetValue("HKEY_CURRENT_USER\Software\IronCAD\IRONCAD " & CInt(Val(App.ApiVersion)) & ".0\Applications\IronPROXT_BAM", "LoadOnStartup", 0)) <> 1 Then Continue For
             Dim site = HostDrops.LoadAddin(App, server)
             For Each cmd In site.Commands
                 Dim c = cmd

@@ -1,0 +1,87 @@
+Imports Xunit
+Imports Microsoft.Win32
+
+''' <summary>024 IPROPrintExe: prints drawings through 001 in the started host, DXF/DWG files directly.</summary>
+Public Class Part024_Tests
+
+    Private Const App As String = "IRONCAD 22.0"
+
+    ' The installed host as the registry names it: <Install>\Bin\IronCAD.exe is the stand-in's start. <Install> sits in
+    ' the build folder, which the started program takes as its own folder (its path holds "\"), so it finds its assemblies.
+    Private Shared Sub InstallHost()
+        Dim bin = AppDomain.CurrentDomain.BaseDirectory, install = IO.Path.Combine(bin, "IronCAD")
+        IO.Directory.CreateDirectory(IO.Path.Combine(install, "Bin"))
+        IO.File.Copy(IO.Path.Combine(bin, "IronCADHost.exe"), IO.Path.Combine(install, "Bin", "IronCAD.exe"), True)
+        Registry.LocalMachine.CreateSubKey("Software\IronCAD\New User Settings\" & App).Close()
+        Using k = Registry.CurrentUser.CreateSubKey("Software\IronCAD\" & App & "\Directories")
+            k.SetValue("Install", install)
+            k.Flush()
+        End Using
+        Registry.CurrentUser.CreateSubKey("Software\IronCAD\" & App & "\Applications\IronPROXT_BAM").Close()
+        Interaction.SaveSetting("IronPROXT", "ProductToRun", "SelectedVersion", "-1")
+    End Sub
+
+    ' The dialog's controls and handlers are Friend/Private: reached as the form's own code reaches them.
+    Private Shared Function Ctl(dlg As Form, name As String) As Object
+        Return dlg.GetType().GetProperty(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dlg)
+    End Function
+    Private Shared Sub Click(dlg As Form, name As String)
+        dlg.GetType().GetMethod(name & "_Click", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dlg, {Ctl(dlg, name), EventArgs.Empty})
+    End Sub
+
+    <Fact>
+    Public Sub PrintSendsTheDrawingThroughTheBatchHostAndTheDxfToThePrinter()
+        InstallHost()
+        Environment.SetEnvironmentVariable("TEMP", IO.Path.GetTempPath().TrimEnd("/"c))
+        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "p024_" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(dir)
+        Dim icd = IO.Path.Combine(dir, "Frame.icd"), dxf = IO.Path.Combine(dir, "Plate.dxf")
+        IO.File.WriteAllLines(icd, {"Sheet=S1;420;297"})
+        Dim m As New WW.Cad.Model.DxfModel
+        m.Entities.Add(New WW.Cad.Model.Entities.DxfLine(New WW.Math.Point3D(0, 0, 0), New WW.Math.Point3D(200, 100, 0)))
+        WW.Cad.IO.DxfWriter.Write(dxf, m, False)
+        IO.File.WriteAllLines(IO.Path.Combine(IO.Path.GetTempPath(), "PrintList.log"), {"# list", icd, dxf})
+
+        Dim dlg As New IPROPrintExe.dlgPrintMgr
+        Using c As New ModalCloser()
+            dlg.Show()
+            Application.DoEvents()
+            Assert.False(CType(Ctl(dlg, "btnPrint"), Button).Enabled)            ' no licence: Print stays disabled
+            Assert.Equal(2, CType(Ctl(dlg, "LvFilesToPrint"), ListView).Items.Count)
+            Dim apps = CType(Ctl(dlg, "ComboApplications"), ComboBox)                ' the user picks the installed host
+            apps.SelectedIndex = apps.Items.Cast(Of String).ToList().FindIndex(Function(a) a.ToUpper() = App)
+            Click(dlg, "btnPrint")
+        End Using
+        Dim log = CType(Ctl(dlg, "txtLog"), TextBox).Text
+        dlg.Close()
+        ' the drawing went through 001 in the started host, which ran the PRINT command and exited
+        Assert.Contains("Closing   of " & icd, log)
+        Assert.Equal(0, CInt(Registry.CurrentUser.OpenSubKey("Software\IronCAD\" & App & "\Applications\IronPROXT_BAM").GetValue("LoadOnStartup")))
+        ' the DXF is printed directly: on a machine without printers the print system's refusal is reported
+        Assert.Contains(If(System.Drawing.Printing.PrinterSettings.InstalledPrinters.Count > 0, "Print Completed   of :", "Error during elaboration of :") & dxf, log)
+    End Sub
+
+    <Fact>
+    Public Sub SelectDrawingsAddsThePickedFilesAndClearListEmptiesTheList()
+        Dim list = IO.Path.Combine(IO.Path.GetTempPath(), "PrintList.log")
+        Environment.SetEnvironmentVariable("TEMP", IO.Path.GetTempPath().TrimEnd("/"c))
+        IO.File.Delete(list)
+        Dim dxf = IO.Path.GetTempFileName() & ".dxf"
+        IO.File.WriteAllText(dxf, "")
+        Dim dlg As New IPROPrintExe.dlgPrintMgr
+        Using New ModalCloser()
+            dlg.Show()
+            Application.DoEvents()
+        End Using
+        Dim files = CType(Ctl(dlg, "LvFilesToPrint"), ListView)
+        Assert.Equal(0, files.Items.Count)
+        IPROUserInput.UserInput.ChosenFiles = {dxf}                                  ' the user picks one drawing
+        Click(dlg, "btnSelectDrawings")
+        Assert.Equal(dxf, files.Items(0).Text)
+        Click(dlg, "btnClearList")
+        Assert.Equal(0, files.Items.Count)
+        Assert.False(IO.File.Exists(list))
+        dlg.Close()
+    End Sub
+
+End Class
