@@ -123,9 +123,9 @@ Public Class IPROInsert
             ' Only enterprise and standalone results count as licensed; any other result leaves
             ' bLicensed False.
             Select Case bLicensedIC17
-                Case IPROMain.IPROLic.LicenseAddinType.lsFile_Enterprise
+                Case IPROMain.IPROLic.LicenseAddinType.Network
                     bLicensed = True
-                Case IPROMain.IPROLic.LicenseAddinType.lsFile_StandAlone
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     bLicensed = True
             End Select
         Else
@@ -140,6 +140,14 @@ Public Class IPROInsert
             End If
         End If
         If bLicensed = False Then Exit Sub
+        ShowCatalogEntryDialog(pDragDropHook)
+
+    End Sub
+
+    ''' <summary>The catalogue-entry drop behind its licence check: the dialog in catalogue mode.</summary>
+    Private Sub ShowCatalogEntryDialog(ByVal pDragDropHook As Object)
+
+        Dim objApp As Object
 
         Dim dlgInsert As New dlgInsert
         objApp = pDragDropHook.application
@@ -192,9 +200,9 @@ Public Class IPROInsert
             cIPROLic.SilentMode = False
             bLicensedIC17 = cIPROLic.VerifyIronCADAddInLicense(m_cIZBase)
             Select Case bLicensedIC17
-                Case IPROMain.IPROLic.LicenseAddinType.lsFile_Enterprise
+                Case IPROMain.IPROLic.LicenseAddinType.Network
                     bLicensed = True
-                Case IPROMain.IPROLic.LicenseAddinType.lsFile_StandAlone
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     bLicensed = True
             End Select
         Else
@@ -207,6 +215,14 @@ Public Class IPROInsert
             End If
         End If
         If bLicensed = False Then Exit Sub
+        InsertAtDrop(pDragDropHook)
+
+    End Sub
+
+    ''' <summary>The insert drop behind its licence check: parent, position, master connector, then the dialog.</summary>
+    Private Sub InsertAtDrop(ByVal pDragDropHook As Object)
+
+        Dim objApp As Object
 
         m_cVecPosition = New ICAOCommon.ICVector4d
         m_cVecRotation = New ICAOCommon.ICVector4d
@@ -337,9 +353,9 @@ Public Class IPROInsert
             cIPROLic.SilentMode = False
             bLicensedIC17 = cIPROLic.VerifyIronCADAddInLicense(m_cIZBase)
             Select Case bLicensedIC17
-                Case IPROMain.IPROLic.LicenseAddinType.lsFile_Enterprise
+                Case IPROMain.IPROLic.LicenseAddinType.Network
                     bLicensed = True
-                Case IPROMain.IPROLic.LicenseAddinType.lsFile_StandAlone
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     bLicensed = True
             End Select
         Else
@@ -442,9 +458,9 @@ Public Class IPROInsert
             cIPROLic.SilentMode = False
             bLicensedIC17 = cIPROLic.VerifyIronCADAddInLicense(m_cIZBase)
             Select Case bLicensedIC17
-                Case IPROMain.IPROLic.LicenseAddinType.lsFile_Enterprise
+                Case IPROMain.IPROLic.LicenseAddinType.Network
                     bLicensed = True
-                Case IPROMain.IPROLic.LicenseAddinType.lsFile_StandAlone
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     bLicensed = True
             End Select
         Else
@@ -458,6 +474,15 @@ Public Class IPROInsert
                 bLicensed = True
             End If
         End If
+        If bLicensed = False Then Exit Sub
+        EditElement(objPart)
+
+    End Sub
+
+    ''' <summary>The double-click behind its licence check: reads the shape back and opens the dialog in edit mode.</summary>
+    Private Sub EditElement(ByVal objPart As Object)
+
+        Dim objApp As Object
 
         Try
             m_cIZElement = Utils.XformShapeToIZElement(objPart)
@@ -779,7 +804,7 @@ Public Class IPROInsert
             Dim cIZCatMgr As IZCatalogMgr = m_cIZBase.CatalogMgr
             Dim cIZCat As IZCatalog = cIZCatMgr.ActiveCatalog
             Dim cIZCatEntry As IZCatalogEntry = cIZCat.AddEntry(objNewShape)
-            Dim strNmeArr() As String = Split(IO.Path.GetDirectoryName(m_strFileName), "\")
+            Dim strNmeArr() As String = Split(IO.Path.GetDirectoryName(m_strFileName), IO.Path.DirectorySeparatorChar)
             ' The entry is named after the last folder of the path. For example,
             ' "Lib\Valves\v.ics" gives "Valves".
             cIZCatEntry.Name = strNmeArr(strNmeArr.Length - 1)
@@ -907,9 +932,9 @@ Public Class IPROInsert
             arMatrix(2, 2) = mtx(10)
             arMatrix(2, 3) = mtx(11)
 
-            arMatrix(3, 0) = .ConvertUnits(Nothing, mtx(12), ICAOCommon.UnitUtils.ICUnit.ICMillimeter, ICAOCommon.UnitUtils.ICUnit.ICProjDefaultLinear)
-            arMatrix(3, 1) = .ConvertUnits(Nothing, mtx(13), ICAOCommon.UnitUtils.ICUnit.ICMillimeter, ICAOCommon.UnitUtils.ICUnit.ICProjDefaultLinear)
-            arMatrix(3, 2) = .ConvertUnits(Nothing, mtx(14), ICAOCommon.UnitUtils.ICUnit.ICMillimeter, ICAOCommon.UnitUtils.ICUnit.ICProjDefaultLinear)
+            arMatrix(3, 0) = .ConvertUnits(Nothing, mtx(12), ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+            arMatrix(3, 1) = .ConvertUnits(Nothing, mtx(13), ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+            arMatrix(3, 2) = .ConvertUnits(Nothing, mtx(14), ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
             arMatrix(3, 3) = mtx(15)
 
             cTmpMtrx.SetMatrix(arMatrix)
@@ -1041,9 +1066,9 @@ Public Class IPROInsert
                     cMtrxLocal.GetTranslation(dPosX, dPosY, dPosZ)
                     Dim cUtilsU As New ICAOCommon.UnitUtils
                     cUtilsU.Page = m_objPage
-                    dPosX = cUtilsU.ConvertUnits(Nothing, dPosX, ICAOCommon.UnitUtils.ICUnit.ICMillimeter, ICAOCommon.UnitUtils.ICUnit.ICProjDefaultLinear)
-                    dPosY = cUtilsU.ConvertUnits(Nothing, dPosY, ICAOCommon.UnitUtils.ICUnit.ICMillimeter, ICAOCommon.UnitUtils.ICUnit.ICProjDefaultLinear)
-                    dPosZ = cUtilsU.ConvertUnits(Nothing, dPosZ, ICAOCommon.UnitUtils.ICUnit.ICMillimeter, ICAOCommon.UnitUtils.ICUnit.ICProjDefaultLinear)
+                    dPosX = cUtilsU.ConvertUnits(Nothing, dPosX, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+                    dPosY = cUtilsU.ConvertUnits(Nothing, dPosY, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+                    dPosZ = cUtilsU.ConvertUnits(Nothing, dPosZ, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
                     Dim cRetVector As New ICAOCommon.ICVector4d
                     cRetVector.SetPosition(dPosX, dPosY, dPosZ)
                     pRetVector = cRetVector

@@ -336,7 +336,7 @@ Module Utils
 
         Dim oUtil As New ICAOCommon.UnitUtils()
         ' Converts from the page's model units, whatever they are, into central units.
-        PageUnitsToCent = oUtil.ConvertUnits(objPage, dblValue, ICAOCommon.UnitUtils.ICUnit.icModelUnits, ICAOCommon.UnitUtils.ICUnit.icCentralUnits)
+        PageUnitsToCent = oUtil.ConvertUnits(objPage, dblValue, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS, ICAOCommon.UnitUtils.ICUnit.UNIT_CENTIMETERS)
         oUtil = Nothing
 
     End Function
@@ -347,7 +347,7 @@ Module Utils
     Public Function InchesToPageUnits(ByVal objPage As Object, ByVal dblValue As Double) As Double
         Dim oUtil As New ICAOCommon.UnitUtils()
         ' Converts inches into the page's model units.
-        InchesToPageUnits = oUtil.ConvertUnits(objPage, dblValue, ICAOCommon.UnitUtils.ICUnit.icInches, ICAOCommon.UnitUtils.ICUnit.icModelUnits)
+        InchesToPageUnits = oUtil.ConvertUnits(objPage, dblValue, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
     End Function
 
     ''' <summary>
@@ -828,9 +828,9 @@ Module Utils
 
         ' Row 3 holds the translation, given in meters and converted to model units; for example
         ' 0.25 becomes 250 when model units are millimetres. Element 15 is copied as is.
-        dblMtx(3, 0) = cICUtil.ConvertUnits(Nothing, mtx(12), ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icModelUnits)
-        dblMtx(3, 1) = cICUtil.ConvertUnits(Nothing, mtx(13), ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icModelUnits)
-        dblMtx(3, 2) = cICUtil.ConvertUnits(Nothing, mtx(14), ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icModelUnits)
+        dblMtx(3, 0) = cICUtil.ConvertUnits(Nothing, mtx(12), ICAOCommon.UnitUtils.ICUnit.UNIT_METERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+        dblMtx(3, 1) = cICUtil.ConvertUnits(Nothing, mtx(13), ICAOCommon.UnitUtils.ICUnit.UNIT_METERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+        dblMtx(3, 2) = cICUtil.ConvertUnits(Nothing, mtx(14), ICAOCommon.UnitUtils.ICUnit.UNIT_METERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
         dblMtx(3, 3) = mtx(15)
         myMat4d.SetMatrix(dblMtx)
 

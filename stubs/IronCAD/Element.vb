@@ -20,6 +20,20 @@ Namespace IronCADStandIn
         Public ReadOnly Connectors As New List(Of KeyValuePair(Of String, MathMatrix))
         Public Transform As New MathMatrix()
         Public Property ExternalLink As String
+        Public AttachedTo As Element
+        Public AttachedConnectorId As Integer
+        ' An imported scene file: one connector a line, name;x;y;z (mm); other lines are skipped.
+        Friend Sub ReadFile(fileName As String, linked As Boolean)
+            If linked Then ExternalLink = fileName
+            Dim inv = Globalization.CultureInfo.InvariantCulture
+            For Each l In IO.File.ReadAllLines(fileName)
+                Dim f = l.Split(";"c)
+                Dim m As New MathMatrix()
+                If l.StartsWith("#") OrElse f.Length <> 4 OrElse Not Double.TryParse(f(1), Globalization.NumberStyles.Float, inv, m.M(12)) OrElse
+                   Not Double.TryParse(f(2), Globalization.NumberStyles.Float, inv, m.M(13)) OrElse Not Double.TryParse(f(3), Globalization.NumberStyles.Float, inv, m.M(14)) Then Continue For
+                Connectors.Add(New KeyValuePair(Of String, MathMatrix)(f(0), m))
+            Next
+        End Sub
         Public Property Suppressed As Boolean
         Public Property MaterialName As String = ""
         Private m_walk As Integer
@@ -146,7 +160,7 @@ Namespace IronCADStandIn
         End Function
         Public Function AddChildFromExternalFile(fileName As String, asLinked As Boolean) As IZElement Implements IZAssembly.AddChildFromExternalFile
             Dim c = Doc.AddElement(Me, eZElementType.Z_ELEMENT_PART, IO.Path.GetFileNameWithoutExtension(fileName))
-            c.ExternalLink = fileName
+            c.ReadFile(fileName, asLinked)
             Return c
         End Function
         Public Sub Disassemble() Implements IZAssembly.Disassemble
@@ -306,7 +320,7 @@ Namespace IronCADStandIn
         End Sub
         Public Sub AttachToConnector(cid As Integer, e As IZElement) Implements IZConnectorMgr.AttachToConnector
             Dim c = CType(e, Element)
-            c.Transform = CType(Connectors(cid - 1).Value.Copy(), MathMatrix)
+            c.AttachedTo = Me : c.AttachedConnectorId = cid
         End Sub
     End Class
 

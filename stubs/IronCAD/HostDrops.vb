@@ -140,6 +140,21 @@ Namespace IronCADStandIn
             Return o
         End Function
 
+        ''' <summary>The drop of a catalogue entry: its shape goes into the scene and the class its add-on component
+        ''' names gets DropHook(shape, target).</summary>
+        Public Function DropEntry(app As StandInApp, entry As CatalogEntry, target As DragDropHook) As Object
+            Dim shape = entry.Shape
+            Dim p = If(target.FastenerParent, app.ActiveScene.Root)
+            shape.ParentElement = p : p.Children.Add(shape) : app.ActiveScene.ById(shape.Id) = shape
+            Dim id As String = Nothing
+            For Each c As Node In shape.Components(43)
+                id = If(c.ClassID, CStr(c.Variable(1).Value))
+            Next
+            Dim o = HostTypes.Create(id)
+            CallByName(o, "DropHook", CallType.Method, shape, target)
+            Return o
+        End Function
+
         ''' <summary>A double-click on a shape: creates the class its add-on component (triAddOn=43) names by
         ''' ClassID/ProgId and calls DblClick(shape, x, y).</summary>
         Public Function DblClick(shape As Element, Optional x As Integer = 0, Optional y As Integer = 0) As Object

@@ -479,7 +479,7 @@ Namespace IronCADStandIn
         Public Function GetFastenerParent(ByRef matrix As Object) As Element
             Dim p = If(FastenerParent, App.ActiveScene.Root)
             matrix = CType(p.GetTransformToGlobal(), MathMatrix).M.Clone()
-            Return If(p.ParentElement Is Nothing, Nothing, p)
+            Return p
         End Function
     End Class
 

@@ -107,7 +107,7 @@ Namespace IronCADStandIn
         End Function
         Public Function ImportModel(fileName As String, linked As Boolean) As IZElement Implements IZSceneDoc.ImportModel
             Dim e = AddElement(Nothing, eZElementType.Z_ELEMENT_PART, IO.Path.GetFileNameWithoutExtension(fileName))
-            e.ExternalLink = fileName
+            e.ReadFile(fileName, linked)
             Return e
         End Function
         Public Sub ExportImage2(fileName As String, eFormat As eZImageFormat, w As Integer, h As Integer, flag As Boolean, extra As Object) Implements IZSceneDoc.ExportImage2

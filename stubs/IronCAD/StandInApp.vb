@@ -111,7 +111,18 @@ Namespace IronCADStandIn
         End Property
         Public ReadOnly Property CatalogMgr As IZCatalogMgr Implements IZBaseApp.CatalogMgr
             Get
+                Return Catalog
+            End Get
+        End Property
+        Public ReadOnly Catalog As New Catalog()
+        Default Public ReadOnly Property Item(fileName As String) As stdole.IPictureDisp Implements IZBaseApp.Item
+            Get
                 Return Nothing
+            End Get
+        End Property
+        Public ReadOnly Property FrameHwnd As Integer Implements IZFrame.HWND
+            Get
+                Return 0
             End Get
         End Property
         Public ReadOnly Property General As ZGeneralOptions Implements IZBaseAppOptions.General
@@ -254,6 +265,25 @@ Namespace IronCADStandIn
             Commands.Add(c)
             Return c
         End Function
+    End Class
+
+    Public Class Catalog
+        Implements IZCatalogMgr, IZCatalog
+        Public ReadOnly Entries As New List(Of CatalogEntry)
+        Public ReadOnly Property ActiveCatalog As IZCatalog Implements IZCatalogMgr.ActiveCatalog
+            Get
+                Return Me
+            End Get
+        End Property
+        Public Function AddEntry(shape As Object) As IZCatalogEntry Implements IZCatalog.AddEntry
+            Dim e As New CatalogEntry With {.Shape = CType(shape, Element)}
+            Entries.Add(e) : Return e
+        End Function
+    End Class
+    Public Class CatalogEntry
+        Implements IZCatalogEntry
+        Public Property Name As String Implements IZCatalogEntry.Name
+        Public Shape As Element
     End Class
 
     Public Class CommandHandler

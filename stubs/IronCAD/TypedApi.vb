@@ -160,6 +160,7 @@ Namespace interop.ICApiIronCAD
     Partial Public Interface IZBaseApp
         ReadOnly Property EnvironmentMgr() As ZEnvironmentMgr
         ReadOnly Property CatalogMgr() As IZCatalogMgr
+        ReadOnly Property Item(ByVal bstrFileName As String) As stdole.IPictureDisp
         ReadOnly Property ProductType() As eZProductType
         ReadOnly Property [Type]() As eZAppType
         Function OpenFile2(ByVal bstrFileName As String, ByVal vbA As Boolean, ByVal vbB As Boolean, ByVal vbAsReadOnly As Boolean) As IZDoc
@@ -341,6 +342,7 @@ Namespace interop.ICApiIronCAD
         Inherits IZGeneralOptions
     End Interface
     Public Interface IZFrame
+        ReadOnly Property HWND() As Integer
         ReadOnly Property Title() As String
     End Interface
     Public Interface ZFrame
