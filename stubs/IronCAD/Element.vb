@@ -25,6 +25,7 @@ Namespace IronCADStandIn
         ' An imported scene file: one connector a line, name;x;y;z (mm); other lines are skipped.
         Friend Sub ReadFile(fileName As String, linked As Boolean)
             If linked Then ExternalLink = fileName
+            If Not IO.File.Exists(fileName) Then Return
             Dim inv = Globalization.CultureInfo.InvariantCulture
             For Each l In IO.File.ReadAllLines(fileName)
                 Dim f = l.Split(";"c)
