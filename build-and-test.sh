@@ -1,15 +1,27 @@
 #!/usr/bin/env bash
-# Builds every project of the solution and runs the test project under Mono inside Xvfb.
+# Builds every project of the solution and runs the test project under Mono inside Xvfb, one test class a run,
+# each with a registry of its own (a new HOME and machine registry), as on a clean machine.
 set -euo pipefail
 cd "$(dirname "$0")"
 dotnet build IronPROXT.sln -nologo -v q
 runner="$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 cd bin
+rm -rf TestResults && mkdir TestResults
 rc=0
-MONO_IOMAP=all xvfb-run -a mono "$runner" Tests.dll -parallel none -noshadow -xml TestResults.xml || rc=$?
+for f in ../tests/*_Tests.vb; do
+  cls="Tests.$(basename "$f" .vb)"
+  home=$(mktemp -d)
+  HOME=$home MONO_REGISTRY_PATH=$home/machine MONO_IOMAP=all timeout 600 xvfb-run -a mono "$runner" Tests.dll \
+    -parallel none -noshadow -class "$cls" -xml "TestResults/$cls.xml" || rc=1
+  [ -f "TestResults/$cls.xml" ] || { echo "$cls: no results (the run did not finish)"; rc=1; }
+  rm -rf "$home"
+done
 python3 - <<'PY'
-import xml.etree.ElementTree as ET
-a = ET.parse("TestResults.xml").getroot().find("assembly")
-print(f"{a.get('passed')} passed, {a.get('failed')} failed, {a.get('skipped')} skipped")
+import glob, xml.etree.ElementTree as ET
+p = f = s = 0
+for x in glob.glob("TestResults/*.xml"):
+    for a in ET.parse(x).getroot().iter("assembly"):
+        p += int(a.get("passed")); f += int(a.get("failed")); s += int(a.get("skipped"))
+print(f"{p} passed, {f} failed, {s} skipped")
 PY
 exit $rc

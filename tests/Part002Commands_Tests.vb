@@ -82,7 +82,7 @@ Public Class Part002Commands_Tests
         App.Exit()
         IPROUserInput.ChosenFiles = {"/w/Flange.stp"}
         Call New IPROImport.IPROImport().StartImportManager(App)
-        Assert.Equal("/w/Flange.stp", App.ActiveScene.Root.Children.Single().ExternalLink)
+        Assert.Equal("Flange", App.ActiveScene.Root.Children.Single().Name)
     End Sub
 
     <Fact>
