@@ -17,7 +17,7 @@ Partial Public Class dlgSettings
     Friend WithEvents ComboLanguage As System.Windows.Forms.ComboBox
     Friend WithEvents ToggleEnableDocEvents As System.Windows.Forms.CheckBox
 
-    Private Sub btnApply_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnApply1.Click
+    Private Sub btnApply_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnApply1.Click, btnApply.Click
         Try
             ' If this key is missing, OpenSubKey returns Nothing and the first unguarded SetValue
             ' throws. Values written before that point stay written, and the dialog stays open.
@@ -96,7 +96,7 @@ Partial Public Class dlgSettings
         End Try
     End Sub
 
-    Private Sub btnExport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnExport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExport.Click
         Dim FileName As String = SelectFileToExport()
         If FileName <> "" Then
             ExportFile(FileName)
@@ -104,14 +104,14 @@ Partial Public Class dlgSettings
 
     End Sub
 
-    Private Sub btnImport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnImport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnImport.Click
         Dim FileName As String = SelectFileToImport()
         If FileName <> "" Then
             ImportFile(FileName)
         End If
     End Sub
 
-    Private Sub btnDefault_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnDefault_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDefault.Click
         Try
             ' The machine-wide key is opened read-only and is the source of the defaults.
             Dim RegistryDefault As Microsoft.Win32.RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
@@ -137,7 +137,7 @@ Partial Public Class dlgSettings
         End Try
     End Sub
 
-    Private Sub TreeProducts_AfterSelect(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinTree.SelectEventArgs)
+    Private Sub TreeProducts_AfterSelect(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinTree.SelectEventArgs) Handles TreeProducts.AfterSelect
         btnBackupIC.Enabled = False
         btnRestoreIC.Enabled = False
         btnDefaultIC.Enabled = False
@@ -169,7 +169,7 @@ Partial Public Class dlgSettings
 
     End Sub
 
-    Private Sub btnBackupIC_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnBackupIC_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBackupIC.Click
         Dim PrefFolder As String = GetPrefsFolder()
         Dim SelectedNode As Infragistics.Win.UltraWinTree.UltraTreeNode = TreeProducts.SelectedNodes(0)
 
@@ -188,7 +188,7 @@ Partial Public Class dlgSettings
 
                 ' Backup layout: Roaming holds a copy of the node's Key folder, and Local holds
                 ' the local settings when they exist.
-                My.Computer.FileSystem.CopyDirectory(SelectedNode.Key, PrefFolder & "ICSettings\" & SelectedNode.Tag & "\Roaming", True)
+                My.Computer.FileSystem.CopyDirectory(SelectedNode.Key, PrefFolder & "\ICSettings\" & SelectedNode.Tag & "\Roaming", True)
                 ' salvo le imp. locali
                 Dim LocalSettingsFolder As String = Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData)
                 ' Children of the node whose Key is 4 keep their local settings under a different
@@ -197,12 +197,12 @@ Partial Public Class dlgSettings
                 If SelectedNode.Parent.Key = 4 Then
                     LocalSettingsFolder = LocalSettingsFolder + "\CAXA"
                     If My.Computer.FileSystem.DirectoryExists(LocalSettingsFolder & "\" & SelectedNode.Tag) Then
-                        My.Computer.FileSystem.CopyDirectory(LocalSettingsFolder & "\" & SelectedNode.Tag, PrefFolder & "ICSettings\" & SelectedNode.Tag & "\Local", True)
+                        My.Computer.FileSystem.CopyDirectory(LocalSettingsFolder & "\" & SelectedNode.Tag, PrefFolder & "\ICSettings\" & SelectedNode.Tag & "\Local", True)
                     End If
                 Else
                     LocalSettingsFolder = LocalSettingsFolder + "\IronCAD"
                     If My.Computer.FileSystem.DirectoryExists(LocalSettingsFolder & "\" & SelectedNode.Tag) Then
-                        My.Computer.FileSystem.CopyDirectory(LocalSettingsFolder & "\" & SelectedNode.Tag, PrefFolder & "ICSettings\" & SelectedNode.Tag & "\Local", True)
+                        My.Computer.FileSystem.CopyDirectory(LocalSettingsFolder & "\" & SelectedNode.Tag, PrefFolder & "\ICSettings\" & SelectedNode.Tag & "\Local", True)
                     End If
                 End If
 
@@ -231,7 +231,7 @@ Partial Public Class dlgSettings
         End Try
     End Sub
 
-    Private Sub btnExportIC_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnExportIC_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExportIC.Click
 
         Dim SelectedNode As Infragistics.Win.UltraWinTree.UltraTreeNode = TreeProducts.SelectedNodes(0)
         Try
@@ -309,7 +309,7 @@ Partial Public Class dlgSettings
         End Try
     End Sub
 
-    Private Sub btnImportIC_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnImportIC_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnImportIC.Click
         Dim SelectedNode As Infragistics.Win.UltraWinTree.UltraTreeNode = TreeProducts.SelectedNodes(0)
         Try
             If SelectedNode.Tag <> "" Then

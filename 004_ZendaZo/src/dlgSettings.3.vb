@@ -21,7 +21,7 @@ Partial Public Class dlgSettings
     '''</summary>
     '''<param name="sender">Button that rised the event</param>
     '''<param name="e">Event arguments</param>
-    Private Sub btnRestoreIC_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub btnRestoreIC_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnRestoreIC.Click
         Dim ZipPath As String = GetPrefsFolder()
 
         ' Here I use the selected nodes to make sure the next tests are effectively performed on 
@@ -36,9 +36,8 @@ Partial Public Class dlgSettings
                 ' Delete current settings content
                 DeleteFolder(oNode.Key)
                 ' The folder is emptied first so that files missing from the backup do not survive
-                ' the restore. The path is built as ZipPath & "ICSettings\", so GetPrefsFolder has
-                ' to return a path ending in a separator.
-                My.Computer.FileSystem.CopyDirectory(ZipPath & "ICSettings\" & oNode.Tag & "\Roaming", oNode.Key, True)
+                ' the restore.
+                My.Computer.FileSystem.CopyDirectory(ZipPath & "\ICSettings\" & oNode.Tag & "\Roaming", oNode.Key, True)
 
                 Dim strApp As String = Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData)
 
@@ -49,21 +48,21 @@ Partial Public Class dlgSettings
                     ' Restore Caxa settings from Preferences folder to Local
                     strApp &= "\CAXA"
                     ' First check if local IC settings per version exist
-                    If My.Computer.FileSystem.DirectoryExists(ZipPath & "ICSettings\" & oNode.Tag & "\Local") Then
+                    If My.Computer.FileSystem.DirectoryExists(ZipPath & "\ICSettings\" & oNode.Tag & "\Local") Then
                         ' Delete old local content
                         DeleteFolder(strApp & "\" & oNode.Tag)
                         ' Local settings are replaced only when the backup holds a Local folder.
                         ' Otherwise the current local settings are left as they are.
-                        My.Computer.FileSystem.CopyDirectory(ZipPath & "ICSettings\" & oNode.Tag & "\Local", strApp & "\" & oNode.Tag, True)
+                        My.Computer.FileSystem.CopyDirectory(ZipPath & "\ICSettings\" & oNode.Tag & "\Local", strApp & "\" & oNode.Tag, True)
                     End If
                 Else
                     ' Restore IC settings from Preferences folder to Local
                     strApp &= "\IronCAD"
                     ' First check if local IC settings per version exist
-                    If My.Computer.FileSystem.DirectoryExists(ZipPath & "ICSettings\" & oNode.Tag & "\Local") Then
+                    If My.Computer.FileSystem.DirectoryExists(ZipPath & "\ICSettings\" & oNode.Tag & "\Local") Then
                         ' Delete old local content
                         DeleteFolder(strApp & "\" & oNode.Tag)
-                        My.Computer.FileSystem.CopyDirectory(ZipPath & "ICSettings\" & oNode.Tag & "\Local", strApp & "\" & oNode.Tag, True)
+                        My.Computer.FileSystem.CopyDirectory(ZipPath & "\ICSettings\" & oNode.Tag & "\Local", strApp & "\" & oNode.Tag, True)
                     End If
                 End If
                 ' The settings folder has content again, so backing it up makes sense.
@@ -98,7 +97,7 @@ Partial Public Class dlgSettings
     '''</summary>
     '''<param name="sender">Button that rised the event</param>
     '''<param name="e">Event arguments</param>
-    Private Sub btnDefaultIC_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub btnDefaultIC_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnDefaultIC.Click
         ' Here I use the selected nodes to make sure the next tests are effectively performed 
         ' on the selected node (special case when the root product node is selected in tree!)
         Dim oNode As Infragistics.Win.UltraWinTree.UltraTreeNode = TreeProducts.SelectedNodes(0)

@@ -451,6 +451,8 @@ Partial Public Class dlgSettings
             kind = cSKeySource.GetValueKind(keyValue)                ' Get the datatype of source
             cSKeyDest.SetValue(keyValue, obj, kind)                  ' Copy to the destination key
         Next
+        ' Written through now: the dialog reopens the key under another spelling of its path.
+        cSKeyDest.Flush()
 
         ' Walk through the subkeys recursively
         For Each curSubKeyName In cSKeySource.GetSubKeyNames()
@@ -676,7 +678,7 @@ Partial Public Class dlgSettings
 
 #End Region 'Delete Folder
 
-    Private Sub btnResetSetting_Click(sender As Object, e As EventArgs)
+    Private Sub btnResetSetting_Click(sender As Object, e As EventArgs) Handles btnResetSetting.Click
         ' The settings are deleted only when the user confirms with OK.
         If MessageBox.Show(My.Resources.SN_DELETE_IRONPRO_SETTINGS.Replace("%s", m_strApplName), "ZendaZo", MessageBoxButtons.OKCancel, MessageBoxIcon.Question) = Windows.Forms.DialogResult.OK Then
             RemoveAppSettings()

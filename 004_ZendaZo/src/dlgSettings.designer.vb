@@ -791,5 +791,10 @@ Partial Class dlgSettings
         Me.ResumeLayout(False)
 
     End Sub
+    Friend WithEvents TabPage1, TabPage2, TabPage3 As System.Windows.Forms.TabPage
+    Friend WithEvents GroupBox1, GroupBox2, GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents btnApplication, btnCatalogs, btnLibrary, btnMaterial, btnNormative, btnTemplate, btnPreferences, btnArch As System.Windows.Forms.Button
+    Friend WithEvents btnApply, btnDefault, btnImport, btnExport, btnResetSetting, BtnSetExtensions As System.Windows.Forms.Button
+    Friend WithEvents Label1, Label2, Label3, Label4, Label5, Label6, Label7, Label8, Label9, Label10, Label11, Label12, Label13, Label14, Label15 As System.Windows.Forms.Label
 
 End Class

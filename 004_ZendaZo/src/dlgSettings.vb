@@ -147,19 +147,19 @@ Partial Public Class dlgSettings
     End Try
   End Sub
 
-  Private Sub ComboApplications_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+  Private Sub ComboApplications_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboApplications.SelectedIndexChanged
     Me.btnSetAssociation.Enabled = True
   End Sub
 
-  Private Sub btnApplication_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+  Private Sub btnApplication_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnApplication.Click
     SelectFolder(Me.txtApplication, My.Resources.SN_APPLICATION)
   End Sub
 
-  Private Sub btnCatalogs_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+  Private Sub btnCatalogs_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCatalogs.Click
     SelectFolder(Me.txtCatalogs, My.Resources.SN_CATALOGS)
   End Sub
 
-  Private Sub btnLibrary_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+  Private Sub btnLibrary_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLibrary.Click
     SelectFolder(Me.txtLibrary, My.Resources.SN_LIBRARY)
   End Sub
 
@@ -167,23 +167,23 @@ Partial Public Class dlgSettings
     SelectFolder(Me.txtUserLibrary, My.Resources.SN_LIBRARY)
   End Sub
 
-  Private Sub btnMaterial_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+  Private Sub btnMaterial_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnMaterial.Click
     SelectFolder(Me.txtMaterial, My.Resources.SN_MATERIAL)
   End Sub
 
-  Private Sub btnNormative_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+  Private Sub btnNormative_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNormative.Click
     SelectFolder(Me.txtNormative, My.Resources.SN_NORMATIVE)
   End Sub
 
-  Private Sub btnTemplate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+  Private Sub btnTemplate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTemplate.Click
     SelectFolder(Me.txtTemplate, My.Resources.SN_TEMPLATE)
   End Sub
 
-  Private Sub btnPreferences_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+  Private Sub btnPreferences_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnPreferences.Click
     SelectFolder(Me.txtPreferences, My.Resources.SN_PREFERENCES)
   End Sub
 
-  Private Sub btnArch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+  Private Sub btnArch_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnArch.Click
     SelectFolder(Me.txtArch, My.Resources.SN_PREFERENCES)
   End Sub
 
@@ -193,5 +193,34 @@ Partial Public Class dlgSettings
 
   Private Sub btnFileNumbering_Click(sender As Object, e As EventArgs) Handles btnFileNumbering.Click
     SelectFolder(Me.txtFileNumbering, My.Resources.SN_NUMBERING)
+  End Sub
+
+  Private Sub ComboSep_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboSep.SelectedIndexChanged
+    ' The labels between the three file-name combos show the chosen separator.
+    lblSep1.Text = CStr(ComboSep.SelectedItem)
+    lblSep2.Text = CStr(ComboSep.SelectedItem)
+  End Sub
+
+  ' The manual update: the data shipped in the application folder (DataFiles, AppData; the same
+  ' subfolders the add-in's start-up copies when they are missing) replaces the files in the
+  ' folders set on this tab.
+  Private Sub btnUpdateDataFiles_Click(sender As Object, e As EventArgs) Handles btnUpdateDataFiles.Click
+    UpdateFolders("DataFiles\", {"Library", "Materials", "Norme", "Arch"}, {txtLibrary.Text, txtMaterial.Text, txtNormative.Text & "\Norme", txtArch.Text})
+  End Sub
+
+  Private Sub btnUpdateAppData_Click(sender As Object, e As EventArgs) Handles btnUpdateAppData.Click
+    UpdateFolders("AppData\", {"Prefs", "Templates"}, {txtPreferences.Text, txtTemplate.Text})
+  End Sub
+
+  Private Sub UpdateFolders(ByVal strSource As String, ByVal strFolders As String(), ByVal strTargets As String())
+    Dim strAppData As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
+    Try
+      For i As Integer = 0 To strFolders.Length - 1
+        Dim strFrom As String = GetAppFolder() & "\" & strSource & strFolders(i)
+        If strTargets(i) <> "" AndAlso IO.Directory.Exists(strFrom) Then My.Computer.FileSystem.CopyDirectory(strFrom, strTargets(i).Replace("%APPDATA%", strAppData), True)
+      Next
+    Catch ex As Exception
+      MessageBox.Show(ex.Message, "ZendaZo", MessageBoxButtons.OK, MessageBoxIcon.Error)
+    End Try
   End Sub
 End Class
