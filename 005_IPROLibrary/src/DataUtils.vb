@@ -105,7 +105,7 @@ Friend Module DataUtils
   Public Function populateGridData(ByVal strFileData As String, ByVal cGrid As DataGridView, ByRef iUnit As ICAOCommon.UnitUtils.ICUnit) As Boolean
     Dim bRes As Boolean
     ' Default unit when the file has no "<UNIT>" row.
-    iUnit = UnitUtils.ICUnit.Milliliters
+    iUnit = UnitUtils.ICUnit.UNIT_MILLIMETERS
     With cGrid
       ' Two columns are used until a header row sets the real count.
       .ColumnCount = 2
@@ -147,11 +147,11 @@ Friend Module DataUtils
                     ' The comparison is case-sensitive after trimming; an unrecognized unit keeps
                     ' the value already set.
                     If strConversionFactor.Trim = "INCHES" Then
-                      iUnit = UnitUtils.ICUnit.Inches
+                      iUnit = UnitUtils.ICUnit.UNIT_INCHES
                     ElseIf strConversionFactor.Trim = "MILLIMETERS" Or strConversionFactor.Trim = "MM" Then
-                      iUnit = UnitUtils.ICUnit.Milliliters
+                      iUnit = UnitUtils.ICUnit.UNIT_MILLIMETERS
                     ElseIf strConversionFactor.Trim = "FEET" Then
-                      iUnit = UnitUtils.ICUnit.Feets
+                      iUnit = UnitUtils.ICUnit.UNIT_FEET
                     End If
                   Else
                     ' All "<" and ">" characters are removed from the row, not only the enclosing

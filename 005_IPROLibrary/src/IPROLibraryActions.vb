@@ -385,9 +385,9 @@ Public Class IPROLibraryActions
             licAddin = cIPROActiveLic.VerifyIronCADAddInLicense(cIZBaseApp)
 
             Select Case licAddin
-                Case IPROMain.IPROLic.LicenseAddinType.IRONPROXT_LICENSED
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     bIsAddinLicensed = True
-                Case IPROMain.IPROLic.LicenseAddinType.IRONCADXMP_LICENSED
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     bIsAddinLicensed = True
             End Select
         Else
@@ -424,9 +424,9 @@ Public Class IPROLibraryActions
             Dim bFoundSel As Boolean = False
 
             ' A single selected shape is rejected the same way as a selection without pipes.
-            If (page.SelectedItems(EyeSelectedItemsTypes.eyeSelectedItemsTypes_TopLevelShapes).Count > 1) Then
-                For i As Integer = 1 To page.SelectedItems(EyeSelectedItemsTypes.eyeSelectedItemsTypes_TopLevelShapes).Count
-                    o_tmpobj = page.SelectedItems(EyeSelectedItemsTypes.eyeSelectedItemsTypes_TopLevelShapes).item(i)
+            If (page.SelectedItems(EyeSelectedItemsTypes.triShape).Count > 1) Then
+                For i As Integer = 1 To page.SelectedItems(EyeSelectedItemsTypes.triShape).Count
+                    o_tmpobj = page.SelectedItems(EyeSelectedItemsTypes.triShape).item(i)
                     If (IsTubeElement(o_tmpobj)) Then
                         m_objShape = o_tmpobj
                         bFoundSel = True
@@ -441,7 +441,7 @@ Public Class IPROLibraryActions
 
                     dlgModify = New dlgModify()
 
-                    dlgModify.ActiveSelection = page.SelectedItems(EyeSelectedItemsTypes.eyeSelectedItemsTypes_FlatSelectedShapeComponents)
+                    dlgModify.ActiveSelection = page.SelectedItems(EyeSelectedItemsTypes.triTreeShape)
 
                     ' Loads the pipe's stored data and keys into this object before the dialog
                     ' reads them.
@@ -506,7 +506,7 @@ Public Class IPROLibraryActions
                 If strParam.StartsWith("sizebox") Then
 
                     strParam = strParam.Replace("sizebox\", "")
-                    objLink = objShape.Components(EyeShapeComponentTypes.eyeShapeComponent_Sizebox).Item(1)
+                    objLink = objShape.Components(EyeShapeComponentTypes.triSizeBox).Item(1)
                     dParValue = cParam.Parametervalue(lParID)
 
                     ' A negative number of decimals means no rounding. With 2, for example,
@@ -517,13 +517,13 @@ Public Class IPROLibraryActions
 
                     Select Case strParam
                         Case "height"
-                            objLink.Variable(EyeSizeboxComponentVariables.eyeSizeboxVariable_Height).Value = dParValue
+                            objLink.Variable(EyeSizeboxComponentVariables.triHeight).Value = dParValue
 
                         Case "width"
-                            objLink.Variable(EyeSizeboxComponentVariables.eyeSizeboxVariable_Width).Value = dParValue
+                            objLink.Variable(EyeSizeboxComponentVariables.triWidth).Value = dParValue
 
                         Case "length"
-                            objLink.Variable(EyeSizeboxComponentVariables.eyeSizeboxVariable_Length).Value = dParValue
+                            objLink.Variable(EyeSizeboxComponentVariables.triLength).Value = dParValue
                     End Select
                 End If
             Next
@@ -643,9 +643,9 @@ Public Class IPROLibraryActions
             licAddin = cIPROActiveLic.VerifyIronCADAddInLicense(cIZBaseApp)
 
             Select Case licAddin
-                Case IPROMain.IPROLic.LicenseAddinType.IRONPROXT_LICENSED
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     bIsAddinLicensed = True
-                Case IPROMain.IPROLic.LicenseAddinType.IRONCADXMP_LICENSED
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     bIsAddinLicensed = True
             End Select
         Else
@@ -764,9 +764,9 @@ Public Class IPROLibraryActions
             licAddin = cIPROActiveLic.VerifyIronCADAddInLicense(m_cIZBaseApp)
 
             Select Case licAddin
-                Case IPROMain.IPROLic.LicenseAddinType.IRONPROXT_LICENSED
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     bIsAddinLicensed = True
-                Case IPROMain.IPROLic.LicenseAddinType.IRONCADXMP_LICENSED
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     bIsAddinLicensed = True
             End Select
         Else
@@ -1008,9 +1008,9 @@ Public Class IPROLibraryActions
                                     ' replace it reads 12.5.
                                     cParamValue = Val(strValue.Replace(",", "."))
 
-                                    If (objParam.ParameterType(lParID) = eyeParameterTypes.eyeParameterMeasurement) Then
+                                    If (objParam.ParameterType(lParID) = eyeParameterTypes.triParameterTypeLength) Then
                                         Dim UnitUtl As New ICAOCommon.UnitUtils
-                                        cParamValue = UnitUtl.ConvertUnits(m_objShape.page, cParamValue, m_iUnit, ICAOCommon.UnitUtils.ICUnit.UNITS_MILLIMETERS)
+                                        cParamValue = UnitUtl.ConvertUnits(m_objShape.page, cParamValue, m_iUnit, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
                                     End If
                                     objParam.ParameterValue(lParID) = cParamValue
                                     ApplyParameterUsingGrid = True
@@ -1019,25 +1019,25 @@ Public Class IPROLibraryActions
                                     dParValue = Val(strValue.Replace(",", "."))
 
                                     Dim UnitUtl As New ICAOCommon.UnitUtils
-                                    dParValue = UnitUtl.ConvertUnits(m_objShape.Page, dParValue, m_iUnit, ICAOCommon.UnitUtils.ICUnit.UNITS_MILLIMETERS)
+                                    dParValue = UnitUtl.ConvertUnits(m_objShape.Page, dParValue, m_iUnit, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
 
                                     strParamName = objParam.ParameterExpression(lParID).ToString.Trim.ToLower()
                                     If strParamName.StartsWith("sizebox") Then
 
                                         strParamName = strParamName.Replace("sizebox\", "")
                                         Dim objSBLink As Object
-                                        objSBLink = m_objShape.Components(EyeShapeComponentTypes.eyeShapeComponent_Sizebox).Item(1)
+                                        objSBLink = m_objShape.Components(EyeShapeComponentTypes.triSizeBox).Item(1)
 
 
                                         Select Case strParamName
                                             Case "height"
-                                                objSBLink.Variable(EyeSizeboxComponentVariables.eyeSizeboxVariable_Height).Value = dParValue
+                                                objSBLink.Variable(EyeSizeboxComponentVariables.triHeight).Value = dParValue
 
                                             Case "width"
-                                                objSBLink.Variable(EyeSizeboxComponentVariables.eyeSizeboxVariable_Width).Value = dParValue
+                                                objSBLink.Variable(EyeSizeboxComponentVariables.triWidth).Value = dParValue
 
                                             Case "length"
-                                                objSBLink.Variable(EyeSizeboxComponentVariables.eyeSizeboxVariable_Length).Value = dParValue
+                                                objSBLink.Variable(EyeSizeboxComponentVariables.triLength).Value = dParValue
                                         End Select
                                     End If
                                 End If
@@ -1115,19 +1115,19 @@ Public Class IPROLibraryActions
             Next
 
             'SetMaterialInShape
-            If (m_objShape.type = EyeShapeTypes.eyeShape_Flat) Then
-                If (m_objShape.Components(EyeShapeComponentTypes.eyeShapeComponent_Shape).Count > 0) Then
+            If (m_objShape.type = EyeShapeTypes.triCompoundShape) Then
+                If (m_objShape.Components(EyeShapeComponentTypes.triHistory).Count > 0) Then
                     Dim objShapes As Object
-                    objShapes = m_objShape.Components(EyeShapeComponentTypes.eyeShapeComponent_Shape).Item(1).Shapes
+                    objShapes = m_objShape.Components(EyeShapeComponentTypes.triHistory).Item(1).Shapes
                     For nShapeIndex As Integer = 1 To objShapes.Count
                         Dim objMatHitShape As Object
                         objMatHitShape = objShapes.Item(nShapeIndex)
-                        If (objMatHitShape.type = EyeShapeTypes.eyeShape_Solid) Then
+                        If (objMatHitShape.type = EyeShapeTypes.triExtrudeShape) Then
                             If (IsIronPROPart(objMatHitShape)) Then
                                 'Assegno eventualmente material in GDi Shape
                                 setUnitOfMeasureInIronPROPart(objMatHitShape)
                                 Dim objSD As Object
-                                objSD = objMatHitShape.Components(EyeShapeComponentTypes.eyeShapeComponent_Display).Item(1).Shapes.item(1)
+                                objSD = objMatHitShape.Components(EyeShapeComponentTypes.triHistory).Item(1).Shapes.item(1)
                                 objSD.update()
                             End If
                         End If
@@ -1149,9 +1149,9 @@ Public Class IPROLibraryActions
         Dim objCustPropIP As Object
 
         'Set Drawing UM 
-        If (objPart.Components(EyeShapeComponentTypes.eyeShapeComponent_SpecificShape).Count > 0) Then
-            objCustPropIP = objPart.Components(EyeShapeComponentTypes.eyeShapeComponent_SpecificShape).Item(1)
-            objCustPropIP.Variable(EyeVariableComponentVariables.eyeVariableComponent_Integer, 50).Value = m_iUnit
+        If (objPart.Components(EyeShapeComponentTypes.triVariable).Count > 0) Then
+            objCustPropIP = objPart.Components(EyeShapeComponentTypes.triVariable).Item(1)
+            objCustPropIP.Variable(EyeVariableComponentVariables.triNumber, 50).Value = m_iUnit
         End If
     End Sub
 
@@ -1298,7 +1298,7 @@ Public Class IPROLibraryActions
             cIZCustomPropMgr = m_cIZElement(True)
             'Remove all Custom Before
             For i As Integer = 1 To cIZCustomPropMgr.Count
-                cIZCustomPropMgr.RemoveAt(1)
+                cIZCustomPropMgr.RemoveAt(0)
             Next
             ' Update custom data
             If (Not (m_tDCustoms Is Nothing)) Then
@@ -1383,13 +1383,13 @@ Public Class IPROLibraryActions
                 Dim objSBShape As Object
                 Dim objSB As Object
 
-                objGrp = m_objShape.Components(EyeShapeComponentTypes.eyeShapeComponent_Display)
+                objGrp = m_objShape.Components(EyeShapeComponentTypes.triHistory)
                 objShapeList = objGrp.Item(1).Shapes
                 objSBShape = objShapeList.Item(1)
-                objSB = objSBShape.Components(EyeShapeComponentTypes.eyeShapeComponent_Sizebox).Item(1)
-                Dim dh As Double = objSB.Variable(EyeSizeboxComponentVariables.eyeSizeboxVariable_Height).Value
-                Dim dl As Double = objSB.Variable(EyeSizeboxComponentVariables.eyeSizeboxVariable_Length).Value
-                Dim dw As Double = objSB.Variable(EyeSizeboxComponentVariables.eyeSizeboxVariable_Width).Value
+                objSB = objSBShape.Components(EyeShapeComponentTypes.triSizeBox).Item(1)
+                Dim dh As Double = objSB.Variable(EyeSizeboxComponentVariables.triHeight).Value
+                Dim dl As Double = objSB.Variable(EyeSizeboxComponentVariables.triLength).Value
+                Dim dw As Double = objSB.Variable(EyeSizeboxComponentVariables.triWidth).Value
 
                 ' A negative number of decimals falls back to 3.
                 If (m_iNumOfDecimals >= 0) Then
@@ -1440,29 +1440,29 @@ Public Class IPROLibraryActions
         ' Set shape information
         Dim objLink As Object
 
-        If (objShape.Components(EyeShapeComponentTypes.eyeShapeComponent_SpecificShape).Count = 0) Then
-            objLink = objShape.Components(EyeShapeComponentTypes.eyeShapeComponent_SpecificShape).Add()
+        If (objShape.Components(EyeShapeComponentTypes.triVariable).Count = 0) Then
+            objLink = objShape.Components(EyeShapeComponentTypes.triVariable).Add()
         Else
-            objLink = objShape.Components(EyeShapeComponentTypes.eyeShapeComponent_SpecificShape).Item(1)
+            objLink = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
         End If
 
 
         ' IsTubeElement requires this exact tag.
-        objLink.Variable(EyeVariableComponentVariables.eyeVariableComponent_String, 1).Value = "IPROLibrary"
-        objLink.Variable(EyeVariableComponentVariables.eyeVariableComponent_String, 3).Value = m_strNormaDir
-        objLink.Variable(EyeVariableComponentVariables.eyeVariableComponent_String, 4).Value = m_strPNSchema
-        objLink.Variable(EyeVariableComponentVariables.eyeVariableComponent_String, 5).Value = m_strDescrSchema
-        objLink.Variable(EyeVariableComponentVariables.eyeVariableComponent_Integer, 4).Value = m_iAutoPartNumber
-        objLink.Variable(EyeVariableComponentVariables.eyeVariableComponent_Integer, 5).Value = m_iIDType
-        objLink.Variable(EyeVariableComponentVariables.eyeVariableComponent_Integer, 7).Value = m_iNumOfDecimals
-        objLink.Variable(EyeVariableComponentVariables.eyeVariableComponent_String, 6).Value = m_strDescrType
-        objLink.Variable(EyeVariableComponentVariables.eyeVariableComponent_String, 14).Value = m_strMainKey
-        objLink.Variable(EyeVariableComponentVariables.eyeVariableComponent_String, 15).Value = m_strDataFile
-        objLink.Variable(EyeVariableComponentVariables.eyeVariableComponent_String, 16).Value = m_strMatCode
-        objLink.Variable(EyeVariableComponentVariables.eyeVariableComponent_String, 17).Value = m_strFileMaterial
-        objLink.Variable(EyeVariableComponentVariables.eyeVariableComponent_String, 18).Value = m_strSubKey1
-        objLink.Variable(EyeVariableComponentVariables.eyeVariableComponent_String, 19).Value = m_strSubKey2
-        objLink.Variable(EyeVariableComponentVariables.eyeVariableComponent_String, 20).Value = m_strSubKey3
+        objLink.Variable(EyeVariableComponentVariables.triName, 1).Value = "IPROLibrary"
+        objLink.Variable(EyeVariableComponentVariables.triName, 3).Value = m_strNormaDir
+        objLink.Variable(EyeVariableComponentVariables.triName, 4).Value = m_strPNSchema
+        objLink.Variable(EyeVariableComponentVariables.triName, 5).Value = m_strDescrSchema
+        objLink.Variable(EyeVariableComponentVariables.triNumber, 4).Value = m_iAutoPartNumber
+        objLink.Variable(EyeVariableComponentVariables.triNumber, 5).Value = m_iIDType
+        objLink.Variable(EyeVariableComponentVariables.triNumber, 7).Value = m_iNumOfDecimals
+        objLink.Variable(EyeVariableComponentVariables.triName, 6).Value = m_strDescrType
+        objLink.Variable(EyeVariableComponentVariables.triName, 14).Value = m_strMainKey
+        objLink.Variable(EyeVariableComponentVariables.triName, 15).Value = m_strDataFile
+        objLink.Variable(EyeVariableComponentVariables.triName, 16).Value = m_strMatCode
+        objLink.Variable(EyeVariableComponentVariables.triName, 17).Value = m_strFileMaterial
+        objLink.Variable(EyeVariableComponentVariables.triName, 18).Value = m_strSubKey1
+        objLink.Variable(EyeVariableComponentVariables.triName, 19).Value = m_strSubKey2
+        objLink.Variable(EyeVariableComponentVariables.triName, 20).Value = m_strSubKey3
 
     End Sub
 
@@ -1473,31 +1473,31 @@ Public Class IPROLibraryActions
         Dim retVal As Boolean = False
         Dim objLink As Object
 
-        If (objShape.Components(EyeShapeComponentTypes.eyeShapeComponent_SpecificShape).Count > 0) Then
-            objLink = objShape.Components(EyeShapeComponentTypes.eyeShapeComponent_SpecificShape).Item(1)
-            m_strNormaDir = objLink.Variable(EyeVariableComponentVariables.eyeVariableComponent_String, 3).Value
-            m_strPNSchema = objLink.Variable(EyeVariableComponentVariables.eyeVariableComponent_String, 4).Value
-            m_strDescrSchema = objLink.Variable(EyeVariableComponentVariables.eyeVariableComponent_String, 5).Value
+        If (objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0) Then
+            objLink = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
+            m_strNormaDir = objLink.Variable(EyeVariableComponentVariables.triName, 3).Value
+            m_strPNSchema = objLink.Variable(EyeVariableComponentVariables.triName, 4).Value
+            m_strDescrSchema = objLink.Variable(EyeVariableComponentVariables.triName, 5).Value
 
-            m_iAutoPartNumber = CInt(objLink.Variable(EyeVariableComponentVariables.eyeVariableComponent_Integer, 4).Value)
-            m_iIDType = CInt(objLink.Variable(EyeVariableComponentVariables.eyeVariableComponent_Integer, 5).Value)
-            m_strDescrType = objLink.Variable(EyeVariableComponentVariables.eyeVariableComponent_String, 6).Value
-            m_iNumOfDecimals = CInt(objLink.Variable(EyeVariableComponentVariables.eyeVariableComponent_Integer, 7).Value)
+            m_iAutoPartNumber = CInt(objLink.Variable(EyeVariableComponentVariables.triNumber, 4).Value)
+            m_iIDType = CInt(objLink.Variable(EyeVariableComponentVariables.triNumber, 5).Value)
+            m_strDescrType = objLink.Variable(EyeVariableComponentVariables.triName, 6).Value
+            m_iNumOfDecimals = CInt(objLink.Variable(EyeVariableComponentVariables.triNumber, 7).Value)
 
 
-            m_strMainKey = objLink.Variable(EyeVariableComponentVariables.eyeVariableComponent_String, 14).Value
-            m_strDataFile = objLink.Variable(EyeVariableComponentVariables.eyeVariableComponent_String, 15).Value
+            m_strMainKey = objLink.Variable(EyeVariableComponentVariables.triName, 14).Value
+            m_strDataFile = objLink.Variable(EyeVariableComponentVariables.triName, 15).Value
 
-            m_strMatCode = objLink.Variable(EyeVariableComponentVariables.eyeVariableComponent_String, 16).Value
-            m_strFileMaterial = objLink.Variable(EyeVariableComponentVariables.eyeVariableComponent_String, 17).Value
+            m_strMatCode = objLink.Variable(EyeVariableComponentVariables.triName, 16).Value
+            m_strFileMaterial = objLink.Variable(EyeVariableComponentVariables.triName, 17).Value
 
-            m_strSubKey1 = objLink.Variable(EyeVariableComponentVariables.eyeVariableComponent_String, 18).Value
-            m_strSubKey2 = objLink.Variable(EyeVariableComponentVariables.eyeVariableComponent_String, 19).Value
-            m_strSubKey3 = objLink.Variable(EyeVariableComponentVariables.eyeVariableComponent_String, 20).Value
+            m_strSubKey1 = objLink.Variable(EyeVariableComponentVariables.triName, 18).Value
+            m_strSubKey2 = objLink.Variable(EyeVariableComponentVariables.triName, 19).Value
+            m_strSubKey3 = objLink.Variable(EyeVariableComponentVariables.triName, 20).Value
 
             ' For parts tagged "IronPRO" the data file is cleared, so UpdateShapeParamsReadingData
             ' exits at once without a lookup.
-            If (objLink.Variable(EyeVariableComponentVariables.eyeVariableComponent_String, 0).Value = "IronPRO") Then
+            If (objLink.Variable(EyeVariableComponentVariables.triName, 0).Value = "IronPRO") Then
                 m_strDataFile = ""
             End If
 
@@ -1517,13 +1517,13 @@ Public Class IPROLibraryActions
         Dim objLink As Object
 
         ' Set Link informations
-        If (objShape.Components(EyeShapeComponentTypes.eyeShapeComponent_SpecificShape).Count = 0) Then
-            objLink = objShape.Components(EyeShapeComponentTypes.eyeShapeComponent_SpecificShape).Add()
+        If (objShape.Components(EyeShapeComponentTypes.triVariable).Count = 0) Then
+            objLink = objShape.Components(EyeShapeComponentTypes.triVariable).Add()
         Else
-            objLink = objShape.Components(EyeShapeComponentTypes.eyeShapeComponent_SpecificShape).Item(1)
+            objLink = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
         End If
 
-        objLink.Variable(EyeVariableComponentVariables.eyeVariableComponent_Integer, 7).Value = m_iNumOfDecimals
+        objLink.Variable(EyeVariableComponentVariables.triNumber, 7).Value = m_iNumOfDecimals
     End Sub
 
     ''' <summary>
@@ -1533,9 +1533,9 @@ Public Class IPROLibraryActions
         Dim strNormativa As String = ""
         Dim objLink As Object
 
-        If (objShape.Components(EyeShapeComponentTypes.eyeShapeComponent_SpecificShape).Count > 0) Then
-            objLink = objShape.Components(EyeShapeComponentTypes.eyeShapeComponent_SpecificShape).Item(1)
-            strNormativa = objLink.Variable(EyeVariableComponentVariables.eyeVariableComponent_String, 3).Value
+        If (objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0) Then
+            objLink = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
+            strNormativa = objLink.Variable(EyeVariableComponentVariables.triName, 3).Value
         End If
 
         Return strNormativa
@@ -1647,11 +1647,11 @@ Public Class IPROLibraryActions
     Private Function IsTubeElement(ByVal objShapePart As Object) As Boolean
         Dim retVal As Boolean = False
 
-        If (objShapePart.Components(EyeShapeComponentTypes.eyeShapeComponent_SpecificShape).Count > 0) Then
+        If (objShapePart.Components(EyeShapeComponentTypes.triVariable).Count > 0) Then
             Dim objLink As Object
-            objLink = objShapePart.Components(EyeShapeComponentTypes.eyeShapeComponent_SpecificShape).Item(1)
-            If objLink.Variable(EyeVariableComponentVariables.eyeVariableComponent_String, 1).Value = "IPROLibrary" Then
-                If objLink.Variable(EyeVariableComponentVariables.eyeVariableComponent_String, 2).Value = "Pipes\Pipes.ini" Then
+            objLink = objShapePart.Components(EyeShapeComponentTypes.triVariable).Item(1)
+            If objLink.Variable(EyeVariableComponentVariables.triName, 1).Value = "IPROLibrary" Then
+                If objLink.Variable(EyeVariableComponentVariables.triName, 2).Value = "Pipes\Pipes.ini" Then
                     retVal = True
                 Else
                 End If
@@ -1665,10 +1665,10 @@ Public Class IPROLibraryActions
 
     Private Function IsIronPROPart(ByVal objShapePart As Object) As Boolean
         Dim retVal As Boolean = False
-        If (objShapePart.Components(EyeShapeComponentTypes.eyeShapeComponent_SpecificShape).Count > 0) Then
+        If (objShapePart.Components(EyeShapeComponentTypes.triVariable).Count > 0) Then
             Dim objLink As Object
-            objLink = objShapePart.Components(EyeShapeComponentTypes.eyeShapeComponent_SpecificShape).Item(1)
-            If (objLink.Variable(EyeVariableComponentVariables.eyeVariableComponent_String, 0).Value = "IronPRO") Then
+            objLink = objShapePart.Components(EyeShapeComponentTypes.triVariable).Item(1)
+            If (objLink.Variable(EyeVariableComponentVariables.triName, 0).Value = "IronPRO") Then
                 retVal = True
             Else
             End If
@@ -1751,7 +1751,7 @@ Public Class IPROLibraryActions
                                 ' m_iUnit, so the shape value is converted before comparing. For
                                 ' example, with m_iUnit in inches a 25.4 mm parameter is compared
                                 ' as 1.
-                                dParamValue = UnitUtl.ConvertUnits(m_objShape.page, dParamValue, ICAOCommon.UnitUtils.ICUnit.UNITS_MILLIMETERS, m_iUnit)
+                                dParamValue = UnitUtl.ConvertUnits(m_objShape.page, dParamValue, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, m_iUnit)
                                 dOrgParamValue(nKeyFixedValuesCount) = dParamValue
                                 Debug.Print("PArametro = " & CStr(dOrgParamValue(nKeyFixedValuesCount)))
                                 ' Incremento contatore delle colonne da comparare
@@ -1784,7 +1784,7 @@ Public Class IPROLibraryActions
                                     Dim dParamValue As Double
                                     dParamValue = objParam.ParameterValue(lParID)
                                     Dim UnitUtl As New ICAOCommon.UnitUtils
-                                    dParamValue = UnitUtl.ConvertUnits(m_objShape.page, dParamValue, ICAOCommon.UnitUtils.ICUnit.UNITS_MILLIMETERS, m_iUnit)
+                                    dParamValue = UnitUtl.ConvertUnits(m_objShape.page, dParamValue, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, m_iUnit)
                                     dOrgParamValue(nKeyFixedValuesCount) = dParamValue
                                     Debug.Print("PArametro = " & CStr(dOrgParamValue(nKeyFixedValuesCount)))
 
@@ -1904,7 +1904,9 @@ Public Class IPROLibraryActions
     Private Sub populateGridparams(ByVal cGridData As DataGridView, ByRef cGridParam As DataGridView, ByVal cParamArray As ArrayList, ByVal iRowfound As Integer)
 
         With cGridParam
-            .Rows.Add(cGridData.Columns.Count - 1)
+            ' One row per column: the last one no longer relies on the grid's new-row placeholder,
+            ' which an undisplayed grid does not get under Mono.
+            .Rows.Add(cGridData.Columns.Count)
             Dim nRowCount As Integer
             'prima riga inserisco il PartNumber
             If (iRowfound >= 0) Then
@@ -1933,7 +1935,7 @@ Public Class IPROLibraryActions
                         GetParameterValue(cGridData.Columns(nColIndex).Name, cParamArray, cParamValue)
 
                         Dim UnitUtl As New ICAOCommon.UnitUtils
-                        cParamValue = UnitUtl.ConvertUnits(m_objShape.Page, cParamValue, ICAOCommon.UnitUtils.ICUnit.UNITS_MILLIMETERS, m_iUnit)
+                        cParamValue = UnitUtl.ConvertUnits(m_objShape.Page, cParamValue, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, m_iUnit)
 
                         ' Valuto se ho le parentesi quadre
                         If Not (cGridData.Rows(iRowfound).Cells(nColIndex).Value Is Nothing) Then
@@ -2083,9 +2085,9 @@ Public Class IPROLibraryActions
         dblMat4(2, 1) = mtx(9)
         dblMat4(2, 2) = mtx(10)
         dblMat4(2, 3) = mtx(11)
-        dblMat4(3, 0) = UnitsConv.ConvertUnits(Nothing, mtx(12), ICAOCommon.UnitUtils.ICUnit.UNITS_INCHES, ICAOCommon.UnitUtils.ICUnit.UNITS_MILLIMETERS)
-        dblMat4(3, 1) = UnitsConv.ConvertUnits(Nothing, mtx(13), ICAOCommon.UnitUtils.ICUnit.UNITS_INCHES, ICAOCommon.UnitUtils.ICUnit.UNITS_MILLIMETERS)
-        dblMat4(3, 2) = UnitsConv.ConvertUnits(Nothing, mtx(14), ICAOCommon.UnitUtils.ICUnit.UNITS_INCHES, ICAOCommon.UnitUtils.ICUnit.UNITS_MILLIMETERS)
+        dblMat4(3, 0) = UnitsConv.ConvertUnits(Nothing, mtx(12), ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
+        dblMat4(3, 1) = UnitsConv.ConvertUnits(Nothing, mtx(13), ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
+        dblMat4(3, 2) = UnitsConv.ConvertUnits(Nothing, mtx(14), ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
         dblMat4(3, 3) = mtx(15)
 
         dblIcMtx.SetMatrix(dblMat4)
@@ -2157,9 +2159,9 @@ Public Class IPROLibraryActions
         Dim ptFinalUnit As New ICVector4d
         Dim UnitUtl As New ICAOCommon.UnitUtils
 
-        nPX = UnitUtl.ConvertUnits(hook.application.activepage, nPX, ICAOCommon.UnitUtils.ICUnit.UNITS_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNITS_INCHES)
-        nPY = UnitUtl.ConvertUnits(hook.application.activepage, nPY, ICAOCommon.UnitUtils.ICUnit.UNITS_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNITS_INCHES)
-        nPZ = UnitUtl.ConvertUnits(hook.application.activepage, nPZ, ICAOCommon.UnitUtils.ICUnit.UNITS_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNITS_INCHES)
+        nPX = UnitUtl.ConvertUnits(hook.application.activepage, nPX, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES)
+        nPY = UnitUtl.ConvertUnits(hook.application.activepage, nPY, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES)
+        nPZ = UnitUtl.ConvertUnits(hook.application.activepage, nPZ, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES)
         ptFinalUnit.SetPosition(nPX, nPY, nPZ)
         Return ptFinalUnit
     End Function

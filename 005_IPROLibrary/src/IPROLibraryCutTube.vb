@@ -57,8 +57,14 @@ Public Class IPROLibraryCutTube
         End Try
 
 
-        If VerifyLicense() Then
+        If VerifyLicense() Then CutTubeAtDrop(pDragDropHook)
+    End Sub
 
+    ''' <summary>
+    ''' The cut behind the licence check: the library tube hit by the drop is replaced by two copies
+    ''' that meet at the picked point.
+    ''' </summary>
+    Private Sub CutTubeAtDrop(ByVal pDragDropHook As Object)
             m_cIZSelTubeElm = Nothing
             ' When the drop does not land on an element, nothing is changed.
             If Not pDragDropHook.HitElement Is Nothing Then
@@ -133,10 +139,10 @@ Public Class IPROLibraryCutTube
 
 
                     'set the length of the copy
-                    Dim objSizebox As Object = objTShapeTube1.instanceshape.Components(DordaTra.EyeShapeComponentTypes.eyeSizeboxComponent).Item(1)
+                    Dim objSizebox As Object = objTShapeTube1.instanceshape.Components(DordaTra.EyeShapeComponentTypes.triSizeBox).Item(1)
                     ' The Z length of the size box sets the tube length, because the tube runs
                     ' along local Z.
-                    objSizebox.Variable(DordaTra.EyeSizeboxComponentVariables.eyeSizeboxComponentZLength).Value = dist1
+                    objSizebox.Variable(DordaTra.EyeSizeboxComponentVariables.triHeight).Value = dist1
                     ' Applies the new length to the shape.
                     objTShapeTube1.instanceshape.update()
 
@@ -147,8 +153,8 @@ Public Class IPROLibraryCutTube
                     Dim dist2 As Double = Utils.CalcPointDistance(m_cPtEnd, cPtIntersection)
 
                     'set the length of the copy
-                    objSizebox = objTShapeTube2.instanceshape.Components(DordaTra.EyeShapeComponentTypes.eyeSizeboxComponent).Item(1)
-                    objSizebox.Variable(DordaTra.EyeSizeboxComponentVariables.eyeSizeboxComponentZLength).Value = dist2
+                    objSizebox = objTShapeTube2.instanceshape.Components(DordaTra.EyeShapeComponentTypes.triSizeBox).Item(1)
+                    objSizebox.Variable(DordaTra.EyeSizeboxComponentVariables.triHeight).Value = dist2
                     objTShapeTube2.instanceshape.update()
 
 
@@ -168,8 +174,6 @@ Public Class IPROLibraryCutTube
 
             End If
 
-
-        End If
 
     End Sub
     Private Sub SetShapeAttachExpression(ByVal cElms() As IZElement, ByVal objTShapeOld As Object, ByVal objTShapeNew As Object, _
@@ -278,12 +282,12 @@ Public Class IPROLibraryCutTube
         ' check to see if it has the right characteristic values to qualify as a tube
         Dim bRet As Boolean = False
         Dim val As Object
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eyeVariableComponent).Count > 0 Then
-            val = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeVariableComponent).Item(1)
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
+            val = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
             ' A shape counts as a tube only when its first variable component has both of these
             ' characteristic values.
-            If val.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableCharacteristicValue, 1).Value = "IPROLibrary" Then
-                If val.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableCharacteristicValue, 2).Value = "Pipes\Pipes.ini" Then
+            If val.Variable(DordaTra.EyeVariableComponentVariables.triName, 1).Value = "IPROLibrary" Then
+                If val.Variable(DordaTra.EyeVariableComponentVariables.triName, 2).Value = "Pipes\Pipes.ini" Then
                     bRet = True
                 End If
             End If
@@ -331,9 +335,9 @@ Public Class IPROLibraryCutTube
             ' Both the full and the evaluation add-in licence are accepted; any other result
             ' leaves bRet False.
             Select Case objLic.VerifyIronCADAddInLicense(m_cIZBase)
-                Case IPROMain.IPROLic.LicenseAddinType.LicIPROXT
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     bRet = True
-                Case IPROMain.IPROLic.LicenseAddinType.LicIPROXT_eval
+                Case IPROMain.IPROLic.LicenseAddinType.Trial
                     bRet = True
             End Select
         Else
@@ -474,13 +478,13 @@ Public Class IPROLibraryCutTube
                         ' A hit is kept when the ray direction and the hit-to-origin direction are
                         ' colinear in the same direction and less than 90 apart, or are exactly
                         ' colinear.
-                        If cPtInt1.GetColinearStatus(cPtPos1) = ICAOCommon.ICVector4d.ICColinearStatus.icColinearInSameDir Then
+                        If cPtInt1.GetColinearStatus(cPtPos1) = ICAOCommon.ICVector4d.ICColinearStatus.icColinearSameDirection Then
                             Dim dAngle As Double = cPtInt1.AngleBetween(cPtPos1)
                             If dAngle < 90 Then
                                 blnInOppositeDir = True
                             End If
                         End If
-                        If cPtInt1.GetColinearStatus(cPtPos1) = ICAOCommon.ICVector4d.ICColinearStatus.icColinearExact Then
+                        If cPtInt1.GetColinearStatus(cPtPos1) = ICAOCommon.ICVector4d.ICColinearStatus.icColinearSameDirection Then
                             blnInOppositeDir = True
                         End If
                         If blnInOppositeDir Then
@@ -540,15 +544,15 @@ Public Class IPROLibraryCutTube
         Dim objPositionAnchorComponent As Object
 
         ' Only the first position anchor component is read.
-        objPositionAnchorComponent = shape.Components(DordaTra.EyeShapeComponentTypes.eyePositionAnchorComponent).Item(1)
-        strX = objPositionAnchorComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentXVariable).expression
-        strY = objPositionAnchorComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentYVariable).expression
-        strZ = objPositionAnchorComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentZVariable).expression
+        objPositionAnchorComponent = shape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
+        strX = objPositionAnchorComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).expression
+        strY = objPositionAnchorComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).expression
+        strZ = objPositionAnchorComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).expression
 
-        strRX = objPositionAnchorComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentRXVariable).Expression
-        strRY = objPositionAnchorComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentRYVariable).Expression
-        strRZ = objPositionAnchorComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentRZVariable).Expression
-        strRAngle = objPositionAnchorComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentRAngleVariable).Expression
+        strRX = objPositionAnchorComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotX).Expression
+        strRY = objPositionAnchorComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotY).Expression
+        strRZ = objPositionAnchorComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotZ).Expression
+        strRAngle = objPositionAnchorComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotAngle).Expression
         ' An angle expression on its own does not count as an expression.
         If strX <> "" Or strY <> "" Or strZ <> "" Or strRX <> "" Or strRY <> "" Or strRZ <> "" Then
             blnExp = True
@@ -560,28 +564,28 @@ Public Class IPROLibraryCutTube
                                                 ByVal strRX As String, ByVal strRY As String, ByVal strRZ As String, ByVal strRAngle As String)
 
         Dim objPositionAnchorComponent As Object
-        objPositionAnchorComponent = shape.Components(DordaTra.EyeShapeComponentTypes.eyePositionAnchorComponent).Item(1)
+        objPositionAnchorComponent = shape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
         ' An empty argument leaves the existing expression unchanged.
         If strX <> "" Then
-            objPositionAnchorComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentXVariable).expression = strX
+            objPositionAnchorComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).expression = strX
         End If
         If strY <> "" Then
-            objPositionAnchorComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentYVariable).expression = strY
+            objPositionAnchorComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).expression = strY
         End If
         If strZ <> "" Then
-            objPositionAnchorComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentZVariable).expression = strZ
+            objPositionAnchorComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).expression = strZ
         End If
         If strRX <> "" Then
-            objPositionAnchorComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentRXVariable).Expression = strRX
+            objPositionAnchorComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotX).Expression = strRX
         End If
         If strRY <> "" Then
-            objPositionAnchorComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentRYVariable).Expression = strRY
+            objPositionAnchorComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotY).Expression = strRY
         End If
         If strRZ <> "" Then
-            objPositionAnchorComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentRZVariable).Expression = strRZ
+            objPositionAnchorComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotZ).Expression = strRZ
         End If
         If strRAngle <> "" Then
-            objPositionAnchorComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentRAngleVariable).Expression = strRAngle
+            objPositionAnchorComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotAngle).Expression = strRAngle
         End If
     End Sub
     ''' <summary>
@@ -611,9 +615,9 @@ Public Class IPROLibraryCutTube
 
         ' Only the translation row is converted to centimetres; the rotation terms have no unit
         ' and are copied as they are.
-        dblMmtx(3, 0) = unit.ConvertUnits(Nothing, mtx(12), ICAOCommon.UnitUtils.ICUnit.icDimLength, ICAOCommon.UnitUtils.ICUnit.ictocentimeters)
-        dblMmtx(3, 1) = unit.ConvertUnits(Nothing, mtx(13), ICAOCommon.UnitUtils.ICUnit.icDimLength, ICAOCommon.UnitUtils.ICUnit.ictocentimeters)
-        dblMmtx(3, 2) = unit.ConvertUnits(Nothing, mtx(14), ICAOCommon.UnitUtils.ICUnit.icDimLength, ICAOCommon.UnitUtils.ICUnit.ictocentimeters)
+        dblMmtx(3, 0) = unit.ConvertUnits(Nothing, mtx(12), ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+        dblMmtx(3, 1) = unit.ConvertUnits(Nothing, mtx(13), ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+        dblMmtx(3, 2) = unit.ConvertUnits(Nothing, mtx(14), ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
         dblMmtx(3, 3) = mtx(15)
 
         ICmtx.SetMatrix(dblMmtx)

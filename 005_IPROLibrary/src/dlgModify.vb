@@ -260,7 +260,7 @@ Public Class dlgModify
             PopulateGridParams()
 
             Dim zParamsArray As ArrayList = New ArrayList
-            Utils.GetParamsInShape(oIRShape, zParamsArray, True)
+            ParamUtils.GetParamsInShape(oIRShape, zParamsArray, True)
 
 
             ' The key and sub-keys are stored on the part before the grid is applied. Text is used
@@ -678,7 +678,7 @@ Public Class dlgModify
                         Dim dValue As Double = Val(m_cLibActions.SubKeyCode1.Replace(",", "."))
 
                         Dim zConv As ICAOCommon.UnitUtils = New ICAOCommon.UnitUtils
-                        dValue = zConv.ConvertUnits(m_cLibActions.Shape.page, dValue, ICAOCommon.UnitUtils.ICUnit.IC_UNIT_MM, m_cLibActions.UnitOfMeasure)
+                        dValue = zConv.ConvertUnits(m_cLibActions.Shape.page, dValue, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, m_cLibActions.UnitOfMeasure)
                         Dim intIndex = SynchCombo(ComboSubKey1, dValue)
                         If intIndex >= 0 Then
                             ComboSubKey1.SelectedIndex = intIndex
@@ -697,7 +697,7 @@ Public Class dlgModify
                         Dim dValue As Double = Val(m_cLibActions.SubKeyCode2.Replace(",", "."))
 
                         Dim zConv As ICAOCommon.UnitUtils = New ICAOCommon.UnitUtils
-                        dValue = zConv.ConvertUnits(m_cLibActions.Shape.page, dValue, ICAOCommon.UnitUtils.ICUnit.IC_UNIT_MM, m_cLibActions.UnitOfMeasure)
+                        dValue = zConv.ConvertUnits(m_cLibActions.Shape.page, dValue, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, m_cLibActions.UnitOfMeasure)
                         Dim intIndex = SynchCombo(ComboSubKey2, dValue)
                         If intIndex >= 0 Then
                             ComboSubKey2.SelectedIndex = intIndex
@@ -714,7 +714,7 @@ Public Class dlgModify
                         Dim dValue As Double = Val(m_cLibActions.SubKeyCode3.Replace(",", "."))
 
                         Dim zConv As ICAOCommon.UnitUtils = New ICAOCommon.UnitUtils
-                        dValue = zConv.ConvertUnits(m_cLibActions.Shape.page, dValue, ICAOCommon.UnitUtils.ICUnit.IC_UNIT_MM, m_cLibActions.UnitOfMeasure)
+                        dValue = zConv.ConvertUnits(m_cLibActions.Shape.page, dValue, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, m_cLibActions.UnitOfMeasure)
                         Dim intIndex = SynchCombo(ComboSubKey3, dValue)
                         If intIndex >= 0 Then
                             ComboSubKey3.SelectedIndex = intIndex
@@ -756,7 +756,7 @@ Public Class dlgModify
         Dim decPrec As Integer = ICOptions.General.DialogPrecision
 
         Dim objParamList As ArrayList = New ArrayList
-        If Utils.GetParamsInShape(objShape, objParamList, True) Then
+        If ParamUtils.GetParamsInShape(objShape, objParamList, True) Then
 
             Dim intCount As Integer = 0
             Dim intEmpCount As Integer = 0
@@ -797,7 +797,7 @@ Public Class dlgModify
         Dim decPrec As Integer = ICOptions.General.DialogPrecision
 
         Dim objParamList As ArrayList = New ArrayList
-        If Utils.GetParamsInShape(objShape, objParamList, True) Then
+        If ParamUtils.GetParamsInShape(objShape, objParamList, True) Then
             Dim intCount As Integer = 0
             Dim intEmpCount As Integer = 0
 
@@ -819,7 +819,7 @@ Public Class dlgModify
                         Next
 
                         If blReturn Then
-                            Dim zSamplePartUpdater As NorveNix.IPROActivePart = New NorveNix.IPROActivePart
+                            Dim zSamplePartUpdater As Object = CreateObject("NorveNix.IPROActivePart")
                             zSamplePartUpdater.UpdateParamsUsingKey(objShape)
                             Return blReturn
                         End If
@@ -838,9 +838,9 @@ Public Class dlgModify
     ''' </summary>
     Private Function IsIPROLibraryElement(ByVal objShape As Object) As Boolean
         IsIPROLibraryElement = False
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eyeVariableComponent).Count > 0 Then
-            Dim objComp As Object = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeVariableComponent).Item(1)
-            If objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVCVUserText, 1).Value = "IPROLibrary" Then
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
+            Dim objComp As Object = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
+            If objComp.Variable(DordaTra.EyeVariableComponentVariables.triName, 1).Value = "IPROLibrary" Then
                 IsIPROLibraryElement = True
             Else
             End If
@@ -855,10 +855,10 @@ Public Class dlgModify
     ''' </summary>
     Private Function IsIPROActivePart(ByVal objShape As Object) As Boolean
         IsIPROActivePart = False
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eyeAddOnComponent).count > 0 Then
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triAddOn).count > 0 Then
 
-            Dim objComp As Object = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeAddOnComponent).Item(1)
-            If objComp.Variable(DordaTra.EyeAddOnComponentVariables.eyeAOCVGlobalId).Value = CLASS_PROACTIVEPART_ID Then
+            Dim objComp As Object = objShape.Components(DordaTra.EyeShapeComponentTypes.triAddOn).Item(1)
+            If objComp.Variable(DordaTra.EyeAddOnComponentVariables.triClassID).Value = CLASS_PROACTIVEPART_ID Then
                 IsIPROActivePart = True
             Else
             End If

@@ -265,8 +265,8 @@ Public Class dlgSelectComponent
         If Not m_cLibActions Is Nothing Then
             Try
                 Dim doc = m_cLibActions.Shape.page
-                If doc.SelectedItems(DordaTra.EyeSelectedItemsTypes.eEyeSelProductObjects).Count > 0 Then
-                    Dim shape = doc.SelectedItems(DordaTra.EyeSelectedItemsTypes.eEyeSelProductObjects).Item(1)
+                If doc.SelectedItems(DordaTra.EyeSelectedItemsTypes.triShape).Count > 0 Then
+                    Dim shape = doc.SelectedItems(DordaTra.EyeSelectedItemsTypes.triShape).Item(1)
                     If shape IsNot m_cLibActions.Shape Then Utils.SelectShapeInScene(m_cLibActions.Shape)
                 Else
                     Utils.SelectShapeInScene(m_cLibActions.Shape)
@@ -324,7 +324,7 @@ Public Class dlgSelectComponent
                         '
                         '-- sinc
                         dValue = Val(m_cLibActions.SubKeyCode1.Replace(",", "."))
-                        dValue = (New UnitUtils).ConvertUnits(m_cLibActions.Shape.page, dValue, UnitUtils.ICUnit.eICAngle, m_cLibActions.UnitOfMeasure)
+                        dValue = (New UnitUtils).ConvertUnits(m_cLibActions.Shape.page, dValue, UnitUtils.ICUnit.UNIT_PAGEUNITS, m_cLibActions.UnitOfMeasure)
                         i = SynchCombo(ComboSubKey1, dValue)
                         If i >= 0 Then ComboSubKey1.SelectedIndex = i
                     End If
@@ -338,7 +338,7 @@ Public Class dlgSelectComponent
                     If ComboSubKey2.Items.Count > 0 Then
                         '-- sinc
                         dValue = Val(m_cLibActions.SubKeyCode2.Replace(",", "."))
-                        dValue = (New UnitUtils).ConvertUnits(m_cLibActions.Shape.page, dValue, UnitUtils.ICUnit.eICAngle, m_cLibActions.UnitOfMeasure)
+                        dValue = (New UnitUtils).ConvertUnits(m_cLibActions.Shape.page, dValue, UnitUtils.ICUnit.UNIT_PAGEUNITS, m_cLibActions.UnitOfMeasure)
                         i = SynchCombo(ComboSubKey2, dValue)
                         If i >= 0 Then ComboSubKey2.SelectedIndex = i
                     End If
@@ -352,7 +352,7 @@ Public Class dlgSelectComponent
                     If ComboSubKey3.Items.Count > 0 Then
                         '-- sinc
                         dValue = Val(m_cLibActions.SubKeyCode3.Replace(",", "."))
-                        dValue = (New UnitUtils).ConvertUnits(m_cLibActions.Shape.page, dValue, UnitUtils.ICUnit.eICAngle, m_cLibActions.UnitOfMeasure)
+                        dValue = (New UnitUtils).ConvertUnits(m_cLibActions.Shape.page, dValue, UnitUtils.ICUnit.UNIT_PAGEUNITS, m_cLibActions.UnitOfMeasure)
                         i = SynchCombo(ComboSubKey3, dValue)
                         If i >= 0 Then ComboSubKey3.SelectedIndex = i
                     End If
@@ -386,9 +386,9 @@ Public Class dlgSelectComponent
 
         '
         '-------------------------------------------------------------------
-        If m_cLibActions.UnitOfMeasure = UnitUtils.ICUnit.eICMillimetre Then
+        If m_cLibActions.UnitOfMeasure = UnitUtils.ICUnit.UNIT_MILLIMETERS Then
             lblUOM.Text = My.Resources.SN_UNITMM
-        ElseIf m_cLibActions.UnitOfMeasure = UnitUtils.ICUnit.eICInch Then
+        ElseIf m_cLibActions.UnitOfMeasure = UnitUtils.ICUnit.UNIT_INCHES Then
             lblUOM.Text = My.Resources.SN_UNITICHES
         End If
     End Sub
@@ -1289,7 +1289,7 @@ Public Class dlgSelectComponent
         Dim oParamsArray As New ArrayList
 
         '-- get params in shape
-        If Utils.GetParamsInShape(m_cLibActions.Shape, oParamsArray, True) Then
+        If ParamUtils.GetParamsInShape(m_cLibActions.Shape, oParamsArray, True) Then
             ' recupero parametri nella shape
             ' li confronto con i parametri nella tabella e li popolo con i valori nella shape
             idxInGrid = 0
@@ -1307,10 +1307,10 @@ Public Class dlgSelectComponent
                             ' leggo valore numerico parametro
                             oParamValue = oParam.Parametervalue(ParamIndexInShape)
                             ' valuto il tipo del parametro (linear, angular, mass...)
-                            If oParam.ParameterType(ParamIndexInShape) = DordaTra.EyeParameterTypes.eParameterDistance Then
+                            If oParam.ParameterType(ParamIndexInShape) = DordaTra.EyeParameterTypes.triParameterTypeLength Then
                                 'Se è una distanza(length) effettuo la conversione nell'unità di misura della pagina
                                 oUnit = New UnitUtils
-                                oParamValue = oUnit.ConvertUnits(m_cLibActions.Shape.page, oParam.Parametervalue(ParamIndexInShape), ICAOCommon.UnitUtils.ICUnit.eICAngle, m_cLibActions.UnitOfMeasure)
+                                oParamValue = oUnit.ConvertUnits(m_cLibActions.Shape.page, oParam.Parametervalue(ParamIndexInShape), ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS, m_cLibActions.UnitOfMeasure)
                             End If
                             GridParams.Rows(i).Cells(idxColumn + 1).Value = Math.Round(oParamValue, _DIALOG_PRECISION)
                             idxInGrid = idxInGrid + 1

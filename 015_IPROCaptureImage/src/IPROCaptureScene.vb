@@ -55,9 +55,9 @@ Public Class IPROCaptureScene
         If cLicense.IsIronCADAddinVersion Then
             cLicense.SilentMode = False
             Select Case cLicense.VerifyIronCADAddInLicense(m_cIZBase)
-                Case IPROLic.LicenseAddinType.IPROAddInShowExpiredDemoBadLicense
+                Case IPROLic.LicenseAddinType.Expired_License
                     bAllowToRun = True
-                Case IPROLic.LicenseAddinType.IPROAddInShowExpiredRentedBadLicense
+                Case IPROLic.LicenseAddinType.Expired_License
                     bAllowToRun = True
             End Select
         Else
@@ -105,9 +105,9 @@ Public Class IPROCaptureScene
         If cLicense.IsIronCADAddinVersion Then
             cLicense.SilentMode = False
             Select Case cLicense.VerifyIronCADAddInLicense(m_cIZBase)
-                Case IPROLic.LicenseAddinType.IPROAddInShowExpiredDemoBadLicense
+                Case IPROLic.LicenseAddinType.Expired_License
                     bAllowToRun = True
-                Case IPROLic.LicenseAddinType.IPROAddInShowExpiredRentedBadLicense
+                Case IPROLic.LicenseAddinType.Expired_License
                     bAllowToRun = True
             End Select
         Else
@@ -178,7 +178,7 @@ Public Class IPROCaptureScene
             Dim strFileName As String = System.IO.Path.GetRandomFileName()
             ' The temp name is the document file name followed by a random 8.3 name. For example,
             ' "Assy1.ics" becomes "Assy1.icsk3j2m0qa.p1z.jpg".
-            Dim strImageFile As String = strTempFolder & "\" & System.IO.Path.GetFileName(m_cIZBase.ActiveDoc.Name) & strFileName & ".jpg"
+            Dim strImageFile As String = strTempFolder & System.IO.Path.DirectorySeparatorChar & System.IO.Path.GetFileName(m_cIZBase.ActiveDoc.Name) & strFileName & ".jpg"
 
             If My.Computer.FileSystem.FileExists(strImageFile) = True Then
                 Try
@@ -248,7 +248,7 @@ Public Class IPROCaptureScene
 
             Dim strTempFolder As String = My.Computer.FileSystem.SpecialDirectories.Temp
             Dim strFileName As String = System.IO.Path.GetRandomFileName()
-            Dim strImageFile As String = strTempFolder & "\" & System.IO.Path.GetFileName(m_cIZBase.ActiveDoc.Name) & strFileName & ".jpg"
+            Dim strImageFile As String = strTempFolder & System.IO.Path.DirectorySeparatorChar & System.IO.Path.GetFileName(m_cIZBase.ActiveDoc.Name) & strFileName & ".jpg"
 
             If My.Computer.FileSystem.FileExists(strImageFile) = True Then
                 Try
@@ -561,9 +561,9 @@ Public Class IPROCaptureScene
                 End If
                 strTempFolder = System.IO.Path.GetRandomFileName()
                 ' The document's folder is used, or My Pictures when the name has none. A random
-                ' prefix goes before the file name, and only a lower-case ".ics" is replaced. For
+                ' prefix goes before the file name, and ".ics" (in any case) is replaced. For
                 ' example, "C:\Work\Assy1.ics" becomes "C:\Work\k3j2m0qa.p1zAssy1.jpg".
-                strFileName = strFolderName & "\" & strTempFolder & System.IO.Path.GetFileName(m_cIZBase.ActiveDoc.Name).Replace(".ics", ".jpg")
+                strFileName = strFolderName & System.IO.Path.DirectorySeparatorChar & strTempFolder & Replace(System.IO.Path.GetFileName(m_cIZBase.ActiveDoc.Name), ".ics", ".jpg", Compare:=CompareMethod.Text)
                 m_cPictureBox.Image.Save(strFileName)
 
                 System.Diagnostics.Process.Start(m_strPaintApp, """" & strFileName & """")
@@ -617,7 +617,7 @@ Public Class IPROCaptureScene
                 Dim dlg As New SaveFileDialog()
                 ' For example, "C:\Work\Assy1.ics" gives the name "C:\Work\Assy1" and the start
                 ' folder "C:\Work". An empty name lets the dialog restore its own folder.
-                Dim sFileName As String = m_cIZBase.ActiveDoc.Name.Replace(".ics", "")
+                Dim sFileName As String = Replace(m_cIZBase.ActiveDoc.Name, ".ics", "", Compare:=CompareMethod.Text)
 
                 dlg.FileName = sFileName
 
@@ -846,8 +846,8 @@ Public Class IPROCaptureScene
     ''' <summary>
     ''' Coordinates are in picture-box pixels. The displayed image is first rescaled to the
     ''' control's Width and Height. For example, with a 1600x1200 image in an 800x600 box, a crop of
-    ''' (100,100,200,150) covers image pixels (200,200,400,300). The result stays the size of the
-    ''' box, with the cropped region at the top left and transparent pixels elsewhere.
+    ''' (100,100,200,150) covers image pixels (200,200,400,300). The result is the size of the
+    ''' cropped region.
     ''' </summary>
     Public Function Crop(ByVal cropX As Integer, ByVal cropY As Integer, ByVal cropWidth As Integer, ByVal cropHeight As Integer) As Boolean
         Try
@@ -856,7 +856,7 @@ Public Class IPROCaptureScene
             ' Scaling the image to the control's size puts the crop rectangle in the same units as
             ' the on-screen selection.
             Dim source As New Bitmap(m_cPictureBox.Image, m_cPictureBox.Width, m_cPictureBox.Height)
-            Dim target As New Bitmap(m_cPictureBox.Width, m_cPictureBox.Height)
+            Dim target As New Bitmap(cropWidth, cropHeight)
 
             Dim g As Graphics = Graphics.FromImage(target)
 

@@ -420,6 +420,7 @@ Public Class dlgImageMgr
     '-------------------------------------------------------------------------------------------------
     Private Sub setEnableStateOfSelectionBtn()
         Me.btnExportSelected.Enabled = False
+        If m_cIZBaseApp.ActiveDoc.Type <> eZDocType.Z_SCENE Then Exit Sub
         Dim scene As IZSceneDoc = CType(m_cIZBaseApp.ActiveDoc, IZSceneDoc)
         Dim selMgr As IZSelectionMgr = scene.SelectionMgr
         If selMgr.SelectionsAvailable Then

@@ -336,9 +336,9 @@ Public Class AnTenuta
             Dim en As IPROMain.IPROLic.LicenseAddinType
             en = cIPROLicense.VerifyIronCADAddInLicense(cBApp)
             Select Case en
-                Case IPROLic.LicenseAddinType.ADDIN_IRC_PROGETTAZIONE
+                Case IPROLic.LicenseAddinType.Full
                     bLicensed = True
-                Case IPROLic.LicenseAddinType.ADDIN_IRC_DISEGNO
+                Case IPROLic.LicenseAddinType.Full
                     bLicensed = True
             End Select
         Else
@@ -397,7 +397,7 @@ Public Class AnTenuta
         Dim objCurrent As Object = cSUtils.GetShapeHistory(objParent)
 
         'Creates a part shape in the current level
-        m_objShapePart = objCurrent.Shapes(DordaTra.EyeShapeTypes.eyeShapeType_Parts).Add
+        m_objShapePart = objCurrent.Shapes(DordaTra.EyeShapeTypes.triCompoundShape).Add
 
         CreateInPart(m_objShapePart)
         cSUtils = Nothing
@@ -434,6 +434,8 @@ Public Class AnTenuta
                                          m_iUnit, _
                                          strValues) Then
         Else
+            ' The part-number data (<X>) of the row, as LoadData reads it.
+            m_strPNData = strValues(strValues.Length - 1).Trim
             'Carica gli attributi degli oggetti della geometria
             ' Esegue automaticamente la funzione di Creazione Componente
             Dim objSceneUtils As Object = New SceneUtils
@@ -634,14 +636,14 @@ Public Class AnTenuta
             ReDim m_tDCustoms(25)
         End If
         Dim CIZProp As IZCustomPropMgr
-        CIZProp = cIZElem.CustomPropertyMgr(True)
+        CIZProp = cIZElem.CustomPropMgr(True)
 
         Dim i As Integer
 
         ' The loop bound is read once at the start, and each pass removes the current first entry,
         ' so all existing properties are cleared.
         For i = 1 To CIZProp.Count
-            CIZProp.RemoveAt(1)
+            CIZProp.RemoveAt(0)
         Next
 
         CIZProp.AddCustomProp(My.Resources.CUSTOM_MEASURE, m_strCodice, True)
@@ -722,13 +724,13 @@ Public Class AnTenuta
 
 
         'Create Shape Composition 
-        If m_dblD1 < ConvertFromSceneUnitToMM(m_objShapePart.page, 30) Then
-            m_dblSm = ConvertToSceneUnit(m_objShapePart.page, 0.3, UnitUtils.ICUnit.mmUnit)
-        ElseIf m_dblD1 >= ConvertFromSceneUnitToMM(m_objShapePart.page, 30) And _
-            m_dblD1 <= ConvertFromSceneUnitToMM(m_objShapePart.page, 60) Then
-            m_dblSm = ConvertToSceneUnit(m_objShapePart.page, 0.4, UnitUtils.ICUnit.mmUnit)
+        If ConvertFromSceneUnitToMM(m_objShapePart.page, m_dblD1) < 30 Then
+            m_dblSm = ConvertToSceneUnit(m_objShapePart.page, 0.3, UnitUtils.ICUnit.UNIT_MILLIMETERS)
+        ElseIf ConvertFromSceneUnitToMM(m_objShapePart.page, m_dblD1) >= 30 And _
+            ConvertFromSceneUnitToMM(m_objShapePart.page, m_dblD1) <= 60 Then
+            m_dblSm = ConvertToSceneUnit(m_objShapePart.page, 0.4, UnitUtils.ICUnit.UNIT_MILLIMETERS)
         Else
-            m_dblSm = ConvertToSceneUnit(m_objShapePart.page, 0.5, UnitUtils.ICUnit.mmUnit)
+            m_dblSm = ConvertToSceneUnit(m_objShapePart.page, 0.5, UnitUtils.ICUnit.UNIT_MILLIMETERS)
         End If
 
         ' Only ring types 1, 2 and 3 build geometry. Any other type leaves the shape empty, but
@@ -798,7 +800,7 @@ Public Class AnTenuta
             m_bAddToBOM = cIZPart.IncludedInBOM
 
             Dim CIZProp As IZCustomPropMgr
-            CIZProp = cIZElem.CustomPropertyMgr(True)
+            CIZProp = cIZElem.CustomPropMgr(True)
 
             ' The table has 26 slots by default. With more than 25 properties it grows to Count +
             ' 6 slots; for example, 30 properties give 36.
@@ -837,63 +839,63 @@ Public Class AnTenuta
         Dim objComponent As Object
 
         ' Check For existing component
-        If objShape.Components(EyeShapeComponentTypes.eyeShapeComponent_UserData).Count = 0 Then
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count = 0 Then
             ' Add & Set Variables
-            objComponent = objShape.Components(EyeShapeComponentTypes.eyeShapeComponent_UserData).Add
+            objComponent = objShape.Components(EyeShapeComponentTypes.triVariable).Add
         Else
-            objComponent = objShape.Components(EyeShapeComponentTypes.eyeShapeComponent_UserData).Item(1)
+            objComponent = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
         End If
 
         ' Set Variables
-        objComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariable_Value, _
+        objComponent.Variable(DordaTra.EyeVariableComponentVariables.triName, _
                               IPROConstParts.DataVariables.eyeValDesSystem).Value = "IronPRO"
-        objComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariable_Value, _
+        objComponent.Variable(DordaTra.EyeVariableComponentVariables.triName, _
                               IPROConstParts.DataVariables.eyeValTypePart).Value = "ANTenuta"
-        objComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariable_Value, _
+        objComponent.Variable(DordaTra.EyeVariableComponentVariables.triName, _
                               IPROConstParts.DataVariables.eyeValDesPartCode).Value = m_strDesCode
         ' GetData accepts a part only when the type is "ANTenuta" and this count is 0. Both values
         ' must stay as written here.
-        objComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariable_Count, _
+        objComponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, _
                               IPROConstParts.DataVariables.eyeNumComponents).Value = 0
 
-        objComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariable_Count, _
+        objComponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, _
                       IPROConstParts.DataVariables.eyeEnumTypeComponent).Value = m_iHRingType
 
-        objComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariable_Count, _
+        objComponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, _
                               IPROConstParts.DataVariables.eyeEnumIDComp).Value = CDbl(m_lngCompID)
 
-        objComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariable_Count, _
+        objComponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, _
                               IPROConstParts.DataVariables.eyeEnumAutoPN).Value = m_iAutoPartNumber
 
-        objComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariable_Count, _
+        objComponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, _
                               IPROConstParts.DataVariables.eyeEnumIDNormative).Value = m_iIDNorma
-        objComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariable_Count, _
+        objComponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, _
                               IPROConstParts.DataVariables.eyeEnumDirection).Value = m_iDirection
-        objComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariable_Count, _
+        objComponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, _
                               IPROConstParts.DataVariables.eyeEnumOffset).Value = 0
 
-        objComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariable_Value, _
+        objComponent.Variable(DordaTra.EyeVariableComponentVariables.triName, _
                               IPROConstParts.DataVariables.eyeArrD1).value = m_dblD1.ToString().Replace(",", ".")
-        objComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariable_Value, _
+        objComponent.Variable(DordaTra.EyeVariableComponentVariables.triName, _
                                IPROConstParts.DataVariables.eyeArrD2).value = m_dblD2.ToString().Replace(",", ".")
-        objComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariable_Value, _
+        objComponent.Variable(DordaTra.EyeVariableComponentVariables.triName, _
                               IPROConstParts.DataVariables.eyeStrNormative).Value = m_strNorma
-        objComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariable_Value, _
+        objComponent.Variable(DordaTra.EyeVariableComponentVariables.triName, _
                               IPROConstParts.DataVariables.eyeStrCodMeasure).Value = m_strCodice
-        objComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariable_Value, _
+        objComponent.Variable(DordaTra.EyeVariableComponentVariables.triName, _
                               IPROConstParts.DataVariables.eyeStrDataFile).Value = m_strDataFile
-        objComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariable_Value, _
+        objComponent.Variable(DordaTra.EyeVariableComponentVariables.triName, _
                               IPROConstParts.DataVariables.eyeStrMaterialCode).Value = m_strMatCode
-        objComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariable_Value, _
+        objComponent.Variable(DordaTra.EyeVariableComponentVariables.triName, _
                               IPROConstParts.DataVariables.eyeStrFileMaterial).Value = m_strFileMaterial
-        objComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariable_Value, _
+        objComponent.Variable(DordaTra.EyeVariableComponentVariables.triName, _
                               IPROConstParts.DataVariables.eyeStrNormDescr).Value = m_strNormDescr
-        objComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariable_Count, _
+        objComponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, _
                                                           IPROConstParts.DataVariables.eyeValUsePrefix).Value = CInt(m_bUsePNPrefix)
-        objComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariable_Value, _
+        objComponent.Variable(DordaTra.EyeVariableComponentVariables.triName, _
                               IPROConstParts.DataVariables.eyeValPrefix).Value = m_strPNPrefix
 
-        objComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariable_Count, _
+        objComponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, _
                             IPROConstParts.DataVariables.eyeEnumUnit).Value = m_iUnit
 
     End Sub
@@ -905,55 +907,55 @@ Public Class AnTenuta
     Private Function GetData(ByVal objShape As Object) As Boolean
         Dim objComponent As Object
 
-        If objShape.Components(EyeShapeComponentTypes.eyeShapeComponent_UserData).Count > 0 Then
-            objComponent = objShape.Components(EyeShapeComponentTypes.eyeShapeComponent_UserData).Item(1)
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
+            objComponent = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
 
             ' Get Variables
-            If objComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariable_Value, _
+            If objComponent.Variable(DordaTra.EyeVariableComponentVariables.triName, _
                 IPROConstParts.DataVariables.eyeValTypePart).Value = "ANTenuta" And _
-            objComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariable_Count, _
+            objComponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, _
                IPROConstParts.DataVariables.eyeNumComponents).Value = 0 Then
                 ' Load Data
-                m_strDesCode = objComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariable_Value, _
+                m_strDesCode = objComponent.Variable(DordaTra.EyeVariableComponentVariables.triName, _
                                                IPROConstParts.DataVariables.eyeValDesPartCode).Value
-                m_iHRingType = objComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariable_Count, _
+                m_iHRingType = objComponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, _
                                                IPROConstParts.DataVariables.eyeEnumTypeComponent).Value
-                m_lngCompID = objComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariable_Count, _
+                m_lngCompID = objComponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, _
                                           IPROConstParts.DataVariables.eyeEnumIDComp).Value
-                m_iIDNorma = objComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariable_Count, _
+                m_iIDNorma = objComponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, _
                                             IPROConstParts.DataVariables.eyeEnumIDNormative).Value
-                m_iAutoPartNumber = objComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariable_Count, _
+                m_iAutoPartNumber = objComponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, _
                                             IPROConstParts.DataVariables.eyeEnumAutoPN).Value
-                m_iDirection = objComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariable_Count, _
+                m_iDirection = objComponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, _
                                            IPROConstParts.DataVariables.eyeEnumDirection).Value
 
 
-                m_dblD1 = Val(objComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariable_Value, _
+                m_dblD1 = Val(objComponent.Variable(DordaTra.EyeVariableComponentVariables.triName, _
                                                 IPROConstParts.DataVariables.eyeArrD1).value)
-                m_dblD2 = Val(objComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariable_Value, _
+                m_dblD2 = Val(objComponent.Variable(DordaTra.EyeVariableComponentVariables.triName, _
                                             IPROConstParts.DataVariables.eyeArrD2).value)
-                m_strNorma = objComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariable_Value, _
+                m_strNorma = objComponent.Variable(DordaTra.EyeVariableComponentVariables.triName, _
                                             IPROConstParts.DataVariables.eyeStrNormative).Value
-                m_strCodice = objComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariable_Value, _
+                m_strCodice = objComponent.Variable(DordaTra.EyeVariableComponentVariables.triName, _
                                           IPROConstParts.DataVariables.eyeStrCodMeasure).Value
-                m_strDataFile = objComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariable_Value, _
+                m_strDataFile = objComponent.Variable(DordaTra.EyeVariableComponentVariables.triName, _
                                            IPROConstParts.DataVariables.eyeStrDataFile).Value
-                m_strMatCode = objComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariable_Value, _
+                m_strMatCode = objComponent.Variable(DordaTra.EyeVariableComponentVariables.triName, _
                                           IPROConstParts.DataVariables.eyeStrMaterialCode).Value
-                m_strFileMaterial = objComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariable_Value, _
+                m_strFileMaterial = objComponent.Variable(DordaTra.EyeVariableComponentVariables.triName, _
                                          IPROConstParts.DataVariables.eyeStrFileMaterial).Value
-                m_strNormDescr = objComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariable_Value, _
+                m_strNormDescr = objComponent.Variable(DordaTra.EyeVariableComponentVariables.triName, _
                                         IPROConstParts.DataVariables.eyeStrNormDescr).Value
 
-                m_bUsePNPrefix = objComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariable_Count, _
+                m_bUsePNPrefix = objComponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, _
                                                           IPROConstParts.DataVariables.eyeValUsePrefix).Value
-                m_strPNPrefix = objComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariable_Value, _
+                m_strPNPrefix = objComponent.Variable(DordaTra.EyeVariableComponentVariables.triName, _
                                                 IPROConstParts.DataVariables.eyeValPrefix).Value
-                m_iUnit = objComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariable_Count, _
+                m_iUnit = objComponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, _
                                                 IPROConstParts.DataVariables.eyeEnumUnit).Value
 
                 ' Parts stored without a unit are treated as millimetres.
-                If m_iUnit = UnitUtils.ICUnit.Undefined Then m_iUnit = UnitUtils.ICUnit.mmUnit
+                If m_iUnit = UnitUtils.ICUnit.UNIT_UNDEFINED Then m_iUnit = UnitUtils.ICUnit.UNIT_MILLIMETERS
                 GetData = True
             End If
         End If
@@ -964,7 +966,7 @@ Public Class AnTenuta
     ''' </summary>
     Private Function GetCustomData(ByVal cIZElem As IZElement) As Boolean
         Dim CIZProp As IZCustomPropMgr
-        CIZProp = cIZElem.CustomPropertyMgr(True)
+        CIZProp = cIZElem.CustomPropMgr(True)
 
         m_tDCustoms = New tCustomData(CIZProp.Count) {}
 

@@ -103,9 +103,10 @@ Module DataUtils
                         strTmp = strTmp.Replace(Chr(9), "")
                         If strTmp.StartsWith("#") = False Then
                             ' Empty fields are removed before counting, so a row with a blank part
-                            ' number has only three fields and is skipped.
+                            ' number has only three fields and is skipped; a fifth field names the
+                            ' custom-property file that GetCustomDefined reads.
                             Dim values As String() = strTmp.Split(separators, StringSplitOptions.RemoveEmptyEntries)
-                            If values.Length = 4 Then
+                            If values.Length > 3 Then
                                 ' The file name is compared ignoring case, and Val of the fourth
                                 ' field must equal iIDComp. Only the first matching row is used.
                                 If values(0).Trim().ToUpper = strINIFile.ToUpper And Val(values(3)) = iIDComp Then
@@ -425,7 +426,7 @@ Module DataUtils
     End Function
     Public Function GetComponentData(strPathFile As String, strCode As String, ByRef iUnit As ICAOCommon.UnitUtils.ICUnit, ByRef strValues() As String) As Boolean
         ' Millimetres is the result when no <UNIT> line precedes the row or the file is missing.
-        iUnit = UnitUtils.ICUnit.icMillimeter
+        iUnit = UnitUtils.ICUnit.UNIT_MILLIMETERS
         If My.Computer.FileSystem.FileExists(strPathFile) = True Then
             Try
                 Dim objReader As New System.IO.StreamReader(strPathFile, System.Text.Encoding.Default)
@@ -452,11 +453,11 @@ Module DataUtils
                                 ' An unrecognised unit word leaves the unit set by an earlier
                                 ' line, or millimetres.
                                 If strTmpUnit.Trim() = "INCHES" Then
-                                    iUnit = UnitUtils.ICUnit.icInch
+                                    iUnit = UnitUtils.ICUnit.UNIT_INCHES
                                 ElseIf strTmpUnit.Trim() = "MILLIMETERS" Or strTmpUnit.Trim() = "MM" Then
-                                    iUnit = UnitUtils.ICUnit.icMillimeter
+                                    iUnit = UnitUtils.ICUnit.UNIT_MILLIMETERS
                                 ElseIf strTmpUnit.Trim() = "FEET" Then
-                                    iUnit = UnitUtils.ICUnit.icFoot
+                                    iUnit = UnitUtils.ICUnit.UNIT_FEET
                                 End If
                             End If
                         End If
@@ -470,7 +471,7 @@ Module DataUtils
     End Function
 
     Public Function GetUnitOfMeasure(strPathFile As String) As ICAOCommon.UnitUtils.ICUnit
-        Dim iUnit As UnitUtils.ICUnit = UnitUtils.ICUnit.icMillimeter
+        Dim iUnit As UnitUtils.ICUnit = UnitUtils.ICUnit.UNIT_MILLIMETERS
         If My.Computer.FileSystem.FileExists(strPathFile) = True Then
             Try
                 Dim objReader As New System.IO.StreamReader(strPathFile, System.Text.Encoding.Default)
@@ -486,11 +487,11 @@ Module DataUtils
                             If strTmp.StartsWith("<UNIT>") Then
                                 strTmpUnit = strTmp.Replace("<UNIT>", "")
                                 If strTmpUnit.Trim() = "INCHES" Then
-                                    iUnit = UnitUtils.ICUnit.icInch
+                                    iUnit = UnitUtils.ICUnit.UNIT_INCHES
                                 ElseIf strTmpUnit.Trim() = "MILLIMETERS" Or strTmpUnit.Trim() = "MM" Then
-                                    iUnit = UnitUtils.ICUnit.icMillimeter
+                                    iUnit = UnitUtils.ICUnit.UNIT_MILLIMETERS
                                 ElseIf strTmpUnit.Trim() = "FEET" Then
-                                    iUnit = UnitUtils.ICUnit.icFoot
+                                    iUnit = UnitUtils.ICUnit.UNIT_FEET
                                 End If
                                 Exit Do
                             End If

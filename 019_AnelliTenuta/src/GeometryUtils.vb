@@ -32,7 +32,7 @@ Module GeometryUtils
         objSolidComponent = parent.Components(23).Item(1)
 
         ' Recupera la shape (corpo)
-        objSolidShape = objSolidComponent.Shapes(EyeShapeTypes.EyeBox).Add
+        objSolidShape = objSolidComponent.Shapes(EyeShapeTypes.triTurnShape).Add
         InitializeSizebox(objSolidShape, dblDExt / 2, dblDExt / 2, dblSpess)
         ' Poisiziona il corpo
         SetShapePosition(objSolidShape, 0, 0, dblZ)
@@ -41,7 +41,7 @@ Module GeometryUtils
         objSolidShape.Name = "Body"
 
         ' restituise i componenti del corpo (corpo solido o profilo)
-        objSolidShapeProfileComponents = objSolidShape.Components(EyeShapeComponentTypes.eyeProfile).Item(1)
+        objSolidShapeProfileComponents = objSolidShape.Components(EyeShapeComponentTypes.triProfile).Item(1)
 
         ' restituisce il profilio del corpo
         objSolidShapeProfile = objSolidShapeProfileComponents.Profile
@@ -50,7 +50,7 @@ Module GeometryUtils
         SetShapePosition(objSolidShapeProfile, 0, 0, 0)
 
         ' creazione variabile
-        objFirstShapeVariable = objSolidShapeProfile.Components.Add(EyeShapeComponentTypes.eyeFirstVariable)
+        objFirstShapeVariable = objSolidShapeProfile.Components.Add(EyeShapeComponentTypes.triPath)
         'creo il profilo
         dblEspInc = (dblDExt - dblDInt) / 2 / 3
         ' All steps scale with the ring. For example, dblDInt=20, dblDExt=38 and dblSpess=9
@@ -95,10 +95,10 @@ Module GeometryUtils
         objFirstShapeVariable.AddLineTo(dblDExt / 2, dblSpess - dblSmusso)
 
         ' Recupera le shape (corpo) al primo livello del componente
-        objSolidShapes = objSolidShape.Components(EyeShapeComponentTypes.eyeVariable).Item(1)
+        objSolidShapes = objSolidShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
 
         ' Setta una variabile del profilo
-        objSolidShapes.Variable(EyeSolidComponentVariables.eyeProfileVariableDepth).value = EyeActivatedEditHandles.eyeEndPoint
+        objSolidShapes.Variable(EyeSolidComponentVariables.triActivatedEditHandles).value = EyeActivatedEditHandles.triHeightEditHandles
 
         objSolidShape.Update()
         objSolidShape.ResetSizeBox()
@@ -135,7 +135,7 @@ Module GeometryUtils
         objSolidComponent = parent.Components(23).Item(1)
 
         ' Recupera la shape (corpo)
-        objSolidShape = objSolidComponent.Shapes(EyeShapeTypes.EyeBox).Add
+        objSolidShape = objSolidComponent.Shapes(EyeShapeTypes.triTurnShape).Add
         InitializeSizebox(objSolidShape, dblDExt / 2, dblDExt / 2, dblSpess)
         ' Poisiziona il corpo
         SetShapePosition(objSolidShape, 0, 0, dblZ)
@@ -144,7 +144,7 @@ Module GeometryUtils
         objSolidShape.Name = "Body"
 
         ' restituise i componenti del corpo (corpo solido o profilo)
-        objSolidShapeProfileComponents = objSolidShape.Components(EyeShapeComponentTypes.eyeProfile).Item(1)
+        objSolidShapeProfileComponents = objSolidShape.Components(EyeShapeComponentTypes.triProfile).Item(1)
 
         ' restituisce il profilio del corpo
         objSolidShapeProfile = objSolidShapeProfileComponents.Profile
@@ -153,7 +153,7 @@ Module GeometryUtils
         SetShapePosition(objSolidShapeProfile, 0, 0, 0)
 
         ' creazione variabile
-        objFirstShapeVariable = objSolidShapeProfile.Components.Add(EyeShapeComponentTypes.eyeFirstVariable)
+        objFirstShapeVariable = objSolidShapeProfile.Components.Add(EyeShapeComponentTypes.triPath)
         'creo il profilo
         dblEspInc = (dblDExt - dblDInt) / 2 / 3
         dblRaccRaid = dblEspInc / 3
@@ -191,10 +191,10 @@ Module GeometryUtils
         objFirstShapeVariable.AddLineTo(dblDExt / 2, dblSpess - dblSmusso)
 
         ' Recupera le shape (corpo) al primo livello del componente
-        objSolidShapes = objSolidShape.Components(EyeShapeComponentTypes.eyeVariable).Item(1)
+        objSolidShapes = objSolidShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
 
         ' Setta una variabile del profilo
-        objSolidShapes.Variable(EyeSolidComponentVariables.eyeProfileVariableDepth).value = EyeActivatedEditHandles.eyeEndPoint
+        objSolidShapes.Variable(EyeSolidComponentVariables.triActivatedEditHandles).value = EyeActivatedEditHandles.triHeightEditHandles
 
         objSolidShape.Update()
         objSolidShape.ResetSizeBox()
@@ -233,7 +233,7 @@ Module GeometryUtils
         objSolidComponent = parent.Components(23).Item(1)
 
         ' Recupera la shape (corpo)
-        objSolidShape = objSolidComponent.Shapes(EyeShapeTypes.EyeBox).Add
+        objSolidShape = objSolidComponent.Shapes(EyeShapeTypes.triTurnShape).Add
         InitializeSizebox(objSolidShape, dblDExt / 2, dblDExt / 2, dblSpess)
         ' Poisiziona il corpo
         SetShapePosition(objSolidShape, 0, 0, dblZ)
@@ -242,7 +242,7 @@ Module GeometryUtils
         objSolidShape.Name = "Body"
 
         ' restituise i componenti del corpo (corpo solido o profilo)
-        objSolidShapeProfileComponents = objSolidShape.Components(EyeShapeComponentTypes.eyeProfile).Item(1)
+        objSolidShapeProfileComponents = objSolidShape.Components(EyeShapeComponentTypes.triProfile).Item(1)
 
         ' restituisce il profilio del corpo
         objSolidShapeProfile = objSolidShapeProfileComponents.Profile
@@ -251,7 +251,7 @@ Module GeometryUtils
         SetShapePosition(objSolidShapeProfile, 0, 0, 0)
 
         ' creazione variabile
-        objFirstShapeVariable = objSolidShapeProfile.Components.Add(EyeShapeComponentTypes.eyeFirstVariable)
+        objFirstShapeVariable = objSolidShapeProfile.Components.Add(EyeShapeComponentTypes.triPath)
         'creo il profilo
         dblEspInc = (dblDExt - dblDInt) / 2 / 4
         ' Example: dblDInt=20, dblDExt=36 and dblSpess=12 give dblEspInc=2, dblSmussoInt=2 and
@@ -290,10 +290,10 @@ Module GeometryUtils
         objFirstShapeVariable.AddLineTo(dblDExt / 2, dblSpess)
 
         ' Recupera le shape (corpo) al primo livello del componente
-        objSolidShapes = objSolidShape.Components(EyeShapeComponentTypes.eyeVariable).Item(1)
+        objSolidShapes = objSolidShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
 
         ' Setta una variabile del profilo
-        objSolidShapes.Variable(EyeSolidComponentVariables.eyeProfileVariableDepth).value = EyeActivatedEditHandles.eyeEndPoint
+        objSolidShapes.Variable(EyeSolidComponentVariables.triActivatedEditHandles).value = EyeActivatedEditHandles.triHeightEditHandles
 
         objSolidShape.Update()
         objSolidShape.ResetSizeBox()

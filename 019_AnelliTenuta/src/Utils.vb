@@ -195,15 +195,15 @@ Module Utils
     ''' </summary>
     Public Sub InitializeSizebox(shape As Object, lung As Double, Width As Double, alt As Double)
         Dim comp As Object
-        comp = shape.Components(EyeShapeComponentTypes.eySizeboxComponent).Item(1)
-        comp.Variable(EyeSizeboxComponentVariables.eySizeboxComponentLength).Value = lung
-        comp.Variable(EyeSizeboxComponentVariables.eySizeboxComponentWidth).Value = Width
-        comp.Variable(EyeSizeboxComponentVariables.eySizeboxComponentHeight).Value = alt
-        comp.Variable(EyeSizeboxComponentVariables.eySizeboxComponentCurveSubdivision).Value = 1
-        comp.Variable(EyeSizeboxComponentVariables.eySizeboxComponentVerticalSubdivision).Value = 1
-        comp.Variable(EyeSizeboxComponentVariables.eySizeboxComponentHorizontalSubdivision).Value = 1
-        comp.Variable(EyeSizeboxComponentVariables.eySizeboxComponentDisplay).Value = EyeSizeboxDisplayTypes.eySizeboxDisplayShaded
-        comp.Variable(EyeSizeboxComponentVariables.eySizeboxComponentLinkHandles).Value = EyeSizeboxLinkHandles.eySizeboxLinkHandleFirst
+        comp = shape.Components(EyeShapeComponentTypes.triSizeBox).Item(1)
+        comp.Variable(EyeSizeboxComponentVariables.triLength).Value = lung
+        comp.Variable(EyeSizeboxComponentVariables.triWidth).Value = Width
+        comp.Variable(EyeSizeboxComponentVariables.triHeight).Value = alt
+        comp.Variable(EyeSizeboxComponentVariables.triLengthFixedPt).Value = 1
+        comp.Variable(EyeSizeboxComponentVariables.triHeightFixedPt).Value = 1
+        comp.Variable(EyeSizeboxComponentVariables.triWidthFixedPt).Value = 1
+        comp.Variable(EyeSizeboxComponentVariables.triDisplayType).Value = EyeSizeboxDisplayTypes.triBoxOnly
+        comp.Variable(EyeSizeboxComponentVariables.triLinkHandles).Value = EyeSizeboxLinkHandles.triLinkLengthToWidth
     End Sub
 
     ''' <summary>
@@ -214,52 +214,52 @@ Module Utils
     Public Sub SetShapeAnchorRotation(shape As Object, RotX As Double, RotY As Double, RotZ As Double, RotAngle As Double)
         Dim comp As Object
 
-        comp = shape.Components(EyeShapeComponentTypes.eyeAnchorComponent).Item(1)
-        comp.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentRotateX).Value = RotX
-        comp.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentRotateY).Value = RotY
-        comp.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentRotateZ).Value = RotZ
-        comp.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentRotateAngle).Value = RotAngle
+        comp = shape.Components(EyeShapeComponentTypes.triAnchor).Item(1)
+        comp.Variable(EyePositionAndAnchorComponentVariables.triRotX).Value = RotX
+        comp.Variable(EyePositionAndAnchorComponentVariables.triRotY).Value = RotY
+        comp.Variable(EyePositionAndAnchorComponentVariables.triRotZ).Value = RotZ
+        comp.Variable(EyePositionAndAnchorComponentVariables.triRotAngle).Value = RotAngle
 
     End Sub
 
     Public Sub SetShapePosition(shape As Object, X As Double, y As Double, z As Double)
         Dim comp As Object
 
-        comp = shape.Components(EyeShapeComponentTypes.eyePositionAndAnchorComponent).Item(1)
-        comp.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentX).Value = X
-        comp.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentY).Value = y
-        comp.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentZ).Value = z
+        comp = shape.Components(EyeShapeComponentTypes.triPosition).Item(1)
+        comp.Variable(EyePositionAndAnchorComponentVariables.triX).Value = X
+        comp.Variable(EyePositionAndAnchorComponentVariables.triY).Value = y
+        comp.Variable(EyePositionAndAnchorComponentVariables.triZ).Value = z
 
     End Sub
 
     Public Sub GetShapePosition(shape As Object, ByRef X As Double, ByRef Y As Double, ByRef Z As Double)
         Dim comp As Object
 
-        comp = shape.Components(EyeShapeComponentTypes.eyePositionAndAnchorComponent).Item(1)
-        X = comp.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentX).Value
-        Y = comp.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentY).Value
-        Z = comp.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentZ).Value
+        comp = shape.Components(EyeShapeComponentTypes.triPosition).Item(1)
+        X = comp.Variable(EyePositionAndAnchorComponentVariables.triX).Value
+        Y = comp.Variable(EyePositionAndAnchorComponentVariables.triY).Value
+        Z = comp.Variable(EyePositionAndAnchorComponentVariables.triZ).Value
 
     End Sub
 
     Public Sub SetShapeAnchorPosition(shape As Object, X As Double, y As Double, z As Double)
 
         Dim comp As Object
-        comp = shape.Components(EyeShapeComponentTypes.eyeAnchorComponent).Item(1)
-        comp.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentX).Value = X
-        comp.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentY).Value = y
-        comp.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentZ).Value = z
+        comp = shape.Components(EyeShapeComponentTypes.triAnchor).Item(1)
+        comp.Variable(EyePositionAndAnchorComponentVariables.triX).Value = X
+        comp.Variable(EyePositionAndAnchorComponentVariables.triY).Value = y
+        comp.Variable(EyePositionAndAnchorComponentVariables.triZ).Value = z
 
     End Sub
 
     Public Sub SetShapeRotation(shape As Object, RotX As Double, RotY As Double, RotZ As Double, RotAngle As Double)
         Dim comp As Object
 
-        comp = shape.Components(EyeShapeComponentTypes.eyePositionAndAnchorComponent).Item(1)
-        comp.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentRotateX).Value = RotX
-        comp.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentRotateY).Value = RotY
-        comp.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentRotateZ).Value = RotZ
-        comp.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentRotateAngle).Value = RotAngle
+        comp = shape.Components(EyeShapeComponentTypes.triPosition).Item(1)
+        comp.Variable(EyePositionAndAnchorComponentVariables.triRotX).Value = RotX
+        comp.Variable(EyePositionAndAnchorComponentVariables.triRotY).Value = RotY
+        comp.Variable(EyePositionAndAnchorComponentVariables.triRotZ).Value = RotZ
+        comp.Variable(EyePositionAndAnchorComponentVariables.triRotAngle).Value = RotAngle
     End Sub
 
     ''' <summary>
@@ -269,14 +269,14 @@ Module Utils
         Dim dRet As Double
 
         Dim objUnit As New UnitUtils
-        dRet = objUnit.ConvertUnits(objPage, dblValue, UnitUtils.ICUnit.icScenePageUnit, UnitUtils.ICUnit.icCentimeters)
+        dRet = objUnit.ConvertUnits(objPage, dblValue, UnitUtils.ICUnit.UNIT_PAGEUNITS, UnitUtils.ICUnit.UNIT_CENTIMETERS)
 
         PageUnitsToCent = dRet
         objUnit = Nothing
     End Function
     Public Function InchesToPageUnits(objPage As Object, dblValue As Double) As Double
         Dim objUnit As New UnitUtils
-        InchesToPageUnits = objUnit.ConvertUnits(objPage, dblValue, UnitUtils.ICUnit.icInches, UnitUtils.ICUnit.icScenePageUnit)
+        InchesToPageUnits = objUnit.ConvertUnits(objPage, dblValue, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_PAGEUNITS)
     End Function
 
     ''' <summary>
@@ -286,30 +286,30 @@ Module Utils
     Public Sub SetShapeBehavior(objShape As Object, strClassID As String)
         Dim objMoveBehaviorComp As Object, objAddOnBehaviorComp As Object
 
-        If objShape.Components(EyeShapeComponentTypes.eyeBehaviorComponent).Count = 0 Then
-            objMoveBehaviorComp = objShape.Components(EyeShapeComponentTypes.eyeBehaviorComponent).Add
+        If objShape.Components(EyeShapeComponentTypes.triUIBehavior).Count = 0 Then
+            objMoveBehaviorComp = objShape.Components(EyeShapeComponentTypes.triUIBehavior).Add
         Else
-            objMoveBehaviorComp = objShape.Components(EyeShapeComponentTypes.eyeBehaviorComponent).Item(1)
+            objMoveBehaviorComp = objShape.Components(EyeShapeComponentTypes.triUIBehavior).Item(1)
         End If
 
         'active event
-        objMoveBehaviorComp.Variable(EyeBehaviorComponentVariables.eyeBehaviorEventType).Value = EyeEventActions.eyeEventDragDropped
+        objMoveBehaviorComp.Variable(EyeBehaviorComponentVariables.triDoubleClickEvent).Value = EyeEventActions.triExecuteAddOn
 
         'event action
-        objMoveBehaviorComp.Variable(EyeBehaviorComponentVariables.eyeBehaviorEventAction).Value = EyeEventActions.eyeEventDragDropped
+        objMoveBehaviorComp.Variable(EyeBehaviorComponentVariables.triUpdateEvent).Value = EyeEventActions.triExecuteAddOn
 
         'change behaviour action
-        objMoveBehaviorComp.Variable(EyeBehaviorComponentVariables.eyeBehaviorEventTarget).Value = EyeMoveBehaviorTypes.eyePositionShapeTarget
+        objMoveBehaviorComp.Variable(EyeBehaviorComponentVariables.triMoveControl).Value = EyeMoveBehaviorTypes.triMoveOnSurface
 
         'addon component
 
-        If objShape.Components(EyeShapeComponentTypes.eyeAddOnComponent).Count = 0 Then
-            objAddOnBehaviorComp = objShape.Components(EyeShapeComponentTypes.eyeAddOnComponent).Add
+        If objShape.Components(EyeShapeComponentTypes.triAddOn).Count = 0 Then
+            objAddOnBehaviorComp = objShape.Components(EyeShapeComponentTypes.triAddOn).Add
         Else
-            objAddOnBehaviorComp = objShape.Components(EyeShapeComponentTypes.eyeAddOnComponent).Item(1)
+            objAddOnBehaviorComp = objShape.Components(EyeShapeComponentTypes.triAddOn).Item(1)
         End If
 
-        objAddOnBehaviorComp.Variable(EyeAddOnComponentVariables.eyeAddOnComponentClassName).Value = strClassID
+        objAddOnBehaviorComp.Variable(EyeAddOnComponentVariables.triClassID).Value = strClassID
 
     End Sub
 
@@ -320,14 +320,14 @@ Module Utils
     Public Sub ResetShapeBehavior(objShape As Object)
         Dim objMoveBehaviorComp As Object, objAddOnBehaviorComp As Object
 
-        If objShape.Components(EyeShapeComponentTypes.eyeBehaviorComponent).count > 0 Then
-            objMoveBehaviorComp = objShape.Components(EyeShapeComponentTypes.eyeBehaviorComponent).Item(1)
-            objShape.Components(EyeShapeComponentTypes.eyeBehaviorComponent).remove(objMoveBehaviorComp)
+        If objShape.Components(EyeShapeComponentTypes.triUIBehavior).count > 0 Then
+            objMoveBehaviorComp = objShape.Components(EyeShapeComponentTypes.triUIBehavior).Item(1)
+            objShape.Components(EyeShapeComponentTypes.triUIBehavior).remove(objMoveBehaviorComp)
         End If
 
-        If objShape.Components(EyeShapeComponentTypes.eyeAddOnComponent).Count > 0 Then
-            objAddOnBehaviorComp = objShape.Components(EyeShapeComponentTypes.eyeAddOnComponent).Item(1)
-            objShape.Components(EyeShapeComponentTypes.eyeAddOnComponent).remove(objAddOnBehaviorComp)
+        If objShape.Components(EyeShapeComponentTypes.triAddOn).Count > 0 Then
+            objAddOnBehaviorComp = objShape.Components(EyeShapeComponentTypes.triAddOn).Item(1)
+            objShape.Components(EyeShapeComponentTypes.triAddOn).remove(objAddOnBehaviorComp)
         End If
     End Sub
 
@@ -357,7 +357,7 @@ Module Utils
             ' containers can only be its own tree shape.
             selMgr.RemoveAllFromSelection()
             selMgr.AddElementToSelection(cIZElem, True)  'add the specified element to selection
-            ObjSelectedItems = objPage.SelectedItems(EyeSelectedItemsTypes.eySelectedItemsContainer)
+            ObjSelectedItems = objPage.SelectedItems(EyeSelectedItemsTypes.triTreeShape)
             If ObjSelectedItems.Count > 0 Then
                 objTS = ObjSelectedItems.item(1)
             End If
@@ -394,7 +394,7 @@ Module Utils
         Dim lTSID As Long
 
         'Search in IronPRO App
-        objSelectedItems = objShape.application.activePage.SelectedItems(EyeSelectedItemsTypes.eySelectedItemsContainer)
+        objSelectedItems = objShape.application.activePage.SelectedItems(EyeSelectedItemsTypes.triTreeShape)
         objTS = XFormShapeToTreeShape(objShape.application.activePage.shape.ChildShapes, objShape)
         If Not objTS Is Nothing Then
             lTSID = objTS.tsid
@@ -451,7 +451,7 @@ Module Utils
                     If XFormShapeToTreeShape Is Nothing Then
                         ' Only assembly and product-scaling shapes are searched inside, so a shape
                         ' nested under any other type is not found.
-                        If pChildShapes.Item(lIndex).InstanceShape.Type = EyeShapeTypes.eyeAssemblyShape Or pChildShapes.Item(lIndex).InstanceShape.Type = EyeShapeTypes.eyeProductScalingShape Then    'only ASSEMBLY shape can contain list of child shapes
+                        If pChildShapes.Item(lIndex).InstanceShape.Type = EyeShapeTypes.triGroupShape Or pChildShapes.Item(lIndex).InstanceShape.Type = EyeShapeTypes.triCompoundShape Then    'only ASSEMBLY shape can contain list of child shapes
                             XFormShapeToTreeShape = XFormShapeToTreeShape(pChildShapes.Item(lIndex).ChildShapes, pShape)
                             If Not XFormShapeToTreeShape Is Nothing Then
                                 Exit Function
@@ -550,7 +550,7 @@ Module Utils
             Dim objSurfaceStffinish As Object
 
 
-            objInspectionSurfaceComponents = objShape.Components(EyeShapeComponentTypes.eySurfaceComponent) '' inspection surface components
+            objInspectionSurfaceComponents = objShape.Components(EyeShapeComponentTypes.triShapeFinish) '' inspection surface components
             If objInspectionSurfaceComponents.count = 0 Then
                 objInspectionSurfaceComponent = objInspectionSurfaceComponents.Add()
             Else
@@ -570,7 +570,7 @@ Module Utils
             Dim objInspectionSurfaceComponent As Object
             Dim objSurfaceStffinish As Object
 
-            objInspectionSurfaceComponents = objShape.Components(EyeShapeComponentTypes.eySurfaceComponent) ' inspection surface components
+            objInspectionSurfaceComponents = objShape.Components(EyeShapeComponentTypes.triShapeFinish) ' inspection surface components
 
             If objInspectionSurfaceComponents.count = 0 Then
                 objInspectionSurfaceComponent = objInspectionSurfaceComponents.Add()
@@ -591,12 +591,12 @@ Module Utils
     Public Function GetUniqueIDOfComponent(objShape As Object) As Long
         GetUniqueIDOfComponent = -1
 
-        If objShape.Components(EyeShapeComponentTypes.eyeCustomComponent).Count > 0 Then
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
             Dim uniqueIDComp As Object
-            uniqueIDComp = objShape.Components(EyeShapeComponentTypes.eyeCustomComponent).Item(1)
+            uniqueIDComp = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
 
-            If uniqueIDComp.Variable(EyeVariableComponentVariables.eyeVariableName, 1).Value = "ANTenuta" Then
-                GetUniqueIDOfComponent = uniqueIDComp.Variable(EyeVariableComponentVariables.eyeVariableValue, 2).Value
+            If uniqueIDComp.Variable(EyeVariableComponentVariables.triName, 1).Value = "ANTenuta" Then
+                GetUniqueIDOfComponent = uniqueIDComp.Variable(EyeVariableComponentVariables.triNumber, 2).Value
             Else
 
             End If
@@ -659,15 +659,15 @@ Module Utils
 
     Public Sub SetTriBallPosition(shape As Object, x As Double, Y As Double, z As Double)
         Dim behComponent As Object
-        If shape.Components(EyeShapeComponentTypes.eyeTriBallComponent).Count > 0 Then
-            behComponent = shape.Components(EyeShapeComponentTypes.eyeTriBallComponent).item(1)
+        If shape.Components(EyeShapeComponentTypes.triBall).Count > 0 Then
+            behComponent = shape.Components(EyeShapeComponentTypes.triBall).item(1)
         Else
-            behComponent = shape.Components(EyeShapeComponentTypes.eyeTriBallComponent).Add()
+            behComponent = shape.Components(EyeShapeComponentTypes.triBall).Add()
         End If
 
-        behComponent.Variable(EyeTriBallComponentVariables.eyeTriBallPositionX).value = x
-        behComponent.Variable(EyeTriBallComponentVariables.eyeTriBallPositionY).value = Y
-        behComponent.Variable(EyeTriBallComponentVariables.eyeTriBallPositionZ).value = z
+        behComponent.Variable(EyeTriBallComponentVariables.triBallX).value = x
+        behComponent.Variable(EyeTriBallComponentVariables.triBallY).value = Y
+        behComponent.Variable(EyeTriBallComponentVariables.triBallZ).value = z
 
     End Sub
 
@@ -722,7 +722,7 @@ Module Utils
         objTS = XFormShapeToTreeShape(objShape.application.activePage.shape.ChildShapes, objShape)
 
         If Not objTS Is Nothing Then
-            objShape.application.activePage.SelectItem(objTS, EyeSelectActionType.eySelectSet)
+            objShape.application.activePage.SelectItem(objTS, EyeSelectActionType.triSelectOnly)
             objShape.application.activePage.Update()
         End If
     End Sub
@@ -734,13 +734,13 @@ Module Utils
     Public Function isAnIronPROHolderRing(objShape As Object) As Boolean
         isAnIronPROHolderRing = False
 
-        If objShape.Type = EyeShapeTypes.eyeProductScalingShape Then
+        If objShape.Type = EyeShapeTypes.triCompoundShape Then
 
-            If objShape.Components(EyeShapeComponentTypes.eyeCustomComponent).Count > 0 Then
+            If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
                 Dim uniqueIDComp As Object
-                uniqueIDComp = objShape.Components(EyeShapeComponentTypes.eyeCustomComponent).Item(1)
+                uniqueIDComp = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
 
-                If uniqueIDComp.Variable(EyeVariableComponentVariables.eyeVariableName, 1).Value = "ANTenuta" Then
+                If uniqueIDComp.Variable(EyeVariableComponentVariables.triName, 1).Value = "ANTenuta" Then
                     isAnIronPROHolderRing = True
                 Else
 
@@ -757,7 +757,7 @@ Module Utils
     Public Function ConvertFromPageUnitToUnit(objPage As Object, value As Double, iUnit As UnitUtils.ICUnit) As Double
         Dim objUnit As New ICAOCommon.UnitUtils
 
-        ConvertFromPageUnitToUnit = objUnit.ConvertUnits(objPage, value, UnitUtils.ICUnit.icScenePageUnit, iUnit)
+        ConvertFromPageUnitToUnit = objUnit.ConvertUnits(objPage, value, UnitUtils.ICUnit.UNIT_PAGEUNITS, iUnit)
 
         objUnit = Nothing
 
@@ -766,7 +766,7 @@ Module Utils
     Public Function ConvertToSceneUnit(objPage As Object, value As Double, iUnit As UnitUtils.ICUnit) As Double
         Dim objUnit As New ICAOCommon.UnitUtils
 
-        ConvertToSceneUnit = objUnit.ConvertUnits(objPage, value, iUnit, UnitUtils.ICUnit.icScenePageUnit)
+        ConvertToSceneUnit = objUnit.ConvertUnits(objPage, value, iUnit, UnitUtils.ICUnit.UNIT_PAGEUNITS)
 
         objUnit = Nothing
 
@@ -775,7 +775,7 @@ Module Utils
     Public Function ConvertFromSceneUnitToMM(objPage As Object, value As Double) As Double
         Dim objUnit As New ICAOCommon.UnitUtils
 
-        ConvertFromSceneUnitToMM = objUnit.ConvertUnits(objPage, value, UnitUtils.ICUnit.icScenePageUnit, UnitUtils.ICUnit.icMillimeters)
+        ConvertFromSceneUnitToMM = objUnit.ConvertUnits(objPage, value, UnitUtils.ICUnit.UNIT_PAGEUNITS, UnitUtils.ICUnit.UNIT_MILLIMETERS)
 
         objUnit = Nothing
 

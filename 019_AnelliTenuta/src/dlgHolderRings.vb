@@ -275,9 +275,9 @@ Public Class dlgHolderRings
         ' Show Catalgo item selected
         If m_bOnEdit Then
             ' Check width another piston is selected during Edit
-            If objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.eyeSelObjects).Count > 0 Then
+            If objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.triShape).Count > 0 Then
                 ' COM selection collections are 1-based, so Item(1) is the first selected object.
-                objShape = objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.eyeSelObjects).Item(1)
+                objShape = objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.triShape).Item(1)
 
                 ' Reselect shape to edit
                 If objShape Is m_objShapePart Then Exit Sub
@@ -310,10 +310,10 @@ Public Class dlgHolderRings
         Else ' New Shape
             Try
                 ' Consistency check
-                If objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.eyeSelObjects).Count = 0 Then
+                If objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.triShape).Count = 0 Then
                     Call SelectShapeInScene(m_objShapePart)
                 Else
-                    If objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.eyeSelObjects).Item(1) IsNot m_objShapePart Then
+                    If objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.triShape).Item(1) IsNot m_objShapePart Then
                         Call SelectShapeInScene(m_objShapePart)
                     End If
                 End If
@@ -572,7 +572,13 @@ Public Class dlgHolderRings
 
 
     Private Sub GridCustomData_CellEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles GridCustom.CellEnter
-
+        ' The two combos edit the entered row: titles its name cell, values its value cell.
+        ComboCustomTitles.Tag = Nothing : ComboCustomValues.Tag = Nothing
+        ComboCustomTitles.Text = CStr(GridCustom.Rows(e.RowIndex).Cells(0).Value)
+        Call populateComboItems(ComboCustomTitles.Text, ComboCustomValues)
+        ComboCustomValues.Text = CStr(GridCustom.Rows(e.RowIndex).Cells(1).Value)
+        ComboCustomTitles.Tag = GridCustom.Rows(e.RowIndex).Cells(0)
+        ComboCustomValues.Tag = GridCustom.Rows(e.RowIndex).Cells(1)
     End Sub
     ' ************** TRI CUBE ************** '
     Private Sub btnTriBall_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnTriBall.Click
@@ -666,7 +672,7 @@ ErrorHandler:
 
         ' Check the path
         If Not strLibraryRootDir.EndsWith("\") Then strLibraryRootDir = strLibraryRootDir & "\"
-        If strKey.StartsWith("\") Then strKey.Substring(1)
+        If strKey.StartsWith("\") Then strKey = strKey.Substring(1)
 
         ' Struttura dati della normativa
         objNormativeData = ComboNormative.SelectedItem
@@ -706,7 +712,7 @@ ErrorHandler:
 
         ' Check the path
         If Not strLibraryRootDir.EndsWith("\") Then strLibraryRootDir = strLibraryRootDir & "\"
-        If strKey.StartsWith("\") Then strKey.Substring(1)
+        If strKey.StartsWith("\") Then strKey = strKey.Substring(1)
 
         ' Struttura dati della normativa
         objNormativeData = ComboNormative.SelectedItem
@@ -744,7 +750,7 @@ ErrorHandler:
 
         ' Check the path
         If Not strLibraryRootDir.EndsWith("\") Then strLibraryRootDir = strLibraryRootDir & "\"
-        If strKey.StartsWith("\") Then strKey.Substring(1)
+        If strKey.StartsWith("\") Then strKey = strKey.Substring(1)
 
         ' Struttura dati della normativa
         objNormativeData = ComboNormative.SelectedItem
@@ -787,7 +793,7 @@ ErrorHandler:
 
         ' Check the path
         If Not strLibraryRootDir.EndsWith("\") Then strLibraryRootDir = strLibraryRootDir & "\"
-        If strKey.StartsWith("\") Then strKey.Substring(1)
+        If strKey.StartsWith("\") Then strKey = strKey.Substring(1)
 
         ' Struttura dati della normativa
         objNormativeData = ComboNormative.SelectedItem
@@ -802,7 +808,7 @@ ErrorHandler:
         dlgOffset = Math.Round(ConvertFromPageUnitToUnit(m_cPlacement.Page, m_cPlacement.EdgeDiameter, unitPagina), 3)
 
         ' Search the diameter
-        strDiamShaft = DataUtils.FindShaftDiameter(objFilePath, dlgOffset, bMode)
+        strDiamShaft = DataUtils.FindShaftDiameter(objFilePath, dlgOffset, Not bMode)
         If strDiamShaft <> "" Then
             Dim iSel As Integer
             ' The returned text must equal a combo entry exactly. Otherwise the search counts as

@@ -25,18 +25,18 @@ Module GeometryUtils
 
         Dim ssc As Object
         Dim sss, ss, scr As Object
-        ssc = parent.Components(IRC.EyeShapeComponentTypes.EyeComponentSubShapesComponent).Item(1)
-        sss = ssc.Shapes(IRC.EyeShapeTypes.EyeSubShape).Add()
+        ssc = parent.Components(IRC.EyeShapeComponentTypes.triHistory).Item(1)
+        sss = ssc.Shapes(IRC.EyeShapeTypes.triTurnShape).Add()
         Call Utils.InitializeSizebox(sss, dblDExt / 2, dblDExt / 2, dblDiamToro)
 
         Call Utils.SetShapePosition(sss, 0, 0, dblHoleZ)
         Call Utils.SetShapeAnchorPosition(sss, 0, 0, 0)
         sss.Name = "Body"
 
-        scr = sss.Components(IRC.EyeShapeComponentTypes.EyeComponentSections).Item(1)
+        scr = sss.Components(IRC.EyeShapeComponentTypes.triProfile).Item(1)
         ss = scr.Profile
         Call Utils.SetShapePosition(ss, 0, 0, 0)
-        ssc = ss.Components(IRC.EyeShapeComponentTypes.EyeComponentSegments).Add()
+        ssc = ss.Components(IRC.EyeShapeComponentTypes.triPath).Add()
 
         ' Radius midway between the inner and outer radii, e.g. DExt 40 and DInt 30 give 15 + 2.5
         ' = 17.5.
@@ -46,8 +46,8 @@ Module GeometryUtils
         ssc.SetStartPoint(dblX, 0)
         ssc.AddEllipse(0, 0, dblDiamToro / 2)
 
-        scr = sss.Components(IRC.EyeShapeComponentTypes.EyeComponentFeatures).Item(1)
-        scr.Variable(IRC.EyeSolidComponentVariables.EyeSolidComponentDiameter).value = CType(0, IRC.EyeActivatedEditHandles)
+        scr = sss.Components(IRC.EyeShapeComponentTypes.triSweep).Item(1)
+        scr.Variable(IRC.EyeSolidComponentVariables.triActivatedEditHandles).value = CType(0, IRC.EyeActivatedEditHandles)
 
         Call sss.Update()
 
@@ -69,18 +69,18 @@ Module GeometryUtils
 
         Dim ssc As Object
         Dim sss, ss, scr As Object
-        ssc = parent.Components(IRC.EyeShapeComponentTypes.EyeComponentSubShapesComponent).Item(1)
-        sss = ssc.Shapes(IRC.EyeShapeTypes.EyeSubShape).Add()
+        ssc = parent.Components(IRC.EyeShapeComponentTypes.triHistory).Item(1)
+        sss = ssc.Shapes(IRC.EyeShapeTypes.triTurnShape).Add()
         Call Utils.InitializeSizebox(sss, dblDExt / 2, dblDExt / 2, dblDiamToro)
 
         Call Utils.SetShapePosition(sss, 0, 0, dblHoleZ)
         Call Utils.SetShapeAnchorPosition(sss, 0, 0, 0)
         sss.Name = "Body"
 
-        scr = sss.Components(IRC.EyeShapeComponentTypes.EyeComponentSections).Item(1)
+        scr = sss.Components(IRC.EyeShapeComponentTypes.triProfile).Item(1)
         ss = scr.Profile
         Call Utils.SetShapePosition(ss, 0, 0, 0)
-        ssc = ss.Components(IRC.EyeShapeComponentTypes.EyeComponentSegments).Add()
+        ssc = ss.Components(IRC.EyeShapeComponentTypes.triPath).Add()
 
         Dim dblX As Double = (dblDInt / 2 + ((dblDExt - dblDInt) / 4))
         dblDiam = (dblDExt - dblDInt) / 2 * 0.8
@@ -88,8 +88,8 @@ Module GeometryUtils
         ssc.SetStartPoint(dblX, 0)
         ssc.AddEllipse(0, 0, dblDiamToro / 2)
 
-        scr = sss.Components(IRC.EyeShapeComponentTypes.EyeComponentFeatures).Item(1)
-        scr.Variable(IRC.EyeSolidComponentVariables.EyeSolidComponentDiameter).value = CType(0, IRC.EyeActivatedEditHandles)
+        scr = sss.Components(IRC.EyeShapeComponentTypes.triSweep).Item(1)
+        scr.Variable(IRC.EyeSolidComponentVariables.triActivatedEditHandles).value = CType(0, IRC.EyeActivatedEditHandles)
 
         Call sss.Update()
 
@@ -111,27 +111,27 @@ Module GeometryUtils
         objHole.Name = "HORing" + Str(dblDiam)
 
         Dim objFeature As Object
-        objFeature = objHole.Components(IRC.EyeShapeComponentTypes.EyeComponentSections).Item(1)
+        objFeature = objHole.Components(IRC.EyeShapeComponentTypes.triProfile).Item(1)
         Dim objSection As Object
         objSection = objFeature.Profile
 
 
-        If objSection.Components(IRC.EyeShapeComponentTypes.EyeComponentSegments).Count > 0 Then
+        If objSection.Components(IRC.EyeShapeComponentTypes.triPath).Count > 0 Then
             Dim i As Integer
 
             ' Count is read once and Item(1) is removed each pass, because removal shifts the
             ' indexes and removing Item(i) would skip segments.
-            For i = 1 To objSection.Components(IRC.EyeShapeComponentTypes.EyeComponentSegments).Count
+            For i = 1 To objSection.Components(IRC.EyeShapeComponentTypes.triPath).Count
                 Dim objSegment As Object
-                objSegment = objSection.Components(IRC.EyeShapeComponentTypes.EyeComponentSegments).Item(1)
-                objSection.Components(IRC.EyeShapeComponentTypes.EyeComponentSegments).Remove(objSegment)
+                objSegment = objSection.Components(IRC.EyeShapeComponentTypes.triPath).Item(1)
+                objSection.Components(IRC.EyeShapeComponentTypes.triPath).Remove(objSegment)
             Next
         End If
 
         If iDirection = 1 Then dblHoleZ = 0 Else dblHoleZ = -dblAlt
         Call Utils.SetShapePosition(objSection, 0, 0, dblHoleZ)
 
-        Dim objSegmentShaft As Object = objSection.Components(IRC.EyeShapeComponentTypes.EyeComponentSegments).Add()
+        Dim objSegmentShaft As Object = objSection.Components(IRC.EyeShapeComponentTypes.triPath).Add()
 
         ' The profile ends back at its start point to close the rectangle, e.g. diameter 20, depth
         ' 2 and width 3 span radius 10 to 8 and Z 0 to 3.
@@ -143,9 +143,9 @@ Module GeometryUtils
         objSegmentShaft.AddLineTo(dblDiam / 2, dblLarg)
 
         Dim objHoleFeature As Object
-        objHoleFeature = objHole.Components(IRC.EyeShapeComponentTypes.EyeComponentFeatures).Item(1)
-        objHoleFeature.Variable(IRC.EyeSolidComponentVariables.EyeSolidComponentDiameter).value = CType(0, IRC.EyeActivatedEditHandles)
-        objHoleFeature.Variable(CType(1, IRC.EyeSolidComponentVariables)) = CType(1, IRC.EyeShapeOperationTypes)
+        objHoleFeature = objHole.Components(IRC.EyeShapeComponentTypes.triSweep).Item(1)
+        objHoleFeature.Variable(IRC.EyeSolidComponentVariables.triActivatedEditHandles).value = CType(0, IRC.EyeActivatedEditHandles)
+        objHoleFeature.Variable(CType(1, IRC.EyeSolidComponentVariables)).Value = CType(1, IRC.EyeShapeOperationTypes)
         Call objHole.Update()
 
         Call objHole.ResetSizeBox()
@@ -164,25 +164,25 @@ Module GeometryUtils
         objHole.Name = "HORing" + Str(dblDiam)
 
         Dim objFeature As Object
-        objFeature = objHole.Components(IRC.EyeShapeComponentTypes.EyeComponentSections).Item(1)
+        objFeature = objHole.Components(IRC.EyeShapeComponentTypes.triProfile).Item(1)
         Dim objSection As Object
         objSection = objFeature.Profile
 
 
-        If objSection.Components(IRC.EyeShapeComponentTypes.EyeComponentSegments).Count > 0 Then
+        If objSection.Components(IRC.EyeShapeComponentTypes.triPath).Count > 0 Then
             Dim i As Integer
 
-            For i = 1 To objSection.Components(IRC.EyeShapeComponentTypes.EyeComponentSegments).Count
+            For i = 1 To objSection.Components(IRC.EyeShapeComponentTypes.triPath).Count
                 Dim objSegment As Object
-                objSegment = objSection.Components(IRC.EyeShapeComponentTypes.EyeComponentSegments).Item(1)
-                objSection.Components(IRC.EyeShapeComponentTypes.EyeComponentSegments).Remove(objSegment)
+                objSegment = objSection.Components(IRC.EyeShapeComponentTypes.triPath).Item(1)
+                objSection.Components(IRC.EyeShapeComponentTypes.triPath).Remove(objSegment)
             Next
         End If
 
         If iDirection = 1 Then dblHoleZ = 0 Else dblHoleZ = -dblAlt
         Call Utils.SetShapePosition(objSection, 0, 0, dblHoleZ)
 
-        Dim objSegmentShaft As Object = objSection.Components(IRC.EyeShapeComponentTypes.EyeComponentSegments).Add()
+        Dim objSegmentShaft As Object = objSection.Components(IRC.EyeShapeComponentTypes.triPath).Add()
 
         ' With diameter 20 and depth 2, the rectangle spans radius 10 to 12.
         objSegmentShaft.SetStartPoint(dblDiam / 2, dblLarg)
@@ -193,9 +193,9 @@ Module GeometryUtils
         objSegmentShaft.AddLineTo(dblDiam / 2, dblLarg)
 
         Dim objHoleFeature As Object
-        objHoleFeature = objHole.Components(IRC.EyeShapeComponentTypes.EyeComponentFeatures).Item(1)
-        objHoleFeature.Variable(IRC.EyeSolidComponentVariables.EyeSolidComponentDiameter).value = CType(0, IRC.EyeActivatedEditHandles)
-        objHoleFeature.Variable(CType(1, IRC.EyeSolidComponentVariables)) = CType(1, IRC.EyeShapeOperationTypes)
+        objHoleFeature = objHole.Components(IRC.EyeShapeComponentTypes.triSweep).Item(1)
+        objHoleFeature.Variable(IRC.EyeSolidComponentVariables.triActivatedEditHandles).value = CType(0, IRC.EyeActivatedEditHandles)
+        objHoleFeature.Variable(CType(1, IRC.EyeSolidComponentVariables)).Value = CType(1, IRC.EyeShapeOperationTypes)
         Call objHole.Update()
 
         Call objHole.ResetSizeBox()

@@ -98,9 +98,9 @@ Module HoleUtils
         iZMathPoint = izMathUtility.CreateMathPoint(results)
         ' The origin is converted from page units to meters. The direction is a unit vector and
         ' needs no conversion.
-        iZMathPoint.X = ConvertFromPageUnitToUnit(objShapeSeeger.page, dx, ICAOCommon.UnitUtils.ICUnit.Meter)
-        iZMathPoint.Y = ConvertFromPageUnitToUnit(objShapeSeeger.page, dy, ICAOCommon.UnitUtils.ICUnit.Meter)
-        iZMathPoint.Z = ConvertFromPageUnitToUnit(objShapeSeeger.page, dz, ICAOCommon.UnitUtils.ICUnit.Meter)
+        iZMathPoint.X = ConvertFromPageUnitToUnit(objShapeSeeger.page, dx, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
+        iZMathPoint.Y = ConvertFromPageUnitToUnit(objShapeSeeger.page, dy, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
+        iZMathPoint.Z = ConvertFromPageUnitToUnit(objShapeSeeger.page, dz, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
 
         izMathVector = izMathUtility.CreateMathVector(results)
         izMathVector.X = icGrooveAxis.X
@@ -198,27 +198,27 @@ Module HoleUtils
             ' Shape collections here are indexed from 1.
             For nLoopSearch = 1 To pChildShapes.Count
 
-                If (pChildShapes.Item(nLoopSearch).InstanceShape.Type = DordaTra.EyeShapeTypes.eyeSTBlock) Then
+                If (pChildShapes.Item(nLoopSearch).InstanceShape.Type = DordaTra.EyeShapeTypes.triCompoundShape) Then
 
                     getCollectionOfHolesUsingID(pChildShapes.Item(nLoopSearch).ChildShapes, lID, objHoleCollection)
 
-                ElseIf (pChildShapes.Item(nLoopSearch).InstanceShape.Type = DordaTra.EyeShapeTypes.eyeSTAssembly) Then
+                ElseIf (pChildShapes.Item(nLoopSearch).InstanceShape.Type = DordaTra.EyeShapeTypes.triGroupShape) Then
 
                     getCollectionOfHolesUsingID(pChildShapes.Item(nLoopSearch).ChildShapes, lID, objHoleCollection)
 
                 ElseIf (pChildShapes.Item(nLoopSearch).InstanceShape.Type > 0) Then
 
-                    If (pChildShapes.Item(nLoopSearch).InstanceShape.Components(DordaTra.EyeShapeComponentTypes.eyeCTParameterSet).Count > 0) Then
+                    If (pChildShapes.Item(nLoopSearch).InstanceShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0) Then
 
                         ' Only the first parameter set of a shape is examined.
-                        objInstanceParam = pChildShapes.Item(nLoopSearch).InstanceShape.Components(DordaTra.EyeShapeComponentTypes.eyeCTParameterSet).Item(1)
+                        objInstanceParam = pChildShapes.Item(nLoopSearch).InstanceShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
 
-                        If (objInstanceParam.Variable(DordaTra.EyeVariableComponentVariables.eyeVCVName, 0).value = "IronPRO" _
-                        And objInstanceParam.Variable(DordaTra.EyeVariableComponentVariables.eyeVCVName, 1).value = "HORing") Then
+                        If (objInstanceParam.Variable(DordaTra.EyeVariableComponentVariables.triName, 0).value = "IronPRO" _
+                        And objInstanceParam.Variable(DordaTra.EyeVariableComponentVariables.triName, 1).value = "HORing") Then
 
                             ' The text value is compared with the Long ID through late-bound
                             ' conversion.
-                            If (objInstanceParam.Variable(DordaTra.EyeVariableComponentVariables.eyeVCVText, 2).value = lID) Then
+                            If (objInstanceParam.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 2).value = lID) Then
                                 objHoleCollection.Add(pChildShapes.Item(nLoopSearch).InstanceShape)
                             End If
 

@@ -353,8 +353,8 @@ Imports ICAOCommon
         If objIPROLIC.IsIronCADAddinVersion Then
             objIPROLIC.SilentMode = False
             Select Case objIPROLIC.VerifyIronCADAddInLicense(cIZApp)
-                Case IPROMain.IPROLic.LicenseAddinType.LICENSE_ADDIN_CURRENTSERIAL, _
-                    IPROMain.IPROLic.LicenseAddinType.LICENSE_ADDIN_NOLOCK
+                Case IPROMain.IPROLic.LicenseAddinType.Full, _
+                    IPROMain.IPROLic.LicenseAddinType.Full
                     bIsLicensed = True
             End Select
         Else
@@ -389,7 +389,7 @@ Imports ICAOCommon
         ' The host main window is passed as the owner of the modeless dialog.
         lWinHwnd = objICApp.hwnd
         ' setup its pointer
-        Dim mainWindow As New Win32HWNDWrapper(New IntPtr(lWinHwnd)) 'pass the main IC window
+        Dim mainWindow As New IPROMain.Win32HWNDWrapper(New IntPtr(lWinHwnd)) 'pass the main IC window
         dlgORing.OnEdit = True
         dlgORing.LicenseExpired = Not bIsLicensed
         dlgORing.ComponentToEdit = Me
@@ -608,13 +608,13 @@ Imports ICAOCommon
 
             Dim objCustomProp As IZCustomPropMgr
             Dim i As Integer
-            objCustomProp = m_cIZElement.GetCustomPropMgr(True)
+            objCustomProp = m_cIZElement.CustomPropMgr(True)
             Dim count As Integer
             count = objCustomProp.Count
-            ' The list shrinks on every removal, so index 1 is always the next entry. Count
+            ' The list shrinks on every removal, so index 0 is always the next entry. Count
             ' removals empty it.
             For i = 1 To count
-                objCustomProp.RemoveAt(1)
+                objCustomProp.RemoveAt(0)
             Next i
 
             'add the CUSTOM info for the Material
@@ -776,11 +776,11 @@ Imports ICAOCommon
 
             objHostInstance = GetTreeShapeUsingID(objSeegerPart.application.activepage, cElemHosting.Id)
 
-            If objHostInstance.InstanceShape.Components(EyeShapeComponentTypes.eyeComponentMonitorShape).Count > 0 Then 'It is an INSTANCE
+            If objHostInstance.InstanceShape.Components(EyeShapeComponentTypes.triHistory).Count > 0 Then 'It is an INSTANCE
 
                 Dim objTmp1 As Object
 
-                objTmp1 = objHostInstance.InstanceShape.Components(EyeShapeComponentTypes.eyeComponentMonitorShape).Item(1)
+                objTmp1 = objHostInstance.InstanceShape.Components(EyeShapeComponentTypes.triHistory).Item(1)
                 objShape = objTmp1.Shapes(CType(6, DordaTra.EyeShapeTypes)).Add
 
                 cIOrigin = Nothing 'la nostra origine per creare il cilindro
@@ -932,7 +932,7 @@ Imports ICAOCommon
             m_strPartNumber = cIZPart.BOMPartNumber
             m_bAddToBOM = cIZPart.IncludedInBOM
 
-            oCustomProp = cIZElem.GetCustomPropMgr(True)
+            oCustomProp = cIZElem.CustomPropMgr(True)
 
             ReDim m_tDCustoms(0 To 25)
             If oCustomProp.Count > 25 Then
@@ -962,38 +962,38 @@ Imports ICAOCommon
         'retrieve the comp
         Dim objComp As Object
 
-        If objShape.Components(EyeShapeComponentTypes.eyeComponentGenericParm).Count = 0 Then
-            objComp = objShape.Components(EyeShapeComponentTypes.eyeComponentGenericParm).Add
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count = 0 Then
+            objComp = objShape.Components(EyeShapeComponentTypes.triVariable).Add
         Else
-            objComp = objShape.Components(EyeShapeComponentTypes.eyeComponentGenericParm).Item(1)
+            objComp = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
         End If
 
         'We set the attributes
-        objComp.Variable(EyeVariableComponentVariables.eyeStringVar, 0).Value = "IronPRO"
-        objComp.Variable(EyeVariableComponentVariables.eyeStringVar, 1).Value = "ORing"
-        objComp.Variable(EyeVariableComponentVariables.eyeStringVar, 2).Value = m_strDesCode
-        objComp.Variable(EyeVariableComponentVariables.eyeIntegerVar, 0).Value = 0
-        objComp.Variable(EyeVariableComponentVariables.eyeIntegerVar, 1).Value = m_iOringType
-        objComp.Variable(EyeVariableComponentVariables.eyeIntegerVar, 2).Value = CDbl(m_lngCompID)
-        objComp.Variable(EyeVariableComponentVariables.eyeIntegerVar, 4).Value = m_iAutoPartNumber
-        objComp.Variable(EyeVariableComponentVariables.eyeIntegerVar, 5).Value = m_iIDNorma
-        objComp.Variable(EyeVariableComponentVariables.eyeIntegerVar, 3).Value = m_iDirection
-        objComp.Variable(EyeVariableComponentVariables.eyeIntegerVar, 6).Value = 0
+        objComp.Variable(EyeVariableComponentVariables.triName, 0).Value = "IronPRO"
+        objComp.Variable(EyeVariableComponentVariables.triName, 1).Value = "ORing"
+        objComp.Variable(EyeVariableComponentVariables.triName, 2).Value = m_strDesCode
+        objComp.Variable(EyeVariableComponentVariables.triNumber, 0).Value = 0
+        objComp.Variable(EyeVariableComponentVariables.triNumber, 1).Value = m_iOringType
+        objComp.Variable(EyeVariableComponentVariables.triNumber, 2).Value = CDbl(m_lngCompID)
+        objComp.Variable(EyeVariableComponentVariables.triNumber, 4).Value = m_iAutoPartNumber
+        objComp.Variable(EyeVariableComponentVariables.triNumber, 5).Value = m_iIDNorma
+        objComp.Variable(EyeVariableComponentVariables.triNumber, 3).Value = m_iDirection
+        objComp.Variable(EyeVariableComponentVariables.triNumber, 6).Value = 0
         ' Doubles are stored as text with "," turned into ".", so Val reads them back under any
         ' culture. For example "12,5" is stored as "12.5" and reads back as 12.5, whereas
         ' Val("12,5") would give 12.
-        objComp.Variable(EyeVariableComponentVariables.eyeStringVar, 10).value = m_dblD1.ToString.Replace(",", ".")
-        objComp.Variable(EyeVariableComponentVariables.eyeStringVar, 11).value = m_dblDOr.ToString.Replace(",", ".")
-        objComp.Variable(EyeVariableComponentVariables.eyeStringVar, 13).Value = m_strNorma
-        objComp.Variable(EyeVariableComponentVariables.eyeStringVar, 14).Value = m_strCodice
-        objComp.Variable(EyeVariableComponentVariables.eyeStringVar, 15).Value = m_strDataFile
-        objComp.Variable(EyeVariableComponentVariables.eyeStringVar, 16).Value = m_strMatCode
-        objComp.Variable(EyeVariableComponentVariables.eyeStringVar, 17).Value = m_strFileMaterial
-        objComp.Variable(EyeVariableComponentVariables.eyeStringVar, 18).Value = m_strNormDescr
+        objComp.Variable(EyeVariableComponentVariables.triName, 10).value = m_dblD1.ToString.Replace(",", ".")
+        objComp.Variable(EyeVariableComponentVariables.triName, 11).value = m_dblDOr.ToString.Replace(",", ".")
+        objComp.Variable(EyeVariableComponentVariables.triName, 13).Value = m_strNorma
+        objComp.Variable(EyeVariableComponentVariables.triName, 14).Value = m_strCodice
+        objComp.Variable(EyeVariableComponentVariables.triName, 15).Value = m_strDataFile
+        objComp.Variable(EyeVariableComponentVariables.triName, 16).Value = m_strMatCode
+        objComp.Variable(EyeVariableComponentVariables.triName, 17).Value = m_strFileMaterial
+        objComp.Variable(EyeVariableComponentVariables.triName, 18).Value = m_strNormDescr
         ' CInt(True) is -1. GetData reads any nonzero value back as True.
-        objComp.Variable(EyeVariableComponentVariables.eyeIntegerVar, 47).Value = CInt(m_bUsePNPrefix)
-        objComp.Variable(EyeVariableComponentVariables.eyeStringVar, 47).Value = m_strPNPrefix
-        objComp.Variable(EyeVariableComponentVariables.eyeIntegerVar, 50).Value = m_iUnit
+        objComp.Variable(EyeVariableComponentVariables.triNumber, 47).Value = CInt(m_bUsePNPrefix)
+        objComp.Variable(EyeVariableComponentVariables.triName, 47).Value = m_strPNPrefix
+        objComp.Variable(EyeVariableComponentVariables.triNumber, 50).Value = m_iUnit
     End Sub
 
     ''' <summary>
@@ -1003,34 +1003,34 @@ Imports ICAOCommon
         'get comp
         Dim objComp As Object
 
-        If objShape.Components(EyeShapeComponentTypes.eyeComponentGenericParm).Count > 0 Then
-            objComp = objShape.Components(EyeShapeComponentTypes.eyeComponentGenericParm).Item(1)
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
+            objComp = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
             'verifichiamo se sono un oring normale o una sede per l'oring
-            If (objComp.Variable(EyeVariableComponentVariables.eyeStringVar, 1).Value = "ORing") And _
-               (objComp.Variable(EyeVariableComponentVariables.eyeIntegerVar, 0).Value = 0) Then
+            If (objComp.Variable(EyeVariableComponentVariables.triName, 1).Value = "ORing") And _
+               (objComp.Variable(EyeVariableComponentVariables.triNumber, 0).Value = 0) Then
 
-                m_strDesCode = objComp.Variable(EyeVariableComponentVariables.eyeStringVar, 2).Value
-                m_iOringType = objComp.Variable(EyeVariableComponentVariables.eyeIntegerVar, 1).Value
-                m_lngCompID = objComp.Variable(EyeVariableComponentVariables.eyeIntegerVar, 2).Value
-                m_iIDNorma = objComp.Variable(EyeVariableComponentVariables.eyeIntegerVar, 5).Value
-                m_iAutoPartNumber = objComp.Variable(EyeVariableComponentVariables.eyeIntegerVar, 4).Value
-                m_iDirection = objComp.Variable(EyeVariableComponentVariables.eyeIntegerVar, 3).Value
+                m_strDesCode = objComp.Variable(EyeVariableComponentVariables.triName, 2).Value
+                m_iOringType = objComp.Variable(EyeVariableComponentVariables.triNumber, 1).Value
+                m_lngCompID = objComp.Variable(EyeVariableComponentVariables.triNumber, 2).Value
+                m_iIDNorma = objComp.Variable(EyeVariableComponentVariables.triNumber, 5).Value
+                m_iAutoPartNumber = objComp.Variable(EyeVariableComponentVariables.triNumber, 4).Value
+                m_iDirection = objComp.Variable(EyeVariableComponentVariables.triNumber, 3).Value
 
-                m_dblD1 = Val(objComp.Variable(EyeVariableComponentVariables.eyeStringVar, 10).value)
-                m_dblDOr = Val(objComp.Variable(EyeVariableComponentVariables.eyeStringVar, 11).value)
-                m_strNorma = objComp.Variable(EyeVariableComponentVariables.eyeStringVar, 13).Value
-                m_strCodice = objComp.Variable(EyeVariableComponentVariables.eyeStringVar, 14).Value
-                m_strDataFile = objComp.Variable(EyeVariableComponentVariables.eyeStringVar, 15).Value
-                m_strMatCode = objComp.Variable(EyeVariableComponentVariables.eyeStringVar, 16).Value
-                m_strFileMaterial = objComp.Variable(EyeVariableComponentVariables.eyeStringVar, 17).Value
-                m_strNormDescr = objComp.Variable(EyeVariableComponentVariables.eyeStringVar, 18).Value
-                m_bUsePNPrefix = objComp.Variable(EyeVariableComponentVariables.eyeIntegerVar, 47).Value
-                m_strPNPrefix = objComp.Variable(EyeVariableComponentVariables.eyeStringVar, 47).Value
-                m_iUnit = objComp.Variable(EyeVariableComponentVariables.eyeIntegerVar, 50).Value
+                m_dblD1 = Val(objComp.Variable(EyeVariableComponentVariables.triName, 10).value)
+                m_dblDOr = Val(objComp.Variable(EyeVariableComponentVariables.triName, 11).value)
+                m_strNorma = objComp.Variable(EyeVariableComponentVariables.triName, 13).Value
+                m_strCodice = objComp.Variable(EyeVariableComponentVariables.triName, 14).Value
+                m_strDataFile = objComp.Variable(EyeVariableComponentVariables.triName, 15).Value
+                m_strMatCode = objComp.Variable(EyeVariableComponentVariables.triName, 16).Value
+                m_strFileMaterial = objComp.Variable(EyeVariableComponentVariables.triName, 17).Value
+                m_strNormDescr = objComp.Variable(EyeVariableComponentVariables.triName, 18).Value
+                m_bUsePNPrefix = objComp.Variable(EyeVariableComponentVariables.triNumber, 47).Value
+                m_strPNPrefix = objComp.Variable(EyeVariableComponentVariables.triName, 47).Value
+                m_iUnit = objComp.Variable(EyeVariableComponentVariables.triNumber, 50).Value
 
                 ' Rings saved with no valid unit are treated as metric.
-                If m_iUnit = ICAOCommon.UnitUtils.ICUnit.IC_INVALID Then
-                    m_iUnit = ICAOCommon.UnitUtils.ICUnit.IC_METRIC
+                If m_iUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_UNDEFINED Then
+                    m_iUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS
                 End If
                 Return True
             End If
@@ -1042,26 +1042,26 @@ Imports ICAOCommon
     Private Sub SetHollowData(ByVal objShape As Object)
 
         Dim objComp As Object
-        If objShape.Components(EyeShapeComponentTypes.eyeComponentGenericParm).Count = 0 Then
-            objComp = objShape.Components(EyeShapeComponentTypes.eyeComponentGenericParm).Add 'if no comp is present we add one
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count = 0 Then
+            objComp = objShape.Components(EyeShapeComponentTypes.triVariable).Add 'if no comp is present we add one
         Else
-            objComp = objShape.Components(EyeShapeComponentTypes.eyeComponentGenericParm).Item(1)
+            objComp = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
         End If
 
         'We set the attributes
-        objComp.Variable(EyeVariableComponentVariables.eyeStringVar, 0).value = "IronPRO"
-        objComp.Variable(EyeVariableComponentVariables.eyeStringVar, 1).value = "HORing"
-        objComp.Variable(EyeVariableComponentVariables.eyeStringVar, 2).value = ""
-        objComp.Variable(EyeVariableComponentVariables.eyeIntegerVar, 0).value = 0
-        objComp.Variable(EyeVariableComponentVariables.eyeIntegerVar, 1).value = m_iOringType
-        objComp.Variable(EyeVariableComponentVariables.eyeIntegerVar, 2).value = CDbl(m_lAssociatedOring) 'reference to the original Oring
-        objComp.Variable(EyeVariableComponentVariables.eyeIntegerVar, 5).Value = m_iIDNorma
-        objComp.Variable(EyeVariableComponentVariables.eyeIntegerVar, 6).Value = 1
-        objComp.Variable(EyeVariableComponentVariables.eyeIntegerVar, 10).Value = m_dblD1
-        objComp.Variable(EyeVariableComponentVariables.eyeStringVar, 13).Value = m_strNorma
-        objComp.Variable(EyeVariableComponentVariables.eyeStringVar, 14).Value = m_strCodice
-        objComp.Variable(EyeVariableComponentVariables.eyeStringVar, 15).Value = m_strDataFile
-        objComp.Variable(EyeVariableComponentVariables.eyeIntegerVar, 50).Value = m_iUnit
+        objComp.Variable(EyeVariableComponentVariables.triName, 0).value = "IronPRO"
+        objComp.Variable(EyeVariableComponentVariables.triName, 1).value = "HORing"
+        objComp.Variable(EyeVariableComponentVariables.triName, 2).value = ""
+        objComp.Variable(EyeVariableComponentVariables.triNumber, 0).value = 0
+        objComp.Variable(EyeVariableComponentVariables.triNumber, 1).value = m_iOringType
+        objComp.Variable(EyeVariableComponentVariables.triNumber, 2).value = CDbl(m_lAssociatedOring) 'reference to the original Oring
+        objComp.Variable(EyeVariableComponentVariables.triNumber, 5).Value = m_iIDNorma
+        objComp.Variable(EyeVariableComponentVariables.triNumber, 6).Value = 1
+        objComp.Variable(EyeVariableComponentVariables.triNumber, 10).Value = m_dblD1
+        objComp.Variable(EyeVariableComponentVariables.triName, 13).Value = m_strNorma
+        objComp.Variable(EyeVariableComponentVariables.triName, 14).Value = m_strCodice
+        objComp.Variable(EyeVariableComponentVariables.triName, 15).Value = m_strDataFile
+        objComp.Variable(EyeVariableComponentVariables.triNumber, 50).Value = m_iUnit
     End Sub
 
     ''' <summary>
@@ -1070,7 +1070,7 @@ Imports ICAOCommon
     Private Function GetCustomData(ByVal cIZElem As IZElement) As Boolean
         Dim oCustomProp As IZCustomPropMgr
 
-        oCustomProp = cIZElem.GetCustomPropMgr(True)
+        oCustomProp = cIZElem.CustomPropMgr(True)
         ReDim m_tDCustoms(0 To oCustomProp.Count)
         Dim strCustomName As String = ""
         Dim strCustomValue As String = ""

@@ -142,9 +142,9 @@ Public Class Placement
         m_objShapeParent = pDragDropHook.Page.shape
 
         'Store the part that is dropped on
-        If pDragDropHook.Page.SelectedItems(EyeSelectedItemsTypes.eeSITCurrentSelection).Count > 0 Then
-            If pDragDropHook.Page.SelectedItems(EyeSelectedItemsTypes.eeSITCurrentSelection).Item(1).Type = EyeShapeTypes.eeSTPart Then
-                m_objShapeParent = pDragDropHook.Page.SelectedItems(EyeSelectedItemsTypes.eeSITCurrentSelection).Item(1)
+        If pDragDropHook.Page.SelectedItems(EyeSelectedItemsTypes.triShape).Count > 0 Then
+            If pDragDropHook.Page.SelectedItems(EyeSelectedItemsTypes.triShape).Item(1).Type = EyeShapeTypes.triCompoundShape Then
+                m_objShapeParent = pDragDropHook.Page.SelectedItems(EyeSelectedItemsTypes.triShape).Item(1)
             End If
         End If
 
@@ -160,7 +160,7 @@ Public Class Placement
 
         ' Edge and face hits go through the geometry checks. Any other hit takes the first hit
         ' point with no rotation and a zero diameter.
-        If pDragDropHook.HitElementType = EyeHitElementTypes.eeHitEdge Or pDragDropHook.HitElementType = EyeHitElementTypes.eeHitFace Then
+        If pDragDropHook.HitElementType = EyeHitElementTypes.triElementHitTypeEdge Or pDragDropHook.HitElementType = EyeHitElementTypes.triElementHitTypeFace Then
 
             ' Transform position of fastener to page units
             m_cVecPosition.X = pDragDropHook.HitElement.PointX
@@ -169,7 +169,7 @@ Public Class Placement
 
             ' Other geometry types show the bad-selection dialog and return without opening the
             ' O-ring dialog.
-            If pDragDropHook.HitElement.GeometryType = EyeGeometryTypes.eeGTSolid Or pDragDropHook.HitElement.GeometryType = EyeGeometryTypes.eeGTCylinder Or pDragDropHook.HitElement.GeometryType = EyeGeometryTypes.eeGTCone Then
+            If pDragDropHook.HitElement.GeometryType = EyeGeometryTypes.triCurveCircle Or pDragDropHook.HitElement.GeometryType = EyeGeometryTypes.triSurfaceCylinder Or pDragDropHook.HitElement.GeometryType = EyeGeometryTypes.triSurfaceCone Then
                 ' Find the position, angle, and dxf of a round pin
                 ' The position is the center of the hole
                 ' The rotation axis it the cylinder axis
@@ -205,7 +205,7 @@ Public Class Placement
         Dim lHwnd As Integer
         lHwnd = fsObj.hwnd
 
-        Dim wWin As New Win32HWNDWrapper(New IntPtr(lHwnd))
+        Dim wWin As New IPROMain.Win32HWNDWrapper(New IntPtr(lHwnd))
         frmORings.OnEdit = False
         ' The dialog opens even without an active licence. It is only told that the licence has
         ' expired.
@@ -248,9 +248,9 @@ Public Class Placement
         dmtx(2, 3) = mtx(11)
 
         'get translations in page units and place in 4x4 matrix in page units
-        dmtx(3, 0) = oUtil.ConvertUnits(Nothing, mtx(12), UnitUtils.ICUnit.icUnitMillimeter, UnitUtils.ICUnit.icUnitPage)
-        dmtx(3, 1) = oUtil.ConvertUnits(Nothing, mtx(13), UnitUtils.ICUnit.icUnitMillimeter, UnitUtils.ICUnit.icUnitPage)
-        dmtx(3, 2) = oUtil.ConvertUnits(Nothing, mtx(14), UnitUtils.ICUnit.icUnitMillimeter, UnitUtils.ICUnit.icUnitPage)
+        dmtx(3, 0) = oUtil.ConvertUnits(Nothing, mtx(12), UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_PAGEUNITS)
+        dmtx(3, 1) = oUtil.ConvertUnits(Nothing, mtx(13), UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_PAGEUNITS)
+        dmtx(3, 2) = oUtil.ConvertUnits(Nothing, mtx(14), UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_PAGEUNITS)
         dmtx(3, 3) = mtx(15)
         mtxRet.SetMatrix(dmtx)
 
@@ -292,14 +292,14 @@ Public Class Placement
 
         'Take the center o the edge
 
-        If hook.HitElementType = EyeHitElementTypes.eeHitEdge Then
+        If hook.HitElementType = EyeHitElementTypes.triElementHitTypeEdge Then
             bIsOnEdge = True
             dPointOnLine_X = obj.PointX
             dPointOnLine_Y = obj.PointY
             dPointOnLine_Z = obj.PointZ
         End If
 
-        If hook.HitElementType = EyeHitElementTypes.eeHitFace Then
+        If hook.HitElementType = EyeHitElementTypes.triElementHitTypeFace Then
             dPointOnLine_X = obj.PointX
             dPointOnLine_Y = obj.PointY
             dPointOnLine_Z = obj.PointZ
@@ -322,11 +322,11 @@ Public Class Placement
         vecCylDir.Normalize()
 
 
-        If hook.HitElementType = EyeHitElementTypes.eeHitEdge Then
+        If hook.HitElementType = EyeHitElementTypes.triElementHitTypeEdge Then
             dI = obj.DirectionX
             dJ = obj.DirectionY
             dK = obj.DirectionZ
-        ElseIf hook.HitElement.GeometryType = EyeGeometryTypes.eeGTCylinder Or hook.HitElement.GeometryType = EyeGeometryTypes.eeGTCone Then
+        ElseIf hook.HitElement.GeometryType = EyeGeometryTypes.triSurfaceCylinder Or hook.HitElement.GeometryType = EyeGeometryTypes.triSurfaceCone Then
             dI = obj.NormalX
             dJ = obj.NormalY
             dK = obj.NormalZ
@@ -448,9 +448,9 @@ Public Class Placement
                 cVectorMid.Y = cPntCenter.Y
                 cVectorMid.Z = cPntCenter.Z
 
-                oPointBase.X = Utils.ConvertFromPageUnitToUnit(m_objPartOverDrop.page, cVectorMid.X, UnitUtils.ICUnit.icUnitMillimeter)
-                oPointBase.Y = Utils.ConvertFromPageUnitToUnit(m_objPartOverDrop.page, cVectorMid.Y, UnitUtils.ICUnit.icUnitMillimeter)
-                oPointBase.Z = Utils.ConvertFromPageUnitToUnit(m_objPartOverDrop.page, cVectorMid.Z, UnitUtils.ICUnit.icUnitMillimeter)
+                oPointBase.X = Utils.ConvertFromPageUnitToUnit(m_objPartOverDrop.page, cVectorMid.X, UnitUtils.ICUnit.UNIT_MILLIMETERS)
+                oPointBase.Y = Utils.ConvertFromPageUnitToUnit(m_objPartOverDrop.page, cVectorMid.Y, UnitUtils.ICUnit.UNIT_MILLIMETERS)
+                oPointBase.Z = Utils.ConvertFromPageUnitToUnit(m_objPartOverDrop.page, cVectorMid.Z, UnitUtils.ICUnit.UNIT_MILLIMETERS)
 
                 oBody.FindClosestToPoint(oPointBase, dDistance, pPoint, pnltType, lngEntitySubIDEdge, pExpMathVector)
                 lngEntityID = lngEntitySubIDEdge
@@ -466,7 +466,7 @@ Public Class Placement
                     Dim oBodyFace As IZBodyFace
                     oBodyFace = DirectCast(oBody, IZBodyFace)
 
-                    If oBodyFace(lngEntityID) = eZSurfaceType.Z_SURFACE_CYLINDER Then
+                    If oBodyFace.Type(lngEntityID) = eZSurfaceType.Z_SURFACE_CYLINDER Then
 
                         oBodyFace.GetCylinderData(lngEntityID, blnIsCylinder, expCylPntCenter, expCylVectorDir, dCylinderRadius)
                         If blnIsCylinder = False Then blnIsSolidEdge = True
@@ -491,9 +491,9 @@ Public Class Placement
                 cVectorMid.Y = cPntCenter.Y
                 cVectorMid.Z = cPntCenter.Z
 
-                oPointBase.X = Utils.ConvertFromPageUnitToUnit(m_objPartOverDrop.page, cVectorMid.X, UnitUtils.ICUnit.icUnitMillimeter)
-                oPointBase.Y = Utils.ConvertFromPageUnitToUnit(m_objPartOverDrop.page, cVectorMid.Y, UnitUtils.ICUnit.icUnitMillimeter)
-                oPointBase.Z = Utils.ConvertFromPageUnitToUnit(m_objPartOverDrop.page, cVectorMid.Z, UnitUtils.ICUnit.icUnitMillimeter)
+                oPointBase.X = Utils.ConvertFromPageUnitToUnit(m_objPartOverDrop.page, cVectorMid.X, UnitUtils.ICUnit.UNIT_MILLIMETERS)
+                oPointBase.Y = Utils.ConvertFromPageUnitToUnit(m_objPartOverDrop.page, cVectorMid.Y, UnitUtils.ICUnit.UNIT_MILLIMETERS)
+                oPointBase.Z = Utils.ConvertFromPageUnitToUnit(m_objPartOverDrop.page, cVectorMid.Z, UnitUtils.ICUnit.UNIT_MILLIMETERS)
 
                 oBody.FindClosestToPoint(oPointBase, dDistance, pPoint, pnltType, lngEntitySubIDEdge, pExpMathVector)
                 lngEntityID = lngEntitySubIDEdge
@@ -502,7 +502,7 @@ Public Class Placement
 
                 ' FindClosestToPoint is given millimetres, so the distance is converted back to
                 ' page units before it is compared with m_dEdgeDiameter, which is in page units.
-                dDistance = Utils.ConvertUnit(m_objPartOverDrop.page, dDistance, UnitUtils.ICUnit.icUnitMillimeter, UnitUtils.ICUnit.icUnitPage)
+                dDistance = Utils.ConvertUnit(m_objPartOverDrop.page, dDistance, UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_PAGEUNITS)
                 dDistance = Math.Round(dDistance, 6)
 
 
@@ -511,7 +511,7 @@ Public Class Placement
                     Dim oBodyFace As IZBodyFace
                     oBodyFace = DirectCast(oBody, IZBodyFace)
 
-                    If oBodyFace(lngEntityID) = eZSurfaceType.Z_SURFACE_PLANE Then
+                    If oBodyFace.Type(lngEntityID) = eZSurfaceType.Z_SURFACE_PLANE Then
 
                         ' On a plane, the point must lie on the face: the rounded distance must be
                         ' below 0.0005 page units.
@@ -542,7 +542,7 @@ Public Class Placement
                         ' Only the first cylindrical face found decides the result. The loop stops
                         ' there.
                         For i = 0 To (IDFaces.length - 1)
-                            If (oBodyFace(IDFaces(i)) = eZSurfaceType.Z_SURFACE_CYLINDER) Then
+                            If (oBodyFace.Type(IDFaces(i)) = eZSurfaceType.Z_SURFACE_CYLINDER) Then
                                 oBodyFace.GetCylinderData(IDFaces(i), blnIsCylinder, expCylPntCenter, expCylVectorDir, dCylinderRadius)
                                 If blnIsCylinder = False Then blnIsSolidEdge = True
                                 Exit For
@@ -584,7 +584,7 @@ Public Class Placement
         vecUp.Z = drz
 
         m4dRefai.SetRotationAboutArbitraryAxis(vecUp, drangle, True)
-        m4dRefai.SetTranslation(dx, dy, dz)
+        m4dRefai.SetTranslation(dx, dy, dz, False)
 
 
         icShpLoop = New ICAOCommon.ICShape

@@ -355,10 +355,10 @@ Public Class dlgORings
 
             ' While editing, selecting another O-ring in the scene switches the dialog to it.
             ' Selecting anything else, or nothing, reselects the part being edited.
-            If (objIronCadScene.SelectedItems(EyeSelectedItemsTypes.eyeSelectedItems_ShapesOnly).Count > 0) Then
+            If (objIronCadScene.SelectedItems(EyeSelectedItemsTypes.triShape).Count > 0) Then
 
                 Dim objPart As Object
-                objPart = objIronCadScene.SelectedItems(EyeSelectedItemsTypes.eyeSelectedItems_ShapesOnly).Item(1)
+                objPart = objIronCadScene.SelectedItems(EyeSelectedItemsTypes.triShape).Item(1)
 
                 If (Not objPart Is m_objShapePart) Then
                     If (Utils.isAnIronPROOring(objPart) = True) Then
@@ -388,9 +388,9 @@ Public Class dlgORings
             Try
                 ' In insert mode, the preview part is kept selected whenever the dialog regains
                 ' focus or the mouse enters it.
-                If (objIronCadScene.SelectedItems(EyeSelectedItemsTypes.eyeSelectedItems_ShapesOnly).Count = 0) Then
+                If (objIronCadScene.SelectedItems(EyeSelectedItemsTypes.triShape).Count = 0) Then
                     Utils.SelectShapeInScene(m_objShapePart)
-                ElseIf (Not objIronCadScene.SelectedItems(EyeSelectedItemsTypes.eyeSelectedItems_ShapesOnly).Item(1) Is m_objShapePart) Then
+                ElseIf (Not objIronCadScene.SelectedItems(EyeSelectedItemsTypes.triShape).Item(1) Is m_objShapePart) Then
                     Utils.SelectShapeInScene(m_objShapePart)
                 End If
             Catch ex As Exception

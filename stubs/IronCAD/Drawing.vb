@@ -46,6 +46,7 @@ Namespace IronCADStandIn
         Public ReadOnly Views As New List(Of TDView)
         Public Sub New(d As SceneDoc, lbl As String)
             Doc = d : Label = lbl
+            TDExportControl = New TDExport(Me)
         End Sub
         Public ReadOnly Property Label As String Implements IZTDSheet.Label
         Public ReadOnly Property Name As String
@@ -56,10 +57,6 @@ Namespace IronCADStandIn
         Public ReadOnly Property DefaultCurveType As Integer Implements IZTDSheet.DefaultCurveType
         Public Property ZeroWidthLines As Boolean Implements IZTDSheet.ZeroWidthLines
         Public ReadOnly Property TDExportControl As IZTDExportControl Implements IZTDSheet.TDExportControl
-            Get
-                Return New TDExport(Me)
-            End Get
-        End Property
         Public ReadOnly Property ExportDrawingControl As Object
             Get
                 Return New TDExport(Me)
@@ -146,7 +143,13 @@ Namespace IronCADStandIn
                 txt.Append(String.Format(Globalization.CultureInfo.InvariantCulture, "0\nLINE\n8\n0\n10\n{0}\n20\n{1}\n30\n0\n11\n{2}\n21\n{3}\n31\n0\n", l(0), l(1), l(2), l(3)).Replace("\n", vbLf))
             Next
             txt.Append("0" & vbLf & "ENDSEC" & vbLf & "0" & vbLf & "EOF" & vbLf)
-            IO.File.WriteAllText(f, If(IO.Path.GetExtension(f).ToLower() = ".dxf", txt.ToString(), "placeholder"))
+            Select Case IO.Path.GetExtension(f).ToLower()
+                Case ".dxf" : IO.File.WriteAllText(f, txt.ToString())
+                Case ".jpg", ".jpeg", ".bmp", ".png"
+                    Pane.SavePicture(f, If(Width > 0, Width, CInt(w)), If(Height > 0, Height, CInt(h)),
+                                     {s.Label}.Concat(s.Views.Select(Function(v) v.Label)), If(f.ToLower().EndsWith(".bmp"), Imaging.ImageFormat.Bmp, Imaging.ImageFormat.Jpeg))
+                Case Else : IO.File.WriteAllText(f, "placeholder")
+            End Select
             m_s.Doc.App.FilesWritten.Add(f)
         End Sub
     End Class

@@ -37,6 +37,7 @@ Namespace IronCADStandIn
         End Sub
         Public Property Suppressed As Boolean
         Public Property MaterialName As String = ""
+        Public Property AuthoredState As Boolean = True
         Private m_walk As Integer
 
         Public Sub New(doc As SceneDoc, parent As Element, kind As eZElementType, name As String)
@@ -231,10 +232,28 @@ Namespace IronCADStandIn
                 t.MultiplyBy(m)
                 Dim c = Doc.AddElement(ParentElement, Kind, Name)
                 c.Transform = CType(t.Copy(), MathMatrix)
+                c.Type = Type : c.Box = CType(Box.Clone(), Double()) : c.FaceType = FaceType
+                CopyComponents(Me, c)
+                For Each p In Parameters
+                    c.Parameters.Add(New Parameter(p.Name, p.Type, p.Value, p.Expression) With {.Notes = p.Notes})
+                Next
+                c.CustomProps.Items.AddRange(CustomProps.Items)
+                c.BOMPartNumber = BOMPartNumber : c.BOMDescription = BOMDescription : c.IncludedInBOM = IncludedInBOM
+                c.MaterialName = MaterialName : c.MassDensity = MassDensity
                 r.Add(c)
             Next
             Return r.ToArray()
         End Function
+        Private Shared Sub CopyComponents(src As Node, dst As Node)
+            For Each kv In src.ComponentLists
+                For Each n As Node In kv.Value.Items
+                    Dim c As Node = CType(dst.Components(kv.Key).Add(n.ClassID), Node)
+                    For Each v In n.Variables
+                        c.Variables(v.Key) = New VariableSlot With {.Value = v.Value.Value, .Expression = v.Value.Expression, .Lock = v.Value.Lock}
+                    Next
+                Next
+            Next
+        End Sub
         Public Function CreateLinks(n As Integer, m As IZMathMatrix) As Object Implements IZSceneElement.CreateLinks
             Return CreateCopies(n, m)
         End Function
@@ -408,6 +427,7 @@ Namespace IronCADStandIn
         Public ReadOnly Property Name As String Implements IZParameter.Name
         Public ReadOnly Property Type As eZParamType Implements IZParameter.Type
         Public Property Expression As String Implements IZParameter.Expression
+        Public Property Notes As String = ""
         Public Property Value As Double Implements IZParameter.Value
     End Class
 

@@ -5,7 +5,7 @@ Imports interop.ICApiIronCAD
 Namespace IronCADStandIn
 
     ''' <summary>A shape or a component: typed component lists, variable slots, profile segments, child shapes.</summary>
-    Public Class Node
+    Partial Public Class Node
         Public ReadOnly Owner As Node
         ''' <summary>Shape type (EyeShapeTypes) for a shape, component type (EyeShapeComponentTypes) for a component.</summary>
         Public Property Type As Integer
@@ -20,7 +20,7 @@ Namespace IronCADStandIn
             Me.Owner = owner : Me.Type = type
         End Sub
 
-        Public Function Components(ByVal type As Integer) As ItemList
+        Public Function Components(Optional ByVal type As Integer = 0) As ItemList
             If Not ComponentLists.ContainsKey(type) Then ComponentLists(type) = New ItemList(Me, type, True)
             Return ComponentLists(type)
         End Function
@@ -76,6 +76,7 @@ Namespace IronCADStandIn
 
         ''' <summary>Shape finish component (type 7): its colour, kept as written.</summary>
         Public Property SurfaceColor As Object
+        Public Property Transparency As Object
         Public ReadOnly Property SurfaceFinish As Node
             Get
                 Return Me
@@ -133,6 +134,7 @@ Namespace IronCADStandIn
             End Get
         End Property
         Public Function Add(Optional arg As Object = Nothing) As Object
+            If m_components AndAlso m_type = 0 AndAlso arg IsNot Nothing Then Return m_owner.Components(CInt(arg)).Add()
             If m_components Then
                 Dim n As New Node(m_owner, m_type)
                 If arg IsNot Nothing Then n.ClassID = CStr(arg)
@@ -214,6 +216,14 @@ Namespace IronCADStandIn
         Public Box As Double() = {0, 0, 0, 0, 0, 0}
         Public Sub ResetSizeBox()
         End Sub
+        ''' <summary>A turned shape (type 6) takes its box from its profile's points (x = radius, y = axial).</summary>
+        Public Overrides Sub Update()
+            If Type <> 6 Then Return
+            Dim pts = Components(15).Cast(Of Node).SelectMany(Function(c) c.Profile.Components(3).Cast(Of Node)).SelectMany(Function(s) s.Points).ToList()
+            If pts.Count = 0 Then Return
+            Dim r = pts.Max(Function(p) Math.Abs(p(0)))
+            Box = {-r, -r, pts.Min(Function(p) p(1)), r, r, pts.Max(Function(p) p(1))}
+        End Sub
         ''' <summary>Moves the shape by (dx, dy, dz).</summary>
         Public Sub Shift(dx As Double, dy As Double, dz As Double, Optional relative As Boolean = False)
             Transform.M(12) += dx : Transform.M(13) += dy : Transform.M(14) += dz
@@ -245,6 +255,10 @@ Namespace IronCADStandIn
         End Sub
         ''' <summary>Global axis-aligned extents: Box moved by the element's and its parents' translations.</summary>
         Public Function Extents() As Double()
+            If Box.All(Function(v) v = 0) AndAlso Children.Count > 0 Then
+                Dim all = Children.Select(Function(c) c.Extents()).ToList()
+                Return Enumerable.Range(0, 6).Select(Function(i) If(i < 3, all.Min(Function(x) x(i)), all.Max(Function(x) x(i)))).ToArray()
+            End If
             Dim m = CType(GetTransformToGlobal(), MathMatrix)
             Dim dx = m.M(12), dy = m.M(13), dz = m.M(14)
             Return {Box(0) + dx, Box(1) + dy, Box(2) + dz, Box(3) + dx, Box(4) + dy, Box(5) + dz}
@@ -256,6 +270,7 @@ Namespace IronCADStandIn
         Public Function AddShape(parent As Element, shapeType As Integer, name As String) As Element
             Dim e = AddElement(parent, eZElementType.Z_ELEMENT_PART, name)
             e.Type = shapeType
+            If shapeType = 3 Then e.Components(23).Add()
             Return e
         End Function
     End Class
@@ -300,7 +315,7 @@ Namespace IronCADStandIn
         Public Sub ClearSelectedItems()
             Doc.Selection.Clear()
         End Sub
-        Public Sub Update()
+        Public Sub Update(Optional redraw As Object = Nothing)
             UpdateCount += 1
         End Sub
         ''' <summary>The page's units (EyeUnits): length (type 2) 0 mm .. 5 yard, angle (type 1) 6 degrees, 7 radians.</summary>

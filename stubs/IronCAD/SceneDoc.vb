@@ -137,8 +137,24 @@ Namespace IronCADStandIn
             ById.TryGetValue(id, e)
             Return e
         End Function
+        ''' <summary>The unsuppressed parts whose global extents the ray's line (point in metres) passes through, nearest first.</summary>
         Public Function RayTest(ctx As ZRayTestContext) As IZArray Implements IZSceneDocUtility.RayTest
-            Return New ZArrayList(New List(Of Object))
+            Dim p = {ctx.RayPoint.X * 1000, ctx.RayPoint.Y * 1000, ctx.RayPoint.Z * 1000}
+            Dim d = {ctx.RayDirection.X, ctx.RayDirection.Y, ctx.RayDirection.Z}
+            Dim hits As New List(Of KeyValuePair(Of Double, Element))
+            For Each e In ById.Values.Where(Function(x) x.ParentElement IsNot Nothing AndAlso Not x.Suppressed AndAlso x.Kind = eZElementType.Z_ELEMENT_PART)
+                Dim b = e.Extents(), t0 = Double.NegativeInfinity, t1 = Double.PositiveInfinity
+                For i = 0 To 2
+                    If Math.Abs(d(i)) < 0.000000001 Then
+                        If p(i) < b(i) OrElse p(i) > b(i + 3) Then t0 = 1 : t1 = 0
+                    Else
+                        Dim a = (b(i) - p(i)) / d(i), c = (b(i + 3) - p(i)) / d(i)
+                        t0 = Math.Max(t0, Math.Min(a, c)) : t1 = Math.Min(t1, Math.Max(a, c))
+                    End If
+                Next
+                If t0 <= t1 Then hits.Add(New KeyValuePair(Of Double, Element)(Math.Max(0, t0), e))
+            Next
+            Return New ZArrayList(hits.OrderBy(Function(h) h.Key).Take(If(ctx.MaxHitNumber > 0, ctx.MaxHitNumber, Integer.MaxValue)).Select(Function(h) CObj(New RayTestResult(h.Value))).ToList())
         End Function
 
         ' ---- selection ----
@@ -160,6 +176,24 @@ Namespace IronCADStandIn
         Public ReadOnly Property SelectionsAvailable As Boolean Implements IZSelectionMgr.SelectionsAvailable
             Get
                 Return Selection.Count > 0
+            End Get
+        End Property
+        Public Sub SelectAllTopLevelElements() Implements IZSelectionMgr.SelectAllTopLevelElements
+            For Each e In Root.Children
+                AddElementToSelection(e, True)
+            Next
+        End Sub
+        Public Sub RemoveElementFromSelection(e As IZElement) Implements IZSelectionMgr.RemoveElementFromSelection
+            Selection.Remove(CType(e, Element))
+        End Sub
+        Public Sub HideSelectedElements() Implements IZSelectionMgr.HideSelectedElements
+            For Each e In Selection
+                e.IsHidden = True
+            Next
+        End Sub
+        Private ReadOnly Property DocumentType As eZDocType Implements IZDoc.Type
+            Get
+                Return DocType
             End Get
         End Property
         Public Sub UnhideAllElements() Implements IZSelectionMgr.UnhideAllElements
@@ -257,6 +291,16 @@ Namespace IronCADStandIn
     End Class
 
     ''' <summary>A host array (ZArray): Count(ByRef n), Get(i, ByRef obj), 0-based.</summary>
+    Public Class RayTestResult
+        Implements IZRayTestResult
+        Public Sub New(e As Element)
+            HitElement = e
+        End Sub
+        Public ReadOnly Property HitElement As IZElement Implements IZRayTestResult.HitElement
+        Public ReadOnly Property HitPoint As ZMathPoint Implements IZRayTestResult.HitPoint
+        Public ReadOnly Property NormalDirection As ZMathVector Implements IZRayTestResult.NormalDirection
+    End Class
+
     Public Class ZArrayList
         Implements ZArray
         Public ReadOnly Items As List(Of Object)

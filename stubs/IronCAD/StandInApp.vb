@@ -122,9 +122,15 @@ Namespace IronCADStandIn
         End Property
         Public ReadOnly Property FrameHwnd As Integer Implements IZFrame.HWND
             Get
-                Return 0
+                Return hwnd
             End Get
         End Property
+        ''' <summary>The host frame's screen rectangle: the main window's bounds.</summary>
+        Public Sub GetWindowRect(ByRef left As Integer, ByRef top As Integer, ByRef right As Integer, ByRef bottom As Integer) Implements IZFrame.GetWindowRect
+            Dim unused = hwnd
+            Dim b = MainWindow.Bounds
+            left = b.Left : top = b.Top : right = b.Right : bottom = b.Bottom
+        End Sub
         Public ReadOnly Property General As ZGeneralOptions Implements IZBaseAppOptions.General
             Get
                 Return Me

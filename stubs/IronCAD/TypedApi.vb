@@ -180,6 +180,7 @@ Namespace interop.ICApiIronCAD
     End Interface
 
     Partial Public Interface IZDoc
+        ReadOnly Property [Type]() As eZDocType
         Sub Close()
         Sub Save()
         Sub SaveAs(ByVal bstrFileName As String)
@@ -260,6 +261,9 @@ Namespace interop.ICApiIronCAD
         Function GetSelectedElementsZArray() As ZArray
         ReadOnly Property SelectionsAvailable() As Boolean
         Sub UnhideAllElements()
+        Sub SelectAllTopLevelElements()
+        Sub RemoveElementFromSelection(ByVal piElement As IZElement)
+        Sub HideSelectedElements()
     End Interface
     Public Interface ZSelectionMgr
         Inherits IZSelectionMgr
@@ -343,6 +347,7 @@ Namespace interop.ICApiIronCAD
     End Interface
     Public Interface IZFrame
         ReadOnly Property HWND() As Integer
+        Sub GetWindowRect(ByRef left As Integer, ByRef top As Integer, ByRef right As Integer, ByRef bottom As Integer)
         ReadOnly Property Title() As String
     End Interface
     Public Interface ZFrame
@@ -418,6 +423,12 @@ Namespace interop.ICApiIronCAD
 
     Public Interface IZRayTestEntityResult
     End Interface
+    ''' <summary>What a ray test reports (flags, summed into ZRayTestContext.RayTestRequestTypes).</summary>
+    Public Enum ZRayTestRequestTypes
+        ZRayTestRequest_StopOnFirstFeature = 1
+        ZRayTestRequest_IterateOverHits = 2
+        ZRayTestRequest_StopOnFirstInstance = 4
+    End Enum
     <ComImport(), Guid("1B7B9E5A-5C2E-4F33-9C1E-2F7A3A0D0002"), CoClass(GetType(IronCADStandIn.RayTestContext))>
     Public Interface ZRayTestContext
         Property MaxHitNumber() As Integer

@@ -103,17 +103,23 @@ Namespace IronCADStandIn
             x = m_c(0) + a * m_r(0) + b * m_u(0) : y = m_c(1) + a * m_r(1) + b * m_u(1) : z = m_c(2) + a * m_r(2) + b * m_u(2)
         End Sub
 
-        ''' <summary>Writes a w x h picture of the scene (its shape names) as JPEG or BMP.</summary>
+        ''' <summary>Writes a w x h picture of the scene (the names of its shown shapes) as JPEG or BMP.</summary>
         Public Sub ExportImage(fileName As String, eFormat As eZImageFormat, w As Integer, h As Integer)
-            Using bmp As New Bitmap(w, h), g = Graphics.FromImage(bmp)
+            SavePicture(fileName, w, h, m_doc.Root.Children.Where(Function(e) Not e.IsHidden).Select(Function(e) e.Name),
+                        If(eFormat = eZImageFormat.Z_IMAGE_JPG, Imaging.ImageFormat.Jpeg, Imaging.ImageFormat.Bmp))
+            m_doc.App.FilesWritten.Add(fileName)
+        End Sub
+
+        ''' <summary>A plain w x h picture: white, with the given lines of text.</summary>
+        Friend Shared Sub SavePicture(fileName As String, w As Integer, h As Integer, lines As IEnumerable(Of String), format As Imaging.ImageFormat)
+            Using bmp As New Bitmap(w, h), g = Graphics.FromImage(bmp), fs = IO.File.Create(fileName)
                 g.Clear(Color.White)
                 Dim y = 4
-                For Each e In m_doc.Root.Children
-                    g.DrawString(e.Name, SystemFonts.DefaultFont, Brushes.Black, 4, y) : y += 14
+                For Each l In lines
+                    g.DrawString(l, SystemFonts.DefaultFont, Brushes.Black, 4, y) : y += 14
                 Next
-                bmp.Save(fileName, If(eFormat = eZImageFormat.Z_IMAGE_JPG, Imaging.ImageFormat.Jpeg, Imaging.ImageFormat.Bmp))
+                bmp.Save(fs, format)
             End Using
-            m_doc.App.FilesWritten.Add(fileName)
         End Sub
     End Class
 
