@@ -3,7 +3,7 @@ Imports IronCADStandIn
 Imports interop.ICApiIronCAD
 Imports Microsoft.Win32
 
-''' <summary>The classes 002's command buttons (and 024's "select drawings") start: each on the user's input, result read back.</summary>
+''' <summary>002's command buttons (and 024's "select drawings") and the classes they start: each on the user's input, result read back.</summary>
 Public Class Part002Commands_Tests
     Implements IDisposable
 
@@ -64,16 +64,24 @@ Public Class Part002Commands_Tests
         Return Sub(f) f.Controls.OfType(Of DataGridView).First().Rows(row).Cells(col).Value = value
     End Function
 
+    Private m_Site As AddinSite
+
+    ''' <summary>Presses the command button 002 (loaded by the host at start) created under that name.</summary>
+    Private Sub Press(name As String)
+        If m_Site Is Nothing Then m_Site = HostDrops.LoadAddin(App, "TalroFen.IPROStartup")
+        m_Site.Commands.Single(Function(c) c.Name = name).Click()
+    End Sub
+
     <Fact>
     Public Sub ExplorerOpensInsertsAndSaves()
         IPROUserInput.ChosenFiles = {"/w/Pump.ics"}
-        Call New IPROExplorer.IPROExplorer().StartIPROExplorerToOpen(App)
+        Press("IPROExplorer")
         Assert.Equal("/w/Pump.ics", App.ActiveScene.FullPath)
         IPROUserInput.ChosenFiles = {"/w/Shaft.ics"}
-        Call New IPROExplorer.IPROExplorer().StartIPROExplorerToInsert(App)
+        Press("IPROInsert")
         Assert.Equal("/w/Shaft.ics", App.ActiveScene.Root.Children.Single().ExternalLink)
         IPROUserInput.ChosenFiles = {"/w/Pump2.ics"}
-        Call New IPROExplorer.IPROExplorer().StartIPROExplorerToSave(App)
+        Press("IPROSaveAs")
         Assert.Equal("/w/Pump2.ics", App.FilesWritten.Last())
     End Sub
 
@@ -81,7 +89,7 @@ Public Class Part002Commands_Tests
     Public Sub ImportOpensANewSceneWhenNoneIsOpen()
         App.Exit()
         IPROUserInput.ChosenFiles = {"/w/Flange.stp"}
-        Call New IPROImport.IPROImport().StartImportManager(App)
+        Press("IPROImport")
         Assert.Equal("Flange", App.ActiveScene.Root.Children.Single().Name)
     End Sub
 
@@ -89,7 +97,7 @@ Public Class Part002Commands_Tests
     Public Sub ExportWritesTheTopElementInThePickedFormat()
         Doc.Name = "Pump"
         IPROUserInput.ChosenFiles = {"/w/Pump.stl", "/w/Pump.txt"}
-        Call New IPROExport.IPROExport().StartExportManager(App)
+        Press("IPRO3DExport")
         Assert.Equal({"/w/Pump.stl"}, App.FilesWritten)
     End Sub
 
@@ -99,7 +107,7 @@ Public Class Part002Commands_Tests
         SetSetting("ApplDir", Dir & "\")
         Registry.CurrentUser.CreateSubKey("Software\IronCAD\IronCAD 22.0\LangDependent\ENU").Close()
         Using Answer("IronPRO catalogue set", Tick("B.icc"))
-            Call New IPROCatalogSet.PROCatalogSet().StartIPROCatalogSet(App)
+            Press("PROCatalogSet")
         End Using
         Using k = Registry.CurrentUser.OpenSubKey("Software\IronCAD\IronCAD 22.0\LangDependent\ENU\CatalogSets\IronPRO")
             Assert.Equal(Dir & "\Catalogs\B.icc", k.GetValue("Cat0001"))
@@ -113,7 +121,7 @@ Public Class Part002Commands_Tests
         SetSetting("MaterialDir", IO.Path.Combine(Dir, "Mat"))
         Dim part = Doc.AddPart("P", Doc.AddAssembly("G"))
         Using Answer("Material", Tick("Metals: Alu"))
-            Call New IPROSetMaterial.SetMaterial().ApplyMaterialToSelection(New ZArrayList(New List(Of Object) From {part.ParentElement}))
+            Doc.AddElementToSelection(part.ParentElement, True) : Press("PROSetDensity")
         End Using
         Assert.Equal(2700, part.MassDensity, 6)
         Assert.Equal("Alu", part.MaterialName)
@@ -140,7 +148,7 @@ Public Class Part002Commands_Tests
     <Fact>
     Public Sub Create2DSavesTheDrawingBesideTheScene()
         Doc.Name = WriteFile("Pump.ics")
-        Call New PROActive.CALRERACreate2D().StartCreate2D(App)
+        Press("Create2D")
         Assert.Equal(IO.Path.Combine(Dir, "Pump.icd"), App.FilesWritten.Single())
         Assert.Equal(eZDocType.Z_DRAWING, App.ActiveScene.DocType)
     End Sub
@@ -155,7 +163,7 @@ Public Class Part002Commands_Tests
         atSet.ByName("IRows").AttributeSet.Add("Row0", "20|Steel|", False)
         atSet.ByName("IRows").AttributeSet.Add("Row1", "@30|Alu|", False)
         Using Answer("PROActive parts", Tick("Pin - Row1"))
-            Call New IPROActiveManager.IPROActiveManager().StartApplication(App)
+            Press("IPROActiveManager")
         End Using
         Assert.Equal(30, part.Parameters(0).Value)
         Assert.Equal("Alu", part.CustomProps.GetValueByName("Mat"))
@@ -167,7 +175,7 @@ Public Class Part002Commands_Tests
         part.Parameters.Add(New Parameter("D", eZParamType.Z_PARAMETER_TYPE_LENGTH, 8))
         Doc.AddElementToSelection(part, True)
         Using Answer("Code template", SetCell(0, 0, "SCR-{D}-{Name}"))
-            Call New IPROCodeGen.IPROCodeGen().StartAddEDOCodeGen(App)
+            Press("IPROCodeGen")
         End Using
         Assert.Equal("SCR-8-Screw", part.BOMPartNumber)
     End Sub
@@ -177,7 +185,7 @@ Public Class Part002Commands_Tests
         Dim a = Doc.AddPart("A"), b = Doc.AddPart("B")
         b.KernelType = 2
         Using Answer("Parasolid kernel (not ticked: ACIS)", Tick("B ["))
-            Call New IPROKernelMgr.KernelMgr().StartKernelMgr(App)
+            Press("IPROKernelMgr")
         End Using
         Assert.Equal({2, 1}, {a.KernelType, b.KernelType})
     End Sub
@@ -187,7 +195,7 @@ Public Class Part002Commands_Tests
         Dim f = WriteFile("Norme/SheetMetal/SheetMet01.dat", "# Thickness|Radius", "1|1", "2|2")
         SetSetting("NormeDir", Dir)
         Using Answer("Sheet-metal table", SetCell(1, 1, "3"))
-            Call New IPROSMFeatures.SMEditFileTable().StartEditSMFileTable(App)
+            Press("IPROEditSMTable")
         End Using
         Assert.Equal({"# Thickness|Radius", "1|1", "2|3"}, IO.File.ReadAllLines(f))
     End Sub
@@ -197,7 +205,7 @@ Public Class Part002Commands_Tests
         Dim old = Doc.AddPart("Old", Doc.AddAssembly("G"))
         old.Transform.M(12) = 50
         IPROUserInput.ChosenFiles = {"/w/New.ics"}
-        Call New IPROExtLinkMgr.ExtLinkMgr().ReplaceSelectedElementCMD(old)
+        Doc.AddElementToSelection(old, True) : Press("IPROReplaceElms")
         Dim replaced = old.ParentElement.Children.Single()
         Assert.Equal("/w/New.ics", replaced.ExternalLink)
         Assert.Equal(50, replaced.Transform.M(12))
@@ -209,7 +217,7 @@ Public Class Part002Commands_Tests
         Assert.False(IPROAttachment.IPROAttachment.AreThereAttachements(part))
         For i = 1 To 2
             IPROUserInput.ChosenFiles = {"/w/spec.pdf"}
-            Call New IPROAttachment.IPROAttachment().CmdAddAttachmentToElement(part)
+            Doc.AddElementToSelection(part, True) : Press("IPROAddAttachment")
         Next
         Assert.True(IPROAttachment.IPROAttachment.AreThereAttachements(part))
         Assert.Equal(1, part.GetAttributeSet("IPROAttachment").Count)
