@@ -23,24 +23,24 @@ Partial Public Class ICAppSketcher
         Dim objSolid As Object
 
         ' Item(1) is the first IShape component of the parent.
-        objPart = objParent.Components(EyeShapeComponentTypes.eShpCpnt_IShape).Item(1)
-        objIShape = objPart.Shapes(EyeShapeTypes.eIShape).Add()
+        objPart = objParent.Components(EyeShapeComponentTypes.triGroup).Item(1)
+        objIShape = objPart.Shapes(EyeShapeTypes.triGroupShape).Add()
 
         CreateFloorRoofIShape(objIShape, cFloor, iType)
 
         ' Reuses the first variable component if the shape already has one, and adds one only when
         ' none exists.
-        If (objIShape.Components(EyeShapeComponentTypes.eShpCpnt_Variable).Count) Then
-            objSolid = objIShape.Components(EyeShapeComponentTypes.eShpCpnt_Variable).Item(1)
+        If (objIShape.Components(EyeShapeComponentTypes.triVariable).Count) Then
+            objSolid = objIShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
         Else
-            objSolid = objIShape.Components(EyeShapeComponentTypes.eShpCpnt_Variable).Add()
+            objSolid = objIShape.Components(EyeShapeComponentTypes.triVariable).Add()
         End If
-        objSolid.Variable(EyeVariableComponentVariables.eCptCustomData_CV, 0).Value = "GARDENIAArch"
+        objSolid.Variable(EyeVariableComponentVariables.triNumber, 0).Value = "GARDENIAArch"
         ' Only iType 0 is tagged as a floor; every other value is tagged as a roof.
         If (iType = 0) Then
-            objSolid.Variable(EyeVariableComponentVariables.eCptCustomData_CV, 1).Value = "GARDENIAFloor"
+            objSolid.Variable(EyeVariableComponentVariables.triNumber, 1).Value = "GARDENIAFloor"
         Else
-            objSolid.Variable(EyeVariableComponentVariables.eCptCustomData_CV, 1).Value = "GARDENIARoof"
+            objSolid.Variable(EyeVariableComponentVariables.triNumber, 1).Value = "GARDENIARoof"
         End If
 
         Return objIShape
@@ -51,13 +51,13 @@ Partial Public Class ICAppSketcher
 
         Dim objProfile As Object = CreateFloorProfile(objPart, cFloor, True) ' lock rotation
 
-        Dim objSolid As Object = objProfile.Components(EyeShapeComponentTypes.eShpCpnt_Variable).Add()
+        Dim objSolid As Object = objProfile.Components(EyeShapeComponentTypes.triVariable).Add()
 
-        objSolid.Variable(EyeVariableComponentVariables.eCptCustomData_CV, 0).Value = "GARDENIAArch"
+        objSolid.Variable(EyeVariableComponentVariables.triNumber, 0).Value = "GARDENIAArch"
         If (iType = 0) Then
-            objSolid.Variable(EyeVariableComponentVariables.eCptCustomData_CV, 1).Value = "GARDENIAFloor"
+            objSolid.Variable(EyeVariableComponentVariables.triNumber, 1).Value = "GARDENIAFloor"
         Else
-            objSolid.Variable(EyeVariableComponentVariables.eCptCustomData_CV, 1).Value = "GARDENIARoof"
+            objSolid.Variable(EyeVariableComponentVariables.triNumber, 1).Value = "GARDENIARoof"
         End If
 
         Return objProfile
@@ -73,20 +73,20 @@ Partial Public Class ICAppSketcher
         Dim objPositionAndAnchor As Object
         Dim objIShapeAnchor As Object
 
-        objPart = objParent.Components(EyeShapeComponentTypes.eShpCpnt_Profile).Item(1)
-        objProfile = objPart.Shapes(EyeShapeTypes.eSketch).Add()
+        objPart = objParent.Components(EyeShapeComponentTypes.triProfile).Item(1)
+        objProfile = objPart.Shapes(EyeShapeTypes.triProfileShape).Add()
         InitializeSizebox(objProfile)
         SetShapePosition(objProfile, 0, 0, 0.0)
         SetShapeAnchorPosition(objProfile, 0, 0, 0.0)
 
-        objIShapeAnchor = objProfile.Components(EyeShapeComponentTypes.eShpCpnt_IShapeAnchor).Item(1)
+        objIShapeAnchor = objProfile.Components(EyeShapeComponentTypes.triAnchor).Item(1)
         objSketch = objIShapeAnchor.Profile
         SetShapePosition(objSketch, 0, 0, 0.0)
 
         Dim units As UnitUtils = New UnitUtils()
         Dim iSystem As Long = units.GetPageLengthUnits(m_objICPage)
 
-        objCurve = objSketch.Components(EyeShapeComponentTypes.eShpCpnt_Curve).Add()
+        objCurve = objSketch.Components(EyeShapeComponentTypes.triPath).Add()
 
         ' Corners and thickness are converted from m_iUnits into the page's length units, so the
         ' block matches the page however the floor was measured.
@@ -110,11 +110,11 @@ Partial Public Class ICAppSketcher
         Dim dThickness As Double = units.ConvertUnits(m_objICPage, cFloor.Thickness, m_iUnits, iSystem)
 
 
-        objSolid = objProfile.Components(EyeShapeComponentTypes.eShpCpnt_Solid).Item(1)
-        objSolid.Variable(EyeSolidComponentVariables.eCpntSolid_Depth).Value = EyeActivatedEditHandles.eActivatedEditHandles_First
+        objSolid = objProfile.Components(EyeShapeComponentTypes.triSweep).Item(1)
+        objSolid.Variable(EyeSolidComponentVariables.triActivatedEditHandles).Value = EyeActivatedEditHandles.triNoEditHandles
         ' The solid's height is the slab thickness, so a floor 0.2 thick in m_iUnits becomes a
         ' block 0.2 thick after conversion.
-        objSolid.Variable(EyeSolidComponentVariables.eCpntSolid_Height).Value = dThickness
+        objSolid.Variable(EyeSolidComponentVariables.triExtrudeDistUp).Value = dThickness
         ' Update runs before ResetSizeBox so the size box is reset around the new outline and
         ' height.
         objProfile.Update()
@@ -124,11 +124,11 @@ Partial Public Class ICAppSketcher
         ' Locking the anchor's Z direction (I, J, K) and its Y position keeps the slab from being
         ' tilted or moved up or down in the scene.
         If (bLockRotation = True) Then
-            objPositionAndAnchor = objProfile.Components(EyeShapeComponentTypes.eShpCpnt_PositionAndAnchor).Item(1)
-            objPositionAndAnchor.Variable(EyePositionAndAnchorComponentVariables.eCpntPaA_AnchorPositionY).Lock = True
-            objPositionAndAnchor.Variable(EyePositionAndAnchorComponentVariables.eCpntPaA_AnchorZDirectionI).Lock = True
-            objPositionAndAnchor.Variable(EyePositionAndAnchorComponentVariables.eCpntPaA_AnchorZDirectionJ).Lock = True
-            objPositionAndAnchor.Variable(EyePositionAndAnchorComponentVariables.eCpntPaA_AnchorZDirectionK).Lock = True
+            objPositionAndAnchor = objProfile.Components(EyeShapeComponentTypes.triPosition).Item(1)
+            objPositionAndAnchor.Variable(EyePositionAndAnchorComponentVariables.triY).Lock = True
+            objPositionAndAnchor.Variable(EyePositionAndAnchorComponentVariables.triRotX).Lock = True
+            objPositionAndAnchor.Variable(EyePositionAndAnchorComponentVariables.triRotY).Lock = True
+            objPositionAndAnchor.Variable(EyePositionAndAnchorComponentVariables.triRotZ).Lock = True
         End If
 
         Return objProfile

@@ -39,31 +39,31 @@ Partial Public Class ICAppSketcher
             Dim objPolyPart As Object
 
             ' Parts without a solid extrusion component are left untouched.
-            If objPart.Components(EyeShapeComponentTypes.eSolidExtrusion).Count Then
+            If objPart.Components(EyeShapeComponentTypes.triSweep).Count Then
                 bEditPoly = False
-                objVariable = objPart.Components(EyeShapeComponentTypes.eSolidExtrusion).Item(1)
+                objVariable = objPart.Components(EyeShapeComponentTypes.triSweep).Item(1)
                 ' Stored layout: slot 10 type tag, 11 key, 12 Z, 13 height, 14 element count,
                 ' then three slots per element from 15 (start, end, ratio). For example, 4
                 ' elements fill slots 15 to 26.
-                If Not (Val(objVariable.Variable(EyeVariableComponentVariables.ePData, 14).Value) = cPoly.Elements.Count) Then bEditPoly = True
+                If Not (Val(objVariable.Variable(EyeVariableComponentVariables.triNumber, 14).Value) = cPoly.Elements.Count) Then bEditPoly = True
                 Dim iPos As Integer = 15
                 For i = 0 To cPoly.Elements.Count - 1
                     Dim cElement As PolyElement
                     cElement = cPoly.Elements.Item(i)
                     ' Points are stored as "x ; y". Val skips the spaces around the separator.
-                    Dim sNum As String() = objVariable.Variable(EyeVariableComponentVariables.ePData, iPos + 0).Value.ToString.Split(";")
+                    Dim sNum As String() = objVariable.Variable(EyeVariableComponentVariables.triNumber, iPos + 0).Value.ToString.Split(";")
                     ' Values are compared at 3 decimals, so smaller drift does not trigger a
                     ' rebuild.
                     If Not (Round(Val(sNum(0)), 3) = Round(cElement.PStart.X, 3)) Or Not (Round(Val(sNum(1)), 3) = Round(cElement.PStart.Y, 3)) Then
                         bEditPoly = True
                         Exit For
                     End If
-                    sNum = objVariable.Variable(EyeVariableComponentVariables.ePData, iPos + 1).Value.ToString.Split(";")
+                    sNum = objVariable.Variable(EyeVariableComponentVariables.triNumber, iPos + 1).Value.ToString.Split(";")
                     If Not (Round(Val(sNum(0)), 3) = Round(cElement.PEnd.X, 3)) Or Not (Round(Val(sNum(1)), 3) = Round(cElement.PEnd.Y, 3)) Then
                         bEditPoly = True
                         Exit For
                     End If
-                    If Not (Round(Val(objVariable.Variable(EyeVariableComponentVariables.ePData, iPos + 2).Value), 3) = Round(cElement.EllipticalRatio, 3)) Then
+                    If Not (Round(Val(objVariable.Variable(EyeVariableComponentVariables.triNumber, iPos + 2).Value), 3) = Round(cElement.EllipticalRatio, 3)) Then
                         bEditPoly = True
                         Exit For
                     End If
@@ -82,14 +82,14 @@ Partial Public Class ICAppSketcher
                     End If
                     CreatePolyIShape(objPart, cPoly)
                     bExtrusion = True
-                ElseIf Not (Val(objVariable.Variable(EyeVariableComponentVariables.ePData, 13).Value) = cPoly.Height) Then
+                ElseIf Not (Val(objVariable.Variable(EyeVariableComponentVariables.triNumber, 13).Value) = cPoly.Height) Then
                     objPolyPart = GetPolygonalIShape(objPart, cPoly.Key)
 
                     If Not objPolyPart Is Nothing Then
                         iZType = cUnits.GetPageLengthUnits(m_objICPage)
-                        Dim part As Object = objPolyPart.Components(EyeShapeComponentTypes.eVariableData).Item(1)
+                        Dim part As Object = objPolyPart.Components(EyeShapeComponentTypes.triVariable).Item(1)
                         dZ2 = cUnits.ConvertUnits(m_objICPage, cPoly.Height, m_iUnits, iZType)
-                        part.Variable(EyeSolidComponentVariables.ePData).Value = dZ2
+                        part.Variable(EyeSolidComponentVariables.triExtrudeDistUp).Value = dZ2
                         bExtrusion = True
                     End If
                 End If
@@ -97,20 +97,20 @@ Partial Public Class ICAppSketcher
                 ' The stored data is rewritten only when the shape was rebuilt or resized. A
                 ' level-only change is applied below but not stored in slot 12.
                 If bExtrusion Then
-                    objVariable.Variable(EyeVariableComponentVariables.ePData, 10).Value = "POLYGONAL"
-                    objVariable.Variable(EyeVariableComponentVariables.ePData, 11).Value = cPoly.Key
+                    objVariable.Variable(EyeVariableComponentVariables.triNumber, 10).Value = "POLYGONAL"
+                    objVariable.Variable(EyeVariableComponentVariables.triNumber, 11).Value = cPoly.Key
                     ' Val parses only "." as the decimal separator, so commas from the current
                     ' culture are replaced before storing.
-                    objVariable.Variable(EyeVariableComponentVariables.ePData, 12).Value = CStr(cPoly.ZPosition.ToString.Replace(",", "."))
-                    objVariable.Variable(EyeVariableComponentVariables.ePData, 13).Value = CStr(cPoly.Height.ToString.Replace(",", "."))
-                    objVariable.Variable(EyeVariableComponentVariables.ePData, 14).Value = CStr(cPoly.Elements.Count.ToString())
+                    objVariable.Variable(EyeVariableComponentVariables.triNumber, 12).Value = CStr(cPoly.ZPosition.ToString.Replace(",", "."))
+                    objVariable.Variable(EyeVariableComponentVariables.triNumber, 13).Value = CStr(cPoly.Height.ToString.Replace(",", "."))
+                    objVariable.Variable(EyeVariableComponentVariables.triNumber, 14).Value = CStr(cPoly.Elements.Count.ToString())
                     iPos = 15
                     For i = 0 To cPoly.Elements.Count - 1
                         Dim cElement As PolyElement
                         cElement = cPoly.Elements.Item(i)
-                        objVariable.Variable(EyeVariableComponentVariables.ePData, iPos + 0).Value = CStr(cElement.PStart.X.ToString.Replace(",", ".")) & " ; " & CStr(cElement.PStart.Y.ToString.Replace(",", "."))
-                        objVariable.Variable(EyeVariableComponentVariables.ePData, iPos + 1).Value = CStr(cElement.PEnd.X.ToString.Replace(",", ".")) & " ; " & CStr(cElement.PEnd.Y.ToString.Replace(",", "."))
-                        objVariable.Variable(EyeVariableComponentVariables.ePData, iPos + 2).Value = CStr(cElement.EllipticalRatio.ToString.Replace(",", "."))
+                        objVariable.Variable(EyeVariableComponentVariables.triNumber, iPos + 0).Value = CStr(cElement.PStart.X.ToString.Replace(",", ".")) & " ; " & CStr(cElement.PStart.Y.ToString.Replace(",", "."))
+                        objVariable.Variable(EyeVariableComponentVariables.triNumber, iPos + 1).Value = CStr(cElement.PEnd.X.ToString.Replace(",", ".")) & " ; " & CStr(cElement.PEnd.Y.ToString.Replace(",", "."))
+                        objVariable.Variable(EyeVariableComponentVariables.triNumber, iPos + 2).Value = CStr(cElement.EllipticalRatio.ToString.Replace(",", "."))
                         iPos += 3
                     Next
                 End If
@@ -146,22 +146,22 @@ Partial Public Class ICAppSketcher
         Dim objCamera As Object = m_objICPage.ActivePane.camera
         Select Case iUnits
             Case DrawingUnits.Meters
-                m_iUnits = ICAOCommon.UnitUtils.ICUnit.ICU_METRE
+                m_iUnits = ICAOCommon.UnitUtils.ICUnit.UNIT_METERS
             Case DrawingUnits.Centimeters
-                m_iUnits = ICAOCommon.UnitUtils.ICUnit.ICU_CENTIMETER
+                m_iUnits = ICAOCommon.UnitUtils.ICUnit.UNIT_CENTIMETERS
             Case DrawingUnits.Millimeters
-                m_iUnits = ICAOCommon.UnitUtils.ICUnit.ICU_MILLIMETER
+                m_iUnits = ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS
             Case DrawingUnits.Inches
-                m_iUnits = ICAOCommon.UnitUtils.ICUnit.ICU_INCHES
+                m_iUnits = ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES
             Case DrawingUnits.Feet
-                m_iUnits = ICAOCommon.UnitUtils.ICUnit.ICU_FEET
+                m_iUnits = ICAOCommon.UnitUtils.ICUnit.UNIT_FEET
             Case DrawingUnits.Yards
-                m_iUnits = ICAOCommon.UnitUtils.ICUnit.ICU_UM
+                m_iUnits = ICAOCommon.UnitUtils.ICUnit.UNIT_YARDS
             Case DrawingUnits.Unitless
-                m_iUnits = ICAOCommon.UnitUtils.ICUnit.ICU_MILLIMETER
+                m_iUnits = ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS
             ' Unitless and unknown units fall back to millimetres.
             Case Else
-                m_iUnits = ICAOCommon.UnitUtils.ICUnit.ICU_MILLIMETER
+                m_iUnits = ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS
         End Select
         vExt = New ICAOCommon.UnitUtils
         iType = vExt.GetPageLengthUnits(m_objICPage)
@@ -181,7 +181,7 @@ Partial Public Class ICAppSketcher
         dz = vExt.ConvertUnits(m_objICPage, cActiveCamera.LookAtZ / 1000, m_iUnits, iType)
         objCamera.FieldOfView = cActiveCamera.Angle
         objCamera.SetLookAtPoint(dX + 1, dY, dz)
-        objCamera.cameratype = EyeCameraProjectionTypes.eParallelTo3DWorkingPlanes
+        objCamera.cameratype = EyeCameraProjectionTypes.triOrthographic
         objCamera.SetLookAtPoint(dX, dY, dz)
         objCamera.SetUpDirection(vVec.X, vVec.Y, vVec.Z)
         m_objICPage.Update()

@@ -16,7 +16,7 @@ Partial Public Class ICAppSketcher
     ''' </summary>
     Public Sub SaveCameraInfo(cActiveCamera As Camera)
 
-        Dim ShapeComponents As Object = Me.m_objArchAssembly.Components(DordaTra.EyeShapeComponentTypes.eshpNamedPartOrAssembly)
+        Dim ShapeComponents As Object = Me.m_objArchAssembly.Components(DordaTra.EyeShapeComponentTypes.triVariable)
 
         Dim AComponent As Object = ShapeComponents.item(1)
 
@@ -26,7 +26,7 @@ Partial Public Class ICAppSketcher
         ' Scans identifier variables from index 10 upward. The scan stops after the first empty
         ' value, so a key stored past a gap is never found.
         Do
-            contenutoVariable = AComponent.Variable(DordaTra.EyeVariableComponentVariables.evcIdentifier, 10 + iCont).Value
+            contenutoVariable = AComponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10 + iCont).Value
             If contenutoVariable = "Key =" & cActiveCamera.Key Then
                 bFound = True
                 Exit Do
@@ -40,25 +40,25 @@ Partial Public Class ICAppSketcher
         If bFound Then
 
             '1 PTD
-            AComponent.Variable(DordaTra.EyeVariableComponentVariables.evcIdentifier, 10 + iCont - 1).Value = "PTD =" & cActiveCamera.LookAt.X.ToString.Replace(",", ".") & " ; " & cActiveCamera.LookAt.Y.ToString.Replace(",", ".")
+            AComponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10 + iCont - 1).Value = "PTD =" & cActiveCamera.LookAt.X.ToString.Replace(",", ".") & " ; " & cActiveCamera.LookAt.Y.ToString.Replace(",", ".")
 
             '2 PTO
-            AComponent.Variable(DordaTra.EyeVariableComponentVariables.evcIdentifier, 10 + iCont - 2).Value = "PTO =" & cActiveCamera.Position.X.ToString.Replace(",", ".") & " ; " & cActiveCamera.Position.Y.ToString.Replace(",", ".")
+            AComponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10 + iCont - 2).Value = "PTO =" & cActiveCamera.Position.X.ToString.Replace(",", ".") & " ; " & cActiveCamera.Position.Y.ToString.Replace(",", ".")
 
             '3 LookAtZ
-            AComponent.Variable(DordaTra.EyeVariableComponentVariables.evcIdentifier, 10 + iCont - 3).Value = "LookAtZ =" & cActiveCamera.LookAtZ.ToString.Replace(",", ".")
+            AComponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10 + iCont - 3).Value = "LookAtZ =" & cActiveCamera.LookAtZ.ToString.Replace(",", ".")
 
             '4 RotationZ
-            AComponent.Variable(DordaTra.EyeVariableComponentVariables.evcIdentifier, 10 + iCont - 4).Value = "RotationZ =" & cActiveCamera.RotationZ.ToString.Replace(",", ".")
+            AComponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10 + iCont - 4).Value = "RotationZ =" & cActiveCamera.RotationZ.ToString.Replace(",", ".")
 
             '5 Distance
-            AComponent.Variable(DordaTra.EyeVariableComponentVariables.evcIdentifier, 10 + iCont - 5).Value = "Distance =" & cActiveCamera.Distance.ToString.Replace(",", ".")
+            AComponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10 + iCont - 5).Value = "Distance =" & cActiveCamera.Distance.ToString.Replace(",", ".")
 
             '6 Angle
-            AComponent.Variable(DordaTra.EyeVariableComponentVariables.evcIdentifier, 10 + iCont - 6).Value = "Angle =" & cActiveCamera.Angle.ToString.Replace(",", ".")
+            AComponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10 + iCont - 6).Value = "Angle =" & cActiveCamera.Angle.ToString.Replace(",", ".")
 
             '7 Height
-            AComponent.Variable(DordaTra.EyeVariableComponentVariables.evcIdentifier, 10 + iCont - 7).Value = "Height =" & cActiveCamera.Height.ToString.Replace(",", ".")
+            AComponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10 + iCont - 7).Value = "Height =" & cActiveCamera.Height.ToString.Replace(",", ".")
 
 
         End If
@@ -89,27 +89,27 @@ Partial Public Class ICAppSketcher
             Dim bFound As Boolean = False
 
             ' Shapes without a named part or assembly carry no tags and are kept.
-            If oTempShape.Components(DordaTra.EyeShapeComponentTypes.eshpNamedPartOrAssembly).Count > 0 Then
+            If oTempShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
 
-                Dim oTemp As Object = oTempShape.Components(DordaTra.EyeShapeComponentTypes.eshpNamedPartOrAssembly).Item(1)
+                Dim oTemp As Object = oTempShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
 
-                If (oTemp.Variable(DordaTra.EyeVariableComponentVariables.evcIdentifier, 10).Value = "WALL") Then
+                If (oTemp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10).Value = "WALL") Then
                     bFound = True
                 End If
 
-                If (oTemp.Variable(DordaTra.EyeVariableComponentVariables.evcIdentifier, 10).Value = "POLYGONAL") Then
+                If (oTemp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10).Value = "POLYGONAL") Then
                     bFound = True
                 End If
 
-                If (oTemp.Variable(DordaTra.EyeVariableComponentVariables.evcIdentifier, 10).Value = "WINDOOR") Then
+                If (oTemp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10).Value = "WINDOOR") Then
                     bFound = True
                 End If
 
-                If (oTemp.Variable(DordaTra.EyeVariableComponentVariables.evcIdentifier, 1).Value = "GARDENIAFloor") Then
+                If (oTemp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 1).Value = "GARDENIAFloor") Then
                     bFound = True
                 End If
 
-                If (oTemp.Variable(DordaTra.EyeVariableComponentVariables.evcIdentifier, 1).Value = "GARDENIARoof") Then
+                If (oTemp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 1).Value = "GARDENIARoof") Then
                     bFound = True
                 End If
 
@@ -150,13 +150,13 @@ Partial Public Class ICAppSketcher
             Dim oTempShape As Object = Me.m_objArchAssembly.Components(CType(2, DordaTra.EyeShapeComponentTypes)).Item(1).shapes.item(iC)
             Dim oWall As Object = Nothing
             Dim WallKey As String = ""
-            If oTempShape.Components(DordaTra.EyeShapeComponentTypes.eshpNamedPartOrAssembly).Count > 0 Then
+            If oTempShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
 
-                oWall = oTempShape.Components(DordaTra.EyeShapeComponentTypes.eshpNamedPartOrAssembly).item(1)
+                oWall = oTempShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).item(1)
 
-                If (oWall.Variable(DordaTra.EyeVariableComponentVariables.evcIdentifier, 10).Value = "WALL") Then
+                If (oWall.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10).Value = "WALL") Then
 
-                    WallKey = oWall.Variable(DordaTra.EyeVariableComponentVariables.evcIdentifier, 11).Value
+                    WallKey = oWall.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 11).Value
 
                     ' A wall with an empty key is always kept.
                     If Not WallKey = "" Then
@@ -212,13 +212,13 @@ Partial Public Class ICAppSketcher
 
             Dim WallKey As String = ""
 
-            If oTempShape.Components(DordaTra.EyeShapeComponentTypes.eshpNamedPartOrAssembly).Count > 0 Then
+            If oTempShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
 
-                oWall = oTempShape.Components(DordaTra.EyeShapeComponentTypes.eshpNamedPartOrAssembly).item(1)
+                oWall = oTempShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).item(1)
 
-                If (oWall.Variable(DordaTra.EyeVariableComponentVariables.evcIdentifier, 10).Value = "POLYGONAL") Then
+                If (oWall.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10).Value = "POLYGONAL") Then
 
-                    WallKey = oWall.Variable(DordaTra.EyeVariableComponentVariables.evcIdentifier, 11).Value
+                    WallKey = oWall.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 11).Value
 
                     ' A polygonal piece with an empty key is always kept.
                     If Not WallKey = "" Then

@@ -16,19 +16,19 @@ Partial Public Class ICAppSketcher
         Dim i As Integer
         Dim strTag As String
 
-        Debug.Print(m_objArchAssembly.Components(DordaTra.EyeShapeComponentTypes.eICpart)(1).Shapes.Count())
+        Debug.Print(m_objArchAssembly.Components(DordaTra.EyeShapeComponentTypes.triGroup)(1).Shapes.Count())
         ' Counts down from the 1-based count so deleting item i does not shift the indices still
         ' to be visited.
-        For i = m_objArchAssembly.Components(DordaTra.EyeShapeComponentTypes.eICpart)(1).shapes.count To 1 Step -1
-            objPart = m_objArchAssembly.Components(DordaTra.EyeShapeComponentTypes.eICpart)(1).shapes.item(i)
+        For i = m_objArchAssembly.Components(DordaTra.EyeShapeComponentTypes.triGroup)(1).shapes.count To 1 Step -1
+            objPart = m_objArchAssembly.Components(DordaTra.EyeShapeComponentTypes.triGroup)(1).shapes.item(i)
             objVar = Nothing
             strTag = ""
             ' Only the first variable component is read. Its slot 10 holds the type marker and
             ' slot 11 the tag.
-            If objPart.Components(DordaTra.EyeShapeComponentTypes.eICvariable).Count > 0 Then
-                objVar = objPart.Components(DordaTra.EyeShapeComponentTypes.eICvariable)(1)
-                If objVar.Variable(DordaTra.EyeVariableComponentVariables.evByIndex, 10).Value = "WINDOOR" Then
-                    strTag = objVar.Variable(DordaTra.EyeVariableComponentVariables.evByIndex, 11).Value
+            If objPart.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
+                objVar = objPart.Components(DordaTra.EyeShapeComponentTypes.triVariable)(1)
+                If objVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10).Value = "WINDOOR" Then
+                    strTag = objVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 11).Value
                     ' Shapes with an empty tag are always kept.
                     If strTag <> "" Then
                         Dim bFound As Boolean = False
@@ -55,22 +55,22 @@ Partial Public Class ICAppSketcher
         Dim strTagFromIShape As String
         ' Walls are not deleted here. Each wall's first assembly component holds its windows and
         ' doors.
-        For k = m_objArchAssembly.Components(DordaTra.EyeShapeComponentTypes.eICpart)(1).shapes.count To 1 Step -1
-            objPartIShape = m_objArchAssembly.Components(DordaTra.EyeShapeComponentTypes.eICpart)(1).shapes.item(k)
+        For k = m_objArchAssembly.Components(DordaTra.EyeShapeComponentTypes.triGroup)(1).shapes.count To 1 Step -1
+            objPartIShape = m_objArchAssembly.Components(DordaTra.EyeShapeComponentTypes.triGroup)(1).shapes.item(k)
             objVarIShape = Nothing
             strTagFromIShape = ""
-            If objPartIShape.Components(DordaTra.EyeShapeComponentTypes.eICvariable).Count > 0 Then
-                objVarIShape = objPartIShape.Components(DordaTra.EyeShapeComponentTypes.eICvariable)(1)
-                If objVarIShape.Variable(DordaTra.EyeVariableComponentVariables.evByIndex, 10).Value = "WALL" Then
+            If objPartIShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
+                objVarIShape = objPartIShape.Components(DordaTra.EyeShapeComponentTypes.triVariable)(1)
+                If objVarIShape.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10).Value = "WALL" Then
 
                     ' Counts down for the same reason as the outer loop, since shapes are deleted
                     ' from this collection.
-                    For n As Integer = objPartIShape.Components(DordaTra.EyeShapeComponentTypes.eICassembly)(1).shapes.count To 1 Step -1
-                        objPart = objPartIShape.Components(DordaTra.EyeShapeComponentTypes.eICassembly)(1).shapes.item(n)
-                        If objPart.Components(DordaTra.EyeShapeComponentTypes.eICvariable).count > 0 Then
-                            objVar = objPart.Components(DordaTra.EyeShapeComponentTypes.eICvariable)(1)
-                            If objVar.Variable(DordaTra.EyeVariableComponentVariables.evByIndex, 10).Value = "WINDOOR" Then
-                                strTagFromIShape = objVar.Variable(DordaTra.EyeVariableComponentVariables.evByIndex, 11).Value
+                    For n As Integer = objPartIShape.Components(DordaTra.EyeShapeComponentTypes.triGroup)(1).shapes.count To 1 Step -1
+                        objPart = objPartIShape.Components(DordaTra.EyeShapeComponentTypes.triGroup)(1).shapes.item(n)
+                        If objPart.Components(DordaTra.EyeShapeComponentTypes.triVariable).count > 0 Then
+                            objVar = objPart.Components(DordaTra.EyeShapeComponentTypes.triVariable)(1)
+                            If objVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10).Value = "WINDOOR" Then
+                                strTagFromIShape = objVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 11).Value
                                 If strTagFromIShape <> "" Then
                                     Dim bFound As Boolean = False
                                     For j As Integer = 0 To cWinDoor.Count - 1
@@ -107,13 +107,13 @@ Partial Public Class ICAppSketcher
         Dim objVar As Object
         Dim i As Integer
 
-        For i = m_objArchAssembly.Components(DordaTra.EyeShapeComponentTypes.eICpart)(1).shapes.count To 1 Step -1
-            objPart = m_objArchAssembly.Components(DordaTra.EyeShapeComponentTypes.eICpart)(1).shapes.item(i)
+        For i = m_objArchAssembly.Components(DordaTra.EyeShapeComponentTypes.triGroup)(1).shapes.count To 1 Step -1
+            objPart = m_objArchAssembly.Components(DordaTra.EyeShapeComponentTypes.triGroup)(1).shapes.item(i)
             objVar = Nothing
-            If objPart.Components(DordaTra.EyeShapeComponentTypes.eICvariable).Count > 0 Then
-                objVar = objPart.Components(DordaTra.EyeShapeComponentTypes.eICvariable)(1)
-                If objVar.Variable(DordaTra.EyeVariableComponentVariables.evByIndex, 10).Value = "WALL" Then
-                    If strKey = objVar.Variable(DordaTra.EyeVariableComponentVariables.evByIndex, 11).Value Then
+            If objPart.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
+                objVar = objPart.Components(DordaTra.EyeShapeComponentTypes.triVariable)(1)
+                If objVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10).Value = "WALL" Then
+                    If strKey = objVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 11).Value Then
                         GetWall = objPart
                         Exit For
                     End If
@@ -132,14 +132,14 @@ Partial Public Class ICAppSketcher
         Dim objPartIShape As Object
         Dim objVarIShape As Object
         Dim k As Integer
-        For k = objPart.Components(DordaTra.EyeShapeComponentTypes.eICassembly)(1).shapes.count To 1 Step -1
-            objPartIShape = objPart.Components(DordaTra.EyeShapeComponentTypes.eICassembly)(1).shapes.item(k)
+        For k = objPart.Components(DordaTra.EyeShapeComponentTypes.triGroup)(1).shapes.count To 1 Step -1
+            objPartIShape = objPart.Components(DordaTra.EyeShapeComponentTypes.triGroup)(1).shapes.item(k)
             objVarIShape = Nothing
-            If objPartIShape.Components(DordaTra.EyeShapeComponentTypes.eICvariable).Count > 0 Then
-                objVarIShape = objPart.Components(DordaTra.EyeShapeComponentTypes.eICvariable)(1)
-                If objVarIShape.Variable(DordaTra.EyeVariableComponentVariables.evByIndex, 10).Value = "WALL" Then
+            If objPartIShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
+                objVarIShape = objPart.Components(DordaTra.EyeShapeComponentTypes.triVariable)(1)
+                If objVarIShape.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10).Value = "WALL" Then
 
-                    If strKey = objVarIShape.Variable(DordaTra.EyeVariableComponentVariables.evByIndex, 11).Value Then
+                    If strKey = objVarIShape.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 11).Value Then
                         GetWallIShape = objPartIShape
                         Exit For
                     End If

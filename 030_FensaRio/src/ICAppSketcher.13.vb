@@ -31,16 +31,16 @@ Partial Public Class ICAppSketcher
         Dim objShape As Object
         ' Walks from the highest index down to 1, so when two shapes share a key, the one with the
         ' higher index is returned.
-        For i As Integer = m_objArchAssembly.Components(DordaTra.EyeShapeComponentTypes.eyeShapeTypeShapeAssembly).Item(1).shapes.count To 1 Step -1
-            objShape = m_objArchAssembly.Components(DordaTra.EyeShapeComponentTypes.eyeShapeTypeShapeAssembly).Item(1).shapes.item(i)
+        For i As Integer = m_objArchAssembly.Components(DordaTra.EyeShapeComponentTypes.triGroup).Item(1).shapes.count To 1 Step -1
+            objShape = m_objArchAssembly.Components(DordaTra.EyeShapeComponentTypes.triGroup).Item(1).shapes.item(i)
 
             Dim objTempVar As Object = Nothing
             ' Only the first variable component is read, and shapes without one are skipped.
-            If objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeTypeVariable).Count > 0 Then
-                objTempVar = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeTypeVariable).Item(1)
+            If objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
+                objTempVar = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
 
-                If objTempVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableString, 10).Value = "POLYGONAL" Then
-                    If strKey = objTempVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableString, 11).Value Then
+                If objTempVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10).Value = "POLYGONAL" Then
+                    If strKey = objTempVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 11).Value Then
                         objPoly = objShape
                         Exit For
                     End If
@@ -59,15 +59,15 @@ Partial Public Class ICAppSketcher
         Dim objPoly As Object = Nothing
 
         Dim objShape As Object
-        For i As Integer = objPart.Components(DordaTra.EyeShapeComponentTypes.eyeShapeTypeElectricalTie).Item(1).shapes.count To 1 Step -1
-            objShape = objPart.Components(DordaTra.EyeShapeComponentTypes.eyeShapeTypeElectricalTie).Item(1).shapes.item(i)
+        For i As Integer = objPart.Components(DordaTra.EyeShapeComponentTypes.triGroup).Item(1).shapes.count To 1 Step -1
+            objShape = objPart.Components(DordaTra.EyeShapeComponentTypes.triGroup).Item(1).shapes.item(i)
 
             Dim objTempVar As Object = Nothing
-            If objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeTypeVariable).Count > 0 Then
-                objTempVar = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeTypeVariable).Item(1)
+            If objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
+                objTempVar = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
 
-                If objTempVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableString, 10).Value = "POLYGONAL" Then
-                    If strKey = objTempVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableString, 11).Value Then
+                If objTempVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10).Value = "POLYGONAL" Then
+                    If strKey = objTempVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 11).Value Then
                         objPoly = objShape
                         Exit For
                     End If
@@ -86,9 +86,9 @@ Partial Public Class ICAppSketcher
     Private Function GetIShapeFloorFromAssembly(ByVal objParent As Object, ByVal iType As Integer) As Object
         Dim objIShapeFloor As Object
         ' With no shape-assembly component, the loop is skipped and Nothing is returned.
-        If objParent.Components(DordaTra.EyeShapeComponentTypes.eyeShapeTypeShapeAssembly).Count > 0 Then
-            For i As Integer = 1 To objParent.Components(DordaTra.EyeShapeComponentTypes.eyeShapeTypeShapeAssembly).Item(1).Shapes.Count
-                objIShapeFloor = objParent.Components(DordaTra.EyeShapeComponentTypes.eyeShapeTypeShapeAssembly).Item(1).Shapes.Item(i)
+        If objParent.Components(DordaTra.EyeShapeComponentTypes.triGroup).Count > 0 Then
+            For i As Integer = 1 To objParent.Components(DordaTra.EyeShapeComponentTypes.triGroup).Item(1).Shapes.Count
+                objIShapeFloor = objParent.Components(DordaTra.EyeShapeComponentTypes.triGroup).Item(1).Shapes.Item(i)
 
                 Dim objHIShapeFloor As Object
                 objHIShapeFloor = GetIShapeFloorFromPart(objIShapeFloor, iType)
@@ -117,15 +117,15 @@ Partial Public Class ICAppSketcher
         End If
 
         Dim objShape As Object
-        For i As Integer = m_objArchAssembly.Components(DordaTra.EyeShapeComponentTypes.eyeShapeTypeShapeAssembly).Item(1).shapes.count To 1 Step -1
-            objShape = m_objArchAssembly.Components(DordaTra.EyeShapeComponentTypes.eyeShapeTypeShapeAssembly).Item(1).shapes.item(i)
+        For i As Integer = m_objArchAssembly.Components(DordaTra.EyeShapeComponentTypes.triGroup).Item(1).shapes.count To 1 Step -1
+            objShape = m_objArchAssembly.Components(DordaTra.EyeShapeComponentTypes.triGroup).Item(1).shapes.item(i)
 
             Dim objTempVar As Object = Nothing
-            If objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeTypeVariable).Count > 0 Then
-                objTempVar = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeTypeVariable).Item(1)
+            If objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
+                objTempVar = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
 
-                If objTempVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableString, 10).Value = "WINDOOR" Then
-                    If strKey = objTempVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableString, 11).Value Then
+                If objTempVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10).Value = "WINDOOR" Then
+                    If strKey = objTempVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 11).Value Then
                         objWinDoor = objShape
                         Exit For
                     End If
@@ -162,18 +162,18 @@ Partial Public Class ICAppSketcher
         ' Returns Nothing when neither host is found.
         If Not objHIShapeRef Is Nothing Then
 
-            For k As Integer = objHIShapeRef.Components(DordaTra.EyeShapeComponentTypes.eyeShapeTypeElectricalTie).Item(1).shapes.count To 1 Step -1
-                objShapeBox = objHIShapeRef.Components(DordaTra.EyeShapeComponentTypes.eyeShapeTypeElectricalTie).Item(1).shapes.item(k)
+            For k As Integer = objHIShapeRef.Components(DordaTra.EyeShapeComponentTypes.triGroup).Item(1).shapes.count To 1 Step -1
+                objShapeBox = objHIShapeRef.Components(DordaTra.EyeShapeComponentTypes.triGroup).Item(1).shapes.item(k)
 
-                If objShapeBox.Components(DordaTra.EyeShapeComponentTypes.eyeShapeTypeVariable).count > 0 Then
+                If objShapeBox.Components(DordaTra.EyeShapeComponentTypes.triVariable).count > 0 Then
                     Dim objTempVar As Object
-                    objTempVar = objShapeBox.Components(DordaTra.EyeShapeComponentTypes.eyeShapeTypeVariable).Item(1)
+                    objTempVar = objShapeBox.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
 
 
-                    If objTempVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableString, 10).Value = "WINDOOR" Then
+                    If objTempVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10).Value = "WINDOOR" Then
 
                         Dim strKeyWinDoorTemp As String
-                        strKeyWinDoorTemp = objTempVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableString, 11).Value
+                        strKeyWinDoorTemp = objTempVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 11).Value
 
                         If strKeyWinDoorTemp = strKeyWinDoor Then
                             objWinDoor = objShapeBox

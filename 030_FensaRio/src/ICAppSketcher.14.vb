@@ -12,7 +12,7 @@ Imports devDept.Geometry
 Imports CX_ICAOCommon
 Imports GARDENIASafeLib
 
-Imports ICAPIIRONCADLib
+Imports interop.ICApiIronCAD
 Imports CX_ICAppSketcher
 Imports WW.Cad.Drawing
 Imports WW.Math
@@ -29,20 +29,20 @@ Partial Public Class ICAppSketcher
 	''' </summary>
 	Private Function GetIShapeFloorFromPart(ByVal objParent As Object, ByVal iType As Integer) As Object
 		'Gets the child component (ishape component) of floor or roof part
-		If objParent.Components(DordaTra.EyeShapeComponentTypes.eyeIShape).Count > 0 Then
-			For i As Integer = 1 To objParent.Components(DordaTra.EyeShapeComponentTypes.eyeIShape).Item(1).Shapes.Count
-				Dim objIShapeComp As Object = objParent.Components(DordaTra.EyeShapeComponentTypes.eyeIShape).Item(1).Shapes.Item(i)
-				If objIShapeComp.components(DordaTra.EyeShapeComponentTypes.eyeVariable).count > 0 Then
-					Dim objVariableComp As Object = objIShapeComp.components(DordaTra.EyeShapeComponentTypes.eyeVariable).item(1)
-					Debug.Print(objVariableComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentDescription, 5).Value)
+		If objParent.Components(DordaTra.EyeShapeComponentTypes.triGroup).Count > 0 Then
+			For i As Integer = 1 To objParent.Components(DordaTra.EyeShapeComponentTypes.triGroup).Item(1).Shapes.Count
+				Dim objIShapeComp As Object = objParent.Components(DordaTra.EyeShapeComponentTypes.triGroup).Item(1).Shapes.Item(i)
+				If objIShapeComp.components(DordaTra.EyeShapeComponentTypes.triVariable).count > 0 Then
+					Dim objVariableComp As Object = objIShapeComp.components(DordaTra.EyeShapeComponentTypes.triVariable).item(1)
+					Debug.Print(objVariableComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 5).Value)
 
-					Debug.Print(objVariableComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentDescription, 1).Value)
+					Debug.Print(objVariableComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 1).Value)
 					If iType = 0 Then
-						If objVariableComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentDescription, 1).Value = "GARDENIAFloor" Then
+						If objVariableComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 1).Value = "GARDENIAFloor" Then
 							Return objIShapeComp
 						End If
 					ElseIf iType = 1 Then
-						If objVariableComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentDescription, 1).Value = "GARDENIARoof" Then
+						If objVariableComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 1).Value = "GARDENIARoof" Then
 							Return objIShapeComp
 						End If
 					End If
@@ -55,11 +55,11 @@ Partial Public Class ICAppSketcher
 
 	Private Sub ApplyTextureToPart(ByVal objPart As Object, ByVal strTexture As String, ByVal iReflection As Integer)
 		If strTexture <> "" Then
-			Dim objIZElement As ICAPIIRONCADLib.IZElement = DordaTra.Utils.XformShapeToIZElement(objPart)
+			Dim objIZElement As ICAPIIRONCADLib.IZElement = Utils.XformShapeToIZElement(objPart)
 			ApplyTextureToPart(objIZElement, strTexture, iReflection)
 			' This assumes the part has an eyeIShape component with at least one shape. The shape,
 			' part and page are updated in that order.
-			objPart.Components(DordaTra.EyeShapeComponentTypes.eyeIShape).Item(1).shapes.item(1).update()
+			objPart.Components(DordaTra.EyeShapeComponentTypes.triGroup).Item(1).shapes.item(1).update()
 			objPart.update()
 			objPart.page.update()
 
@@ -122,7 +122,7 @@ Partial Public Class ICAppSketcher
 						lUnits = CLng(cUnits.GetPageLengthUnits(m_objICPage))
 						' A fixed 600 mm tile is used whatever the part size, e.g. a millimetre
 						' page gives a scaling of 0.6 on both axes.
-						Dim dVal As Double = cUnits.ConvertUnits(m_objICPage, 600, ICAOCommon.UnitUtils.ICUnit.Millimeters, CType(lUnits, ICAOCommon.UnitUtils.ICUnit))
+						Dim dVal As Double = cUnits.ConvertUnits(m_objICPage, 600, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, CType(lUnits, ICAOCommon.UnitUtils.ICUnit))
 						cIZTexture.Projection.SetScaling(dVal / 1000, dVal / 1000)
 					End If
 				Else

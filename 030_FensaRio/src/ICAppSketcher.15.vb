@@ -106,23 +106,23 @@ Partial Public Class ICAppSketcher
             objTString = Utils.XformIZElementToTShape(m_objICPage, cIZElementChild)
 
             objShape = objTString.instanceshape
-            oBehavior = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeBehavior).Add()
-            oBehavior.Variable(DordaTra.EyeVariableComponentVariables.eyeValueVariable, 0).Value = "GARDENIAArch"
-            oBehavior.Variable(DordaTra.EyeVariableComponentVariables.eyeValueVariable, 1).Value = "GARDENIAWall"
-            oBehavior.Variable(DordaTra.EyeVariableComponentVariables.eyeValueVariable, 10).Value = "WALL"
-            oBehavior.Variable(DordaTra.EyeVariableComponentVariables.eyeValueVariable, 11).Value = cWall.Key
+            oBehavior = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Add()
+            oBehavior.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 0).Value = "GARDENIAArch"
+            oBehavior.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 1).Value = "GARDENIAWall"
+            oBehavior.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10).Value = "WALL"
+            oBehavior.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 11).Value = cWall.Key
             ' Replacing commas keeps a point as the decimal separator under any culture, e.g.
             ' "2,5" is stored as "2.5". These tags hold the wall's own values, not the page-unit
             ' ones.
-            oBehavior.Variable(DordaTra.EyeVariableComponentVariables.eyeValueVariable, 12).Value = cWall.Thickness.ToString().Replace(",", ".")
-            oBehavior.Variable(DordaTra.EyeVariableComponentVariables.eyeValueVariable, 13).Value = cWall.Height.ToString().Replace(",", ".")
-            oBehavior.Variable(DordaTra.EyeVariableComponentVariables.eyeValueVariable, 14).Value = cWall.Direction.ToString()
-            oBehavior.Variable(DordaTra.EyeVariableComponentVariables.eyeValueVariable, 15).Value = cWall.P0.X.ToString().Replace(",", ".") + " ; " + cWall.P0.Y.ToString().Replace(",", ".")
-            oBehavior.Variable(DordaTra.EyeVariableComponentVariables.eyeValueVariable, 16).Value = cWall.P1.X.ToString().Replace(",", ".") + " ; " + cWall.P1.Y.ToString().Replace(",", ".")
-            oBehavior.Variable(DordaTra.EyeVariableComponentVariables.eyeValueVariable, 17).Value = cWall.P2.X.ToString().Replace(",", ".") + " ; " + cWall.P2.Y.ToString().Replace(",", ".")
-            oBehavior.Variable(DordaTra.EyeVariableComponentVariables.eyeValueVariable, 18).Value = cWall.P3.X.ToString().Replace(",", ".") + " ; " + cWall.P3.Y.ToString().Replace(",", ".")
-            oBehavior.Variable(DordaTra.EyeVariableComponentVariables.eyeValueVariable, 19).Value = cWall.KeyNext
-            oBehavior.Variable(DordaTra.EyeVariableComponentVariables.eyeValueVariable, 20).Value = cWall.KeyPrevious
+            oBehavior.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 12).Value = cWall.Thickness.ToString().Replace(",", ".")
+            oBehavior.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 13).Value = cWall.Height.ToString().Replace(",", ".")
+            oBehavior.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 14).Value = cWall.Direction.ToString()
+            oBehavior.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 15).Value = cWall.P0.X.ToString().Replace(",", ".") + " ; " + cWall.P0.Y.ToString().Replace(",", ".")
+            oBehavior.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 16).Value = cWall.P1.X.ToString().Replace(",", ".") + " ; " + cWall.P1.Y.ToString().Replace(",", ".")
+            oBehavior.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 17).Value = cWall.P2.X.ToString().Replace(",", ".") + " ; " + cWall.P2.Y.ToString().Replace(",", ".")
+            oBehavior.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 18).Value = cWall.P3.X.ToString().Replace(",", ".") + " ; " + cWall.P3.Y.ToString().Replace(",", ".")
+            oBehavior.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 19).Value = cWall.KeyNext
+            oBehavior.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 20).Value = cWall.KeyPrevious
 
             ApplyTextureToPart(cIZElementChild, cWall.Texture, cWall.Reflection)
 
@@ -132,12 +132,12 @@ Partial Public Class ICAppSketcher
             oCollisionComp = Nothing
             ' This reuses an existing collision component rather than adding a second one. Item(1)
             ' is the first entry, so the collection is one-based.
-            If objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeCollision).Count = 0 Then
-                oCollisionComp = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeCollision).Add()
+            If objShape.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Count = 0 Then
+                oCollisionComp = objShape.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Add()
             Else
-                oCollisionComp = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeCollision).item(1)
+                oCollisionComp = objShape.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).item(1)
             End If
-            oCollisionComp.Variable(DordaTra.EyeBehaviorComponentVariables.eyeBehaviorMoveBehavior).Value = DordaTra.EyeMoveBehaviorTypes.eyeMoveBehaviorSelect
+            oCollisionComp.Variable(DordaTra.EyeBehaviorComponentVariables.triMoveControl).Value = DordaTra.EyeMoveBehaviorTypes.triMoveOnSurface
 
             ' The shape is updated before its page.
             objShape.update()

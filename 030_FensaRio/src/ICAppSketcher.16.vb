@@ -1,5 +1,5 @@
 Imports System.Activator
-Imports JalsarioMain
+Imports IPROMain
 Imports ICAOCommon
 Imports IICAppDrawer = ICAPIIRONCADLib.IICAppDrawer
 Imports System.Math
@@ -119,21 +119,21 @@ Partial Public Class ICAppSketcher
 
             ' The first existing fixed component is reused; the collection is 1-based. One is
             ' added only if none exists.
-            If m_cInstanceShape.Components(DordaTra.EyeShapeComponentTypes.eyeComponentFixed).Count Then
-                cCompListVar = m_cInstanceShape.Components(DordaTra.EyeShapeComponentTypes.eyeComponentFixed).Item(1)
+            If m_cInstanceShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count Then
+                cCompListVar = m_cInstanceShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
             Else
-                cCompListVar = m_cInstanceShape.Components(DordaTra.EyeShapeComponentTypes.eyeComponentFixed).Add
+                cCompListVar = m_cInstanceShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Add
             End If
 
-            cCompListVar.Variable(DordaTra.EyeVariableComponentVariables.eyeComponentFixedVariableIds, 0).Value = "GARDENIAArch"
-            cCompListVar.Variable(DordaTra.EyeVariableComponentVariables.eyeComponentFixedVariableIds, 1).Value = "GARDENIAWall"
+            cCompListVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 0).Value = "GARDENIAArch"
+            cCompListVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 1).Value = "GARDENIAWall"
             ' Z and height are stored in the polyline's own units, not converted. Commas become
             ' dots so the decimals read the same in any culture.
-            cCompListVar.Variable(DordaTra.EyeVariableComponentVariables.eyeComponentFixedVariableIds, 10).Value = "POLYGONAL"
-            cCompListVar.Variable(DordaTra.EyeVariableComponentVariables.eyeComponentFixedVariableIds, 11).Value = cPoly.Key
-            cCompListVar.Variable(DordaTra.EyeVariableComponentVariables.eyeComponentFixedVariableIds, 12).Value = cPoly.ZPosition.ToString().Replace(",", ".")
-            cCompListVar.Variable(DordaTra.EyeVariableComponentVariables.eyeComponentFixedVariableIds, 13).Value = cPoly.Height.ToString().Replace(",", ".")
-            cCompListVar.Variable(DordaTra.EyeVariableComponentVariables.eyeComponentFixedVariableIds, 14).Value = cPoly.Elements.Count.ToString()
+            cCompListVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10).Value = "POLYGONAL"
+            cCompListVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 11).Value = cPoly.Key
+            cCompListVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 12).Value = cPoly.ZPosition.ToString().Replace(",", ".")
+            cCompListVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 13).Value = cPoly.Height.ToString().Replace(",", ".")
+            cCompListVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 14).Value = cPoly.Elements.Count.ToString()
 
             ' Each element takes three slots from 15: element i uses 15+3i to 17+3i, so 4 elements
             ' fill 15 to 26.
@@ -141,21 +141,21 @@ Partial Public Class ICAppSketcher
             Dim cCurrElem As PolyElement
             For liCount As Integer = 0 To cPoly.Elements.Count - 1
                 cCurrElem = cPoly.Elements(liCount)
-                cCompListVar.Variable(DordaTra.EyeVariableComponentVariables.eyeComponentFixedVariableIds, iPosVar + 0).Value = cCurrElem.PStart.X.ToString().Replace(",", ".") & " ; " & cCurrElem.PStart.Y.ToString().Replace(",", ".")
-                cCompListVar.Variable(DordaTra.EyeVariableComponentVariables.eyeComponentFixedVariableIds, iPosVar + 1).Value = cCurrElem.PEnd.X.ToString().Replace(",", ".") & " ; " & cCurrElem.PEnd.Y.ToString().Replace(",", ".")
-                cCompListVar.Variable(DordaTra.EyeVariableComponentVariables.eyeComponentFixedVariableIds, iPosVar + 2).Value = cCurrElem.EllipticalRatio.ToString().Replace(",", ".") & " ; " & cCurrElem.PThird.X.ToString().Replace(",", ".") & " ; " & cCurrElem.PThird.Y.ToString().Replace(",", ".")
+                cCompListVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, iPosVar + 0).Value = cCurrElem.PStart.X.ToString().Replace(",", ".") & " ; " & cCurrElem.PStart.Y.ToString().Replace(",", ".")
+                cCompListVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, iPosVar + 1).Value = cCurrElem.PEnd.X.ToString().Replace(",", ".") & " ; " & cCurrElem.PEnd.Y.ToString().Replace(",", ".")
+                cCompListVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, iPosVar + 2).Value = cCurrElem.EllipticalRatio.ToString().Replace(",", ".") & " ; " & cCurrElem.PThird.X.ToString().Replace(",", ".") & " ; " & cCurrElem.PThird.Y.ToString().Replace(",", ".")
                 iPosVar = iPosVar + 3
             Next liCount
             'transfer texture from Texture List to Element
             ApplyTextureToPart(cIZElmnt, cPoly.Texture, cPoly.Reflection)
             Dim m_cComponentVariable As Object = Nothing
 
-            If m_cInstanceShape.Components(DordaTra.EyeShapeComponentTypes.eyeComponentBehavior).Count Then
-                m_cComponentVariable = m_cInstanceShape.Components(DordaTra.EyeShapeComponentTypes.eyeComponentBehavior).Item(1)
+            If m_cInstanceShape.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Count Then
+                m_cComponentVariable = m_cInstanceShape.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Item(1)
             Else
-                m_cComponentVariable = m_cInstanceShape.Components(DordaTra.EyeShapeComponentTypes.eyeComponentBehavior).Add()
+                m_cComponentVariable = m_cInstanceShape.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Add()
             End If
-            m_cComponentVariable.Variable(DordaTra.EyeBehaviorComponentVariables.eyeComponentBehaviorVariableMove).Value = DordaTra.EyeMoveBehaviorTypes.eyeMoveBehaviorVariesWithShape
+            m_cComponentVariable.Variable(DordaTra.EyeBehaviorComponentVariables.triMoveControl).Value = DordaTra.EyeMoveBehaviorTypes.triMoveOnSurface
             ' Applies the variable and behaviour changes to the shape.
             m_cInstanceShape.update()
 

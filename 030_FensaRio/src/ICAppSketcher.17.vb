@@ -1,4 +1,4 @@
-Imports ICAPIIRONCADLib
+Imports interop.ICApiIronCAD
 Imports IronCADUtils
 Imports DordaTra
 Imports ICAOCommon
@@ -60,9 +60,9 @@ Partial Public Class ICAppSketcher
             Dim cTShape = Utils.XformIZElementToTShape(m_objICPage, cIZEl)
             Dim cShape = cTShape.instanceshape
             ' These two handler tags mark the imported part as an architectural floor.
-            Dim comp = cShape.Components(EyeShapeComponentTypes.eyeShapeComponentEventHandlers).Add()
-            comp.Variable(EyeVariableComponentVariables.eyeVariableComponentVariables_Handler, 0).Value = "GARDENIAArch"
-            comp.Variable(EyeVariableComponentVariables.eyeVariableComponentVariables_Handler, 1).Value = "GARDENIAFloor"
+            Dim comp = cShape.Components(EyeShapeComponentTypes.triVariable).Add()
+            comp.Variable(EyeVariableComponentVariables.triNumber, 0).Value = "GARDENIAArch"
+            comp.Variable(EyeVariableComponentVariables.triNumber, 1).Value = "GARDENIAFloor"
             ApplyTextureToPart(cIZEl, cFloor.Texture, cFloor.Reflection)
             ' The shape is updated once its handler tags and texture are set.
             cShape.Update()
@@ -105,9 +105,9 @@ Partial Public Class ICAppSketcher
             Dim cIZEl As IZElement = cIZAsm.AddChildFromExternalFile(strFilename, False)
             Dim cTShape = Utils.XformIZElementToTShape(m_objICPage, cIZEl)
             Dim cShape = cTShape.instanceshape
-            Dim comp = cShape.Components(EyeShapeComponentTypes.eyeShapeComponentEventHandlers).Add()
-            comp.Variable(EyeVariableComponentVariables.eyeVariableComponentVariables_Handler, 0).Value = "GARDENIAArch"
-            comp.Variable(EyeVariableComponentVariables.eyeVariableComponentVariables_Handler, 1).Value = "GARDENIARoof"
+            Dim comp = cShape.Components(EyeShapeComponentTypes.triVariable).Add()
+            comp.Variable(EyeVariableComponentVariables.triNumber, 0).Value = "GARDENIAArch"
+            comp.Variable(EyeVariableComponentVariables.triNumber, 1).Value = "GARDENIARoof"
             ApplyTextureToPart(cIZEl, cRoof.Texture, cRoof.Reflection)
             cShape.Update()
         Catch ex As Exception

@@ -9,7 +9,7 @@ Imports WW.Cad.Model.Tables
 Imports WW.Cad.Drawing
 Imports DordaTra
 Imports System.Windows.Forms
-Imports ICAPIIRONCADLib
+Imports interop.ICApiIronCAD
 Imports FensaRio.FensaRio
 Imports ICAOCommon.UnitUtils
 Imports AlbeVia
@@ -46,22 +46,22 @@ Partial Public Class ICAppSketcher
             'Arch New Unit
             Select Case iUnits
                 Case WW.Cad.Model.DrawingUnits.Meters
-                    m_iUnits = ICUnit.ICMeters
+                    m_iUnits = ICUnit.UNIT_METERS
                 Case WW.Cad.Model.DrawingUnits.Centimeters
-                    m_iUnits = ICUnit.ICCentimeters
+                    m_iUnits = ICUnit.UNIT_CENTIMETERS
                 Case WW.Cad.Model.DrawingUnits.Millimeters
-                    m_iUnits = ICUnit.ICMillimeters
+                    m_iUnits = ICUnit.UNIT_MILLIMETERS
                 Case WW.Cad.Model.DrawingUnits.Inches
-                    m_iUnits = ICUnit.ICInches
+                    m_iUnits = ICUnit.UNIT_INCHES
                 Case WW.Cad.Model.DrawingUnits.Feet
-                    m_iUnits = ICUnit.ICFeet
+                    m_iUnits = ICUnit.UNIT_FEET
                 Case WW.Cad.Model.DrawingUnits.Yards
-                    m_iUnits = ICUnit.ICYards
+                    m_iUnits = ICUnit.UNIT_YARDS
                 ' Unitless and unknown drawing units are treated as millimeters.
                 Case WW.Cad.Model.DrawingUnits.Unitless
-                    m_iUnits = ICUnit.ICMillimeters
+                    m_iUnits = ICUnit.UNIT_MILLIMETERS
                 Case Else
-                    m_iUnits = ICUnit.ICMillimeters
+                    m_iUnits = ICUnit.UNIT_MILLIMETERS
             End Select
 
 
@@ -81,8 +81,8 @@ Partial Public Class ICAppSketcher
                 End If
 
                 ' begin update
-                Dim objvar As Object = m_objArchAssembly.Components(EyeShapeComponentTypes.eyeVariableComponent).item(1)
-                objvar.Variable(EyeVariableComponentVariables.eyeVariableValue, 3).Value = 0
+                Dim objvar As Object = m_objArchAssembly.Components(EyeShapeComponentTypes.triVariable).item(1)
+                objvar.Variable(EyeVariableComponentVariables.triNumber, 3).Value = 0
 
                 Dim i As Integer = 0
 
@@ -90,12 +90,12 @@ Partial Public Class ICAppSketcher
                 ' 5-line buffer fills slots 10 to 13, and an empty or 1-line buffer stores
                 ' nothing.
                 For i = 0 To strFileBuff.Length - 2
-                    objvar.Variable(EyeVariableComponentVariables.eyeVariableName, 10 + i).Value = strFileBuff(i)
+                    objvar.Variable(EyeVariableComponentVariables.triNumber, 10 + i).Value = strFileBuff(i)
                 Next
 
                 strFileBuff = Nothing
 
-                If objvar.Variable(EyeVariableComponentVariables.eyeVariableValue, 3).Value = 1 Then
+                If objvar.Variable(EyeVariableComponentVariables.triNumber, 3).Value = 1 Then
                     'Remove Room
                     RemoveRoom()
                 End If
@@ -219,21 +219,21 @@ Partial Public Class ICAppSketcher
                         Dim objUtils As New ICAOCommon.UnitUtils
                         Dim unitOld As Long = objUtils.GetPageLengthUnits(m_objICPage)
 
-                        Debug.Print(m_objICPage.shape.Components(EyeShapeComponentTypes.eyeGroupComponent).item(1).shapes.count)
+                        Debug.Print(m_objICPage.shape.Components(EyeShapeComponentTypes.triGroup).item(1).shapes.count)
 
                         Dim yy As Integer
                         ' Scans the first group's shapes from the last one back. The first shape
                         ' carrying a light component gets this light's position, and the scan
                         ' stops there.
-                        For yy = CInt(m_objICPage.shape.Components(EyeShapeComponentTypes.eyeGroupComponent).item(1).shapes.count) To 1 Step -1
+                        For yy = CInt(m_objICPage.shape.Components(EyeShapeComponentTypes.triGroup).item(1).shapes.count) To 1 Step -1
 
                             Dim objShape As Object = Nothing
 
-                            objShape = m_objICPage.shape.Components(EyeShapeComponentTypes.eyeGroupComponent).item(1).shapes.item(yy)
+                            objShape = m_objICPage.shape.Components(EyeShapeComponentTypes.triGroup).item(1).shapes.item(yy)
                             ' Any failure while reading or placing a shape skips that shape and
                             ' moves on to the next.
                             Try
-                                If objShape.Components(EyeShapeComponentTypes.eyeLightComponent).count > 0 Then
+                                If objShape.Components(EyeShapeComponentTypes.triLight).count > 0 Then
 
                                     Debug.Print(objShape.name)
                                     Dim Height As Double = objLight.Height
@@ -251,7 +251,7 @@ Partial Public Class ICAppSketcher
                                     ElseIf objLight.TypeLight = 2 Then
                                         ' Lowers the light by 10 mm expressed in room units, which
                                         ' is 0.01 when the room is in meters.
-                                        Height = Height - objUtils.ConvertUnits(m_objICPage, 10, ICUnit.ICMillimeters, m_iUnits)
+                                        Height = Height - objUtils.ConvertUnits(m_objICPage, 10, ICUnit.UNIT_MILLIMETERS, m_iUnits)
                                     End If
 
                                     'Position
@@ -379,34 +379,34 @@ Partial Public Class ICAppSketcher
 
         ' The parent must already have an assembly component, because item 1 is used as the
         ' container.
-        objArchShape = objParent.Components(EyeShapeComponentTypes.eyeAssemblyComponent).Item(1)
+        objArchShape = objParent.Components(EyeShapeComponentTypes.triGroup).Item(1)
 
         ' create new engineering assembly inside archViewAss
-        objArchViewAss = objArchShape.Shapes(EyeShapeTypes.eyeShapeAssembly).Add
+        objArchViewAss = objArchShape.Shapes(EyeShapeTypes.triGroupShape).Add
         objArchViewAss.Name = "Room"
 
         ' create event component for Arch info
-        objEventComponent = objArchViewAss.Components(EyeShapeComponentTypes.eyeVariableComponent).Add
-        objEventComponent.Variable(EyeVariableComponentVariables.eyeVariableName, 0).Value = "NorreLio"
-        objEventComponent.Variable(EyeVariableComponentVariables.eyeVariableName, 1).Value = "TalvaVel"
+        objEventComponent = objArchViewAss.Components(EyeShapeComponentTypes.triVariable).Add
+        objEventComponent.Variable(EyeVariableComponentVariables.triNumber, 0).Value = "NorreLio"
+        objEventComponent.Variable(EyeVariableComponentVariables.triNumber, 1).Value = "TalvaVel"
 
         ' create new Viewpoint behavior
         Dim objBehaviorComponent As Object
 
         ' Reuses an existing behavior component if there is one; otherwise it adds one.
-        If (objArchViewAss.Components(EyeShapeComponentTypes.eyeBehaviorComponent).Count = 0) Then
-            objBehaviorComponent = objArchViewAss.Components(EyeShapeComponentTypes.eyeBehaviorComponent).Add
+        If (objArchViewAss.Components(EyeShapeComponentTypes.triUIBehavior).Count = 0) Then
+            objBehaviorComponent = objArchViewAss.Components(EyeShapeComponentTypes.triUIBehavior).Add
         Else
-            objBehaviorComponent = objArchViewAss.Components(EyeShapeComponentTypes.eyeBehaviorComponent).Item(1)
+            objBehaviorComponent = objArchViewAss.Components(EyeShapeComponentTypes.triUIBehavior).Item(1)
         End If
-        objBehaviorComponent.Variable(EyeBehaviorComponentVariables.eyeBehaviorBehaviorType).Value = EyeMoveBehaviorTypes.eyeMoveBehaviorViewpoint
-        objBehaviorComponent.Variable(EyeBehaviorComponentVariables.eyeBehaviorEventAction).Value = EyeEventActions.eyeExecuteActions
-        objBehaviorComponent.Variable(EyeBehaviorComponentVariables.eyeBehaviorEventCondition).Value = EyeEventActions.eyeExecuteActions
+        objBehaviorComponent.Variable(EyeBehaviorComponentVariables.triMoveControl).Value = EyeMoveBehaviorTypes.triNoMove
+        objBehaviorComponent.Variable(EyeBehaviorComponentVariables.triDoubleClickEvent).Value = EyeEventActions.triExecuteAddOn
+        objBehaviorComponent.Variable(EyeBehaviorComponentVariables.triUpdateEvent).Value = EyeEventActions.triExecuteAddOn
 
         'Create Add Component Class ID
-        objAddOnComponent = objArchViewAss.Components(EyeShapeComponentTypes.eyeAddOnComponent).Add()
+        objAddOnComponent = objArchViewAss.Components(EyeShapeComponentTypes.triAddOn).Add()
         ' Tags the room assembly with this add-in's class id.
-        objAddOnComponent.Variable(EyeAddOnComponentVariables.eyeAddOnClassID).Value = CLASS_ASS_ID
+        objAddOnComponent.Variable(EyeAddOnComponentVariables.triClassID).Value = CLASS_ASS_ID
 
         ' return archViewAss
         Return objArchViewAss

@@ -45,9 +45,9 @@ Partial Public Class ICAppSketcher
 
             Dim iPageLengthUnits As Long
             ' The parent must already hold a container component; collection indexes start at 1.
-            objPart = objParent.Components(IronCAD.EyeShapeComponentTypes.eyeShapeContainer).Item(1)
+            objPart = objParent.Components(IronCAD.EyeShapeComponentTypes.triGroup).Item(1)
 
-            objShape = objPart.Shapes(IronCAD.EyeShapeTypes.eyeShapeSweep3D).Add
+            objShape = objPart.Shapes(IronCAD.EyeShapeTypes.triExtrudeShape).Add
             objShape.name = "WinDoor"
 
             ' CREATE THE WINDOOR SHAPE.
@@ -82,54 +82,54 @@ Partial Public Class ICAppSketcher
             Utils.SetShapePosition(objShape, dPosX, dPosY, dPosZ)
             ' Turns the part to the wall angle about Z, then tips the sweep a quarter turn about
             ' Y.
-            objShape.Rotate(IronCAD.EyePositionAndAnchorComponentVariables.eyeAnchorComponentAngleZ, cWinDoor.Angle * (PI / 180))
-            objShape.Rotate(IronCAD.EyePositionAndAnchorComponentVariables.eyePositionComponentAngleY, PI / 2)
+            objShape.Rotate(IronCAD.EyePositionAndAnchorComponentVariables.triRotZ, cWinDoor.Angle * (PI / 180))
+            objShape.Rotate(IronCAD.EyePositionAndAnchorComponentVariables.triRotY, PI / 2)
 
             ' GET OR ADD THE OPERATION COMPONENT
-            If objShape.Components(IronCAD.EyeShapeComponentTypes.eyeShapeComponentOperation).Count Then
-                objBehavior = objShape.Components(IronCAD.EyeShapeComponentTypes.eyeShapeComponentOperation).Item(1)
+            If objShape.Components(IronCAD.EyeShapeComponentTypes.triVariable).Count Then
+                objBehavior = objShape.Components(IronCAD.EyeShapeComponentTypes.triVariable).Item(1)
             Else
-                objBehavior = objShape.Components(IronCAD.EyeShapeComponentTypes.eyeShapeComponentOperation).Add
+                objBehavior = objShape.Components(IronCAD.EyeShapeComponentTypes.triVariable).Add
             End If
             ' ADD CUSTOM DATA
             '------------------------------------------
 
             ' GARDENIAArch Key
-            objBehavior.Variable(IronCAD.EyeVariableComponentVariables.eyeVariableComponentCustomData, 0).Value = "GARDENIAArch"
+            objBehavior.Variable(IronCAD.EyeVariableComponentVariables.triNumber, 0).Value = "GARDENIAArch"
 
             ' GARDENIA Name "GARDENIAWinDoor"
-            objBehavior.Variable(IronCAD.EyeVariableComponentVariables.eyeVariableComponentCustomData, 1).Value = "GARDENIAWinDoor"
+            objBehavior.Variable(IronCAD.EyeVariableComponentVariables.triNumber, 1).Value = "GARDENIAWinDoor"
 
             ' GARDENIA Type (Windoor)
-            objBehavior.Variable(IronCAD.EyeVariableComponentVariables.eyeVariableComponentCustomData, 10).Value = "WINDOOR"
+            objBehavior.Variable(IronCAD.EyeVariableComponentVariables.triNumber, 10).Value = "WINDOOR"
 
             'GARDENIA Key
-            objBehavior.Variable(IronCAD.EyeVariableComponentVariables.eyeVariableComponentCustomData, 11).Value = cWinDoor.Key
+            objBehavior.Variable(IronCAD.EyeVariableComponentVariables.triNumber, 11).Value = cWinDoor.Key
 
             'WINDOOR TYPE
-            objBehavior.Variable(IronCAD.EyeVariableComponentVariables.eyeVariableComponentCustomData, 12).Value = cWinDoor.Type.ToString()
+            objBehavior.Variable(IronCAD.EyeVariableComponentVariables.triNumber, 12).Value = cWinDoor.Type.ToString()
 
             'GARDENIA Name
-            objBehavior.Variable(IronCAD.EyeVariableComponentVariables.eyeVariableComponentCustomData, 13).Value = cWinDoor.Name
+            objBehavior.Variable(IronCAD.EyeVariableComponentVariables.triNumber, 13).Value = cWinDoor.Name
 
             'THICKNESS
-            objBehavior.Variable(IronCAD.EyeVariableComponentVariables.eyeVariableComponentCustomData, 14).Value = cWinDoor.Thickness.ToString.Replace(",", ".")
+            objBehavior.Variable(IronCAD.EyeVariableComponentVariables.triNumber, 14).Value = cWinDoor.Thickness.ToString.Replace(",", ".")
 
             'HEIGHT
-            objBehavior.Variable(IronCAD.EyeVariableComponentVariables.eyeVariableComponentCustomData, 15).Value = cWinDoor.Height.ToString.Replace(",", ".")
+            objBehavior.Variable(IronCAD.EyeVariableComponentVariables.triNumber, 15).Value = cWinDoor.Height.ToString.Replace(",", ".")
 
             'WIDTH
-            objBehavior.Variable(IronCAD.EyeVariableComponentVariables.eyeVariableComponentCustomData, 16).Value = cWinDoor.Width.ToString.Replace(",", ".")
+            objBehavior.Variable(IronCAD.EyeVariableComponentVariables.triNumber, 16).Value = cWinDoor.Width.ToString.Replace(",", ".")
 
             'GARDENIA ZPosition (In CM stored no conversion required)
-            objBehavior.Variable(IronCAD.EyeVariableComponentVariables.eyeVariableComponentCustomData, 17).Value = cWinDoor.ZPosition.ToString.Replace(",", ".")
+            objBehavior.Variable(IronCAD.EyeVariableComponentVariables.triNumber, 17).Value = cWinDoor.ZPosition.ToString.Replace(",", ".")
 
             'OffsetThickness
-            objBehavior.Variable(IronCAD.EyeVariableComponentVariables.eyeVariableComponentCustomData, 18).Value = cWinDoor.OffsetThickness.ToString.Replace(",", ".")
+            objBehavior.Variable(IronCAD.EyeVariableComponentVariables.triNumber, 18).Value = cWinDoor.OffsetThickness.ToString.Replace(",", ".")
 
 
             'POSITION
-            objBehavior.Variable(IronCAD.EyeVariableComponentVariables.eyeVariableComponentCustomData, 19).Value = cWinDoor.Position.X.ToString.Replace(",", ".") & " ; " & cWinDoor.Position.Y.ToString.Replace(",", ".")
+            objBehavior.Variable(IronCAD.EyeVariableComponentVariables.triNumber, 19).Value = cWinDoor.Position.X.ToString.Replace(",", ".") & " ; " & cWinDoor.Position.Y.ToString.Replace(",", ".")
 
             ' Name doubles as the texture file path. An empty name skips texturing and the
             ' intermediate updates, and a path that does not exist leaves the part untextured.
@@ -137,13 +137,13 @@ Partial Public Class ICAppSketcher
 
                 objTempPart = Nothing
 
-                If objShape.Components(IronCAD.EyeShapeComponentTypes.eyeShapeComponentTexture).count = 0 Then
+                If objShape.Components(IronCAD.EyeShapeComponentTypes.triShapeFinish).count = 0 Then
 
-                    objTempPart = objShape.Components(IronCAD.EyeShapeComponentTypes.eyeShapeComponentTexture).add
+                    objTempPart = objShape.Components(IronCAD.EyeShapeComponentTypes.triShapeFinish).add
 
                 Else
 
-                    objTempPart = objShape.Components(IronCAD.EyeShapeComponentTypes.eyeShapeComponentTexture).item(1)
+                    objTempPart = objShape.Components(IronCAD.EyeShapeComponentTypes.triShapeFinish).item(1)
 
                 End If
 
@@ -154,7 +154,7 @@ Partial Public Class ICAppSketcher
                         objTexture = objTempPart.SurfaceFinish
 
                         objTexture.TextureFile = cWinDoor.Name
-                        objTexture.ProjectionType(1) = IronCAD.EyeTextureProjectionTypes.eyeTextureProjectPlanar
+                        objTexture.ProjectionType(1) = IronCAD.EyeTextureProjectionTypes.triSlideProjection
 
                         dWindowWidth = iuU.ConvertUnits(m_objICPage, cWinDoor.Width, m_iUnits, iPageLengthUnits)
                         dWindowHeight = iuU.ConvertUnits(m_objICPage, cWinDoor.Height, m_iUnits, iPageLengthUnits)
@@ -166,7 +166,7 @@ Partial Public Class ICAppSketcher
                             .PreserveAspectRatio(1) = False
                             .ProjectionHeight(1) = dWindowHeight
                             .ProjectionWidth(1) = dWindowWidth
-                            .ProjectionType(1) = IronCAD.EyeTextureProjectionTypes.eyeTextureProjectBottomUp
+                            .ProjectionType(1) = IronCAD.EyeTextureProjectionTypes.triBoxNormal
 
                             ' Opening senses 1 and 3 mirror the image. Every other sense
                             ' explicitly clears flip, so a reused texture component does not keep
@@ -187,14 +187,14 @@ Partial Public Class ICAppSketcher
             End If
 
             ' SET THE MOVE BEHAVIOR
-            If objShape.Components(IronCAD.EyeShapeComponentTypes.eyeShapeComponentBehavior).Count Then
-                objMoveBehavior = objShape.Components(IronCAD.EyeShapeComponentTypes.eyeShapeComponentBehavior).Item(1)
+            If objShape.Components(IronCAD.EyeShapeComponentTypes.triUIBehavior).Count Then
+                objMoveBehavior = objShape.Components(IronCAD.EyeShapeComponentTypes.triUIBehavior).Item(1)
             Else
-                objMoveBehavior = objShape.Components(IronCAD.EyeShapeComponentTypes.eyeShapeComponentBehavior).Add
+                objMoveBehavior = objShape.Components(IronCAD.EyeShapeComponentTypes.triUIBehavior).Add
             End If
 
             ' Fixed move type pins the part at its computed position in the wall.
-            objMoveBehavior.Variable(IronCAD.EyeBehaviorComponentVariables.eyeBehaviorComponentMoveType).Value = IronCAD.EyeMoveBehaviorTypes.eyeMoveBehaviorFixed
+            objMoveBehavior.Variable(IronCAD.EyeBehaviorComponentVariables.triMoveControl).Value = IronCAD.EyeMoveBehaviorTypes.triNoMove
 
             objShape.update()
             objShape.page.update()

@@ -30,12 +30,12 @@ Partial Public Class ICAppSketcher
 		Dim objIEditHandle As Object, objIRectangleComp As Object, objIRectangleShape As Object, objIShape As Object, objInstanceComp As Object
 		Dim objIComponentInstance As Object
 
-		objIComponentInstance = objParent.Components(DordaTra.EyeShapeComponentTypes.eIPartComp).Item(1)
-		objIRectangleShape = objIComponentInstance.Shapes(DordaTra.EyeShapeTypes.eIRectangleShape).Add
+		objIComponentInstance = objParent.Components(DordaTra.EyeShapeComponentTypes.triGroup).Item(1)
+		objIRectangleShape = objIComponentInstance.Shapes(DordaTra.EyeShapeTypes.triExtrudeShape).Add
 		Call Utils.InitializeSizebox(objIRectangleShape)
 		Call Utils.SetShapePosition(objIRectangleShape, 0, 0, 0)
 		Call Utils.SetShapeAnchorPosition(objIRectangleShape, 0, 0, 0)
-		objInstanceComp = objIRectangleShape.Components(DordaTra.EyeShapeComponentTypes.eIExtrudeComp).Item(1)
+		objInstanceComp = objIRectangleShape.Components(DordaTra.EyeShapeComponentTypes.triSweep).Item(1)
 		objIRectangleComp = objInstanceComp.Profile
 		Call Utils.SetShapePosition(objIRectangleComp, 0, 0, 0)
 
@@ -43,7 +43,7 @@ Partial Public Class ICAppSketcher
 		objICUtils = New ICAOCommon.UnitUtils
 		lLengthUnits = objICUtils.GetPageLengthUnits(m_objICPage)
 
-		objIShape = objIRectangleComp.Components(DordaTra.EyeShapeComponentTypes.eILineShape).Add
+		objIShape = objIRectangleComp.Components(DordaTra.EyeShapeComponentTypes.triPath).Add
 		Call objIShape.SetStartPoint(0, 0)
 
 		' Dimensions arrive in m_iUnits and must be in the page's length units before they are
@@ -58,24 +58,24 @@ Partial Public Class ICAppSketcher
 		Call objIShape.AddLineTo(0, dHeight)
 		Call objIShape.AddLineTo(0, 0)
 
-		objIEditHandle = objIRectangleShape.Components(DordaTra.EyeShapeComponentTypes.eISolidComp).Item(1)
-		objIEditHandle.Variable(DordaTra.EyeSolidComponentVariables.eIActivatedEditHandles).Value = DordaTra.EyeActivatedEditHandles.eINoEditHandle
+		objIEditHandle = objIRectangleShape.Components(DordaTra.EyeShapeComponentTypes.triSweep).Item(1)
+		objIEditHandle.Variable(DordaTra.EyeSolidComponentVariables.triActivatedEditHandles).Value = DordaTra.EyeActivatedEditHandles.triNoEditHandles
 
 		' Convert value from m_lUnits to lLengthUnits
 		dThickness = objICUtils.ConvertUnits(m_objICPage, cWinDoor.Thickness, m_iUnits, lLengthUnits)
 
 		' Thickness is set after the profile is drawn, and Update runs before ResetSizeBox.
-		objIEditHandle.Variable(DordaTra.EyeSolidComponentVariables.eIThickness).Value = dThickness
+		objIEditHandle.Variable(DordaTra.EyeSolidComponentVariables.triExtrudeDistUp).Value = dThickness
 		Call objIRectangleShape.Update
 		Call objIRectangleShape.ResetSizeBox
 
 		' Lock the position and anchor variables
-		objIPosAnchorComp = objIRectangleShape.Components(DordaTra.EyeShapeComponentTypes.eIPositionAndAnchorComp).Item(1)
+		objIPosAnchorComp = objIRectangleShape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
 		' X, Y, Z and Z-rotation are locked on the rectangle shape.
-		objIPosAnchorComp.Variable(EyePositionAndAnchorComponentVariables.eISystemLocationX).Lock = True
-		objIPosAnchorComp.Variable(EyePositionAndAnchorComponentVariables.eISystemLocationY).Lock = True
-		objIPosAnchorComp.Variable(EyePositionAndAnchorComponentVariables.eISystemLocationZ).Lock = True
-		objIPosAnchorComp.Variable(EyePositionAndAnchorComponentVariables.eISystemRotationZ).Lock = True
+		objIPosAnchorComp.Variable(EyePositionAndAnchorComponentVariables.triX).Lock = True
+		objIPosAnchorComp.Variable(EyePositionAndAnchorComponentVariables.triY).Lock = True
+		objIPosAnchorComp.Variable(EyePositionAndAnchorComponentVariables.triZ).Lock = True
+		objIPosAnchorComp.Variable(EyePositionAndAnchorComponentVariables.triRotZ).Lock = True
 
 		Return objIRectangleShape
 	End Function
@@ -92,55 +92,55 @@ Partial Public Class ICAppSketcher
 		Dim objVariableComp As Object
 
 		Try
-			objIComponentInstance = objParent.Components(DordaTra.EyeShapeComponentTypes.eIShapeComponentInstance).Item(1)
-			objIPart = objIComponentInstance.Shapes(EyeShapeTypes.eIPartShape).Add
+			objIComponentInstance = objParent.Components(DordaTra.EyeShapeComponentTypes.triGroup).Item(1)
+			objIPart = objIComponentInstance.Shapes(EyeShapeTypes.triGroupShape).Add
 			objIPart.name = "Wall"
 
 			objIWallShape = CreateWallIShape(objIPart, cWall)
 
 			'Link component variable
-			If objIPart.Components(EyeShapeComponentTypes.eIVariableComp).Count Then
-				objVariableComp = objIPart.Components(EyeShapeComponentTypes.eIVariableComp).Item(1)
+			If objIPart.Components(EyeShapeComponentTypes.triVariable).Count Then
+				objVariableComp = objIPart.Components(EyeShapeComponentTypes.triVariable).Item(1)
 			Else
-				objVariableComp = objIPart.Components(EyeShapeComponentTypes.eIVariableComp).Add()
+				objVariableComp = objIPart.Components(EyeShapeComponentTypes.triVariable).Add()
 			End If
 
 			' reserved for I-Sketch (index 0)
-			objVariableComp.Variable(EyeVariableComponentVariables.eIVariableCompVariableKey, 0).Value = "GARDENIAArch"
+			objVariableComp.Variable(EyeVariableComponentVariables.triNumber, 0).Value = "GARDENIAArch"
 			' reserved for I-Sketch (index 1)
-			objVariableComp.Variable(EyeVariableComponentVariables.eIVariableCompVariableKey, 1).Value = "GARDENIAWall"
+			objVariableComp.Variable(EyeVariableComponentVariables.triNumber, 1).Value = "GARDENIAWall"
 			' The keys sit at fixed indices: 10 holds the tag, 11 the key, 12 to 13 the sizes, 14
 			' the direction, 15 to 18 the four corners, and 19 to 20 the neighbour keys. Readers
 			' of this part depend on these slots.
-			objVariableComp.Variable(EyeVariableComponentVariables.eIVariableCompVariableKey, 10).Value = "WALL"
-			objVariableComp.Variable(EyeVariableComponentVariables.eIVariableCompVariableKey, 11).Value = cWall.Key
+			objVariableComp.Variable(EyeVariableComponentVariables.triNumber, 10).Value = "WALL"
+			objVariableComp.Variable(EyeVariableComponentVariables.triNumber, 11).Value = cWall.Key
 
 			' Decimal values are stored with a dot whatever the culture's separator, so a
 			' thickness of 0,25 is written as "0.25".
-			objVariableComp.Variable(EyeVariableComponentVariables.eIVariableCompVariableKey, 12).Value = cWall.Thickness.ToString().Replace(",", ".")
+			objVariableComp.Variable(EyeVariableComponentVariables.triNumber, 12).Value = cWall.Thickness.ToString().Replace(",", ".")
 
-			objVariableComp.Variable(EyeVariableComponentVariables.eIVariableCompVariableKey, 13).Value = cWall.Height.ToString().Replace(",", ".")
+			objVariableComp.Variable(EyeVariableComponentVariables.triNumber, 13).Value = cWall.Height.ToString().Replace(",", ".")
 
-			objVariableComp.Variable(EyeVariableComponentVariables.eIVariableCompVariableKey, 14).Value = cWall.Direction.ToString()
+			objVariableComp.Variable(EyeVariableComponentVariables.triNumber, 14).Value = cWall.Direction.ToString()
 
 			' Each corner is stored as "X ; Y", for example "1.5 ; 2", using the same dot-decimal
 			' rule.
-			objVariableComp.Variable(EyeVariableComponentVariables.eIVariableCompVariableKey, 15).Value = (cWall.P0.X.ToString().Replace(",", ".")) + " ; " + (cWall.P0.Y.ToString().Replace(",", "."))
-			objVariableComp.Variable(EyeVariableComponentVariables.eIVariableCompVariableKey, 16).Value = (cWall.P1.X.ToString().Replace(",", ".")) + " ; " + (cWall.P1.Y.ToString().Replace(",", "."))
-			objVariableComp.Variable(EyeVariableComponentVariables.eIVariableCompVariableKey, 17).Value = (cWall.P2.X.ToString().Replace(",", ".")) + " ; " + (cWall.P2.Y.ToString().Replace(",", "."))
-			objVariableComp.Variable(EyeVariableComponentVariables.eIVariableCompVariableKey, 18).Value = (cWall.P3.X.ToString().Replace(",", ".")) + " ; " + (cWall.P3.Y.ToString().Replace(",", "."))
-			objVariableComp.Variable(EyeVariableComponentVariables.eIVariableCompVariableKey, 19).Value = cWall.KeyNext
-			objVariableComp.Variable(EyeVariableComponentVariables.eIVariableCompVariableKey, 20).Value = cWall.KeyPrevious
+			objVariableComp.Variable(EyeVariableComponentVariables.triNumber, 15).Value = (cWall.P0.X.ToString().Replace(",", ".")) + " ; " + (cWall.P0.Y.ToString().Replace(",", "."))
+			objVariableComp.Variable(EyeVariableComponentVariables.triNumber, 16).Value = (cWall.P1.X.ToString().Replace(",", ".")) + " ; " + (cWall.P1.Y.ToString().Replace(",", "."))
+			objVariableComp.Variable(EyeVariableComponentVariables.triNumber, 17).Value = (cWall.P2.X.ToString().Replace(",", ".")) + " ; " + (cWall.P2.Y.ToString().Replace(",", "."))
+			objVariableComp.Variable(EyeVariableComponentVariables.triNumber, 18).Value = (cWall.P3.X.ToString().Replace(",", ".")) + " ; " + (cWall.P3.Y.ToString().Replace(",", "."))
+			objVariableComp.Variable(EyeVariableComponentVariables.triNumber, 19).Value = cWall.KeyNext
+			objVariableComp.Variable(EyeVariableComponentVariables.triNumber, 20).Value = cWall.KeyPrevious
 
 			ApplyTextureToPart(objIPart, cWall.Texture, cWall.Reflection)
 
-			If (objIPart.Components(EyeShapeComponentTypes.eIBehaviorComp).Count) Then
-				objIBehaviorComp = objIPart.Components(EyeShapeComponentTypes.eIBehaviorComp).Item(1)
+			If (objIPart.Components(EyeShapeComponentTypes.triUIBehavior).Count) Then
+				objIBehaviorComp = objIPart.Components(EyeShapeComponentTypes.triUIBehavior).Item(1)
 			Else
-				objIBehaviorComp = objIPart.Components(EyeShapeComponentTypes.eIBehaviorComp).Add()
+				objIBehaviorComp = objIPart.Components(EyeShapeComponentTypes.triUIBehavior).Add()
 			End If
 
-			objIBehaviorComp.Variable(EyeBehaviorComponentVariables.eIMoveBehavior).Value = EyeMoveBehaviorTypes.eIMoveAlongAnchor
+			objIBehaviorComp.Variable(EyeBehaviorComponentVariables.triMoveControl).Value = EyeMoveBehaviorTypes.triMoveOnSurface
 
 			objIPart.update()
 			' The page containing the part should be updated 

@@ -21,19 +21,19 @@ Partial Public Class ICAppSketcher
         objGroup = Me.CreateShape(objPart, cWall)
 
         objGroup.Name = "Wall"
-        objVarSource = objGroup.Components(EyeShapeComponentTypes.estVariableComponent).Add
-        objVarSource.Variable(EyeVariableComponentVariables.evcvSource, 0).Value = "GARDENIAArch"
-        objVarSource.Variable(EyeVariableComponentVariables.evcvSource, 1).Value = "GARDENIAWall"
-        objVarSource.Variable(EyeVariableComponentVariables.evcvSource, 10).Value = "WALL"
+        objVarSource = objGroup.Components(EyeShapeComponentTypes.triVariable).Add
+        objVarSource.Variable(EyeVariableComponentVariables.triNumber, 0).Value = "GARDENIAArch"
+        objVarSource.Variable(EyeVariableComponentVariables.triNumber, 1).Value = "GARDENIAWall"
+        objVarSource.Variable(EyeVariableComponentVariables.triNumber, 10).Value = "WALL"
         ' Slot 11 carries the wall's key, tying the shape back to its Wall; slots 0, 1 and 10 hold
         ' fixed tags.
-        objVarSource.Variable(EyeVariableComponentVariables.evcvSource, 11).Value = cWall.Key
+        objVarSource.Variable(EyeVariableComponentVariables.triNumber, 11).Value = cWall.Key
 
 
-        objBeh = objGroup.Components(EyeShapeComponentTypes.estBehaviorComponent).Add
+        objBeh = objGroup.Components(EyeShapeComponentTypes.triUIBehavior).Add
         ' Locked move behavior adds to the position, rotation, scale and shear locks set in
         ' CreateShape.
-        objBeh.Variable((EyeBehaviorComponentVariables.ebcvMoveBehavior)).Value = EyeMoveBehaviorTypes.emvbtLocked
+        objBeh.Variable((EyeBehaviorComponentVariables.triMoveControl)).Value = EyeMoveBehaviorTypes.triNoMove
 
         objPart.Update
 
@@ -60,14 +60,14 @@ Partial Public Class ICAppSketcher
 
         Dim lUnits As Long
 
-        objShapeComp = objParent.Components(EyeShapeComponentTypes.estShape).Item(1)
-        objGroup = objShapeComp.Shapes(EyeShapeTypes.estRegion).Add
+        objShapeComp = objParent.Components(EyeShapeComponentTypes.triGroup).Item(1)
+        objGroup = objShapeComp.Shapes(EyeShapeTypes.triGroupShape).Add
 
         Utils.InitializeSizebox(objGroup)
         Utils.SetShapePosition(objGroup, 0, 0, 0)
         Utils.SetShapeAnchorPosition(objGroup, 0, 0, 0)
 
-        objWall = objGroup.Components(EyeShapeComponentTypes.estSolid).Item(1)
+        objWall = objGroup.Components(EyeShapeComponentTypes.triSweep).Item(1)
         objProfile2 = objWall.Profile
 
 
@@ -78,7 +78,7 @@ Partial Public Class ICAppSketcher
 
         lUnits = uu.GetPageLengthUnits(m_objICPage)
 
-        objPathLine = objProfile2.Components(EyeShapeComponentTypes.estLine).Add
+        objPathLine = objProfile2.Components(EyeShapeComponentTypes.triPath).Add
 
         ' Wall coordinates are in m_iUnits and are converted to the page's length units, so
         ' m_objICPage and m_iUnits must be set before this runs.
@@ -104,14 +104,14 @@ Partial Public Class ICAppSketcher
         dblY = uu.ConvertUnits(m_objICPage, cWall.P0.Y, m_iUnits, lUnits)
         objPathLine.AddLineTo(dblX, dblY)
 
-        objSolid = objGroup.Components(EyeShapeComponentTypes.estPipe).Item(1)
-        objSolid.Variable(EyeSolidComponentVariables.escvActivatedEditHandles).Value = EyeActivatedEditHandles.esehObject
+        objSolid = objGroup.Components(EyeShapeComponentTypes.triSweep).Item(1)
+        objSolid.Variable(EyeSolidComponentVariables.triActivatedEditHandles).Value = EyeActivatedEditHandles.triProfileEditHandles
 
         ' Height goes through the same conversion as the corners so the extrusion matches the
         ' outline's scale.
         dblHeight = uu.ConvertUnits(m_objICPage, cWall.Height, m_iUnits, lUnits)
 
-        objSolid.Variable(EyeSolidComponentVariables.escvHeight).Value = dblHeight
+        objSolid.Variable(EyeSolidComponentVariables.triExtrudeDistUp).Value = dblHeight
 
         ' The group is updated before its size box is reset, so the box is reset against the
         ' updated shape.
@@ -120,11 +120,11 @@ Partial Public Class ICAppSketcher
         objGroup.ResetSizeBox()
 
         Dim lockVariables As Object
-        lockVariables = objGroup.Components(EyeShapeComponentTypes.estTransform).Item(1)
-        lockVariables.Variable(EyePositionAndAnchorComponentVariables.epcvLocked).Lock = True
-        lockVariables.Variable(EyePositionAndAnchorComponentVariables.epcvRotation).Lock = True
-        lockVariables.Variable(EyePositionAndAnchorComponentVariables.epcvScale).Lock = True
-        lockVariables.Variable(EyePositionAndAnchorComponentVariables.epcvShear).Lock = True
+        lockVariables = objGroup.Components(EyeShapeComponentTypes.triPosition).Item(1)
+        lockVariables.Variable(EyePositionAndAnchorComponentVariables.triX).Lock = True
+        lockVariables.Variable(EyePositionAndAnchorComponentVariables.triRotAngle).Lock = True
+        lockVariables.Variable(EyePositionAndAnchorComponentVariables.triZ).Lock = True
+        lockVariables.Variable(EyePositionAndAnchorComponentVariables.triMirror).Lock = True
 
 
         CreateShape = objGroup

@@ -27,9 +27,9 @@ Partial Public Class ICAppSketcher
         Dim objExtrusion As Object
         Try
             ' Parts without a variable component are left untouched.
-            If objPart.Components(EyeShapeComponentTypes.eyeVariableComponent).Count Then
+            If objPart.Components(EyeShapeComponentTypes.triVariable).Count Then
                 bChanged = False
-                objWall = objPart.Components(EyeShapeComponentTypes.eyeVariableComponent).Item(1)
+                objWall = objPart.Components(EyeShapeComponentTypes.triVariable).Item(1)
 
                 'Is different?
                 If Not (Val(objWall.Variable(2, 12).Value) = cWall.Thickness) Then bChanged = True '#1
@@ -72,11 +72,11 @@ Partial Public Class ICAppSketcher
                         If Not objWallSolid Is Nothing Then
                             connUtils = New UnitUtils
                             iUnitsType = connUtils.GetPageLengthUnits(m_objICPage)
-                            objExtrusion = objWallSolid.Components(EyeShapeComponentTypes.eyeSolidComponent).Item(1)
+                            objExtrusion = objWallSolid.Components(EyeShapeComponentTypes.triSweep).Item(1)
                             ' Wall height is held in m_iUnits and must be converted to the page
                             ' length units before it is set on the extrusion.
                             dHeight = connUtils.ConvertUnits(m_objICPage, cWall.Height, m_iUnits, iUnitsType)
-                            objExtrusion.Variable(EyeSolidComponentVariables.eyeExtrusionDecreasingHeight).Value = dHeight
+                            objExtrusion.Variable(EyeSolidComponentVariables.triExtrudeDistUp).Value = dHeight
                             bEdit = True
                         End If
                     End If
@@ -198,7 +198,7 @@ Partial Public Class ICAppSketcher
         dPosY = connUtils.ConvertUnits(m_objICPage, cFloor.Bounds.Delta.X, m_iUnits, iUnitsType)
         ' iType 0 builds a floor and 1 builds a roof, matching GetIShapeFloorFromAssembly.
         objSolid = CreateFloorRoofPart(objAss, cFloor, iType)
-        objExtr = objSolid.Components(EyeShapeComponentTypes.eyeSketchComponent).Item(1).shapes.item(1)
+        objExtr = objSolid.Components(EyeShapeComponentTypes.triProfile).Item(1).shapes.item(1)
         'Texture
         Call ApplyTextureToPart(objSolid, cFloor.Texture, cFloor.Reflection)
         'Update

@@ -18,7 +18,7 @@ Partial Public Class ICAppSketcher
 
     Try
       Dim objCompVertex As Object
-      objPart = objParent.Components(EyeShapeComponentTypes.eiCompGroup).Item(1).Shapes(EyeShapeTypes.eiGroupShape).Add
+      objPart = objParent.Components(EyeShapeComponentTypes.triGroup).Item(1).Shapes(EyeShapeTypes.triGroupShape).Add
       objPart.name = "Polygonal"
 
       'Into iShape
@@ -35,21 +35,21 @@ Partial Public Class ICAppSketcher
 
       'Compileing the variables
 
-      If objPart.Components(EyeShapeComponentTypes.eiCompVariable).Count Then
-        objCompVertex = objPart.Components(EyeShapeComponentTypes.eiCompVariable).Item(1)
+      If objPart.Components(EyeShapeComponentTypes.triVariable).Count Then
+        objCompVertex = objPart.Components(EyeShapeComponentTypes.triVariable).Item(1)
       Else
-        objCompVertex = objPart.Components(EyeShapeComponentTypes.eiCompVariable).Add
+        objCompVertex = objPart.Components(EyeShapeComponentTypes.triVariable).Add
       End If
 
-      objCompVertex.Variable(EyeVariableComponentVariables.eiVariableApplication, 0).Value = "NorreLio"
-      objCompVertex.Variable(EyeVariableComponentVariables.eiVariableApplication, 1).Value = "TalvaVel"
-      objCompVertex.Variable(EyeVariableComponentVariables.eiVariableApplication, 10).Value = "POLYGONAL"
-      objCompVertex.Variable(EyeVariableComponentVariables.eiVariableApplication, 11).Value = cPoly.Key
+      objCompVertex.Variable(EyeVariableComponentVariables.triNumber, 0).Value = "NorreLio"
+      objCompVertex.Variable(EyeVariableComponentVariables.triNumber, 1).Value = "TalvaVel"
+      objCompVertex.Variable(EyeVariableComponentVariables.triNumber, 10).Value = "POLYGONAL"
+      objCompVertex.Variable(EyeVariableComponentVariables.triNumber, 11).Value = cPoly.Key
       ' ToString follows the current culture, so commas are swapped for dots to keep stored
       ' decimals readable in any locale. For example, "2,5" is stored as "2.5".
-      objCompVertex.Variable(EyeVariableComponentVariables.eiVariableApplication, 12).Value = cPoly.ZPosition.ToString.Replace(",", ".")
-      objCompVertex.Variable(EyeVariableComponentVariables.eiVariableApplication, 13).Value = cPoly.Height.ToString.Replace(",", ".")
-      objCompVertex.Variable(EyeVariableComponentVariables.eiVariableApplication, 14).Value = cPoly.Elements.Count.ToString
+      objCompVertex.Variable(EyeVariableComponentVariables.triNumber, 12).Value = cPoly.ZPosition.ToString.Replace(",", ".")
+      objCompVertex.Variable(EyeVariableComponentVariables.triNumber, 13).Value = cPoly.Height.ToString.Replace(",", ".")
+      objCompVertex.Variable(EyeVariableComponentVariables.triNumber, 14).Value = cPoly.Elements.Count.ToString
 
       ' Slots 15 onward hold three entries per edge, so edge n starts at 15 + 3n. For example,
       ' edge 2 uses slots 21, 22 and 23. Slot 14 holds the edge count needed to read them back.
@@ -58,12 +58,12 @@ Partial Public Class ICAppSketcher
       For index As Integer = 0 To cPoly.Elements.Count - 1
         mPolyElement = cPoly.Elements(index)
         ' Each point is stored as "X ; Y".
-        objCompVertex.Variable(EyeVariableComponentVariables.eiVariableApplication, iCount + 0).Value = mPolyElement.PStart.X.ToString.Replace(",", ".") & " ; " & mPolyElement.PStart.Y.ToString.Replace(",", ".")
+        objCompVertex.Variable(EyeVariableComponentVariables.triNumber, iCount + 0).Value = mPolyElement.PStart.X.ToString.Replace(",", ".") & " ; " & mPolyElement.PStart.Y.ToString.Replace(",", ".")
 
-        objCompVertex.Variable(EyeVariableComponentVariables.eiVariableApplication, iCount + 1).Value = mPolyElement.PEnd.X.ToString.Replace(",", ".") & " ; " & mPolyElement.PEnd.Y.ToString.Replace(",", ".")
+        objCompVertex.Variable(EyeVariableComponentVariables.triNumber, iCount + 1).Value = mPolyElement.PEnd.X.ToString.Replace(",", ".") & " ; " & mPolyElement.PEnd.Y.ToString.Replace(",", ".")
 
         ' Stored as "ratio ; X ; Y", with the third point after the curve ratio.
-        objCompVertex.Variable(EyeVariableComponentVariables.eiVariableApplication, iCount + 2).Value = mPolyElement.EllipticalRatio.ToString.Replace(",", ".") & " ; " & mPolyElement.PThird.X.ToString.Replace(",", ".") & " ; " & mPolyElement.PThird.Y.ToString.Replace(",", ".")
+        objCompVertex.Variable(EyeVariableComponentVariables.triNumber, iCount + 2).Value = mPolyElement.EllipticalRatio.ToString.Replace(",", ".") & " ; " & mPolyElement.PThird.X.ToString.Replace(",", ".") & " ; " & mPolyElement.PThird.Y.ToString.Replace(",", ".")
         iCount = iCount + 3
       Next
 
@@ -71,13 +71,13 @@ Partial Public Class ICAppSketcher
       ApplyTextureToPart(objPart, cPoly.Texture, cPoly.Reflection)
 
       Dim objICompTex As Object
-      If objPart.Components(EyeShapeComponentTypes.eiCompBehavior).Count Then
-        objICompTex = objPart.Components(EyeShapeComponentTypes.eiCompBehavior).Item(1)
+      If objPart.Components(EyeShapeComponentTypes.triUIBehavior).Count Then
+        objICompTex = objPart.Components(EyeShapeComponentTypes.triUIBehavior).Item(1)
       Else
-        objICompTex = objPart.Components(EyeShapeComponentTypes.eiCompBehavior).Add
+        objICompTex = objPart.Components(EyeShapeComponentTypes.triUIBehavior).Add
       End If
 
-      objICompTex.Variable(EyeBehaviorComponentVariables.eiVariableBehavior).Value = EyeMoveBehaviorTypes.eiMoveHide
+      objICompTex.Variable(EyeBehaviorComponentVariables.triMoveControl).Value = EyeMoveBehaviorTypes.triNoMove
       objPart.update()
 
     Catch ex As Exception
@@ -102,14 +102,14 @@ Partial Public Class ICAppSketcher
 
     objIPart.Name = "Polygonal"
 
-    objICompVar = objIPart.Components(EyeShapeComponentTypes.eiCompVariable).Add
-    objICompVar.Variable(EyeVariableComponentVariables.eiVariableApplication, 0).Value = "NorreLio"
-    objICompVar.Variable(EyeVariableComponentVariables.eiVariableApplication, 1).Value = "TalvaVel"
-    objICompVar.Variable(EyeVariableComponentVariables.eiVariableApplication, 10).Value = "POLYGONAL"
-    objICompVar.Variable(EyeVariableComponentVariables.eiVariableApplication, 11).Value = cPoly.Key
+    objICompVar = objIPart.Components(EyeShapeComponentTypes.triVariable).Add
+    objICompVar.Variable(EyeVariableComponentVariables.triNumber, 0).Value = "NorreLio"
+    objICompVar.Variable(EyeVariableComponentVariables.triNumber, 1).Value = "TalvaVel"
+    objICompVar.Variable(EyeVariableComponentVariables.triNumber, 10).Value = "POLYGONAL"
+    objICompVar.Variable(EyeVariableComponentVariables.triNumber, 11).Value = cPoly.Key
 
-    Dim oBhv As Object = objIPart.Components(EyeShapeComponentTypes.eiCompBehavior).Add
-    oBhv.Variable(EyeBehaviorComponentVariables.eiVariableBehavior).Value = EyeMoveBehaviorTypes.eiMoveHide
+    Dim oBhv As Object = objIPart.Components(EyeShapeComponentTypes.triUIBehavior).Add
+    oBhv.Variable(EyeBehaviorComponentVariables.triMoveControl).Value = EyeMoveBehaviorTypes.triNoMove
 
     objPart.Update()
 

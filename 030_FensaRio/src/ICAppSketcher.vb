@@ -65,7 +65,7 @@ Partial Public Class ICAppSketcher
                 ' False overwrites the empty temp file that GetTempFileName creates; the text is
                 ' written in the system ANSI code page.
                 Sw = New System.IO.StreamWriter(sTempSketchFile, False, System.Text.Encoding.Default)
-                Dim TxtVariant As Object = m_objArchAssembly.Components(DordaTra.EyeShapeComponentTypes.eyeTextComponent).item(1)
+                Dim TxtVariant As Object = m_objArchAssembly.Components(DordaTra.EyeShapeComponentTypes.triVariable).item(1)
                 Dim sTextBuff As String
                 'read the file until end of the file
                 sTextBuff = ""
@@ -74,7 +74,7 @@ Partial Public Class ICAppSketcher
                     ' Sketch lines are stored one per string variable from slot 10 upward, and the
                     ' first empty value ends the read, so the stored text must hold no blank line
                     ' before its end.
-                    sTextBuff = TxtVariant.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableValueAsString, 10 + iCount).Value 'get a line at time
+                    sTextBuff = TxtVariant.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10 + iCount).Value 'get a line at time
                     If sTextBuff <> "" Then
                         Sw.WriteLine(sTextBuff)
                     End If
@@ -110,7 +110,7 @@ Partial Public Class ICAppSketcher
         ' Identifier object will give us a nice shortcut to the selected surface, if
         ' the drop occured on a shape.
 
-        Dim cJalsarioLic As JalsarioMain.JalsarioLic = New JalsarioMain.JalsarioLic
+        Dim cJalsarioLic As IPROMain.IPROLic = New IPROMain.IPROLic
         Dim lResultCode As Long = 0
         Dim lResultCodeInt As Long = 0
         Dim bLicenseValid As Boolean = False
@@ -118,8 +118,8 @@ Partial Public Class ICAppSketcher
         'License control
         Try
             cJalsarioLic.SilentMode = False
-            cJalsarioLic.ProductToVerify = JalsarioMain.JalsarioLic.ProductType.eGardeniaArchIC
-            lResultCode = cJalsarioLic.verifyGARDENIALicense(Utils.GetLicenseFolder() + "\JalsarioEng.lic", "", lResultCodeInt)
+            cJalsarioLic.ProductToVerify = IPROMain.IPROLic.ProductType.eGardeniaArchIC
+            lResultCode = cJalsarioLic.verifyLicense(Utils.GetLicenseFolder() + "\JalsarioEng.lic", "", lResultCodeInt)
 
             ' The licence passes only when the difference of the two result codes equals this
             ' fixed value; any other difference, including both codes zero, fails.
@@ -188,13 +188,13 @@ Partial Public Class ICAppSketcher
         Dim bLicenseValid As Boolean
         ' Without a licence file, bLicenseValid stays False and the hardware key check below runs.
         If My.Computer.FileSystem.FileExists(Utils.GetLicenseFolder() + "\JalsarioEng.lic") = True Then
-            Dim cJalsarioLic As JalsarioMain.JalsarioLic = New JalsarioMain.JalsarioLic
+            Dim cJalsarioLic As IPROMain.IPROLic = New IPROMain.IPROLic
             Dim lResultCode As Long = 0
             Dim lResultCodeInt As Long = 0
 
             cJalsarioLic.SilentMode = False
-            cJalsarioLic.ProductToVerify = JalsarioMain.JalsarioLic.ProductType.eGardeniaArchIC
-            lResultCode = cJalsarioLic.verifyGARDENIALicense(Utils.GetLicenseFolder() + "\JalsarioEng.lic", "", lResultCodeInt)
+            cJalsarioLic.ProductToVerify = IPROMain.IPROLic.ProductType.eGardeniaArchIC
+            lResultCode = cJalsarioLic.verifyLicense(Utils.GetLicenseFolder() + "\JalsarioEng.lic", "", lResultCodeInt)
 
             If lResultCode - lResultCodeInt <> 90929500 Then
                 bLicenseValid = False
@@ -225,13 +225,13 @@ Partial Public Class ICAppSketcher
                     ' present but lacks the feature, its status is shown and there is no fallback.
                     If cSafeLib.IsKeyNotConnected = True Then
                         'check license IC id 58
-                        Dim cJalsarioLic As JalsarioMain.JalsarioLic = New JalsarioMain.JalsarioLic
+                        Dim cJalsarioLic As IPROMain.IPROLic = New IPROMain.IPROLic
                         Dim lResultCode As Long = 0
                         Dim lResultCodeInt As Long = 0
 
                         cJalsarioLic.SilentMode = False
-                        cJalsarioLic.ProductToVerify = JalsarioMain.JalsarioLic.ProductType.eGardeniaArchIC
-                        lResultCode = cJalsarioLic.verifyGARDENIALicense(Utils.GetLicenseFolder() + "\JalsarioEng.lic", "", lResultCodeInt)
+                        cJalsarioLic.ProductToVerify = IPROMain.IPROLic.ProductType.eGardeniaArchIC
+                        lResultCode = cJalsarioLic.verifyLicense(Utils.GetLicenseFolder() + "\JalsarioEng.lic", "", lResultCodeInt)
 
                         If lResultCode - lResultCodeInt <> 90929500 Then
                             bLicenseValid = False
@@ -253,14 +253,14 @@ Partial Public Class ICAppSketcher
                 End If
             Catch ex As Exception
                 'check license IC id 58
-                Dim cJalsarioLic As JalsarioMain.JalsarioLic = New JalsarioMain.JalsarioLic
+                Dim cJalsarioLic As IPROMain.IPROLic = New IPROMain.IPROLic
                 ' Any exception from SafeLib also falls back to the licence file check.
                 Dim lResultCode As Long = 0
                 Dim lResultCodeInt As Long = 0
 
                 cJalsarioLic.SilentMode = False
-                cJalsarioLic.ProductToVerify = JalsarioMain.JalsarioLic.ProductType.eGardeniaArchIC
-                lResultCode = cJalsarioLic.verifyGARDENIALicense(Utils.GetLicenseFolder() + "\JalsarioEng.lic", "", lResultCodeInt)
+                cJalsarioLic.ProductToVerify = IPROMain.IPROLic.ProductType.eGardeniaArchIC
+                lResultCode = cJalsarioLic.verifyLicense(Utils.GetLicenseFolder() + "\JalsarioEng.lic", "", lResultCodeInt)
 
                 If lResultCode - lResultCodeInt <> 90929500 Then
                     bLicenseValid = False
@@ -294,13 +294,13 @@ Partial Public Class ICAppSketcher
             Sw = Nothing
             Sw = New System.IO.StreamWriter(sTempSketchFile, False, System.Text.Encoding.Default)
 
-            Dim TxtVariant As Object = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeTextComponent).item(1)
+            Dim TxtVariant As Object = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).item(1)
 
             'read the buffer until the end
             Dim sTextBuff As String = ""
             Dim iCount As Integer = 0
             Do
-                sTextBuff = TxtVariant.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableValueAsString, 10 + iCount).Value
+                sTextBuff = TxtVariant.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10 + iCount).Value
 
                 If sTextBuff <> "" Then
                     Sw.WriteLine(sTextBuff)
@@ -346,22 +346,22 @@ Partial Public Class ICAppSketcher
             'set the units
             Select Case iUnits
                 Case DrawingUnits.Meters
-                    m_iUnits = UnitUtils.ICUnit.eZMeter
+                    m_iUnits = UnitUtils.ICUnit.UNIT_METERS
                 Case DrawingUnits.Centimeters
-                    m_iUnits = UnitUtils.ICUnit.eZCentimeter
+                    m_iUnits = UnitUtils.ICUnit.UNIT_CENTIMETERS
                 Case DrawingUnits.Millimeters
-                    m_iUnits = UnitUtils.ICUnit.eZMillimeter
+                    m_iUnits = UnitUtils.ICUnit.UNIT_MILLIMETERS
                 Case DrawingUnits.Inches
-                    m_iUnits = UnitUtils.ICUnit.eZInch
+                    m_iUnits = UnitUtils.ICUnit.UNIT_INCHES
                 Case DrawingUnits.Feet
-                    m_iUnits = UnitUtils.ICUnit.eZFoot
+                    m_iUnits = UnitUtils.ICUnit.UNIT_FEET
                 Case DrawingUnits.Yards
-                    m_iUnits = UnitUtils.ICUnit.eZYard
+                    m_iUnits = UnitUtils.ICUnit.UNIT_YARDS
                 ' Unitless and any unknown unit are treated as millimetres.
                 Case DrawingUnits.Unitless
-                    m_iUnits = UnitUtils.ICUnit.eZMillimeter
+                    m_iUnits = UnitUtils.ICUnit.UNIT_MILLIMETERS
                 Case Else
-                    m_iUnits = UnitUtils.ICUnit.eZMillimeter
+                    m_iUnits = UnitUtils.ICUnit.UNIT_MILLIMETERS
             End Select
 
             'sets the maximum height of walls and polylines
@@ -378,12 +378,12 @@ Partial Public Class ICAppSketcher
                 End If
 
                 'set the not checked flag in the file buffer
-                Dim TxtVariant As Object = m_objArchAssembly.Components(DordaTra.EyeShapeComponentTypes.eyeTextComponent).item(1)
+                Dim TxtVariant As Object = m_objArchAssembly.Components(DordaTra.EyeShapeComponentTypes.triVariable).item(1)
                 TxtVariant.Variable(CType(1, DordaTra.EyeVariableComponentVariables), 3).Value = 1
 
                 'store the buff into the text component ov the assembly
                 For i = 0 To strFileBuff.Length - 2 'otherwise it creates ann extra unwanted row
-                    TxtVariant.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableValueAsString, 10 + i).Value = strFileBuff(i)
+                    TxtVariant.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10 + i).Value = strFileBuff(i)
                 Next
 
                 Erase strFileBuff
@@ -494,7 +494,7 @@ Partial Public Class ICAppSketcher
                                         lHeight = dMaxHeight - cLight.Height
                                     ElseIf cLight.TypeLight = 2 Then
                                         'ADATTAMENTO PER PROBLEMI SPOSTO IN BASSO POSIZIONANDO A LUCE DI SPOT
-                                        lHeight -= cUtils.ConvertUnits(m_objICPage, 10, UnitUtils.ICUnit.eZMillimeter, m_iUnits)
+                                        lHeight -= cUtils.ConvertUnits(m_objICPage, 10, UnitUtils.ICUnit.UNIT_MILLIMETERS, m_iUnits)
                                     End If
 
                                     'convert the units to the ICAD units

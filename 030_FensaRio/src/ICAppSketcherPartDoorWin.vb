@@ -122,24 +122,24 @@ Partial Public Class ICAppSketcher
 
             ' Values are stored by slot index, so a field keeps its meaning only while its index
             ' stays the same.
-            Dim VariableComponent As Object = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeVariableComponent).Add()
+            Dim VariableComponent As Object = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Add()
 
             With VariableComponent
-                .Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentValue, 0).Value = "GARDENIAArch"
-                .Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentValue, 1).Value = "GARDENIAWinDoor"
-                .Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentValue, 10).Value = "WINDOOR"
-                .Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentValue, 11).Value = cWinDoor.Key
-                .Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentValue, 12).Value = cWinDoor.Type.ToString
-                .Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentValue, 13).Value = cWinDoor.Name
+                .Variable(DordaTra.EyeVariableComponentVariables.triNumber, 0).Value = "GARDENIAArch"
+                .Variable(DordaTra.EyeVariableComponentVariables.triNumber, 1).Value = "GARDENIAWinDoor"
+                .Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10).Value = "WINDOOR"
+                .Variable(DordaTra.EyeVariableComponentVariables.triNumber, 11).Value = cWinDoor.Key
+                .Variable(DordaTra.EyeVariableComponentVariables.triNumber, 12).Value = cWinDoor.Type.ToString
+                .Variable(DordaTra.EyeVariableComponentVariables.triNumber, 13).Value = cWinDoor.Name
                 ' Forces a dot decimal separator under cultures that format with a comma, e.g.
                 ' "2,1" becomes "2.1".
-                .Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentValue, 14).Value = cWinDoor.Thickness.ToString.Replace(",", ".")
-                .Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentValue, 15).Value = cWinDoor.Height.ToString.Replace(",", ".")
-                .Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentValue, 16).Value = cWinDoor.Width.ToString.Replace(",", ".")
-                .Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentValue, 17).Value = cWinDoor.ZPosition.ToString.Replace(",", ".")
-                .Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentValue, 18).Value = cWinDoor.OffsetThickness.ToString.Replace(",", ".")
+                .Variable(DordaTra.EyeVariableComponentVariables.triNumber, 14).Value = cWinDoor.Thickness.ToString.Replace(",", ".")
+                .Variable(DordaTra.EyeVariableComponentVariables.triNumber, 15).Value = cWinDoor.Height.ToString.Replace(",", ".")
+                .Variable(DordaTra.EyeVariableComponentVariables.triNumber, 16).Value = cWinDoor.Width.ToString.Replace(",", ".")
+                .Variable(DordaTra.EyeVariableComponentVariables.triNumber, 17).Value = cWinDoor.ZPosition.ToString.Replace(",", ".")
+                .Variable(DordaTra.EyeVariableComponentVariables.triNumber, 18).Value = cWinDoor.OffsetThickness.ToString.Replace(",", ".")
                 ' Stored in the catalog units as "X ; Y", not converted to page units.
-                .Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentValue, 19).Value = cWinDoor.Position.X.ToString.Replace(",", ".") & " ; " & cWinDoor.Position.Y.ToString.Replace(",", ".")
+                .Variable(DordaTra.EyeVariableComponentVariables.triNumber, 19).Value = cWinDoor.Position.X.ToString.Replace(",", ".") & " ; " & cWinDoor.Position.Y.ToString.Replace(",", ".")
             End With
 
             If cWinDoor.Name <> "" Then
@@ -148,8 +148,8 @@ Partial Public Class ICAppSketcher
                 Dim cBarCodeToPlane As Object = Nothing
 
                 ' The image component collection is 1-based, so item(1) is the first image.
-                If objShape.Components(DordaTra.EyeShapeComponentTypes.eyeImageComponent).count > 0 Then
-                    cBarCodeToPlane = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeImageComponent).item(1)
+                If objShape.Components(DordaTra.EyeShapeComponentTypes.triShapeFinish).count > 0 Then
+                    cBarCodeToPlane = objShape.Components(DordaTra.EyeShapeComponentTypes.triShapeFinish).item(1)
                     Dim ObjSurfaceFinish As Object = cBarCodeToPlane.SurfaceFinish
                     Dim dProjW As Double = cUnit.ConvertUnits(m_objICPage, cWinDoor.Width, m_iUnits, iPageUnit)
                     Dim dProjH As Double = cUnit.ConvertUnits(m_objICPage, cWinDoor.Height, m_iUnits, iPageUnit)
@@ -172,15 +172,15 @@ Partial Public Class ICAppSketcher
 
 
             ' Reuses an existing dynamic component so a second one is never added.
-            If objShape.Components(DordaTra.EyeShapeComponentTypes.eyeDynamicComponent).Count Then
-                ObjDynamicComponents = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeDynamicComponent).Item(1)
+            If objShape.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Count Then
+                ObjDynamicComponents = objShape.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Item(1)
             Else
-                ObjDynamicComponents = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeDynamicComponent).Add
+                ObjDynamicComponents = objShape.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Add
             End If
 
 
             With ObjDynamicComponents
-                .Variable(DordaTra.EyeBehaviorComponentVariables.eyeDynamicMoveBehavior).Value = DordaTra.EyeMoveBehaviorTypes.eyeKinematicMove
+                .Variable(DordaTra.EyeBehaviorComponentVariables.triMoveControl).Value = DordaTra.EyeMoveBehaviorTypes.triMoveInSpace
             End With
 
             objShape.update()

@@ -237,7 +237,7 @@ Public Class Measurement
     End Sub
 
     Private Sub setImageScaleUsingMeasure(dDist As Double)
-        Dim cDlgTool As New dlgScaleRefImage
+        Dim cDlgTool As New dlgMeasureToCADUnit
         Dim dRealMeasure As Double
         Dim dIntor As Double
         Dim dScaleFact As Double
@@ -248,22 +248,22 @@ Public Class Measurement
         Select Case m_cSketcher.Units
             Case WW.Cad.Model.DrawingUnits.Millimeters
                 cDlgTool.OptUnitOfMeasure.SelectedIndex = 0
-                iFrom = ICAOCommon.UnitUtils.ICUnit.Millimetre
+                iFrom = ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS
             Case WW.Cad.Model.DrawingUnits.Centimeters
                 cDlgTool.OptUnitOfMeasure.SelectedIndex = 1
-                iFrom = ICAOCommon.UnitUtils.ICUnit.Centimetre
+                iFrom = ICAOCommon.UnitUtils.ICUnit.UNIT_CENTIMETERS
             Case WW.Cad.Model.DrawingUnits.Meters
                 cDlgTool.OptUnitOfMeasure.SelectedIndex = 2
-                iFrom = ICAOCommon.UnitUtils.ICUnit.Metre
+                iFrom = ICAOCommon.UnitUtils.ICUnit.UNIT_METERS
             Case WW.Cad.Model.DrawingUnits.Inches
                 cDlgTool.OptUnitOfMeasure.SelectedIndex = 3
-                iFrom = ICAOCommon.UnitUtils.ICUnit.Inch
+                iFrom = ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES
             Case WW.Cad.Model.DrawingUnits.Feet
                 cDlgTool.OptUnitOfMeasure.SelectedIndex = 4
-                iFrom = ICAOCommon.UnitUtils.ICUnit.Foot
+                iFrom = ICAOCommon.UnitUtils.ICUnit.UNIT_FEET
             Case WW.Cad.Model.DrawingUnits.Yards
                 cDlgTool.OptUnitOfMeasure.SelectedIndex = 5
-                iFrom = ICAOCommon.UnitUtils.ICUnit.Yard
+                iFrom = ICAOCommon.UnitUtils.ICUnit.UNIT_YARDS
         End Select
 
         cDlgTool.ShowDialog()
@@ -276,22 +276,22 @@ Public Class Measurement
         Select Case cDlgTool.OptUnitOfMeasure.SelectedIndex
             Case 0
                 m_cSketcher.Units = WW.Cad.Model.DrawingUnits.Millimeters
-                iTo = ICAOCommon.UnitUtils.ICUnit.Millimetre
+                iTo = ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS
             Case 1
                 m_cSketcher.Units = WW.Cad.Model.DrawingUnits.Centimeters
-                iTo = ICAOCommon.UnitUtils.ICUnit.Centimetre
+                iTo = ICAOCommon.UnitUtils.ICUnit.UNIT_CENTIMETERS
             Case 2
                 m_cSketcher.Units = WW.Cad.Model.DrawingUnits.Meters
-                iTo = ICAOCommon.UnitUtils.ICUnit.Metre
+                iTo = ICAOCommon.UnitUtils.ICUnit.UNIT_METERS
             Case 3
                 m_cSketcher.Units = WW.Cad.Model.DrawingUnits.Inches
-                iTo = ICAOCommon.UnitUtils.ICUnit.Inch
+                iTo = ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES
             Case 4
                 m_cSketcher.Units = WW.Cad.Model.DrawingUnits.Feet
-                iTo = ICAOCommon.UnitUtils.ICUnit.Foot
+                iTo = ICAOCommon.UnitUtils.ICUnit.UNIT_FEET
             Case 5
                 m_cSketcher.Units = WW.Cad.Model.DrawingUnits.Yards
-                iTo = ICAOCommon.UnitUtils.ICUnit.Yard
+                iTo = ICAOCommon.UnitUtils.ICUnit.UNIT_YARDS
         End Select
 
         Dim xtrUt As New ICAOCommon.UnitUtils

@@ -1062,7 +1062,7 @@ Public Class SketcherCtrl
         m_cSnap.ProcessKeyPress(e)
 
         '-- The Escape key aborts the interactor
-        If e.KeyChar = Convert.ToChar(27) Then
+        If e.KeyChar = System.Convert.ToChar(27) Then
             ' Escape, character 27, turns snap off, ends the interactor and returns to Select.
             m_cSnap.IsActive = False
             DisableInteractor()

@@ -329,27 +329,27 @@ Module Utils
 
         ' The shape must already carry a size box component. The first one is the one configured,
         ' since these collections are indexed from 1.
-        SizeBoxObject = Shape.Components(DordaTra.EyeShapeComponentTypes.Z_SIZEBOX).Item(1)
+        SizeBoxObject = Shape.Components(DordaTra.EyeShapeComponentTypes.triSizeBox).Item(1)
 
-        SizeBoxObject.Variable(DordaTra.EyeSizeboxComponentVariables.Z_SIZEBOX_FIXEDPOINT_SU).Value = 1
-        SizeBoxObject.Variable(DordaTra.EyeSizeboxComponentVariables.Z_SIZEBOX_FIXEDPOINT_EU).Value = 1
+        SizeBoxObject.Variable(DordaTra.EyeSizeboxComponentVariables.triHideLengthHandles).Value = 1
+        SizeBoxObject.Variable(DordaTra.EyeSizeboxComponentVariables.triHideWidthHandles).Value = 1
 
-        SizeBoxObject.Variable(DordaTra.EyeSizeboxComponentVariables.Z_SIZEBOX_FIXEDPOINT_NU).Value = 1
+        SizeBoxObject.Variable(DordaTra.EyeSizeboxComponentVariables.triHideHeightHandles).Value = 1
 
-        SizeBoxObject.Variable(DordaTra.EyeSizeboxComponentVariables.Z_SIZEBOX_STYLEVARIATION).Value() = DordaTra.EyeSizeboxDisplayTypes.Z_SIZEBOX_NO_EXTREMES_NO_PERPENDICULAR
+        SizeBoxObject.Variable(DordaTra.EyeSizeboxComponentVariables.triDisplayType).Value() = DordaTra.EyeSizeboxDisplayTypes.triBoxOnly
 
 
-        SizeBoxObject.Variable(DordaTra.EyeSizeboxComponentVariables.Z_SIZEBOX_WELD_CENTER_POINT).Value() = DordaTra.EyeSizeboxFixedPoints.Z_SIZEBOX_FIXEDPOINT_ANCHOR_UP
+        SizeBoxObject.Variable(DordaTra.EyeSizeboxComponentVariables.triFixAnchor).Value() = DordaTra.EyeSizeboxFixedPoints.triFixAnchorPoint
 
-        SizeBoxObject.Variable(DordaTra.EyeSizeboxComponentVariables.Z_SIZEBOX_WELD_CENTER_POINT).Lock() = True
+        SizeBoxObject.Variable(DordaTra.EyeSizeboxComponentVariables.triFixAnchor).Lock() = True
 
-        SizeBoxObject.Variable(DordaTra.EyeSizeboxComponentVariables.Z_SIZEBOX_FIXEDPOINT_BW).Value() = DordaTra.EyeSizeboxFixedPoints.Z_SIZEBOX_FIXEDPOINT_CENTER
-        SizeBoxObject.Variable(DordaTra.EyeSizeboxComponentVariables.Z_SIZEBOX_FIXEDPOINT_BW).Lock() = True
+        SizeBoxObject.Variable(DordaTra.EyeSizeboxComponentVariables.triWidthFixedPt).Value() = DordaTra.EyeSizeboxFixedPoints.triFixCenterOfHandles
+        SizeBoxObject.Variable(DordaTra.EyeSizeboxComponentVariables.triWidthFixedPt).Lock() = True
 
-        SizeBoxObject.Variable(DordaTra.EyeSizeboxComponentVariables.Z_SIZEBOX_FIXEDPOINT_BD).Value() = DordaTra.EyeSizeboxFixedPoints.Z_SIZEBOX_FIXEDPOINT_CENTER
-        SizeBoxObject.Variable(DordaTra.EyeSizeboxComponentVariables.Z_SIZEBOX_FIXEDPOINT_BD).Lock() = True
+        SizeBoxObject.Variable(DordaTra.EyeSizeboxComponentVariables.triHeightFixedPt).Value() = DordaTra.EyeSizeboxFixedPoints.triFixCenterOfHandles
+        SizeBoxObject.Variable(DordaTra.EyeSizeboxComponentVariables.triHeightFixedPt).Lock() = True
 
-        SizeBoxObject.Variable(DordaTra.EyeSizeboxComponentVariables.Z_SIZEBOX_ANGLES_LINK).Value() = DordaTra.EyeSizeboxLinkHandles.Z_SIZEBOX_LINK_HANDLES
+        SizeBoxObject.Variable(DordaTra.EyeSizeboxComponentVariables.triLinkHandles).Value() = DordaTra.EyeSizeboxLinkHandles.triLinkLengthWidthHeight
 
     End Sub
 
@@ -357,31 +357,31 @@ Module Utils
     Public Sub GetShapePosition(ByVal shape As Object, ByRef X As Double, ByRef Y As Double, ByRef Z As Double)
         Dim PositionComponent As Object
 
-        PositionComponent = shape.Components(DordaTra.EyeShapeComponentTypes.Z_POSITION_AND_ANCHOR_COMPONENT).Item(1)
+        PositionComponent = shape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
 
-        X = PositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.Z_POSITION_AND_ANCHOR_COMPONENT_POSITION_X).Value
-        Y = PositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.Z_POSITION_AND_ANCHOR_COMPONENT_POSITION_Y).Value
-        Z = PositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.Z_POSITION_AND_ANCHOR_COMPONENT_POSITION_Z).Value
+        X = PositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Value
+        Y = PositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).Value
+        Z = PositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Value
     End Sub
 
     'Apply change on X, Y, Z position of specific Shape
     Public Sub SetShapePosition(ByVal shape As Object, ByVal X As Double, ByVal y As Double, ByVal z As Double)
         Dim PositionComponent As Object
 
-        PositionComponent = shape.Components(DordaTra.EyeShapeComponentTypes.Z_POSITION_AND_ANCHOR_COMPONENT).Item(1)
+        PositionComponent = shape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
 
-        PositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.Z_POSITION_AND_ANCHOR_COMPONENT_POSITION_X).Value = X
-        PositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.Z_POSITION_AND_ANCHOR_COMPONENT_POSITION_Y).Value = y
-        PositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.Z_POSITION_AND_ANCHOR_COMPONENT_POSITION_Z).Value = z
+        PositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Value = X
+        PositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).Value = y
+        PositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Value = z
     End Sub
 
     'Apply change on Z position of specific Shape
     Public Sub SetShapeZPosition(ByVal shape As Object, ByVal z As Double)
         Dim PositionComponent As Object
 
-        PositionComponent = shape.Components(DordaTra.EyeShapeComponentTypes.Z_POSITION_AND_ANCHOR_COMPONENT).Item(1)
+        PositionComponent = shape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
 
-        PositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.Z_POSITION_AND_ANCHOR_COMPONENT_POSITION_Z).Value = z
+        PositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Value = z
     End Sub
 
     'Apply change on X, Y, Z position of specific Shape
@@ -390,11 +390,11 @@ Module Utils
 
         ' Writes to the anchor component, addressing it with the same position-and-anchor variable
         ' ids used above.
-        PositionComponent = shape.Components(DordaTra.EyeShapeComponentTypes.Z_ANCHOR_COMPONENT).Item(1)
+        PositionComponent = shape.Components(DordaTra.EyeShapeComponentTypes.triAnchor).Item(1)
 
-        PositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.Z_POSITION_AND_ANCHOR_COMPONENT_POSITION_X).Value = X
-        PositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.Z_POSITION_AND_ANCHOR_COMPONENT_POSITION_Y).Value = y
-        PositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.Z_POSITION_AND_ANCHOR_COMPONENT_POSITION_Z).Value = z
+        PositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Value = X
+        PositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).Value = y
+        PositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Value = z
     End Sub
 
 
@@ -423,11 +423,11 @@ Module Utils
         Dim ZSelection As Object
         ' Taken before the selection is replaced, so the previous selection can be rebuilt at the
         ' end.
-        ZSelection = objShape.Page.SelectedItems(DordaTra.EyeSelectedItemsTypes.Z_SELECTED_ITEMS_SHAPES)
+        ZSelection = objShape.Page.SelectedItems(DordaTra.EyeSelectedItemsTypes.triShape)
 
         ' Clear-and-select leaves this shape as the only selected item, which is why Item(1) below
         ' is this shape.
-        objShape.Page.SelectItem(strPathShape, DordaTra.EyeSelectActionType.Z_SELECT_ACTIONTYPE_CLEARANDSELECT)
+        objShape.Page.SelectItem(strPathShape, DordaTra.EyeSelectActionType.triSelectOnly)
         'Restore the original name
         objShape.name = strName
 
@@ -440,7 +440,7 @@ Module Utils
         Dim ZUtilities As ICAPIIRONCADLib.IZSceneDocUtility
 
         ' This must be read before ClearSelectedItems below.
-        pItem = objShape.Page.SelectedItems(DordaTra.EyeSelectedItemsTypes.Z_SELECTED_ITEMS_SHAPES).Item(1)
+        pItem = objShape.Page.SelectedItems(DordaTra.EyeSelectedItemsTypes.triShape).Item(1)
         If Not (pItem Is Nothing) Then
             lTsid = pItem.tsid
 
@@ -476,7 +476,7 @@ Module Utils
             ' SELECTION adds to the current selection, so the old selection is rebuilt one item at
             ' a time after the clear above.
             For iItem = 1 To ZSelection.count
-                objShape.Page.SelectItem(ZSelection.item(iItem), DordaTra.EyeSelectActionType.Z_SELECT_ACTIONTYPE_SELECTION)
+                objShape.Page.SelectItem(ZSelection.item(iItem), DordaTra.EyeSelectActionType.triSelectAdd)
             Next
         End If
 
@@ -492,7 +492,7 @@ ERR_XformShapeToIZElement:
     ''' </summary>
     Public Function XFormShapeToTreeShape(ByVal objShape As Object)
         Dim ZSelection As Object
-        ZSelection = objShape.Page.SelectedItems(DordaTra.EyeSelectedItemsTypes.Z_SELECTED_ITEMS_SHAPES)
+        ZSelection = objShape.Page.SelectedItems(DordaTra.EyeSelectedItemsTypes.triShape)
 
         Dim strName As String
         strName = objShape.name
@@ -504,7 +504,7 @@ ERR_XformShapeToIZElement:
         Dim strPathShape As String
         strPathShape = GetShapePathName(objShape)
 
-        objShape.Page.SelectItem(strPathShape, DordaTra.EyeSelectActionType.Z_SELECT_ACTIONTYPE_CLEARANDSELECT)
+        objShape.Page.SelectItem(strPathShape, DordaTra.EyeSelectActionType.triSelectOnly)
 
         'Restore the original name
         objShape.name = strName
@@ -512,13 +512,13 @@ ERR_XformShapeToIZElement:
         Dim iItem As Integer
         Dim pItem As Object
         ' Read before the selection is cleared on the next line.
-        pItem = objShape.Page.SelectedItems(DordaTra.EyeSelectedItemsTypes.Z_SELECTED_ITEMS_SHAPES).Item(1)
+        pItem = objShape.Page.SelectedItems(DordaTra.EyeSelectedItemsTypes.triShape).Item(1)
         objShape.Page.ClearSelectedItems()
 
         'You need to set the selection appropriatly otherwise the shape will not be selected
         If Not ZSelection Is Nothing Then
             For iItem = 1 To ZSelection.count
-                objShape.Page.SelectItem(ZSelection.item(iItem), DordaTra.EyeSelectActionType.Z_SELECT_ACTIONTYPE_SELECTION)
+                objShape.Page.SelectItem(ZSelection.item(iItem), DordaTra.EyeSelectActionType.triSelectAdd)
             Next
         End If
 
@@ -562,7 +562,7 @@ ERR_XformShapeToIZElement:
                     Return pChildShapes.Item(I)
                 ElseIf (findTShapeInScene Is Nothing = False) Then
                     Exit While
-                ElseIf (pChildShapes.Item(I).InstanceShape.Type = DordaTra.EyeShapeTypes.Z_SHAPETYPE_COMPONENT) Then
+                ElseIf (pChildShapes.Item(I).InstanceShape.Type = DordaTra.EyeShapeTypes.triGroupShape) Then
                     findTShapeInScene = findTShapeInScene(pChildShapes.Item(I).ChildShapes, lID)
                 End If
 

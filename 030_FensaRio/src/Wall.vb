@@ -336,9 +336,9 @@ Public Class Wall
             Dim p1 As Point2D = m_cSketcher.GDIGraphics.To2DTransform.Transform(m_cP1)
             Dim p2 As Point2D = m_cSketcher.GDIGraphics.To2DTransform.Transform(m_cP2)
             Dim p3 As Point2D = m_cSketcher.GDIGraphics.To2DTransform.Transform(m_cP3)
-            Path.AddLine(p0.X, p0.Y, p1.X, p1.Y)
-            Path.AddLine(p1.X, p1.Y, p2.X, p2.Y)
-            Path.AddLine(p2.X, p2.Y, p3.X, p3.Y)
+            Path.AddLine(CSng(p0.X), CSng(p0.Y), CSng(p1.X), CSng(p1.Y))
+            Path.AddLine(CSng(p1.X), CSng(p1.Y), CSng(p2.X), CSng(p2.Y))
+            Path.AddLine(CSng(p2.X), CSng(p2.Y), CSng(p3.X), CSng(p3.Y))
             Path.CloseFigure()
             Path.FillMode = System.Drawing.Drawing2D.FillMode.Winding
             Path.Widen(cPen)

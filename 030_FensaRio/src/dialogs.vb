@@ -5,7 +5,7 @@ Imports WW.Cad.Base
 Imports WW.Math
 Imports WW.Math.Geometry
 Imports IronCAD
-Imports JalsarioMain
+Imports IPROMain
 Imports CX_ICAOCommon
 
 

@@ -26,7 +26,7 @@ Public Class dlgCADLevels
             Dim dxfLayer As DxfLayer = m_cSketcherCtrl.DxfModel.Layers(index)
             Me.GridLevels.Rows(index).Cells(0).Value = dxfLayer.Name
             Me.GridLevels.Rows(index).Cells(1).Value = dxfLayer.Enabled
-            Dim cObjectColor As WW.Cad.Model.Color = WW.Cad.Model.Color.CreateFromColorIndex(dxfLayer.Color.ColorIndex)
+            Dim cObjectColor As WW.Cad.Model.Entities.EntityColor = WW.Cad.Model.Entities.EntityColor.CreateFromColorIndex(dxfLayer.Color.ColorIndex)
             ' On failure the cell keeps its default back colour.
             Try
                 Me.GridLevels.Rows(index).Cells(2).Style.BackColor = System.Drawing.Color.FromArgb(cObjectColor.ToArgb)
@@ -137,7 +137,7 @@ Public Class dlgCADLevels
         ' An unset Tag converts to 0, which is the first layer.
         Dim index As Integer = ColorPickerLevel.Tag
         Dim dxfLayer As DxfLayer = m_cSketcherCtrl.DxfModel.Layers(index)
-        dxfLayer.Color = WW.Cad.Model.Color.CreateFromRgb(ColorPickerLevel.Color.ToArgb())
+        dxfLayer.Color = WW.Cad.Model.Entities.EntityColor.CreateFromRgb(ColorPickerLevel.Color.ToArgb())
         Me.GridLevels.Rows(index).Cells(2).Style.BackColor = ColorPickerLevel.Color
         m_cSketcherCtrl.UpdateDrawing()
 
@@ -179,7 +179,7 @@ Public Class dlgCADLevels
             Dim dxfLayer As DxfLayer = m_cSketcherCtrl.DxfModel.Layers(index)
             Me.GridLevels.Rows(index).Cells(0).Value = dxfLayer.Name
             Me.GridLevels.Rows(index).Cells(1).Value = dxfLayer.Enabled
-            Dim cObjectColor As WW.Cad.Model.Color = WW.Cad.Model.Color.CreateFromColorIndex(dxfLayer.Color.ColorIndex)
+            Dim cObjectColor As WW.Cad.Model.Entities.EntityColor = WW.Cad.Model.Entities.EntityColor.CreateFromColorIndex(dxfLayer.Color.ColorIndex)
             Try
                 Me.GridLevels.Rows(index).Cells(2).Style.BackColor = System.Drawing.Color.FromArgb(cObjectColor.ToArgb)
             Catch ex As Exception

@@ -294,17 +294,17 @@ PR19.Click, PR20.Click, PR21.Click, PR22.Click, PR23.Click, PR24.Click, PR25.Cli
         Select Case OptUnitOfMeasure.SelectedIndex
 
             Case 0
-                dUnits = DrawingUnits.Inch
+                dUnits = DrawingUnits.Inches
             Case 1
                 dUnits = DrawingUnits.Feet
             Case 2
-                dUnits = DrawingUnits.FeetAndEighths
+                dUnits = DrawingUnits.Feet
             Case 3
-                dUnits = DrawingUnits.Meter
+                dUnits = DrawingUnits.Meters
             Case 4
-                dUnits = DrawingUnits.Centimeter
+                dUnits = DrawingUnits.Centimeters
             Case 5
-                dUnits = DrawingUnits.Millimeter
+                dUnits = DrawingUnits.Millimeters
 
         End Select
 

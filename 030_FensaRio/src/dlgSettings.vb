@@ -1,6 +1,6 @@
 Imports WW.Cad.Math
 Imports CivilAPS
-Imports JalsarioMain
+Imports IPROMain
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Public Class dlgSettings

@@ -143,26 +143,26 @@ Public Class dlgView
             ' drawing value.
             Select Case SketcherCtrl.Units
                 Case WW.Cad.Model.DrawingUnits.Meters
-                    eUnit = ICAOCommon.UnitUtils.ICUnit.METER
+                    eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_METERS
                 Case WW.Cad.Model.DrawingUnits.Centimeters
-                    eUnit = ICAOCommon.UnitUtils.ICUnit.CENTIMETER
+                    eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_CENTIMETERS
                 Case WW.Cad.Model.DrawingUnits.Millimeters
-                    eUnit = ICAOCommon.UnitUtils.ICUnit.MILLIMETER
+                    eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS
                 Case WW.Cad.Model.DrawingUnits.Inches
-                    eUnit = ICAOCommon.UnitUtils.ICUnit.INCHES
+                    eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES
                 Case WW.Cad.Model.DrawingUnits.Feet
-                    eUnit = ICAOCommon.UnitUtils.ICUnit.FEET_DECIMAL
+                    eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_FEET
                 Case WW.Cad.Model.DrawingUnits.Yards
-                    eUnit = ICAOCommon.UnitUtils.ICUnit.NO_UNIT
+                    eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_UNDEFINED
                 Case WW.Cad.Model.DrawingUnits.Unitless
-                    eUnit = ICAOCommon.UnitUtils.ICUnit.MILLIMETER
+                    eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS
                 Case Else
-                    eUnit = ICAOCommon.UnitUtils.ICUnit.MILLIMETER
+                    eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS
             End Select
             ' The height slider works in millimetres (500 to 2000). In a centimetre drawing, a
             ' height of 150 gives 1500. Only the top end is clamped. A value below 500 makes the
             ' Value setter throw, and the Catch leaves the slider where it was.
-            iNewValue = oConvUnits.ConvertUnits(m_objICPage, m_cActiveCamera.Height, eUnit, ICAOCommon.UnitUtils.ICUnit.MILLIMETER)
+            iNewValue = oConvUnits.ConvertUnits(m_objICPage, m_cActiveCamera.Height, eUnit, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
             If iNewValue <= TrackHeight.Maximum Then
                 Me.TrackHeight.Value = iNewValue
             Else
@@ -179,26 +179,26 @@ Public Class dlgView
         Dim eUnit As ICAOCommon.UnitUtils.ICUnit
         Select Case SketcherCtrl.Units
             Case WW.Cad.Model.DrawingUnits.Meters
-                eUnit = ICAOCommon.UnitUtils.ICUnit.METER
+                eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_METERS
             Case WW.Cad.Model.DrawingUnits.Centimeters
-                eUnit = ICAOCommon.UnitUtils.ICUnit.CENTIMETER
+                eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_CENTIMETERS
             Case WW.Cad.Model.DrawingUnits.Millimeters
-                eUnit = ICAOCommon.UnitUtils.ICUnit.MILLIMETER
+                eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS
             Case WW.Cad.Model.DrawingUnits.Inches
-                eUnit = ICAOCommon.UnitUtils.ICUnit.INCHES
+                eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES
             Case WW.Cad.Model.DrawingUnits.Feet
-                eUnit = ICAOCommon.UnitUtils.ICUnit.FEET_DECIMAL
+                eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_FEET
             Case WW.Cad.Model.DrawingUnits.Yards
-                eUnit = ICAOCommon.UnitUtils.ICUnit.NO_UNIT
+                eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_UNDEFINED
             Case WW.Cad.Model.DrawingUnits.Unitless
-                eUnit = ICAOCommon.UnitUtils.ICUnit.MILLIMETER
+                eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS
             Case Else
-                eUnit = ICAOCommon.UnitUtils.ICUnit.MILLIMETER
+                eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS
         End Select
 
         ' Converts the slider's millimetres back to drawing units. The combo's TextChanged handler
         ' then updates and saves the camera.
-        dValue = oConvUnits.ConvertUnits(m_objICPage, TrackHeight.Value, ICAOCommon.UnitUtils.ICUnit.MILLIMETER, eUnit)
+        dValue = oConvUnits.ConvertUnits(m_objICPage, TrackHeight.Value, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, eUnit)
         Me.ComboCameraHeight.Text = dValue
     End Sub
 
@@ -232,23 +232,23 @@ Public Class dlgView
             Dim eUnit As ICAOCommon.UnitUtils.ICUnit
             Select Case SketcherCtrl.Units
                 Case WW.Cad.Model.DrawingUnits.Meters
-                    eUnit = ICAOCommon.UnitUtils.ICUnit.METER
+                    eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_METERS
                 Case WW.Cad.Model.DrawingUnits.Centimeters
-                    eUnit = ICAOCommon.UnitUtils.ICUnit.CENTIMETER
+                    eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_CENTIMETERS
                 Case WW.Cad.Model.DrawingUnits.Millimeters
-                    eUnit = ICAOCommon.UnitUtils.ICUnit.MILLIMETER
+                    eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS
                 Case WW.Cad.Model.DrawingUnits.Inches
-                    eUnit = ICAOCommon.UnitUtils.ICUnit.INCHES
+                    eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES
                 Case WW.Cad.Model.DrawingUnits.Feet
-                    eUnit = ICAOCommon.UnitUtils.ICUnit.FEET_DECIMAL
+                    eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_FEET
                 Case WW.Cad.Model.DrawingUnits.Yards
-                    eUnit = ICAOCommon.UnitUtils.ICUnit.NO_UNIT
+                    eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_UNDEFINED
                 Case WW.Cad.Model.DrawingUnits.Unitless
-                    eUnit = ICAOCommon.UnitUtils.ICUnit.MILLIMETER
+                    eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS
                 Case Else
-                    eUnit = ICAOCommon.UnitUtils.ICUnit.MILLIMETER
+                    eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS
             End Select
-            iNewValue = oConvUnits.ConvertUnits(m_objICPage, m_cActiveCamera.LookAtZ, eUnit, ICAOCommon.UnitUtils.ICUnit.MILLIMETER)
+            iNewValue = oConvUnits.ConvertUnits(m_objICPage, m_cActiveCamera.LookAtZ, eUnit, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
             If iNewValue <= TrackLookAt.Maximum Then
                 Me.TrackLookAt.Value = iNewValue
             Else
@@ -275,24 +275,24 @@ Public Class dlgView
         Dim eUnit As ICAOCommon.UnitUtils.ICUnit
         Select Case SketcherCtrl.Units
             Case WW.Cad.Model.DrawingUnits.Meters
-                eUnit = ICAOCommon.UnitUtils.ICUnit.METER
+                eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_METERS
             Case WW.Cad.Model.DrawingUnits.Centimeters
-                eUnit = ICAOCommon.UnitUtils.ICUnit.CENTIMETER
+                eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_CENTIMETERS
             Case WW.Cad.Model.DrawingUnits.Millimeters
-                eUnit = ICAOCommon.UnitUtils.ICUnit.MILLIMETER
+                eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS
             Case WW.Cad.Model.DrawingUnits.Inches
-                eUnit = ICAOCommon.UnitUtils.ICUnit.INCHES
+                eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES
             Case WW.Cad.Model.DrawingUnits.Feet
-                eUnit = ICAOCommon.UnitUtils.ICUnit.FEET_DECIMAL
+                eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_FEET
             Case WW.Cad.Model.DrawingUnits.Yards
-                eUnit = ICAOCommon.UnitUtils.ICUnit.NO_UNIT
+                eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_UNDEFINED
             Case WW.Cad.Model.DrawingUnits.Unitless
-                eUnit = ICAOCommon.UnitUtils.ICUnit.MILLIMETER
+                eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS
             Case Else
-                eUnit = ICAOCommon.UnitUtils.ICUnit.MILLIMETER
+                eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS
         End Select
 
-        dValue = oConvUnits.ConvertUnits(m_objICPage, TrackLookAt.Value, ICAOCommon.UnitUtils.ICUnit.MILLIMETER, eUnit)
+        dValue = oConvUnits.ConvertUnits(m_objICPage, TrackLookAt.Value, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, eUnit)
         Me.ComboCameraLookAt.Text = dValue
     End Sub
 

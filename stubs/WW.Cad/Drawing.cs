@@ -48,6 +48,48 @@ namespace WW.Cad.Drawing
         }
     }
 
+    /// <summary>An entity found by EntitySelector; Parent is the insert it was drawn through (Nothing at top level).</summary>
+    public class RenderedEntityInfo
+    {
+        public DxfEntity Entity { get; internal set; }
+        public RenderedEntityInfo Parent { get; internal set; }
+    }
+
+    /// <summary>Finds the top-level entities drawn within a distance (in target units) of a point.</summary>
+    public static class EntitySelector
+    {
+        private class HitSink : RenderSink
+        {
+            public Point2D Point; public double Distance; public bool Hit;
+            public override void Polyline(List<Point3D> pts, bool closed)
+            {
+                for (int i = 0; i < pts.Count; i++)
+                {
+                    if (i == pts.Count - 1 && !closed && pts.Count > 1) break;
+                    Point3D a = pts[i], b = pts[(i + 1) % pts.Count];
+                    double dx = b.X - a.X, dy = b.Y - a.Y, l2 = dx * dx + dy * dy;
+                    double t = l2 == 0 ? 0 : System.Math.Max(0, System.Math.Min(1, ((Point.X - a.X) * dx + (Point.Y - a.Y) * dy) / l2));
+                    double ex = a.X + t * dx - Point.X, ey = a.Y + t * dy - Point.Y;
+                    if (ex * ex + ey * ey <= Distance * Distance) Hit = true;
+                }
+            }
+            public override void Text(string text, Matrix4D m, Point3D topLeft, Vector3D dir, Vector3D up, double height) { }
+        }
+
+        public static IList<RenderedEntityInfo> GetEntitiesCloseToPoint(DxfModel model, GraphicsConfig config, Matrix4D transform, Point2D point, double distance)
+        {
+            var found = new List<RenderedEntityInfo>();
+            if (model == null) return found;
+            foreach (DxfEntity e in model.Entities)
+            {
+                var sink = new HitSink { Point = point, Distance = distance };
+                e.Render(sink, transform, EntityColor.CreateFromColorIndex(7));
+                if (sink.Hit) found.Add(new RenderedEntityInfo { Entity = e });
+            }
+            return found;
+        }
+    }
+
     public class GraphicsConfig
     {
         public GraphicsConfig(System.Drawing.Color backColor) { BackColor = backColor; }

@@ -29,6 +29,9 @@ namespace WW.Cad.Model.Entities
         public static EntityColor CreateFromColorIndex(short index) { EntityColor c = new EntityColor(); c.m_index = index; c.m_set = true; return c; }
         public static EntityColor CreateFromRgb(int rgb) { EntityColor c = CreateFromColorIndex(7); c.m_rgb = rgb & 0xFFFFFF; c.m_isRgb = true; return c; }
 
+        /// <summary>The colour as ARGB (an index colour as drawn on a white background).</summary>
+        public int ToArgb() { return m_isRgb ? (int)(0xFF000000u | (uint)m_rgb) : IndexToColor(ColorIndex, false).ToArgb(); }
+
         internal static System.Drawing.Color IndexToColor(int index, bool blackBackground)
         {
             switch (index)

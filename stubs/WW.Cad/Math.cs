@@ -51,6 +51,8 @@ namespace WW.Math
     {
         public double X, Y;
         public Point2D(double x, double y) { X = x; Y = y; }
+        public Point2D(Point2D p) { X = p.X; Y = p.Y; }
+        public static implicit operator Point3D(Point2D p) { return new Point3D(p.X, p.Y, 0); }
         public static readonly Point2D Zero = new Point2D(0, 0);
         public static Vector2D operator -(Point2D a, Point2D b) { return new Vector2D(a.X - b.X, a.Y - b.Y); }
         public static Point2D operator +(Point2D a, Vector2D v) { return new Point2D(a.X + v.X, a.Y + v.Y); }
@@ -59,6 +61,8 @@ namespace WW.Math
         public static bool operator !=(Point2D a, Point2D b) { return !(a == b); }
         public static explicit operator System.Drawing.Point(Point2D p) { return new System.Drawing.Point((int)System.Math.Round(p.X), (int)System.Math.Round(p.Y)); }
         public static bool AreApproxEqual(Point2D a, Point2D b) { return MathUtil.AreApproxEqual(a.X, b.X) && MathUtil.AreApproxEqual(a.Y, b.Y); }
+        /// <summary>True when each coordinate differs by at most tolerance.</summary>
+        public static bool AreApproxEqual(Point2D a, Point2D b, double tolerance) { return System.Math.Abs(a.X - b.X) <= tolerance && System.Math.Abs(a.Y - b.Y) <= tolerance; }
         public override bool Equals(object o) { return o is Point2D && (Point2D)o == this; }
         public override int GetHashCode() { return X.GetHashCode() ^ (Y.GetHashCode() * 31); }
         public override string ToString() { return X + ", " + Y; }
@@ -189,5 +193,62 @@ namespace WW.Math
         }
 
         public void Update(Bounds3D b) { if (b != null && b.m_initialized) { Update(b.m_min); Update(b.m_max); } }
+    }
+}
+
+namespace WW.Math.Geometry
+{
+    /// <summary>A segment from Start to End (equal when both ends are equal).</summary>
+    public struct Segment2D
+    {
+        public Point2D Start, End;
+        public Segment2D(Point2D start, Point2D end) { Start = start; End = end; }
+        public double GetLength() { return (End - Start).GetLength(); }
+        public Point2D GetCenter() { return new Point2D((Start.X + End.X) / 2, (Start.Y + End.Y) / 2); }
+        /// <summary>The point of the segment nearest to p.</summary>
+        public Point2D GetClosestPoint(Point2D p)
+        {
+            Vector2D d = End - Start; double l2 = d.X * d.X + d.Y * d.Y;
+            double t = l2 == 0 ? 0 : System.Math.Max(0, System.Math.Min(1, ((p.X - Start.X) * d.X + (p.Y - Start.Y) * d.Y) / l2));
+            return Start + t * d;
+        }
+    }
+
+    /// <summary>An infinite line through Origin along Direction.</summary>
+    public struct Line2D
+    {
+        public Point2D Origin;
+        public Vector2D Direction;
+        public Line2D(Point2D origin, Vector2D direction) { Origin = origin; Direction = direction; }
+
+        /// <summary>The foot of the perpendicular from p onto the line.</summary>
+        public Point2D GetClosestPoint(Point2D p)
+        {
+            double l2 = Direction.X * Direction.X + Direction.Y * Direction.Y;
+            if (l2 == 0) return Origin;
+            return Origin + (((p.X - Origin.X) * Direction.X + (p.Y - Origin.Y) * Direction.Y) / l2) * Direction;
+        }
+        public double GetDistance(Point2D p) { return (p - GetClosestPoint(p)).GetLength(); }
+
+        /// <summary>True when the line crosses the segment (its ends lie on both sides, or on the line).</summary>
+        public static bool Intersects(Line2D line, Segment2D segment)
+        {
+            double a = Side(line, segment.Start), b = Side(line, segment.End);
+            return a * b <= 0 && !(a == 0 && b == 0 && line.Direction.GetLength() == 0);
+        }
+        static double Side(Line2D l, Point2D p) { return l.Direction.X * (p.Y - l.Origin.Y) - l.Direction.Y * (p.X - l.Origin.X); }
+
+        /// <summary>The point where the line meets the segment's line.</summary>
+        public static Point2D GetIntersection(Line2D line, Segment2D segment) { return GetIntersection(line, new Line2D(segment.Start, segment.End - segment.Start)); }
+
+        /// <summary>The point where the two lines cross; parallel lines have none and throw.</summary>
+        public static Point2D GetIntersection(Line2D a, Line2D b)
+        {
+            double d = a.Direction.X * b.Direction.Y - a.Direction.Y * b.Direction.X;
+            if (System.Math.Abs(d) < MathUtil.Epsilon) throw new System.ArgumentException("The lines are parallel.");
+            Vector2D w = b.Origin - a.Origin;
+            double t = (w.X * b.Direction.Y - w.Y * b.Direction.X) / d;
+            return a.Origin + t * a.Direction;
+        }
     }
 }
