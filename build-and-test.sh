@@ -1,21 +1,24 @@
 #!/usr/bin/env bash
-# Builds every project of the solution and runs the test project under Mono inside Xvfb, one test class a run,
-# each with a registry of its own (a new HOME and machine registry), as on a clean machine.
+# Builds every project of the solution and runs the test project under Mono inside one Xvfb, one test class a
+# run, each with a registry of its own (a new HOME and machine registry), as on a clean machine.
 set -euo pipefail
 cd "$(dirname "$0")"
 dotnet build IronPROXT.sln -nologo -v q
-runner="$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
+export RUNNER="$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 cd bin
 rm -rf TestResults && mkdir TestResults
 rc=0
-for f in ../tests/*_Tests.vb; do
-  cls="Tests.$(basename "$f" .vb)"
-  home=$(mktemp -d)
-  HOME=$home MONO_REGISTRY_PATH=$home/machine MONO_IOMAP=all timeout 600 xvfb-run -a mono "$runner" Tests.dll \
-    -parallel none -noshadow -class "$cls" -xml "TestResults/$cls.xml" || rc=1
-  [ -f "TestResults/$cls.xml" ] || { echo "$cls: no results (the run did not finish)"; rc=1; }
-  rm -rf "$home"
-done
+xvfb-run -a bash -c '
+  rc=0
+  for f in ../tests/*_Tests.vb; do
+    cls="Tests.$(basename "$f" .vb)"
+    home=$(mktemp -d)
+    HOME=$home MONO_REGISTRY_PATH=$home/machine MONO_IOMAP=all timeout 600 mono "$RUNNER" Tests.dll \
+      -parallel none -noshadow -class "$cls" -xml "TestResults/$cls.xml" || rc=1
+    [ -f "TestResults/$cls.xml" ] || { echo "$cls: no results (the run did not finish)"; rc=1; }
+    rm -rf "$home"
+  done
+  exit $rc' || rc=1
 python3 - <<'PY'
 import glob, xml.etree.ElementTree as ET
 p = f = s = 0
