@@ -1298,7 +1298,7 @@ Public Class IPROLibraryActions
             cIZCustomPropMgr = m_cIZElement(True)
             'Remove all Custom Before
             For i As Integer = 1 To cIZCustomPropMgr.Count
-                cIZCustomPropMgr.RemoveAt(0)
+                cIZCustomPropMgr.RemoveAt(1)
             Next
             ' Update custom data
             If (Not (m_tDCustoms Is Nothing)) Then

@@ -331,6 +331,9 @@ namespace DordaTra
 		MB_Open = 2,
 		MB_Save = 3,
 	}
+	public enum EyeMirrorType {
+		eyeMirrorNone = 0,
+	}
 	public enum EyeMoveBehaviorTypes {
 		triNoMove = 1,
 		triMoveOnSurface = 2,

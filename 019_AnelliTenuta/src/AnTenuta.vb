@@ -643,7 +643,7 @@ Public Class AnTenuta
         ' The loop bound is read once at the start, and each pass removes the current first entry,
         ' so all existing properties are cleared.
         For i = 1 To CIZProp.Count
-            CIZProp.RemoveAt(0)
+            CIZProp.RemoveAt(1)
         Next
 
         CIZProp.AddCustomProp(My.Resources.CUSTOM_MEASURE, m_strCodice, True)

@@ -611,10 +611,10 @@ Imports ICAOCommon
             objCustomProp = m_cIZElement.CustomPropMgr(True)
             Dim count As Integer
             count = objCustomProp.Count
-            ' The list shrinks on every removal, so index 0 is always the next entry. Count
+            ' The list shrinks on every removal, so index 1 is always the next entry. Count
             ' removals empty it.
             For i = 1 To count
-                objCustomProp.RemoveAt(0)
+                objCustomProp.RemoveAt(1)
             Next i
 
             'add the CUSTOM info for the Material

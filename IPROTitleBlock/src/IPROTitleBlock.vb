@@ -17,7 +17,7 @@ Public Class TitleBlockEditor
         Dim edited As List(Of String()) = EditTable("Title block", {"Field", "Value"}, rows)
         If edited Is Nothing Then Exit Sub
         While props.Count > 0
-            props.RemoveAt(0)
+            props.RemoveAt(1)
         End While
         For Each r As String() In edited.Where(Function(x) x(0) <> "")
             props.AddCustomProp(r(0), r(1), True)

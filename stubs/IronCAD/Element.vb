@@ -368,8 +368,9 @@ Namespace IronCADStandIn
                 Return Items.Count
             End Get
         End Property
+        ''' <summary>Removes the i-th property, counted from 1 as the suite's callers count it (GetAt counts from 0).</summary>
         Public Sub RemoveAt(i As Integer) Implements IZCustomPropMgr.RemoveAt
-            Items.RemoveAt(i)
+            Items.RemoveAt(i - 1)
         End Sub
     End Class
 

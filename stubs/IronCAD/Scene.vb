@@ -64,6 +64,19 @@ Namespace IronCADStandIn
         Public Sub AddFilletAt(index As Integer, radius As Double)
             Segments.Add(String.Format("Fillet({0},{1})", index, radius))
         End Sub
+        ''' <summary>A closed path; the loft section this curve starts matching at (SetMatchPoint).</summary>
+        Public Property Closed As Boolean
+        Public Property MatchPoint As Integer
+        Public Sub SetMatchPoint(matchID As Integer, startCurveID As Integer)
+            MatchPoint = matchID
+        End Sub
+        ''' <summary>A loft component: a new section (profile shape, type 9) at 1-based position index among the loft's shapes.</summary>
+        Public Function InsertSection(index As Integer) As Element
+            Dim p = OwnerElement
+            Dim e = p.Doc.AddShape(p, 9, "Section")
+            p.Children.Remove(e) : p.Children.Insert(Math.Max(0, Math.Min(index - 1, p.Children.Count)), e)
+            Return e
+        End Function
 
         ''' <summary>A path's construction kind (EyeConstructionTypes: 1 real geometry).</summary>
         Public Property Construction As Integer = 1
@@ -227,6 +240,21 @@ Namespace IronCADStandIn
         ''' <summary>Moves the shape by (dx, dy, dz).</summary>
         Public Sub Shift(dx As Double, dy As Double, dz As Double, Optional relative As Boolean = False)
             Transform.M(12) += dx : Transform.M(13) += dy : Transform.M(14) += dz
+        End Sub
+        ''' <summary>Turns the shape about its parent's X (1), Y (2) or Z (3) axis by angle radians.</summary>
+        Public Sub Rotate(axis As Integer, angle As Double)
+            Dim c = Math.Cos(angle), s = Math.Sin(angle)
+            Dim i = If(axis = 1, 1, 0), j = If(axis = 3, 1, 2)
+            Dim r As New MathMatrix()
+            r.M(i * 4 + i) = c : r.M(i * 4 + j) = s : r.M(j * 4 + i) = -s : r.M(j * 4 + j) = c
+            Transform.MultiplyBy(r)
+        End Sub
+        ''' <summary>Mirrors the shape across the plane normal to its X (1), Y (2) or Z (3) axis; the position keeps the mirror (variable 9).</summary>
+        Public Sub Mirror(axis As Integer)
+            For k = 0 To 3
+                Transform.M(k * 4 + axis - 1) = -Transform.M(k * 4 + axis - 1)
+            Next
+            Components(4).Item(1).Variable(9).Value = axis
         End Sub
         ''' <summary>The shape's local Z axis in global coordinates.</summary>
         Public Sub GetNormal(ByRef x As Double, ByRef y As Double, ByRef z As Double)

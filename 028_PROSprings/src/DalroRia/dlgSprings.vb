@@ -2,69 +2,10 @@ Option Strict Off
 Option Explicit On
 
 
-Namespace DalroRia
+Namespace PROSprings
 Partial Public Class dlgSprings
     Inherits System.Windows.Forms.Form
 
-	'local variable set to represent current state
-	Private m_bOnInit As Boolean
-    ''' <summary>
-    ''' Set by every edit that changes a spring model.
-    ''' </summary>
-    Private m_bUpdateComponent As Boolean
-    Private m_cCompression As SpringCompression
-    Private m_cExtension As SpringExtension
-    Private m_cTorsion As SpringTorsion
-    Private m_objShapePart As Object
-    ''' <summary>
-    ''' Taken from whichever spring model UpdateDialog built last, and read by ShowBOMInformations.
-    ''' </summary>
-    Private m_cIZElement As interop.ICApiIronCAD.IZElement
-
-    Friend WithEvents txtDescr As System.Windows.Forms.TextBox
-    Friend WithEvents txtPN As System.Windows.Forms.TextBox
-    Friend WithEvents ComboPNMode As System.Windows.Forms.ComboBox
-    Friend WithEvents TabTypes As Infragistics.Win.UltraWinTabControl.UltraTabControl
-    Friend WithEvents TabTypeTorsion As Infragistics.Win.UltraWinTabControl.UltraTabControl
-    Friend WithEvents ComboTypeTorsion As System.Windows.Forms.ComboBox
-    Friend WithEvents ComboLSTorsion As System.Windows.Forms.ComboBox
-    Friend WithEvents ComboSTorsion As System.Windows.Forms.ComboBox
-    Friend WithEvents ComboDTorsion As System.Windows.Forms.ComboBox
-    Friend WithEvents ComboDWTorsion As System.Windows.Forms.ComboBox
-    Friend WithEvents ComboDirTorsion As System.Windows.Forms.ComboBox
-    Friend WithEvents txtDETorsion As System.Windows.Forms.TextBox
-    Friend WithEvents ToggleACISTorsion As System.Windows.Forms.CheckBox
-    Friend WithEvents ToggleAuthoredTorsion As System.Windows.Forms.CheckBox
-    Friend WithEvents ToggleFastTorsion As System.Windows.Forms.CheckBox
-    Friend WithEvents ComboLk0Torsion As System.Windows.Forms.ComboBox
-    Friend WithEvents ComboLegRotTorsion As System.Windows.Forms.ComboBox
-    Friend WithEvents ComboLegRotAlfaNTorsion As System.Windows.Forms.ComboBox
-    Friend WithEvents ComboTypeCompression As System.Windows.Forms.ComboBox
-    Friend WithEvents PicPreviewExtension As System.Windows.Forms.PictureBox
-    Friend WithEvents TabTypeExtended As Infragistics.Win.UltraWinTabControl.UltraTabControl
-    Friend WithEvents lblLoop As System.Windows.Forms.Label
-    Friend WithEvents lblLH As System.Windows.Forms.Label
-    Friend WithEvents ToggleACISExtension As System.Windows.Forms.CheckBox
-    Friend WithEvents ToggleAuthoredExtension As System.Windows.Forms.CheckBox
-    Friend WithEvents ToggleFastExtension As System.Windows.Forms.CheckBox
-    Friend WithEvents txtDEExtension As System.Windows.Forms.TextBox
-    Friend WithEvents ComboDirExtension As System.Windows.Forms.ComboBox
-    Friend WithEvents ComboLHExtension As System.Windows.Forms.ComboBox
-    Friend WithEvents ComboDExtension As System.Windows.Forms.ComboBox
-    Friend WithEvents ComboDWExtension As System.Windows.Forms.ComboBox
-    Friend WithEvents ComboTypeExtension As System.Windows.Forms.ComboBox
-    Friend WithEvents lbl_L0 As System.Windows.Forms.Label
-    Friend WithEvents ComboLKExtension As System.Windows.Forms.ComboBox
-    Friend WithEvents ComboMExtension As System.Windows.Forms.ComboBox
-    Friend WithEvents ComboLoopRot As System.Windows.Forms.ComboBox
-    Friend WithEvents ComboLNExtension As System.Windows.Forms.ComboBox
-    Friend WithEvents ComboL0Extension As System.Windows.Forms.ComboBox
-    Friend WithEvents lblM As System.Windows.Forms.Label
-    Friend WithEvents ComboMaterialCompression As System.Windows.Forms.ComboBox
-    Friend WithEvents ComboMaterialExtension As System.Windows.Forms.ComboBox
-    Friend WithEvents ComboMaterialTorsion As System.Windows.Forms.ComboBox
-    Friend WithEvents GridCustom As System.Windows.Forms.DataGridView
-    Friend WithEvents ComboUOM As System.Windows.Forms.ComboBox
 
 
     '------------------------------------------------------------------------------------------------

@@ -634,9 +634,9 @@ Public Class SpringCompression
         If licPST.IsIronCADAddinVersion Then
             licPST.SilentMode = False
             Select Case licPST.VerifyIronCADAddInLicense(zcadApp)
-                Case IPROMain.IPROLic.LicenseAddinType.LicenseAddin_Full
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     bResult = True
-                Case IPROMain.IPROLic.LicenseAddinType.LicenseAddin_Eval
+                Case IPROMain.IPROLic.LicenseAddinType.Trial
                     bResult = True
             End Select
         Else
@@ -685,7 +685,7 @@ Public Class SpringCompression
         objHistoryPart = sUtil.GetShapeHistory(objParent)
 
         'create new shape
-        m_objShapePart = objHistoryPart.Shapes(DordaTra.EyeShapeTypes.eyeShapePart).Add
+        m_objShapePart = objHistoryPart.Shapes(DordaTra.EyeShapeTypes.triCompoundShape).Add
         bResult = CreateInPart(m_objShapePart)
         sUtil = Nothing
 
@@ -949,7 +949,7 @@ Public Class SpringCompression
         Dim objCommand As Object
         Dim objLoft As Object
 
-        objCommand = m_objShapePart.Components(DordaTra.EyeShapeComponentTypes.eyeCommandComponent).Item(1)
+        objCommand = m_objShapePart.Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1)
 
         'Initial Position
         dPosZ = 0
@@ -959,7 +959,7 @@ Public Class SpringCompression
 
         If Not m_bEndLess Then
             'Create end of spring
-            objLoft = objCommand.Shapes(DordaTra.EyeShapeTypes.eyeShapeLoft).Add
+            objLoft = objCommand.Shapes(DordaTra.EyeShapeTypes.triLoftShape).Add
 
             ' Each loft is reset to the part origin with no rotation, so the helix coordinates it
             ' builds are absolute within the part.
@@ -985,14 +985,14 @@ Public Class SpringCompression
         'set units 
         Dim sUnit As New ICAOCommon.UnitUtils
         If Not m_bIsImperial Then
-            dblFreeLengthReal = sUnit.ConvertUnits(m_objShapePart.page, m_Ln, ICAOCommon.UnitUtils.ICUnit.eyeMM, ICAOCommon.UnitUtils.ICUnit.eyeSI)
-            dblHeight = sUnit.ConvertUnits(m_objShapePart.page, m_L0, ICAOCommon.UnitUtils.ICUnit.eyeMM, ICAOCommon.UnitUtils.ICUnit.eyeSI)
-            dblDiameterReal = sUnit.ConvertUnits(m_objShapePart.page, m_Dw, ICAOCommon.UnitUtils.ICUnit.eyeMM, ICAOCommon.UnitUtils.ICUnit.eyeSI)
+            dblFreeLengthReal = sUnit.ConvertUnits(m_objShapePart.page, m_Ln, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dblHeight = sUnit.ConvertUnits(m_objShapePart.page, m_L0, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dblDiameterReal = sUnit.ConvertUnits(m_objShapePart.page, m_Dw, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
 
         Else
-            dblFreeLengthReal = sUnit.ConvertUnits(m_objShapePart.page, m_Ln, ICAOCommon.UnitUtils.ICUnit.eyeINCH, ICAOCommon.UnitUtils.ICUnit.eyeSI)
-            dblHeight = sUnit.ConvertUnits(m_objShapePart.page, m_L0, ICAOCommon.UnitUtils.ICUnit.eyeINCH, ICAOCommon.UnitUtils.ICUnit.eyeSI)
-            dblDiameterReal = sUnit.ConvertUnits(m_objShapePart.page, m_Dw, ICAOCommon.UnitUtils.ICUnit.eyeINCH, ICAOCommon.UnitUtils.ICUnit.eyeSI)
+            dblFreeLengthReal = sUnit.ConvertUnits(m_objShapePart.page, m_Ln, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dblHeight = sUnit.ConvertUnits(m_objShapePart.page, m_L0, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dblDiameterReal = sUnit.ConvertUnits(m_objShapePart.page, m_Dw, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
         End If
 
         ' Compression is applied only when the flag is set and the field m_Ln is positive. An Ln
@@ -1011,7 +1011,7 @@ Public Class SpringCompression
             dHeight = dblHeightReal - dHeight
         Else
             'Create main Spring body
-            objLoft = objCommand.Shapes(DordaTra.EyeShapeTypes.eyeShapeLoft).Add
+            objLoft = objCommand.Shapes(DordaTra.EyeShapeTypes.triLoftShape).Add
 
             SetShapeAnchorRotation(objLoft, 0, 0, 0, 0)
             SetShapeRotation(objLoft, 0, 0, 0, 0)
@@ -1027,7 +1027,7 @@ Public Class SpringCompression
 
         If Not m_bEndLess Then
             'Create end of spring
-            objLoft = objCommand.Shapes(DordaTra.EyeShapeTypes.eyeShapeLoft).Add
+            objLoft = objCommand.Shapes(DordaTra.EyeShapeTypes.triLoftShape).Add
 
             SetShapeAnchorRotation(objLoft, 0, 0, 0, 0)
             SetShapeRotation(objLoft, 0, 0, 0, 0)
@@ -1074,9 +1074,9 @@ Public Class SpringCompression
 
         ' The kernel is chosen after all shapes exist. GetData reads it back to restore UseACIS.
         If m_bUseACIS Then
-            m_objShapePart.KernelType = DordaTra.EyeShapeKernelTypes.eyeShapeKernelAcis
+            m_objShapePart.KernelType = DordaTra.EyeShapeKernelTypes.triACIS
         Else
-            m_objShapePart.KernelType = DordaTra.EyeShapeKernelTypes.eyeShapeKernelParasolid
+            m_objShapePart.KernelType = DordaTra.EyeShapeKernelTypes.triParaSolid
         End If
 
         m_objShapePart.Page.Update()
@@ -1099,12 +1099,12 @@ Public Class SpringCompression
         'Set units
         Dim sUnit As New ICAOCommon.UnitUtils
         If Not m_bIsImperial Then
-            dblRadius = sUnit.ConvertUnits(m_objShapePart.page, m_D, ICAOCommon.UnitUtils.ICUnit.eyeMM, ICAOCommon.UnitUtils.ICUnit.eyeSI)
-            dblSectionDiameter = sUnit.ConvertUnits(m_objShapePart.page, m_Dw, ICAOCommon.UnitUtils.ICUnit.eyeMM, ICAOCommon.UnitUtils.ICUnit.eyeSI)
+            dblRadius = sUnit.ConvertUnits(m_objShapePart.page, m_D, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dblSectionDiameter = sUnit.ConvertUnits(m_objShapePart.page, m_Dw, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
 
         Else
-            dblRadius = sUnit.ConvertUnits(m_objShapePart.page, m_D, ICAOCommon.UnitUtils.ICUnit.eyeINCH, ICAOCommon.UnitUtils.ICUnit.eyeSI)
-            dblSectionDiameter = sUnit.ConvertUnits(m_objShapePart.page, m_Dw, ICAOCommon.UnitUtils.ICUnit.eyeINCH, ICAOCommon.UnitUtils.ICUnit.eyeSI)
+            dblRadius = sUnit.ConvertUnits(m_objShapePart.page, m_D, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dblSectionDiameter = sUnit.ConvertUnits(m_objShapePart.page, m_Dw, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
         End If
 
         objLoft.Name = "SpringEnd"
@@ -1142,17 +1142,17 @@ Public Class SpringCompression
 
         Dim sUnit As New ICAOCommon.UnitUtils
         If Not m_bIsImperial Then
-            dblRadius = sUnit.ConvertUnits(m_objShapePart.page, m_D, ICAOCommon.UnitUtils.ICUnit.eyeMM, ICAOCommon.UnitUtils.ICUnit.eyeSI)
-            dblSectionDiameter = sUnit.ConvertUnits(m_objShapePart.page, m_Dw, ICAOCommon.UnitUtils.ICUnit.eyeMM, ICAOCommon.UnitUtils.ICUnit.eyeSI)
-            dblFreeLength = sUnit.ConvertUnits(m_objShapePart.page, m_L0, ICAOCommon.UnitUtils.ICUnit.eyeMM, ICAOCommon.UnitUtils.ICUnit.eyeSI)
-            dblUnderCompressionFreeLength = sUnit.ConvertUnits(m_objShapePart.page, m_Ln, ICAOCommon.UnitUtils.ICUnit.eyeMM, ICAOCommon.UnitUtils.ICUnit.eyeSI)
-            dblUnderCompressionPitch = sUnit.ConvertUnits(m_objShapePart.page, m_s, ICAOCommon.UnitUtils.ICUnit.eyeMM, ICAOCommon.UnitUtils.ICUnit.eyeSI)
+            dblRadius = sUnit.ConvertUnits(m_objShapePart.page, m_D, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dblSectionDiameter = sUnit.ConvertUnits(m_objShapePart.page, m_Dw, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dblFreeLength = sUnit.ConvertUnits(m_objShapePart.page, m_L0, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dblUnderCompressionFreeLength = sUnit.ConvertUnits(m_objShapePart.page, m_Ln, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dblUnderCompressionPitch = sUnit.ConvertUnits(m_objShapePart.page, m_s, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
         Else
-            dblRadius = sUnit.ConvertUnits(m_objShapePart.page, m_D, ICAOCommon.UnitUtils.ICUnit.eyeINCH, ICAOCommon.UnitUtils.ICUnit.eyeSI)
-            dblSectionDiameter = sUnit.ConvertUnits(m_objShapePart.page, m_Dw, ICAOCommon.UnitUtils.ICUnit.eyeINCH, ICAOCommon.UnitUtils.ICUnit.eyeSI)
-            dblFreeLength = sUnit.ConvertUnits(m_objShapePart.page, m_L0, ICAOCommon.UnitUtils.ICUnit.eyeINCH, ICAOCommon.UnitUtils.ICUnit.eyeSI)
-            dblUnderCompressionFreeLength = sUnit.ConvertUnits(m_objShapePart.page, m_Ln, ICAOCommon.UnitUtils.ICUnit.eyeINCH, ICAOCommon.UnitUtils.ICUnit.eyeSI)
-            dblUnderCompressionPitch = sUnit.ConvertUnits(m_objShapePart.page, m_s, ICAOCommon.UnitUtils.ICUnit.eyeINCH, ICAOCommon.UnitUtils.ICUnit.eyeSI)
+            dblRadius = sUnit.ConvertUnits(m_objShapePart.page, m_D, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dblSectionDiameter = sUnit.ConvertUnits(m_objShapePart.page, m_Dw, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dblFreeLength = sUnit.ConvertUnits(m_objShapePart.page, m_L0, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dblUnderCompressionFreeLength = sUnit.ConvertUnits(m_objShapePart.page, m_Ln, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dblUnderCompressionPitch = sUnit.ConvertUnits(m_objShapePart.page, m_s, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
         End If
 
         objLoft.Name = "SpringBody"
@@ -1217,18 +1217,18 @@ Public Class SpringCompression
 
         Dim sUnit As New ICAOCommon.UnitUtils
         If Not m_bIsImperial Then
-            dblRadius = sUnit.ConvertUnits(m_objShapePart.page, m_D, ICAOCommon.UnitUtils.ICUnit.eyeMM, ICAOCommon.UnitUtils.ICUnit.eyeSI)
-            dblOSectionDiameter = sUnit.ConvertUnits(m_objShapePart.page, m_Dw, ICAOCommon.UnitUtils.ICUnit.eyeMM, ICAOCommon.UnitUtils.ICUnit.eyeSI)
-            dblFreeLength = sUnit.ConvertUnits(m_objShapePart.page, m_L0, ICAOCommon.UnitUtils.ICUnit.eyeMM, ICAOCommon.UnitUtils.ICUnit.eyeSI)
-            dblUnderCompressionFreeLength = sUnit.ConvertUnits(m_objShapePart.page, m_Ln, ICAOCommon.UnitUtils.ICUnit.eyeMM, ICAOCommon.UnitUtils.ICUnit.eyeSI)
-            dblUnderCompressionPitch = sUnit.ConvertUnits(m_objShapePart.page, m_s, ICAOCommon.UnitUtils.ICUnit.eyeMM, ICAOCommon.UnitUtils.ICUnit.eyeSI)
+            dblRadius = sUnit.ConvertUnits(m_objShapePart.page, m_D, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dblOSectionDiameter = sUnit.ConvertUnits(m_objShapePart.page, m_Dw, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dblFreeLength = sUnit.ConvertUnits(m_objShapePart.page, m_L0, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dblUnderCompressionFreeLength = sUnit.ConvertUnits(m_objShapePart.page, m_Ln, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dblUnderCompressionPitch = sUnit.ConvertUnits(m_objShapePart.page, m_s, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
 
         Else
-            dblRadius = sUnit.ConvertUnits(m_objShapePart.page, m_D, ICAOCommon.UnitUtils.ICUnit.eyeINCH, ICAOCommon.UnitUtils.ICUnit.eyeSI)
-            dblOSectionDiameter = sUnit.ConvertUnits(m_objShapePart.page, m_Dw, ICAOCommon.UnitUtils.ICUnit.eyeINCH, ICAOCommon.UnitUtils.ICUnit.eyeSI)
-            dblFreeLength = sUnit.ConvertUnits(m_objShapePart.page, m_L0, ICAOCommon.UnitUtils.ICUnit.eyeINCH, ICAOCommon.UnitUtils.ICUnit.eyeSI)
-            dblUnderCompressionFreeLength = sUnit.ConvertUnits(m_objShapePart.page, m_Ln, ICAOCommon.UnitUtils.ICUnit.eyeINCH, ICAOCommon.UnitUtils.ICUnit.eyeSI)
-            dblUnderCompressionPitch = sUnit.ConvertUnits(m_objShapePart.page, m_s, ICAOCommon.UnitUtils.ICUnit.eyeINCH, ICAOCommon.UnitUtils.ICUnit.eyeSI)
+            dblRadius = sUnit.ConvertUnits(m_objShapePart.page, m_D, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dblOSectionDiameter = sUnit.ConvertUnits(m_objShapePart.page, m_Dw, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dblFreeLength = sUnit.ConvertUnits(m_objShapePart.page, m_L0, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dblUnderCompressionFreeLength = sUnit.ConvertUnits(m_objShapePart.page, m_Ln, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dblUnderCompressionPitch = sUnit.ConvertUnits(m_objShapePart.page, m_s, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
 
         End If
 
@@ -1253,22 +1253,22 @@ Public Class SpringCompression
             dblFreeLength = dblPitch - dblOSectionDiameter
         End If
 
-        objCommand = objParent.Components(DordaTra.EyeShapeComponentTypes.eyeCommandComponent).Item(1)
+        objCommand = objParent.Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1)
 
         'Create main Spring body
-        Sphere = objCommand.Shapes(DordaTra.EyeShapeTypes.eyeShapeExtrude).Add
+        Sphere = objCommand.Shapes(DordaTra.EyeShapeTypes.triExtrudeShape).Add
         Sphere.Name = "SpringBodyFast"
         SetShapeAnchorPosition(Sphere, 0, 0, 0)
         InitializeSizebox(Sphere, dblISectionDiameter, dblISectionDiameter, dblFreeLength)
         SetShapePosition(Sphere, 0, 0, dPosZ)
-        Profile = Sphere.Components(DordaTra.EyeShapeComponentTypes.eyeSweepProfileComponent).Item(1).Profile
-        Circle1 = Profile.Components(DordaTra.EyeShapeComponentTypes.eyeShapeCurveComponent).Add
+        Profile = Sphere.Components(DordaTra.EyeShapeComponentTypes.triProfile).Item(1).Profile
+        Circle1 = Profile.Components(DordaTra.EyeShapeComponentTypes.triPath).Add
         Circle1.SetStartPoint(0, 0)
         Circle1.AddEllipse(0, 0, dblISectionDiameter / 2)
-        Circle2 = Profile.Components(DordaTra.EyeShapeComponentTypes.eyeShapeCurveComponent).Add
+        Circle2 = Profile.Components(DordaTra.EyeShapeComponentTypes.triPath).Add
         ' The inner circle makes the extrude a hollow tube, with a wall one wire diameter thick.
         Circle2.AddEllipse(0, 0, dblISectionDiameter / 2 - dblOSectionDiameter)
-        Sphere.Components(DordaTra.EyeShapeComponentTypes.eyeSolidComponent).Item(1).Variable(DordaTra.EyeSolidComponentVariables.ePathDirReversed).Value = DordaTra.EyeActivatedEditHandles.eyeParameterReverseNone
+        Sphere.Components(DordaTra.EyeShapeComponentTypes.triSweep).Item(1).Variable(DordaTra.EyeSolidComponentVariables.triActivatedEditHandles).Value = DordaTra.EyeActivatedEditHandles.triNoEditHandles
 
         Sphere.Update()
 
@@ -1299,38 +1299,38 @@ Public Class SpringCompression
 
         Dim sUnit As New ICAOCommon.UnitUtils
         If Not m_bIsImperial Then
-            dblRadius = sUnit.ConvertUnits(m_objShapePart.page, m_D, ICAOCommon.UnitUtils.ICUnit.eyeMM, ICAOCommon.UnitUtils.ICUnit.eyeSI)
-            dblSectionDiameter = sUnit.ConvertUnits(m_objShapePart.page, m_Dw, ICAOCommon.UnitUtils.ICUnit.eyeMM, ICAOCommon.UnitUtils.ICUnit.eyeSI)
-            dblFreeLength = sUnit.ConvertUnits(m_objShapePart.page, m_L0, ICAOCommon.UnitUtils.ICUnit.eyeMM, ICAOCommon.UnitUtils.ICUnit.eyeSI)
-            dblUnderCompressionFreeLength = sUnit.ConvertUnits(m_objShapePart.page, m_Ln, ICAOCommon.UnitUtils.ICUnit.eyeMM, ICAOCommon.UnitUtils.ICUnit.eyeSI)
-            dblUnderCompressionPitch = sUnit.ConvertUnits(m_objShapePart.page, m_s, ICAOCommon.UnitUtils.ICUnit.eyeMM, ICAOCommon.UnitUtils.ICUnit.eyeSI)
+            dblRadius = sUnit.ConvertUnits(m_objShapePart.page, m_D, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dblSectionDiameter = sUnit.ConvertUnits(m_objShapePart.page, m_Dw, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dblFreeLength = sUnit.ConvertUnits(m_objShapePart.page, m_L0, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dblUnderCompressionFreeLength = sUnit.ConvertUnits(m_objShapePart.page, m_Ln, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dblUnderCompressionPitch = sUnit.ConvertUnits(m_objShapePart.page, m_s, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
         Else
-            dblRadius = sUnit.ConvertUnits(m_objShapePart.page, m_D, ICAOCommon.UnitUtils.ICUnit.eyeINCH, ICAOCommon.UnitUtils.ICUnit.eyeSI)
-            dblSectionDiameter = sUnit.ConvertUnits(m_objShapePart.page, m_Dw, ICAOCommon.UnitUtils.ICUnit.eyeINCH, ICAOCommon.UnitUtils.ICUnit.eyeSI)
-            dblFreeLength = sUnit.ConvertUnits(m_objShapePart.page, m_L0, ICAOCommon.UnitUtils.ICUnit.eyeINCH, ICAOCommon.UnitUtils.ICUnit.eyeSI)
-            dblUnderCompressionFreeLength = sUnit.ConvertUnits(m_objShapePart.page, m_Ln, ICAOCommon.UnitUtils.ICUnit.eyeINCH, ICAOCommon.UnitUtils.ICUnit.eyeSI)
-            dblUnderCompressionPitch = sUnit.ConvertUnits(m_objShapePart.page, m_s, ICAOCommon.UnitUtils.ICUnit.eyeINCH, ICAOCommon.UnitUtils.ICUnit.eyeSI)
+            dblRadius = sUnit.ConvertUnits(m_objShapePart.page, m_D, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dblSectionDiameter = sUnit.ConvertUnits(m_objShapePart.page, m_Dw, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dblFreeLength = sUnit.ConvertUnits(m_objShapePart.page, m_L0, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dblUnderCompressionFreeLength = sUnit.ConvertUnits(m_objShapePart.page, m_Ln, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dblUnderCompressionPitch = sUnit.ConvertUnits(m_objShapePart.page, m_s, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
         End If
 
         dblOuterDiameter = dblRadius + dblSectionDiameter * 2
 
-        objCommand = objParent.Components(DordaTra.EyeShapeComponentTypes.eyeCommandComponent).Item(1)
+        objCommand = objParent.Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1)
 
         'Create recess body
-        objRecess = objCommand.Shapes(DordaTra.EyeShapeTypes.eyeShapeExtrude).Add
+        objRecess = objCommand.Shapes(DordaTra.EyeShapeTypes.triExtrudeShape).Add
         objRecess.Name = "Recess"
         SetShapeAnchorPosition(objRecess, 0, 0, 0)
         InitializeSizebox(objRecess, dblOuterDiameter, dblOuterDiameter, dHeight)
         SetShapePosition(objRecess, 0, 0, dPosZ)
-        objSweep = objRecess.Components(DordaTra.EyeShapeComponentTypes.eyeSweepProfileComponent).Item(1)
+        objSweep = objRecess.Components(DordaTra.EyeShapeComponentTypes.triProfile).Item(1)
         objProfile = objSweep.Profile
-        objCircle = objProfile.Components(DordaTra.EyeShapeComponentTypes.eyeShapeCurveComponent).Add
+        objCircle = objProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Add
         objCircle.SetStartPoint(0, 0)
         objCircle.AddEllipse(0, 0, dblOuterDiameter / 2)
-        objSolid = objRecess.Components(DordaTra.EyeShapeComponentTypes.eyeSolidComponent).Item(1)
-        objSolid.Variable(DordaTra.EyeSolidComponentVariables.ePathDirReversed).Value = DordaTra.EyeActivatedEditHandles.eyeParameterReverseNone
+        objSolid = objRecess.Components(DordaTra.EyeShapeComponentTypes.triSweep).Item(1)
+        objSolid.Variable(DordaTra.EyeSolidComponentVariables.triActivatedEditHandles).Value = DordaTra.EyeActivatedEditHandles.triNoEditHandles
         ' The Remove operation makes this shape subtract from the part instead of adding to it.
-        objSolid.Variable(DordaTra.EyeSolidComponentVariables.eyeShapeOperation) = DordaTra.EyeShapeOperationTypes.eyeShapeOperationRemove
+        objSolid.Variable(DordaTra.EyeSolidComponentVariables.triOperationType).Value = DordaTra.EyeShapeOperationTypes.triSubtract
 
         objRecess.Update()
 
@@ -1365,15 +1365,15 @@ Public Class SpringCompression
         InitializeSizebox(objLoft, dRadius * 2 + dSectionDiameter, dRadius * 2 + dSectionDiameter, dHeightMax)
 
         'Get the loft section command
-        objCommand = objLoft.Components(DordaTra.EyeShapeComponentTypes.eyeLoftSectionComponent).Item(1)
+        objCommand = objLoft.Components(DordaTra.EyeShapeComponentTypes.triLoft).Item(1)
 
         'Add initial profile
         Dim loftSect As Object
         'Loft arc
-        loftSect = objCommand.Shapes(DordaTra.EyeShapeTypes.eyeShapeBaseProfile).Add
+        loftSect = objCommand.Shapes(DordaTra.EyeShapeTypes.triProfileShape).Add
 
         Dim objSketch As Object
-        objSketch = loftSect.Components(DordaTra.EyeShapeComponentTypes.eyeProfileSketchComponent).Add
+        objSketch = loftSect.Components(DordaTra.EyeShapeComponentTypes.triLoftSection).Add
 
 
         ' The section centre sits at dRadius from the Z axis, at dAngle degrees.
@@ -1386,15 +1386,15 @@ Public Class SpringCompression
         drawCircle(loftSect, (dXProfile), (dYProfile), (dHelixZ), dSectionDiameter, dAngle)
 
         ' Create and initializes last profile
-        objProfile = objCommand.Shapes(DordaTra.EyeShapeTypes.eyeShapeBaseProfile).Add
-        objSketch = objProfile.Components(DordaTra.EyeShapeComponentTypes.eyeProfileSketchComponent).Add
+        objProfile = objCommand.Shapes(DordaTra.EyeShapeTypes.triProfileShape).Add
+        objSketch = objProfile.Components(DordaTra.EyeShapeComponentTypes.triLoftSection).Add
 
         ' This placement is temporary; setProfilePosition moves it once the real end angle and
         ' height are known.
         drawCircle(objProfile, dXProfile, dYProfile, dHeightMax, dSectionDiameter, dAngle)
 
         'Add this part
-        objLoftCommand = objLoft.Components(DordaTra.EyeShapeComponentTypes.eyeLoftCommandComponent).Item(1)
+        objLoftCommand = objLoft.Components(DordaTra.EyeShapeComponentTypes.triLoft).Item(1)
 
         'Loop the profile for all the steps
         Dim iStep As Integer = 2
@@ -1457,23 +1457,23 @@ Public Class SpringCompression
             objStep = objCommand.Shapes.Item(i)
 
             Dim objLinkSec As Object
-            objLinkSec = objStep.Components(DordaTra.EyeShapeComponentTypes.eyeShapeCurveComponent).Item(1)
+            objLinkSec = objStep.Components(DordaTra.EyeShapeComponentTypes.triPath).Item(1)
 
             objLinkSec.SetMatchPoint(i, 1)
 
         Next
 
         'Create the path line of the spring
-        If objLoft.Components(DordaTra.EyeShapeComponentTypes.eyeSweepProfileComponent).Count > 0 Then
+        If objLoft.Components(DordaTra.EyeShapeComponentTypes.triProfile).Count > 0 Then
             ' Get Helix Profile
-            objProfile = objLoft.Components(DordaTra.EyeShapeComponentTypes.eyeSweepProfileComponent).Item(1)
+            objProfile = objLoft.Components(DordaTra.EyeShapeComponentTypes.triProfile).Item(1)
         Else
-            objProfile = objLoft.Components(DordaTra.EyeShapeComponentTypes.eyeSweepProfileComponent).Add
+            objProfile = objLoft.Components(DordaTra.EyeShapeComponentTypes.triProfile).Add
         End If
 
         ' The sweep path is a straight line along Z, from 0 to the final top height.
         objSketch = objProfile.Profile
-        Dim objSketchLine As Object = objSketch.Components(DordaTra.EyeShapeComponentTypes.eyeShapeCurveComponent).Add
+        Dim objSketchLine As Object = objSketch.Components(DordaTra.EyeShapeComponentTypes.triPath).Add
         objSketchLine.SetStartPoint(0, 0)
         objSketchLine.AddLineTo(0, dHeightMax)
 
@@ -1508,7 +1508,7 @@ Public Class SpringCompression
         SetShapePosition(objProfile, x, Y, Z)  'Translate to the new point
 
         ' Create circle section
-        objCircle = objProfile.Components(DordaTra.EyeShapeComponentTypes.eyeShapeCurveComponent).Add
+        objCircle = objProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Add
         objCircle.SetStartPoint(SDiam / 2, 0)
         objCircle.AddEllipse(0, 0, SDiam / 2)
         objCircle.Closed = True
@@ -1547,44 +1547,44 @@ Public Class SpringCompression
         ' Initialize Component
         Dim objComp As Object       'Declare an object to hold the shape
 
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eyeVariableComponent).Count = 0 Then
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count = 0 Then
             'Add a Variable Component to the shape
-            objComp = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeVariableComponent).Add
-        Else : objComp = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeVariableComponent).Item(1)
+            objComp = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Add
+        Else : objComp = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
         End If
 
-        objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableString, 0).Value = "IronPRO"
-        objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableString, 1).Value = "ProSprings.SpringCompression"
+        objComp.Variable(DordaTra.EyeVariableComponentVariables.triName, 0).Value = "IronPRO"
+        objComp.Variable(DordaTra.EyeVariableComponentVariables.triName, 1).Value = "ProSprings.SpringCompression"
 
-        objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableString, 2).Value = m_strDesCode
+        objComp.Variable(DordaTra.EyeVariableComponentVariables.triName, 2).Value = m_strDesCode
 
         ' Lk, Lc, Fc, n, nt, R, Sh, density, material and the dyn values are not written here.
-        objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 1).Value = m_Dw
-        objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 2).Value = m_D
-        objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 3).Value = m_Dd
-        objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 4).Value = m_De
-        objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 5).Value = m_L0
-        objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 6).Value = m_s
-        objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 10).Value = m_F1
-        objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 11).Value = m_F2
-        objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 12).Value = m_Fn
-        objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 15).Value = m_L1
-        objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 16).Value = m_L2
-        objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 17).Value = m_Ln
-        objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 20).Value = m_S1
-        objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 21).Value = m_S2
-        objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 22).Value = m_Sn
+        objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 1).Value = m_Dw
+        objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 2).Value = m_D
+        objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 3).Value = m_Dd
+        objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 4).Value = m_De
+        objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 5).Value = m_L0
+        objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 6).Value = m_s
+        objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10).Value = m_F1
+        objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 11).Value = m_F2
+        objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 12).Value = m_Fn
+        objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 15).Value = m_L1
+        objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 16).Value = m_L2
+        objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 17).Value = m_Ln
+        objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 20).Value = m_S1
+        objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 21).Value = m_S2
+        objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 22).Value = m_Sn
 
         ' Booleans are stored as CInt values, True as -1 and False as 0. Reading them back, any
         ' non-zero value gives True.
-        objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 30).Value = CInt(m_bFastMode)
-        objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 31).Value = CInt(m_bReverseDir)
-        objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 32).Value = CInt(m_bEndLess)
-        objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 33).Value = CInt(m_bApplyCompression)
+        objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 30).Value = CInt(m_bFastMode)
+        objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 31).Value = CInt(m_bReverseDir)
+        objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 32).Value = CInt(m_bEndLess)
+        objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 33).Value = CInt(m_bApplyCompression)
 
-        objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 34).Value = m_iAutoPartNumber
+        objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 34).Value = m_iAutoPartNumber
 
-        objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 50).Value = CInt(m_bIsImperial)
+        objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 50).Value = CInt(m_bIsImperial)
 
     End Sub
 
@@ -1595,41 +1595,41 @@ Public Class SpringCompression
     Public Sub GetData(ByVal objShape As Object)
         Dim objComp As Object       'Declare an object to hold the shape
 
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eyeVariableComponent).Count > 0 Then
-            objComp = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeVariableComponent).Item(1)
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
+            objComp = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
 
-            m_strDesCode = objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableString, 2).Value
-            m_Dw = objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 1).Value
-            m_D = objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 2).Value
-            m_Dd = objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 3).Value
-            m_De = objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 4).Value
-            m_L0 = objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 5).Value
-            m_s = objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 6).Value
-            m_F1 = objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 10).Value
-            m_F2 = objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 11).Value
-            m_Fn = objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 12).Value
-            m_L1 = objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 15).Value
-            m_L2 = objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 16).Value
-            m_Ln = objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 17).Value
-            m_S1 = objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 20).Value
-            m_S2 = objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 21).Value
-            m_Sn = objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 22).Value
+            m_strDesCode = objComp.Variable(DordaTra.EyeVariableComponentVariables.triName, 2).Value
+            m_Dw = objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 1).Value
+            m_D = objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 2).Value
+            m_Dd = objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 3).Value
+            m_De = objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 4).Value
+            m_L0 = objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 5).Value
+            m_s = objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 6).Value
+            m_F1 = objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10).Value
+            m_F2 = objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 11).Value
+            m_Fn = objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 12).Value
+            m_L1 = objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 15).Value
+            m_L2 = objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 16).Value
+            m_Ln = objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 17).Value
+            m_S1 = objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 20).Value
+            m_S2 = objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 21).Value
+            m_Sn = objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 22).Value
 
-            m_bFastMode = objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 30).Value
-            m_bReverseDir = objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 31).Value
-            m_bEndLess = objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 32).Value
-            m_bApplyCompression = objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 33).Value
+            m_bFastMode = objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 30).Value
+            m_bReverseDir = objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 31).Value
+            m_bEndLess = objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 32).Value
+            m_bApplyCompression = objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 33).Value
 
-            m_iAutoPartNumber = objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 34).Value
+            m_iAutoPartNumber = objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 34).Value
 
 
-            m_bIsImperial = objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableDouble, 50).Value
+            m_bIsImperial = objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 50).Value
 
             ' AuthoredState and the kernel come from the shape itself, not from the variable
             ' slots.
             m_bAuthoredState = objShape.AuthoredState
 
-            If objShape.KernelType = DordaTra.EyeShapeKernelTypes.eyeShapeKernelAcis Then
+            If objShape.KernelType = DordaTra.EyeShapeKernelTypes.triACIS Then
                 m_bUseACIS = True
             Else
                 m_bUseACIS = False

@@ -677,10 +677,10 @@ Try
     If lic.IsIronCADAddinVersion Then
       lic.SilentMode = False
       licType = lic.VerifyIronCADAddInLicense(ZApiApp) ' calling must return Dongle_Full AND licenseLevel not used
-      If licType = ipromain.iprolic.LicenseAddinType.LIC_DONGLE Then
+      If licType = ipromain.iprolic.LicenseAddinType.Full Then
         bAllowedExecution = True
       End If
-      If licType = ipromain.iprolic.LicenseAddinType.LIC_FLOAT Then
+      If licType = ipromain.iprolic.LicenseAddinType.Network Then
         bAllowedExecution = True
       End If
     Else
@@ -722,7 +722,7 @@ End Try
 
     Dim objHistory As Object
     objHistory = oSU.GetShapeHistory(objParent)
-    m_objShapePart = objHistory.Shapes(EyeShapeTypes.eyePart).Add
+    m_objShapePart = objHistory.Shapes(EyeShapeTypes.triCompoundShape).Add
     Call CreateInPart(m_objShapePart)
     oSU = Nothing
     Create = m_objShapePart
@@ -797,7 +797,7 @@ End Try
     ' get custom info
     If m_tDCustoms Is Nothing Then ReDim m_tDCustoms(25)
 
-    objCustomProps = m_cIZElement.CustomProperties
+    objCustomProps = m_cIZElement.CustomPropMgr(True)
 
     ' Count is evaluated once, and each pass removes the current first entry, so this empties the
     ' list whatever its size.
@@ -902,7 +902,7 @@ End Try
 
       ' get custom info
       Try
-        objCustomProps = objElement.CustomProperties
+        objCustomProps = objElement.CustomPropMgr(True)
         ' The buffer keeps at least 26 slots, or the property count plus 5 when there are more
         ' than 25 properties.
         ReDim m_tDCustoms(25)
@@ -949,25 +949,25 @@ End Try
     Dim dSavePos As Double
 
     ' Create the SPRING MASTER COMPONENT for all SPRING Sub-Components
-    objSpringMasterComponent = m_objShapePart.Components(EyeShapeComponentTypes.eyeShapeComponentPart).Item(1)
+    objSpringMasterComponent = m_objShapePart.Components(EyeShapeComponentTypes.triSweep).Item(1)
     ' Add a Accuracy variable to the SPRING MASTER COMPONENT that will be used ti control accuracy of Sub-Components
-    objSpringMasterComponent.Variable(eyeSolidbuildeyeShapeCircleCount).value = 20
+    objSpringMasterComponent.Variable(triFacetApproxLevel).value = 20
 
     ' Geometry is built in meters, from millimeters or from inches when IsImperial is set.
     If (Not m_bIsImperial) Then
-      dH = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Ln, eyeDistanceMillimeters, eyeDistanceMeters)
-      dL = objUnitUtils.ConvertUnits(m_objShapePart.page, m_L0, eyeDistanceMillimeters, eyeDistanceMeters)
-      dLh = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Lh, eyeDistanceMillimeters, eyeDistanceMeters)
-      dLk = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Lk, eyeDistanceMillimeters, eyeDistanceMeters)
-      dD = objUnitUtils.ConvertUnits(m_objShapePart.page, m_D, eyeDistanceMillimeters, eyeDistanceMeters)
-      dDw = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Dw, eyeDistanceMillimeters, eyeDistanceMeters)
+      dH = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Ln, UNIT_MILLIMETERS, UNIT_METERS)
+      dL = objUnitUtils.ConvertUnits(m_objShapePart.page, m_L0, UNIT_MILLIMETERS, UNIT_METERS)
+      dLh = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Lh, UNIT_MILLIMETERS, UNIT_METERS)
+      dLk = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Lk, UNIT_MILLIMETERS, UNIT_METERS)
+      dD = objUnitUtils.ConvertUnits(m_objShapePart.page, m_D, UNIT_MILLIMETERS, UNIT_METERS)
+      dDw = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Dw, UNIT_MILLIMETERS, UNIT_METERS)
     Else
-      dH = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Ln, eyeDistanceInch, eyeDistanceMeters)
-      dL = objUnitUtils.ConvertUnits(m_objShapePart.page, m_L0, eyeDistanceInch, eyeDistanceMeters)
-      dLh = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Lh, eyeDistanceInch, eyeDistanceMeters)
-      dLk = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Lk, eyeDistanceInch, eyeDistanceMeters)
-      dD = objUnitUtils.ConvertUnits(m_objShapePart.page, m_D, eyeDistanceInch, eyeDistanceMeters)
-      dDw = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Dw, eyeDistanceInch, eyeDistanceMeters)
+      dH = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Ln, UNIT_INCHES, UNIT_METERS)
+      dL = objUnitUtils.ConvertUnits(m_objShapePart.page, m_L0, UNIT_INCHES, UNIT_METERS)
+      dLh = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Lh, UNIT_INCHES, UNIT_METERS)
+      dLk = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Lk, UNIT_INCHES, UNIT_METERS)
+      dD = objUnitUtils.ConvertUnits(m_objShapePart.page, m_D, UNIT_INCHES, UNIT_METERS)
+      dDw = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Dw, UNIT_INCHES, UNIT_METERS)
     End If
     ' In extension mode the body height is Ln minus two heads. Otherwise it is the closed length.
     ' For example, Ln = 120 and Lh = 10 give 100, converted to meters.
@@ -1009,7 +1009,7 @@ End Try
       End If
     Else
       ' Create Spring Body
-      objSpringBodyShape = m_objShapePart.Components(EyeShapeComponentTypes.eyeShapeComponentAssembly).Item(1).Shapes(eyeLoftShape).Add
+      objSpringBodyShape = m_objShapePart.Components(EyeShapeComponentTypes.triHistory).Item(1).Shapes(triLoftShape).Add
       Call Utils.SetShapeAnchorRotation(objSpringBodyShape, 0, 0, 0, 0)
       Call Utils.SetShapeRotation(objSpringBodyShape, 0, 0, 0, 0)
       Call Utils.SetShapeAnchorPosition(objSpringBodyShape, 0, 0, 0)
@@ -1033,7 +1033,7 @@ End Try
         Call CreateBlendEnd(m_objShapePart, m_dLastX, m_dLastY, m_dLastZ, -m_dLastAngle, -1, False)
         Dim dDistance As Double
         ' A 0.001 mm gap, in meters, separates the loops and cuts from the wire ends.
-        dDistance = objUnitUtils.ConvertUnits(m_objShapePart.page, 0.001, eyeDistanceMillimeters, eyeDistanceMeters)
+        dDistance = objUnitUtils.ConvertUnits(m_objShapePart.page, 0.001, UNIT_MILLIMETERS, UNIT_METERS)
         m_dLastY = (dD / 2) * Math.Sin(Math.PI / 180 * m_dFirstAngle * nSection)
         m_dLastX = ((dD / 2) * Math.Cos(Math.PI / 180 * m_dFirstAngle * nSection))
         ' LEFT CUT
@@ -1041,17 +1041,17 @@ End Try
         objSpringLeftPillar = CreateLoop(m_objShapePart, m_dLastX, m_dLastY, -((dDw / 2) + dDistance), 0, -1, False)
         ' The rotation and its inverse bracket the shift, so the loop keeps the orientation it was
         ' created with.
-        objSpringLeftPillar.Rotate(eyeMoveZ, m_dFirstAngle * (Math.PI / 180) * nSection)
+        objSpringLeftPillar.Rotate(3, m_dFirstAngle * (Math.PI / 180) * nSection)
         objSpringLeftPillar.Shift(0, convertToCentimeters(-(dDw / 2) * nSection), dDistance, False)
-        objSpringLeftPillar.Rotate(eyeMoveZ, (-m_dFirstAngle * (Math.PI / 180) * nSection))
+        objSpringLeftPillar.Rotate(3, (-m_dFirstAngle * (Math.PI / 180) * nSection))
         If m_m > 0 Then
           ' LEFT CUT
           Dim objSpringLeftPillarCut As Object
           ' Move cut to profile elipse position
           objSpringLeftPillarCut = CreateLoopCut(m_objShapePart, m_dLastX, m_dLastY, -(dDw / 10), -1)
-          objSpringLeftPillarCut.Rotate(eyeMoveZ, m_dFirstAngle * (Math.PI / 180) * nSection)
+          objSpringLeftPillarCut.Rotate(3, m_dFirstAngle * (Math.PI / 180) * nSection)
           objSpringLeftPillarCut.Shift(0, convertToCentimeters(-(dDw / 2) * nSection), convertToCentimeters(-(dDw / 100)), False)
-          objSpringLeftPillarCut.Rotate(eyeMoveZ, (-m_dFirstAngle * (Math.PI / 180) * nSection))
+          objSpringLeftPillarCut.Rotate(3, (-m_dFirstAngle * (Math.PI / 180) * nSection))
           ' Update Spring Left Pillar Cut
           objSpringLeftPillarCut.Shift(convertToCentimeters(-(dD + dDistance)), 0, 0, False)
         End If
@@ -1062,21 +1062,21 @@ End Try
         objSpringRightPillar = CreateLoop(m_objShapePart, m_dLastX, m_dLastY, (m_dLastZ + dDw / 2), m_dLastAngle, 1, False)
         'Update Right Loop
         objSpringRightPillar.Shift(0, convertToCentimeters(-((dDw / 2) + dDistance) * nSection), dDistance, False)
-        objSpringRightPillar.Rotate(eyeMoveZ, m_dFirstAngle * (Math.PI / 180) * nSection)
+        objSpringRightPillar.Rotate(3, m_dFirstAngle * (Math.PI / 180) * nSection)
         If m_m > 0 Then
           ' RIGHT CUT
           Dim objSpringRightPillarCut As Object
           ' Move cut to profile elipse position
           objSpringRightPillarCut = CreateLoopCut(m_objShapePart, m_dLastX, m_dLastY, m_dLastZ + (dDw / 10), +1)
-          objSpringRightPillarCut.Rotate(eyeMoveZ, m_dLastAngle * (Math.PI / 180) * nSection)
+          objSpringRightPillarCut.Rotate(3, m_dLastAngle * (Math.PI / 180) * nSection)
           objSpringRightPillarCut.Shift(0, convertToCentimeters(dDw / 2 * nSection), convertToCentimeters(dDw / 100), False)
-          objSpringRightPillarCut.Rotate(eyeMoveZ, (-m_dLastAngle * (Math.PI / 180) * nSection))
+          objSpringRightPillarCut.Rotate(3, (-m_dLastAngle * (Math.PI / 180) * nSection))
           ' Update Spring Right Pillar
           ' Here to avoid double translation of loop
           Dim moveVect As New ICAOCommon.ICVector4d
           moveVect.SetPosition(convertToCentimeters((dD + dDistance) * nSection), 0, 0) ' right direction
           ' Corretto 23 Novembre 2010 - Errore di allineamento e di simulazione del CUT Tagliafilo
-          moveVect.Rotate(eyeMoveZ, objSpringRightPillar.Components(EyeShapeComponentTypes.eyeShapeComponentPosition).Item(1).Variable(eyePosAndAnchVarRotationAngleZ).Value)
+          moveVect.Rotate(3, objSpringRightPillar.Components(EyeShapeComponentTypes.triPosition).Item(1).Variable(triRotAngle).Value)
           objSpringRightPillarCut.Shift(moveVect.X, moveVect.Y, moveVect.Z, False)
         End If
       End If
@@ -1092,7 +1092,7 @@ End Try
 
     ' Mirroring
     If m_bReverseDir And dspStart.Mirror = EyeMirrorType.eyeMirrorNone Then
-      m_objShapePart.Mirror(eyeMoveX)
+      m_objShapePart.Mirror(1)
     End If
     ' Redifine the position vector, if necessary
     If Not m_bReverseDir Then
@@ -1117,9 +1117,9 @@ End Try
     End If
     ' The kernel choice is saved on the part, and GetData derives UseACIS from it.
     If m_bUseACIS Then
-      m_objShapePart.KernelType = eyeACISKernel
+      m_objShapePart.KernelType = triACIS
     Else
-      m_objShapePart.KernelType = eyeSIMPLEKernel
+      m_objShapePart.KernelType = triParaSolid
     End If
     m_objShapePart.Page.Update()
 
@@ -1132,19 +1132,19 @@ End Try
     Dim objUnitUtils As New ICAOCommon.UnitUtils
     Dim dDw, dD, dH, dL, dLk, dLh As Double
     If (Not m_bIsImperial) Then
-      dH = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Ln, eyeDistanceMillimeters, eyeDistanceMeters)
-      dL = objUnitUtils.ConvertUnits(m_objShapePart.page, m_L0, eyeDistanceMillimeters, eyeDistanceMeters)
-      dLh = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Lh, eyeDistanceMillimeters, eyeDistanceMeters)
-      dLk = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Lk, eyeDistanceMillimeters, eyeDistanceMeters)
-      dD = objUnitUtils.ConvertUnits(m_objShapePart.page, m_D, eyeDistanceMillimeters, eyeDistanceMeters)
-      dDw = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Dw, eyeDistanceMillimeters, eyeDistanceMeters)
+      dH = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Ln, UNIT_MILLIMETERS, UNIT_METERS)
+      dL = objUnitUtils.ConvertUnits(m_objShapePart.page, m_L0, UNIT_MILLIMETERS, UNIT_METERS)
+      dLh = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Lh, UNIT_MILLIMETERS, UNIT_METERS)
+      dLk = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Lk, UNIT_MILLIMETERS, UNIT_METERS)
+      dD = objUnitUtils.ConvertUnits(m_objShapePart.page, m_D, UNIT_MILLIMETERS, UNIT_METERS)
+      dDw = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Dw, UNIT_MILLIMETERS, UNIT_METERS)
     Else
-      dH = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Ln, eyeDistanceInch, eyeDistanceMeters)
-      dL = objUnitUtils.ConvertUnits(m_objShapePart.page, m_L0, eyeDistanceInch, eyeDistanceMeters)
-      dLh = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Lh, eyeDistanceInch, eyeDistanceMeters)
-      dLk = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Lk, eyeDistanceInch, eyeDistanceMeters)
-      dD = objUnitUtils.ConvertUnits(m_objShapePart.page, m_D, eyeDistanceInch, eyeDistanceMeters)
-      dDw = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Dw, eyeDistanceInch, eyeDistanceMeters)
+      dH = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Ln, UNIT_INCHES, UNIT_METERS)
+      dL = objUnitUtils.ConvertUnits(m_objShapePart.page, m_L0, UNIT_INCHES, UNIT_METERS)
+      dLh = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Lh, UNIT_INCHES, UNIT_METERS)
+      dLk = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Lk, UNIT_INCHES, UNIT_METERS)
+      dD = objUnitUtils.ConvertUnits(m_objShapePart.page, m_D, UNIT_INCHES, UNIT_METERS)
+      dDw = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Dw, UNIT_INCHES, UNIT_METERS)
     End If
     Dim nSection As Double, dCapSquare As Double, dHel As Double
     Dim dAtn As Double
@@ -1203,11 +1203,11 @@ End Try
 
     ' Create base cylinder
     If (Not m_bIsImperial) Then
-      dDiamW = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Dw, eyeDistanceMillimeters, eyeDistanceMeters)
-      dDiamE = objUnitUtils.ConvertUnits(m_objShapePart.page, m_De, eyeDistanceMillimeters, eyeDistanceMeters)
+      dDiamW = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Dw, UNIT_MILLIMETERS, UNIT_METERS)
+      dDiamE = objUnitUtils.ConvertUnits(m_objShapePart.page, m_De, UNIT_MILLIMETERS, UNIT_METERS)
     Else
-      dDiamW = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Dw, eyeDistanceInch, eyeDistanceMeters)
-      dDiamE = objUnitUtils.ConvertUnits(m_objShapePart.page, m_De, eyeDistanceInch, eyeDistanceMeters)
+      dDiamW = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Dw, UNIT_INCHES, UNIT_METERS)
+      dDiamE = objUnitUtils.ConvertUnits(m_objShapePart.page, m_De, UNIT_INCHES, UNIT_METERS)
     End If
 
     ' The tube runs from radius De/2 − Dw out to De/2. For example, De = 14 and Dw = 2 give 5 to
@@ -1220,8 +1220,8 @@ End Try
     Dim objCrossSection As Object
     Dim objProfileSz As Object
 
-    objComponent = objParent.Components(EyeShapeComponentTypes.eyeShapeComponentAssembly).Item(1)
-    objSpring = objComponent.Shapes(eyeSizeBasedShape).Add
+    objComponent = objParent.Components(EyeShapeComponentTypes.triHistory).Item(1)
+    objSpring = objComponent.Shapes(triExtrudeShape).Add
     ' Memorize spring usint helix
     objSpring.Name = "SpringBody_Fast"
     Call Utils.SetShapeAnchorPosition(objSpring, 0, 0, 0)
@@ -1229,19 +1229,19 @@ End Try
     Call Utils.InitializeSizebox(objSpring, dRadius * 2, dRadius * 2, dHeight)
     Call Utils.SetShapePosition(objSpring, 0, 0, 0)
     ' Default Profile for Sizebox
-    objSpringComponent = objSpring.Components(EyeShapeComponentTypes.eyeShapeComponentLoop).Item(1)
+    objSpringComponent = objSpring.Components(EyeShapeComponentTypes.triProfile).Item(1)
 
     objProfileSz = objSpringComponent.Profile
     ' Default Crosssection for Sizebox will be re-set
-    objCrossSection = objProfileSz.Components(EyeShapeComponentTypes.eyeShapeComponentCrossSection).Add
+    objCrossSection = objProfileSz.Components(EyeShapeComponentTypes.triPath).Add
     objCrossSection.SetStartPoint(0, 0)
     ' Default Ellipse for Sizebox will be re-set
     objCrossSection.AddEllipse(0, 0, dRadius)
     ' Contain default Extrude component
-    objCrossSection = objProfileSz.Components(EyeShapeComponentTypes.eyeShapeComponentCrossSection).Add
+    objCrossSection = objProfileSz.Components(EyeShapeComponentTypes.triPath).Add
     objCrossSection.AddEllipse(0, 0, dRadius + dDiamW)
     ' It is required to update or partReset and sizeboxresetmethod do not perform inside macro
-    objSpring.Components(EyeShapeComponentTypes.eyeShapeComponentExtrusion).Item(1).Variable(EyeSolidComponentVariables.eyeSolidComponentVariableCombinationMode).Value = EyeActivatedEditHandles.eyeUnite
+    objSpring.Components(EyeShapeComponentTypes.triSweep).Item(1).Variable(EyeSolidComponentVariables.triOperationType).Value = EyeShapeOperationTypes.triUnite
     objSpring.Update()
     objSpring.ResetSizeBox()
 
@@ -1312,13 +1312,13 @@ End Try
     ' Imposta lo squarebox in modo da racchiudere l'elica
     '
     Utils.InitializeSizebox(objLoft, dRadius * 2 + dSectionDiameter, dRadius * 2 + dSectionDiameter, dHeightMax)
-    ObjCrtPath = objLoft.Components(EyeShapeComponentTypes.eyeShapeComponentLoft).Item(1)
-    objCrtSection = ObjCrtPath.Shapes(eyeCircleShape).Add
+    ObjCrtPath = objLoft.Components(EyeShapeComponentTypes.triLoft).Item(1)
+    objCrtSection = ObjCrtPath.Shapes(triProfileShape).Add
 
     '
     ' Close the circle
     '
-    objTemp = objCrtSection.Components(EyeShapeComponentTypes.eyeShapeComponentSection).Add
+    objTemp = objCrtSection.Components(EyeShapeComponentTypes.triLoftSection).Add
     dRadYValue = dRadius * Math.Sin(Math.PI / 180 * dAngle)
     dRadXValue = dRadius * Math.Cos(Math.PI / 180 * dAngle)
 
@@ -1331,8 +1331,8 @@ End Try
     '
     ' Creazione punto di riferimento per la gestione di raggio variabile
     '
-    objCrtSection = ObjCrtPath.Shapes(eyeCircleShape).Add
-    objTemp = objCrtSection.Components(EyeShapeComponentTypes.eyeShapeComponentSection).Add
+    objCrtSection = ObjCrtPath.Shapes(triProfileShape).Add
+    objTemp = objCrtSection.Components(EyeShapeComponentTypes.triLoftSection).Add
     dRadYValue = dRadius * Math.Sin(Math.PI / 180 * nAngTemp)
     dRadXValue = dRadius * Math.Cos(Math.PI / 180 * nAngTemp)
     Call drawCircle(objCrtSection, _
@@ -1344,7 +1344,7 @@ End Try
     '                
     ' ReDim the dHeightMax cue to size offset calc
     ' Molle predefinite: aggiunta lunghezza testata
-    objSections = objLoft.Components(EyeShapeComponentTypes.eyeShapeComponentSizeBoxComponent).Item(1)
+    objSections = objLoft.Components(EyeShapeComponentTypes.triLoft).Item(1)
     ' CInt rounds to the nearest whole number, with halves going to even. For example, 40 / 2.01 =
     ' 19.9 gives 20 turns. The loop below then adds (20 − 1) × 8 = 152 intermediate sections.
     nTurns = CInt(dHeightMax / dPitch)
@@ -1423,16 +1423,16 @@ End Try
     '
     For i = 1 To nCount
       objCrtSection = ObjCrtPath.Shapes.Item(i)
-      objTemp = objCrtSection.Components(EyeShapeComponentTypes.eyeShapeComponentCrossSection).Item(1)
+      objTemp = objCrtSection.Components(EyeShapeComponentTypes.triPath).Item(1)
       Call objTemp.SetMatchPoint(i, 1)
     Next i
-    If objLoft.Components(EyeShapeComponentTypes.eyeShapeComponentLoop).Count > 0 Then
-      objTemp = objLoft.Components(EyeShapeComponentTypes.eyeShapeComponentLoop).Item(1)
+    If objLoft.Components(EyeShapeComponentTypes.triProfile).Count > 0 Then
+      objTemp = objLoft.Components(EyeShapeComponentTypes.triProfile).Item(1)
     Else
-      objTemp = objLoft.Components(EyeShapeComponentTypes.eyeShapeComponentLoop).Add
+      objTemp = objLoft.Components(EyeShapeComponentTypes.triProfile).Add
     End If
     objTemp = objTemp.Profile
-    objTemp = objTemp.Components(EyeShapeComponentTypes.eyeShapeComponentCrossSection).Add
+    objTemp = objTemp.Components(EyeShapeComponentTypes.triPath).Add
     objTemp.SetStartPoint(0, 0)
     ' The loft path is a straight line along the spring axis, as tall as the helix.
     objTemp.AddLineTo(0, dHeightMax)
@@ -1450,13 +1450,13 @@ End Try
     Dim angle1, xs, ys, zs As Double
     ' The section is first stood up 90° about X, then turned about Z by its helix angle. The
     ' product is converted to axis and angle because SetShapeRotation takes that form.
-    Call iMatrix.SetRotation(EyeArgPartRotationX, 90, False)
-    Call jMatrix.SetRotation(EyeArgPartRotationZ, angle, False)
+    Call iMatrix.SetRotation(1, 90, False)
+    Call jMatrix.SetRotation(3, angle, False)
     Call iMatrix.MultiplySelfByMatrix(jMatrix)
     Call iMatrix.GetAxisAndAngle(xs, ys, zs, angle1)
     Call Utils.SetShapeRotation(objProfile, xs, ys, zs, angle1)
     Call Utils.SetShapePosition(objProfile, x, Y, Z)
-    objTemp = objProfile.Components(EyeShapeComponentTypes.eyeShapeComponentCrossSection).Add
+    objTemp = objProfile.Components(EyeShapeComponentTypes.triPath).Add
     objTemp.SetStartPoint((SDiam / 2), 0)
     objTemp.AddEllipse(0, 0, SDiam / 2)
     objTemp.Closed = True
@@ -1469,8 +1469,8 @@ End Try
     Dim iMatrix As New ICAOCommon.ICMatrix4d
     Dim jMatrix As New ICAOCommon.ICMatrix4d
     Dim angle1, xs, ys, zs As Double
-    Call iMatrix.SetRotation(EyeArgPartRotationX, 90, False)
-    Call jMatrix.SetRotation(EyeArgPartRotationZ, angle, False)
+    Call iMatrix.SetRotation(1, 90, False)
+    Call jMatrix.SetRotation(3, angle, False)
     Call iMatrix.MultiplySelfByMatrix(jMatrix)
     Call iMatrix.GetAxisAndAngle(xs, ys, zs, angle1)
     'disegno sezione con modificatore
@@ -1488,20 +1488,20 @@ End Try
     Dim oPath, otmp, oSection, oEllip As Object
     Dim dDiaW, dDiaE, dPosAngle, ddepth, dRatio As Double
 
-    oPath = objParent.Components(EyeShapeComponentTypes.eyeShapeComponentAssembly).Item(1)
-    nResult = oPath.Shapes(eyeBlendShape).Add
+    oPath = objParent.Components(EyeShapeComponentTypes.triHistory).Item(1)
+    nResult = oPath.Shapes(triGeneralSweepShape).Add
     nResult.Name = "Blend"
     Dim objUnitUtils As New ICAOCommon.UnitUtils
     ' Convert units
     If (Not m_bIsImperial) Then
-      dDiaW = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Dw, eyeDistanceMillimeters, eyeDistanceMeters)
-      dDiaE = objUnitUtils.ConvertUnits(m_objShapePart.page, m_De, eyeDistanceMillimeters, eyeDistanceMeters)
+      dDiaW = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Dw, UNIT_MILLIMETERS, UNIT_METERS)
+      dDiaE = objUnitUtils.ConvertUnits(m_objShapePart.page, m_De, UNIT_MILLIMETERS, UNIT_METERS)
     Else
-      dDiaW = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Dw, eyeDistanceInch, eyeDistanceMeters)
-      dDiaE = objUnitUtils.ConvertUnits(m_objShapePart.page, m_De, eyeDistanceInch, eyeDistanceMeters)
+      dDiaW = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Dw, UNIT_INCHES, UNIT_METERS)
+      dDiaE = objUnitUtils.ConvertUnits(m_objShapePart.page, m_De, UNIT_INCHES, UNIT_METERS)
     End If
-    ddepth = objUnitUtils.ConvertUnits(m_objShapePart.page, 0.001, eyeDistanceMillimeters, eyeDistanceMeters)
-    dPosAngle = objUnitUtils.ConvertUnits(m_objShapePart.page, 0.01, eyeDistanceMillimeters, eyeDistanceMeters)
+    ddepth = objUnitUtils.ConvertUnits(m_objShapePart.page, 0.001, UNIT_MILLIMETERS, UNIT_METERS)
+    dPosAngle = objUnitUtils.ConvertUnits(m_objShapePart.page, 0.01, UNIT_MILLIMETERS, UNIT_METERS)
 
     ' Create Path
     Call Utils.InitializeSizebox(nResult, dDiaW, dDiaW, dDiaW)
@@ -1512,27 +1512,27 @@ End Try
       ' The axis (±1/√3, ±1/√3, ±1/√3) with 120° is a rotation about a cube diagonal, which cycles
       ' the X, Y and Z axes.
       Call Utils.SetShapeRotation(nResult, -0.577, 0.577, 0.577, 120)
-      nResult.Rotate(eyeMoveX, dAngle * (Math.PI / 180))
+      nResult.Rotate(1, dAngle * (Math.PI / 180))
     Else
       Call Utils.SetShapeRotation(nResult, 0.577, 0.577, -0.577, 120)
-      nResult.Rotate(eyeMoveX, dAngle * (Math.PI / 180))
+      nResult.Rotate(1, dAngle * (Math.PI / 180))
     End If
-    oSection = nResult.Components(EyeShapeComponentTypes.eyeShapeComponentLoop).Item(1)
+    oSection = nResult.Components(EyeShapeComponentTypes.triProfile).Item(1)
     oEllip = oSection.Profile
     Call Utils.SetShapePosition(oEllip, dDiaW / 2, dDiaW / 2, 0)
     ' Create First Profile with a Pin
-    otmp = oEllip.Components(EyeShapeComponentTypes.eyeShapeComponentCrossSection).Add
+    otmp = oEllip.Components(EyeShapeComponentTypes.triPath).Add
     otmp.SetStartPoint(0, 0)
     otmp.AddEllipse(0, 0, (dDiaW / 2) - ddepth)
     ' Define a new Ellipse ratio using setRadius function
     dRatio = calcEllipticalRatioUsingRadius(0, 0, (dW / 2 + dPosAngle) * iDir, (dW / 2 + dPosAngle) * iDir, dW / 2 + dPosAngle)
-    oSection = nResult.Components(EyeShapeComponentTypes.eyeShapeComponentBlend).Item(1)
+    oSection = nResult.Components(EyeShapeComponentTypes.triPathSweep).Item(1)
     oEllip = oSection.Profile
-    otmp = oEllip.Components(EyeShapeComponentTypes.eyeShapeComponentCrossSection).Add
+    otmp = oEllip.Components(EyeShapeComponentTypes.triPath).Add
     otmp.SetStartPoint(0, 0)
     otmp.AddArcTo((dDiaW / 2 + dPosAngle) * iDir, (dDiaW / 2 + dPosAngle) * iDir, dRatio)
-    otmp = nResult.Components(EyeShapeComponentTypes.eyeShapeComponentExtrusion).Item(1)
-    otmp.Variable(eyeSolidComponentVariableCombinationMode).Value = EyeActivatedEditHandles.eyeUnite
+    otmp = nResult.Components(EyeShapeComponentTypes.triSweep).Item(1)
+    otmp.Variable(triOperationType).Value = EyeShapeOperationTypes.triUnite
     nResult.Update()
     Return nResult
   End Function
@@ -1548,26 +1548,26 @@ End Try
     Dim oPath, oSection, oEllip, oCircle As Object
     Dim dDiaW, dDiaE, dPosAngle, ddepth, dLk, dLh, dL, dD As Double
     ' oPath - Components(eyeShapeComponentAssembly).Item(1)
-    oPath = objParent.Components(EyeShapeComponentTypes.eyeShapeComponentAssembly).Item(1)
-    oCircle = oPath.Shapes(eyeBlendShape).Add
+    oPath = objParent.Components(EyeShapeComponentTypes.triHistory).Item(1)
+    oCircle = oPath.Shapes(triGeneralSweepShape).Add
     oCircle.Name = "Loop"
     Dim objUnitUtils As New ICAOCommon.UnitUtils
     If (Not m_bIsImperial) Then
       ' In this method dD holds the wire diameter, dDiaW the coil diameter, dLk the free length
       ' and dDiaE the closed length. The profile below uses them that way.
-      dL = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Ln, eyeDistanceMillimeters, eyeDistanceMeters)
-      dLk = objUnitUtils.ConvertUnits(m_objShapePart.page, m_L0, eyeDistanceMillimeters, eyeDistanceMeters)
-      dLh = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Lh, eyeDistanceMillimeters, eyeDistanceMeters)
-      dDiaE = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Lk, eyeDistanceMillimeters, eyeDistanceMeters)
-      dDiaW = objUnitUtils.ConvertUnits(m_objShapePart.page, m_D, eyeDistanceMillimeters, eyeDistanceMeters)
-      dD = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Dw, eyeDistanceMillimeters, eyeDistanceMeters)
+      dL = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Ln, UNIT_MILLIMETERS, UNIT_METERS)
+      dLk = objUnitUtils.ConvertUnits(m_objShapePart.page, m_L0, UNIT_MILLIMETERS, UNIT_METERS)
+      dLh = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Lh, UNIT_MILLIMETERS, UNIT_METERS)
+      dDiaE = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Lk, UNIT_MILLIMETERS, UNIT_METERS)
+      dDiaW = objUnitUtils.ConvertUnits(m_objShapePart.page, m_D, UNIT_MILLIMETERS, UNIT_METERS)
+      dD = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Dw, UNIT_MILLIMETERS, UNIT_METERS)
     Else
-      dL = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Ln, eyeDistanceInch, eyeDistanceMeters)
-      dLk = objUnitUtils.ConvertUnits(m_objShapePart.page, m_L0, eyeDistanceInch, eyeDistanceMeters)
-      dLh = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Lh, eyeDistanceInch, eyeDistanceMeters)
-      dDiaE = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Lk, eyeDistanceInch, eyeDistanceMeters)
-      dDiaW = objUnitUtils.ConvertUnits(m_objShapePart.page, m_D, eyeDistanceInch, eyeDistanceMeters)
-      dD = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Dw, eyeDistanceInch, eyeDistanceMeters)
+      dL = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Ln, UNIT_INCHES, UNIT_METERS)
+      dLk = objUnitUtils.ConvertUnits(m_objShapePart.page, m_L0, UNIT_INCHES, UNIT_METERS)
+      dLh = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Lh, UNIT_INCHES, UNIT_METERS)
+      dDiaE = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Lk, UNIT_INCHES, UNIT_METERS)
+      dDiaW = objUnitUtils.ConvertUnits(m_objShapePart.page, m_D, UNIT_INCHES, UNIT_METERS)
+      dD = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Dw, UNIT_INCHES, UNIT_METERS)
     End If
 
     ' Create Path for Loop
@@ -1580,9 +1580,9 @@ End Try
       Call Utils.SetShapeRotation(oCircle, 0, 0, 0, 0)
     End If
 
-    oSection = oCircle.Components(EyeShapeComponentTypes.eyeShapeComponentLoop).Item(1)
+    oSection = oCircle.Components(EyeShapeComponentTypes.triProfile).Item(1)
     oEllip = oSection.Profile
-    oPath = oEllip.Components(EyeShapeComponentTypes.eyeShapeComponentCrossSection).Add
+    oPath = oEllip.Components(EyeShapeComponentTypes.triPath).Add
     oPath.SetStartPoint(dD / 2, dD / 2)
     oPath.AddEllipse(0, 0, dD / 2)
 
@@ -1592,7 +1592,7 @@ End Try
     ddepth = (dLh + dD / 2) * iDir
     dPosAngle = (dDiaW + 0) * iDir
     Dim dDistance As Double, dRoundCap As Double
-    dDistance = objUnitUtils.ConvertUnits(m_objShapePart.page, 0.01, eyeDistanceMillimeters, eyeDistanceMeters)
+    dDistance = objUnitUtils.ConvertUnits(m_objShapePart.page, 0.01, UNIT_MILLIMETERS, UNIT_METERS)
     ' Distance roundcap
     If Math.Abs(dPosAngle) / 2 > Math.Abs(ddepth) Then
       ' ddepth is the short side: dDistance is round cap depth
@@ -1602,9 +1602,9 @@ End Try
       dRoundCap = (Math.Abs(dPosAngle) - dDistance) / 2
     End If
 
-    oSection = oCircle.Components(EyeShapeComponentTypes.eyeShapeComponentBlend).Item(1)
+    oSection = oCircle.Components(EyeShapeComponentTypes.triPathSweep).Item(1)
     oEllip = oSection.Profile
-    oPath = oEllip.Components(EyeShapeComponentTypes.eyeShapeComponentCrossSection).Add
+    oPath = oEllip.Components(EyeShapeComponentTypes.triPath).Add
     If Not bFast Then
       oPath.SetStartPoint(0, 0)
       oPath.AddLineTo(0, ddepth)
@@ -1625,8 +1625,8 @@ End Try
     End If
     oPath.AddFilletAt(2, dRoundCap)
     oPath.AddFilletAt(4, dRoundCap)
-    oSection = oCircle.Components(EyeShapeComponentTypes.eyeShapeComponentExtrusion).Item(1)
-    oSection.Variable(eyeSolidComponentVariableCombinationMode).Value = EyeActivatedEditHandles.eyeUnite
+    oSection = oCircle.Components(EyeShapeComponentTypes.triSweep).Item(1)
+    oSection.Variable(triOperationType).Value = EyeShapeOperationTypes.triUnite
     oCircle.Update()
     Return oCircle
   End Function
@@ -1638,38 +1638,38 @@ End Try
     Dim oLoft, oPath, oEllip, oSection, oCircle, otm As Object
     Dim dDiaW, dPosAngle As Double
 
-    oLoft = objParent.Components(EyeShapeComponentTypes.eyeShapeComponentAssembly).Item(1)
-    oCircle = oLoft.Shapes(eyeSizeBasedShape).Add
+    oLoft = objParent.Components(EyeShapeComponentTypes.triHistory).Item(1)
+    oCircle = oLoft.Shapes(triExtrudeShape).Add
     oCircle.Name = "Cut"
     Call Utils.SetShapeAnchorPosition(oCircle, 0, 0, 0)
     ' Convert Units
 
     Dim objUnitUtils As New ICAOCommon.UnitUtils
     If (Not m_bIsImperial) Then
-      dPosAngle = objUnitUtils.ConvertUnits(m_objShapePart.page, m_m, eyeDistanceMillimeters, eyeDistanceMeters)
-      dDiaW = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Dw, eyeDistanceMillimeters, eyeDistanceMeters)
+      dPosAngle = objUnitUtils.ConvertUnits(m_objShapePart.page, m_m, UNIT_MILLIMETERS, UNIT_METERS)
+      dDiaW = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Dw, UNIT_MILLIMETERS, UNIT_METERS)
     Else
-      dPosAngle = objUnitUtils.ConvertUnits(m_objShapePart.page, m_m, eyeDistanceInch, eyeDistanceMeters)
-      dDiaW = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Dw, eyeDistanceInch, eyeDistanceMeters)
+      dPosAngle = objUnitUtils.ConvertUnits(m_objShapePart.page, m_m, UNIT_INCHES, UNIT_METERS)
+      dDiaW = objUnitUtils.ConvertUnits(m_objShapePart.page, m_Dw, UNIT_INCHES, UNIT_METERS)
     End If
 
     ' The cut depth is the spiral delta, signed by end direction, so the left and right cuts
     ' extend away from the body.
     Call Utils.InitializeSizebox(oCircle, dDiaW, dDiaW, dPosAngle * iDir)
     Call Utils.SetShapePosition(oCircle, dX, dY, dZ)
-    oPath = oCircle.Components(EyeShapeComponentTypes.eyeShapeComponentLoop).Item(1)
+    oPath = oCircle.Components(EyeShapeComponentTypes.triProfile).Item(1)
     oEllip = oPath.Profile
-    oSection = oEllip.Components(EyeShapeComponentTypes.eyeShapeComponentCrossSection).Add
+    oSection = oEllip.Components(EyeShapeComponentTypes.triPath).Add
       ' Add dummy profile to get solid cut
     oSection.SetStartPoint(0, 0)
     ' The cut ellipse has a radius of one full wire diameter, twice the wire radius, so it covers
     ' the whole wire section.
     oSection.AddEllipse(0, 0, dDiaW)
     'Molle predefinite: impossibile effettuare tornitura con accuracy loop
-    otm = oCircle.Components(EyeShapeComponentTypes.eyeShapeComponentExtrusion).Item(1)
-    otm.Variable(eyeSolidComponentVariableCombinationMode).Value = EyeActivatedEditHandles.eyeUnite
+    otm = oCircle.Components(EyeShapeComponentTypes.triSweep).Item(1)
+    otm.Variable(triOperationType).Value = EyeShapeOperationTypes.triUnite
     ' The extrusion is switched to a tool action, which removes its volume from the body.
-    otm.Variable(eyeSolidComponentVariableActionType) = eyeToolChange
+    otm.Variable(triOperationType).Value = triSubtract
     ' Execute Cut
     oCircle.Update()
     oCircle.ResetSizeBox()
@@ -1685,65 +1685,65 @@ End Try
     With objShape
     ' The existing characteristic component is reused, so repeated saves overwrite it instead of
     ' adding more.
-    If .Components(EyeShapeComponentTypes.eyeCharacteristicComponent).Count = 0 Then
-      otmp = .Components(EyeShapeComponentTypes.eyeCharacteristicComponent).Add
+    If .Components(EyeShapeComponentTypes.triVariable).Count = 0 Then
+      otmp = .Components(EyeShapeComponentTypes.triVariable).Add
     Else
-      otmp = .Components(EyeShapeComponentTypes.eyeCharacteristicComponent).Item(1)
+      otmp = .Components(EyeShapeComponentTypes.triVariable).Item(1)
     End If
     ' Set Application Variable (no longer supported)
-    otmp.Variable(eyeVarCompStringVariable, 0).Value = "IronPRO"
+    otmp.Variable(triName, 0).Value = "IronPRO"
     ' Set Application Object Code variable
-    otmp.Variable(eyeVarCompStringVariable, 1).Value = "ProSprings.SpringExtension"
+    otmp.Variable(triName, 1).Value = "ProSprings.SpringExtension"
     ' Set Configuration Code
-    otmp.Variable(eyeVarCompStringVariable, 2).Value = m_strDesCode
+    otmp.Variable(triName, 2).Value = m_strDesCode
     ' Set Wire Diameter Variable
-    otmp.Variable(eyeVarCompNumberVariable, 1).Value = m_Dw
+    otmp.Variable(triNumber, 1).Value = m_Dw
     ' Set Inside Diameter Variable
-    otmp.Variable(eyeVarCompNumberVariable, 2).Value = m_D
+    otmp.Variable(triNumber, 2).Value = m_D
     ' Set External Diameter Variable
-    otmp.Variable(eyeVarCompNumberVariable, 3).Value = m_De
+    otmp.Variable(triNumber, 3).Value = m_De
     ' Set Free Length Variable
-    otmp.Variable(eyeVarCompNumberVariable, 4).Value = m_L0
+    otmp.Variable(triNumber, 4).Value = m_L0
     ' Set Solid (closed) length Variable
-    otmp.Variable(eyeVarCompNumberVariable, 5).Value = m_Lk
+    otmp.Variable(triNumber, 5).Value = m_Lk
     ' Head height
-    otmp.Variable(eyeVarCompNumberVariable, 6).Value = m_Lh
+    otmp.Variable(triNumber, 6).Value = m_Lh
     ' Set Spiral Delta/ distance amoung one spiral and after variable
-    otmp.Variable(eyeVarCompNumberVariable, 7).Value = m_m
+    otmp.Variable(triNumber, 7).Value = m_m
     ' Set Offset Start variable
-    otmp.Variable(eyeVarCompNumberVariable, 8).Value = m_Oest
+    otmp.Variable(triNumber, 8).Value = m_Oest
     ' Set F0: Final Coil F(0) Variable 
-    otmp.Variable(eyeVarCompNumberVariable, 10).Value = m_F0
+    otmp.Variable(triNumber, 10).Value = m_F0
     ' Set F1: Final Coil F(1) Variable 
-    otmp.Variable(eyeVarCompNumberVariable, 11).Value = m_F1
+    otmp.Variable(triNumber, 11).Value = m_F1
     ' Set F2: Final Coil F(2) Variable 
-    otmp.Variable(eyeVarCompNumberVariable, 12).Value = m_F2
+    otmp.Variable(triNumber, 12).Value = m_F2
     ' Set Fn:Final Coil F(n) Variable 
-    otmp.Variable(eyeVarCompNumberVariable, 13).Value = m_Fn
+    otmp.Variable(triNumber, 13).Value = m_Fn
     ' Set L1 Variable 
-    otmp.Variable(eyeVarCompNumberVariable, 15).Value = m_L1
+    otmp.Variable(triNumber, 15).Value = m_L1
     ' Set L2 Variable 
-    otmp.Variable(eyeVarCompNumberVariable, 16).Value = m_L2
+    otmp.Variable(triNumber, 16).Value = m_L2
     ' Set Ln Variable 
-    otmp.Variable(eyeVarCompNumberVariable, 17).Value = m_Ln
+    otmp.Variable(triNumber, 17).Value = m_Ln
     ' Set S1 Variable 
-    otmp.Variable(eyeVarCompNumberVariable, 20).Value = m_S1
+    otmp.Variable(triNumber, 20).Value = m_S1
     ' Set S2 Variable 
-    otmp.Variable(eyeVarCompNumberVariable, 21).Value = m_S2
+    otmp.Variable(triNumber, 21).Value = m_S2
     ' Set Sn Variable 
-    otmp.Variable(eyeVarCompNumberVariable, 22).Value = m_Sn
+    otmp.Variable(triNumber, 22).Value = m_Sn
     ' Set FastMode Boolean Flag Variable
-    otmp.Variable(eyeVarCompNumberVariable, 30).Value = CInt(m_bFastMode)
+    otmp.Variable(triNumber, 30).Value = CInt(m_bFastMode)
     ' Set ReverseDir Boolean Flag Variable
-    otmp.Variable(eyeVarCompNumberVariable, 31).Value = CInt(m_bReverseDir)
+    otmp.Variable(triNumber, 31).Value = CInt(m_bReverseDir)
     ' Set EndLess Boolean Flag Variable
-    otmp.Variable(eyeVarCompNumberVariable, 32).Value = CInt(m_bEndLess)
+    otmp.Variable(triNumber, 32).Value = CInt(m_bEndLess)
     ' Set ApplyExtension Boolean Flag Variable
-    otmp.Variable(eyeVarCompNumberVariable, 33).Value = CInt(m_bApplyExtension)
+    otmp.Variable(triNumber, 33).Value = CInt(m_bApplyExtension)
     ' Set AutoPartnumber Flag Variable
-    otmp.Variable(eyeVarCompNumberVariable, 34).Value = m_iAutoPartNumber
+    otmp.Variable(triNumber, 34).Value = m_iAutoPartNumber
     ' Set IsImperial Variable
-    otmp.Variable(eyeVarCompNumberVariable, 50).Value = CInt(m_bIsImperial)
+    otmp.Variable(triNumber, 50).Value = CInt(m_bIsImperial)
     End With
   End Sub
   '////////////////////////////////////////////////////////////////////////////////
@@ -1762,61 +1762,61 @@ End Try
     ' Conta se esiste lo strumento BEHAVIOR per MOLLA
     With objShape
     ' A shape without a characteristic component leaves every field at its current value.
-    If .Components(EyeShapeComponentTypes.eyeCharacteristicComponent).Count > 0 Then
-      otmp = .Components(EyeShapeComponentTypes.eyeCharacteristicComponent).Item(1)
+    If .Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
+      otmp = .Components(EyeShapeComponentTypes.triVariable).Item(1)
       ' Get Configuration Code
-      m_strDesCode = otmp.Variable(eyeVarCompStringVariable, 2).Value
+      m_strDesCode = otmp.Variable(triName, 2).Value
       ' Get Wire Diameter Variable
-      m_Dw = otmp.Variable(eyeVarCompNumberVariable, 1).Value
+      m_Dw = otmp.Variable(triNumber, 1).Value
       ' Get Inside Diameter Variable
-      m_D = otmp.Variable(eyeVarCompNumberVariable, 2).Value
+      m_D = otmp.Variable(triNumber, 2).Value
       ' Get External Diameter Variable
-      m_De = otmp.Variable(eyeVarCompNumberVariable, 3).Value
+      m_De = otmp.Variable(triNumber, 3).Value
       ' Get Free Length Variable
-      m_L0 = otmp.Variable(eyeVarCompNumberVariable, 4).Value
+      m_L0 = otmp.Variable(triNumber, 4).Value
       ' Get Solid (closed) length Variable
-      m_Lk = otmp.Variable(eyeVarCompNumberVariable, 5).Value
+      m_Lk = otmp.Variable(triNumber, 5).Value
       ' Get Head height
-      m_Lh = otmp.Variable(eyeVarCompNumberVariable, 6).Value
+      m_Lh = otmp.Variable(triNumber, 6).Value
       ' Set Spiral Delta/ distance amoung one spiral and after variable
-      m_m = otmp.Variable(eyeVarCompNumberVariable, 7).Value
+      m_m = otmp.Variable(triNumber, 7).Value
       ' Set Offset Start variable
-      m_Oest = otmp.Variable(eyeVarCompNumberVariable, 8).Value
+      m_Oest = otmp.Variable(triNumber, 8).Value
       ' Get F0: Final Coil F(0) Variable 
-      m_F0 = otmp.Variable(eyeVarCompNumberVariable, 10).Value
+      m_F0 = otmp.Variable(triNumber, 10).Value
       ' Get F1: Final Coil F(1) Variable 
-      m_F1 = otmp.Variable(eyeVarCompNumberVariable, 11).Value
+      m_F1 = otmp.Variable(triNumber, 11).Value
       ' Get F2: Final Coil F(2) Variable 
-      m_F2 = otmp.Variable(eyeVarCompNumberVariable, 12).Value
+      m_F2 = otmp.Variable(triNumber, 12).Value
       ' Get Fn:Final Coil F(n) Variable 
-      m_Fn = otmp.Variable(eyeVarCompNumberVariable, 13).Value
+      m_Fn = otmp.Variable(triNumber, 13).Value
       ' Get L1 Variable 
-      m_L1 = otmp.Variable(eyeVarCompNumberVariable, 15).Value
+      m_L1 = otmp.Variable(triNumber, 15).Value
       ' Get L2 Variable 
-      m_L2 = otmp.Variable(eyeVarCompNumberVariable, 16).Value
+      m_L2 = otmp.Variable(triNumber, 16).Value
       ' Get Ln Variable 
-      m_Ln = otmp.Variable(eyeVarCompNumberVariable, 17).Value
+      m_Ln = otmp.Variable(triNumber, 17).Value
       ' Get S1 Variable 
-      m_S1 = otmp.Variable(eyeVarCompNumberVariable, 20).Value
+      m_S1 = otmp.Variable(triNumber, 20).Value
       ' Get S2 Variable 
-      m_S2 = otmp.Variable(eyeVarCompNumberVariable, 21).Value
+      m_S2 = otmp.Variable(triNumber, 21).Value
       ' Get Sn Variable 
-      m_Sn = otmp.Variable(eyeVarCompNumberVariable, 22).Value
+      m_Sn = otmp.Variable(triNumber, 22).Value
       ' Get FastMode Boolean Flag Variable
-      m_bFastMode = otmp.Variable(eyeVarCompNumberVariable, 30).Value
+      m_bFastMode = otmp.Variable(triNumber, 30).Value
       ' Set ReverseDir Boolean Flag Variable
-      m_bReverseDir = otmp.Variable(eyeVarCompNumberVariable, 31).Value
+      m_bReverseDir = otmp.Variable(triNumber, 31).Value
       ' Get EndLess Boolean Flag Variable
-      m_bEndLess = otmp.Variable(eyeVarCompNumberVariable, 32).Value
+      m_bEndLess = otmp.Variable(triNumber, 32).Value
       ' Get ApplyExtension Boolean Flag Variable
-      m_bApplyExtension = otmp.Variable(eyeVarCompNumberVariable, 33).Value
+      m_bApplyExtension = otmp.Variable(triNumber, 33).Value
       ' Get AutoPartnumber Flag Variable
-      m_iAutoPartNumber = otmp.Variable(eyeVarCompNumberVariable, 34).Value
+      m_iAutoPartNumber = otmp.Variable(triNumber, 34).Value
       ' Get IsImperial Flag Variable
-      m_bIsImperial = otmp.Variable(eyeVarCompNumberVariable, 50).Value
+      m_bIsImperial = otmp.Variable(triNumber, 50).Value
       ' Retrieve variable in object
       m_bAuthoredState = objShape.AuthoredState
-      If objShape.KernelType = EyeShapeKernelTypes.eyeACISKernel Then
+      If objShape.KernelType = EyeShapeKernelTypes.triACIS Then
         m_bUseACIS = True
       Else
         m_bUseACIS = False
@@ -1835,7 +1835,7 @@ End Try
     m_dWorkingUnits = oSceneUtils.GetPageLengthUnits(m_objShapePart.Page)
     ' Convert from whatever to centimeters using the
     ' SceneUtils object
-    convertToCentimeters = oSceneUtils.ConvertUnits(m_objShapePart.Page, dblValue, m_dWorkingUnits, eyeDistanceCentimeters)
+    convertToCentimeters = oSceneUtils.ConvertUnits(m_objShapePart.Page, dblValue, m_dWorkingUnits, UNIT_CENTIMETERS)
   End Function
 
   ''' <summary>

@@ -552,7 +552,7 @@ Namespace PROSprings
     Public Function Create(ByVal objParent As Object) As Object
         Dim objUtils As New ICAOCommon.SceneUtils
         Dim objSceneHistory As Object = objUtils.GetShapeHistory(objParent)
-        m_objShapePart = objSceneHistory.Shapes(DordaTra.EyeShapeTypes.eyeShapePart).Add
+        m_objShapePart = objSceneHistory.Shapes(DordaTra.EyeShapeTypes.triCompoundShape).Add
         Call CreateInPart(m_objShapePart)
         objUtils = Nothing
         Return m_objShapePart
@@ -633,7 +633,7 @@ Namespace PROSprings
 
         ' All existing custom properties are cleared before writing, so a rebuild does not
         ' duplicate them.
-        objCustoms = m_cIZElement.CustomProps(True)
+        objCustoms = m_cIZElement.CustomPropMgr(True)
         For i As Integer = 1 To objCustoms.Count
             objCustoms.RemoveAt(1)
         Next i
@@ -715,7 +715,7 @@ Namespace PROSprings
 
 
             Try
-                objCustoms = objElement.CustomProps(True)
+                objCustoms = objElement.CustomPropMgr(True)
                 ' 26 slots, or Count + 6 when the part has more than 25 custom properties.
                 ReDim m_tDCustoms(25)
 
@@ -764,23 +764,23 @@ Namespace PROSprings
         Dim objVarGroup As Object
 
         '.. Set Edit Component Variables Authoring
-        objVarGroup = m_objShapePart.Components(DordaTra.EyeShapeComponentTypes.eyeShapeVariableGroup).Item(1)
-        objVarGroup.Variable(DordaTra.EyeSolidComponentVariables.eyeSolidComponentVariablePartType).Value = 20
+        objVarGroup = m_objShapePart.Components(DordaTra.EyeShapeComponentTypes.triSweep).Item(1)
+        objVarGroup.Variable(DordaTra.EyeSolidComponentVariables.triFacetApproxLevel).Value = 20
 
         objUnits = New ICAOCommon.UnitUtils
 
         If Not m_bIsImperial Then
-            dAlfa = objUnits.ConvertUnits(m_objShapePart.page, m_alfa, ICAOCommon.UnitUtils.ICUnit.ICDEG, ICAOCommon.UnitUtils.ICUnit.ICMM)
-            dAlfaN = objUnits.ConvertUnits(m_objShapePart.page, m_alfan, ICAOCommon.UnitUtils.ICUnit.ICDEG, ICAOCommon.UnitUtils.ICUnit.ICMM)
-            dDw = objUnits.ConvertUnits(m_objShapePart.page, m_Dw, ICAOCommon.UnitUtils.ICUnit.ICDEG, ICAOCommon.UnitUtils.ICUnit.ICMM)
-            dDi = objUnits.ConvertUnits(m_objShapePart.page, m_Di, ICAOCommon.UnitUtils.ICUnit.ICDEG, ICAOCommon.UnitUtils.ICUnit.ICMM)
-            dLK0 = objUnits.ConvertUnits(m_objShapePart.page, m_Lk0, ICAOCommon.UnitUtils.ICUnit.ICDEG, ICAOCommon.UnitUtils.ICUnit.ICMM)
+            dAlfa = objUnits.ConvertUnits(m_objShapePart.page, m_alfa, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dAlfaN = objUnits.ConvertUnits(m_objShapePart.page, m_alfan, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dDw = objUnits.ConvertUnits(m_objShapePart.page, m_Dw, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dDi = objUnits.ConvertUnits(m_objShapePart.page, m_Di, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dLK0 = objUnits.ConvertUnits(m_objShapePart.page, m_Lk0, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
         Else
-            dAlfa = objUnits.ConvertUnits(m_objShapePart.page, m_alfa, ICAOCommon.UnitUtils.ICUnit.ICIN, ICAOCommon.UnitUtils.ICUnit.ICMM)
-            dAlfaN = objUnits.ConvertUnits(m_objShapePart.page, m_alfan, ICAOCommon.UnitUtils.ICUnit.ICIN, ICAOCommon.UnitUtils.ICUnit.ICMM)
-            dDw = objUnits.ConvertUnits(m_objShapePart.page, m_Dw, ICAOCommon.UnitUtils.ICUnit.ICIN, ICAOCommon.UnitUtils.ICUnit.ICMM)
-            dDi = objUnits.ConvertUnits(m_objShapePart.page, m_Di, ICAOCommon.UnitUtils.ICUnit.ICIN, ICAOCommon.UnitUtils.ICUnit.ICMM)
-            dLK0 = objUnits.ConvertUnits(m_objShapePart.page, m_Lk0, ICAOCommon.UnitUtils.ICUnit.ICIN, ICAOCommon.UnitUtils.ICUnit.ICMM)
+            dAlfa = objUnits.ConvertUnits(m_objShapePart.page, m_alfa, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dAlfaN = objUnits.ConvertUnits(m_objShapePart.page, m_alfan, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dDw = objUnits.ConvertUnits(m_objShapePart.page, m_Dw, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dDi = objUnits.ConvertUnits(m_objShapePart.page, m_Di, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dLK0 = objUnits.ConvertUnits(m_objShapePart.page, m_Lk0, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
         End If
 
         ' With torsion applied, the second leg is turned by alfa + alfan. Without it, only by
@@ -817,9 +817,9 @@ Namespace PROSprings
             End If
 
         Else
-            objComponents = m_objShapePart.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentExtruder)
+            objComponents = m_objShapePart.Components(DordaTra.EyeShapeComponentTypes.triHistory)
             objComponent = objComponents.Item(1)
-            objSolid = objComponent.Shapes(DordaTra.EyeShapeTypes.eyeShapeLoft).Add
+            objSolid = objComponent.Shapes(DordaTra.EyeShapeTypes.triLoftShape).Add
 
             Utils.SetShapeAnchorRotation(objSolid, 0, 0, 0, 0)
             Utils.SetShapeRotation(objSolid, 0, 0, 0, 0)
@@ -867,9 +867,9 @@ Namespace PROSprings
 
         ' The kernel chosen here is what GetData reads back into m_bUseACIS.
         If m_bUseACIS Then
-            m_objShapePart.KernelType = DordaTra.EyeShapeKernelTypes.eyeACIS
+            m_objShapePart.KernelType = DordaTra.EyeShapeKernelTypes.triACIS
         Else
-            m_objShapePart.KernelType = DordaTra.EyeShapeKernelTypes.eyeParasolid
+            m_objShapePart.KernelType = DordaTra.EyeShapeKernelTypes.triParaSolid
         End If
 
         m_objShapePart.Page.Update()
@@ -890,19 +890,19 @@ Namespace PROSprings
 
 
         If Not m_bIsImperial Then
-            dAlfa = objUnits.ConvertUnits(m_objShapePart.page, m_alfa, ICAOCommon.UnitUtils.ICUnit.ICDEG, ICAOCommon.UnitUtils.ICUnit.ICMM)
-            dAlfaN = objUnits.ConvertUnits(m_objShapePart.page, m_alfan, ICAOCommon.UnitUtils.ICUnit.ICDEG, ICAOCommon.UnitUtils.ICUnit.ICMM)
-            dDw = objUnits.ConvertUnits(m_objShapePart.page, m_Dw, ICAOCommon.UnitUtils.ICUnit.ICDEG, ICAOCommon.UnitUtils.ICUnit.ICMM)
-            dDi = objUnits.ConvertUnits(m_objShapePart.page, m_Di, ICAOCommon.UnitUtils.ICUnit.ICDEG, ICAOCommon.UnitUtils.ICUnit.ICMM)
-            dLK0 = objUnits.ConvertUnits(m_objShapePart.page, m_Lk0, ICAOCommon.UnitUtils.ICUnit.ICDEG, ICAOCommon.UnitUtils.ICUnit.ICMM)
-            dLS = objUnits.ConvertUnits(m_objShapePart.page, m_St, ICAOCommon.UnitUtils.ICUnit.ICDEG, ICAOCommon.UnitUtils.ICUnit.ICMM)
+            dAlfa = objUnits.ConvertUnits(m_objShapePart.page, m_alfa, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dAlfaN = objUnits.ConvertUnits(m_objShapePart.page, m_alfan, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dDw = objUnits.ConvertUnits(m_objShapePart.page, m_Dw, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dDi = objUnits.ConvertUnits(m_objShapePart.page, m_Di, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dLK0 = objUnits.ConvertUnits(m_objShapePart.page, m_Lk0, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dLS = objUnits.ConvertUnits(m_objShapePart.page, m_St, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
         Else
-            dAlfa = objUnits.ConvertUnits(m_objShapePart.page, m_alfa, ICAOCommon.UnitUtils.ICUnit.ICIN, ICAOCommon.UnitUtils.ICUnit.ICMM)
-            dAlfaN = objUnits.ConvertUnits(m_objShapePart.page, m_alfan, ICAOCommon.UnitUtils.ICUnit.ICIN, ICAOCommon.UnitUtils.ICUnit.ICMM)
-            dDw = objUnits.ConvertUnits(m_objShapePart.page, m_Dw, ICAOCommon.UnitUtils.ICUnit.ICIN, ICAOCommon.UnitUtils.ICUnit.ICMM)
-            dDi = objUnits.ConvertUnits(m_objShapePart.page, m_Di, ICAOCommon.UnitUtils.ICUnit.ICIN, ICAOCommon.UnitUtils.ICUnit.ICMM)
-            dLK0 = objUnits.ConvertUnits(m_objShapePart.page, m_Lk0, ICAOCommon.UnitUtils.ICUnit.ICIN, ICAOCommon.UnitUtils.ICUnit.ICMM)
-            dLS = objUnits.ConvertUnits(m_objShapePart.page, m_St, ICAOCommon.UnitUtils.ICUnit.ICIN, ICAOCommon.UnitUtils.ICUnit.ICMM)
+            dAlfa = objUnits.ConvertUnits(m_objShapePart.page, m_alfa, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dAlfaN = objUnits.ConvertUnits(m_objShapePart.page, m_alfan, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dDw = objUnits.ConvertUnits(m_objShapePart.page, m_Dw, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dDi = objUnits.ConvertUnits(m_objShapePart.page, m_Di, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dLK0 = objUnits.ConvertUnits(m_objShapePart.page, m_Lk0, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dLS = objUnits.ConvertUnits(m_objShapePart.page, m_St, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
         End If
 
         ' With torsion applied, the coil end is turned further by alfan. This matches the angle
@@ -949,23 +949,23 @@ Namespace PROSprings
         Dim objUnits As New ICAOCommon.UnitUtils
 
         If Not m_bIsImperial Then
-            dDW = objUnits.ConvertUnits(m_objShapePart.page, m_Dw, ICAOCommon.UnitUtils.ICUnit.ICDEG, ICAOCommon.UnitUtils.ICUnit.ICMM)
-            dDi = objUnits.ConvertUnits(m_objShapePart.page, m_Di, ICAOCommon.UnitUtils.ICUnit.ICDEG, ICAOCommon.UnitUtils.ICUnit.ICMM)
-            dLK0 = objUnits.ConvertUnits(m_objShapePart.page, m_Lk0, ICAOCommon.UnitUtils.ICUnit.ICDEG, ICAOCommon.UnitUtils.ICUnit.ICMM)
+            dDW = objUnits.ConvertUnits(m_objShapePart.page, m_Dw, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dDi = objUnits.ConvertUnits(m_objShapePart.page, m_Di, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dLK0 = objUnits.ConvertUnits(m_objShapePart.page, m_Lk0, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
 
         Else
-            dDW = objUnits.ConvertUnits(m_objShapePart.page, m_Dw, ICAOCommon.UnitUtils.ICUnit.ICIN, ICAOCommon.UnitUtils.ICUnit.ICMM)
-            dDi = objUnits.ConvertUnits(m_objShapePart.page, m_Di, ICAOCommon.UnitUtils.ICUnit.ICIN, ICAOCommon.UnitUtils.ICUnit.ICMM)
-            dLK0 = objUnits.ConvertUnits(m_objShapePart.page, m_Lk0, ICAOCommon.UnitUtils.ICUnit.ICIN, ICAOCommon.UnitUtils.ICUnit.ICMM)
+            dDW = objUnits.ConvertUnits(m_objShapePart.page, m_Dw, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dDi = objUnits.ConvertUnits(m_objShapePart.page, m_Di, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dLK0 = objUnits.ConvertUnits(m_objShapePart.page, m_Lk0, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
         End If
 
         ' Inner radius of the fast-mode tube. With Di 10 and Dw 2, the two circles below have
         ' radii 4 and 6, giving a ring one wire thick.
         dMajorAxis = (dDi - dDW) / 2
 
-        objPart = objParent.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentExtruder).Item(1)
+        objPart = objParent.Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1)
 
-        objLoft = objPart.Shapes(DordaTra.EyeShapeTypes.eyeShapeCompound).Add
+        objLoft = objPart.Shapes(DordaTra.EyeShapeTypes.triExtrudeShape).Add
 
         objLoft.Name = "SpringBody_Fast"
 
@@ -973,19 +973,19 @@ Namespace PROSprings
         Utils.InitializeSizebox(objLoft, dMajorAxis * 2, dMajorAxis * 2, dLK0)
         Utils.SetShapePosition(objLoft, 0, 0, 0)
 
-        objCrossSectionProfile = objLoft.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentProfileGeneratorPath).Item(1)
+        objCrossSectionProfile = objLoft.Components(DordaTra.EyeShapeComponentTypes.triProfile).Item(1)
 
         objProfile = objCrossSectionProfile.Profile
 
-        objHelix = objProfile.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponent2DPrimitiveEllipse).Add
+        objHelix = objProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Add
         objHelix.SetStartPoint(0, 0)
         objHelix.AddEllipse(0, 0, dMajorAxis)
 
-        objHelix = objProfile.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponent2DPrimitiveEllipse).Add
+        objHelix = objProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Add
         objHelix.AddEllipse(0, 0, dMajorAxis + dDW)
 
-        objSolid = objLoft.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentSolid).Item(1)
-        objSolid.Variable(DordaTra.EyeSolidComponentVariables.eyeSolidComponentVariableEditHandle).Value = DordaTra.EyeActivatedEditHandles.eyeActivatedByNone
+        objSolid = objLoft.Components(DordaTra.EyeShapeComponentTypes.triSweep).Item(1)
+        objSolid.Variable(DordaTra.EyeSolidComponentVariables.triActivatedEditHandles).Value = DordaTra.EyeActivatedEditHandles.triNoEditHandles
 
         objLoft.Update()
         objLoft.ResetSizeBox()
@@ -1047,21 +1047,21 @@ Namespace PROSprings
 
         Utils.InitializeSizebox(objLoft, dRadius * 2 + dSectionDiameter, dRadius * 2 + dSectionDiameter, dHeightMax)
 
-        objChannel = objLoft.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentCrossSectionComposite).Item(1)
-        objProfile = objChannel.Shapes(DordaTra.EyeShapeTypes.eyeShapeCrossSectionComposite).Add
-        objPath = objProfile.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentVariablePath).Add
+        objChannel = objLoft.Components(DordaTra.EyeShapeComponentTypes.triLoft).Item(1)
+        objProfile = objChannel.Shapes(DordaTra.EyeShapeTypes.triProfileShape).Add
+        objPath = objProfile.Components(DordaTra.EyeShapeComponentTypes.triLoftSection).Add
 
         Y = dRadius * Math.Sin(0.017453292519943295 * dRot)
         x = dRadius * Math.Cos(0.017453292519943295 * dRot)
         drawCircle(objProfile, x, Y, dHelixZ, dSectionDiameter, dRot)
 
-        objEndProfile = objChannel.Shapes(DordaTra.EyeShapeTypes.eyeShapeCrossSectionComposite).Add
-        objPath = objEndProfile.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentVariablePath).Add
+        objEndProfile = objChannel.Shapes(DordaTra.EyeShapeTypes.triProfileShape).Add
+        objPath = objEndProfile.Components(DordaTra.EyeShapeComponentTypes.triLoftSection).Add
         Y = dRadius * Math.Sin(0.017453292519943295 * dRotValue)
         x = dRadius * Math.Cos(0.017453292519943295 * dRotValue)
         drawCircle(objEndProfile, x, Y, dHeightMax, dSectionDiameter, dRotValue)
 
-        objSolid = objLoft.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentLoft).Item(1)
+        objSolid = objLoft.Components(DordaTra.EyeShapeComponentTypes.triLoft).Item(1)
 
         ' The Double quotient is rounded to Integer, not truncated. 20 / 2.01 = 9.95 gives 10, so
         ' 9 full turns are inserted here and the rest is filled below.
@@ -1142,21 +1142,21 @@ Namespace PROSprings
         For j As Integer = 1 To jobj
 
             objSection = objChannel.Shapes.Item(j)
-            objCircle = objSection.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponent2DPrimitiveEllipse).Item(1)
+            objCircle = objSection.Components(DordaTra.EyeShapeComponentTypes.triPath).Item(1)
             objCircle.SetMatchPoint(j, 1)
 
         Next
 
-        If objLoft.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentProfileGeneratorPath).Count > 0 Then
-            objComposite = objLoft.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentProfileGeneratorPath).Item(1)
+        If objLoft.Components(DordaTra.EyeShapeComponentTypes.triProfile).Count > 0 Then
+            objComposite = objLoft.Components(DordaTra.EyeShapeComponentTypes.triProfile).Item(1)
         Else
-            objComposite = objLoft.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentProfileGeneratorPath).Add
+            objComposite = objLoft.Components(DordaTra.EyeShapeComponentTypes.triProfile).Add
         End If
 
         ' A straight line up the axis for the full height dHeightMax is added as the generator
         ' path of the loft.
         objSection = objComposite.Profile
-        objCircle = objSection.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponent2DPrimitiveEllipse).Add
+        objCircle = objSection.Components(DordaTra.EyeShapeComponentTypes.triPath).Add
         objCircle.SetStartPoint(0, 0)
         objCircle.AddLineTo(0, dHeightMax)
 
@@ -1186,7 +1186,7 @@ Namespace PROSprings
         Utils.SetShapeRotation(objProfile, dx, Dy, dz, ang)
         Utils.SetShapePosition(objProfile, x, Y, Z)
 
-        objCircle = objProfile.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponent2DPrimitiveEllipse).Add
+        objCircle = objProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Add
         ' Starting the outline at the rim and adding an ellipse of equal radius gives a closed
         ' circle of diameter SDiam.
         objCircle.SetStartPoint(SDiam / 2, 0)
@@ -1237,18 +1237,18 @@ Namespace PROSprings
         Dim objSolid As Object
         Dim objUnits As ICAOCommon.UnitUtils
 
-        objExtruder = objParent.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentExtruder).Item(1)
-        objLeg = objExtruder.Shapes(DordaTra.EyeShapeTypes.eyeShapeCompound).Add
+        objExtruder = objParent.Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1)
+        objLeg = objExtruder.Shapes(DordaTra.EyeShapeTypes.triExtrudeShape).Add
         objLeg.Name = "Leg"
 
         objUnits = New ICAOCommon.UnitUtils
 
         If Not m_bIsImperial Then
-            dISize_X = objUnits.ConvertUnits(m_objShapePart.page, m_Dw, ICAOCommon.UnitUtils.ICUnit.ICDEG, ICAOCommon.UnitUtils.ICUnit.ICMM)
-            dMetricLS = objUnits.ConvertUnits(m_objShapePart.page, m_LS, ICAOCommon.UnitUtils.ICUnit.ICDEG, ICAOCommon.UnitUtils.ICUnit.ICMM)
+            dISize_X = objUnits.ConvertUnits(m_objShapePart.page, m_Dw, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dMetricLS = objUnits.ConvertUnits(m_objShapePart.page, m_LS, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
         Else
-            dISize_X = objUnits.ConvertUnits(m_objShapePart.page, m_Dw, ICAOCommon.UnitUtils.ICUnit.ICIN, ICAOCommon.UnitUtils.ICUnit.ICMM)
-            dMetricLS = objUnits.ConvertUnits(m_objShapePart.page, m_LS, ICAOCommon.UnitUtils.ICUnit.ICIN, ICAOCommon.UnitUtils.ICUnit.ICMM)
+            dISize_X = objUnits.ConvertUnits(m_objShapePart.page, m_Dw, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            dMetricLS = objUnits.ConvertUnits(m_objShapePart.page, m_LS, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
 
         End If
 
@@ -1261,7 +1261,7 @@ Namespace PROSprings
         Utils.InitializeSizebox(objLeg, dISize_X, dISize_Y, dISize_Z)
         Utils.SetShapePosition(objLeg, dX, dY, dZ)
 
-        objComposite = objLeg.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentProfileGeneratorPath).Item(1)
+        objComposite = objLeg.Components(DordaTra.EyeShapeComponentTypes.triProfile).Item(1)
         objLegCirc = objComposite.Profile
 
         photo_matrix.SetRotation(1, 90, False)
@@ -1273,12 +1273,12 @@ Namespace PROSprings
         photo_matrix.GetAxisAndAngle(x, Y, z, ang)
         Utils.SetShapeRotation(objLegCirc, x, Y, z, ang)
 
-        objCircle = objLegCirc.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponent2DPrimitiveEllipse).Add
+        objCircle = objLegCirc.Components(DordaTra.EyeShapeComponentTypes.triPath).Add
         objCircle.SetStartPoint(0, 0)
         objCircle.AddEllipse(0, 0, dISize_X / 2)
 
-        objSolid = objLeg.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentSolid).Item(1)
-        objSolid.Variable(DordaTra.EyeSolidComponentVariables.eyeSolidComponentVariableEditHandle).Value = DordaTra.EyeActivatedEditHandles.eyeActivatedByNone
+        objSolid = objLeg.Components(DordaTra.EyeShapeComponentTypes.triSweep).Item(1)
+        objSolid.Variable(DordaTra.EyeSolidComponentVariables.triActivatedEditHandles).Value = DordaTra.EyeActivatedEditHandles.triNoEditHandles
 
         objLeg.Update()
         objLeg.ResetSizeBox()
@@ -1293,88 +1293,88 @@ Namespace PROSprings
         Dim objCVar As Object
 
         '.. Check if we are removing components
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeGroupComponent).Count = 0 Then
-            ObjCompo = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeGroupComponent).Add
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count = 0 Then
+            ObjCompo = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Add
         Else
-            ObjCompo = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeGroupComponent).Item(1)
+            ObjCompo = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
         End If
 
         ' Slots 0 and 1 hold fixed tag strings and slot 2 the design code. GetData reads back only
         ' slot 2.
-        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableUserDefined, 0)
+        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.triName, 0)
         objCVar.Value = "IronPRO"
 
-        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableUserDefined, 1)
+        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.triName, 1)
         objCVar.Value = "ProSprings.SpringTorsion"
 
-        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableUserDefined, 2)
+        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.triName, 2)
         objCVar.Value = m_strDesCode
 
         ' These slot numbers must match those in GetData. Ddmin, Ddmax, Rh and alfah are not
         ' stored, so they are not restored when the part is reopened.
-        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 1)
+        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 1)
         objCVar.Value = m_Dw
 
-        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 2)
+        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 2)
         objCVar.Value = m_Di
 
-        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 3)
+        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 3)
         objCVar.Value = m_De
 
-        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 4)
+        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 4)
         objCVar.Value = m_St
 
-        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 5)
+        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 5)
         objCVar.Value = m_Lk0
 
-        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 6)
+        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 6)
         objCVar.Value = m_LS
 
-        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 7)
+        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 7)
         objCVar.Value = m_alfa
 
-        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 10)
+        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10)
         objCVar.Value = m_F1
 
-        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 11)
+        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 11)
         objCVar.Value = m_F2
 
-        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 12)
+        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 12)
         objCVar.Value = m_Fn
 
-        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 15)
+        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 15)
         objCVar.Value = m_alfa1
 
-        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 16)
+        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 16)
         objCVar.Value = m_alfa2
 
-        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 17)
+        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 17)
         objCVar.Value = m_alfan
 
-        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 20)
+        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 20)
         objCVar.Value = m_M1
 
-        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 21)
+        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 21)
         objCVar.Value = m_M2
 
-        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 22)
+        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 22)
         objCVar.Value = m_Mn
 
-        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 30)
+        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 30)
         ' Booleans are stored as CInt, so True is saved as -1. GetData turns any non-zero value
         ' back into True.
         objCVar.Value = CInt(m_bFastMode)
 
-        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 31)
+        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 31)
         objCVar.Value = CInt(m_bReverseDir)
 
-        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 33)
+        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 33)
         objCVar.Value = CInt(m_bApplyTorsion)
 
-        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 34)
+        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 34)
         objCVar.Value = m_iAutoPartNumber
 
-        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 50)
+        objCVar = ObjCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 50)
         objCVar.Value = CInt(m_bIsImperial)
 
     End Sub
@@ -1383,37 +1383,37 @@ Namespace PROSprings
         Dim objCompo As Object
 
         '.. Check if we are removing components
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeGroupComponent).Count > 0 Then
-            objCompo = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeGroupComponent).Item(1)
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
+            objCompo = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
 
-            m_strDesCode = objCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableUserDefined, 2).Value
-            m_Dw = objCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 1).Value
-            m_Di = objCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 2).Value
-            m_De = objCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 3).Value
-            m_St = objCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 4).Value
-            m_Lk0 = objCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 5).Value
-            m_LS = objCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 6).Value
-            m_alfa = objCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 7).Value
-            m_F1 = objCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 10).Value
-            m_F2 = objCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 11).Value
-            m_Fn = objCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 12).Value
-            m_alfa1 = objCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 15).Value
-            m_alfa2 = objCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 16).Value
-            m_alfan = objCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 17).Value
-            m_M1 = objCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 20).Value
-            m_M2 = objCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 21).Value
-            m_Mn = objCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 22).Value
-            m_bFastMode = objCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 30).Value
-            m_bReverseDir = objCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 31).Value
-            m_bApplyTorsion = objCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 33).Value
-            m_iAutoPartNumber = objCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 34).Value
-            m_bIsImperial = objCompo.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableProfileCompositeSection, 50).Value
+            m_strDesCode = objCompo.Variable(DordaTra.EyeVariableComponentVariables.triName, 2).Value
+            m_Dw = objCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 1).Value
+            m_Di = objCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 2).Value
+            m_De = objCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 3).Value
+            m_St = objCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 4).Value
+            m_Lk0 = objCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 5).Value
+            m_LS = objCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 6).Value
+            m_alfa = objCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 7).Value
+            m_F1 = objCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10).Value
+            m_F2 = objCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 11).Value
+            m_Fn = objCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 12).Value
+            m_alfa1 = objCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 15).Value
+            m_alfa2 = objCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 16).Value
+            m_alfan = objCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 17).Value
+            m_M1 = objCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 20).Value
+            m_M2 = objCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 21).Value
+            m_Mn = objCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 22).Value
+            m_bFastMode = objCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 30).Value
+            m_bReverseDir = objCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 31).Value
+            m_bApplyTorsion = objCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 33).Value
+            m_iAutoPartNumber = objCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 34).Value
+            m_bIsImperial = objCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 50).Value
 
             ' Authoring state and kernel type come from the shape itself, not from the stored
             ' variables.
             m_bAuthoredState = objShape.AuthoredState
 
-            If (objShape.KernelType = DordaTra.EyeShapeKernelTypes.eyeACIS) Then
+            If (objShape.KernelType = DordaTra.EyeShapeKernelTypes.triACIS) Then
                 m_bUseACIS = True
             Else
                 m_bUseACIS = False

@@ -126,17 +126,17 @@ Module Utils
     Public Sub InitializeSizebox(shape As Object, lung As Double, Width As Double, alt As Double)
         Dim CompCollection
         ' The shape must already have a sizebox component, since only the first one is written.
-        CompCollection = shape.Components(EyeShapeComponentTypes.eyeShapeComponentSizebox)
+        CompCollection = shape.Components(EyeShapeComponentTypes.triSizeBox)
         Dim VS
         VS = CompCollection.Item(1) 'Item Index is 1 Based
-        VS.Variable(EyeSizeboxComponentVariables.eyeSizeboxVariableLength).Value = lung
-        VS.Variable(EyeSizeboxComponentVariables.eyeSizeboxVariableWidth).Value = Width
-        VS.Variable(EyeSizeboxComponentVariables.eyeSizeboxVariableHeight).Value = alt
-        VS.Variable(EyeSizeboxComponentVariables.eyeSizeboxVariableXAttachment).Value = 1
-        VS.Variable(EyeSizeboxComponentVariables.eyeSizeboxVariableYAttachment).Value = 1
-        VS.Variable(EyeSizeboxComponentVariables.eyeSizeboxVariableZAttachment).Value = 1
-        VS.Variable(EyeSizeboxComponentVariables.eyeSizeboxVariableDisplayType).Value = EyeSizeboxDisplayTypes.eyeSizeboxDisplayTypeAutomatic
-        VS.Variable(EyeSizeboxComponentVariables.eyeSizeboxVariableHandles).Value = EyeSizeboxLinkHandles.eyeSizeboxLinkBoth
+        VS.Variable(EyeSizeboxComponentVariables.triLength).Value = lung
+        VS.Variable(EyeSizeboxComponentVariables.triWidth).Value = Width
+        VS.Variable(EyeSizeboxComponentVariables.triHeight).Value = alt
+        VS.Variable(EyeSizeboxComponentVariables.triLengthFixedPt).Value = 1
+        VS.Variable(EyeSizeboxComponentVariables.triWidthFixedPt).Value = 1
+        VS.Variable(EyeSizeboxComponentVariables.triHeightFixedPt).Value = 1
+        VS.Variable(EyeSizeboxComponentVariables.triDisplayType).Value = EyeSizeboxDisplayTypes.triBoxAndHandles
+        VS.Variable(EyeSizeboxComponentVariables.triLinkHandles).Value = EyeSizeboxLinkHandles.triLinkLengthToWidth
     End Sub
 
 
@@ -150,13 +150,13 @@ Module Utils
         Dim CompCollection
         ' Writes the anchor component. SetShapeRotation writes the same rotation variables on the
         ' position component instead.
-        CompCollection = shape.Components(EyeShapeComponentTypes.eyeShapeComponentAnchor)
+        CompCollection = shape.Components(EyeShapeComponentTypes.triAnchor)
         Dim VS
         VS = CompCollection.Item(1) 'Item Index is 1 Based
-        VS.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVariableRotationX).Value = RotX
-        VS.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVariableRotationY).Value = RotY
-        VS.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVariableRotationZ).Value = RotZ
-        VS.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVariableRotationAngle).Value = RotAngle
+        VS.Variable(EyePositionAndAnchorComponentVariables.triRotX).Value = RotX
+        VS.Variable(EyePositionAndAnchorComponentVariables.triRotY).Value = RotY
+        VS.Variable(EyePositionAndAnchorComponentVariables.triRotZ).Value = RotZ
+        VS.Variable(EyePositionAndAnchorComponentVariables.triRotAngle).Value = RotAngle
     End Sub
 
     '    ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
@@ -174,12 +174,12 @@ Module Utils
     Public Sub SetShapePosition(shape As Object, X As Double, y As Double, z As Double)
         Dim CompCollection
         ' The shape must already have a position component, and only the first one is written.
-        CompCollection = shape.Components(EyeShapeComponentTypes.eyeShapeComponentPosition)
+        CompCollection = shape.Components(EyeShapeComponentTypes.triPosition)
         Dim VS
         VS = CompCollection.Item(1) 'Item Index is 1 Based
-        VS.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVariableX).Value = X
-        VS.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVariableY).Value = y
-        VS.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVariableZ).Value = z
+        VS.Variable(EyePositionAndAnchorComponentVariables.triX).Value = X
+        VS.Variable(EyePositionAndAnchorComponentVariables.triY).Value = y
+        VS.Variable(EyePositionAndAnchorComponentVariables.triZ).Value = z
     End Sub
 
     '    ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
@@ -191,24 +191,24 @@ Module Utils
 
     Public Sub GetShapePosition(shape As Object, ByRef X As Double, ByRef Y As Double, ByRef Z As Double)
         Dim CompCollection
-        CompCollection = shape.Components(EyeShapeComponentTypes.eyeShapeComponentPosition)
+        CompCollection = shape.Components(EyeShapeComponentTypes.triPosition)
         Dim VS
         VS = CompCollection.Item(1) 'Item Index is 1 Based
-        X = VS.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVariableX).Value
-        Y = VS.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVariableY).Value
-        Z = VS.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVariableZ).Value
+        X = VS.Variable(EyePositionAndAnchorComponentVariables.triX).Value
+        Y = VS.Variable(EyePositionAndAnchorComponentVariables.triY).Value
+        Z = VS.Variable(EyePositionAndAnchorComponentVariables.triZ).Value
     End Sub
 
     Public Sub SetShapeAnchorPosition(shape As Object, X As Double, y As Double, z As Double)
         Dim CompCollection
         ' These are the same X, Y and Z variables as in SetShapePosition, but on the anchor
         ' component.
-        CompCollection = shape.Components(EyeShapeComponentTypes.eyeShapeComponentAnchor)
+        CompCollection = shape.Components(EyeShapeComponentTypes.triAnchor)
         Dim VS
         VS = CompCollection.Item(1) 'Item Index is 1 Based
-        VS.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVariableX).Value = X
-        VS.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVariableY).Value = y
-        VS.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVariableZ).Value = z
+        VS.Variable(EyePositionAndAnchorComponentVariables.triX).Value = X
+        VS.Variable(EyePositionAndAnchorComponentVariables.triY).Value = y
+        VS.Variable(EyePositionAndAnchorComponentVariables.triZ).Value = z
     End Sub
 
     ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
@@ -221,13 +221,13 @@ Module Utils
         Dim CompCollection
         ' Rotation is read from the position component, not the anchor. Values written by
         ' SetShapeAnchorRotation are not returned here.
-        CompCollection = shape.Components(EyeShapeComponentTypes.eyeShapeComponentPosition)
+        CompCollection = shape.Components(EyeShapeComponentTypes.triPosition)
         Dim VS
         VS = CompCollection.Item(1) 'Item Index is 1 Based
-        RotX = VS.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVariableRotationX).Value
-        RotY = VS.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVariableRotationY).Value
-        RotZ = VS.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVariableRotationZ).Value
-        RotAngle = VS.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVariableRotationAngle).Value
+        RotX = VS.Variable(EyePositionAndAnchorComponentVariables.triRotX).Value
+        RotY = VS.Variable(EyePositionAndAnchorComponentVariables.triRotY).Value
+        RotZ = VS.Variable(EyePositionAndAnchorComponentVariables.triRotZ).Value
+        RotAngle = VS.Variable(EyePositionAndAnchorComponentVariables.triRotAngle).Value
     End Sub
 
     '    ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
@@ -238,13 +238,13 @@ Module Utils
     '    ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
     Public Sub SetShapeRotation(shape As Object, RotX As Double, RotY As Double, RotZ As Double, RotAngle As Double)
         Dim CompCollection
-        CompCollection = shape.Components(EyeShapeComponentTypes.eyeShapeComponentPosition)
+        CompCollection = shape.Components(EyeShapeComponentTypes.triPosition)
         Dim VS
         VS = CompCollection.Item(1) 'Item Index is 1 Based
-        VS.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVariableRotationX).Value = RotX
-        VS.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVariableRotationY).Value = RotY
-        VS.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVariableRotationZ).Value = RotZ
-        VS.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorVariableRotationAngle).Value = RotAngle
+        VS.Variable(EyePositionAndAnchorComponentVariables.triRotX).Value = RotX
+        VS.Variable(EyePositionAndAnchorComponentVariables.triRotY).Value = RotY
+        VS.Variable(EyePositionAndAnchorComponentVariables.triRotZ).Value = RotZ
+        VS.Variable(EyePositionAndAnchorComponentVariables.triRotAngle).Value = RotAngle
     End Sub
 #End Region
 
@@ -256,7 +256,7 @@ Module Utils
     Public Function PageUnitsToCent(ByVal objPage As Object, ByVal dblValue As Double) As Double
         Dim ICUtil As New UnitUtils
 
-        PageUnitsToCent = ICUtil.ConvertUnits(objPage, dblValue, UnitUtils.ICUnit.icuPageUnits, UnitUtils.ICUnit.icuCentimeters)
+        PageUnitsToCent = ICUtil.ConvertUnits(objPage, dblValue, UnitUtils.ICUnit.UNIT_PAGEUNITS, UnitUtils.ICUnit.UNIT_CENTIMETERS)
 
         ICUtil = Nothing
     End Function
@@ -264,7 +264,7 @@ Module Utils
     Public Function InchesToPageUnits(ByVal objPage As Object, ByVal dblValue As Double) As Double
         Dim ICUtil As New UnitUtils
 
-        InchesToPageUnits = ICUtil.ConvertUnits(objPage, dblValue, UnitUtils.ICUnit.icuInches, UnitUtils.ICUnit.icuPageUnits)
+        InchesToPageUnits = ICUtil.ConvertUnits(objPage, dblValue, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_PAGEUNITS)
 
     End Function
 #End Region
@@ -298,25 +298,25 @@ Module Utils
         Dim objAddOnComp As Object
 
         ' Move Behavior parameters - move when selected
-        If objShape.Components(EyeShapeComponentTypes.eyeShapeComponentBehavior).Count = 0 Then
+        If objShape.Components(EyeShapeComponentTypes.triUIBehavior).Count = 0 Then
             ' The first behavior component is reused when one exists, so repeated calls do not
             ' stack components.
-            objBehavComp = objShape.Components(EyeShapeComponentTypes.eyeShapeComponentBehavior).Add
+            objBehavComp = objShape.Components(EyeShapeComponentTypes.triUIBehavior).Add
         Else
-            objBehavComp = objShape.Components(EyeShapeComponentTypes.eyeShapeComponentBehavior).Item(1)
+            objBehavComp = objShape.Components(EyeShapeComponentTypes.triUIBehavior).Item(1)
         End If
-        objBehavComp.Variable(EyeBehaviorComponentVariables.eyeBehaviorVariableEventType).Value = EyeEventActions.eyeEventActionSelectedMouseDragged
-        objBehavComp.Variable(EyeBehaviorComponentVariables.eyeBehaviorVariableBehaviorType).Value = EyeMoveBehaviorTypes.eyeMoveBehaviorFree
+        objBehavComp.Variable(EyeBehaviorComponentVariables.triDoubleClickEvent).Value = EyeEventActions.triExecuteAddOn
+        objBehavComp.Variable(EyeBehaviorComponentVariables.triMoveControl).Value = EyeMoveBehaviorTypes.triMoveInSpace
 
         ' Add-On Behavior parameters - add-on spring type
-        If objShape.Components(EyeShapeComponentTypes.eyeShapeComponentAddOn).Count = 0 Then
+        If objShape.Components(EyeShapeComponentTypes.triAddOn).Count = 0 Then
             ' The first add-on component is reused in the same way, so only its class ID is
             ' overwritten.
-            objAddOnComp = objShape.Components(EyeShapeComponentTypes.eyeShapeComponentAddOn).Add
+            objAddOnComp = objShape.Components(EyeShapeComponentTypes.triAddOn).Add
         Else
-            objAddOnComp = objShape.Components(EyeShapeComponentTypes.eyeShapeComponentAddOn).Item(1)
+            objAddOnComp = objShape.Components(EyeShapeComponentTypes.triAddOn).Item(1)
         End If
-        objAddOnComp.Variable(EyeAddOnComponentVariables.eyeAddOnVariableClassID).Value = strClassID
+        objAddOnComp.Variable(EyeAddOnComponentVariables.triClassID).Value = strClassID
     End Sub
 
     ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
@@ -330,17 +330,17 @@ Module Utils
         Dim objAddOnComp As Object
 
         ' Move Behavior
-        If objShape.Components(EyeShapeComponentTypes.eyeShapeComponentBehavior).Count > 0 Then
+        If objShape.Components(EyeShapeComponentTypes.triUIBehavior).Count > 0 Then
             ' Only the first component of each kind is removed. A shape that carries several keeps
             ' the rest.
-            objBehavComp = objShape.Components(EyeShapeComponentTypes.eyeShapeComponentBehavior).Item(1)
-            objShape.Components(EyeShapeComponentTypes.eyeShapeComponentBehavior).remove(objBehavComp)
+            objBehavComp = objShape.Components(EyeShapeComponentTypes.triUIBehavior).Item(1)
+            objShape.Components(EyeShapeComponentTypes.triUIBehavior).remove(objBehavComp)
         End If
 
         ' Add-On Behavior
-        If objShape.Components(EyeShapeComponentTypes.eyeShapeComponentAddOn).Count > 0 Then
-            objAddOnComp = objShape.Components(EyeShapeComponentTypes.eyeShapeComponentAddOn).Item(1)
-            objShape.Components(EyeShapeComponentTypes.eyeShapeComponentAddOn).remove(objAddOnComp)
+        If objShape.Components(EyeShapeComponentTypes.triAddOn).Count > 0 Then
+            objAddOnComp = objShape.Components(EyeShapeComponentTypes.triAddOn).Item(1)
+            objShape.Components(EyeShapeComponentTypes.triAddOn).remove(objAddOnComp)
         End If
     End Sub
 
@@ -454,7 +454,7 @@ Done:
                     XFormShapeToTreeShape = pChildShapes.Item(lIndex)
                     '  --- else, if not found, look at the ShapeUnit children
                 ElseIf XFormShapeToTreeShape Is Nothing Then
-                    If pChildShapes.Item(lIndex).InstanceShape.Type = EyeShapeTypes.eyeShapeTypeSubContainer Or pChildShapes.Item(lIndex).InstanceShape.Type = EyeShapeTypes.eyeShapeTypeAssembly Then
+                    If pChildShapes.Item(lIndex).InstanceShape.Type = EyeShapeTypes.triCompoundShape Or pChildShapes.Item(lIndex).InstanceShape.Type = EyeShapeTypes.triGroupShape Then
                         XFormShapeToTreeShape = XFormShapeToTreeShape(pChildShapes.Item(lIndex).ChildShapes, pShape)
                         '  --- quit if found
                         If Not XFormShapeToTreeShape Is Nothing Then
@@ -488,7 +488,7 @@ Done:
                     findTShapeInScene = pChildShapes.Item(lIndex)
                     ' --- else, if not found, look at the ShapeUnit children
                 ElseIf findTShapeInScene Is Nothing Then
-                    If pChildShapes.Item(lIndex).InstanceShape.Type = EyeShapeTypes.eyeShapeTypeSubContainer Then
+                    If pChildShapes.Item(lIndex).InstanceShape.Type = EyeShapeTypes.triCompoundShape Then
                         findTShapeInScene = findTShapeInScene(pChildShapes.Item(lIndex).ChildShapes, lID)
                     End If
                 Else
@@ -577,7 +577,7 @@ Done:
 
         'The function below uses the IAO UnitUtils.ConvertUnit method
         ' in the ICAOCommon.dll to convert the values between units 
-        GetValueInSystemUnits = ICUtil.ConvertUnits(objPage, Value, UnitUtils.ICUnit.icuMillimeters, UnitUtils.ICUnit.icuSystem)
+        GetValueInSystemUnits = ICUtil.ConvertUnits(objPage, Value, UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
 
         ICUtil = Nothing
     End Function
@@ -701,7 +701,7 @@ Done:
         objTreeShape = XFormShapeToTreeShape(objShape.application.activePage.shape.ChildShapes, objShape)
         If Not objTreeShape Is Nothing Then
             '  --- Select it
-            objShape.application.activePage.SelectItem(objTreeShape, EyeSelectActionType.eyeSelectToggle)
+            objShape.application.activePage.SelectItem(objTreeShape, EyeSelectActionType.triSelectOnly)
             '  --- Update the display
             objShape.application.activePage.Update()
         End If
@@ -740,9 +740,9 @@ Done:
                 pQQ = pShapes.Item(i)
                 ' --- Got one
                 If Not pQQ Is Nothing Then
-                    If pQQ.Components(EyeShapeComponentTypes.eyeShapeComponentVariableList).Count > 0 Then
-                        pQQVS = pQQ.Components(EyeShapeComponentTypes.eyeShapeComponentVariableList).Item(1)
-                        If pQQVS.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableComponent, 100).Value = strVarName Then
+                    If pQQ.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
+                        pQQVS = pQQ.Components(EyeShapeComponentTypes.triVariable).Item(1)
+                        If pQQVS.Variable(EyeVariableComponentVariables.triName, 100).Value = strVarName Then
                             GetIShapeByVarName = pQQ
                             pShapeUtil = Nothing
                             Exit Function
@@ -814,11 +814,11 @@ Done:
 
         ' Only assemblies qualify. A part that carries the same variable is reported as not a
         ' spring.
-        If objShape.Type = EyeShapeTypes.eyeShapeTypeAssembly Then
+        If objShape.Type = EyeShapeTypes.triGroupShape Then
 
-            If objShape.Components(EyeShapeComponentTypes.eyeShapeComponentVariableList).Count > 0 Then
-                obj = objShape.Components(EyeShapeComponentTypes.eyeShapeComponentVariableList).Item(1)
-                strVarValue = obj.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableComponent, 1).Value
+            If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
+                obj = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
+                strVarValue = obj.Variable(EyeVariableComponentVariables.triName, 1).Value
 
                 ' Any value starting with ProSprings counts. A shape can therefore pass here and
                 ' still get -1 from GetFamilyOfComponent.
@@ -842,9 +842,9 @@ Done:
 
         GetFamilyOfComponent = -1
 
-        If objShape.Components(EyeShapeComponentTypes.eyeShapeComponentVariableList).Count > 0 Then
-            obj = objShape.Components(EyeShapeComponentTypes.eyeShapeComponentVariableList).Item(1)
-            strVarValue = obj.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableComponent, 1).Value
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
+            obj = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
+            strVarValue = obj.Variable(EyeVariableComponentVariables.triName, 1).Value
 
             ' The match is exact on the whole string: 0 is compression, 1 extension, 2 torsion.
             ' Any other value, or no variable-list component, leaves -1. Unlike isAnIronPROSpring,
@@ -891,7 +891,7 @@ Done:
         Dim objSurfFinish As Object
 
         ' Check if component already exists
-        objSurfCompColln = objShape.Components(EyeShapeComponentTypes.eyeShapeComponentColor)
+        objSurfCompColln = objShape.Components(EyeShapeComponentTypes.triShapeFinish)
         ' The first color component is reused when present, so repeated calls recolour the shape
         ' instead of adding components.
         If objSurfCompColln.Count = 0 Then

@@ -402,7 +402,7 @@ Partial Public Class dlgSprings
                     m_cCompression.IsImperial = True
                 End If
                 m_cCompression.dW = dW
-                m_cCompression.dD = dD
+                m_cCompression.d = dD
                 m_cCompression.s = S
                 m_cCompression.L0 = L0
                 m_cCompression.Ln = Ln

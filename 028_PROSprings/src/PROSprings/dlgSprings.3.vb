@@ -160,7 +160,7 @@ Partial Public Class dlgSprings
                 End If
 
                 '========================= Dimensions ====================
-                If Not m_cCompression.d = Val(ComboL0Compression.Text.Replace(",", ".")) Then
+                If Not m_cCompression.d = Val(ComboDCompression.Text.Replace(",", ".")) Then
                     GetUpdateMode = 1
                     Exit Function
                 End If

@@ -35,7 +35,7 @@ Partial Public Class dlgSprings
 
         m_cCompression.Density = DataUtils.GetMaterialDensity(sFileMaterial, ComboMaterialCompression.SelectedItem)
 
-        m_cCompression.d = Val(ComboL0Compression.Text.Replace(",", "."))
+        m_cCompression.d = Val(ComboDCompression.Text.Replace(",", "."))
         ' Val reads only the leading number and uses a period as the decimal separator, which is
         ' why commas are replaced first. Text with no leading number gives 0 instead of an error.
         m_cCompression.dW = Val(ComboDWCompression.Text.Replace(",", "."))

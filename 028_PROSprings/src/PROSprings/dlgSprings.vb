@@ -3,7 +3,7 @@ Imports System.Diagnostics
 Imports System.Windows.Forms
 
 Imports IRO = IronCAD.Interop
-Imports INTEROP = interop.ICApiIronCAD
+Imports interop.ICApiIronCAD
 
 Namespace PROSprings
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
@@ -46,7 +46,7 @@ Partial Public Class dlgSprings
     ''' A COM interop reference. It is valid only while the document that owns the element remains
     ''' open in the host application.
     ''' </summary>
-    Private m_cIZElement As INTEROP.IZElement
+    Private m_cIZElement As IZElement
 
 #End Region 'Private members
 
