@@ -334,6 +334,10 @@ namespace DordaTra
 	public enum EyeMirrorType {
 		eyeMirrorNone = 0,
 	}
+	public enum EyeCustomShapeTaperOrientation {
+		eCUSTOMSHAPETAPER_LEFT = 1,
+		eCUSTOMSHAPETAPER_RIGHT = 3,
+	}
 	public enum EyeMoveBehaviorTypes {
 		triNoMove = 1,
 		triMoveOnSurface = 2,

@@ -85,9 +85,9 @@ Module CalcDistance
 
         ' Overwrites the page-unit values passed to CreateMathPoint, because the ray test takes
         ' its point in inches.
-        point.X = ConvertFromPageUnitToUnit(objPart.page, dxglobal, UnitUtils.ICUnit.icInch)
-        point.Y = ConvertFromPageUnitToUnit(objPart.page, dyglobal, UnitUtils.ICUnit.icInch)
-        point.Z = ConvertFromPageUnitToUnit(objPart.page, dzglobal, UnitUtils.ICUnit.icInch)
+        point.X = ConvertFromPageUnitToUnit(objPart.page, dxglobal, UnitUtils.ICUnit.UNIT_INCHES)
+        point.Y = ConvertFromPageUnitToUnit(objPart.page, dyglobal, UnitUtils.ICUnit.UNIT_INCHES)
+        point.Z = ConvertFromPageUnitToUnit(objPart.page, dzglobal, UnitUtils.ICUnit.UNIT_INCHES)
 
 
         'Global NORMAL
@@ -114,10 +114,10 @@ Module CalcDistance
 
         ' Length and width come from the variables of the first shape in the part's sizebox
         ' component.
-        dvalz = objPart.components(DordaTra.EyeShapeComponentTypes.eyePdSizeboxSuperShape).Item(1).Shapes.item(1)
-        tdvalz = dvalz.Components(EyeShapeComponentTypes.eyeVariables).Item(1)
-        mo1 = tdvalz.Variable(DordaTra.EyeSizeboxComponentVariables.eyePdSizeboxVariableLength).Value
-        mo2 = tdvalz.Variable(DordaTra.EyeSizeboxComponentVariables.eyePdSizeboxVariableWidth).Value
+        dvalz = objPart.components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1).Shapes.item(1)
+        tdvalz = dvalz.Components(EyeShapeComponentTypes.triSizeBox).Item(1)
+        mo1 = tdvalz.Variable(DordaTra.EyeSizeboxComponentVariables.triLength).Value
+        mo2 = tdvalz.Variable(DordaTra.EyeSizeboxComponentVariables.triWidth).Value
 
 
         Dim l As Double 'lenght
@@ -139,11 +139,11 @@ Module CalcDistance
         oRayTestContext.RayPoint = point
         ' The ray radius is half the larger of length and width, in inches. For example, length
         ' 200 and width 120 give a radius equal to 100 page units.
-        oRayTestContext.RayRadius = ConvertFromPageUnitToUnit(objPart.page, l, UnitUtils.ICUnit.icInch)
+        oRayTestContext.RayRadius = ConvertFromPageUnitToUnit(objPart.page, l, UnitUtils.ICUnit.UNIT_INCHES)
 
 
 
-        oRayTestContext.RayTestRequestTypes = interop.ICApiIronCAD.ZRayTestRequestTypes.ZRayTestRequest_Entity + interop.ICApiIronCAD.ZRayTestRequestTypes.ZRayTestRequest_ExtendedInfo
+        oRayTestContext.RayTestRequestTypes = interop.ICApiIronCAD.ZRayTestRequestTypes.ZRayTestRequest_IterateOverHits
 
         Dim results As interop.ICApiIronCAD.IZArray = doc.RayTest(oRayTestContext)
 
@@ -198,7 +198,7 @@ Module CalcDistance
 
                             ' Keeps only hits lying under 45 from the part normal that the
                             ' colinear check does not report as parallel.
-                            If dAngle < 45 And pointVector.GetColinearStatus(pointDirect) <> ICVector4d.ICColinearStatus.icColinearStatusParallel Then
+                            If dAngle < 45 And pointVector.GetColinearStatus(pointDirect) <> ICVector4d.ICColinearStatus.icColinearSameDirection Then
 
                                 Dim oConvertUnits As New ICAOCommon.UnitUtils
 
@@ -206,11 +206,11 @@ Module CalcDistance
                                 ' The ray point was stored in inches and is brought to millimetres
                                 ' here, because getGlobalHitPoint returns millimetres and both
                                 ' ends of the distance must share one unit.
-                                x = oConvertUnits.ConvertUnits(objPart.application.activePage, point.X, UnitUtils.ICUnit.icInch, UnitUtils.ICUnit.icMilliMeter)
+                                x = oConvertUnits.ConvertUnits(objPart.application.activePage, point.X, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_MILLIMETERS)
                                 Dim y As Double
-                                y = oConvertUnits.ConvertUnits(objPart.application.activePage, point.Y, UnitUtils.ICUnit.icInch, UnitUtils.ICUnit.icMilliMeter)
+                                y = oConvertUnits.ConvertUnits(objPart.application.activePage, point.Y, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_MILLIMETERS)
                                 Dim z As Double
-                                z = oConvertUnits.ConvertUnits(objPart.application.activePage, point.Z, UnitUtils.ICUnit.icInch, UnitUtils.ICUnit.icMilliMeter)
+                                z = oConvertUnits.ConvertUnits(objPart.application.activePage, point.Z, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_MILLIMETERS)
 
                                 dDistance = Math.Sqrt((x - dGLX) ^ 2 + (y - dGLy) ^ 2 + (z - dGLZ) ^ 2)
 
@@ -309,9 +309,9 @@ Module CalcDistance
 
         point = oMathUtil.CreateMathPoint(vect)
 
-        point.X = ConvertFromPageUnitToUnit(objPage, cPosition.X, UnitUtils.ICUnit.icInch)
-        point.Y = ConvertFromPageUnitToUnit(objPage, cPosition.Y, UnitUtils.ICUnit.icInch)
-        point.Z = ConvertFromPageUnitToUnit(objPage, cPosition.Z, UnitUtils.ICUnit.icInch)
+        point.X = ConvertFromPageUnitToUnit(objPage, cPosition.X, UnitUtils.ICUnit.UNIT_INCHES)
+        point.Y = ConvertFromPageUnitToUnit(objPage, cPosition.Y, UnitUtils.ICUnit.UNIT_INCHES)
+        point.Z = ConvertFromPageUnitToUnit(objPage, cPosition.Z, UnitUtils.ICUnit.UNIT_INCHES)
 
 
         'Global NORMAL
@@ -330,7 +330,7 @@ Module CalcDistance
         oRayTestContext.RayPoint = point
         ' A near-zero radius keeps the ray thin, so only faces lying on the line are hit.
         oRayTestContext.RayRadius = 0.0000001
-        oRayTestContext.RayTestRequestTypes = interop.ICApiIronCAD.ZRayTestRequestTypes.ZRayTestRequest_Entity + interop.ICApiIronCAD.ZRayTestRequestTypes.ZRayTestRequest_ExtendedInfo
+        oRayTestContext.RayTestRequestTypes = interop.ICApiIronCAD.ZRayTestRequestTypes.ZRayTestRequest_IterateOverHits
 
         Dim results As interop.ICApiIronCAD.IZArray = doc.RayTest(oRayTestContext)
 
@@ -371,18 +371,18 @@ Module CalcDistance
                     ' Counts only hits on the requested part whose surface normal points the same
                     ' way as cLocalDir.
                     If oResult.HitElement.Id = iIDPart Then
-                        If cnDirect.GetColinearStatus(cLocalDir) = ICVector4d.ICColinearStatus.icColinearStatusSame Then
+                        If cnDirect.GetColinearStatus(cLocalDir) = ICVector4d.ICColinearStatus.icColinearSameDirection Then
                             getGlobalHitPoint(objPage.application.activePage, oResult, dGLX, dGLy, dGLZ)
 
 
                             Dim oConvertUnits As New ICAOCommon.UnitUtils
 
                             Dim x As Double
-                            x = oConvertUnits.ConvertUnits(objPage, point.X, UnitUtils.ICUnit.icInch, UnitUtils.ICUnit.icMilliMeter)
+                            x = oConvertUnits.ConvertUnits(objPage, point.X, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_MILLIMETERS)
                             Dim y As Double
-                            y = oConvertUnits.ConvertUnits(objPage, point.Y, UnitUtils.ICUnit.icInch, UnitUtils.ICUnit.icMilliMeter)
+                            y = oConvertUnits.ConvertUnits(objPage, point.Y, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_MILLIMETERS)
                             Dim z As Double
-                            z = oConvertUnits.ConvertUnits(objPage, point.Z, UnitUtils.ICUnit.icInch, UnitUtils.ICUnit.icMilliMeter)
+                            z = oConvertUnits.ConvertUnits(objPage, point.Z, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_MILLIMETERS)
 
                             dDistance = Math.Sqrt((x - dGLX) ^ 2 + (y - dGLy) ^ 2 + (z - dGLZ) ^ 2)
 
@@ -503,9 +503,9 @@ Module CalcDistance
         Dim oConvertUnits As New ICAOCommon.UnitUtils
         ' Ray-test coordinates are in inches and are converted to millimetres before any transform
         ' is built.
-        dSpx = oConvertUnits.ConvertUnits(objPage, cZrayResult.HitPoint.X, UnitUtils.ICUnit.icInch, UnitUtils.ICUnit.icMilliMeter)
-        dSpy = oConvertUnits.ConvertUnits(objPage, cZrayResult.HitPoint.Y, UnitUtils.ICUnit.icInch, UnitUtils.ICUnit.icMilliMeter)
-        dSPz = oConvertUnits.ConvertUnits(objPage, cZrayResult.HitPoint.Z, UnitUtils.ICUnit.icInch, UnitUtils.ICUnit.icMilliMeter)
+        dSpx = oConvertUnits.ConvertUnits(objPage, cZrayResult.HitPoint.X, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_MILLIMETERS)
+        dSpy = oConvertUnits.ConvertUnits(objPage, cZrayResult.HitPoint.Y, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_MILLIMETERS)
+        dSPz = oConvertUnits.ConvertUnits(objPage, cZrayResult.HitPoint.Z, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_MILLIMETERS)
 
 
         Dim oMTranslation As New ICAOCommon.ICTransform
@@ -587,7 +587,7 @@ Module CalcDistance
                         End If
 
                         'Look in the sub-scene
-                        If (pChildShapes.Item(i).InstanceShape.Type = eySHAPETYPE_SCENE) Then
+                        If (pChildShapes.Item(i).InstanceShape.Type = EyeShapeTypes.triGroupShape) Then
                             pInscene = findTShapeInScene(pChildShapes.Item(i).ChildShapes, lId)
                             If Not pInscene Is Nothing Then
                                 Return pInscene

@@ -21,7 +21,7 @@ Partial Module GeomUtils
         ' The first existing shape is reused, so calling this again on the same parent redraws
         ' that shape.
         If rootPart.Shapes.Count = 0 Then
-            oFoot = rootPart.Shapes(EyeShapeTypes.eyeSizeboxShape).Add
+            oFoot = rootPart.Shapes(EyeShapeTypes.triExtrudeShape).Add
         Else
             oFoot = rootPart.Shapes.Item(1)
         End If
@@ -33,17 +33,17 @@ Partial Module GeomUtils
         Call Utils.SetShapeAnchorPosition(oFoot, 0, 0, 0)
         oFoot.name = "Steel"
 
-        oBaseSketch = oFoot.Components(EyeShapeComponentTypes.eyeSketchComponent).Item(1)
+        oBaseSketch = oFoot.Components(EyeShapeComponentTypes.triProfile).Item(1)
         oBProf = oBaseSketch.Profile
         Call Utils.SetShapePosition(oBProf, 0, 0, 0)
 
         ' The count is read once before the loop and Item(1) is removed each pass, so every
         ' existing curve goes even though indexes shift after each removal.
-        For x = 1 To oBProf.Components(EyeShapeComponentTypes.eyeCurveComponent).Count
-            oBProf.Components(EyeShapeComponentTypes.eyeCurveComponent).Remove(oBProf.Components(EyeShapeComponentTypes.eyeCurveComponent).Item(1))
+        For x = 1 To oBProf.Components(EyeShapeComponentTypes.triPath).Count
+            oBProf.Components(EyeShapeComponentTypes.triPath).Remove(oBProf.Components(EyeShapeComponentTypes.triPath).Item(1))
         Next
 
-        oBLines = oBProf.Components(EyeShapeComponentTypes.eyeCurveComponent).Add
+        oBLines = oBProf.Components(EyeShapeComponentTypes.triPath).Add
 
         ' The outline is drawn in one direction and ends at its start point, so it stays closed.
         ' Example: A=100, B=50, C=15, Spess=3 starts at (100, 10).
@@ -74,17 +74,17 @@ Partial Module GeomUtils
         oBLines.AddFilletAt(16, dblSpess / 2)
         oBLines.AddFilletAt(18, dblSpess / 2)
 
-        oVariable = oFoot.Components(EyeShapeComponentTypes.eyeVariableSettingsComponent).Item(1)
-        oVariable.Variable(EyeSizeboxComponentVariables.eyeSizeboxComponentCustomValueA).Value = 0
-        oVariable.Variable(EyeSizeboxComponentVariables.eyeSizeboxComponentDisplayType).Value = EyeSizeboxDisplayTypes.eyeSizeboxDisplayTypeSketch
+        oVariable = oFoot.Components(EyeShapeComponentTypes.triSizeBox).Item(1)
+        oVariable.Variable(EyeSizeboxComponentVariables.triHideHeightHandles).Value = 0
+        oVariable.Variable(EyeSizeboxComponentVariables.triDisplayType).Value = EyeSizeboxDisplayTypes.triHandles
 
-        If oFoot.Components(EyeShapeComponentTypes.eyeBehaviorComponent).Count = 0 Then
-            oBehavior = oFoot.Components(EyeShapeComponentTypes.eyeBehaviorComponent).Add
+        If oFoot.Components(EyeShapeComponentTypes.triUIBehavior).Count = 0 Then
+            oBehavior = oFoot.Components(EyeShapeComponentTypes.triUIBehavior).Add
         Else
-            oBehavior = oFoot.Components(EyeShapeComponentTypes.eyeBehaviorComponent).Item(1)
+            oBehavior = oFoot.Components(EyeShapeComponentTypes.triUIBehavior).Item(1)
         End If
 
-        oBehavior.Variable(EyeBehaviorComponentVariables.eyeBehaviorComponentMoveBehavior).Value = EyeMoveBehaviorTypes.eyeMoveBehaviorInterference
+        oBehavior.Variable(EyeBehaviorComponentVariables.triMoveControl).Value = EyeMoveBehaviorTypes.triNoMove
 
         oFoot.Update()
         oFoot.ResetSizeBox()

@@ -31,7 +31,7 @@ Partial Friend Module GeomUtils
         ' An existing shape is reused, so repeated calls rebuild the same part instead of adding
         ' another.
         If objTempSB.Shapes.Count = 0 Then
-            objSizeBox = objTempSB.Shapes(EyeShapeTypes.eyeShapeFlangePlate).Add
+            objSizeBox = objTempSB.Shapes(EyeShapeTypes.triExtrudeShape).Add
         Else
             objSizeBox = objTempSB.Shapes.Item(1)
         End If
@@ -46,19 +46,19 @@ Partial Friend Module GeomUtils
         objSizeBox.name = "Steel"
 
         ' Aggiusta profilo steel
-        objProfileComp = objSizeBox.Components(EyeShapeComponentTypes.eyeShapeProfile).Item(1)
+        objProfileComp = objSizeBox.Components(EyeShapeComponentTypes.triProfile).Item(1)
         objProf = objProfileComp.Profile
         Utils.SetShapePosition(objProf, 0, 0, 0)
 
         ' Cancella vecchio profilo piastra
-        For I = 1 To objProf.Components(EyeShapeComponentTypes.eyeShapeComponentLine).Count
+        For I = 1 To objProf.Components(EyeShapeComponentTypes.triPath).Count
             ' The loop bound is read once, so each pass removes Item(1) until every old line is
             ' gone; an empty profile runs no passes.
-            objProf.Components(EyeShapeComponentTypes.eyeShapeComponentLine).Remove(objProf.Components(EyeShapeComponentTypes.eyeShapeComponentLine).Item(1))
+            objProf.Components(EyeShapeComponentTypes.triPath).Remove(objProf.Components(EyeShapeComponentTypes.triPath).Item(1))
         Next I
 
         ' Crea profilo piastra
-        objLine = objProf.Components(EyeShapeComponentTypes.eyeShapeComponentLine).Add
+        objLine = objProf.Components(EyeShapeComponentTypes.triPath).Add
         ' Closed L outline: leg A up the Y axis, leg B along X, both of thickness dblSpess. With
         ' A=100, B=80, dblSpess=10 it runs (0,100),(0,0),(80,0),(80,10),(10,10),(10,100) and back.
         objLine.SetStartPoint(0, dblA)
@@ -73,17 +73,17 @@ Partial Friend Module GeomUtils
         objLine.AddFilletAt(6, dblSpess / 2)
 
         ' Resetta sizebox
-        objSbxVar = objSizeBox.Components(EyeShapeComponentTypes.eyeSizebox).Item(1)
-        objSbxVar.Variable(EyeSizeboxComponentVariables.eyeSbcSizeMode).Value = 0
-        objSbxVar.Variable(EyeSizeboxComponentVariables.eyeSbcDisplayMode).Value = EyeSizeboxDisplayTypes.eyeSizeboxDisplayModeFineTuneWithLines
+        objSbxVar = objSizeBox.Components(EyeShapeComponentTypes.triSizeBox).Item(1)
+        objSbxVar.Variable(EyeSizeboxComponentVariables.triHideHeightHandles).Value = 0
+        objSbxVar.Variable(EyeSizeboxComponentVariables.triDisplayType).Value = EyeSizeboxDisplayTypes.triHandles
 
         ' Crea componente behavior
-        If objSizeBox.Components(EyeShapeComponentTypes.eyeShapeComponentBehavior).Count = 0 Then
-            objBehaviorComp = objSizeBox.Components(EyeShapeComponentTypes.eyeShapeComponentBehavior).Add
+        If objSizeBox.Components(EyeShapeComponentTypes.triUIBehavior).Count = 0 Then
+            objBehaviorComp = objSizeBox.Components(EyeShapeComponentTypes.triUIBehavior).Add
         Else
-            objBehaviorComp = objSizeBox.Components(EyeShapeComponentTypes.eyeShapeComponentBehavior).Item(1)
+            objBehaviorComp = objSizeBox.Components(EyeShapeComponentTypes.triUIBehavior).Item(1)
         End If
-        objBehaviorComp.Variable(EyeBehaviorComponentVariables.eyeBcBehaviorType).Value = EyeMoveBehaviorTypes.eyeMoveBehavior
+        objBehaviorComp.Variable(EyeBehaviorComponentVariables.triMoveControl).Value = EyeMoveBehaviorTypes.triNoMove
         objSizeBox.Update()
         objSizeBox.ResetSizeBox()
         Return objSizeBox

@@ -6,12 +6,12 @@ Partial Module GeomUtils
     Public Function CreateZ(ByVal Parent As Object, ByVal dblA As Double, ByVal dblB As Double, ByVal dblC As Double, ByVal dblSpess As Double, ByVal dblLen As Double) As Object
         Dim oshape As Object, SbdZ As Object, Profile As Object, oline As Object, oassembly As Object
         Dim xpos As Double, ypos As Double, zpos As Double
-        oassembly = Parent.Components(EyeShapeComponentTypes.eyeObjectComponent).Item(1)
-        oassembly = Parent.Components(EyeShapeComponentTypes.eyeObjectComponent).Item(1)
+        oassembly = Parent.Components(EyeShapeComponentTypes.triHistory).Item(1)
+        oassembly = Parent.Components(EyeShapeComponentTypes.triHistory).Item(1)
         ' An existing shape is reused, so calling this again redraws the same part instead of
         ' adding another.
         If oassembly.Shapes.Count = 0 Then
-            SbdZ = oassembly.Shapes(EyeShapeTypes.eyeShapeSizebox).Add
+            SbdZ = oassembly.Shapes(EyeShapeTypes.triExtrudeShape).Add
         Else
             SbdZ = oassembly.Shapes.Item(1)
         End If
@@ -23,14 +23,14 @@ Partial Module GeomUtils
         SetShapePosition(SbdZ, 0, 0, zpos)
         SetShapeAnchorPosition(SbdZ, 0, 0, 0)
         SbdZ.name = "Steel"
-        Profile = SbdZ.Components(EyeShapeComponentTypes.eyeProfileComponent).Item(1).Profile
+        Profile = SbdZ.Components(EyeShapeComponentTypes.triProfile).Item(1).Profile
         SetShapePosition(Profile, 0, 0, 0)
         ' Count is read once before the loop and Item(1) is removed each pass, so every old path
         ' goes as the collection shrinks.
-        For i = 1 To Profile.Components(EyeShapeComponentTypes.eyePathComponent).Count
-            Profile.Components(EyeShapeComponentTypes.eyePathComponent).Remove(Profile.Components(EyeShapeComponentTypes.eyePathComponent).Item(1))
+        For i = 1 To Profile.Components(EyeShapeComponentTypes.triPath).Count
+            Profile.Components(EyeShapeComponentTypes.triPath).Remove(Profile.Components(EyeShapeComponentTypes.triPath).Item(1))
         Next
-        oline = Profile.Components(EyeShapeComponentTypes.eyePathComponent).Add()
+        oline = Profile.Components(EyeShapeComponentTypes.triPath).Add()
         oline.SetStartPoint(-dblA + dblSpess, dblB / 2)
         oline.AddLineTo(dblSpess, dblB / 2)
         oline.AddLineTo(dblSpess, -dblB / 2 + dblSpess)
@@ -47,15 +47,15 @@ Partial Module GeomUtils
         oline.AddFilletAt(8, dblSpess / 2)
         oline.AddFilletAt(10, dblSpess / 2)
 
-        Dim SbdZSize = SbdZ.Components(EyeShapeComponentTypes.eyeSizeBoxComponent).Item(1)
-        SbdZSize.Variable(EyeSizeboxComponentVariables.eyeSizeboxRadiusExtend).Value = 0
-        SbdZSize.Variable(EyeSizeboxComponentVariables.eyeSizeboxDisplayType).Value = EyeSizeboxDisplayTypes.eyeSizeboxDisplayEdge
-        If SbdZ.Components(EyeShapeComponentTypes.eyeBehaviorComponent).Count = 0 Then
-            oshape = SbdZ.Components(EyeShapeComponentTypes.eyeBehaviorComponent).Add
+        Dim SbdZSize = SbdZ.Components(EyeShapeComponentTypes.triSizeBox).Item(1)
+        SbdZSize.Variable(EyeSizeboxComponentVariables.triHideHeightHandles).Value = 0
+        SbdZSize.Variable(EyeSizeboxComponentVariables.triDisplayType).Value = EyeSizeboxDisplayTypes.triHandles
+        If SbdZ.Components(EyeShapeComponentTypes.triUIBehavior).Count = 0 Then
+            oshape = SbdZ.Components(EyeShapeComponentTypes.triUIBehavior).Add
         Else
-            oshape = SbdZ.Components(EyeShapeComponentTypes.eyeBehaviorComponent).Item(1)
+            oshape = SbdZ.Components(EyeShapeComponentTypes.triUIBehavior).Item(1)
         End If
-        oshape.Variable(EyeBehaviorComponentVariables.eyeBehaviorBehaviorType).Value = EyeMoveBehaviorTypes.eyeMoveBehavior
+        oshape.Variable(EyeBehaviorComponentVariables.triMoveControl).Value = EyeMoveBehaviorTypes.triNoMove
 
         SbdZ.Update()
         SbdZ.ResetSizeBox()

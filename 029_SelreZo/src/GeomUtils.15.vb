@@ -12,11 +12,11 @@ Partial Module GeomUtils
         ' the lips end at y=±5 and the opening is 2*S high.
         Dim dblRaggio As Double = (dblB - (dblSpess * 2)) / 2
 
-        mSketch = Parent.Components(DesignCAD.EyeShapeComponentTypes.eyeSketchComponent).Item(1)
-        mSketch = Parent.Components(DesignCAD.EyeShapeComponentTypes.eyeSketchComponent).Item(1)
+        mSketch = Parent.Components(DesignCAD.EyeShapeComponentTypes.triHistory).Item(1)
+        mSketch = Parent.Components(DesignCAD.EyeShapeComponentTypes.triHistory).Item(1)
         ' Reuse the sketch's first shape when one exists instead of adding another.
         If mSketch.Shapes.Count = 0 Then
-            mBox = mSketch.Shapes(DesignCAD.EyeShapeTypes.eyeSizeboxShape).Add
+            mBox = mSketch.Shapes(DesignCAD.EyeShapeTypes.triExtrudeShape).Add
         Else
             mBox = mSketch.Shapes.Item(1)
         End If
@@ -28,23 +28,23 @@ Partial Module GeomUtils
         SetShapeAnchorPosition(mBox, 0, 0, 0)
 
         mBox.name = "Steel"
-        mFace = mBox.Components(DesignCAD.EyeShapeComponentTypes.eyeFaceComponent).Item(1)
+        mFace = mBox.Components(DesignCAD.EyeShapeComponentTypes.triProfile).Item(1)
 
         Dim mEdgeEnumerator As Integer
         mComponent = mFace.Profile
 
         SetShapePosition(mComponent, 0, 0, 0)
-        For mEdgeEnumerator = 1 To mComponent.Components(DesignCAD.EyeShapeComponentTypes.eyeEdgeComponent).Count
+        For mEdgeEnumerator = 1 To mComponent.Components(DesignCAD.EyeShapeComponentTypes.triPath).Count
             ' Always remove Item(1): the For bound is read once, so this clears every existing
             ' edge, while removing by loop index would skip edges as the list shrinks.
-            mComponent.Components(DesignCAD.EyeShapeComponentTypes.eyeEdgeComponent).Remove(mComponent.Components(DesignCAD.EyeShapeComponentTypes.eyeEdgeComponent).Item(1))
+            mComponent.Components(DesignCAD.EyeShapeComponentTypes.triPath).Remove(mComponent.Components(DesignCAD.EyeShapeComponentTypes.triPath).Item(1))
 
         Next
 
 
         'Create the sketch Up
         Dim mProfile
-        mProfile = mComponent.Components(DesignCAD.EyeShapeComponentTypes.eyeEdgeComponent).Add
+        mProfile = mComponent.Components(DesignCAD.EyeShapeComponentTypes.triPath).Add
         ' The outline starts and ends on this point, closing one loop round the outer then the
         ' inner wall.
         mProfile.SetStartPoint(dblA, dblB / 2 - dblRaggio)
@@ -73,17 +73,17 @@ Partial Module GeomUtils
 
         Dim mSizebox, mBehavior
 
-        mSizebox = mBox.Components(DesignCAD.EyeShapeComponentTypes.eyeSizeboxComponent).Item(1)
-        mSizebox.Variable(DesignCAD.EyeSizeboxComponentVariables.eyeSizeboxLengthVariable).Value = 0
-        mSizebox.Variable(DesignCAD.EyeSizeboxComponentVariables.eyeSizeboxDisplayType).Value = CType(2, DesignCAD.EyeSizeboxDisplayTypes)
+        mSizebox = mBox.Components(DesignCAD.EyeShapeComponentTypes.triSizeBox).Item(1)
+        mSizebox.Variable(DesignCAD.EyeSizeboxComponentVariables.triHideHeightHandles).Value = 0
+        mSizebox.Variable(DesignCAD.EyeSizeboxComponentVariables.triDisplayType).Value = CType(2, DesignCAD.EyeSizeboxDisplayTypes)
 
-        If mBox.Components(DesignCAD.EyeShapeComponentTypes.eyeBehaviorComponent).Count = 0 Then
-            mBehavior = mBox.Components(DesignCAD.EyeShapeComponentTypes.eyeBehaviorComponent).Add
+        If mBox.Components(DesignCAD.EyeShapeComponentTypes.triUIBehavior).Count = 0 Then
+            mBehavior = mBox.Components(DesignCAD.EyeShapeComponentTypes.triUIBehavior).Add
         Else
-            mBehavior = mBox.Components(DesignCAD.EyeShapeComponentTypes.eyeBehaviorComponent).Item(1)
+            mBehavior = mBox.Components(DesignCAD.EyeShapeComponentTypes.triUIBehavior).Item(1)
         End If
 
-        mBehavior.Variable(DesignCAD.EyeBehaviorComponentVariables.eyeMoveBehaviorType).Value = CType(1, DesignCAD.EyeMoveBehaviorTypes)
+        mBehavior.Variable(DesignCAD.EyeBehaviorComponentVariables.triMoveControl).Value = CType(1, DesignCAD.EyeMoveBehaviorTypes)
 
         mBox.Update()
         mBox.ResetSizeBox()

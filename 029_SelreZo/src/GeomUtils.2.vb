@@ -25,13 +25,13 @@ Partial Module GeomUtils
         Dim i As Integer, l As Double, m As Double
 
 
-        shSteelS = Parent.Components(EyeShapeComponentTypes.eyeShapeComponentAssembly).Item(1)
-        shSteelS = Parent.Components(EyeShapeComponentTypes.eyeShapeComponentAssembly).Item(1)
+        shSteelS = Parent.Components(EyeShapeComponentTypes.triHistory).Item(1)
+        shSteelS = Parent.Components(EyeShapeComponentTypes.triHistory).Item(1)
 
         ' Reuses an existing sizebox, so a repeated call reshapes the same part instead of adding
         ' another.
         If shSteelS.Shapes.Count = 0 Then
-            shTunnel = shSteelS.Shapes(EyeShapeTypes.eyeShapeSizebox).Add
+            shTunnel = shSteelS.Shapes(EyeShapeTypes.triExtrudeShape).Add
         Else
             shTunnel = shSteelS.Shapes.Item(1)
         End If
@@ -43,15 +43,15 @@ Partial Module GeomUtils
         SetShapeAnchorPosition(shTunnel, dblH, dblB, 0)
         shTunnel.name = "Steel"
 
-        shTubeobj = shTunnel.Components(EyeShapeComponentTypes.eyeShapeComponentProfile).Item(1)
+        shTubeobj = shTunnel.Components(EyeShapeComponentTypes.triProfile).Item(1)
         shBox = shTubeobj.Profile
         SetShapePosition(shBox, dblH, dblB, 0)
 
         ' The count is read once and Item(1) is removed each pass, so every old profile element is
         ' cleared.
-        For i = 1 To shBox.Components(EyeShapeComponentTypes.eyeShapeComponentProfileElement).Count
-            shBox.Components(EyeShapeComponentTypes.eyeShapeComponentProfileElement).Remove _
-                (shBox.Components(EyeShapeComponentTypes.eyeShapeComponentProfileElement).Item(1))
+        For i = 1 To shBox.Components(EyeShapeComponentTypes.triPath).Count
+            shBox.Components(EyeShapeComponentTypes.triPath).Remove _
+                (shBox.Components(EyeShapeComponentTypes.triPath).Item(1))
         Next i
 
         'rysowanie profilu
@@ -61,7 +61,7 @@ Partial Module GeomUtils
         ' quarter-width out from dblE; l is the thickness where it meets the web. Example: B=100,
         ' A=6, E=10 gives m=10-3.5=6.5 and l=6.5+47*0.14=13.08.
         l = m + ((dblB / 2 - dblA / 2) * 0.14)
-        shBox = shBox.Components(EyeShapeComponentTypes.eyeShapeComponentProfileElement).Add()
+        shBox = shBox.Components(EyeShapeComponentTypes.triPath).Add()
         ' The outline is centred on the origin and starts at the top-left corner.
         shBox.SetStartPoint(-dblB / 2, dblH / 2)
         shBox.AddLineTo(dblB / 2, dblH / 2)
@@ -89,17 +89,17 @@ Partial Module GeomUtils
         shBox.AddFilletAt(19, dblR1)
 
 
-        With shTunnel.Components(EyeShapeComponentTypes.eyeShapeComponentCourier).Item(1)
-            .Variable(EyeSizeboxComponentVariables.eyeSizeboxComponentCourierRepeat).Value = 0
-            .Variable(EyeSizeboxComponentVariables.eyeSizeboxComponentCourierDisplay).Value = EyeSizeboxDisplayTypes.eyeSizeboxDisplayFixed
+        With shTunnel.Components(EyeShapeComponentTypes.triSizeBox).Item(1)
+            .Variable(EyeSizeboxComponentVariables.triHideHeightHandles).Value = 0
+            .Variable(EyeSizeboxComponentVariables.triDisplayType).Value = EyeSizeboxDisplayTypes.triHandles
         End With
-        If shTunnel.Components(EyeShapeComponentTypes.eyeShapeComponentBehavior).Count = 0 Then
-            shSteelT = shTunnel.Components(EyeShapeComponentTypes.eyeShapeComponentBehavior).Add
+        If shTunnel.Components(EyeShapeComponentTypes.triUIBehavior).Count = 0 Then
+            shSteelT = shTunnel.Components(EyeShapeComponentTypes.triUIBehavior).Add
         Else
-            shSteelT = shTunnel.Components(EyeShapeComponentTypes.eyeShapeComponentBehavior).Item(1)
+            shSteelT = shTunnel.Components(EyeShapeComponentTypes.triUIBehavior).Item(1)
         End If
 
-        shSteelT.Variable(EyeBehaviorComponentVariables.eyeBehaviorComponentMove).Value = EyeMoveBehaviorTypes.eyeMoveSizebox
+        shSteelT.Variable(EyeBehaviorComponentVariables.triMoveControl).Value = EyeMoveBehaviorTypes.triNoMove
 
         shTunnel.Update
         shTunnel.ResetSizeBox

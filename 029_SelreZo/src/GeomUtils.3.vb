@@ -22,12 +22,12 @@ Partial Module GeomUtils
 
         ' 'Albero Part1
 
-        oPart = Parent.Components(DordaTra.EyeShapeComponentTypes.EyeShapeContainer).Item(1)
-        oPart = Parent.Components(DordaTra.EyeShapeComponentTypes.EyeShapeContainer).Item(1)
+        oPart = Parent.Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1)
+        oPart = Parent.Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1)
         ' The part's first shape is reused if it has one, so a second call does not add another
         ' shape.
         If oPart.Shapes.Count = 0 Then
-            oShape = oPart.Shapes.Add(DordaTra.EyeShapeTypes.EyeShapeSizebox)
+            oShape = oPart.Shapes.Add(DordaTra.EyeShapeTypes.triExtrudeShape)
         Else
             oShape = oPart.Shapes.Item(1)
         End If
@@ -46,21 +46,21 @@ Partial Module GeomUtils
         Dim oProfile As Object
         Dim oSizeboxComponent As Object
 
-        oSizeboxComponent = oShape.Components(DordaTra.EyeShapeComponentTypes.EyeShapeSizeboxComponent).Item(1)
+        oSizeboxComponent = oShape.Components(DordaTra.EyeShapeComponentTypes.triSizeBox).Item(1)
         oProfile = oSizeboxComponent.Profile
 
         Call SetShapePosition(oProfile, dblH, dblB, 0.0)
         ' The count is read once when the loop starts, and Item(1) is removed each pass, so every
         ' existing profile component is cleared before the new outline is added.
-        For lngLines = 1 To oProfile.Components(DordaTra.EyeShapeComponentTypes.EyeShapeProfileComponent).Count
-            oProfile.Components(DordaTra.EyeShapeComponentTypes.EyeShapeProfileComponent).Remove(oProfile.Components(DordaTra.EyeShapeComponentTypes.EyeShapeProfileComponent).Item(1))
+        For lngLines = 1 To oProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Count
+            oProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Remove(oProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Item(1))
         Next
 
         ' The flange inner face drops 0.08 in y per unit of x, from the gap at x=dblB to the bevel
         ' depth at x=dblA. With E=11, B=80, A=7: gap 7.8, bevel 13.64.
         dblGap = (dblE - dblB / 2 * 0.08)
         dblBevelDepth = dblGap + (dblB - dblA) * 0.08
-        oLine = oProfile.Components(DordaTra.EyeShapeComponentTypes.EyeShapeProfileComponent).Add()
+        oLine = oProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Add()
         ' This is a closed outline, symmetric about y=0: the back is at x=0, the flanges reach
         ' x=dblB, and it ends at the start point.
         oLine.SetStartPoint(0, dblH / 2)
@@ -78,15 +78,15 @@ Partial Module GeomUtils
         oLine.AddFilletAt(9, dblR1)
 
         oComp = oShape.Components(CType(1, DordaTra.EyeShapeComponentTypes)).Item(1)
-        oComp.Variable(DordaTra.EyeSizeboxComponentVariables.EyeSizeboxVariableLength).Value = 0
-        oComp.Variable(DordaTra.EyeSizeboxComponentVariables.EyeSizeboxVariableDisplayType).Value = DordaTra.EyeSizeboxDisplayTypes.EyeSizeboxCDTBottom
+        oComp.Variable(DordaTra.EyeSizeboxComponentVariables.triHideHeightHandles).Value = 0
+        oComp.Variable(DordaTra.EyeSizeboxComponentVariables.triDisplayType).Value = DordaTra.EyeSizeboxDisplayTypes.triHandles
         ' An existing output component is reused, not duplicated.
-        If oShape.Components(DordaTra.EyeShapeComponentTypes.EyeShapeOutputComponent).Count = 0 Then
-            oRibbitShape = oShape.Components(DordaTra.EyeShapeComponentTypes.EyeShapeOutputComponent).Add()
+        If oShape.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Count = 0 Then
+            oRibbitShape = oShape.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Add()
         Else
-            oRibbitShape = oShape.Components(DordaTra.EyeShapeComponentTypes.EyeShapeOutputComponent).Item(1)
+            oRibbitShape = oShape.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Item(1)
         End If
-        oRibbitShape.Variable(DordaTra.EyeBehaviorComponentVariables.EyeBehaviorMoveBehavior).Value = DordaTra.EyeMoveBehaviorTypes.EyeMoveBehavior
+        oRibbitShape.Variable(DordaTra.EyeBehaviorComponentVariables.triMoveControl).Value = DordaTra.EyeMoveBehaviorTypes.triNoMove
         oShape.Update()
         oShape.ResetSizeBox()
         CreateUPN = oShape

@@ -28,13 +28,13 @@ Partial Module GeomUtils
         Dim dblY As Double
         Dim dblZ As Double
 
-        oSizebox = Parent.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentTypeCuboid).Item(1)
-        oSizebox = Parent.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentTypeCuboid).Item(1)
+        oSizebox = Parent.Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1)
+        oSizebox = Parent.Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1)
 
         ' Reuses an existing shape, so calling this again rebuilds the same part instead of adding
         ' another.
         If oSizebox.Shapes.Count = 0 Then
-            oShape = oSizebox.Shapes(DordaTra.EyeShapeTypes.eyeShapeTypePart).Add
+            oShape = oSizebox.Shapes(DordaTra.EyeShapeTypes.triExtrudeShape).Add
         Else
             oShape = oSizebox.Shapes.Item(1)
         End If
@@ -52,7 +52,7 @@ Partial Module GeomUtils
         oShape.name = "Steel"
 
         'get parametric part from cuboid
-        oPart = oShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentTypePart).Item(1)
+        oPart = oShape.Components(DordaTra.EyeShapeComponentTypes.triProfile).Item(1)
 
         'Set the profile
         oProfile = oPart.Profile
@@ -61,13 +61,13 @@ Partial Module GeomUtils
         SetShapePosition(oProfile, dblA, dblB, 0)
 
         'Remove existing segments
-        For i = 1 To oProfile.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentTypeCurve).Count
+        For i = 1 To oProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Count
             ' Always removes Item(1), since each removal shifts the rest down; the loop count is
             ' fixed at its start.
-            oProfile.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentTypeCurve).Remove(oProfile.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentTypeCurve).Item(1))
+            oProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Remove(oProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Item(1))
         Next i
 
-        oCurve = oProfile.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentTypeCurve).Add
+        oCurve = oProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Add
         oCurve.SetStartPoint(0, dblA)       '0, A
         oCurve.AddLineTo(dblE, dblA)        'E, A
         oCurve.AddLineTo(dblE, dblE)        'E, dblE
@@ -85,23 +85,23 @@ Partial Module GeomUtils
         End If
 
         'Set Sizebox characteristics
-        oVariable = oShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentTypeSizeBox).Item(1) 'Get SizeBox
+        oVariable = oShape.Components(DordaTra.EyeShapeComponentTypes.triSizeBox).Item(1) 'Get SizeBox
 
-        oVariable.Variable(DordaTra.EyeSizeboxComponentVariables.eyeSizeboxVariableBoxAnchortType).Value = 0
+        oVariable.Variable(DordaTra.EyeSizeboxComponentVariables.triHideHeightHandles).Value = 0
 
-        oVariable.Variable(DordaTra.EyeSizeboxComponentVariables.eyeSizeboxVariableBoxDisplayType).Value = _
-                                      DordaTra.EyeSizeboxDisplayTypes.eyeSizeboxDisplayTypeEndPieces
+        oVariable.Variable(DordaTra.EyeSizeboxComponentVariables.triDisplayType).Value = _
+                                      DordaTra.EyeSizeboxDisplayTypes.triHandles
 
         'Create a behavior component
-        If oShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentTypeBehavior).Count = 0 Then
-            oBehavior = oShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentTypeBehavior).Add
+        If oShape.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Count = 0 Then
+            oBehavior = oShape.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Add
         Else
-            oBehavior = oShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentTypeBehavior).Item(1)
+            oBehavior = oShape.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Item(1)
         End If
 
         'Move Behavior
-        oBehavior.Variable(DordaTra.EyeBehaviorComponentVariables.eyeBehaviorVariableMoveBehavior).Value = _
-                                      DordaTra.EyeMoveBehaviorTypes.eyeMoveBehaviorTypeAlwaysMove
+        oBehavior.Variable(DordaTra.EyeBehaviorComponentVariables.triMoveControl).Value = _
+                                      DordaTra.EyeMoveBehaviorTypes.triMoveInSpace
 
         oShape.Update()
         oShape.ResetSizeBox()

@@ -21,12 +21,12 @@ Partial Module GeomUtils
         Dim dblY As Double
         Dim dblZ As Double
 
-        shpTemp = Parent.Components(EyeShapeComponentTypes.eySHCPsizeboxcontext).Item(1)
-        shpTemp = Parent.Components(EyeShapeComponentTypes.eySHCPsizeboxcontext).Item(1)
+        shpTemp = Parent.Components(EyeShapeComponentTypes.triHistory).Item(1)
+        shpTemp = Parent.Components(EyeShapeComponentTypes.triHistory).Item(1)
 
         ' An existing sizebox shape is reused, so calling this again rebuilds the same part.
         If shpTemp.Shapes.Count = 0 Then
-            shpT = shpTemp.Shapes(EyeShapeTypes.eySHPsizebox).Add
+            shpT = shpTemp.Shapes(EyeShapeTypes.triExtrudeShape).Add
         Else
             shpT = shpTemp.Shapes.Item(1)
         End If
@@ -42,20 +42,20 @@ Partial Module GeomUtils
         Call Utils.SetShapeAnchorPosition(shpT, dblA, dblB, 0)
         shpT.name = "Steel"
 
-        sckT = shpT.Components(EyeShapeComponentTypes.eySHCPcurveprofile).Item(1)
+        sckT = shpT.Components(EyeShapeComponentTypes.triProfile).Item(1)
 
         cpfT = sckT.Profile
         Call Utils.SetShapePosition(cpfT, dblA, dblB, 0)
 
         ' The count is read once, before the loop, and Item(1) is removed each pass, so every
         ' existing trim is cleared even as the collection shrinks.
-        For i = 1 To cpfT.Components(EyeShapeComponentTypes.eySHCPcurveprofiletrim).Count
+        For i = 1 To cpfT.Components(EyeShapeComponentTypes.triPath).Count
             ' On retire les formes existantes
-            cpfT.Components(EyeShapeComponentTypes.eySHCPcurveprofiletrim).Remove(cpfT.Components(EyeShapeComponentTypes.eySHCPcurveprofiletrim).Item(1))
+            cpfT.Components(EyeShapeComponentTypes.triPath).Remove(cpfT.Components(EyeShapeComponentTypes.triPath).Item(1))
         Next
 
 
-        With cpfT.Components(EyeShapeComponentTypes.eySHCPcurveprofiletrim).Add
+        With cpfT.Components(EyeShapeComponentTypes.triPath).Add
             ' The outline closes back on this point. dblE is both the flange height and the web
             ' width. Example: A=100, B=80, E=10 gives a 100x10 flange with a 10-wide web up to
             ' y=80.
@@ -77,19 +77,19 @@ Partial Module GeomUtils
         End With
 
         ' Créé un comportement local pour que la géométrie se cale sur la pièce
-        With shpT.Components(EyeShapeComponentTypes.eySHCPsizebox).Item(1)
-            .Variable(EyeSizeboxComponentVariables.eySZBCsizeboxAlignment).Value = 0   ' Center
-            .Variable(EyeSizeboxComponentVariables.eySZBCsizeboxDisplay).Value = EyeSizeboxDisplayTypes.eySZBDDrawNeither
+        With shpT.Components(EyeShapeComponentTypes.triSizeBox).Item(1)
+            .Variable(EyeSizeboxComponentVariables.triHideHeightHandles).Value = 0   ' Center
+            .Variable(EyeSizeboxComponentVariables.triDisplayType).Value = EyeSizeboxDisplayTypes.triHandles
         End With
 
         ' An existing behavior is reused so that repeated calls do not stack components.
-        If shpT.Components(EyeShapeComponentTypes.eySHCPbehavior).Count = 0 Then
-            shpTemp = shpT.Components(EyeShapeComponentTypes.eySHCPbehavior).Add
+        If shpT.Components(EyeShapeComponentTypes.triUIBehavior).Count = 0 Then
+            shpTemp = shpT.Components(EyeShapeComponentTypes.triUIBehavior).Add
         Else
-            shpTemp = shpT.Components(EyeShapeComponentTypes.eySHCPbehavior).Item(1)
+            shpTemp = shpT.Components(EyeShapeComponentTypes.triUIBehavior).Item(1)
         End If
 
-        shpTemp.Variable(EyeBehaviorComponentVariables.eyBVCmoveType).Value = EyeMoveBehaviorTypes.eyMVTmoveInFreespace
+        shpTemp.Variable(EyeBehaviorComponentVariables.triMoveControl).Value = EyeMoveBehaviorTypes.triMoveInSpace
 
         shpT.Update()
         shpT.ResetSizeBox()

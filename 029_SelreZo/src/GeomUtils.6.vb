@@ -22,12 +22,12 @@ Partial Module GeomUtils
         If dblF <= 0 Then dblF = dblE
 
         '### generate solid arr
-        oPart = Parent.Components(DordaTra.EyeShapeComponentTypes.eyePartComponent).Item(1)
-        oPart = Parent.Components(DordaTra.EyeShapeComponentTypes.eyePartComponent).Item(1)
+        oPart = Parent.Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1)
+        oPart = Parent.Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1)
         ' An existing first shape is reused, so a repeat call rebuilds it in place instead of
         ' adding a second extrusion.
         If oPart.Shapes.Count = 0 Then
-            oST = oPart.Shapes(DordaTra.EyeShapeTypes.eyeExtrudeShape).Add
+            oST = oPart.Shapes(DordaTra.EyeShapeTypes.triExtrudeShape).Add
         Else
             oST = oPart.Shapes.Item(1)
         End If
@@ -38,14 +38,14 @@ Partial Module GeomUtils
         oST.name = "Steel"
 
         'add profile of arr
-        oProfComp = oST.Components(DordaTra.EyeShapeComponentTypes.eyeProfileComponent).Item(1)
+        oProfComp = oST.Components(DordaTra.EyeShapeComponentTypes.triProfile).Item(1)
         oProfile = oProfComp.Profile
         Utils.SetShapePosition(oProfile, dblA, dblB, 0)
 
         ' The count is read once, before any removal, and Item(1) is always removed, so the loop
         ' empties the list without skipping lines as indices shift.
-        For i As Integer = 1 To oProfile.Components(DordaTra.EyeShapeComponentTypes.eyeLineComponent).Count
-            oProfile.Components(DordaTra.EyeShapeComponentTypes.eyeLineComponent).Remove(oProfile.Components(DordaTra.EyeShapeComponentTypes.eyeLineComponent).Item(1))
+        For i As Integer = 1 To oProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Count
+            oProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Remove(oProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Item(1))
         Next
 
         'fillet radiuses (left flange)
@@ -59,7 +59,7 @@ Partial Module GeomUtils
         ' With F=10 and A=100, F2=10-25*0.02=9.5, the flange height at its outer edges.
         dblF2 = dblF - dblA / 4 * 0.02
 
-        oCont = oProfile.Components(DordaTra.EyeShapeComponentTypes.eyeLineComponent).Add  '=== add start line
+        oCont = oProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Add  '=== add start line
         ' The outline is symmetric about x=0, runs from y=0 to y=B, and closes back at its start
         ' point.
         oCont.SetStartPoint(-dblH / 2, dblB) '=== set start point
@@ -84,16 +84,16 @@ Partial Module GeomUtils
             oCont.AddFilletAt(3, dblR)
             oCont.AddFilletAt(9, dblR)
         End If
-        oSizebox = oST.Components(DordaTra.EyeShapeComponentTypes.eyeSizeboxComponent).Item(1)
-        oSizebox.Variable(DordaTra.EyeSizeboxComponentVariables.eyeSizeboxDepth).Value = 0
-        oSizebox.Variable(DordaTra.EyeSizeboxComponentVariables.eyeSizeboxDisplayStyle).Value = DordaTra.EyeSizeboxDisplayTypes.eyeSizeboxWireframe  '#2
+        oSizebox = oST.Components(DordaTra.EyeShapeComponentTypes.triSizeBox).Item(1)
+        oSizebox.Variable(DordaTra.EyeSizeboxComponentVariables.triHideHeightHandles).Value = 0
+        oSizebox.Variable(DordaTra.EyeSizeboxComponentVariables.triDisplayType).Value = DordaTra.EyeSizeboxDisplayTypes.triHandles  '#2
 
-        If oST.Components(DordaTra.EyeShapeComponentTypes.eyeBehaviorComponent).Count = 0 Then
-            oBehavior = oST.Components(DordaTra.EyeShapeComponentTypes.eyeBehaviorComponent).Add
+        If oST.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Count = 0 Then
+            oBehavior = oST.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Add
         Else
-            oBehavior = oST.Components(DordaTra.EyeShapeComponentTypes.eyeBehaviorComponent).Item(1)
+            oBehavior = oST.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Item(1)
         End If
-        oBehavior.Variable(DordaTra.EyeBehaviorComponentVariables.eyeBehaviorMove).Value = DordaTra.EyeMoveBehaviorTypes.eyeMoveFreeProfile
+        oBehavior.Variable(DordaTra.EyeBehaviorComponentVariables.triMoveControl).Value = DordaTra.EyeMoveBehaviorTypes.triMoveInSpace
 
         ' ResetSizeBox runs after Update so it works on the rebuilt shape.
         oST.Update()

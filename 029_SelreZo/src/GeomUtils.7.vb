@@ -104,7 +104,7 @@ Partial Module GeomUtils
         ' An existing first shape is reused, so calling this again on the same parent reshapes
         ' that tube instead of adding a second one.
         If Comp.Shapes.Count = 0 Then
-            Sizebox = Comp.Shapes(EyeShapeTypes.eyeShapeSizebox).Add
+            Sizebox = Comp.Shapes(EyeShapeTypes.triExtrudeShape).Add
         Else
             Sizebox = Comp.Shapes.Item(1)
         End If
@@ -150,19 +150,19 @@ Partial Module GeomUtils
 
 
         Dim Var_ As Object
-        Var_ = Sizebox.Components(EyeShapeComponentTypes.eyeShapeComponentVariables).Item(1)
-        Var_.Variable(EyeSizeboxComponentVariables.eyeSizeboxComponentVariableRadius).Value = 0
-        Var_.Variable(EyeSizeboxComponentVariables.eyeSizeboxComponentVariableDisplay).Value = EyeSizeboxDisplayTypes.eyeSizeboxDisplayPoint
+        Var_ = Sizebox.Components(EyeShapeComponentTypes.triSizeBox).Item(1)
+        Var_.Variable(EyeSizeboxComponentVariables.triHideHeightHandles).Value = 0
+        Var_.Variable(EyeSizeboxComponentVariables.triDisplayType).Value = EyeSizeboxDisplayTypes.triHandles
 
         Dim b As Object
         ' An existing behaviour is reused so that repeated calls never stack extra behaviours on
         ' the shape.
-        If Sizebox.Components(EyeShapeComponentTypes.eyeShapeComponentBehaviors).Count = 0 Then
-            b = Sizebox.Components(EyeShapeComponentTypes.eyeShapeComponentBehaviors).Add
+        If Sizebox.Components(EyeShapeComponentTypes.triUIBehavior).Count = 0 Then
+            b = Sizebox.Components(EyeShapeComponentTypes.triUIBehavior).Add
         Else
-            b = Sizebox.Components(EyeShapeComponentTypes.eyeShapeComponentBehaviors).Item(1)
+            b = Sizebox.Components(EyeShapeComponentTypes.triUIBehavior).Item(1)
         End If
-        b.Variable(EyeBehaviorComponentVariables.eyeBehaviorComponentVariableType).Value = EyeMoveBehaviorTypes.eyeMoveBehaviorTranslate
+        b.Variable(EyeBehaviorComponentVariables.triMoveControl).Value = EyeMoveBehaviorTypes.triMoveInSpace
 
         ' This applies the profile, variable and behaviour changes made above.
         Sizebox.Update()

@@ -18,12 +18,12 @@ Partial Module GeomUtils
         Dim tmpSizeboxVar As Object
         Dim tmpFilletBeh As Object
 
-        tmpParent = Parent.Components(DordaTra.EyeShapeComponentTypes.eProfileSketchComponent).Item(1)
-        tmpParent = Parent.Components(DordaTra.EyeShapeComponentTypes.eProfileSketchComponent).Item(1)
+        tmpParent = Parent.Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1)
+        tmpParent = Parent.Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1)
         ' An existing first shape is reused, so calling this again reshapes it rather than adding
         ' another box.
         If tmpParent.Shapes.Count = 0 Then
-            tmpSizebox = tmpParent.Shapes(DordaTra.EyeShapeTypes.eBoxShape).Add
+            tmpSizebox = tmpParent.Shapes(DordaTra.EyeShapeTypes.triExtrudeShape).Add
         Else
             tmpSizebox = tmpParent.Shapes.Item(1)
         End If
@@ -35,19 +35,19 @@ Partial Module GeomUtils
         Utils.SetShapeAnchorPosition(tmpSizebox, dblL, dblL1, 0)
         tmpSizebox.name = "Steel"
 
-        tmpSizeboxVar = tmpSizebox.Components(DordaTra.EyeShapeComponentTypes.eSizeboxComponent).Item(1)
+        tmpSizeboxVar = tmpSizebox.Components(DordaTra.EyeShapeComponentTypes.triSizeBox).Item(1)
         tmpProfile = tmpSizeboxVar.Profile
         Utils.SetShapePosition(tmpProfile, dblL, dblL1, 0)
 
         Dim i As Integer
         ' The count is read once before the loop, and Item(1) is taken each pass, so every
         ' existing curve is removed even as the indexes shift.
-        For i = 1 To tmpProfile.Components(DordaTra.EyeShapeComponentTypes.eLocalCurveComponent).Count
-            tmpProfile.Components(DordaTra.EyeShapeComponentTypes.eLocalCurveComponent).Remove _
-                (tmpProfile.Components(DordaTra.EyeShapeComponentTypes.eLocalCurveComponent).Item(1))
+        For i = 1 To tmpProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Count
+            tmpProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Remove _
+                (tmpProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Item(1))
         Next
 
-        tmpCurve = tmpProfile.Components(DordaTra.EyeShapeComponentTypes.eLocalCurveComponent).Add
+        tmpCurve = tmpProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Add
         ' The outer outline is centred on the profile origin and closed back at its start point.
         tmpCurve.SetStartPoint(-dblL / 2, dblL1 / 2)
         tmpCurve.AddLineTo(dblL / 2, dblL1 / 2)
@@ -67,7 +67,7 @@ Partial Module GeomUtils
             tmpCurve.AddFilletAt(7, dRExt)
         End If
 
-        tmpCurve = tmpProfile.Components(DordaTra.EyeShapeComponentTypes.eLocalCurveComponent).Add
+        tmpCurve = tmpProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Add
         ' The inner outline is inset by the thickness on every side, so 2 * dblS must be less than
         ' both dblL and dblL1. Example: 100 x 50 with thickness 5 gives a 90 x 40 opening.
         tmpCurve.SetStartPoint(-(dblL / 2) + dblS, dblL1 / 2 - dblS)
@@ -91,17 +91,17 @@ Partial Module GeomUtils
             tmpCurve.AddFilletAt(7, dRInt)
         End If
 
-        tmpFilletBeh = tmpSizebox.Components(DordaTra.EyeShapeComponentTypes.eFilletBehaviorComponent).Item(1)
-        tmpFilletBeh.Variable(DordaTra.EyeSizeboxComponentVariables.eSizeboxComponentVariableCornerRadius).Value = 0
-        tmpFilletBeh.Variable(DordaTra.EyeSizeboxComponentVariables.eSizeboxComponentVariableDisplayType).Value = DordaTra.EyeSizeboxDisplayTypes.eSizeboxDisplayDifference
+        tmpFilletBeh = tmpSizebox.Components(DordaTra.EyeShapeComponentTypes.triSizeBox).Item(1)
+        tmpFilletBeh.Variable(DordaTra.EyeSizeboxComponentVariables.triHideHeightHandles).Value = 0
+        tmpFilletBeh.Variable(DordaTra.EyeSizeboxComponentVariables.triDisplayType).Value = DordaTra.EyeSizeboxDisplayTypes.triHandles
 
         ' Add move to override sectionable
-        If tmpSizebox.Components(DordaTra.EyeShapeComponentTypes.eMoveCopyBehaviorComponent).Count = 0 Then
-            tmpMoveBeh = tmpSizebox.Components(DordaTra.EyeShapeComponentTypes.eMoveCopyBehaviorComponent).Add()
+        If tmpSizebox.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Count = 0 Then
+            tmpMoveBeh = tmpSizebox.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Add()
         Else
-            tmpMoveBeh = tmpSizebox.Components(DordaTra.EyeShapeComponentTypes.eMoveCopyBehaviorComponent).Item(1)
+            tmpMoveBeh = tmpSizebox.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Item(1)
         End If
-        tmpMoveBeh.Variable(DordaTra.EyeBehaviorComponentVariables.eBehaviorVariableBehaviorType).Value = DordaTra.EyeMoveBehaviorTypes.eBehaviorMove
+        tmpMoveBeh.Variable(DordaTra.EyeBehaviorComponentVariables.triMoveControl).Value = DordaTra.EyeMoveBehaviorTypes.triNoMove
 
         tmpSizebox.Update()
         tmpSizebox.ResetSizeBox()

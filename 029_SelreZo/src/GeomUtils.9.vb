@@ -28,7 +28,7 @@ Partial Module GeomUtils
         If sbParentBox.Shapes.Count = 0 Then
             ' The first child shape is reused when one exists, so calling this again reshapes the
             ' same block instead of adding another.
-            sbBox = sbParentBox.Shapes(EyeShapeTypes.eyeShapeBlock).Add
+            sbBox = sbParentBox.Shapes(EyeShapeTypes.triExtrudeShape).Add
         Else
             sbBox = sbParentBox.Shapes.Item(1)
         End If
@@ -48,21 +48,21 @@ Partial Module GeomUtils
 
         sbBox.name = "Steel"
 
-        shpBlocco = sbBox.Components(EyeShapeComponentTypes.eyeShapeProfileComponent).Item(1)
+        shpBlocco = sbBox.Components(EyeShapeComponentTypes.triProfile).Item(1)
         prflBlocco = shpBlocco.Profile
 
         Call SetShapePosition(prflBlocco, dblL, dblS, 0)
 
         ' The For bound is read once, so removing Item(1) that many times clears every old linear
         ' component, and an empty profile skips the loop.
-        For ndxProfile = 1 To prflBlocco.Components(EyeShapeComponentTypes.eyeShapeLinearComponent).Count
-            prflBlocco.Components(EyeShapeComponentTypes.eyeShapeLinearComponent).Remove(prflBlocco.Components(EyeShapeComponentTypes.eyeShapeLinearComponent).Item(1))
+        For ndxProfile = 1 To prflBlocco.Components(EyeShapeComponentTypes.triPath).Count
+            prflBlocco.Components(EyeShapeComponentTypes.triPath).Remove(prflBlocco.Components(EyeShapeComponentTypes.triPath).Item(1))
         Next
 
 
         ' The rectangle is centred on the profile origin and closes by returning to its start
         ' point; for example dblL = 40 and dblS = 20 give corners at (±20, ±10).
-        shpSteel = prflBlocco.Components(EyeShapeComponentTypes.eyeShapeLinearComponent).Add
+        shpSteel = prflBlocco.Components(EyeShapeComponentTypes.triPath).Add
         Call shpSteel.SetStartPoint(-dblL / 2, dblS / 2)
 
         Call shpSteel.AddLineTo(dblL / 2, dblS / 2)
@@ -73,20 +73,20 @@ Partial Module GeomUtils
 
         Call shpSteel.AddLineTo(-dblL / 2, dblS / 2)
 
-        varDepth = sbBox.Components(EyeShapeComponentTypes.eyeShapeSizeboxComponent).Item(1)
-        varDepth.Variable(EyeSizeboxComponentVariables.eyeSizeboxVarDepth).Value = 0
-        varDepth.Variable(EyeSizeboxComponentVariables.eyeSizeboxVarDisplay).Value = EyeSizeboxDisplayTypes.eyeSizeboxDisplayTranslucid
+        varDepth = sbBox.Components(EyeShapeComponentTypes.triSizeBox).Item(1)
+        varDepth.Variable(EyeSizeboxComponentVariables.triHideHeightHandles).Value = 0
+        varDepth.Variable(EyeSizeboxComponentVariables.triDisplayType).Value = EyeSizeboxDisplayTypes.triHandles
 
         ' An existing behavior component is reused, so repeated calls do not stack move behaviors.
-        If sbBox.Components(EyeShapeComponentTypes.eyeShapeBehaviorComponent).Count = 0 Then
-            shpBlocco = sbBox.Components(EyeShapeComponentTypes.eyeShapeBehaviorComponent).Add
+        If sbBox.Components(EyeShapeComponentTypes.triUIBehavior).Count = 0 Then
+            shpBlocco = sbBox.Components(EyeShapeComponentTypes.triUIBehavior).Add
         Else
-            shpBlocco = sbBox.Components(EyeShapeComponentTypes.eyeShapeBehaviorComponent).Item(1)
+            shpBlocco = sbBox.Components(EyeShapeComponentTypes.triUIBehavior).Item(1)
         End If
 
         ''This component behavior is used to associate a move behavior to the component
         ''in order to allow the drag of the component using the mousedown event.
-        shpBlocco.Variable(EyeBehaviorComponentVariables.eyeBehaviorVarMove).Value = EyeMoveBehaviorTypes.eyeMoveBehaviorSeparate
+        shpBlocco.Variable(EyeBehaviorComponentVariables.triMoveControl).Value = EyeMoveBehaviorTypes.triNoMove
 
         ' Update runs after every edit, before the size box is reset.
         Call sbBox.Update()
@@ -120,7 +120,7 @@ Partial Module GeomUtils
 
         ''The regular section bar will be created in its own sizebox.
         If sbParentBox.Shapes.Count = 0 Then
-            sbBox = sbParentBox.Shapes(EyeShapeTypes.eyeShapeBlock).Add
+            sbBox = sbParentBox.Shapes(EyeShapeTypes.triExtrudeShape).Add
         Else
             sbBox = sbParentBox.Shapes.Item(1)
         End If
@@ -139,36 +139,36 @@ Partial Module GeomUtils
 
         sbBox.name = "Steel"
 
-        shpBlocco = sbBox.Components(EyeShapeComponentTypes.eyeShapeProfileComponent).Item(1)
+        shpBlocco = sbBox.Components(EyeShapeComponentTypes.triProfile).Item(1)
         prflBlocco = shpBlocco.Profile
 
         ' With the profile at (dblD / 2, dblD / 2), a circle of radius dblD / 2 spans 0 to dblD on
         ' both axes; for example dblD = 30 gives a radius of 15.
         Call SetShapePosition(prflBlocco, dblD / 2, dblD / 2, 0)
 
-        For ndxProfile = 1 To prflBlocco.Components(EyeShapeComponentTypes.eyeShapeLinearComponent).Count
-            prflBlocco.Components(EyeShapeComponentTypes.eyeShapeLinearComponent).Remove(prflBlocco.Components(EyeShapeComponentTypes.eyeShapeLinearComponent).Item(1))
+        For ndxProfile = 1 To prflBlocco.Components(EyeShapeComponentTypes.triPath).Count
+            prflBlocco.Components(EyeShapeComponentTypes.triPath).Remove(prflBlocco.Components(EyeShapeComponentTypes.triPath).Item(1))
         Next
 
 
-        shpSteel = prflBlocco.Components(EyeShapeComponentTypes.eyeShapeLinearComponent).Add
+        shpSteel = prflBlocco.Components(EyeShapeComponentTypes.triPath).Add
         Call shpSteel.SetStartPoint(0, 0)
 
         Call shpSteel.AddEllipse(0, 0, dblD / 2)
 
-        varDepth = sbBox.Components(EyeShapeComponentTypes.eyeShapeSizeboxComponent).Item(1)
-        varDepth.Variable(EyeSizeboxComponentVariables.eyeSizeboxVarDepth).Value = 0
-        varDepth.Variable(EyeSizeboxComponentVariables.eyeSizeboxVarDisplay).Value = EyeSizeboxDisplayTypes.eyeSizeboxDisplayTranslucid
+        varDepth = sbBox.Components(EyeShapeComponentTypes.triSizeBox).Item(1)
+        varDepth.Variable(EyeSizeboxComponentVariables.triHideHeightHandles).Value = 0
+        varDepth.Variable(EyeSizeboxComponentVariables.triDisplayType).Value = EyeSizeboxDisplayTypes.triHandles
 
-        If sbBox.Components(EyeShapeComponentTypes.eyeShapeBehaviorComponent).Count = 0 Then
-            shpBlocco = sbBox.Components(EyeShapeComponentTypes.eyeShapeBehaviorComponent).Add
+        If sbBox.Components(EyeShapeComponentTypes.triUIBehavior).Count = 0 Then
+            shpBlocco = sbBox.Components(EyeShapeComponentTypes.triUIBehavior).Add
         Else
-            shpBlocco = sbBox.Components(EyeShapeComponentTypes.eyeShapeBehaviorComponent).Item(1)
+            shpBlocco = sbBox.Components(EyeShapeComponentTypes.triUIBehavior).Item(1)
         End If
 
         ''This component behavior is used to associate a move behavior to the component
         ''in order to allow the drag of the component using the mousedown event.
-        shpBlocco.Variable(EyeBehaviorComponentVariables.eyeBehaviorVarMove).Value = EyeMoveBehaviorTypes.eyeMoveBehaviorSeparate
+        shpBlocco.Variable(EyeBehaviorComponentVariables.triMoveControl).Value = EyeMoveBehaviorTypes.triNoMove
 
         Call sbBox.Update()
         sbBox.ResetSizeBox()

@@ -8,11 +8,11 @@ Module GeomUtils
 		Dim objShape As Object, objBehC As Object, objT As Object
 		Dim objSzc As Object, objSld As Object
 
-		objT = Parent.Components(DordaTra.EyeShapeComponentTypes.eeSketches).Item(1)
+		objT = Parent.Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1)
 		' An existing shape is reused, so repeated calls redraw one section instead of adding new
 		' ones.
 		If objT.Shapes.Count = 0 Then
-			objShape = objT.Shapes(DordaTra.EyeShapeTypes.eeShapeSketch).Add
+			objShape = objT.Shapes(DordaTra.EyeShapeTypes.triExtrudeShape).Add
 		Else
 			objShape = objT.Shapes.Item(1)
 		End If
@@ -32,11 +32,11 @@ Module GeomUtils
 
 		' Count is read once before the loop and Item(1) is removed each pass, so every existing
 		' control point is cleared before the new outline is added.
-		For x = 1 To objSzc.Components(DordaTra.EyeShapeComponentTypes.eeControlPoints).Count
-			objSzc.Components(DordaTra.EyeShapeComponentTypes.eeControlPoints).Remove(objSzc.Components(DordaTra.EyeShapeComponentTypes.eeControlPoints).Item(1))
+		For x = 1 To objSzc.Components(DordaTra.EyeShapeComponentTypes.triPath).Count
+			objSzc.Components(DordaTra.EyeShapeComponentTypes.triPath).Remove(objSzc.Components(DordaTra.EyeShapeComponentTypes.triPath).Item(1))
 		Next
 
-		objBehC = objSzc.Components(DordaTra.EyeShapeComponentTypes.eeControlPoints).Add
+		objBehC = objSzc.Components(DordaTra.EyeShapeComponentTypes.triPath).Add
 
 		' The outline is centred on the origin. For example, with H=200, B=100 and E=10, the
 		' flange inner edges sit at y=90 and y=-90.
@@ -62,18 +62,18 @@ Module GeomUtils
 		objBehC.AddFilletAt(14, dblR)
 
 		objSld = objShape.Components(CType(14, DordaTra.EyeShapeComponentTypes)).Item(1)
-		objSld.Variable(DordaTra.EyeSolidComponentVariables.eeSolidVariableSketchOrientation).Value = DordaTra.EyeActivatedEditHandles.eeTopHandle
+		objSld.Variable(DordaTra.EyeSolidComponentVariables.triXsectAlign).Value = DordaTra.EyeActivatedEditHandles.triNoEditHandles
 
-		objT = objShape.Components(DordaTra.EyeShapeComponentTypes.eeSizeBoxes).Item(1)
-		objT.Variable(DordaTra.EyeSizeboxComponentVariables.eeSizeboxVariableMaxSizeOfBox).Value = 0
-		objT.Variable(DordaTra.EyeSizeboxComponentVariables.eeSizeboxVariableDisplay).Value = DordaTra.EyeSizeboxDisplayTypes.eeSizeboxDisplayAlways
+		objT = objShape.Components(DordaTra.EyeShapeComponentTypes.triSizeBox).Item(1)
+		objT.Variable(DordaTra.EyeSizeboxComponentVariables.triHideHeightHandles).Value = 0
+		objT.Variable(DordaTra.EyeSizeboxComponentVariables.triDisplayType).Value = DordaTra.EyeSizeboxDisplayTypes.triHandles
 
-		If objShape.Components(DordaTra.EyeShapeComponentTypes.eeBehaviors).Count = 0 Then
-			objBehC = objShape.Components(DordaTra.EyeShapeComponentTypes.eeBehaviors).Add
+		If objShape.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Count = 0 Then
+			objBehC = objShape.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Add
 		Else
-			objBehC = objShape.Components(DordaTra.EyeShapeComponentTypes.eeBehaviors).Item(1)
+			objBehC = objShape.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Item(1)
 		End If
-		objBehC.Variable(DordaTra.EyeBehaviorComponentVariables.eeBehaviorVariableMove).Value = DordaTra.EyeMoveBehaviorTypes.eeMoveWithHandle
+		objBehC.Variable(DordaTra.EyeBehaviorComponentVariables.triMoveControl).Value = DordaTra.EyeMoveBehaviorTypes.triNoMove
 
 		objShape.Update()
 		objShape.ResetSizeBox()

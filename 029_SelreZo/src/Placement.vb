@@ -179,10 +179,10 @@ Public Class Placement
                 ' Only the attached and evaluation-period results grant the licence. Any other
                 ' result leaves bLicense False.
                 Select Case cLic.VerifyIronCADAddInLicense(pCADApp)
-                    Case IPROMain.IPROLic.LicenseAddinType.ICADATTACHED
+                    Case IPROMain.IPROLic.LicenseAddinType.Full
                         bLicense = True
 
-                    Case IPROMain.IPROLic.LicenseAddinType.ICADEVALPERIOD
+                    Case IPROMain.IPROLic.LicenseAddinType.Trial
                         bLicense = True
                 End Select
             Else
@@ -216,9 +216,9 @@ Public Class Placement
         ' The page shape is the default parent. The first top-level selected item replaces it when
         ' it is a shape. GetFastenerParent runs afterwards, so its parent wins whenever it does
         ' not throw.
-        If pDragDropHook.Page.SelectedItems(EyeSelectedItemsTypes.eSELITEMS_TOPLEVEL).Count > 0 Then
-            If pDragDropHook.Page.SelectedItems(EyeSelectedItemsTypes.eSELITEMS_TOPLEVEL).Item(1).Type = EyeShapeTypes.eTYPE_SHAPE Then
-                m_objShapeParent = pDragDropHook.Page.SelectedItems(EyeSelectedItemsTypes.eSELITEMS_TOPLEVEL).Item(1)
+        If pDragDropHook.Page.SelectedItems(EyeSelectedItemsTypes.triShape).Count > 0 Then
+            If pDragDropHook.Page.SelectedItems(EyeSelectedItemsTypes.triShape).Item(1).Type = EyeShapeTypes.triGroupShape Then
+                m_objShapeParent = pDragDropHook.Page.SelectedItems(EyeSelectedItemsTypes.triShape).Item(1)
             End If
         End If
 
@@ -235,7 +235,7 @@ Public Class Placement
 
         ' This hit type is handled as a face hit. The X/Y/Z set here are provisional, because
         ' setPositionOnFace overwrites the position with the transformed face point.
-        If pDragDropHook.HitElementType = EyeHitElementTypes.eELEM_OTHER Then
+        If pDragDropHook.HitElementType = EyeHitElementTypes.triElementHitTypeFace Then
             '  shape is being dragged 
             m_cVecPosition.X = pDragDropHook.HitElement.PointX
             m_cVecPosition.Y = pDragDropHook.HitElement.PointY
@@ -243,8 +243,8 @@ Public Class Placement
 
             setPositionOnFace(pDragDropHook, m_cMtrxParent)
 
-        ElseIf pDragDropHook.HitElementType = EyeHitElementTypes.eELEM_PLANE Or _
-                 pDragDropHook.HitElementType = EyeHitElementTypes.eELEM_FRONTPLANE Then
+        ElseIf pDragDropHook.HitElementType = EyeHitElementTypes.triElementHitTypeEdge Or _
+                 pDragDropHook.HitElementType = EyeHitElementTypes.triElementHitTypeVertex Then
             m_cVecPosition.X = pDragDropHook.HitPointX(1)
             m_cVecPosition.Y = pDragDropHook.HitPointY(1)
             m_cVecPosition.Z = pDragDropHook.HitPointZ(1)
@@ -307,9 +307,9 @@ Public Class Placement
         m(2, 1) = mtx(9)
         m(2, 2) = mtx(10)
         m(2, 3) = mtx(11)
-        m(3, 0) = cUpUtil.ConvertUnits(Nothing, mtx(12), UnitUtils.ICUnit.eUTDistance, UnitUtils.ICUnit.eUTLength)
-        m(3, 1) = cUpUtil.ConvertUnits(Nothing, mtx(13), UnitUtils.ICUnit.eUTDistance, UnitUtils.ICUnit.eUTLength)
-        m(3, 2) = cUpUtil.ConvertUnits(Nothing, mtx(14), UnitUtils.ICUnit.eUTDistance, UnitUtils.ICUnit.eUTLength)
+        m(3, 0) = cUpUtil.ConvertUnits(Nothing, mtx(12), UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, UnitUtils.ICUnit.UNIT_PAGEUNITS)
+        m(3, 1) = cUpUtil.ConvertUnits(Nothing, mtx(13), UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, UnitUtils.ICUnit.UNIT_PAGEUNITS)
+        m(3, 2) = cUpUtil.ConvertUnits(Nothing, mtx(14), UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, UnitUtils.ICUnit.UNIT_PAGEUNITS)
         m(3, 3) = mtx(15)
 
         mtxIC.SetMatrix(m)
@@ -430,15 +430,15 @@ Public Class Placement
     Private Function GetSizeBoxW(ByVal objIShape As Object) As Double
         Dim cICTempShape As Object
 
-        cICTempShape = objIShape.Components(EyeShapeComponentTypes.eSHAPECOMP_SIZEBOX).Item(1)
-        Return CDbl(cICTempShape.Variable(EyeSizeboxComponentVariables.eSBVAR_WIDTH).Value)
+        cICTempShape = objIShape.Components(EyeShapeComponentTypes.triSizeBox).Item(1)
+        Return CDbl(cICTempShape.Variable(EyeSizeboxComponentVariables.triWidth).Value)
     End Function
 
     Private Function GetSizeBoxL(ByVal objIShape As Object) As Double
         Dim cICTempShape As Object
 
-        cICTempShape = objIShape.Components(EyeShapeComponentTypes.eSHAPECOMP_SIZEBOX).Item(1)
-        Return CDbl(cICTempShape.Variable(EyeSizeboxComponentVariables.eSBVAR_LENGTH).Value)
+        cICTempShape = objIShape.Components(EyeShapeComponentTypes.triSizeBox).Item(1)
+        Return CDbl(cICTempShape.Variable(EyeSizeboxComponentVariables.triLength).Value)
 
     End Function
 
@@ -511,14 +511,14 @@ Public Class Placement
                     '******************************************************************************
                     '   accept to handle as Steel fastener HOSTED to SIZEBOX
                     '******************************************************************************
-                    If (m_objTPartOverDrop.instanceshape.components(EyeShapeComponentTypes.eSHAPECOMP_HOSTIDS).Item(1).Shapes.count >= iHostsCount) Then
-                        objHost = m_objTPartOverDrop.instanceshape.components(EyeShapeComponentTypes.eSHAPECOMP_HOSTIDS).Item(1).Shapes.item(iHostsCount)
+                    If (m_objTPartOverDrop.instanceshape.components(EyeShapeComponentTypes.triHistory).Item(1).Shapes.count >= iHostsCount) Then
+                        objHost = m_objTPartOverDrop.instanceshape.components(EyeShapeComponentTypes.triHistory).Item(1).Shapes.item(iHostsCount)
                         ' dVarSBVAL keeps the host depth. It later offsets the end point from the
                         ' start point.
                         If objHost.suppressed = False And objHost.type = CType(5, EyeShapeTypes) Then
                             'found hosting shape !!!
-                            objSizeBox = objHost.Components(EyeShapeComponentTypes.eSHAPECOMP_SIZEBOX).Item(1)
-                            dVarSBVAL = objSizeBox.Variable(EyeSizeboxComponentVariables.eSBVAR_DEPTH).Value
+                            objSizeBox = objHost.Components(EyeShapeComponentTypes.triSizeBox).Item(1)
+                            dVarSBVAL = objSizeBox.Variable(EyeSizeboxComponentVariables.triHeight).Value
                             If dVarSBVAL > 1 Then Exit Do
                         End If
                         iHostsCount += 1
@@ -546,9 +546,9 @@ Public Class Placement
                     dAcceptableDist = dDistEnd
                 End If
                 GetShapePosition(objHost, dHostX, dHostY, dHostZ)
-                dDistStart = CalcPointDistance(dHostX, dHostY, dHostZ, pxs, pys, pzs)
+                dDistStart = Utils.CalcPointDistance(dHostX, dHostY, dHostZ, pxs, pys, pzs)
                 ' The end point is the host position moved by the depth along global Z only.
-                dDistEnd = CalcPointDistance(dHostX, dHostY, dHostZ + dVarSBVAL, pxs, pys, pzs)
+                dDistEnd = Utils.CalcPointDistance(dHostX, dHostY, dHostZ + dVarSBVAL, pxs, pys, pzs)
 
                 ' -1 marks "no connector chosen".
                 m_iIdxOverDropAttachPoint = -1
@@ -670,9 +670,9 @@ Public Class Placement
                     cIZTmpMtx.GetTranslation(x, y, z)
                     Dim cUtils As New UnitUtils
                     cUtils.Page = m_objPage
-                    x = cUtils.ConvertUnits(Nothing, x, ICAOCommon.UnitUtils.ICUnit.eUTDistance, ICAOCommon.UnitUtils.ICUnit.eUTLength)
-                    y = cUtils.ConvertUnits(Nothing, y, ICAOCommon.UnitUtils.ICUnit.eUTDistance, ICAOCommon.UnitUtils.ICUnit.eUTLength)
-                    z = cUtils.ConvertUnits(Nothing, z, ICAOCommon.UnitUtils.ICUnit.eUTDistance, ICAOCommon.UnitUtils.ICUnit.eUTLength)
+                    x = cUtils.ConvertUnits(Nothing, x, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+                    y = cUtils.ConvertUnits(Nothing, y, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+                    z = cUtils.ConvertUnits(Nothing, z, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
 
                     vecLoc = New ICVector4d
                     vecLoc.SetPosition(x, y, z)

@@ -114,9 +114,9 @@ Partial Public Class SelreZo
                                 cIZMathMatrix.GetTranslation(dxMain, dyMain, dzMain)
                                 ' All three components are converted with ICU_MM before
                                 ' SetShapePosition reuses them at the end of CreateInPart.
-                                dxMain = ConvertToSceneUnit(m_objShapePart.page, dxMain, ICAOCommon.UnitUtils.ICUnit.ICU_MM)
-                                dyMain = ConvertToSceneUnit(m_objShapePart.page, dyMain, ICAOCommon.UnitUtils.ICUnit.ICU_MM)
-                                dzMain = ConvertToSceneUnit(m_objShapePart.page, dzMain, ICAOCommon.UnitUtils.ICUnit.ICU_MM)
+                                dxMain = ConvertToSceneUnit(m_objShapePart.page, dxMain, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
+                                dyMain = ConvertToSceneUnit(m_objShapePart.page, dyMain, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
+                                dzMain = ConvertToSceneUnit(m_objShapePart.page, dzMain, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
                             End If
                             cIZElement.Remove()
                         Next
@@ -186,12 +186,12 @@ Partial Public Class SelreZo
                 Dim k As Integer
                 For k = 0 To m_cIShapeList.Count - 1
                     objItem = m_cIShapeList.Item(k)
-                    objCompShapeSizebox = objItem.Components(EyeShapeComponentTypes.eyeComponentGenerator).Item(1)
+                    objCompShapeSizebox = objItem.Components(EyeShapeComponentTypes.triSizeBox).Item(1)
                     ' The profile length drives the sizebox Z size. m_dblL has already been
                     ' rounded above.
-                    objCompShapeSizebox.Variable(EyeSizeboxComponentVariables.eyeSizeboxComponentSizeZVariable).Value = m_dblL
-                    objCompShape = objItem.Components(EyeShapeComponentTypes.eyeComponentPositionAndAnchor).Item(1)
-                    objCompShape.Variable(EyePositionAndAnchorComponentVariables.eyeComponentPositionAndAnchorAnchorVariable).value = 0
+                    objCompShapeSizebox.Variable(EyeSizeboxComponentVariables.triHeight).Value = m_dblL
+                    objCompShape = objItem.Components(EyeShapeComponentTypes.triAnchor).Item(1)
+                    objCompShape.Variable(EyePositionAndAnchorComponentVariables.triX).value = 0
                     objItem.update() 'cause iRebuild problem on Inovate
                     SetLockPosition(objItem)
                     SetShapePosition(objItem, dxMain, dyMain, dzMain)
@@ -224,8 +224,8 @@ Partial Public Class SelreZo
         ' the same length.
         For i = 0 To m_cIShapeList.Count - 1
             objItem = m_cIShapeList.Item(i)
-            objCompShape = objItem.Components(EyeShapeComponentTypes.eyeComponentGenerator).Item(1)
-            objCompShape.Variable(EyeSizeboxComponentVariables.eyeSizeboxComponentSizeZVariable).Value = m_dblL
+            objCompShape = objItem.Components(EyeShapeComponentTypes.triSizeBox).Item(1)
+            objCompShape.Variable(EyeSizeboxComponentVariables.triHeight).Value = m_dblL
             objItem.update() 'cause iRebuild problem on Inovate
         Next i
 

@@ -147,14 +147,14 @@ lbSwitch:
 
                 For [iN] = 0 To m_cIShapeList.Count - 1
                     objComp = m_cIShapeList.Item([iN])
-                    objSuppComp = objComp.Components(EyeShapeComponentTypes.eyeSuppressibleComponent).Item(1)
+                    objSuppComp = objComp.Components(EyeShapeComponentTypes.triSizeBox).Item(1)
 
-                    If objSuppComp.Variable(EyeSizeboxComponentVariables.eyeSizeboxLength).Expression = "" Then
+                    If objSuppComp.Variable(EyeSizeboxComponentVariables.triHeight).Expression = "" Then
                         ' The length is only pushed when no expression drives it and when it
                         ' changed by more than 0.1 mm in scene units, so formula-driven lengths
                         ' and tiny rounding differences leave the shape untouched.
                         If Math.Abs(m_dblPreviousLen - m_dblL) > Utils.ConvertMMtoScene(m_objShapePart.page, 0.1) Then
-                            objSuppComp.Variable(EyeSizeboxComponentVariables.eyeSizeboxLength).Value = m_dblL
+                            objSuppComp.Variable(EyeSizeboxComponentVariables.triHeight).Value = m_dblL
                         End If
                     End If
 
@@ -208,7 +208,7 @@ lbSwitch:
 
 
                 Dim iCIZCustomPropMgr As IZCustomPropMgr
-                iCIZCustomPropMgr = .m_cIZElement.Custom(True)
+                iCIZCustomPropMgr = .m_cIZElement.CustomPropMgr(True)
                 ' Entries 0 to 25 give room for 26 properties; above 25 the array becomes Count +
                 ' 6 entries, so every index below Count fits.
                 ReDim .m_tDCustoms(25)
@@ -245,49 +245,49 @@ lbSwitch:
     Public Sub StoreNumOfDecimals()
         Dim objVariableXX As Object
 
-        If m_objShapePart.Components(EyeShapeComponentTypes.eyeExternalViewComponent).Count = 0 Then
-            objVariableXX = m_objShapePart.Components(EyeShapeComponentTypes.eyeExternalViewComponent).Add
+        If m_objShapePart.Components(EyeShapeComponentTypes.triVariable).Count = 0 Then
+            objVariableXX = m_objShapePart.Components(EyeShapeComponentTypes.triVariable).Add
         Else
-            objVariableXX = m_objShapePart.Components(EyeShapeComponentTypes.eyeExternalViewComponent).Item(1)
+            objVariableXX = m_objShapePart.Components(EyeShapeComponentTypes.triVariable).Item(1)
         End If
 
         ' Integer slot 7 is the same slot SetData writes; both must keep the same index.
-        objVariableXX.Variable(EyeVariableComponentVariables.eyeInteger, 7).Value = m_iNumOfDecimals
+        objVariableXX.Variable(EyeVariableComponentVariables.triNumber, 7).Value = m_iNumOfDecimals
     End Sub
 
     Private Sub SetData(ByVal objShape As Object)
         Dim objVariableXX As Object
 
-        If objShape.Components(EyeShapeComponentTypes.eyeExternalViewComponent).Count = 0 Then
-            objVariableXX = objShape.Components(EyeShapeComponentTypes.eyeExternalViewComponent).Add
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count = 0 Then
+            objVariableXX = objShape.Components(EyeShapeComponentTypes.triVariable).Add
         Else
-            objVariableXX = objShape.Components(EyeShapeComponentTypes.eyeExternalViewComponent).Item(1)
+            objVariableXX = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
         End If
 
         '-- LIBRERIA A CUI APPARTIENE LA FORMA
-        objVariableXX.Variable(EyeVariableComponentVariables.eyeString, 0).Value = "IronPRO"
-        objVariableXX.Variable(EyeVariableComponentVariables.eyeString, 1).Value = "CustomSteel"
-        objVariableXX.Variable(EyeVariableComponentVariables.eyeString, 2).Value = m_strDesCode
+        objVariableXX.Variable(EyeVariableComponentVariables.triName, 0).Value = "IronPRO"
+        objVariableXX.Variable(EyeVariableComponentVariables.triName, 1).Value = "CustomSteel"
+        objVariableXX.Variable(EyeVariableComponentVariables.triName, 2).Value = m_strDesCode
 
-        objVariableXX.Variable(EyeVariableComponentVariables.eyeInteger, 0).Value = 0
+        objVariableXX.Variable(EyeVariableComponentVariables.triNumber, 0).Value = 0
         ' CInt(True) is -1 in VB, so these flags are stored as -1 or 0, not 1 or 0.
-        objVariableXX.Variable(EyeVariableComponentVariables.eyeInteger, 3).Value = CInt(m_bUseDecimalInLen)
-        objVariableXX.Variable(EyeVariableComponentVariables.eyeInteger, 4).Value = m_iAutoPartNumber
-        objVariableXX.Variable(EyeVariableComponentVariables.eyeInteger, 6).Value = CDbl(m_lngCompID)
-        objVariableXX.Variable(EyeVariableComponentVariables.eyeInteger, 7).Value = m_iNumOfDecimals
+        objVariableXX.Variable(EyeVariableComponentVariables.triNumber, 3).Value = CInt(m_bUseDecimalInLen)
+        objVariableXX.Variable(EyeVariableComponentVariables.triNumber, 4).Value = m_iAutoPartNumber
+        objVariableXX.Variable(EyeVariableComponentVariables.triNumber, 6).Value = CDbl(m_lngCompID)
+        objVariableXX.Variable(EyeVariableComponentVariables.triNumber, 7).Value = m_iNumOfDecimals
 
         'campi aggiuntivi 
-        objVariableXX.Variable(EyeVariableComponentVariables.eyeString, 10).Value = m_strProfileModelName 'nome del modello di profilo
-        objVariableXX.Variable(EyeVariableComponentVariables.eyeString, 11).Value = m_strGroupName
-        objVariableXX.Variable(EyeVariableComponentVariables.eyeString, 16).Value = m_strMatCode
-        objVariableXX.Variable(EyeVariableComponentVariables.eyeString, 17).Value = m_strFileMaterial
+        objVariableXX.Variable(EyeVariableComponentVariables.triName, 10).Value = m_strProfileModelName 'nome del modello di profilo
+        objVariableXX.Variable(EyeVariableComponentVariables.triName, 11).Value = m_strGroupName
+        objVariableXX.Variable(EyeVariableComponentVariables.triName, 16).Value = m_strMatCode
+        objVariableXX.Variable(EyeVariableComponentVariables.triName, 17).Value = m_strFileMaterial
 
-        objVariableXX.Variable(EyeVariableComponentVariables.eyeInteger, 47).Value = CInt(m_bUsePNPrefix)
-        objVariableXX.Variable(EyeVariableComponentVariables.eyeString, 47).Value = m_strPNPrefix
-        objVariableXX.Variable(EyeVariableComponentVariables.eyeString, 3).Value = m_strActiveIShapeName
+        objVariableXX.Variable(EyeVariableComponentVariables.triNumber, 47).Value = CInt(m_bUsePNPrefix)
+        objVariableXX.Variable(EyeVariableComponentVariables.triName, 47).Value = m_strPNPrefix
+        objVariableXX.Variable(EyeVariableComponentVariables.triName, 3).Value = m_strActiveIShapeName
         ' Integer and string slots are indexed separately, so integer 47 and string 47 hold
         ' different values.
-        objVariableXX.Variable(EyeVariableComponentVariables.eyeInteger, 5).Value = m_dblPreviousLen
+        objVariableXX.Variable(EyeVariableComponentVariables.triNumber, 5).Value = m_dblPreviousLen
     End Sub
 
 End Class

@@ -11,24 +11,24 @@ Partial Public Class SelreZo
     ''' default False.
     ''' </summary>
     Private Function GetData(objShape As Object) As Boolean
-        If objShape.Components(EyeShapeComponentTypes.eiSTSolid).Count > 0 Then
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
             Dim oVariable As Object
-            oVariable = objShape.Components(EyeShapeComponentTypes.eiSTSolid).Item(1)
-            If oVariable.Variable(EyeVariableComponentVariables.eiVCName, 1).Value = "CustomSteel" Then
-                m_strDesCode = oVariable.Variable(EyeVariableComponentVariables.eiVCName, 2).Value
-                m_bUseDecimalInLen = oVariable.Variable(EyeVariableComponentVariables.eiVCValue, 3).Value
-                m_iAutoPartNumber = oVariable.Variable(EyeVariableComponentVariables.eiVCValue, 4).Value
-                m_lngCompID = oVariable.Variable(EyeVariableComponentVariables.eiVCValue, 6).Value
-                m_iNumOfDecimals = oVariable.Variable(EyeVariableComponentVariables.eiVCValue, 7).Value
-                m_strProfileModelName = oVariable.Variable(EyeVariableComponentVariables.eiVCName, 10).Value
-                m_strGroupName = oVariable.Variable(EyeVariableComponentVariables.eiVCName, 11).Value
-                m_strMatCode = oVariable.Variable(EyeVariableComponentVariables.eiVCName, 16).Value
-                m_strFileMaterial = oVariable.Variable(EyeVariableComponentVariables.eiVCName, 17).Value
+            oVariable = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
+            If oVariable.Variable(EyeVariableComponentVariables.triName, 1).Value = "CustomSteel" Then
+                m_strDesCode = oVariable.Variable(EyeVariableComponentVariables.triName, 2).Value
+                m_bUseDecimalInLen = oVariable.Variable(EyeVariableComponentVariables.triNumber, 3).Value
+                m_iAutoPartNumber = oVariable.Variable(EyeVariableComponentVariables.triNumber, 4).Value
+                m_lngCompID = oVariable.Variable(EyeVariableComponentVariables.triNumber, 6).Value
+                m_iNumOfDecimals = oVariable.Variable(EyeVariableComponentVariables.triNumber, 7).Value
+                m_strProfileModelName = oVariable.Variable(EyeVariableComponentVariables.triName, 10).Value
+                m_strGroupName = oVariable.Variable(EyeVariableComponentVariables.triName, 11).Value
+                m_strMatCode = oVariable.Variable(EyeVariableComponentVariables.triName, 16).Value
+                m_strFileMaterial = oVariable.Variable(EyeVariableComponentVariables.triName, 17).Value
                 ' Slot 47 carries two settings: its value is the prefix flag and its name is the
                 ' prefix text.
-                m_bUsePNPrefix = oVariable.Variable(EyeVariableComponentVariables.eiVCValue, 47).Value
-                m_strPNPrefix = oVariable.Variable(EyeVariableComponentVariables.eiVCName, 47).Value
-                m_dblPreviousLen = oVariable.Variable(EyeVariableComponentVariables.eiVCValue, 5).Value
+                m_bUsePNPrefix = oVariable.Variable(EyeVariableComponentVariables.triNumber, 47).Value
+                m_strPNPrefix = oVariable.Variable(EyeVariableComponentVariables.triName, 47).Value
+                m_dblPreviousLen = oVariable.Variable(EyeVariableComponentVariables.triNumber, 5).Value
                 GetIShapeSteels()
                 If (m_cIShapeList.Count > 0) Then
                     ' Taper settings are read from the first IShape only. setTaperReshapeInfo then
@@ -73,16 +73,16 @@ Partial Public Class SelreZo
         If (objIShape IsNot Nothing) Then
 
             Dim oVariable As Object
-            oVariable = objIShape.Components(EyeShapeComponentTypes.eiSTProfileOp).Item(1)
+            oVariable = objIShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
 
             ' Angles are stored as positive magnitudes. setTaperReshapeInfo writes them back
             ' negated, so a stored -5 is read as 5 and rewritten as -5, and a stored +5 also comes
             ' back as -5.
-            m_dEndTaperAngle = Math.Abs(oVariable.Variable(EyeSolidComponentVariables.eiVCIShapeEEndTaper).Value)
-            m_dStartTaperAngle = Math.Abs(oVariable.Variable(EyeSolidComponentVariables.eiVCIShapeEAngleFromHere).Value)
+            m_dEndTaperAngle = Math.Abs(oVariable.Variable(EyeSolidComponentVariables.triDraftPlaneTop).Value)
+            m_dStartTaperAngle = Math.Abs(oVariable.Variable(EyeSolidComponentVariables.triDraftPlaneBottom).Value)
 
-            Dim EEndTaperOrient As Integer = oVariable.Variable(EyeSolidComponentVariables.eiVCIShapeEEndOrient).Value
-            Dim EStartTaperOrient As Integer = oVariable.Variable(EyeSolidComponentVariables.eiVCIShapeEOrient).Value
+            Dim EEndTaperOrient As Integer = oVariable.Variable(EyeSolidComponentVariables.triDraftPlaneOrientTop).Value
+            Dim EStartTaperOrient As Integer = oVariable.Variable(EyeSolidComponentVariables.triDraftPlaneOrientBottom).Value
 
             ' Maps degrees to an index: 0→0, 90→1, 180→2, 270→3. Any other angle leaves the
             ' previous index unchanged.
@@ -122,7 +122,7 @@ Partial Public Class SelreZo
                 oIShape = m_cIShapeList.Item(i)
 
                 Dim oVariable As Object
-                oVariable = oIShape.Components(EyeShapeComponentTypes.eiSTProfileOp).Item(1)
+                oVariable = oIShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
 
                 ' Inverse of the mapping in getTaperReshapeInfo. The results are declared outside
                 ' the loop, so an index outside 0–3 reuses the last value, or 0 on the first pass.
@@ -148,12 +148,12 @@ Partial Public Class SelreZo
                         iEEndOrient = 270
                 End Select
 
-                oVariable.Variable(EyeSolidComponentVariables.eiVCIShapeEEndTaper).Value = -m_dEndTaperAngle
-                oVariable.Variable(EyeSolidComponentVariables.eiVCIShapeEAngleFromHere).Value = -m_dStartTaperAngle
-                oVariable.Variable(EyeSolidComponentVariables.eiVCIShapeEEndOrient).Value = iEEndOrient
-                oVariable.Variable(EyeSolidComponentVariables.eiVCIShapeEOrient).Value = iEOrient
-                oVariable.Variable(EyeSolidComponentVariables.eiVCIShapeEEndTaperType).Value = 1
-                oVariable.Variable(EyeSolidComponentVariables.eiVCIShapeEEndTaperRadiusRule).Value = 1
+                oVariable.Variable(EyeSolidComponentVariables.triDraftPlaneTop).Value = -m_dEndTaperAngle
+                oVariable.Variable(EyeSolidComponentVariables.triDraftPlaneBottom).Value = -m_dStartTaperAngle
+                oVariable.Variable(EyeSolidComponentVariables.triDraftPlaneOrientTop).Value = iEEndOrient
+                oVariable.Variable(EyeSolidComponentVariables.triDraftPlaneOrientBottom).Value = iEOrient
+                oVariable.Variable(EyeSolidComponentVariables.triFaceExtremeForTopTaper).Value = 1
+                oVariable.Variable(EyeSolidComponentVariables.triFaceExtremeForBottomTaper).Value = 1
             Next
         End If
     End Sub

@@ -15,7 +15,7 @@ Partial Public Class SelreZo
 
     Public Sub CreateAttachPoints()
         If (m_cIZElement Is Nothing) = True Then
-            m_cIZElement = IPROMain.Utils.XformShapeToIZElement(m_objShapePart)
+            m_cIZElement = Utils.XformShapeToIZElement(m_objShapePart)
         End If
 
         If m_bCreateConnectors = True Then
@@ -84,16 +84,16 @@ Partial Public Class SelreZo
                 Dim objTemp As Object
                 ' Marks are a COM collection and Item(1) is its first entry; the block runs only
                 ' when one exists.
-                If m_objShapePart.Components(DordaTra.EyeShapeComponentTypes.eIPShapeComponent_Marks).count > 0 Then
-                    objTemp = m_objShapePart.Components(DordaTra.EyeShapeComponentTypes.eIPShapeComponent_Marks).Item(1)
-                    objTemp.Variable(DordaTra.EyeBehaviorComponentVariables.eIPMarkComp_Visible).Value = DordaTra.EyeMoveBehaviorTypes.eIPMoveBehavier_Suppress
+                If m_objShapePart.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).count > 0 Then
+                    objTemp = m_objShapePart.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Item(1)
+                    objTemp.Variable(DordaTra.EyeBehaviorComponentVariables.triMoveControl).Value = DordaTra.EyeMoveBehaviorTypes.triNoMove
                     m_objShapePart.update()
                     ' The +0.1 and -0.1 shifts cancel, so the part ends where it started. The
                     ' first shift runs while the mark behaviour is Suppress and the second after
                     ' it is set back to TranslateObjectPositions, so keep both the pairing and
                     ' this order.
                     m_objShapePart.shift(0, 0, 0.1, True)
-                    objTemp.Variable(DordaTra.EyeBehaviorComponentVariables.eIPMarkComp_Visible).Value = DordaTra.EyeMoveBehaviorTypes.eIPMoveBehavier_TranslateObjectPositions
+                    objTemp.Variable(DordaTra.EyeBehaviorComponentVariables.triMoveControl).Value = DordaTra.EyeMoveBehaviorTypes.triMoveInSpace
                     m_objShapePart.shift(0, 0, -0.1, True)
                 End If
             End If
@@ -120,7 +120,7 @@ Partial Public Class SelreZo
         ' The part is updated before the matrices below read its size box and position.
         m_objShapePart.update()
         If (m_cIZElement Is Nothing) = True Then
-            m_cIZElement = IPROMain.Utils.XformShapeToIZElement(m_objShapePart)
+            m_cIZElement = Utils.XformShapeToIZElement(m_objShapePart)
         End If
 
         Dim cIConnMgr As ICApiIronCAD.IZConnectorMgr = m_cIZElement
@@ -236,12 +236,12 @@ Partial Public Class SelreZo
 
                     ' Values are converted from page units to millimetres before they go into the
                     ' matrix.
-                    Dim newX As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dNewX + (sbWidth / 2), IC_MILLIMETERS)
-                    Dim newY As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dNewY, IC_MILLIMETERS)
+                    Dim newX As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dNewX + (sbWidth / 2), ICUnit.UNIT_MILLIMETERS)
+                    Dim newY As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dNewY, ICUnit.UNIT_MILLIMETERS)
                     ' Along the member, each side point is set back from the start by half the
                     ' face's cross size. With dShZ 0, width 100 and height 200, cases 1 and 3 sit
                     ' at Z 50 and cases 2 and 4 at Z 100.
-                    Dim newZ As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dShZ + (sbWidth / 2), IC_MILLIMETERS)
+                    Dim newZ As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dShZ + (sbWidth / 2), ICUnit.UNIT_MILLIMETERS)
 
                     ICm.SetTranslation(newX, newY, newZ, False)
 
@@ -250,9 +250,9 @@ Partial Public Class SelreZo
                     dAngle = 90
                     ICm.SetRotationAboutArbitraryAxis(v4d, dAngle, False)
 
-                    Dim newX As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dNewX, IC_MILLIMETERS)
-                    Dim newY As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dNewY + (sbHeight / 2), IC_MILLIMETERS)
-                    Dim newZ As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dShZ + (sbHeight / 2), IC_MILLIMETERS)
+                    Dim newX As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dNewX, ICUnit.UNIT_MILLIMETERS)
+                    Dim newY As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dNewY + (sbHeight / 2), ICUnit.UNIT_MILLIMETERS)
+                    Dim newZ As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dShZ + (sbHeight / 2), ICUnit.UNIT_MILLIMETERS)
 
                     ICm.SetTranslation(newX, newY, newZ, False)
 
@@ -261,9 +261,9 @@ Partial Public Class SelreZo
                     dAngle = 90
                     ICm.SetRotationAboutArbitraryAxis(v4d, dAngle, False)
 
-                    Dim newX As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dNewX - (sbWidth / 2), IC_MILLIMETERS)
-                    Dim newY As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dNewY, IC_MILLIMETERS)
-                    Dim newZ As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dShZ + (sbWidth / 2), IC_MILLIMETERS)
+                    Dim newX As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dNewX - (sbWidth / 2), ICUnit.UNIT_MILLIMETERS)
+                    Dim newY As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dNewY, ICUnit.UNIT_MILLIMETERS)
+                    Dim newZ As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dShZ + (sbWidth / 2), ICUnit.UNIT_MILLIMETERS)
 
                     ICm.SetTranslation(newX, newY, newZ, False)
 
@@ -272,9 +272,9 @@ Partial Public Class SelreZo
                     dAngle = 90
                     ICm.SetRotationAboutArbitraryAxis(v4d, dAngle, False)
 
-                    Dim newX As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dNewX, IC_MILLIMETERS)
-                    Dim newY As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dNewY - (sbHeight / 2), IC_MILLIMETERS)
-                    Dim newZ As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dShZ + (sbHeight / 2), IC_MILLIMETERS)
+                    Dim newX As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dNewX, ICUnit.UNIT_MILLIMETERS)
+                    Dim newY As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dNewY - (sbHeight / 2), ICUnit.UNIT_MILLIMETERS)
+                    Dim newZ As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dShZ + (sbHeight / 2), ICUnit.UNIT_MILLIMETERS)
 
                     ICm.SetTranslation(newX, newY, newZ, False)
             End Select
@@ -336,11 +336,11 @@ Partial Public Class SelreZo
                     dAngle = 90
                     ICm.SetRotationAboutArbitraryAxis(v4d, dAngle, False)
 
-                    Dim newX As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dNewX + (sbWidth / 2), IC_MILLIMETERS)
-                    Dim newY As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dNewY, IC_MILLIMETERS)
+                    Dim newX As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dNewX + (sbWidth / 2), ICUnit.UNIT_MILLIMETERS)
+                    Dim newY As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dNewY, ICUnit.UNIT_MILLIMETERS)
                     ' This mirrors the bottom point from the far end. With dShZ 0, depth 3000 and
                     ' width 100, Z is 2950.
-                    Dim newZ As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dShZ + sbDepth - (sbWidth / 2), IC_MILLIMETERS)
+                    Dim newZ As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dShZ + sbDepth - (sbWidth / 2), ICUnit.UNIT_MILLIMETERS)
 
                     ICm.SetTranslation(newX, newY, newZ, False)
                 Case 2
@@ -349,11 +349,11 @@ Partial Public Class SelreZo
                     ICm.SetRotationAboutArbitraryAxis(v4d, dAngle, False)
                     ICm.SetRotationAboutArbitraryAxis(v4d, dAngle, False)
 
-                    Dim newX As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dNewX, IC_MILLIMETERS)
-                    Dim newY As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dNewY + (sbHeight / 2), IC_MILLIMETERS)
+                    Dim newX As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dNewX, ICUnit.UNIT_MILLIMETERS)
+                    Dim newY As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dNewY + (sbHeight / 2), ICUnit.UNIT_MILLIMETERS)
                     ' With height 200 and depth 3000, Z is 2900, half the height back from the far
                     ' end.
-                    Dim newZ As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dShZ + sbDepth - (sbHeight / 2), IC_MILLIMETERS)
+                    Dim newZ As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dShZ + sbDepth - (sbHeight / 2), ICUnit.UNIT_MILLIMETERS)
 
                     ICm.SetTranslation(newX, newY, newZ, False)
 
@@ -362,9 +362,9 @@ Partial Public Class SelreZo
                     dAngle = 90
                     ICm.SetRotationAboutArbitraryAxis(v4d, dAngle, False)
 
-                    Dim newX As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dNewX - (sbWidth / 2), IC_MILLIMETERS)
-                    Dim newY As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dNewY, IC_MILLIMETERS)
-                    Dim newZ As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dShZ + sbDepth - (sbWidth / 2), IC_MILLIMETERS)
+                    Dim newX As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dNewX - (sbWidth / 2), ICUnit.UNIT_MILLIMETERS)
+                    Dim newY As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dNewY, ICUnit.UNIT_MILLIMETERS)
+                    Dim newZ As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dShZ + sbDepth - (sbWidth / 2), ICUnit.UNIT_MILLIMETERS)
 
                     ICm.SetTranslation(newX, newY, newZ, False)
 
@@ -373,9 +373,9 @@ Partial Public Class SelreZo
                     dAngle = 90
                     ICm.SetRotationAboutArbitraryAxis(v4d, dAngle, False)
 
-                    Dim newX As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dNewX, IC_MILLIMETERS)
-                    Dim newY As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dNewY - (sbHeight / 2), IC_MILLIMETERS)
-                    Dim newZ As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dShZ + sbDepth - (sbHeight / 2), IC_MILLIMETERS)
+                    Dim newX As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dNewX, ICUnit.UNIT_MILLIMETERS)
+                    Dim newY As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dNewY - (sbHeight / 2), ICUnit.UNIT_MILLIMETERS)
+                    Dim newZ As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dShZ + sbDepth - (sbHeight / 2), ICUnit.UNIT_MILLIMETERS)
 
                     ICm.SetTranslation(newX, newY, newZ, False)
             End Select

@@ -101,11 +101,11 @@ Partial Public Class SelreZo
 
             ' Offsets are in page units and must become millimetres before they go into the
             ' matrix.
-            Tx = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, ICoffsetX, ICAOCommon.UnitUtils.ICUnit.ICUnitMilimeter)
-            Ty = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, ICoffsetY, ICAOCommon.UnitUtils.ICUnit.ICUnitMilimeter)
+            Tx = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, ICoffsetX, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
+            Ty = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, ICoffsetY, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
             ' The start sits at the shape's base Z. The end sits at base Z plus the size-box
             ' height, so the member runs along Z.
-            Tz = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dStartZ + iStartTaper, ICAOCommon.UnitUtils.ICUnit.ICUnitMilimeter)
+            Tz = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dStartZ + iStartTaper, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
 
             ' This rotation comes after the orientation-specific SetRotation calls above. The
             ' translation is set only after both.
@@ -211,9 +211,9 @@ Partial Public Class SelreZo
             ' If the end has no taper, this call gets a zero axis and a zero angle.
             cICmatrixend.SetRotationAboutArbitraryAxis(rotationICVector, dEndRotation, True)
             Dim Tx, Ty, Tz, Angle As Double
-            Tx = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, ICoffsetX, ICAOCommon.UnitUtils.ICUnit.ICUnitMilimeter)
-            Ty = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, ICoffsetY, ICAOCommon.UnitUtils.ICUnit.ICUnitMilimeter)
-            Tz = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dendZ + dH - iEndTaperAdjust, ICAOCommon.UnitUtils.ICUnit.ICUnitMilimeter)
+            Tx = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, ICoffsetX, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
+            Ty = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, ICoffsetY, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
+            Tz = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dendZ + dH - iEndTaperAdjust, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
             cICmatrixend.SetTranslation(Tx, Ty, Tz, False)
             cICmatrixend.GetVectorAxisAndAngle(rotationAxisPosition, Angle)
             Dim FlatMatrix(15) As Double
@@ -240,11 +240,11 @@ Partial Public Class SelreZo
     Private Sub GetSizeBox(ByVal objISHape As Object, ByRef dl As Double, ByRef dW As Double, ByRef dH As Double)
         Dim objISHapeSizeBox As Object
         ' Only the first size-box component of the shape is read. COM collections here start at 1.
-        objISHapeSizeBox = objISHape.Components(DordaTra.EyeShapeComponentTypes.eyeGroupSizeBoxComponent).Item(1)
+        objISHapeSizeBox = objISHape.Components(DordaTra.EyeShapeComponentTypes.triSizeBox).Item(1)
 
-        dl = objISHapeSizeBox.Variable(DordaTra.EyeSizeboxComponentVariables.eyeSizeboxComponentLength).Value
-        dW = objISHapeSizeBox.Variable(DordaTra.EyeSizeboxComponentVariables.eyeSizeboxComponentWidth).Value
-        dH = objISHapeSizeBox.Variable(DordaTra.EyeSizeboxComponentVariables.eyeSizeboxComponentHeight).Value
+        dl = objISHapeSizeBox.Variable(DordaTra.EyeSizeboxComponentVariables.triLength).Value
+        dW = objISHapeSizeBox.Variable(DordaTra.EyeSizeboxComponentVariables.triWidth).Value
+        dH = objISHapeSizeBox.Variable(DordaTra.EyeSizeboxComponentVariables.triHeight).Value
     End Sub
     ''' <summary>
     ''' Returns the first unsuppressed steel member whose height exceeds 1 in scene units, which are
@@ -254,13 +254,13 @@ Partial Public Class SelreZo
     Private Function GetIShapeSteel() As Object
         Dim GetIShape As Object = Nothing
         Dim ilength As Integer
-        For ilength = 1 To m_objShapePart.components(DordaTra.EyeShapeComponentTypes.eyeGroupShapeComponent).Item(1).Shapes.count
-            GetIShape = m_objShapePart.components(DordaTra.EyeShapeComponentTypes.eyeGroupShapeComponent).Item(1).Shapes.item(ilength)
-            If (GetIShape.suppressed = False) And (GetIShape.type = DordaTra.EyeShapeTypes.eyeShapeTypeStructuralSteelMember) Then
+        For ilength = 1 To m_objShapePart.components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1).Shapes.count
+            GetIShape = m_objShapePart.components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1).Shapes.item(ilength)
+            If (GetIShape.suppressed = False) And (GetIShape.type = DordaTra.EyeShapeTypes.triExtrudeShape) Then
                 Dim dHeight As Double
                 Dim objSizeBox As Object
-                objSizeBox = GetIShape.Components(DordaTra.EyeShapeComponentTypes.eyeGroupSizeBoxComponent).Item(1)
-                dHeight = objSizeBox.Variable(DordaTra.EyeSizeboxComponentVariables.eyeSizeboxComponentHeight).Value
+                objSizeBox = GetIShape.Components(DordaTra.EyeShapeComponentTypes.triSizeBox).Item(1)
+                dHeight = objSizeBox.Variable(DordaTra.EyeSizeboxComponentVariables.triHeight).Value
                 If (dHeight > 1) Then
                     Exit For
                 End If
@@ -276,9 +276,9 @@ Partial Public Class SelreZo
         m_cIShapeList = New ArrayList
         Dim GetIShape As Object = Nothing
         Dim ilength As Integer
-        For ilength = 1 To m_objShapePart.components(DordaTra.EyeShapeComponentTypes.eyeGroupShapeComponent).Item(1).Shapes.count
-            GetIShape = m_objShapePart.components(DordaTra.EyeShapeComponentTypes.eyeGroupShapeComponent).Item(1).Shapes.item(ilength)
-            If GetIShape.type = DordaTra.EyeShapeTypes.eyeShapeTypeStructuralSteelMember Then
+        For ilength = 1 To m_objShapePart.components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1).Shapes.count
+            GetIShape = m_objShapePart.components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1).Shapes.item(ilength)
+            If GetIShape.type = DordaTra.EyeShapeTypes.triExtrudeShape Then
                 Dim stStrutingRibName As String
                 stStrutingRibName = GetIShape.name.ToString
                 If stStrutingRibName.StartsWith("_") Then
@@ -291,13 +291,13 @@ Partial Public Class SelreZo
         ' scene units. The list can still end up empty.
         If m_cIShapeList.Count = 0 Then
             Dim iIICListCounter As Integer
-            For iIICListCounter = 1 To m_objShapePart.components(DordaTra.EyeShapeComponentTypes.eyeGroupShapeComponent).Item(1).Shapes.count
-                GetIShape = m_objShapePart.components(DordaTra.EyeShapeComponentTypes.eyeGroupShapeComponent).Item(1).Shapes.item(iIICListCounter)
-                If (GetIShape.suppressed = False) And (GetIShape.type = DordaTra.EyeShapeTypes.eyeShapeTypeStructuralSteelMember) Then
+            For iIICListCounter = 1 To m_objShapePart.components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1).Shapes.count
+                GetIShape = m_objShapePart.components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1).Shapes.item(iIICListCounter)
+                If (GetIShape.suppressed = False) And (GetIShape.type = DordaTra.EyeShapeTypes.triExtrudeShape) Then
                     Dim dLength As Double
                     Dim objSizeBox As Object
-                    objSizeBox = GetIShape.Components(DordaTra.EyeShapeComponentTypes.eyeGroupSizeBoxComponent).Item(1)
-                    dLength = objSizeBox.Variable(DordaTra.EyeSizeboxComponentVariables.eyeSizeboxComponentHeight).Value
+                    objSizeBox = GetIShape.Components(DordaTra.EyeShapeComponentTypes.triSizeBox).Item(1)
+                    dLength = objSizeBox.Variable(DordaTra.EyeSizeboxComponentVariables.triHeight).Value
                     If dLength > Utils.ConvertMMtoScene(m_objShapePart.page, 1) Then
                         m_cIShapeList.Add(GetIShape)
                         Exit For

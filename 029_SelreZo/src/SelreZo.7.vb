@@ -99,9 +99,9 @@ Partial Public Class SelreZo
         dMaxValue = 0
         For intIndex = 0 To m_cIShapeList.Count - 1 'le forme sono sisteme con _3 prima _2 prima _1.....
             obj_Steel_Iron = m_cIShapeList(intIndex)
-            If obj_Steel_Iron.suppressed = False And obj_Steel_Iron.type = (EyeShapeTypes.eyeShapeSteel) Then
-                obj_Comp = obj_Steel_Iron.Components(EyeShapeComponentTypes.eyeShapeComponentSizebox).Item(1)         'la forma ha una forma di riferimento e un componente col risultato
-                dValue = obj_Comp.Variable(EyeSizeboxComponentVariables.eyeSizeboxHeight).Value
+            If obj_Steel_Iron.suppressed = False And obj_Steel_Iron.type = (EyeShapeTypes.triExtrudeShape) Then
+                obj_Comp = obj_Steel_Iron.Components(EyeShapeComponentTypes.triSizeBox).Item(1)         'la forma ha una forma di riferimento e un componente col risultato
+                dValue = obj_Comp.Variable(EyeSizeboxComponentVariables.triHeight).Value
                 If dValue > dMaxValue Then
                     dMaxValue = dValue
                 End If
@@ -123,7 +123,7 @@ Partial Public Class SelreZo
 
         For intIndex = 0 To m_cIShapeList.Count - 1 'le forme sono sisteme con _3 prima _2 prima _1.....
             obj_Steel_Iron = m_cIShapeList(intIndex)
-            If obj_Steel_Iron.suppressed = False And obj_Steel_Iron.type = (EyeShapeTypes.eyeShapeSteel) Then
+            If obj_Steel_Iron.suppressed = False And obj_Steel_Iron.type = (EyeShapeTypes.triExtrudeShape) Then
                 If obj_Steel_Iron.name.StartsWith("_") Then
                     getActiveIShapeName = obj_Steel_Iron.name
                     Exit For
@@ -177,9 +177,9 @@ Partial Public Class SelreZo
         getPreviousLength = 0
 
 
-        If objShapePart.Components(EyeShapeComponentTypes.eyeShapeComponentEqn).Count > 0 Then
-            objSubSteel = objShapePart.Components(EyeShapeComponentTypes.eyeShapeComponentEqn).Item(1)
-            dDistanceX = objSubSteel.Variable(EyeVariableComponentVariables.eyeVariableComponentEqnX, 5).Value
+        If objShapePart.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
+            objSubSteel = objShapePart.Components(EyeShapeComponentTypes.triVariable).Item(1)
+            dDistanceX = objSubSteel.Variable(EyeVariableComponentVariables.triNumber, 5).Value
         End If
 
         If dDistanceX = 0 Then
@@ -214,13 +214,13 @@ Partial Public Class SelreZo
 
                     dDistance = getPreviousLength(objSteel, cIZElement)
 
-                    nCompCount = objSteel.components(EyeShapeComponentTypes.eyeShapeComponentSubSteel).Item(1).Shapes.count
+                    nCompCount = objSteel.components(EyeShapeComponentTypes.triHistory).Item(1).Shapes.count
                     For nCompIndex = 1 To nCompCount
                         ' An exception on one shape is swallowed, so the remaining shapes are
                         ' still processed.
                         Try
-                            objNextShape = objSteel.components(EyeShapeComponentTypes.eyeShapeComponentSubSteel).Item(1).Shapes.item(nCompIndex)
-                            If objNextShape.type = EyeShapeTypes.eyeShapeSteel Then
+                            objNextShape = objSteel.components(EyeShapeComponentTypes.triHistory).Item(1).Shapes.item(nCompIndex)
+                            If objNextShape.type = EyeShapeTypes.triExtrudeShape Then
                                 strShapeName = objNextShape.name.ToString
                                 If strShapeName.StartsWith("_") Then
                                     If strShapeName = m_strActiveIShapeName Then
@@ -230,8 +230,8 @@ Partial Public Class SelreZo
                                         ' length was found. Otherwise the variant keeps its own
                                         ' sizebox height.
                                         If dDistance > 0 Then
-                                            objNextComponent = objNextShape.Components(EyeShapeComponentTypes.eyeShapeComponentSizebox).Item(1)
-                                            objNextComponent.Variable(EyeSizeboxComponentVariables.eyeSizeboxHeight).Value = dDistance
+                                            objNextComponent = objNextShape.Components(EyeShapeComponentTypes.triSizeBox).Item(1)
+                                            objNextComponent.Variable(EyeSizeboxComponentVariables.triHeight).Value = dDistance
                                             objNextShape.update()
                                         End If
 
@@ -270,10 +270,10 @@ Partial Public Class SelreZo
 
         VerifyCustomSteel = False
 
-        If objShape.Components(EyeShapeComponentTypes.eyeShapeComponentEqn).Count > 0 Then       'Secondo me si dovrebbe modificare con cIZElement.GetFirstChild e iterare tutti gli Shape
-            objComponent = objShape.Components(EyeShapeComponentTypes.eyeShapeComponentEqn).Item(1)
-            If m_strGroupName = objComponent.Variable(EyeVariableComponentVariables.eyeVariableComponentValue, 11).Value Then
-                If m_strProfileModelName = objComponent.Variable(EyeVariableComponentVariables.eyeVariableComponentValue, 10).Value Then
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then       'Secondo me si dovrebbe modificare con cIZElement.GetFirstChild e iterare tutti gli Shape
+            objComponent = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
+            If m_strGroupName = objComponent.Variable(EyeVariableComponentVariables.triName, 11).Value Then
+                If m_strProfileModelName = objComponent.Variable(EyeVariableComponentVariables.triName, 10).Value Then
                     VerifyCustomSteel = True
                 End If
             End If

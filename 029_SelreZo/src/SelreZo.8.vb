@@ -94,8 +94,8 @@ Partial Public Class SelreZo
 
                     ' The offset dZ is measured inward from each end. Example: dZ=2, Z=10 in,
                     ' length 30 in gives bottom 12 and top 38.
-                    dPZ = dZ + ConvertFromPageUnitToUnit(m_objShapePart.page, Z, UnitUtils.ICUnit.icInch)
-                    dAZ = ConvertFromPageUnitToUnit(m_objShapePart.page, Z + dLength, UnitUtils.ICUnit.icInch) - dZ
+                    dPZ = dZ + ConvertFromPageUnitToUnit(m_objShapePart.page, Z, UnitUtils.ICUnit.UNIT_INCHES)
+                    dAZ = ConvertFromPageUnitToUnit(m_objShapePart.page, Z + dLength, UnitUtils.ICUnit.UNIT_INCHES) - dZ
 
                     doubleArray(14) = dPZ
                     ' The matrix is rebuilt because element 14 of doubleArray has changed.

@@ -385,11 +385,11 @@ Partial Public Class SelreZo
 
             ' Any result not listed here leaves bOK at its default of False.
             Select Case cLic.VerifyIronCADAddInLicense(a)
-                Case IPROMain.IPROLic.LicenseAddinType.eIPAddinNoLicense
+                Case IPROMain.IPROLic.LicenseAddinType.NoLicense
                     bOK = False
-                Case IPROMain.IPROLic.LicenseAddinType.eIPAddinFullVersionLicense
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     bOK = True
-                Case IPROMain.IPROLic.LicenseAddinType.eIPAddinTrialVersionLicense
+                Case IPROMain.IPROLic.LicenseAddinType.Trial
                     bOK = True
             End Select
         Else
@@ -423,15 +423,15 @@ Partial Public Class SelreZo
 
                     For i = 0 To m_cIShapeList.Count - 1
                         cIShape = m_cIShapeList(i)
-                        objComp = cIShape.Components(EyeShapeComponentTypes.eyeComponentSizeBox).Item(1)
-                        objSizebox = objComp.Variable(EyeSizeboxComponentVariables.eyeSizeboxVariableLength)
+                        objComp = cIShape.Components(EyeShapeComponentTypes.triSizeBox).Item(1)
+                        objSizebox = objComp.Variable(EyeSizeboxComponentVariables.triHeight)
 
                         ' A length driven by an expression is left alone. A plain value is
                         ' rewritten only when it differs from m_dblPreviousLen by more than 0.1 mm
                         ' in scene units, so tiny differences do not trigger a write.
                         If objSizebox.Expression = "" Then
                             If Abs(m_dblPreviousLen - m_dblL) > ConvertMMtoScene(m_objShapePart.page, 0.1) Then
-                                objComp.Variable(EyeSizeboxComponentVariables.eyeSizeboxVariableLength).Value = m_dblL
+                                objComp.Variable(EyeSizeboxComponentVariables.triHeight).Value = m_dblL
                             End If
                         End If
 
@@ -507,11 +507,11 @@ Partial Public Class SelreZo
             cLic.SilentMode = False
 
             Select Case cLic.VerifyIronCADAddInLicense(a)
-                Case IPROMain.IPROLic.LicenseAddinType.eIPAddinNoLicense
+                Case IPROMain.IPROLic.LicenseAddinType.NoLicense
                     bOK = False
-                Case IPROMain.IPROLic.LicenseAddinType.eIPAddinFullVersionLicense
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     bOK = True
-                Case IPROMain.IPROLic.LicenseAddinType.eIPAddinTrialVersionLicense
+                Case IPROMain.IPROLic.LicenseAddinType.Trial
                     bOK = True
             End Select
         Else
@@ -583,7 +583,7 @@ Partial Public Class SelreZo
         cIShapeHistory = s.GetShapeHistory(objParent)
         ' The new shape is added to the history of objParent, and everything after this line
         ' configures that shape.
-        m_objShapePart = cIShapeHistory.Shapes(EyeShapeTypes.eyeShapeComponent).Add
+        m_objShapePart = cIShapeHistory.Shapes(EyeShapeTypes.triCompoundShape).Add
 
         m_cIZElement = (XformShapeToIZElement(m_objShapePart))
 

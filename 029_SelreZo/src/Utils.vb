@@ -223,16 +223,16 @@ Module Utils
         Dim sizebox
         ' This uses the first sizebox component and throws if the shape has none. lung, Width and
         ' alt map to X, Y and Z. The three ratios are reset to 1.
-        sizebox = shape.Components(DordaTra.EyeShapeComponentTypes.eyeSizeboxComponent).Item(1)
+        sizebox = shape.Components(DordaTra.EyeShapeComponentTypes.triSizeBox).Item(1)
 
-        sizebox.Variable(DordaTra.EyeSizeboxComponentVariables.eyeSizeboxSizeX).Value = lung
-        sizebox.Variable(DordaTra.EyeSizeboxComponentVariables.eyeSizeboxSizeY).Value = Width
-        sizebox.Variable(DordaTra.EyeSizeboxComponentVariables.eyeSizeboxSizeZ).Value = alt
-        sizebox.Variable(DordaTra.EyeSizeboxComponentVariables.eyeSizeboxRatioXY).Value = 1
-        sizebox.Variable(DordaTra.EyeSizeboxComponentVariables.eyeSizeboxRatioXZ).Value = 1
-        sizebox.Variable(DordaTra.EyeSizeboxComponentVariables.eyeSizeboxRatioYZ).Value = 1
-        sizebox.Variable(DordaTra.EyeSizeboxComponentVariables.eyeSizeboxDisplayWireframe).Value = DordaTra.EyeSizeboxDisplayTypes.eyeSizeboxDisplayFillAndEdges
-        sizebox.Variable(DordaTra.EyeSizeboxComponentVariables.eyeSizeboxComponentFeatureLink).Value = DordaTra.EyeSizeboxLinkHandles.eyeSizeboxLinkOverallScaling
+        sizebox.Variable(DordaTra.EyeSizeboxComponentVariables.triLength).Value = lung
+        sizebox.Variable(DordaTra.EyeSizeboxComponentVariables.triWidth).Value = Width
+        sizebox.Variable(DordaTra.EyeSizeboxComponentVariables.triHeight).Value = alt
+        sizebox.Variable(DordaTra.EyeSizeboxComponentVariables.triLengthFixedPt).Value = 1
+        sizebox.Variable(DordaTra.EyeSizeboxComponentVariables.triWidthFixedPt).Value = 1
+        sizebox.Variable(DordaTra.EyeSizeboxComponentVariables.triHeightFixedPt).Value = 1
+        sizebox.Variable(DordaTra.EyeSizeboxComponentVariables.triDisplayType).Value = DordaTra.EyeSizeboxDisplayTypes.triBoxAndHandles
+        sizebox.Variable(DordaTra.EyeSizeboxComponentVariables.triLinkHandles).Value = DordaTra.EyeSizeboxLinkHandles.triLinkLengthWidthHeight
 
     End Sub
 
@@ -247,11 +247,11 @@ Module Utils
         Dim PositionAnchorComponent3
         ' This writes the rotation of the anchor component. SetShapeRotation writes the rotation
         ' of the translation component instead.
-        PositionAnchorComponent3 = shape.Components(DordaTra.EyeShapeComponentTypes.eyePositionAndAnchorComponent).Item(1)
-        PositionAnchorComponent3.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorRotationAxisX).Value = RotX
-        PositionAnchorComponent3.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorRotationAxisY).Value = RotY
-        PositionAnchorComponent3.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorRotationAxisZ).Value = RotZ
-        PositionAnchorComponent3.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorRotationAngle).Value = RotAngle
+        PositionAnchorComponent3 = shape.Components(DordaTra.EyeShapeComponentTypes.triAnchor).Item(1)
+        PositionAnchorComponent3.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotX).Value = RotX
+        PositionAnchorComponent3.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotY).Value = RotY
+        PositionAnchorComponent3.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotZ).Value = RotZ
+        PositionAnchorComponent3.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotAngle).Value = RotAngle
 
     End Sub
 
@@ -266,10 +266,10 @@ Module Utils
         Dim PositionComponent
         ' This writes the translation component, which GetShapePosition reads. The anchor position
         ' is handled by the SetShapeAnchorPosition routines.
-        PositionComponent = shape.Components(DordaTra.EyeShapeComponentTypes.eyeTranslationComponent).Item(1)
-        PositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorX).Value = X
-        PositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorY).Value = y
-        PositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorZ).Value = z
+        PositionComponent = shape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
+        PositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Value = X
+        PositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).Value = y
+        PositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Value = z
 
     End Sub
 
@@ -282,10 +282,10 @@ Module Utils
     Public Sub GetShapePosition(ByVal shape As Object, ByRef X As Double, ByRef Y As Double, ByRef Z As Double)
 
         Dim positionComponent
-        positionComponent = shape.Components(DordaTra.EyeShapeComponentTypes.eyeTranslationComponent).Item(1)
-        X = positionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorX).Value
-        Y = positionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorY).Value
-        Z = positionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorZ).Value
+        positionComponent = shape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
+        X = positionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Value
+        Y = positionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).Value
+        Z = positionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Value
 
     End Sub
 
@@ -300,11 +300,11 @@ Module Utils
         Dim positionComponent
         ' This reads the translation component, so it pairs with SetShapeRotation, not
         ' SetShapeAnchorRotation.
-        positionComponent = shape.Components(DordaTra.EyeShapeComponentTypes.eyeTranslationComponent).Item(1)
-        RotX = positionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorRotationAxisX).Value
-        RotY = positionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorRotationAxisY).Value
-        RotZ = positionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorRotationAxisZ).Value
-        RotAngle = positionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorRotationAngle).Value
+        positionComponent = shape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
+        RotX = positionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotX).Value
+        RotY = positionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotY).Value
+        RotZ = positionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotZ).Value
+        RotAngle = positionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotAngle).Value
 
     End Sub
 
@@ -317,11 +317,11 @@ Module Utils
     Public Sub SetShapeAnchorPosition(ByVal shape As Object, ByVal X As Double, ByVal y As Double, ByVal z As Double)
 
         Dim PositionAnchorComponent2
-        PositionAnchorComponent2 = shape.Components(DordaTra.EyeShapeComponentTypes.eyePositionAndAnchorComponent).Item(1)
+        PositionAnchorComponent2 = shape.Components(DordaTra.EyeShapeComponentTypes.triAnchor).Item(1)
 
-        PositionAnchorComponent2.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorX).Value = X
-        PositionAnchorComponent2.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorY).Value = y
-        PositionAnchorComponent2.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorZ).Value = z
+        PositionAnchorComponent2.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Value = X
+        PositionAnchorComponent2.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).Value = y
+        PositionAnchorComponent2.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Value = z
 
     End Sub
 
@@ -333,10 +333,10 @@ Module Utils
     REM =====================================================================================================================================
     Public Sub GetShapeAnchorPosition(ByVal shape As Object, ByRef X As Double, ByRef y As Double, ByRef z As Double)
         Dim PositionAnchorComponent2
-        PositionAnchorComponent2 = shape.Components(DordaTra.EyeShapeComponentTypes.eyePositionAndAnchorComponent).Item(1)
-        X = PositionAnchorComponent2.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorX).Value
-        y = PositionAnchorComponent2.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorY).Value
-        z = PositionAnchorComponent2.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorZ).Value
+        PositionAnchorComponent2 = shape.Components(DordaTra.EyeShapeComponentTypes.triAnchor).Item(1)
+        X = PositionAnchorComponent2.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Value
+        y = PositionAnchorComponent2.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).Value
+        z = PositionAnchorComponent2.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Value
     End Sub
 
 
@@ -349,11 +349,11 @@ Module Utils
     Public Sub SetShapeRotation(ByVal shape As Object, ByVal RotX As Double, ByVal RotY As Double, ByVal RotZ As Double, ByVal RotAngle As Double)
 
         Dim PositionComponent
-        PositionComponent = shape.Components(DordaTra.EyeShapeComponentTypes.eyeTranslationComponent).Item(1)
-        PositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorRotationAxisX).Value = RotX
-        PositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorRotationAxisY).Value = RotY
-        PositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorRotationAxisZ).Value = RotZ
-        PositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorRotationAngle).Value = RotAngle
+        PositionComponent = shape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
+        PositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotX).Value = RotX
+        PositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotY).Value = RotY
+        PositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotZ).Value = RotZ
+        PositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotAngle).Value = RotAngle
 
     End Sub
 
@@ -367,9 +367,9 @@ Module Utils
 
         ' Only X is written. Y and Z of the anchor keep their values.
         Dim PositionAnchorComponent2
-        PositionAnchorComponent2 = shape.Components(DordaTra.EyeShapeComponentTypes.eyePositionAndAnchorComponent).Item(1)
+        PositionAnchorComponent2 = shape.Components(DordaTra.EyeShapeComponentTypes.triAnchor).Item(1)
 
-        PositionAnchorComponent2.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorX).Value = x
+        PositionAnchorComponent2.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Value = x
 
     End Sub
     REM =====================================================================================================================================
@@ -381,9 +381,9 @@ Module Utils
     Public Sub SetShapeAnchorPositionY(ByVal shape As Object, ByVal y As Double)
 
         Dim PositionAnchorComponent2
-        PositionAnchorComponent2 = shape.Components(DordaTra.EyeShapeComponentTypes.eyePositionAndAnchorComponent).Item(1)
+        PositionAnchorComponent2 = shape.Components(DordaTra.EyeShapeComponentTypes.triAnchor).Item(1)
 
-        PositionAnchorComponent2.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorY).Value = y
+        PositionAnchorComponent2.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).Value = y
 
     End Sub
 
@@ -396,9 +396,9 @@ Module Utils
     Public Sub SetShapeAnchorPositionZ(ByVal shape As Object, ByVal z As Double)
 
         Dim PositionAnchorComponent2
-        PositionAnchorComponent2 = shape.Components(DordaTra.EyeShapeComponentTypes.eyePositionAndAnchorComponent).Item(1)
+        PositionAnchorComponent2 = shape.Components(DordaTra.EyeShapeComponentTypes.triAnchor).Item(1)
 
-        PositionAnchorComponent2.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorZ).Value = z
+        PositionAnchorComponent2.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Value = z
 
     End Sub
 
@@ -415,7 +415,7 @@ Module Utils
         UnitUtilsObject = New UnitUtils
 
         ' Unlike the other converters here, the second unit passed is meters, not centimeters.
-        PageUnitsToCent = UnitUtilsObject.ConvertUnits(objPage, dblValue, eIcLengthCent, eIcLengthMeter)
+        PageUnitsToCent = UnitUtilsObject.ConvertUnits(objPage, dblValue, UNIT_PAGEUNITS, UNIT_CENTIMETERS)
 
         UnitUtilsObject = Nothing
 
@@ -432,7 +432,7 @@ Module Utils
         Dim UnitUtilsObject As UnitUtils
         UnitUtilsObject = New UnitUtils
 
-        InchesToPageUnits = UnitUtilsObject.ConvertUnits(objPage, dblValue, eIcLengthInches, eIcLengthCent)
+        InchesToPageUnits = UnitUtilsObject.ConvertUnits(objPage, dblValue, UNIT_INCHES, UNIT_PAGEUNITS)
 
     End Function
     '------------------------------------------------------------------------------------
@@ -487,7 +487,7 @@ Module Utils
             cIZSelMgr.RemoveAllFromSelection()
             cIZSelMgr.AddElementToSelection(cIZElem, True)
 
-            Dim itm = objPage.SelectedItems(EyeSelectedItemsTypes.eyeSelectionTypeShapes)
+            Dim itm = objPage.SelectedItems(EyeSelectedItemsTypes.triShape)
             If (itm.Count > 0) Then
                 objElem = itm.item(1)
             End If
@@ -571,7 +571,7 @@ Module Utils
 
                 Dim curTreeShape As Object = pChildShapes.Item(i)
                 ' retrieve equivalent ICAssShape if applicable
-                If (curTreeShape.InstanceShape.Type = DordaTra.EyeShapeTypes.eyeAssemblyShape) Or (curTreeShape.InstanceShape.Type = DordaTra.EyeShapeTypes.eyeModelShape) Then
+                If (curTreeShape.InstanceShape.Type = DordaTra.EyeShapeTypes.triGroupShape) Or (curTreeShape.InstanceShape.Type = DordaTra.EyeShapeTypes.triCompoundShape) Then
 
                     result = XFormShapeToTreeShape(curTreeShape.ChildShapes, pShape)
                     If Not result Is Nothing Then
@@ -598,14 +598,14 @@ Module Utils
         objShape.name = Guid.NewGuid().ToString()
         uniqueName = GetShapePathName(objShape)
 
-        objShape.application.activepage.SelectItem(uniqueName, DordaTra.EyeSelectActionType.eyeSelectNew)
+        objShape.application.activepage.SelectItem(uniqueName, DordaTra.EyeSelectActionType.triSelectOnly)
 
         objShape.name = ShapeName
 
         Try
             ' Item(1) throws when the path matched nothing. The Catch then leaves the result as
             ' Nothing.
-            result = objShape.application.activepage.SelectedItems(DordaTra.EyeSelectedItemsTypes.eyeSelectionTypeShapes).Item(1)
+            result = objShape.application.activepage.SelectedItems(DordaTra.EyeSelectedItemsTypes.triShape).Item(1)
         Catch ex As Exception
 
         End Try
@@ -663,10 +663,10 @@ Module Utils
 
         GetUniqueIDOfComponent = -1
         ' This returns -1 when the shape has no variable component. Otherwise it returns the first
-        ' component's value at index 2, converted to Long at run time.
-        If objShape.Components(EyeShapeComponentTypes.eyeVariableComponent).Count > 0 Then
-            Dim vc As Object = objShape.Components(EyeShapeComponentTypes.eyeVariableComponent).Item(1)
-            GetUniqueIDOfComponent = vc.Variable(EyeVariableComponentVariables.eyeVariableComponentValue, 2).Value
+        ' component's value at index 6 (where SetData stores the ID), converted to Long at run time.
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
+            Dim vc As Object = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
+            GetUniqueIDOfComponent = vc.Variable(EyeVariableComponentVariables.triNumber, 6).Value
         End If
 
     End Function
@@ -675,7 +675,7 @@ Module Utils
 
         Dim unitUtils As New UnitUtils
         ' The input is treated as millimetres.
-        GetValueInSystemUnits = unitUtils.ConvertUnits(objPage, Value, eIcLengthMilli, eIcUnitNone)
+        GetValueInSystemUnits = unitUtils.ConvertUnits(objPage, Value, UNIT_MILLIMETERS, UNIT_SYSTEM_LENGTH_UNITS)
         unitUtils = Nothing
 
     End Function
@@ -763,11 +763,11 @@ Module Utils
         Dim Links As Object
 
         '** save event action of shape
-        If (objShape.Components(EyeShapeComponentTypes.eyeBehaviorComponent).Count > 0) Then
+        If (objShape.Components(EyeShapeComponentTypes.triUIBehavior).Count > 0) Then
 
-            oVariableComponent = objShape.Components(EyeShapeComponentTypes.eyeBehaviorComponent).Item(1)
-            oVariableComponent.Variable(EyeBehaviorComponentVariables.eyeBehaviorStartEventTmpValue).Value = eyeIgnoreEventAction
-            oVariableComponent.Variable(EyeBehaviorComponentVariables.eyeBehaviorStartEventValue).Value = eyeIgnoreEventAction
+            oVariableComponent = objShape.Components(EyeShapeComponentTypes.triUIBehavior).Item(1)
+            oVariableComponent.Variable(EyeBehaviorComponentVariables.triPreUpdateEvent).Value = triDefault
+            oVariableComponent.Variable(EyeBehaviorComponentVariables.triUpdateEvent).Value = triDefault
         End If
 
         Links = objShape.Links(True)
@@ -777,11 +777,11 @@ Module Utils
                 Dim ii As Long
                 For ii = 1 To Links.Count
                     ' change the event of linkeds shapes
-                    If (Links.Item(ii).Components(EyeShapeComponentTypes.eyeBehaviorComponent).Count > 0) Then
+                    If (Links.Item(ii).Components(EyeShapeComponentTypes.triUIBehavior).Count > 0) Then
 
-                        oVariableComponent = Links.Item(ii).Components(EyeShapeComponentTypes.eyeBehaviorComponent).Item(1)
-                        oVariableComponent.Variable(EyeBehaviorComponentVariables.eyeBehaviorStartEventTmpValue).Value = eyeIgnoreEventAction
-                        oVariableComponent.Variable(EyeBehaviorComponentVariables.eyeBehaviorStartEventValue).Value = eyeIgnoreEventAction
+                        oVariableComponent = Links.Item(ii).Components(EyeShapeComponentTypes.triUIBehavior).Item(1)
+                        oVariableComponent.Variable(EyeBehaviorComponentVariables.triPreUpdateEvent).Value = triDefault
+                        oVariableComponent.Variable(EyeBehaviorComponentVariables.triUpdateEvent).Value = triDefault
                     End If
                 Next
             End If
@@ -799,11 +799,11 @@ Module Utils
 
 
         '** save event action of shape
-        If (objShape.Components(EyeShapeComponentTypes.eyeBehaviorComponent).Count > 0) Then
+        If (objShape.Components(EyeShapeComponentTypes.triUIBehavior).Count > 0) Then
 
-            oVariableComponent = objShape.Components(EyeShapeComponentTypes.eyeBehaviorComponent).Item(1)
-            oVariableComponent.Variable(EyeBehaviorComponentVariables.eyeBehaviorStartEventTmpValue).Value = eyeApplyUpdateRulesAction
-            oVariableComponent.Variable(EyeBehaviorComponentVariables.eyeBehaviorStartEventValue).Value = eyeApplyUpdateRulesAction
+            oVariableComponent = objShape.Components(EyeShapeComponentTypes.triUIBehavior).Item(1)
+            oVariableComponent.Variable(EyeBehaviorComponentVariables.triPreUpdateEvent).Value = triExecuteAddOn
+            oVariableComponent.Variable(EyeBehaviorComponentVariables.triUpdateEvent).Value = triExecuteAddOn
 
 
         End If
@@ -817,25 +817,25 @@ Module Utils
 
         Dim Component As Object
         '*** Set Start Event Action link's compoennt
-        If objShape.Components(EyeShapeComponentTypes.eyeBehaviorComponent).Count = 0 Then
-            Component = objShape.Components(EyeShapeComponentTypes.eyeBehaviorComponent).Add
+        If objShape.Components(EyeShapeComponentTypes.triUIBehavior).Count = 0 Then
+            Component = objShape.Components(EyeShapeComponentTypes.triUIBehavior).Add
         Else
-            Component = objShape.Components(EyeShapeComponentTypes.eyeBehaviorComponent).Item(1)
+            Component = objShape.Components(EyeShapeComponentTypes.triUIBehavior).Item(1)
         End If
 
-        Component.Variable(EyeBehaviorComponentVariables.eyeBehaviorStartEventSubjectTmpValue).Value = eyeApplyUpdateRulesAction
-        Component.Variable(EyeBehaviorComponentVariables.eyeBehaviorStartEventTmpValue).Value = eyeApplyUpdateRulesAction
-        Component.Variable(EyeBehaviorComponentVariables.eyeBehaviorStartEventValue).Value = eyeApplyUpdateRulesAction
-        Component.Variable(EyeBehaviorComponentVariables.eyeBehaviorMoveType).Value = eyeMoveBehaviorSizeAndPosition
+        Component.Variable(EyeBehaviorComponentVariables.triPostUpdateEvent).Value = triExecuteAddOn
+        Component.Variable(EyeBehaviorComponentVariables.triPreUpdateEvent).Value = triExecuteAddOn
+        Component.Variable(EyeBehaviorComponentVariables.triUpdateEvent).Value = triExecuteAddOn
+        Component.Variable(EyeBehaviorComponentVariables.triMoveControl).Value = triMoveInSpace
 
         '*** Set add-on component
-        If objShape.Components(EyeShapeComponentTypes.eyeAddOnComponent).Count <> 0 Then
-            Component = objShape.Components(EyeShapeComponentTypes.eyeAddOnComponent).Item(1)
+        If objShape.Components(EyeShapeComponentTypes.triAddOn).Count <> 0 Then
+            Component = objShape.Components(EyeShapeComponentTypes.triAddOn).Item(1)
         Else
-            Component = objShape.Components(EyeShapeComponentTypes.eyeAddOnComponent).Add
+            Component = objShape.Components(EyeShapeComponentTypes.triAddOn).Add
         End If
 
-        Component.Variable(EyeAddOnComponentVariables.eyeAddOnComponentClassId).Value = strClassID
+        Component.Variable(EyeAddOnComponentVariables.triClassID).Value = strClassID
 
     End Sub
 
@@ -846,14 +846,14 @@ Module Utils
 
         ' Only the first behavior component and the first add-on component are removed. Any
         ' further ones stay on the shape.
-        If objShape.Components(EyeShapeComponentTypes.eyeBehaviorComponent).Count > 0 Then
-            Component = objShape.Components(EyeShapeComponentTypes.eyeBehaviorComponent).Item(1)
-            objShape.Components(EyeShapeComponentTypes.eyeBehaviorComponent).remove(Component)
+        If objShape.Components(EyeShapeComponentTypes.triUIBehavior).Count > 0 Then
+            Component = objShape.Components(EyeShapeComponentTypes.triUIBehavior).Item(1)
+            objShape.Components(EyeShapeComponentTypes.triUIBehavior).remove(Component)
         End If
 
-        If objShape.Components(EyeShapeComponentTypes.eyeAddOnComponent).Count > 0 Then
-            Component = objShape.Components(EyeShapeComponentTypes.eyeAddOnComponent).Item(1)
-            objShape.Components(EyeShapeComponentTypes.eyeAddOnComponent).remove(Component)
+        If objShape.Components(EyeShapeComponentTypes.triAddOn).Count > 0 Then
+            Component = objShape.Components(EyeShapeComponentTypes.triAddOn).Item(1)
+            objShape.Components(EyeShapeComponentTypes.triAddOn).remove(Component)
         End If
 
     End Sub
@@ -893,7 +893,7 @@ Module Utils
         ' Only the first call reaches ConvertUnits. The UnitUtils object created above is unused
         ' on every later call.
         If blnmmScale = False Then
-            dblMMScale = UnitUtilsObject.ConvertUnits(objPage, 1, eIcLengthMilli, eIcLengthCent)
+            dblMMScale = UnitUtilsObject.ConvertUnits(objPage, 1, UNIT_MILLIMETERS, UNIT_PAGEUNITS)
             blnmmScale = True
         End If
 
@@ -914,7 +914,7 @@ Module Utils
         Dim treeShape As Object = XFormShapeToTreeShapeBYSelection(objShape)
 
         If Not treeShape Is Nothing Then
-            objShape.Page.SelectItem(treeShape, DordaTra.EyeSelectActionType.eyeSelectNew)
+            objShape.Page.SelectItem(treeShape, DordaTra.EyeSelectActionType.triSelectOnly)
             objShape.Page.Update()
         End If
 
@@ -933,13 +933,13 @@ Module Utils
         ' "CustomSteel" at index 1. The comparison is exact and case-sensitive.
         isAnIronPROSteel = False
 
-        If objShape.Type = EyeShapeTypes.eyeModelShape Then
+        If objShape.Type = EyeShapeTypes.triCompoundShape Then
 
             Dim Variable As Object
-            If objShape.Components(EyeShapeComponentTypes.eyeVariableComponent).Count > 0 Then
-                Variable = objShape.Components(EyeShapeComponentTypes.eyeVariableComponent).Item(1)
+            If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
+                Variable = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
 
-                If Variable.Variable(EyeVariableComponentVariables.eyeVariableComponentKey, 1).Value = "CustomSteel" Then
+                If Variable.Variable(EyeVariableComponentVariables.triName, 1).Value = "CustomSteel" Then
                     isAnIronPROSteel = True
                 End If
             End If
@@ -980,7 +980,7 @@ Module Utils
 
             ' The shape needs at least one feature folder component, because Item(1) throws
             ' otherwise. The count is read once, before any deletion.
-            Dim intNbJoins As Integer = objShapeSteel.Components(EyeShapeComponentTypes.eyeFeatureFolderComponent).Item(1).Shapes.Count
+            Dim intNbJoins As Integer = objShapeSteel.Components(EyeShapeComponentTypes.triHistory).Item(1).Shapes.Count
 
             Dim lngCleatType As Long
             Dim shpAttTemp, varComp As Object
@@ -990,18 +990,18 @@ Module Utils
             ' the item that follows each deleted one.
             While intNbJoins >= 1
 
-                shpAttTemp = objShapeSteel.Components(EyeShapeComponentTypes.eyeFeatureFolderComponent).Item(1).Shapes.Item(intNbJoins)
+                shpAttTemp = objShapeSteel.Components(EyeShapeComponentTypes.triHistory).Item(1).Shapes.Item(intNbJoins)
 
-                If shpAttTemp.Components(EyeShapeComponentTypes.eyeVariableComponent).Count > 0 Then
+                If shpAttTemp.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
 
                     'Recuperation du  component Attachement
-                    varComp = shpAttTemp.Components(EyeShapeComponentTypes.eyeVariableComponent).Item(1)
+                    varComp = shpAttTemp.Components(EyeShapeComponentTypes.triVariable).Item(1)
 
                     ' The key is read at variable index 0 here. isAnIronPROSteel reads its key at
                     ' index 1.
-                    If varComp.Variable(EyeVariableComponentVariables.eyeVariableComponentKey, 0).Value = "PROJoinTarget" Then
+                    If varComp.Variable(EyeVariableComponentVariables.triName, 0).Value = "PROJoinTarget" Then
                         'Recuperation de la variable qui contient le type du cleat
-                        lngCleatType = varComp.Variable(EyeVariableComponentVariables.eyeVariableComponentValue, 5).Value
+                        lngCleatType = varComp.Variable(EyeVariableComponentVariables.triNumber, 5).Value
                         ' Only joins whose value at index 5 is 1 or 2 are deleted. Joins of any
                         ' other value are kept.
                         If lngCleatType = 1 Or lngCleatType = 2 Then
@@ -1145,7 +1145,7 @@ Module Utils
         UnitUtilsObject = New UnitUtils
 
         ' ConvertFromPageUnitToUnit passes the same two units in the opposite order.
-        ConvertToSceneUnit = UnitUtilsObject.ConvertUnits(objPage, value, iUnit, eIcLengthCent)
+        ConvertToSceneUnit = UnitUtilsObject.ConvertUnits(objPage, value, iUnit, UNIT_PAGEUNITS)
 
         UnitUtilsObject = Nothing
 
@@ -1162,7 +1162,7 @@ Module Utils
         Dim UnitUtilsObject As UnitUtils
         UnitUtilsObject = New UnitUtils
 
-        ConvertFromPageUnitToUnit = UnitUtilsObject.ConvertUnits(objPage, value, eIcLengthCent, iUnit)
+        ConvertFromPageUnitToUnit = UnitUtilsObject.ConvertUnits(objPage, value, UNIT_PAGEUNITS, iUnit)
 
         UnitUtilsObject = Nothing
 
@@ -1189,9 +1189,9 @@ Module Utils
         ' Only entries 12 to 14 are converted as lengths, into row 3, columns 0 to 2. The other
         ' thirteen entries are copied unchanged. mtx must hold at least 16 values, read row by
         ' row.
-        theMtx(3, 0) = translation.ConvertUnits(Nothing, mtx(12), eIcUnitNone, eIcLengthCent)
-        theMtx(3, 1) = translation.ConvertUnits(Nothing, mtx(13), eIcUnitNone, eIcLengthCent)
-        theMtx(3, 2) = translation.ConvertUnits(Nothing, mtx(14), eIcUnitNone, eIcLengthCent)
+        theMtx(3, 0) = translation.ConvertUnits(Nothing, mtx(12), UNIT_SYSTEM_LENGTH_UNITS, UNIT_PAGEUNITS)
+        theMtx(3, 1) = translation.ConvertUnits(Nothing, mtx(13), UNIT_SYSTEM_LENGTH_UNITS, UNIT_PAGEUNITS)
+        theMtx(3, 2) = translation.ConvertUnits(Nothing, mtx(14), UNIT_SYSTEM_LENGTH_UNITS, UNIT_PAGEUNITS)
         theMtx(3, 3) = mtx(15)
         oMtx.SetMatrix(theMtx)
 
@@ -1208,17 +1208,17 @@ Module Utils
     Public Sub SetLockPosition(ByVal shape As Object)
 
         Dim PositionComponent
-        PositionComponent = shape.Components(EyeShapeComponentTypes.eyeTranslationComponent).Item(1)
+        PositionComponent = shape.Components(EyeShapeComponentTypes.triPosition).Item(1)
 
         ' X, Y and the rotation stay locked. Z is explicitly unlocked so the part can still be
         ' moved along Z. This applies to the translation component, not the anchor.
-        PositionComponent.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorX).Lock = True
-        PositionComponent.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorY).Lock = True
-        PositionComponent.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorZ).Lock = False
-        PositionComponent.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorRotationAxisX).Lock = True
-        PositionComponent.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorRotationAxisY).Lock = True
-        PositionComponent.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorRotationAxisZ).Lock = True
-        PositionComponent.Variable(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorRotationAngle).Lock = True
+        PositionComponent.Variable(EyePositionAndAnchorComponentVariables.triX).Lock = True
+        PositionComponent.Variable(EyePositionAndAnchorComponentVariables.triY).Lock = True
+        PositionComponent.Variable(EyePositionAndAnchorComponentVariables.triZ).Lock = False
+        PositionComponent.Variable(EyePositionAndAnchorComponentVariables.triRotX).Lock = True
+        PositionComponent.Variable(EyePositionAndAnchorComponentVariables.triRotY).Lock = True
+        PositionComponent.Variable(EyePositionAndAnchorComponentVariables.triRotZ).Lock = True
+        PositionComponent.Variable(EyePositionAndAnchorComponentVariables.triRotAngle).Lock = True
 
 
     End Sub

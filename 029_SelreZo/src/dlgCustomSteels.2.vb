@@ -16,15 +16,13 @@ Partial Public Class dlgCustomSteels
     ' dichiarazione dell'oggetto elemento
 
     ' API per il Toolbarbutton
-    Private Declare Function apiSetFocus Lib "user32" Alias "SetFocus" (ByVal hWnd As Integer) As Integer
-    Private Declare Function apiPostMessage Lib "user32" Alias "PostMessageA" (ByVal hWnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As String) As Integer
 #End Region
 
 #Region "Drag Attach"
     '*********************************************************************
     '*          SEZIONE drag&drop punti connettore                 *
     '*********************************************************************
-    Private Sub BtnTop1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub BtnTop1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnTop1.Click
         ' Any failure, such as no placement or no element under the drop, is swallowed and the
         ' click does nothing more.
         Try
@@ -85,7 +83,7 @@ Partial Public Class dlgCustomSteels
         End Try
     End Sub
 
-    Private Sub BtnTop2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub BtnTop2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTop2.Click
         Try
             ' Here the over-drop connector is fixed and the landing connector cycles, starting
             ' from the current landing point name.
@@ -222,14 +220,14 @@ Partial Public Class dlgCustomSteels
     '*****************************************************************************
     '*          SEZIONE CONTROLLI FORM (gestione eventi finestra/pulsanti        *
     '*****************************************************************************
-    Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         Me.Close()
     End Sub
 
     '*****************************************************************************
     '*          SEZIONE verifica INFO LICENZA E APPLICAZIONE
     '****************************************************************************
-    Private Sub btnInfo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnInfo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnInfo.Click
         Dim LicNFO As New IPROLic(m_cIZElement.Application)
         LicNFO.showInformations(Utils.GetAppFolder() & "\IronPROXT.lic", My.Application.Info.Title, My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor & "." & My.Application.Info.Version.Revision)
         LicNFO = Nothing
@@ -241,7 +239,7 @@ Partial Public Class dlgCustomSteels
     '==============================================================================
     '=           SEZIONE MENU GRUPPI
     '==============================================================================
-    Private Sub ComboGroup_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ComboGroup_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboGroup.SelectedIndexChanged
         ' pulisco l'immagine
         If PicPreview.Image Is Nothing = False Then PicPreview.Image.Dispose()
         ' The old image is disposed above to release its resources. The reference is then cleared
@@ -272,10 +270,10 @@ Partial Public Class dlgCustomSteels
     '==============================================================================
     '=           SEZIONE SEZIONI INFORMAZIONI PN
     '==============================================================================
-    Private Sub TogglePNPrefix_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TogglePNPrefix_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TogglePNPrefix.CheckedChanged
         txtBOMPrefix.Enabled = TogglePNPrefix.Checked
     End Sub
-    Private Sub ComboPNMode_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ComboPNMode_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboPNMode.SelectedIndexChanged
         ' Index 0 locks both fields, 1 opens both, 2 opens only the description and 3 only the
         ' part number. Any other index leaves them as they are. Locked fields are greyed with
         ' WhiteSmoke.
@@ -307,7 +305,7 @@ Partial Public Class dlgCustomSteels
     '==============================================================================
     '=           SEZIONE SEZIONI 
     '==============================================================================
-    Private Sub ToggleStartSection_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToggleStartSection_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToggleStartSection.CheckedChanged
         lblAngleS.Enabled = ToggleStartSection.Checked
         ComboOrientStart.Enabled = ToggleStartSection.Checked
         txtAngleStart.Enabled = ToggleStartSection.Checked
@@ -316,7 +314,7 @@ Partial Public Class dlgCustomSteels
     '*****************************************************************************
     '*          SEZIONE COMANDO SEZIONI END
     '****************************************************************************
-    Private Sub ToggleEndSection_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToggleEndSection_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToggleEndSection.CheckedChanged
         lblAngleE.Enabled = ToggleEndSection.Checked
         ComboOrientEnd.Enabled = ToggleEndSection.Checked
         txtAngleEnd.Enabled = ToggleEndSection.Checked
@@ -327,7 +325,7 @@ Partial Public Class dlgCustomSteels
     '*****************************************************************************
     '*          SEZIONE COMANDO "OK"
     '****************************************************************************
-    Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
         ' Runs the full apply, including saving settings, before closing.
         btnApply_Click(btnApply, New System.EventArgs)
         Me.Close()
@@ -336,7 +334,7 @@ Partial Public Class dlgCustomSteels
     '*****************************************************************************
     '*          SEZIONE COMANDO "APPLY CHANGES"
     '****************************************************************************
-    Private Sub btnApply_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnApply_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnApply.Click
         ' The component is updated first. The dialog then switches to edit mode, so from now on
         ' verifySelection follows the user's selection instead of forcing it back. Settings are
         ' saved last.
@@ -351,7 +349,7 @@ Partial Public Class dlgCustomSteels
     '==============================================================================
     '=           SEZIONE GRIGLIA CUSTOM
     '==============================================================================
-    Private Sub ComboCustomValues_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ComboCustomValues_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboCustomValues.TextChanged
         ' The combo's Tag holds the grid cell being edited, and its text is copied into that cell.
         ' This is skipped during init so that loading the combos does not overwrite cell values.
         If m_bOnInit = True Then
@@ -363,7 +361,7 @@ Partial Public Class dlgCustomSteels
             End If
         End If
     End Sub
-    Private Sub ComboCustomTitles_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ComboCustomTitles_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboCustomTitles.TextChanged
         ' Same rule as for the value combo, applied to the title cell.
         If m_bOnInit = True Then
         Else
@@ -374,13 +372,13 @@ Partial Public Class dlgCustomSteels
             End If
         End If
     End Sub
-    Private Sub GridCustomData_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub GridCustomData_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GridCustom.Leave
         GridCustom.ClearSelection()
     End Sub
 #End Region
 
 #Region "Comando TriBall"
-    Private Sub btnTriBall_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnTriBall_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTriBall.Click
         Dim intHwnd As Integer
         ' Focus goes to the host window first so that it handles the F10 key press posted next.
         ' PostMessage only queues the message and does not wait for it.

@@ -333,6 +333,8 @@ Partial Public Class dlgCustomSteels
             ' was computed.
             If m_objShapePart Is Nothing Then
                 m_objShapePart = m_cCompToEdit.Create(m_cPlacement.Parent)
+                SetShapePosition(m_objShapePart, m_cPlacement.VecPosition.X, m_cPlacement.VecPosition.Y, m_cPlacement.VecPosition.Z)
+                SetShapeRotation(m_objShapePart, m_cPlacement.VecRotation.X, m_cPlacement.VecRotation.Y, m_cPlacement.VecRotation.Z, m_cPlacement.AngleRotation)
             Else
                 ' Mode 1 rebuilds inside the existing part. The part and element references are
                 ' taken again and the shape combo is refilled from the new part.
@@ -521,7 +523,7 @@ Partial Public Class dlgCustomSteels
 
     End Sub
 
-    Private Sub btnCalcLen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnCalcLen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCalcLen.Click
         ' The last rounding item means no rounding. For example, 1234.5678 with index 2 becomes
         ' 1234.57. A result of 0 or less leaves the field unchanged.
         Dim value As Double = CalcDistance.calcDistance(m_objShapePart)
@@ -556,7 +558,7 @@ Partial Public Class dlgCustomSteels
         End If
     End Sub
 
-    Private Sub ToggleAuthored_CheckedChanged(sender As System.Object, e As System.EventArgs)
+    Private Sub ToggleAuthored_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles ToggleAuthored.CheckedChanged
         If m_objShapePart IsNot Nothing Then
 
         End If

@@ -3,7 +3,7 @@ Imports IPROGetICOpenDialogs
 Partial Public Class dlgCustomSteels
     Inherits System.Windows.Forms.Form
 
-    Private Sub ComboRound_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub ComboRound_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboRound.SelectedIndexChanged
 
         ' When no part exists yet, neither the length text nor the stored decimal count changes.
         If m_objShapePart Is Nothing = False Then '*********If nothing, means that no part was inserted in IC yet.
@@ -24,7 +24,7 @@ Partial Public Class dlgCustomSteels
 
     End Sub
 
-    Private Sub UltraListViewSteels_ItemActivated(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinListView.ItemActivatedEventArgs)
+    Private Sub UltraListViewSteels_ItemActivated(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinListView.ItemActivatedEventArgs) Handles UltraListViewSteels.ItemActivated
 
         ' Activation events raised while the list is being filled are ignored.
         If UltraListViewSteels.IsUpdating = True Then Exit Sub
@@ -88,7 +88,7 @@ Partial Public Class dlgCustomSteels
 
     End Sub
 
-    Private Sub PopUpContainerNuts_AfterDropDownResize(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub PopUpContainerNuts_AfterDropDownResize(ByVal sender As Object, ByVal e As EventArgs) Handles PopupContainerSteels.AfterDropDownResize
 
         Dim iLastSave_WidtHListView, iLastSave_HeightListView As Integer
 
@@ -105,19 +105,19 @@ Partial Public Class dlgCustomSteels
 
     End Sub
 
-    Private Sub dropBtnSteels_Click(sender As Object, e As EventArgs)
+    Private Sub dropBtnSteels_Click(sender As Object, e As EventArgs) Handles dropBtnSteels.Click
         dropBtnSteels.DropDown()
         UltraListViewSteels.Focus()
     End Sub
 
-    Private Sub ComboElement_Click(sender As Object, e As EventArgs)
+    Private Sub ComboElement_Click(sender As Object, e As EventArgs) Handles ComboElement.Click
         ' The combo is hidden while the list is open and shown again when it closes up.
         ComboElement.Visible = False
         dropBtnSteels.DropDown()
         UltraListViewSteels.Focus()
     End Sub
 
-    Private Sub dropBtnSteels_ClosedUp(sender As Object, e As EventArgs)
+    Private Sub dropBtnSteels_ClosedUp(sender As Object, e As EventArgs) Handles dropBtnSteels.ClosedUp
         ComboElement.Visible = True
 
     End Sub
@@ -247,7 +247,7 @@ Partial Public Class dlgCustomSteels
     End Function
 
 
-    Private Sub tsListDetails_Click(sender As Object, e As EventArgs)
+    Private Sub tsListDetails_Click(sender As Object, e As EventArgs) Handles tsListDetails.Click
 
         Me.UltraListViewSteels.View = CType(0, Infragistics.Win.UltraWinListView.UltraListViewStyle)
         Me.UltraListViewSteels.ViewSettingsDetails.AutoFitColumns = CType(2, Infragistics.Win.UltraWinListView.AutoFitColumns)
@@ -255,15 +255,15 @@ Partial Public Class dlgCustomSteels
         Me.UltraListViewSteels.ViewSettingsDetails.ColumnsShowSortIndicators = True
     End Sub
 
-    Private Sub tsListIcons_Click(sender As Object, e As EventArgs)
+    Private Sub tsListIcons_Click(sender As Object, e As EventArgs) Handles tsListIcons.Click
         Me.UltraListViewSteels.View = CType(3, Infragistics.Win.UltraWinListView.UltraListViewStyle)
     End Sub
 
-    Private Sub tsListTiles_Click(sender As Object, e As EventArgs)
+    Private Sub tsListTiles_Click(sender As Object, e As EventArgs) Handles tsListTiles.Click
         Me.UltraListViewSteels.View = CType(1, Infragistics.Win.UltraWinListView.UltraListViewStyle)
     End Sub
 
-    Private Sub ComboIShapeActive_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub ComboIShapeActive_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboIShapeActive.SelectedIndexChanged
 
         Dim objIShape As Object
         Dim objSizeBoxLengthComp As Object
@@ -316,7 +316,7 @@ Partial Public Class dlgCustomSteels
     ''' <summary>
     ''' These three menu items behave as one exclusive choice, and exactly one is left checked.
     ''' </summary>
-    Private Sub tsApplyConfPart_Click(sender As Object, e As EventArgs)
+    Private Sub tsApplyConfPart_Click(sender As Object, e As EventArgs) Handles tsApplyConfPart.Click
         Me.tsApplyConfPart.Checked = True
         Me.tsApplyConfAss.Checked = False
         Me.tsApplyConfScene.Checked = False
@@ -325,7 +325,7 @@ Partial Public Class dlgCustomSteels
 
     End Sub
 
-    Private Sub tsApplyConfAss_Click(sender As Object, e As EventArgs)
+    Private Sub tsApplyConfAss_Click(sender As Object, e As EventArgs) Handles tsApplyConfAss.Click
         Me.tsApplyConfAss.Checked = True
         Me.tsApplyConfPart.Checked = False
         Me.tsApplyConfScene.Checked = False
@@ -336,7 +336,7 @@ Partial Public Class dlgCustomSteels
     End Sub
 
 
-    Private Sub tsApplyConfScene_Click(sender As Object, e As EventArgs)
+    Private Sub tsApplyConfScene_Click(sender As Object, e As EventArgs) Handles tsApplyConfScene.Click
 
         Me.tsApplyConfScene.Checked = True
         Me.tsApplyConfPart.Checked = False
@@ -352,7 +352,7 @@ Partial Public Class dlgCustomSteels
 
     End Sub
 
-    Private Sub btnSettings_Click(sender As Object, e As EventArgs)
+    Private Sub btnSettings_Click(sender As Object, e As EventArgs) Handles btnSettings.Click
         Dim dlgSettigns As New dlgSettings
         dlgSettigns.ShowDialog()
 

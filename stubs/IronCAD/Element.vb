@@ -6,7 +6,7 @@ Namespace IronCADStandIn
 
     Partial Public Class Element
         Inherits Node
-        Implements IZElement, IZPart, IZAssembly, IZSceneElement, IZPartProperty, IZExtensibility, IZSheetMetalPart, ZAttributeMgr, IZConnectorMgr, IZParameterMgr
+        Implements IZElement, IZPart, IZAssembly, IZSceneElement, IZPartProperty, IZExtensibility, IZSheetMetalPart, ZAttributeMgr, IZConnectorMgr, IZParameterMgr, IZPartFeatureMgr, IZFeature
 
         Public ReadOnly Doc As SceneDoc
         Public ReadOnly Children As New List(Of Element)
@@ -22,13 +22,22 @@ Namespace IronCADStandIn
         Public Property ExternalLink As String
         Public AttachedTo As Element
         Public AttachedConnectorId As Integer
-        ' An imported scene file: one connector a line, name;x;y;z (mm); other lines are skipped.
+        ' An imported scene file: one connector a line, name;x;y;z (mm); bom;part number;description;
+        ' a feature shape shape;name;type;length;width;height (its sizebox); other lines are skipped.
         Friend Sub ReadFile(fileName As String, linked As Boolean)
             If linked Then ExternalLink = fileName
             If Not IO.File.Exists(fileName) Then Return
             Dim inv = Globalization.CultureInfo.InvariantCulture
             For Each l In IO.File.ReadAllLines(fileName)
                 Dim f = l.Split(";"c)
+                If f.Length = 3 AndAlso f(0) = "bom" Then BOMPartNumber = f(1) : BOMDescription = f(2) : Continue For
+                If f.Length = 6 AndAlso f(0) = "shape" Then
+                    Dim sh = Doc.AddShape(Me, CInt(f(2)), f(1))
+                    For v = 1 To 3
+                        sh.Components(1).Item(1).Variable(v).Value = Double.Parse(f(v + 2), inv)
+                    Next
+                    Continue For
+                End If
                 Dim m As New MathMatrix()
                 If l.StartsWith("#") OrElse f.Length <> 4 OrElse Not Double.TryParse(f(1), Globalization.NumberStyles.Float, inv, m.M(12)) OrElse
                    Not Double.TryParse(f(2), Globalization.NumberStyles.Float, inv, m.M(13)) OrElse Not Double.TryParse(f(3), Globalization.NumberStyles.Float, inv, m.M(14)) Then Continue For
@@ -154,6 +163,28 @@ Namespace IronCADStandIn
                 Return Nothing
             End Get
         End Property
+        ' ---- IZPartFeatureMgr / IZFeature: a part's features are its child shapes ----
+        Private ReadOnly Property FeaturesCount As Integer Implements IZPartFeatureMgr.GetFeaturesCount
+            Get
+                Return Children.Count
+            End Get
+        End Property
+        Public Function GetFeatureAt(i As Integer) As IZElement Implements IZPartFeatureMgr.GetFeatureAt
+            Return Children(i)
+        End Function
+        ''' <summary>Copies this feature shape (type, name, box, transform, suppression, components and their variables) into part.</summary>
+        Public Sub CopyFeatureTo(part As IZPart) Implements IZFeature.CopyFeatureTo
+            Dim e = CType(part, Element).InsertShape(Me)
+            For Each kv In ComponentLists
+                For Each n As Node In kv.Value.Items
+                    Dim c = CType(e.Components(kv.Key).Add(), Node)
+                    For Each v In n.Variables
+                        c.Variables(v.Key) = New VariableSlot() With {.Value = v.Value.Value, .Expression = v.Value.Expression, .Lock = v.Value.Lock}
+                    Next
+                Next
+            Next
+        End Sub
+
         Public Function AddChild(e As IZElement) As IZElement Implements IZAssembly.AddChild
             Dim c = CType(e, Element)
             If c.ParentElement IsNot Nothing Then c.ParentElement.Children.Remove(c)

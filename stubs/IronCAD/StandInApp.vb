@@ -79,6 +79,7 @@ Namespace IronCADStandIn
             Dim d = NewScene(IO.Path.GetFileNameWithoutExtension(fileName))
             d.FullPath = fileName : d.Name = fileName
             If IO.Path.GetExtension(fileName).ToLower() = ".icd" Then TDSheet.ReadDrawing(d)
+            If IO.Path.GetExtension(fileName).ToLower() = ".ics" AndAlso IO.File.Exists(fileName) Then d.AddPart(IO.Path.GetFileNameWithoutExtension(fileName)).ReadFile(fileName, False)
             Return d
         End Function
         Public Function OpenFile2(fileName As String, a As Boolean, b As Boolean, asReadOnly As Boolean) As IZDoc Implements IZBaseApp.OpenFile2

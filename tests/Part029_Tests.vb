@@ -1,0 +1,141 @@
+Imports Microsoft.Win32
+Imports Xunit
+Imports IronCADStandIn
+Imports SelreZo
+
+''' <summary>029 SelreZo: custom steel sections from the profile library (data/IPROLibrary/Profiles), placed where they
+''' are dropped, edited by double-click, updated, and their variant applied to the assembly or the scene.</summary>
+Public Class Part029_Tests
+    Implements IDisposable
+
+    Private Const Key As String = "Software\\Prirevo\\IronPROXT\\"
+    Private ReadOnly App As New StandInApp()
+    Private ReadOnly Doc As SceneDoc = App.NewScene()
+
+    Public Sub New()
+        Dim data = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "data"))
+        Using k = Registry.CurrentUser.CreateSubKey(Key)
+            k.SetValue("IPROLibraryDir", IO.Path.Combine(data, "IPROLibrary") & IO.Path.DirectorySeparatorChar)
+            k.SetValue("MaterialDir", IO.Path.Combine(data, "Norme", "Materials"))
+            k.Flush()
+        End Using
+        Try
+            DeleteSetting("IronPROXT-CustomSteels")
+        Catch
+        End Try
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each f In Application.OpenForms.OfType(Of Form)().ToList()
+            f.Close()
+        Next
+    End Sub
+
+    Private Shared Function Ctl(Of T As Control)(f As Form, name As String) As T
+        Return CType(f.Controls.Find(name, True).Single(), T)
+    End Function
+
+    ''' <summary>Just behind the drop's licence check: the drop state at (x, y, z) on the scene, the dialog opened as the drop opens it.</summary>
+    Private Function DropAt(x As Double, y As Double, z As Double) As dlgCustomSteels
+        Dim p As New Placement()
+        Dim pos As New ICAOCommon.ICVector4d() : pos.SetPosition(x, y, z)
+        For Each kv In {New KeyValuePair(Of String, Object)("m_objShapeParent", Doc.Root), New KeyValuePair(Of String, Object)("m_objPage", Doc.Page),
+                        New KeyValuePair(Of String, Object)("m_cVecPosition", pos), New KeyValuePair(Of String, Object)("m_cVecRotation", New ICAOCommon.ICVector4d())}
+            GetType(Placement).GetField(kv.Key, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(p, kv.Value)
+        Next
+        Dim dlg As New dlgCustomSteels() With {.ICPage = Doc.Page, .OnEdit = False, .Placement = p}
+        dlg.Show()
+        Return dlg
+    End Function
+
+    ''' <summary>As the user does: picks the group, then the model in the drop-down list, types the length, presses OK.</summary>
+    Private Shared Sub Pick(dlg As dlgCustomSteels, group As String, model As String, length As String)
+        Dim g = Ctl(Of ComboBox)(dlg, "ComboGroup")
+        g.SelectedIndex = g.FindStringExact(group)
+        Dim lv = Ctl(Of Infragistics.Win.UltraWinListView.UltraListView)(dlg, "UltraListViewSteels")
+        lv.Items.Cast(Of Infragistics.Win.UltraWinListView.UltraListViewItem)().Single(Function(i) i.Text = model).Activate()
+        Ctl(Of TextBox)(dlg, "txtLength").Text = length
+    End Sub
+
+    Private Function Steel(name As String) As Element
+        Return Doc.Root.Children.Single(Function(c) c.Name = name)
+    End Function
+
+    ''' <summary>Length, width, height of a steel shape's sizebox.</summary>
+    Private Shared Function Size(shape As Element) As Double()
+        Return {1, 2, 3}.Select(Function(v) CDbl(shape.Components(1).Item(1).Variable(v).Value)).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub DropWithoutLicenceCreatesNothing()
+        Using New ModalCloser()
+            HostDrops.Drop(App, "SelreZo.Placement", "OnDragDropCreateCustomSteel", HostDrops.EmptySpace(App, 0, 0, 0))
+        End Using
+        Assert.Empty(Application.OpenForms.OfType(Of dlgCustomSteels)())
+        Assert.Empty(Doc.Root.Children)
+    End Sub
+
+    <Theory>
+    <InlineData("IPE", "IPE100", 55.0, 100.0, "IPE beam")>
+    <InlineData("UPN", "UPN80", 45.0, 80.0, "UPN channel")>
+    Public Sub DropCreatesTheSectionOfEachFamilyWithItsTableSizesAndBOMData(group As String, model As String, w As Double, h As Double, descr As String)
+        Dim dlg = DropAt(100, 50, 0)
+        Pick(dlg, group, model, "750")
+        Ctl(Of Button)(dlg, "btnOk").PerformClick()
+
+        Dim part = Steel(model)
+        Dim shape = part.Children.Single()
+        Assert.Equal({w, h, 750.0}, Size(shape))
+        Assert.Equal({100.0, 50.0, 0.0}, {1, 2, 3}.Select(Function(v) CDbl(part.Components(4).Item(1).Variable(v).Value)))
+        Assert.Equal(descr, part.BOMDescription)
+        Assert.Equal("CustomSteel", part.Components(34).Item(1).Variable(2, 1).Value)
+        Assert.Equal(group, part.Components(34).Item(1).Variable(2, 11).Value)
+        Assert.Equal("{C0CD8BB4-66E9-4B4E-ACEF-80F70EBCE132}", part.Components(43).Item(1).Variable(1).Value)
+        Assert.Equal(7850.0, part.MassDensity)
+    End Sub
+
+    Private Function Create(model As String) As Element
+        Dim dlg = DropAt(0, 0, 0)
+        Pick(dlg, "IPE", model, "1000")
+        Ctl(Of Button)(dlg, "btnOk").PerformClick()
+        Return Doc.Root.Children.Last()
+    End Function
+
+    <Fact>
+    Public Sub DoubleClickWithoutLicenceOpensNoDialog()
+        Dim part = Create("IPE100")
+        Using New ModalCloser()
+            Assert.IsType(Of SelreZo.SelreZo)(HostDrops.DblClick(part))
+        End Using
+        Assert.Empty(Application.OpenForms.OfType(Of dlgCustomSteels)().Where(Function(f) f.Visible))
+    End Sub
+
+    <Fact>
+    Public Sub EditBehindTheLicenceChangesTheLengthOfTheSamePart()
+        Dim part = Create("IPE100")
+        Dim comp As New SelreZo.SelreZo(part)
+        Dim dlg As New dlgCustomSteels() With {.ICPage = Doc.Page, .OnEdit = True, .ComponentToEdit = comp, .PartToEdit = part}
+        dlg.Show()
+        Assert.Equal("1000", Ctl(Of TextBox)(dlg, "txtLength").Text)
+        Ctl(Of TextBox)(dlg, "txtLength").Text = "1200"
+        Ctl(Of Button)(dlg, "btnOk").PerformClick()
+        Assert.Equal(1200.0, Size(part.Children.Single())(2))
+        Assert.Same(part, Steel("IPE100"))
+    End Sub
+
+    <Fact>
+    Public Sub ActiveVariantIsAppliedToTheScene()
+        Dim a = Create("IPE120")
+        Dim b = Create("IPE120")
+        Dim comp As New SelreZo.SelreZo(a)
+        Dim dlg As New dlgCustomSteels() With {.ICPage = Doc.Page, .OnEdit = True, .ComponentToEdit = comp, .PartToEdit = a}
+        dlg.Show()
+        Dim combo = Ctl(Of ComboBox)(dlg, "ComboIShapeActive")
+        Assert.Equal(2, combo.Items.Count)
+        CType(GetType(dlgCustomSteels).GetProperty("tsApplyConfScene", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dlg), ToolStripMenuItem).PerformClick()
+        combo.SelectedIndex = combo.FindStringExact("_IPE120 notched")
+        For Each p In {a, b}
+            Assert.Equal({True, False}, p.Children.Select(Function(c) c.Suppressed))
+        Next
+    End Sub
+End Class
