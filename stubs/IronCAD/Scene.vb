@@ -96,7 +96,7 @@ Namespace IronCADStandIn
             End Get
         End Property
 
-        Public Overridable Sub Update()
+        Public Overridable Sub Update(Optional force As Object = Nothing)
         End Sub
 
         ''' <summary>Adds a copy of shape (type, name, box, suppression) to the element that owns this component.</summary>
@@ -230,7 +230,7 @@ Namespace IronCADStandIn
         Public Sub ResetSizeBox()
         End Sub
         ''' <summary>A turned shape (type 6) takes its box from its profile's points (x = radius, y = axial).</summary>
-        Public Overrides Sub Update()
+        Public Overrides Sub Update(Optional force As Object = Nothing)
             If Type <> 6 Then Return
             Dim pts = Components(15).Cast(Of Node).SelectMany(Function(c) c.Profile.Components(3).Cast(Of Node)).SelectMany(Function(s) s.Points).ToList()
             If pts.Count = 0 Then Return
@@ -272,6 +272,11 @@ Namespace IronCADStandIn
         End Property
         ''' <summary>Shape kernel (EyeShapeKernelTypes: 1 Parasolid, 2 ACIS).</summary>
         Public Property KernelType As Integer = 1
+        ''' <summary>Regeneration after each change (kept as written; the stand-in has no geometry to regenerate).</summary>
+        Public Property AutoUpdate As Boolean = True
+        ''' <summary>Removes the finish of the faces made by one profile curve; the stand-in keeps no per-curve finishes, so nothing is left to remove.</summary>
+        Public Sub RemoveSurFinishFromShapeByCurveID(curveID As Integer)
+        End Sub
         Public ReadOnly Property SystemName As String
             Get
                 Return Name
