@@ -22,7 +22,7 @@ Imports WW.Cad.Model.Objects
 ''' and windows, cameras and lights drawn on top. It handles zoom, pan, snap and selection and saves
 ''' the sketch to a text file. The element lists are exposed as the live ArrayLists.
 ''' </summary>
-Public Class SketcherCtrl
+Partial Public Class SketcherCtrl
     Inherits System.Windows.Forms.UserControl
 
 #Region "Properties"

@@ -8,21 +8,21 @@ Partial Public Class dlgSketch
 
     ''' <summary>Floor from the settings: created or not, thickness in the sketch units, reflection.</summary>
     Friend Sub GetActiveFloorInfo()
-        m_cActiveFloor.IsActive = Val(GetSetting("Sketcher", "Settings", "CreateFloor", 0)) <> 0
+        m_cActiveFloor.IsActive = Val(GetSetting("Sketcher", "Settings", "CreateFloor", 1)) <> 0
         m_cActiveFloor.Thickness = Val(GetSetting("Sketcher", "Settings", "ThFloor_" & Me.SketcherCtrl.Units, 0))
         m_cActiveFloor.Reflection = ReflectionSetting("RefFloor")
     End Sub
 
     Friend Sub GetActiveRoofInfo()
-        m_cActiveRoof.IsActive = Val(GetSetting("Sketcher", "Settings", "CreateRoof", 0)) <> 0
+        m_cActiveRoof.IsActive = Val(GetSetting("Sketcher", "Settings", "CreateRoof", 1)) <> 0
         m_cActiveRoof.Thickness = Val(GetSetting("Sketcher", "Settings", "ThRoof_" & Me.SketcherCtrl.Units, 0))
         m_cActiveRoof.Reflection = ReflectionSetting("RefRoof")
     End Sub
 
-    ''' <summary>The checked reflection option 0-3 as 0, 20, 40, 60 (as the wall's options).</summary>
+    ''' <summary>The checked reflection option 0-3 as 0, 20, 40, 70 (as dlgWall's options).</summary>
     Private Function ReflectionSetting(ByVal strKey As String) As Integer
         For i As Integer = 3 To 1 Step -1
-            If Val(GetSetting("Sketcher", "Settings", strKey & i, 0)) <> 0 Then Return i * 20
+            If Val(GetSetting("Sketcher", "Settings", strKey & i, 0)) <> 0 Then Return {0, 20, 40, 70}(i)
         Next
         Return 0
     End Function
@@ -156,5 +156,143 @@ Partial Public Class dlgSketch
         Dim f() As String = Split(GetSetting("Sketcher", "Settings", "ConvertElementsToColor", ""), ";")
         If f.Length < 4 Then Exit Sub
         Me.SketcherCtrl.ConvertAllElementsToColor(Color.FromArgb(CInt(Val(f(0))), CInt(Val(f(1))), CInt(Val(f(2))), CInt(Val(f(3)))))
+    End Sub
+
+    Private Sub OptWallReflession_CheckedChanged(sender As Object, e As EventArgs) Handles OptWallReflession0.CheckedChanged, OptWallReflession1.CheckedChanged, OptWallReflession2.CheckedChanged, OptWallReflession3.CheckedChanged
+        If m_cActiveWall Is Nothing OrElse Not CType(sender, RadioButton).Checked Then Exit Sub
+        m_cActiveWall.Reflection = ReflectionOf(sender, OptWallReflession0, OptWallReflession1, OptWallReflession2)
+    End Sub
+
+    Private Sub OptPolyReflession_CheckedChanged(sender As Object, e As EventArgs) Handles OptPolyReflession0.CheckedChanged, OptPolyReflession1.CheckedChanged, OptPolyReflession2.CheckedChanged, OptPolyReflession3.CheckedChanged
+        If m_cActivePoly Is Nothing OrElse Not CType(sender, RadioButton).Checked Then Exit Sub
+        m_cActivePoly.Reflection = ReflectionOf(sender, OptPolyReflession0, OptPolyReflession1, OptPolyReflession2)
+    End Sub
+
+    Private Shared Function ReflectionOf(sender As Object, opt0 As RadioButton, opt1 As RadioButton, opt2 As RadioButton) As Integer
+        If sender Is opt0 Then Return 0
+        If sender Is opt1 Then Return 20
+        If sender Is opt2 Then Return 40
+        Return 70
+    End Function
+
+    ''' <summary>A colour swatch paints the wall (or polygon) "R,G,B", as dlgWall stores a colour.</summary>
+    Private Sub WallSwatch_Click(sender As Object, e As EventArgs) Handles PC1.Click, PC2.Click, PC3.Click, PC4.Click, PC5.Click, PC6.Click, PC7.Click, PC8.Click, PC9.Click, PC10.Click, PC11.Click, PC12.Click, PC13.Click, PC14.Click, PC15.Click, PC16.Click, PC17.Click, PC18.Click, PC19.Click, PC20.Click, PC21.Click, PC22.Click, PC23.Click, PC24.Click, PC25.Click
+        If m_cActiveWall IsNot Nothing Then m_cActiveWall.Texture = ColorText(CType(sender, Panel).BackColor)
+    End Sub
+
+    Private Sub PolySwatch_Click(sender As Object, e As EventArgs) Handles PP1.Click, PP2.Click, PP3.Click, PP4.Click, PP5.Click, PP6.Click, PP7.Click, PP8.Click, PP9.Click, PP10.Click, PP11.Click, PP12.Click, PP13.Click, PP14.Click, PP15.Click, PP16.Click, PP17.Click, PP18.Click, PP19.Click, PP20.Click, PP21.Click, PP22.Click, PP23.Click, PP24.Click, PP25.Click
+        If m_cActivePoly IsNot Nothing Then m_cActivePoly.Texture = ColorText(CType(sender, Panel).BackColor)
+    End Sub
+
+    Private Shared Function ColorText(c As Color) As String
+        Return c.R & "," & c.G & "," & c.B
+    End Function
+
+    Private Sub WallSwatch_MouseEnter(sender As Object, e As EventArgs) Handles PC1.MouseEnter, PC2.MouseEnter, PC3.MouseEnter, PC4.MouseEnter, PC5.MouseEnter, PC6.MouseEnter, PC7.MouseEnter, PC8.MouseEnter, PC9.MouseEnter, PC10.MouseEnter, PC11.MouseEnter, PC12.MouseEnter, PC13.MouseEnter, PC14.MouseEnter, PC15.MouseEnter, PC16.MouseEnter, PC17.MouseEnter, PC18.MouseEnter, PC19.MouseEnter, PC20.MouseEnter, PC21.MouseEnter, PC22.MouseEnter, PC23.MouseEnter, PC24.MouseEnter, PC25.MouseEnter
+        If CurrSwatch IsNot Nothing Then CurrSwatch.BorderStyle = BorderStyle.Fixed3D
+        CurrSwatch = CType(sender, Panel)
+        CurrSwatch.BorderStyle = BorderStyle.FixedSingle
+    End Sub
+
+    Private Sub PolySwatch_MouseEnter(sender As Object, e As EventArgs) Handles PP1.MouseEnter, PP2.MouseEnter, PP3.MouseEnter, PP4.MouseEnter, PP5.MouseEnter, PP6.MouseEnter, PP7.MouseEnter, PP8.MouseEnter, PP9.MouseEnter, PP10.MouseEnter, PP11.MouseEnter, PP12.MouseEnter, PP13.MouseEnter, PP14.MouseEnter, PP15.MouseEnter, PP16.MouseEnter, PP17.MouseEnter, PP18.MouseEnter, PP19.MouseEnter, PP20.MouseEnter, PP21.MouseEnter, PP22.MouseEnter, PP23.MouseEnter, PP24.MouseEnter, PP25.MouseEnter
+        If CurrPSwatch IsNot Nothing Then CurrPSwatch.BorderStyle = BorderStyle.Fixed3D
+        CurrPSwatch = CType(sender, Panel)
+        CurrPSwatch.BorderStyle = BorderStyle.FixedSingle
+    End Sub
+
+    Private Sub Swatch_MouseLeave(sender As Object, e As EventArgs) Handles PC1.MouseLeave, PC2.MouseLeave, PC3.MouseLeave, PC4.MouseLeave, PC5.MouseLeave, PC6.MouseLeave, PC7.MouseLeave, PC8.MouseLeave, PC9.MouseLeave, PC10.MouseLeave, PC11.MouseLeave, PC12.MouseLeave, PC13.MouseLeave, PC14.MouseLeave, PC15.MouseLeave, PC16.MouseLeave, PC17.MouseLeave, PC18.MouseLeave, PC19.MouseLeave, PC20.MouseLeave, PC21.MouseLeave, PC22.MouseLeave, PC23.MouseLeave, PC24.MouseLeave, PC25.MouseLeave,
+            PP1.MouseLeave, PP2.MouseLeave, PP3.MouseLeave, PP4.MouseLeave, PP5.MouseLeave, PP6.MouseLeave, PP7.MouseLeave, PP8.MouseLeave, PP9.MouseLeave, PP10.MouseLeave, PP11.MouseLeave, PP12.MouseLeave, PP13.MouseLeave, PP14.MouseLeave, PP15.MouseLeave, PP16.MouseLeave, PP17.MouseLeave, PP18.MouseLeave, PP19.MouseLeave, PP20.MouseLeave, PP21.MouseLeave, PP22.MouseLeave, PP23.MouseLeave, PP24.MouseLeave, PP25.MouseLeave
+        CType(sender, Panel).BorderStyle = BorderStyle.Fixed3D
+    End Sub
+
+    Private Sub btnWallOtherColors_Click(sender As Object, e As EventArgs) Handles btnWallOtherColors.Click
+        Using dlg As New ColorDialog
+            If dlg.ShowDialog(Me) = DialogResult.OK AndAlso m_cActiveWall IsNot Nothing Then m_cActiveWall.Texture = ColorText(dlg.Color)
+        End Using
+    End Sub
+
+    Private Sub btnPolyOtherColors_Click(sender As Object, e As EventArgs) Handles btnPolyOtherColors.Click
+        Using dlg As New ColorDialog
+            If dlg.ShowDialog(Me) = DialogResult.OK AndAlso m_cActivePoly IsNot Nothing Then m_cActivePoly.Texture = ColorText(dlg.Color)
+        End Using
+    End Sub
+
+    ''' <summary>Paint "Color" shows the swatches, "Texture" the pictures in their place (as dlgWall).</summary>
+    Private Sub ComboWallPaint_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboWallPaint.SelectedIndexChanged
+        ShowPaint(ComboWallPaint.SelectedIndex = 1, LVWallTexture, PanelWallColors)
+    End Sub
+
+    Private Sub ComboPolyPaint_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboPolyPaint.SelectedIndexChanged
+        ShowPaint(ComboPolyPaint.SelectedIndex = 1, LVPolyTexture, PanelPolyColors)
+    End Sub
+
+    Private Shared Sub ShowPaint(bTexture As Boolean, cLV As ListView, cColors As Panel)
+        cLV.Parent = cColors.Parent
+        cLV.Location = cColors.Location
+        cLV.Visible = bTexture
+        cColors.Visible = Not bTexture
+    End Sub
+
+    Private Sub LVWallTexture_SelectedIndexChanged(sender As Object, e As EventArgs) Handles LVWallTexture.SelectedIndexChanged
+        If m_cActiveWall IsNot Nothing AndAlso LVWallTexture.SelectedItems.Count > 0 Then m_cActiveWall.Texture = LVWallTexture.SelectedItems(0).ImageKey
+    End Sub
+
+    Private Sub LVPolyTexture_SelectedIndexChanged(sender As Object, e As EventArgs) Handles LVPolyTexture.SelectedIndexChanged
+        If m_cActivePoly IsNot Nothing AndAlso LVPolyTexture.SelectedItems.Count > 0 Then m_cActivePoly.Texture = LVPolyTexture.SelectedItems(0).ImageKey
+    End Sub
+
+    ''' <summary>Shows or hides the panel's texture list, as btnExpandDoor does.</summary>
+    Private Sub btnExpandWall_Click(sender As Object, e As EventArgs) Handles btnExpandWall.Click
+        Expand(PanelWall, LVWallTexture, btnExpandWall)
+    End Sub
+
+    Private Sub btnExpandPoly_Click(sender As Object, e As EventArgs) Handles btnExpandPoly.Click
+        Expand(PanelPoly, LVPolyTexture, btnExpandPoly)
+    End Sub
+
+    Private Shared Sub Expand(cPanel As Panel, cLV As ListView, btn As Button)
+        If cPanel.Width > cLV.Left Then
+            cPanel.Width = cLV.Left
+            btn.Text = ">"
+        Else
+            cPanel.Width = cLV.Left + cLV.Width + 4
+            btn.Text = "<"
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' A light option changed: it is kept in the settings DisplayPanelLigth reads, and the panel is read
+    ''' again into the active light (a new light or lamp type lists its own configurations).
+    ''' </summary>
+    Private Sub LigthOptions_Changed(sender As Object, e As EventArgs) Handles OptLight1.CheckedChanged, OptLight2.CheckedChanged, OptLight3.CheckedChanged,
+            OptLamp1.CheckedChanged, OptLamp2.CheckedChanged, OptLamp3.CheckedChanged, OptLamp4.CheckedChanged, OptDir1.CheckedChanged, OptDir2.CheckedChanged,
+            UDLampPower.ValueChanged, ComboLigthDist.TextChanged, ComboLigthConf.SelectedIndexChanged
+        If m_bOnInit OrElse m_cActiveLigth Is Nothing Then Exit Sub
+        If TypeOf sender Is RadioButton AndAlso Not CType(sender, RadioButton).Checked Then Exit Sub
+        For Each o In {OptLight1, OptLight2, OptLight3, OptDir1, OptDir2, OptLamp1, OptLamp2, OptLamp3, OptLamp4}
+            SaveSetting("Sketcher", "Ligth", o.Name.Substring(3), If(o.Checked, "1", "0"))
+        Next
+        SaveSetting("Sketcher", "Ligth", If(OptLight1.Checked, "Height_1", "Height_2") & Me.SketcherCtrl.Units, ComboLigthDist.Text.Replace(",", "."))
+        SaveSetting("Sketcher", "Ligth", "LampPower", CStr(UDLampPower.Value))
+        If sender Is ComboLigthConf Then
+            Dim iLight As Integer = Array.FindIndex({OptLight1, OptLight2, OptLight3}, Function(o) o.Checked)
+            Dim iLamp As Integer = Array.FindIndex({OptLamp1, OptLamp2, OptLamp3, OptLamp4}, Function(o) o.Checked)
+            SaveSetting("Sketcher", "Ligth", "LampConfig" & iLight & "_" & iLamp, ComboLigthConf.Text)
+        End If
+        DisplayPanelLigth(PanelLigth.Left, PanelLigth.Top)
+    End Sub
+
+    ''' <summary>1.2 s after the mouse enters the sketch, the option panels step aside.</summary>
+    Private Sub Timer_Tick(sender As Object, e As EventArgs) Handles Timer.Tick
+        Timer.Enabled = False
+        HidePanelWall()
+        HidePanelPoly()
+        HidePanelWinDoor()
+        HidePanelCamera()
+        HidePanelLigth()
+    End Sub
+
+    Private Sub ToolStripButton1_Click(sender As Object, e As EventArgs) Handles ToolStripButton1.Click
+        MessageBox.Show(Me, Me.Text & vbCrLf & "Version " & GetType(dlgSketch).Assembly.GetName().Version.ToString(), ToolStripButton1.Text)
     End Sub
 End Class

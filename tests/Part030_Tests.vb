@@ -1,0 +1,185 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Xunit
+Imports IronCADStandIn
+Imports FensaRio
+
+''' <summary>030 FensaRio: the architectural sketcher opened from its drop, a room built in the scene, re-opened by double-click.</summary>
+Public Class Part030_Tests
+    Private ReadOnly m_app As New StandInApp()
+
+    ''' <summary>The sketcher's folder (dimension presets, door and texture pictures) as the user sets it.</summary>
+    Public Sub New()
+        Using k = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Prirevo\IronPROXT")
+            k.SetValue("ArchDir", IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "data", "Arch")) & "/")
+            k.Flush()
+        End Using
+    End Sub
+
+    Private Shared Sub SetField(o As Object, name As String, value As Object)
+        o.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(o, value)
+    End Sub
+    Private Shared Function C(dlg As Form, name As String) As Object
+        Return dlg.GetType().GetProperty(name, BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public).GetValue(dlg)
+    End Function
+
+    ''' <summary>OnDragDrop_StartSketcher's work behind its licence check: the hook's application and page kept, the sketcher shown.</summary>
+    Private Function Open(doc As SceneDoc) As dlgSketch
+        Dim sk As New ICAppSketcher()
+        Dim hook = HostDrops.EmptySpace(m_app, 0, 0, 0)
+        SetField(sk, "m_objICAppl", hook.application)
+        SetField(sk, "m_objICPage", hook.page)
+        SetField(sk, "m_cIZBaseApp", hook.application.ZIronCADApp)
+        Dim dlg As New dlgSketch With {.ICAppSketcher = sk}
+        dlg.Show()
+        Application.DoEvents()
+        Return dlg
+    End Function
+
+    <Fact>
+    Public Sub DropIsRefusedWithoutLicence()
+        m_app.NewScene()
+        Using c As New ModalCloser()
+            HostDrops.Drop(m_app, "ArchSketcher.ICAppSketcher", "OnDragDrop_StartSketcher", HostDrops.EmptySpace(m_app, 0, 0, 0))
+            Assert.Contains(c.Texts, Function(s) s.Contains("License not found"))
+        End Using
+        Assert.Empty(Application.OpenForms.OfType(Of dlgSketch)())
+    End Sub
+
+    Private Shared Function Sk(dlg As dlgSketch) As SketcherCtrl
+        Return CType(C(dlg, "SketcherCtrl"), SketcherCtrl)
+    End Function
+    Private Shared Sub Mouse(s As SketcherCtrl, what As String, p As Drawing.Point, Optional b As MouseButtons = MouseButtons.Left)
+        s.GetType().GetMethod("OnMouse" & what, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(s, {New MouseEventArgs(b, 1, p.X, p.Y, 0)})
+    End Sub
+    ''' <summary>A click at a model point (mm): the move there, press and release.</summary>
+    Private Shared Sub Click(dlg As dlgSketch, x As Double, y As Double, Optional b As MouseButtons = MouseButtons.Left)
+        Dim p = Sk(dlg).ConvertModelPoint2Video(New WW.Math.Point2D(x, y))
+        Mouse(Sk(dlg), "Move", p, MouseButtons.None)
+        Mouse(Sk(dlg), "Down", p, b)
+        Mouse(Sk(dlg), "Up", p, b)
+    End Sub
+
+    ''' <summary>Four walls 4 x 3 m (2.7 m high, 200 thick), a door in the first, a floor polygon on the room; then Create 3D.</summary>
+    Private Sub DrawRoom(dlg As dlgSketch)
+        C(dlg, "btnWall").PerformClick()
+        C(dlg, "ComboWallH").Text = "2700"
+        C(dlg, "ComboWallTh").Text = "200"
+        For Each p In {(0, 0), (4000, 0), (4000, 3000), (0, 3000), (0, 0)}
+            Click(dlg, p.Item1, p.Item2)
+        Next
+        Click(dlg, 0, 0, MouseButtons.Right)
+        C(dlg, "btnDoor").PerformClick()
+        C(dlg, "ComboWinDoorW").Text = "900"
+        C(dlg, "ComboWinDoorH").Text = "2100"
+        CType(C(dlg, "LVWinDoor1"), ListView).Items(0).Selected = True
+        Click(dlg, 1000, 0)
+        Click(dlg, 1500, 0)
+        C(dlg, "btnPoly").PerformClick()
+        C(dlg, "ComboPolyTh").Text = "150"
+        For Each p In {(0, 0), (4000, 0), (4000, 3000), (0, 3000), (0, 0)}
+            Click(dlg, p.Item1, p.Item2)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub RoomIsBuiltInTheScene()
+        Dim doc = m_app.NewScene()
+        Dim dlg = Open(doc)
+        DrawRoom(dlg)
+        Assert.Equal(4, Sk(dlg).WallList.Count)
+        Assert.Single(Sk(dlg).WinDoorsList)
+        Assert.Single(Sk(dlg).PolyList)
+        Using m As New ModalCloser()
+            C(dlg, "tsBtnCrea3D").PerformClick()
+            Assert.Empty(m.Texts)
+        End Using
+        Assert.False(dlg.Visible)
+        Dim walls = Tagged(doc, "WALL")
+        Assert.Equal(4, walls.Count)
+        Assert.All(walls, Sub(w)
+                              Assert.Equal("200", w.Components(34).item(1).Variable(1, 12).Value)
+                              Assert.Equal("2700", w.Components(34).item(1).Variable(1, 13).Value)
+                          End Sub)
+        Assert.Single(Tagged(doc, "WINDOOR"))
+        Dim poly = Assert.Single(Tagged(doc, "POLYGONAL"))
+        Assert.Equal("150", poly.Components(34).item(1).Variable(1, 13).Value)
+    End Sub
+
+    Private Shared Function WallText(w As Wall) As String
+        Return String.Join(" ", {w.P0.X, w.P0.Y, w.P1.X, w.P1.Y, w.Thickness, w.Height}.Select(Function(d) d.ToString("F3")))
+    End Function
+
+    ''' <summary>The room's parts tagged (slot 10 of their data) as WALL, WINDOOR or POLYGONAL.</summary>
+    Private Shared Function Tagged(doc As SceneDoc, tag As String) As List(Of Element)
+        Dim room = doc.Root.Children.Single(Function(e) e.Name = "Room")
+        Return room.Children.Where(Function(e) e.Components(34).Count > 0 AndAlso e.Components(34).item(1).Variable(1, 10).Value = tag).ToList()
+    End Function
+
+    <Fact>
+    Public Sub RoomReopensWithItsWalls()
+        Dim doc = m_app.NewScene()
+        Dim dlg = Open(doc)
+        DrawRoom(dlg)
+        Dim drawn = Sk(dlg).WallList.Cast(Of Wall).Select(AddressOf WallText).ToList()
+        C(dlg, "tsBtnCrea3D").PerformClick()
+        ' DblClick behind its licence check: the room assembly kept as the sketch, its text re-opened in the sketcher.
+        Dim room = doc.Root.Children.Single(Function(e) e.Name = "Room")
+        Dim arch As New ICAppSketcher()
+        SetField(arch, "m_objICAppl", room.application)
+        SetField(arch, "m_objICPage", room.page)
+        SetField(arch, "m_objArchAssembly", room)
+        arch.StartSketcher()
+        Dim again = Application.OpenForms.OfType(Of dlgSketch)().Single()
+        Assert.Equal(drawn, Sk(again).WallList.Cast(Of Wall).Select(AddressOf WallText).ToList())
+        Assert.Single(Sk(again).WinDoorsList)
+        Assert.Single(Sk(again).PolyList)
+        again.Close()
+    End Sub
+
+    <Fact>
+    Public Sub WallPanelOptionsGoToTheWall()
+        Dim dlg = Open(m_app.NewScene())
+        C(dlg, "btnWall").PerformClick()
+        C(dlg, "OptWallReflession2").Checked = True
+        Dim swatch = CType(C(dlg, "PC1"), Panel)
+        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(swatch, {EventArgs.Empty})
+        Click(dlg, 0, 0)
+        Click(dlg, 4000, 0)
+        Dim w = CType(Sk(dlg).WallList(0), Wall)
+        Assert.Equal(40, w.Reflection)
+        Assert.Equal(swatch.BackColor.R & "," & swatch.BackColor.G & "," & swatch.BackColor.B, w.Texture)
+        dlg.Close()
+    End Sub
+
+    <Fact>
+    Public Sub LightTakesThePanelOptions()
+        Dim dlg = Open(m_app.NewScene())
+        C(dlg, "btnLigth").PerformClick()
+        C(dlg, "OptLight2").Checked = True
+        C(dlg, "OptLamp3").Checked = True
+        C(dlg, "UDLampPower").Value = 150D
+        Click(dlg, 2000, 1500)
+        Dim l = CType(Assert.Single(Sk(dlg).LightsList), Ligth)
+        Assert.Equal({1, 2, 150}, {l.TypeLight, l.TypeLamp, l.Power})
+        dlg.Close()
+    End Sub
+
+    <Fact>
+    Public Sub DoubleClickIsRefusedWithoutLicence()
+        Using m As New ModalCloser()
+            Call New ICAppSketcher().DblClick(Nothing, 0, 0)
+            Assert.Contains(m.Texts, Function(s) s.Contains("License not found"))
+        End Using
+        Assert.Empty(Application.OpenForms.OfType(Of Form)().Where(Function(f) TypeOf f Is dlgSketch OrElse TypeOf f Is dlgView))
+    End Sub
+
+    <Fact>
+    Public Sub SketcherOpensReadyToSelect()
+        Dim dlg = Open(m_app.NewScene())
+        Assert.True(dlg.Visible)
+        Assert.Equal("Select an element", CType(C(dlg, "tsLblPrompt"), ToolStripStatusLabel).Text)
+        Assert.Equal(WW.Cad.Model.DrawingUnits.Millimeters, Sk(dlg).Units)
+        dlg.Close()
+    End Sub
+End Class
