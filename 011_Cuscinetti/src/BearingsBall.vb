@@ -642,9 +642,9 @@ Module BearingsBall
         'Create the bearing assembly as a subcomponent
         If iParentType = 0 Then
             ' A parent of type 0 gets a part for the ball set; any other value gets a component.
-            BearingPart = ShapeHistory.Shapes.Add(EyeShapeTypes.eyePart)
+            BearingPart = ShapeHistory.Shapes.Add(EyeShapeTypes.triCompoundShape)
         Else
-            BearingPart = ShapeHistory.Shapes.Add(EyeShapeTypes.eyeComponent)
+            BearingPart = ShapeHistory.Shapes.Add(EyeShapeTypes.triGroupShape)
         End If
         ShapeRoot = New ICAOCommon.ICPosition
         ShapeRoot.Shape = BearingPart
@@ -656,7 +656,7 @@ Module BearingsBall
         'Create a base Ball as a part or component in the new assembly
         ShapeHistory = GetShapeHistory(BearingPart)
         Ball = New ICAOCommon.ICShape
-        Ball.Shape = ShapeHistory.Shapes.Add(EyeShapeTypes.eyePart)
+        Ball.Shape = ShapeHistory.Shapes.Add(EyeShapeTypes.triCompoundShape)
 
         Ball.Shape.Name = "Balls"
         ShapeRoot = Ball.Position
@@ -676,14 +676,14 @@ Module BearingsBall
         'Create the Ball Cross Section (Sphere Profile)
         BallSection = New ICAOCommon.ICShape
         BallHistory = Ball.History
-        BallSection.Shape = BallHistory.Shapes.Add(EyeShapeTypes.eyeSketch)
+        BallSection.Shape = BallHistory.Shapes.Add(EyeShapeTypes.triTurnShape)
         ShapeRoot = BallSection.Position
         ShapeRoot.Zero(1 + 2)
         ShapeRoot.SetShapePosition()
 
         BallSketch = BallSection.Component(15, True)
         BallProfile = BallSketch.Profile
-        BallLayer = BallProfile.Components.Add(EyeShapeComponentTypes.eyeSketchComponentLayer)
+        BallLayer = BallProfile.Components.Add(EyeShapeComponentTypes.triPath)
         BallLayer.SetStartPoint(0, 0)
         BallLayer.AddLineTo(0, BallDiameter)
         ' A ratio of 0.5 on a chord equal to BallDiameter makes a half circle, closing the profile

@@ -920,9 +920,9 @@ Module BearingsRoller
 
 		' Adding Main Bore to Add Bearings.
 		If iShapeType = 0 Then
-			objBearingShape = objShapeHistory.Shapes(DordaTra.EyeShapeTypes.eProfileExtrudedShape).Add()
+			objBearingShape = objShapeHistory.Shapes(DordaTra.EyeShapeTypes.triCompoundShape).Add()
 		Else
-			objBearingShape = objShapeHistory.Shapes(DordaTra.EyeShapeTypes.eProfileRevolvedShape).Add()
+			objBearingShape = objShapeHistory.Shapes(DordaTra.EyeShapeTypes.triGroupShape).Add()
 		End If
 
 		BearingPos = New ICAOCommon.ICPosition
@@ -943,7 +943,7 @@ Module BearingsRoller
 		objShapeHistory = GetShapeHistory(objBearingShape)
 
 		PrimRollerCpt = New ICAOCommon.ICShape
-		PrimRollerCpt.Shape = objShapeHistory.Shapes(DordaTra.EyeShapeTypes.eProfileExtrudedShape).Add()
+		PrimRollerCpt.Shape = objShapeHistory.Shapes(DordaTra.EyeShapeTypes.triCompoundShape).Add()
 
 		If bIsSphericalRoller Then
 			PrimRollerCpt.Shape.Name = "SphericalRollers"
@@ -971,7 +971,7 @@ Module BearingsRoller
 
 		objAxisShape = PrimRollerCpt.History
 
-		SecRollerCpt.Shape = (objAxisShape.Shapes(DordaTra.EyeShapeTypes.eLineStringShape).Add())
+		SecRollerCpt.Shape = (objAxisShape.Shapes(DordaTra.EyeShapeTypes.triTurnShape).Add())
 
 		SecRollerPos = SecRollerCpt.Position
 		SecRollerPos.Zero()
@@ -979,7 +979,7 @@ Module BearingsRoller
 
 		objProfile = SecRollerCpt.Component(15, True)
 		objAxisComponents = objProfile.Profile
-		objProfileComponents = objAxisComponents.Components(DordaTra.EyeShapeComponentTypes.eLineShapeComponent).Add()
+		objProfileComponents = objAxisComponents.Components(DordaTra.EyeShapeComponentTypes.triPath).Add()
 
 		If bIsSphericalRoller Then
 			objProfileComponents.SetStartPoint(0, 0)
@@ -1042,8 +1042,8 @@ Module BearingsRoller
 			BearingPos.SetShapePosition()
 
 			If bIsSphericalRoller Or bIsTaperRoller Then
-				BearingPos.Shape.Rotate(DordaTra.EyePositionAndAnchorComponentVariables.eZAxis, dblBearingAngle)
-				BearingPos.Shape.Rotate(DordaTra.EyePositionAndAnchorComponentVariables.eYAxis, -tRollerData.dblAngle)
+				BearingPos.Shape.Rotate(DordaTra.EyePositionAndAnchorComponentVariables.triZ, dblBearingAngle)
+				BearingPos.Shape.Rotate(DordaTra.EyePositionAndAnchorComponentVariables.triY, -tRollerData.dblAngle)
 
 			End If
 
@@ -1074,9 +1074,9 @@ Module BearingsRoller
 				BearingPos.PosZ = BearingPos.PosZ - (2 * tRollerData.dblYPos)
 				BearingPos.SetShapePosition()
 
-				BearingPos.Shape.Rotate(DordaTra.EyePositionAndAnchorComponentVariables.eXAxis, Math.PI)
-				BearingPos.Shape.Rotate(DordaTra.EyePositionAndAnchorComponentVariables.eZAxis, -dblBearingAngle)
-				BearingPos.Shape.Rotate(DordaTra.EyePositionAndAnchorComponentVariables.eYAxis, -tRollerData.dblAngle)
+				BearingPos.Shape.Rotate(DordaTra.EyePositionAndAnchorComponentVariables.triX, Math.PI)
+				BearingPos.Shape.Rotate(DordaTra.EyePositionAndAnchorComponentVariables.triZ, -dblBearingAngle)
+				BearingPos.Shape.Rotate(DordaTra.EyePositionAndAnchorComponentVariables.triY, -tRollerData.dblAngle)
 			Next lngIndex
 		End If
 
@@ -1095,7 +1095,7 @@ Module BearingsRoller
 		' The primitive sits at angle 0, so it needs only the tilt, not the Z rotation given to
 		' the copies.
 		If bIsSphericalRoller Or bIsTaperRoller Then
-			BearingPos.Shape.Rotate(DordaTra.EyePositionAndAnchorComponentVariables.eYAxis, -tRollerData.dblAngle)
+			BearingPos.Shape.Rotate(DordaTra.EyePositionAndAnchorComponentVariables.triY, -tRollerData.dblAngle)
 		End If
 
 		' cleaning up the library

@@ -366,9 +366,9 @@ dblSphericalRollerEllipticalRatio:=dblArcRatio, dblSphericalRollerRotationAngle:
         ' Shape type 0 builds the "Rollers" container as a spin shape, and any other value builds
         ' it as an extrude path.
         If iShapeType = 0 Then
-            objBearing = objShapeHistory.Shapes.Add(EyeShapeTypes.eyeShapeSpinShape)
+            objBearing = objShapeHistory.Shapes.Add(EyeShapeTypes.triCompoundShape)
         Else
-            objBearing = objShapeHistory.Shapes.Add(EyeShapeTypes.eyeShapeExtrudePath)
+            objBearing = objShapeHistory.Shapes.Add(EyeShapeTypes.triGroupShape)
         End If
 
         icpBearing = New ICAOCommon.ICPosition
@@ -381,7 +381,7 @@ dblSphericalRollerEllipticalRatio:=dblArcRatio, dblSphericalRollerRotationAngle:
         objShapeHistory = Utils.GetShapeHistory(objBearing)
 
         icsBearing = New ICAOCommon.ICShape
-        icsBearing.Shape = objShapeHistory.Shapes.Add(EyeShapeTypes.eyeShapeSpinShape)
+        icsBearing.Shape = objShapeHistory.Shapes.Add(EyeShapeTypes.triCompoundShape)
 
         icpBearing = icsBearing.Position
         icpBearing.Zero(3)
@@ -391,14 +391,14 @@ dblSphericalRollerEllipticalRatio:=dblArcRatio, dblSphericalRollerRotationAngle:
         icpBearing.SetShapePosition()
         icsSingleBearing = New ICAOCommon.ICShape
         objShapeHistory = icsBearing.History
-        icsSingleBearing.Shape = objShapeHistory.Shapes.Add(EyeShapeTypes.eyeShapeSphere)
+        icsSingleBearing.Shape = objShapeHistory.Shapes.Add(EyeShapeTypes.triTurnShape)
         icpBearing = icsSingleBearing.Position
         icpBearing.Zero(3)
         icpBearing.SetShapePosition()
 
         objComponent = icsSingleBearing.Component(15, True)
         objProfile = objComponent.Profile
-        objComponent = objProfile.Components.Add(EyeShapeComponentTypes.eyeComponentPathAndProfileVariables)
+        objComponent = objProfile.Components.Add(EyeShapeComponentTypes.triPath)
         If bIsCylindricalRoller Then
             objComponent.SetStartPoint(0, 0)
             objComponent.AddLineTo(dblCylindricalRollerDiameter / 2, 0)
@@ -472,7 +472,7 @@ dblSphericalRollerEllipticalRatio:=dblArcRatio, dblSphericalRollerRotationAngle:
     End Sub
 
     Private Sub PositionRoller(ByVal Shape As Object, ByVal RadianAngle As Double, Optional ByVal bAngleSpecified As Boolean = False, Optional ByVal dblRotationAngle As Double = 0)
-        Shape.Rotate(EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentZ, RadianAngle)
+        Shape.Rotate(EyePositionAndAnchorComponentVariables.triZ, RadianAngle)
         If bAngleSpecified Then
             Shape.Rotate(CType(2, EyePositionAndAnchorComponentVariables), dblRotationAngle)
         Else

@@ -345,9 +345,9 @@ Public Class IPBallBearing
             Select Case lsTypeOfLicense
                 ' Only company and demo licences count as licensed. Any other licence type leaves
                 ' bIsLic False, and the dialog still opens with LicenseExpired set.
-                Case IPROMain.IPROLic.LicenseAddinType.ADD_IN_LICENSE_COMPANY
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     bIsLic = True
-                Case IPROMain.IPROLic.LicenseAddinType.ADD_IN_LICENSE_DEMO
+                Case IPROMain.IPROLic.LicenseAddinType.Trial
                     bIsLic = True
             End Select
         Else
@@ -404,7 +404,7 @@ Public Class IPBallBearing
     Private Function CreatePart(ByVal objParent As Object) As Object
         Dim objSceneUtils As New ICAO.SceneUtils
         'Creo il part
-        m_objShapeMain = objSceneUtils.GetShapeHistory(objParent).Shapes(DordaTra.EyeShapeTypes.eComponent).Add
+        m_objShapeMain = objSceneUtils.GetShapeHistory(objParent).Shapes(DordaTra.EyeShapeTypes.triCompoundShape).Add
 
         'Creo la struttura della parte
         CreateInPart(m_objShapeMain)
@@ -417,7 +417,7 @@ Public Class IPBallBearing
 
         Dim objAssemblyinPartAsMold As Object
         ' The assembly is added inside the first within-assembly mold of the parent.
-        objAssemblyinPartAsMold = objParent.Components(DordaTra.EyeShapeComponentTypes.eWithinAssemblyMold).Item(1).Shapes(DordaTra.EyeShapeTypes.eAssembly).Add
+        objAssemblyinPartAsMold = objParent.Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1).Shapes(DordaTra.EyeShapeTypes.triGroupShape).Add
         m_objShapeMain = objAssemblyinPartAsMold
 
         'Creo la struttura della parte
@@ -454,7 +454,7 @@ Public Class IPBallBearing
             Dim lComponents As Object
             Dim iPartCount As Integer
             Dim objAssemblyMold As Object
-            objAssemblyMold = m_objShapeMain.Components(DordaTra.EyeShapeComponentTypes.eWithinAssemblyMold).Item(1)
+            objAssemblyMold = m_objShapeMain.Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1)
             Dim objSceneUtils As New ICAO.SceneUtils
             lComponents = objAssemblyMold.Shapes
             iPartCount = lComponents.Count
@@ -478,7 +478,7 @@ Public Class IPBallBearing
             Dim objUnit As New ICAO.UnitUtils
             Dim dblVal As Double
 
-            dblVal = objUnit.ConvertUnits(m_objShapeMain.page, m_dblThickness, icu.ICUnit.eMillimeters, icu.ICUnit.eScene)
+            dblVal = objUnit.ConvertUnits(m_objShapeMain.page, m_dblThickness, icu.ICUnit.UNIT_MILLIMETERS, icu.ICUnit.UNIT_PAGEUNITS)
 
             Utils.SetTriBallPosition(m_objShapeMain, 0.0, 0.0, 0.0)
 
@@ -539,7 +539,7 @@ Public Class IPBallBearing
             Dim objUnit As New ICAO.UnitUtils
             Dim dblVal As Double
 
-            dblVal = objUnit.ConvertUnits(m_objShapeMain.page, m_dblThickness, icu.ICUnit.eMillimeters, icu.ICUnit.eScene)
+            dblVal = objUnit.ConvertUnits(m_objShapeMain.page, m_dblThickness, icu.ICUnit.UNIT_MILLIMETERS, icu.ICUnit.UNIT_PAGEUNITS)
 
 
 
@@ -559,7 +559,7 @@ Public Class IPBallBearing
     ''' </summary>
     Public Function CreateComponents(ByRef objShape As Object) As Boolean
         Dim objSceneUtils As New ICAO.SceneUtils
-        If objShape.type = DordaTra.EyeShapeTypes.eComponent Then
+        If objShape.type = DordaTra.EyeShapeTypes.triCompoundShape Then
             If m_iShapeType = 1 Then
                 m_objShapeMain = Nothing
                 m_cIZElement = Nothing
@@ -774,7 +774,7 @@ Public Class IPBallBearing
             ReDim m_tDCustoms(25)
         End If
         Dim CICCustomProp1 As interop.ICApiIronCAD.IZCustomPropMgr
-        CICCustomProp1 = cIZElem.GetCustomPropMgr(True)
+        CICCustomProp1 = cIZElem.CustomPropMgr(True)
 
         ' The For bound is read once, before the loop starts, so removing index 1 Count times
         ' empties the property list.
@@ -856,7 +856,7 @@ Public Class IPBallBearing
         Dim dblPoints() As Double = Nothing
         Dim objBearingStandard As New ICAOStandard.BearingStandards
 
-        objBearingStandard.TypeOfBearing = ICAOStandard.BearingStandards.BearingTypes.eTypeBallBearing
+        objBearingStandard.TypeOfBearing = ICAOStandard.BearingStandards.BearingTypes.BallBearings
         Dim objUnit As New icu
 
         ' Bearing types 1 to 6 map to standard numbers 1, 3, 5, 6, 7 and 8, each with its own
@@ -866,9 +866,9 @@ Public Class IPBallBearing
                 ' Catalogue columns 1, 2 and 3 hold bore, outside diameter and thickness in
                 ' m_iUnit, and are converted here to millimetres. Column 8 goes to the builder
                 ' unconverted. Val always reads "." as the decimal separator.
-                m_dblBoreDiameter = objUnit.ConvertUnits(m_objShapeMain.page, Val(strValues(1)), m_iUnit, icu.ICUnit.eMillimeters)
-                m_dblOutsideDiameter = objUnit.ConvertUnits(m_objShapeMain.page, Val(strValues(2)), m_iUnit, icu.ICUnit.eMillimeters)
-                m_dblThickness = objUnit.ConvertUnits(m_objShapeMain.page, Val(strValues(3)), m_iUnit, icu.ICUnit.eMillimeters)
+                m_dblBoreDiameter = objUnit.ConvertUnits(m_objShapeMain.page, Val(strValues(1)), m_iUnit, icu.ICUnit.UNIT_MILLIMETERS)
+                m_dblOutsideDiameter = objUnit.ConvertUnits(m_objShapeMain.page, Val(strValues(2)), m_iUnit, icu.ICUnit.UNIT_MILLIMETERS)
+                m_dblThickness = objUnit.ConvertUnits(m_objShapeMain.page, Val(strValues(3)), m_iUnit, icu.ICUnit.UNIT_MILLIMETERS)
 
                 'Modifica 18/01/2011
                 If m_dblBoreDiameter = 8 And _
@@ -891,9 +891,9 @@ Public Class IPBallBearing
                 End If
 
             Case 2
-                m_dblBoreDiameter = objUnit.ConvertUnits(m_objShapeMain.page, Val(strValues(1)), m_iUnit, icu.ICUnit.eMillimeters)
-                m_dblOutsideDiameter = objUnit.ConvertUnits(m_objShapeMain.page, Val(strValues(2)), m_iUnit, icu.ICUnit.eMillimeters)
-                m_dblThickness = objUnit.ConvertUnits(m_objShapeMain.page, Val(strValues(3)), m_iUnit, icu.ICUnit.eMillimeters)
+                m_dblBoreDiameter = objUnit.ConvertUnits(m_objShapeMain.page, Val(strValues(1)), m_iUnit, icu.ICUnit.UNIT_MILLIMETERS)
+                m_dblOutsideDiameter = objUnit.ConvertUnits(m_objShapeMain.page, Val(strValues(2)), m_iUnit, icu.ICUnit.UNIT_MILLIMETERS)
+                m_dblThickness = objUnit.ConvertUnits(m_objShapeMain.page, Val(strValues(3)), m_iUnit, icu.ICUnit.UNIT_MILLIMETERS)
 
                 If bUpdateGeometry Then
                     objBearingStandard.Bearing = 3
@@ -904,9 +904,9 @@ Public Class IPBallBearing
                 End If
 
             Case 3
-                m_dblBoreDiameter = objUnit.ConvertUnits(m_objShapeMain.page, Val(strValues(1)), m_iUnit, icu.ICUnit.eMillimeters)
-                m_dblOutsideDiameter = objUnit.ConvertUnits(m_objShapeMain.page, Val(strValues(2)), m_iUnit, icu.ICUnit.eMillimeters)
-                m_dblThickness = objUnit.ConvertUnits(m_objShapeMain.page, Val(strValues(3)), m_iUnit, icu.ICUnit.eMillimeters)
+                m_dblBoreDiameter = objUnit.ConvertUnits(m_objShapeMain.page, Val(strValues(1)), m_iUnit, icu.ICUnit.UNIT_MILLIMETERS)
+                m_dblOutsideDiameter = objUnit.ConvertUnits(m_objShapeMain.page, Val(strValues(2)), m_iUnit, icu.ICUnit.UNIT_MILLIMETERS)
+                m_dblThickness = objUnit.ConvertUnits(m_objShapeMain.page, Val(strValues(3)), m_iUnit, icu.ICUnit.UNIT_MILLIMETERS)
 
                 If bUpdateGeometry Then
                     objBearingStandard.Bearing = 5
@@ -917,9 +917,9 @@ Public Class IPBallBearing
 
                 End If
             Case 4
-                m_dblBoreDiameter = objUnit.ConvertUnits(m_objShapeMain.page, Val(strValues(1)), m_iUnit, icu.ICUnit.eMillimeters)
-                m_dblOutsideDiameter = objUnit.ConvertUnits(m_objShapeMain.page, Val(strValues(2)), m_iUnit, icu.ICUnit.eMillimeters)
-                m_dblThickness = objUnit.ConvertUnits(m_objShapeMain.page, Val(strValues(3)), m_iUnit, icu.ICUnit.eMillimeters)
+                m_dblBoreDiameter = objUnit.ConvertUnits(m_objShapeMain.page, Val(strValues(1)), m_iUnit, icu.ICUnit.UNIT_MILLIMETERS)
+                m_dblOutsideDiameter = objUnit.ConvertUnits(m_objShapeMain.page, Val(strValues(2)), m_iUnit, icu.ICUnit.UNIT_MILLIMETERS)
+                m_dblThickness = objUnit.ConvertUnits(m_objShapeMain.page, Val(strValues(3)), m_iUnit, icu.ICUnit.UNIT_MILLIMETERS)
 
                 If bUpdateGeometry Then
                     objBearingStandard.Bearing = 6
@@ -931,9 +931,9 @@ Public Class IPBallBearing
                 End If
 
             Case 5
-                m_dblBoreDiameter = objUnit.ConvertUnits(m_objShapeMain.page, Val(strValues(1)), m_iUnit, icu.ICUnit.eMillimeters)
-                m_dblOutsideDiameter = objUnit.ConvertUnits(m_objShapeMain.page, Val(strValues(2)), m_iUnit, icu.ICUnit.eMillimeters)
-                m_dblThickness = objUnit.ConvertUnits(m_objShapeMain.page, Val(strValues(3)), m_iUnit, icu.ICUnit.eMillimeters)
+                m_dblBoreDiameter = objUnit.ConvertUnits(m_objShapeMain.page, Val(strValues(1)), m_iUnit, icu.ICUnit.UNIT_MILLIMETERS)
+                m_dblOutsideDiameter = objUnit.ConvertUnits(m_objShapeMain.page, Val(strValues(2)), m_iUnit, icu.ICUnit.UNIT_MILLIMETERS)
+                m_dblThickness = objUnit.ConvertUnits(m_objShapeMain.page, Val(strValues(3)), m_iUnit, icu.ICUnit.UNIT_MILLIMETERS)
 
                 If bUpdateGeometry Then
                     objBearingStandard.Bearing = 7
@@ -944,9 +944,9 @@ Public Class IPBallBearing
 
                 End If
             Case 6
-                m_dblBoreDiameter = objUnit.ConvertUnits(m_objShapeMain.page, Val(strValues(1)), m_iUnit, icu.ICUnit.eMillimeters)
-                m_dblOutsideDiameter = objUnit.ConvertUnits(m_objShapeMain.page, Val(strValues(2)), m_iUnit, icu.ICUnit.eMillimeters)
-                m_dblThickness = objUnit.ConvertUnits(m_objShapeMain.page, Val(strValues(3)), m_iUnit, icu.ICUnit.eMillimeters)
+                m_dblBoreDiameter = objUnit.ConvertUnits(m_objShapeMain.page, Val(strValues(1)), m_iUnit, icu.ICUnit.UNIT_MILLIMETERS)
+                m_dblOutsideDiameter = objUnit.ConvertUnits(m_objShapeMain.page, Val(strValues(2)), m_iUnit, icu.ICUnit.UNIT_MILLIMETERS)
+                m_dblThickness = objUnit.ConvertUnits(m_objShapeMain.page, Val(strValues(3)), m_iUnit, icu.ICUnit.UNIT_MILLIMETERS)
 
                 If bUpdateGeometry Then
                     objBearingStandard.Bearing = 8
@@ -986,23 +986,23 @@ Public Class IPBallBearing
                     dblDimensions(3) = m_dblThickness
                 Else
                     cBearingStandard.Thickness = 0.0
-                    dblDimensions(3) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eThickness, bFlag)
+                    dblDimensions(3) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.Thickness, bFlag)
 
                 End If
 
             Else
                 cBearingStandard.OutsideDiameter = 0.0
-                dblDimensions(2) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eOutsideDiameter, bFlag)
+                dblDimensions(2) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.OutsideDiameter, bFlag)
 
-                dblDimensions(3) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eThickness, bFlag)
+                dblDimensions(3) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.Thickness, bFlag)
 
             End If
 
 
-            dblDimensions(4) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eHalfLongth, bFlag)
-            dblDimensions(5) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eHalfHight, bFlag)
-            dblDimensions(6) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eBallDiameter, bFlag)
-            dblDimensions(7) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eHalfBearingWidth, bFlag)
+            dblDimensions(4) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.InnerRingOuterDiameter, bFlag)
+            dblDimensions(5) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.OuterRingInnerDiameter, bFlag)
+            dblDimensions(6) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.BlendRadius, bFlag)
+            dblDimensions(7) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.BallDiameter, bFlag)
 
         End If
 
@@ -1010,20 +1010,20 @@ Public Class IPBallBearing
         ' and, for type 7, index 9.
         If m_iBearingType = 2 Then
             ReDim Preserve dblDimensions(9)
-            dblDimensions(8) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eHalfInnerLayerWidth, bFlag)
+            dblDimensions(8) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.BlendRadius2, bFlag)
         End If
         If m_iBearingType = 3 Then
             ReDim Preserve dblDimensions(9)
-            dblDimensions(8) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eOffsetDiameter, bFlag)
+            dblDimensions(8) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.ContactAngle, bFlag)
         End If
         If m_iBearingType = 5 Then
             ReDim Preserve dblDimensions(9)
-            dblDimensions(8) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eOffsetDiameter, bFlag)
+            dblDimensions(8) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.ContactAngle, bFlag)
         End If
         If m_iBearingType = 7 Then
             ReDim Preserve dblDimensions(10)
-            dblDimensions(8) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eOffsetDiameterWScrewsArea, bFlag)
-            dblDimensions(9) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eOffsetDiameter, bFlag)
+            dblDimensions(8) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.ScrewsAreaDiameter, bFlag)
+            dblDimensions(9) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.ContactAngle, bFlag)
         End If
 
     End Sub
@@ -1078,7 +1078,7 @@ Public Class IPBallBearing
             End If
             Dim CICCustomProp1 As interop.ICApiIronCAD.IZCustomPropMgr
 
-            CICCustomProp1 = cIZElem.GetCustomPropMgr(True)
+            CICCustomProp1 = cIZElem.CustomPropMgr(True)
 
             ' The array holds 26 entries, or Count + 6 entries when the shape has more than 25
             ' properties. GetAt is indexed from 0 here.
@@ -1105,90 +1105,90 @@ Public Class IPBallBearing
         Dim objS As Object
         ' The first extended-data component is reused, and one is added only when the shape has
         ' none.
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eExtendedData).Count = 0 Then
-            objS = objShape.Components(DordaTra.EyeShapeComponentTypes.eExtendedData).Add
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count = 0 Then
+            objS = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Add
         Else
-            objS = objShape.Components(DordaTra.EyeShapeComponentTypes.eExtendedData).Item(1)
+            objS = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
         End If
 
         ' The slot layout written here is the one GetData reads. String and double slots are
         ' numbered separately, so string 47 and double 47 are different values. Thickness is not
         ' stored; LoadData works it out again from the catalogue.
-        objS.Variable(DordaTra.EyeVariableComponentVariables.eVariableComponentString, 0).Value = "IronPRO" 'ShapeClass = 0 
-        objS.Variable(DordaTra.EyeVariableComponentVariables.eVariableComponentString, 1).Value = "IPBallBearing" 'ShapeClassName = 1 
+        objS.Variable(DordaTra.EyeVariableComponentVariables.triName, 0).Value = "IronPRO" 'ShapeClass = 0 
+        objS.Variable(DordaTra.EyeVariableComponentVariables.triName, 1).Value = "IPBallBearing" 'ShapeClassName = 1 
 
-        objS.Variable(DordaTra.EyeVariableComponentVariables.eVariableComponentString, 2).Value = m_strDesCode
+        objS.Variable(DordaTra.EyeVariableComponentVariables.triName, 2).Value = m_strDesCode
         'Set objects data
-        objS.Variable(DordaTra.EyeVariableComponentVariables.eVariableComponentDouble, 0).Value = 0
-        objS.Variable(DordaTra.EyeVariableComponentVariables.eVariableComponentDouble, 1).Value = m_iBearingType
+        objS.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 0).Value = 0
+        objS.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 1).Value = m_iBearingType
 
-        objS.Variable(DordaTra.EyeVariableComponentVariables.eVariableComponentDouble, 2).Value = CDbl(m_lngCompID)
+        objS.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 2).Value = CDbl(m_lngCompID)
 
-        objS.Variable(DordaTra.EyeVariableComponentVariables.eVariableComponentDouble, 4).Value = m_iAutoPartNumber
-        objS.Variable(DordaTra.EyeVariableComponentVariables.eVariableComponentDouble, 5).Value = m_iIDNorma
+        objS.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 4).Value = m_iAutoPartNumber
+        objS.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 5).Value = m_iIDNorma
 
         ' Diameters are stored as text with any comma turned into a dot, because GetData reads
         ' them back with Val, which takes only "." as the decimal separator. For example, 22.5
         ' written under a comma locale becomes "22,5", is stored as "22.5", and reads back as
         ' 22.5.
-        objS.Variable(DordaTra.EyeVariableComponentVariables.eVariableComponentString, 7).value = m_dblBoreDiameter.ToString.Replace(",", ".")
-        objS.Variable(DordaTra.EyeVariableComponentVariables.eVariableComponentString, 8).value = m_dblOutsideDiameter.ToString.Replace(",", ".")
-        objS.Variable(DordaTra.EyeVariableComponentVariables.eVariableComponentDouble, 10).Value = CInt(m_bIsFullDetailed)
+        objS.Variable(DordaTra.EyeVariableComponentVariables.triName, 7).value = m_dblBoreDiameter.ToString.Replace(",", ".")
+        objS.Variable(DordaTra.EyeVariableComponentVariables.triName, 8).value = m_dblOutsideDiameter.ToString.Replace(",", ".")
+        objS.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10).Value = CInt(m_bIsFullDetailed)
 
-        objS.Variable(DordaTra.EyeVariableComponentVariables.eVariableComponentString, 13).Value = m_strNorma
-        objS.Variable(DordaTra.EyeVariableComponentVariables.eVariableComponentString, 14).Value = m_strCodice
+        objS.Variable(DordaTra.EyeVariableComponentVariables.triName, 13).Value = m_strNorma
+        objS.Variable(DordaTra.EyeVariableComponentVariables.triName, 14).Value = m_strCodice
 
-        objS.Variable(DordaTra.EyeVariableComponentVariables.eVariableComponentString, 15).Value = m_strDataFile
-        objS.Variable(DordaTra.EyeVariableComponentVariables.eVariableComponentString, 16).Value = m_strMatCode
-        objS.Variable(DordaTra.EyeVariableComponentVariables.eVariableComponentString, 17).Value = m_strFileMaterial
+        objS.Variable(DordaTra.EyeVariableComponentVariables.triName, 15).Value = m_strDataFile
+        objS.Variable(DordaTra.EyeVariableComponentVariables.triName, 16).Value = m_strMatCode
+        objS.Variable(DordaTra.EyeVariableComponentVariables.triName, 17).Value = m_strFileMaterial
 
-        objS.Variable(DordaTra.EyeVariableComponentVariables.eVariableComponentDouble, 47).Value = CInt(m_bUsePNPrefix)
-        objS.Variable(DordaTra.EyeVariableComponentVariables.eVariableComponentString, 47).Value = m_strPNPrefix
+        objS.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 47).Value = CInt(m_bUsePNPrefix)
+        objS.Variable(DordaTra.EyeVariableComponentVariables.triName, 47).Value = m_strPNPrefix
 
-        objS.Variable(DordaTra.EyeVariableComponentVariables.eVariableComponentDouble, 50).Value = m_iUnit
+        objS.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 50).Value = m_iUnit
 
     End Sub
     Private Function GetData(ByVal objShape As Object) As Boolean
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eExtendedData).Count > 0 Then
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
             Dim objS As Object
-            objS = objShape.Components(DordaTra.EyeShapeComponentTypes.eExtendedData).Item(1)
+            objS = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
 
             ' A shape is taken as this bearing only when string slot 1 holds "IPBallBearing" and
             ' double slot 0 holds 0. These are the values SetData writes, so the two checks and
             ' the slot numbers must stay in step with SetData.
-            If (objS.Variable(DordaTra.EyeVariableComponentVariables.eVariableComponentString, 1).Value = "IPBallBearing") And (objS.Variable(DordaTra.EyeVariableComponentVariables.eVariableComponentDouble, 0).Value = 0) Then
+            If (objS.Variable(DordaTra.EyeVariableComponentVariables.triName, 1).Value = "IPBallBearing") And (objS.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 0).Value = 0) Then
 
-                m_strDesCode = objS.Variable(DordaTra.EyeVariableComponentVariables.eVariableComponentString, 2).Value
-                m_iBearingType = objS.Variable(DordaTra.EyeVariableComponentVariables.eVariableComponentDouble, 1).Value
+                m_strDesCode = objS.Variable(DordaTra.EyeVariableComponentVariables.triName, 2).Value
+                m_iBearingType = objS.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 1).Value
 
-                m_lngCompID = objS.Variable(DordaTra.EyeVariableComponentVariables.eVariableComponentDouble, 2).Value
-                m_iIDNorma = objS.Variable(DordaTra.EyeVariableComponentVariables.eVariableComponentDouble, 5).Value
-                m_iAutoPartNumber = objS.Variable(DordaTra.EyeVariableComponentVariables.eVariableComponentDouble, 4).Value
-                m_dblBoreDiameter = Val(objS.Variable(DordaTra.EyeVariableComponentVariables.eVariableComponentString, 7).value)
-                m_dblOutsideDiameter = Val(objS.Variable(DordaTra.EyeVariableComponentVariables.eVariableComponentString, 8).value)
-                m_bIsFullDetailed = objS.Variable(DordaTra.EyeVariableComponentVariables.eVariableComponentDouble, 10).Value
+                m_lngCompID = objS.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 2).Value
+                m_iIDNorma = objS.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 5).Value
+                m_iAutoPartNumber = objS.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 4).Value
+                m_dblBoreDiameter = Val(objS.Variable(DordaTra.EyeVariableComponentVariables.triName, 7).value)
+                m_dblOutsideDiameter = Val(objS.Variable(DordaTra.EyeVariableComponentVariables.triName, 8).value)
+                m_bIsFullDetailed = objS.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10).Value
 
-                m_strNorma = objS.Variable(DordaTra.EyeVariableComponentVariables.eVariableComponentString, 13).Value
-                m_strCodice = objS.Variable(DordaTra.EyeVariableComponentVariables.eVariableComponentString, 14).Value
+                m_strNorma = objS.Variable(DordaTra.EyeVariableComponentVariables.triName, 13).Value
+                m_strCodice = objS.Variable(DordaTra.EyeVariableComponentVariables.triName, 14).Value
 
-                m_strDataFile = objS.Variable(DordaTra.EyeVariableComponentVariables.eVariableComponentString, 15).Value
-                m_strMatCode = objS.Variable(DordaTra.EyeVariableComponentVariables.eVariableComponentString, 16).Value
-                m_strFileMaterial = objS.Variable(DordaTra.EyeVariableComponentVariables.eVariableComponentString, 17).Value
+                m_strDataFile = objS.Variable(DordaTra.EyeVariableComponentVariables.triName, 15).Value
+                m_strMatCode = objS.Variable(DordaTra.EyeVariableComponentVariables.triName, 16).Value
+                m_strFileMaterial = objS.Variable(DordaTra.EyeVariableComponentVariables.triName, 17).Value
 
-                m_bUsePNPrefix = objS.Variable(DordaTra.EyeVariableComponentVariables.eVariableComponentDouble, 47).Value
-                m_strPNPrefix = objS.Variable(DordaTra.EyeVariableComponentVariables.eVariableComponentString, 47).Value
+                m_bUsePNPrefix = objS.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 47).Value
+                m_strPNPrefix = objS.Variable(DordaTra.EyeVariableComponentVariables.triName, 47).Value
 
-                m_iUnit = objS.Variable(DordaTra.EyeVariableComponentVariables.eVariableComponentDouble, 50).Value
+                m_iUnit = objS.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 50).Value
                 ' A shape whose unit slot holds eNone is read as millimetres.
-                If m_iUnit = ICAO.UnitUtils.ICUnit.eNone Then
-                    m_iUnit = ICAO.UnitUtils.ICUnit.eMillimeters
+                If m_iUnit = ICAO.UnitUtils.ICUnit.UNIT_UNDEFINED Then
+                    m_iUnit = ICAO.UnitUtils.ICUnit.UNIT_MILLIMETERS
                 End If
 
                 m_bAuthoredState = objShape.AuthoredState
 
                 ' The shape type is taken from the shape itself: a component gives 0 and anything
                 ' else gives 1.
-                If objShape.type = DordaTra.EyeShapeTypes.eComponent Then
+                If objShape.type = DordaTra.EyeShapeTypes.triCompoundShape Then
                     m_iShapeType = 0
                 Else
                     m_iShapeType = 1
@@ -1201,7 +1201,7 @@ Public Class IPBallBearing
     End Function
     Private Function GetCustomData(ByVal cIZElem As interop.ICApiIronCAD.IZElement) As Boolean
         Dim CICCustomProp1 As interop.ICApiIronCAD.IZCustomPropMgr
-        CICCustomProp1 = cIZElem.GetCustomPropMgr(True)
+        CICCustomProp1 = cIZElem.CustomPropMgr(True)
         ReDim m_tDCustoms(CICCustomProp1.Count)
         For ii As Integer = 1 To CICCustomProp1.Count
             Dim strTitle As String = ""

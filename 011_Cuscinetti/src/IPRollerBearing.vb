@@ -378,7 +378,7 @@ Public Class IPRollerBearing
             Select Case AddInLicenseTyp
                 Case IPROMain.IPROLic.LicenseAddinType.Full
                     bLic = True    'Database aperto a scrittura
-                Case IPROMain.IPROLic.LicenseAddinType.Demo
+                Case IPROMain.IPROLic.LicenseAddinType.Trial
                     bLic = True    'Database aperto in sola lettura
             End Select
 
@@ -414,7 +414,7 @@ Public Class IPRollerBearing
                 Dim lngHwnd As Integer = objMainApp.hwnd
 
                 ' Wraps the host window handle so the modeless dialog is owned by the host window.
-                Dim winOffset As New Win32HWNDWrapper(CType(lngHwnd, IntPtr))
+                Dim winOffset As New IPROMain.Win32HWNDWrapper(CType(lngHwnd, IntPtr))
 
                 ' The dialog opens even without a licence and receives that state through
                 ' LicenseExpired.
@@ -460,7 +460,7 @@ Public Class IPRollerBearing
         ShpHistory = cScene.GetShapeHistory(objParent)
 
         'Aggiungi una shape alla Part
-        m_objShapeMain = ShpHistory.Shapes(DordaTra.EyeShapeTypes.eyeShapeSolidModel).Add
+        m_objShapeMain = ShpHistory.Shapes(DordaTra.EyeShapeTypes.triCompoundShape).Add
 
         CreateInPart(m_objShapeMain)
 
@@ -476,10 +476,10 @@ Public Class IPRollerBearing
         Dim ShpHistory As Object
 
         ' The new assembly goes into the shape history of the parent's first instance component.
-        ShpHistory = objParent.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentInstance).Item(1)
+        ShpHistory = objParent.Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1)
 
         'Aggiungi una shape all'Assembly
-        m_objShapeMain = ShpHistory.Shapes(DordaTra.EyeShapeTypes.eyeShapeAssembly).Add
+        m_objShapeMain = ShpHistory.Shapes(DordaTra.EyeShapeTypes.triGroupShape).Add
 
         CreateInAssembly(m_objShapeMain)
 
@@ -523,7 +523,7 @@ Public Class IPRollerBearing
 
             ' Existing children of the assembly are removed before CreateComponent rebuilds them.
             ' This way an edit replaces the geometry instead of adding to it.
-            ShpVar = m_objShapeMain.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentInstance).Item(1)
+            ShpVar = m_objShapeMain.Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1)
             ShpVarIns = ShpVar.Shapes
 
             iShpCount = ShpVarIns.Count
@@ -553,7 +553,7 @@ Public Class IPRollerBearing
             Dim dblNewMovDist As Double
             ' Lifts the component by the bearing thickness. The thickness is in millimetres, so it
             ' is converted to the unit with code 7 before the TriBall moves along Z.
-            dblNewMovDist = cConv.ConvertUnits(m_objShapeMain.page, m_dblThickness, ICAOCommon.UnitUtils.ICUnit.eyeMM, CType(7, ICAOCommon.UnitUtils.ICUnit))
+            dblNewMovDist = cConv.ConvertUnits(m_objShapeMain.page, m_dblThickness, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, CType(7, ICAOCommon.UnitUtils.ICUnit))
             Utils.SetTriBallPosition(m_objShapeMain, 0, 0, dblNewMovDist)
 
             ' Reached only when the row was found. Otherwise the function returns False and
@@ -625,7 +625,7 @@ Public Class IPRollerBearing
             'Sposta in alto la componente
             Dim cConv As New ICAOCommon.UnitUtils
             Dim dblNewMovDist As Double
-            dblNewMovDist = cConv.ConvertUnits(m_objShapeMain.page, m_dblThickness, ICAOCommon.UnitUtils.ICUnit.eyeMM, CType(7, ICAOCommon.UnitUtils.ICUnit))
+            dblNewMovDist = cConv.ConvertUnits(m_objShapeMain.page, m_dblThickness, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, CType(7, ICAOCommon.UnitUtils.ICUnit))
             Utils.SetTriBallPosition(m_objShapeMain, 0, 0, dblNewMovDist)
 
             Return setBOMInformations(m_objShapeMain)
@@ -644,7 +644,7 @@ Public Class IPRollerBearing
         Dim dblRotX As Double, dblRotY As Double, dblRotZ As Double, dblRotAngle As Double
         Dim dblPosX As Double, dblPosY As Double, dblPosZ As Double
 
-        If objShape.type = DordaTra.EyeShapeTypes.eyeShapeSolidModel Then
+        If objShape.type = DordaTra.EyeShapeTypes.triCompoundShape Then
             If m_iShapeType = 1 Then
 
                 ' References are cleared before the delete so no field still points at the removed
@@ -880,7 +880,7 @@ Public Class IPRollerBearing
         If m_tDCustoms Is Nothing Then ReDim m_tDCustoms(25)
 
         Dim cCustomProp As interop.ICApiIronCAD.IZCustomPropMgr
-        cCustomProp = cIron.CustomProps(True)
+        cCustomProp = cIron.CustomPropMgr(True)
 
         'Azzera le proprietà esistenti
         For S As Integer = 1 To cCustomProp.Count
@@ -963,14 +963,14 @@ Public Class IPRollerBearing
         Dim cBear As New ICAOStandard.BearingStandards
         Dim cConv As New ICAOCommon.UnitUtils
 
-        cBear.TypeOfBearing = ICAOStandard.BearingStandards.BearingTypes.eyeRollerBearings
+        cBear.TypeOfBearing = ICAOStandard.BearingStandards.BearingTypes.RollerBearings
 
         Select Case m_iBearingType
             Case 1
 
-                m_dblBoreDiameter = cConv.ConvertUnits(m_objShapeMain.page, Val(strValues(1)), m_iUnit, ICAOCommon.UnitUtils.ICUnit.eyeMM)
-                m_dblOutsideDiameter = cConv.ConvertUnits(m_objShapeMain.page, Val(strValues(2)), m_iUnit, ICAOCommon.UnitUtils.ICUnit.eyeMM)
-                m_dblThickness = cConv.ConvertUnits(m_objShapeMain.page, Val(strValues(3)), m_iUnit, ICAOCommon.UnitUtils.ICUnit.eyeMM)
+                m_dblBoreDiameter = cConv.ConvertUnits(m_objShapeMain.page, Val(strValues(1)), m_iUnit, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
+                m_dblOutsideDiameter = cConv.ConvertUnits(m_objShapeMain.page, Val(strValues(2)), m_iUnit, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
+                m_dblThickness = cConv.ConvertUnits(m_objShapeMain.page, Val(strValues(3)), m_iUnit, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
 
                 If bUpdateGeometry Then
 
@@ -988,9 +988,9 @@ Public Class IPRollerBearing
 
             Case 2
 
-                m_dblBoreDiameter = cConv.ConvertUnits(m_objShapeMain.page, Val(strValues(1)), m_iUnit, ICAOCommon.UnitUtils.ICUnit.eyeMM)
-                m_dblOutsideDiameter = cConv.ConvertUnits(m_objShapeMain.page, Val(strValues(2)), m_iUnit, ICAOCommon.UnitUtils.ICUnit.eyeMM)
-                m_dblThickness = cConv.ConvertUnits(m_objShapeMain.page, Val(strValues(3)), m_iUnit, ICAOCommon.UnitUtils.ICUnit.eyeMM)
+                m_dblBoreDiameter = cConv.ConvertUnits(m_objShapeMain.page, Val(strValues(1)), m_iUnit, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
+                m_dblOutsideDiameter = cConv.ConvertUnits(m_objShapeMain.page, Val(strValues(2)), m_iUnit, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
+                m_dblThickness = cConv.ConvertUnits(m_objShapeMain.page, Val(strValues(3)), m_iUnit, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
 
                 If bUpdateGeometry Then
 
@@ -1009,9 +1009,9 @@ Public Class IPRollerBearing
 
             Case 3
 
-                m_dblBoreDiameter = cConv.ConvertUnits(m_objShapeMain.page, Val(strValues(1)), m_iUnit, ICAOCommon.UnitUtils.ICUnit.eyeMM)
-                m_dblOutsideDiameter = cConv.ConvertUnits(m_objShapeMain.page, Val(strValues(2)), m_iUnit, ICAOCommon.UnitUtils.ICUnit.eyeMM)
-                m_dblThickness = cConv.ConvertUnits(m_objShapeMain.page, Val(strValues(3)), m_iUnit, ICAOCommon.UnitUtils.ICUnit.eyeMM)
+                m_dblBoreDiameter = cConv.ConvertUnits(m_objShapeMain.page, Val(strValues(1)), m_iUnit, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
+                m_dblOutsideDiameter = cConv.ConvertUnits(m_objShapeMain.page, Val(strValues(2)), m_iUnit, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
+                m_dblThickness = cConv.ConvertUnits(m_objShapeMain.page, Val(strValues(3)), m_iUnit, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
 
                 If bUpdateGeometry Then
 
@@ -1029,9 +1029,9 @@ Public Class IPRollerBearing
 
             Case 4
 
-                m_dblBoreDiameter = cConv.ConvertUnits(m_objShapeMain.page, Val(strValues(1)), m_iUnit, ICAOCommon.UnitUtils.ICUnit.eyeMM)
-                m_dblOutsideDiameter = cConv.ConvertUnits(m_objShapeMain.page, Val(strValues(2)), m_iUnit, ICAOCommon.UnitUtils.ICUnit.eyeMM)
-                m_dblThickness = cConv.ConvertUnits(m_objShapeMain.page, Val(strValues(3)), m_iUnit, ICAOCommon.UnitUtils.ICUnit.eyeMM)
+                m_dblBoreDiameter = cConv.ConvertUnits(m_objShapeMain.page, Val(strValues(1)), m_iUnit, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
+                m_dblOutsideDiameter = cConv.ConvertUnits(m_objShapeMain.page, Val(strValues(2)), m_iUnit, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
+                m_dblThickness = cConv.ConvertUnits(m_objShapeMain.page, Val(strValues(3)), m_iUnit, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
 
                 If bUpdateGeometry Then
 
@@ -1051,9 +1051,9 @@ Public Class IPRollerBearing
             ' and builds TS.
             Case 6
 
-                m_dblBoreDiameter = cConv.ConvertUnits(m_objShapeMain.page, Val(strValues(1)), m_iUnit, ICAOCommon.UnitUtils.ICUnit.eyeMM)
-                m_dblOutsideDiameter = cConv.ConvertUnits(m_objShapeMain.page, Val(strValues(2)), m_iUnit, ICAOCommon.UnitUtils.ICUnit.eyeMM)
-                m_dblThickness = cConv.ConvertUnits(m_objShapeMain.page, Val(strValues(3)), m_iUnit, ICAOCommon.UnitUtils.ICUnit.eyeMM)
+                m_dblBoreDiameter = cConv.ConvertUnits(m_objShapeMain.page, Val(strValues(1)), m_iUnit, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
+                m_dblOutsideDiameter = cConv.ConvertUnits(m_objShapeMain.page, Val(strValues(2)), m_iUnit, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
+                m_dblThickness = cConv.ConvertUnits(m_objShapeMain.page, Val(strValues(3)), m_iUnit, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
 
                 If bUpdateGeometry Then
 
@@ -1070,9 +1070,9 @@ Public Class IPRollerBearing
                 End If
 
             Case 5
-                m_dblBoreDiameter = cConv.ConvertUnits(m_objShapeMain.page, Val(strValues(1)), m_iUnit, ICAOCommon.UnitUtils.ICUnit.eyeMM)
-                m_dblOutsideDiameter = cConv.ConvertUnits(m_objShapeMain.page, Val(strValues(2)), m_iUnit, ICAOCommon.UnitUtils.ICUnit.eyeMM)
-                m_dblThickness = cConv.ConvertUnits(m_objShapeMain.page, Val(strValues(3)), m_iUnit, ICAOCommon.UnitUtils.ICUnit.eyeMM)
+                m_dblBoreDiameter = cConv.ConvertUnits(m_objShapeMain.page, Val(strValues(1)), m_iUnit, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
+                m_dblOutsideDiameter = cConv.ConvertUnits(m_objShapeMain.page, Val(strValues(2)), m_iUnit, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
+                m_dblThickness = cConv.ConvertUnits(m_objShapeMain.page, Val(strValues(3)), m_iUnit, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
 
                 If bUpdateGeometry Then
 
@@ -1124,20 +1124,20 @@ Public Class IPRollerBearing
                     dblDimensions(3) = m_dblThickness
                 Else
                     cBearingStandard.Thickness = 0.0
-                    dblDimensions(3) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eyeThickness, bFound)
+                    dblDimensions(3) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.Thickness, bFound)
                 End If
 
             Else
                 ' A zero outside diameter means both it and the thickness come from the table,
                 ' even when a thickness was given.
                 cBearingStandard.OutsideDiameter = 0.0
-                dblDimensions(2) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eyeOutsideDiameter, bFound)
-                dblDimensions(3) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eyeThickness, bFound)
+                dblDimensions(2) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.OutsideDiameter, bFound)
+                dblDimensions(3) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.Thickness, bFound)
             End If
 
             If m_iBearingType = 1 Or m_iBearingType = 2 Or m_iBearingType = 3 Or m_iBearingType = 4 Then
                 ReDim Preserve dblDimensions(5)
-                dblDimensions(4) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eyeR, bFound)
+                dblDimensions(4) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.R, bFound)
             End If
 
         End If
@@ -1145,10 +1145,10 @@ Public Class IPRollerBearing
         If m_iBearingType = 1 Then
             ReDim Preserve dblDimensions(9)
 
-            dblDimensions(5) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eyeR1, bFound)            'R1
-            dblDimensions(6) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eyeK, bFound)            'K
-            dblDimensions(7) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eyeR2, bFound)            'R2
-            dblDimensions(8) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eyeS, bFound)           'S
+            dblDimensions(5) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.R1, bFound)            'R1
+            dblDimensions(6) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.K, bFound)            'K
+            dblDimensions(7) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.R2, bFound)            'R2
+            dblDimensions(8) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.S, bFound)           'S
         End If
 
         If m_iBearingType = 2 Then
@@ -1156,42 +1156,42 @@ Public Class IPRollerBearing
 
             Dim dblDeltaX As Double
 
-            dblDimensions(5) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eyeRc, bFound)
+            dblDimensions(5) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.Rc, bFound)
 
             ' Type 2 example: bore 20, R1 26 and outside diameter 47 give dblDeltaX 6 and
             ' dimension 6 of 41.
-            dblDeltaX = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eyeR1, bFound) - m_dblBoreDiameter
+            dblDeltaX = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.R1, bFound) - m_dblBoreDiameter
             dblDimensions(6) = dblDimensions(2) - dblDeltaX
 
-            dblDimensions(7) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eyeS, bFound)
+            dblDimensions(7) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.S, bFound)
         End If
 
         If m_iBearingType = 3 Then
             ReDim Preserve dblDimensions(8)
 
-            dblDimensions(5) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eyeRc, bFound)
-            dblDimensions(6) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eyeK, bFound)
-            dblDimensions(7) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eyeR2, bFound)
+            dblDimensions(5) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.Rc, bFound)
+            dblDimensions(6) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.K, bFound)
+            dblDimensions(7) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.R2, bFound)
         End If
 
         If m_iBearingType = 4 Then
             ReDim Preserve dblDimensions(8)
 
-            dblDimensions(5) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eyeRc, bFound)
-            dblDimensions(6) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eyeK, bFound)
-            dblDimensions(7) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eyeS, bFound)
+            dblDimensions(5) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.Rc, bFound)
+            dblDimensions(6) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.K, bFound)
+            dblDimensions(7) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.S, bFound)
         End If
 
         If m_iBearingType = 6 Then
             ReDim Preserve dblDimensions(9)
 
-            dblDimensions(4) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eyeRc, bFound)
-            dblDimensions(5) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eyeK, bFound)
-            dblDimensions(6) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eyeR2, bFound)
-            dblDimensions(7) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eyeSR, bFound)
+            dblDimensions(4) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.Rc, bFound)
+            dblDimensions(5) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.K, bFound)
+            dblDimensions(6) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.R2, bFound)
+            dblDimensions(7) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.SR, bFound)
             If Not bFound Then dblDimensions(6) = 0.0
 
-            dblDimensions(8) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eyeJ5, bFound)
+            dblDimensions(8) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.J5, bFound)
             ' A J5 not found in the table is passed as 0.
             If Not bFound Then dblDimensions(8) = 0.0
 
@@ -1201,20 +1201,20 @@ Public Class IPRollerBearing
         If m_iBearingType = 5 Then
             ReDim Preserve dblDimensions(10)
 
-            dblDimensions(4) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eyeR2, bFound)
-            dblDimensions(5) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eyeR3, bFound)
-            dblDimensions(6) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eyeS, bFound)
-            dblDimensions(7) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eyeSr3, bFound)
-            dblDimensions(8) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eyeax3, bFound)
-            dblDimensions(9) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eyeai3, bFound)
+            dblDimensions(4) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.R2, bFound)
+            dblDimensions(5) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.R3, bFound)
+            dblDimensions(6) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.S, bFound)
+            dblDimensions(7) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.Sr3, bFound)
+            dblDimensions(8) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.ax3, bFound)
+            dblDimensions(9) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.ai3, bFound)
         End If
 
         If m_iBearingType = 7 Then
             ReDim Preserve dblDimensions(7)
 
-            dblDimensions(4) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eye_A, bFound)
-            dblDimensions(5) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eyeR2, bFound)
-            dblDimensions(6) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.eyeai3, bFound)
+            dblDimensions(4) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.A, bFound)
+            dblDimensions(5) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.R2, bFound)
+            dblDimensions(6) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.ai3, bFound)
         End If
     End Sub
 #End Region
@@ -1284,7 +1284,7 @@ Public Class IPRollerBearing
                 m_bAddToBOM = cParte.IncludedInBOM
             End If
 
-            cCustomProp = cIron.CustomProps(True)
+            cCustomProp = cIron.CustomPropMgr(True)
 
             ' By default there are 26 slots. With more than 25 properties, Count + 5 leaves spare
             ' room; for example, 30 properties give an upper bound of 35.
@@ -1329,72 +1329,72 @@ Public Class IPRollerBearing
         Dim ShpVarIns As Object
 
         ' The BOM component is created once and reused on later rebuilds.
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentBOM).Count = 0 Then
-            ShpVar = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentBOM).Add
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count = 0 Then
+            ShpVar = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Add
         Else
-            ShpVar = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentBOM).Item(1)
+            ShpVar = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
         End If
 
-        ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableString, 0)
+        ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triName, 0)
         ShpVarIns.Value = "IronPRO"
 
-        ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableString, 1)
+        ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triName, 1)
         ShpVarIns.Value = "IPRollerBearing"
 
-        ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableString, 2)
+        ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triName, 2)
         ShpVarIns.Value = m_strDesCode
 
 
-        ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableValue, 0)
+        ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 0)
         ShpVarIns.Value = 1
 
-        ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableValue, 1)
+        ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 1)
         ShpVarIns.Value = CType(m_iBearingType, Integer)
-        ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableValue, 2)
+        ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 2)
         ' The ID is stored as a Double, so Long values above 2^53 would not survive the round trip
         ' through CLng.
         ShpVarIns.Value = CDbl(m_lngCompID)
 
-        ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableValue, 4)
+        ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 4)
         ShpVarIns.Value = CType(m_iAutoPartNumber, Integer)
 
-        ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableValue, 5)
+        ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 5)
         ShpVarIns.Value = CType(m_iIDNorma, Integer)
 
-        ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableString, 7)
+        ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triName, 7)
         ' A comma becomes a dot so that Val in GetData reads the number back whatever the decimal
         ' separator is. Example: "47,5" is stored as "47.5".
         ShpVarIns.value = CType(m_dblBoreDiameter, Double).ToString().Replace(",", ".")
 
-        ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableString, 8)
+        ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triName, 8)
         ShpVarIns.value = CType(m_dblOutsideDiameter, Double).ToString().Replace(",", ".")
 
-        ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableValue, 10)
+        ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10)
         ' CInt(True) is -1; CBool in GetData turns any non-zero value back into True.
         ShpVarIns.Value = CInt(m_bIsFullDetailed)
 
-        ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableString, 13)
+        ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triName, 13)
         ShpVarIns.Value = m_strNorma
 
-        ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableString, 14)
+        ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triName, 14)
         ShpVarIns.Value = m_strCodice
 
-        ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableString, 15)
+        ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triName, 15)
         ShpVarIns.Value = m_strDataFile
 
-        ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableString, 16)
+        ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triName, 16)
         ShpVarIns.Value = m_strMatCode
 
-        ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableString, 17)
+        ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triName, 17)
         ShpVarIns.Value = m_strFileMaterial
 
-        ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableValue, 47)
+        ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 47)
         ShpVarIns.Value = CInt(m_bUsePNPrefix)
 
-        ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableString, 47)
+        ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triName, 47)
         ShpVarIns.Value = m_strPNPrefix
 
-        ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableValue, 50)
+        ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 50)
         ShpVarIns.Value = m_iUnit
 
     End Sub
@@ -1408,39 +1408,39 @@ Public Class IPRollerBearing
         Dim dwResult As Boolean
         Dim ShpVar As Object
 
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentBOM).Count > 0 Then
-            ShpVar = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentBOM).Item(1)
-            If ShpVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableString, 1).Value = "IPRollerBearing" And ShpVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableValue, 0).Value = 1 Then
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
+            ShpVar = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
+            If ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triName, 1).Value = "IPRollerBearing" And ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 0).Value = 1 Then
 
-                m_strDesCode = CStr(ShpVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableString, 2).Value)
-                m_iBearingType = CInt(ShpVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableValue, 1).Value)
-                m_lngCompID = CLng(ShpVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableValue, 2).Value)
-                m_iIDNorma = CInt(ShpVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableValue, 5).Value)
-                m_iAutoPartNumber = CInt(ShpVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableValue, 4).value)
-                m_dblBoreDiameter = Val(ShpVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableString, 7).value)
-                m_dblOutsideDiameter = Val(ShpVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableString, 8).value)
-                m_bIsFullDetailed = CBool(ShpVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableValue, 10).Value)
+                m_strDesCode = CStr(ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triName, 2).Value)
+                m_iBearingType = CInt(ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 1).Value)
+                m_lngCompID = CLng(ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 2).Value)
+                m_iIDNorma = CInt(ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 5).Value)
+                m_iAutoPartNumber = CInt(ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 4).value)
+                m_dblBoreDiameter = Val(ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triName, 7).value)
+                m_dblOutsideDiameter = Val(ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triName, 8).value)
+                m_bIsFullDetailed = CBool(ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10).Value)
 
-                m_strNorma = CStr(ShpVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableString, 13).Value)
-                m_strCodice = CStr(ShpVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableString, 14).Value)
+                m_strNorma = CStr(ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triName, 13).Value)
+                m_strCodice = CStr(ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triName, 14).Value)
 
-                m_strDataFile = CStr(ShpVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableString, 15).Value)
-                m_strMatCode = CStr(ShpVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableString, 16).Value)
-                m_strFileMaterial = CStr(ShpVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableString, 17).Value)
+                m_strDataFile = CStr(ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triName, 15).Value)
+                m_strMatCode = CStr(ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triName, 16).Value)
+                m_strFileMaterial = CStr(ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triName, 17).Value)
 
-                m_bUsePNPrefix = CBool(ShpVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableValue, 47).Value)
-                m_strPNPrefix = CStr(ShpVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableString, 47).Value)
+                m_bUsePNPrefix = CBool(ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 47).Value)
+                m_strPNPrefix = CStr(ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triName, 47).Value)
 
-                m_iUnit = CType(ShpVar.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableValue, 50).Value, ICAOCommon.UnitUtils.ICUnit)
+                m_iUnit = CType(ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 50).Value, ICAOCommon.UnitUtils.ICUnit)
                 ' A zero unit is treated as millimetres.
-                If m_iUnit = 0 Then m_iUnit = ICAOCommon.UnitUtils.ICUnit.eyeMM
+                If m_iUnit = 0 Then m_iUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS
 
                 'leggi lo stato dallo shape
                 m_bAuthoredState = CBool(objShape.AuthoredState)
 
                 ' ShapeType follows the actual shape, so CreateComponents can compare it with the
                 ' kind requested later.
-                If objShape.type = DordaTra.EyeShapeTypes.eyeShapeSolidModel Then
+                If objShape.type = DordaTra.EyeShapeTypes.triCompoundShape Then
                     m_iShapeType = 0
                 Else
                     m_iShapeType = 1
@@ -1456,7 +1456,7 @@ Public Class IPRollerBearing
     Private Function GetCustomData(ByVal cIZElem As interop.ICApiIronCAD.IZElement) As Boolean
         Dim cCustomProp As interop.ICApiIronCAD.IZCustomPropMgr
 
-        cCustomProp = cIZElem.CustomProps(True)
+        cCustomProp = cIZElem.CustomPropMgr(True)
 
         ReDim m_tDCustoms(cCustomProp.Count)
         Dim strTitle As String

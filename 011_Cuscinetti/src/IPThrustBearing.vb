@@ -360,11 +360,11 @@ Public Class IPThrustBearing
             Select Case lic.VerifyIronCADAddInLicense(cIZBaseApp)
                 ' An expired-day result still allows editing, like FULL and DEMO; every other
                 ' result leaves bCanEDIT False.
-                Case IPROLic.LicenseAddinType.EXPIRED_DAY
+                Case IPROLic.LicenseAddinType.Expired_License
                     'Consenti il drag&drop
                     bCanEDIT = True
 
-                Case IPROLic.LicenseAddinType.FULL, IPROLic.LicenseAddinType.DEMO
+                Case IPROLic.LicenseAddinType.FULL, IPROLic.LicenseAddinType.Trial
                     bCanEDIT = True
             End Select
         Else
@@ -438,7 +438,7 @@ Public Class IPThrustBearing
         objItemShapes = sceUt.GetShapeHistory(objParent)
 
         'Crea la nuova forma
-        objShape = objItemShapes.Shapes(EyeShapeTypes.RUN_SHAPE).Add
+        objShape = objItemShapes.Shapes(EyeShapeTypes.triCompoundShape).Add
         m_objShapeMain = objShape
 
         CreateInPart(m_objShapeMain)
@@ -452,9 +452,9 @@ Public Class IPThrustBearing
     Private Function CreateAssembly(ByVal objParent As Object) As Object
 
         'Get the FIRST component of the parent
-        Dim objComponent As Object = objParent.Components(EyeShapeComponentTypes.SUB_COMPONENT).Item(1)
+        Dim objComponent As Object = objParent.Components(EyeShapeComponentTypes.triHistory).Item(1)
 
-        Dim objShape As Object = objComponent.Shapes(EyeShapeTypes.ASSEMBLY_SHAPE).Add
+        Dim objShape As Object = objComponent.Shapes(EyeShapeTypes.triGroupShape).Add
 
         'Create the geometry
         m_objShapeMain = objShape
@@ -511,7 +511,7 @@ Public Class IPThrustBearing
 
             ' The geometry lives in the first sub-component of the assembly; collection
             ' indexes start at 1.
-            objTmp = m_objShapeMain.Components(EyeShapeComponentTypes.SUB_COMPONENT).Item(1)
+            objTmp = m_objShapeMain.Components(EyeShapeComponentTypes.triHistory).Item(1)
 
             'Retrieve the collection of parts of the parent shape
             sceUt = New ICAOCommon.SceneUtils
@@ -541,7 +541,7 @@ Public Class IPThrustBearing
             cUnitUtils = New ICAOCommon.UnitUtils
             ' Thickness is kept in millimetres and converted to centimetres, e.g. 12 mm gives
             ' 1.2, and the tri-ball is raised by this amount along Z.
-            dblInsertPoint = cUnitUtils.ConvertUnits(m_objShapeMain.page, m_dblThickness, ICUnit.Milli, ICUnit.CM)
+            dblInsertPoint = cUnitUtils.ConvertUnits(m_objShapeMain.page, m_dblThickness, ICUnit.UNIT_MILLIMETERS, ICUnit.UNIT_PAGEUNITS)
             SetTriBallPosition(m_objShapeMain, 0, 0, dblInsertPoint)
 
             'Set information on the BOM
@@ -626,7 +626,7 @@ Public Class IPThrustBearing
             cUnitUtils = New ICAOCommon.UnitUtils
             ' Thickness is kept in millimetres and converted to centimetres, e.g. 12 mm gives
             ' 1.2, and the tri-ball is raised by this amount along Z.
-            dblInsertPoint = cUnitUtils.ConvertUnits(m_objShapeMain.page, m_dblThickness, ICUnit.Milli, ICUnit.CM)
+            dblInsertPoint = cUnitUtils.ConvertUnits(m_objShapeMain.page, m_dblThickness, ICUnit.UNIT_MILLIMETERS, ICUnit.UNIT_PAGEUNITS)
             SetTriBallPosition(m_objShapeMain, 0, 0, dblInsertPoint)
 
             'Set information on the BOM
@@ -652,7 +652,7 @@ Public Class IPThrustBearing
         Dim dblPosX, dblPosY, dblPosZ As Double
 
         'Check if the current form is a assembly or part
-        If objShape.type = EyeShapeTypes.RUN_SHAPE Then
+        If objShape.type = EyeShapeTypes.triCompoundShape Then
 
             'If the part must become an assembly
             If m_iShapeType = 1 Then
@@ -762,7 +762,7 @@ Public Class IPThrustBearing
             Dim strDbDescription As String = ""
             Dim strDbPartNumber As String = ""
 
-            If GetPartNumberAndDescription(strDatSig, strINIFile, 1, m_iBearingType, strDbPartNumber, strDbDescription) Then
+            If GetPartNumberAndDescription(strDatSig, strINIFile, 2, m_iBearingType, strDbPartNumber, strDbDescription) Then
 
                 strDbPartNumber = strDbPartNumber.Trim.Replace(vbTab, "")
 
@@ -896,7 +896,7 @@ Public Class IPThrustBearing
             ReDim m_tDCustoms(25)
         End If
 
-        objCustProp = cIZElement.CustomProperties
+        objCustProp = cIZElement.CustomPropMgr(True)
 
         ' The bound is fixed when the loop starts, so the first entry is removed Count times
         ' and the list ends empty.
@@ -991,9 +991,9 @@ Public Class IPThrustBearing
             Case ThrustBearingsType.TA
 
                 'extract the value
-                m_dblBoreDiameter = cUnitUtils.ConvertUnits(m_objShapeMain.page, Val(strValues(1)), m_iUnit, ICUnit.Milli)
-                m_dblOutsideDiameter = cUnitUtils.ConvertUnits(m_objShapeMain.page, Val(strValues(2)), m_iUnit, ICUnit.Milli)
-                m_dblThickness = cUnitUtils.ConvertUnits(m_objShapeMain.page, Val(strValues(3)), m_iUnit, ICUnit.Milli)
+                m_dblBoreDiameter = cUnitUtils.ConvertUnits(m_objShapeMain.page, Val(strValues(1)), m_iUnit, ICUnit.UNIT_MILLIMETERS)
+                m_dblOutsideDiameter = cUnitUtils.ConvertUnits(m_objShapeMain.page, Val(strValues(2)), m_iUnit, ICUnit.UNIT_MILLIMETERS)
+                m_dblThickness = cUnitUtils.ConvertUnits(m_objShapeMain.page, Val(strValues(3)), m_iUnit, ICUnit.UNIT_MILLIMETERS)
 
                 If bUpdateGeometry Then
                     'Get the dimensions
@@ -1010,9 +1010,9 @@ Public Class IPThrustBearing
             Case ThrustBearingsType.TDA
 
                 'extract the value
-                m_dblBoreDiameter = cUnitUtils.ConvertUnits(m_objShapeMain.page, Val(strValues(1)), m_iUnit, ICUnit.Milli)
-                m_dblOutsideDiameter = cUnitUtils.ConvertUnits(m_objShapeMain.page, Val(strValues(2)), m_iUnit, ICUnit.Milli)
-                m_dblThickness = cUnitUtils.ConvertUnits(m_objShapeMain.page, Val(strValues(3)), m_iUnit, ICUnit.Milli)
+                m_dblBoreDiameter = cUnitUtils.ConvertUnits(m_objShapeMain.page, Val(strValues(1)), m_iUnit, ICUnit.UNIT_MILLIMETERS)
+                m_dblOutsideDiameter = cUnitUtils.ConvertUnits(m_objShapeMain.page, Val(strValues(2)), m_iUnit, ICUnit.UNIT_MILLIMETERS)
+                m_dblThickness = cUnitUtils.ConvertUnits(m_objShapeMain.page, Val(strValues(3)), m_iUnit, ICUnit.UNIT_MILLIMETERS)
 
                 If bUpdateGeometry Then
                     'Get the dimensions
@@ -1029,9 +1029,9 @@ Public Class IPThrustBearing
             Case ThrustBearingsType.TP
 
                 'extract the value
-                m_dblBoreDiameter = cUnitUtils.ConvertUnits(m_objShapeMain.page, Val(strValues(1)), m_iUnit, ICUnit.Milli)
-                m_dblOutsideDiameter = cUnitUtils.ConvertUnits(m_objShapeMain.page, Val(strValues(2)), m_iUnit, ICUnit.Milli)
-                m_dblThickness = cUnitUtils.ConvertUnits(m_objShapeMain.page, Val(strValues(3)), m_iUnit, ICUnit.Milli)
+                m_dblBoreDiameter = cUnitUtils.ConvertUnits(m_objShapeMain.page, Val(strValues(1)), m_iUnit, ICUnit.UNIT_MILLIMETERS)
+                m_dblOutsideDiameter = cUnitUtils.ConvertUnits(m_objShapeMain.page, Val(strValues(2)), m_iUnit, ICUnit.UNIT_MILLIMETERS)
+                m_dblThickness = cUnitUtils.ConvertUnits(m_objShapeMain.page, Val(strValues(3)), m_iUnit, ICUnit.UNIT_MILLIMETERS)
 
                 If bUpdateGeometry Then
                     'Get the dimensions
@@ -1048,9 +1048,9 @@ Public Class IPThrustBearing
             Case ThrustBearingsType.TS
 
                 'extract the value
-                m_dblBoreDiameter = cUnitUtils.ConvertUnits(m_objShapeMain.page, Val(strValues(1)), m_iUnit, ICUnit.Milli)
-                m_dblOutsideDiameter = cUnitUtils.ConvertUnits(m_objShapeMain.page, Val(strValues(2)), m_iUnit, ICUnit.Milli)
-                m_dblThickness = cUnitUtils.ConvertUnits(m_objShapeMain.page, Val(strValues(3)), m_iUnit, ICUnit.Milli)
+                m_dblBoreDiameter = cUnitUtils.ConvertUnits(m_objShapeMain.page, Val(strValues(1)), m_iUnit, ICUnit.UNIT_MILLIMETERS)
+                m_dblOutsideDiameter = cUnitUtils.ConvertUnits(m_objShapeMain.page, Val(strValues(2)), m_iUnit, ICUnit.UNIT_MILLIMETERS)
+                m_dblThickness = cUnitUtils.ConvertUnits(m_objShapeMain.page, Val(strValues(3)), m_iUnit, ICUnit.UNIT_MILLIMETERS)
 
                 If bUpdateGeometry Then
                     'Get the dimensions
@@ -1061,7 +1061,7 @@ Public Class IPThrustBearing
                     ConverArrayFromMMToScene(m_objShapeMain.page, dblDimensions, dblConvDimensions)
 
                     'Create the row
-                    CreateTS(m_objShapeMain, dblConvDimensions(1), dblConvDimensions(2), dblConvDimensions(3), dblConvDimensions(4), dblConvDimensions(5), dblConvDimensions(6), dblConvDimensions(7), dblConvDimensions(8), dblConvDimensions(9), dblConvDimensions(10), m_bIsFullDetailed, m_iShapeType, Val(strValues(8)))
+                    BearingsThrust.CreateTS(m_objShapeMain, dblConvDimensions(1), dblConvDimensions(2), dblConvDimensions(3), dblConvDimensions(4), dblConvDimensions(5), dblConvDimensions(6), dblConvDimensions(7), dblConvDimensions(8), dblConvDimensions(9), dblConvDimensions(10), m_bIsFullDetailed, m_iShapeType, Val(strValues(8)))
                 End If
 
         End Select
@@ -1094,12 +1094,12 @@ Public Class IPThrustBearing
                     dblDimensions(3) = m_dblThickness
                 Else
                     cBearingStandard.Thickness = 0
-                    dblDimensions(3) = cBearingStandard.GetDimension(BearingStandards.BearingDimensions.HEIGHT)
+                    dblDimensions(3) = cBearingStandard.GetDimension(BearingStandards.BearingDimensions.Thickness)
                 End If
             Else
                 cBearingStandard.OutsideDiameter = 0
-                dblDimensions(2) = cBearingStandard.GetDimension(BearingStandards.BearingDimensions.WIDTH)
-                dblDimensions(3) = cBearingStandard.GetDimension(BearingStandards.BearingDimensions.HEIGHT)
+                dblDimensions(2) = cBearingStandard.GetDimension(BearingStandards.BearingDimensions.OutsideDiameter)
+                dblDimensions(3) = cBearingStandard.GetDimension(BearingStandards.BearingDimensions.Thickness)
             End If
 
         End If
@@ -1231,7 +1231,7 @@ Public Class IPThrustBearing
 
             End If
 
-            objCustProp = cIZElement.CustomProperties
+            objCustProp = cIZElement.CustomPropMgr(True)
 
             'Custom Data
 
@@ -1269,47 +1269,47 @@ Public Class IPThrustBearing
         Dim objComp As Object
 
         'Create an instance of the plugin in the compute
-        If objShape.Components(EyeShapeComponentTypes.CUSTOM_COMPONENT).Count = 0 Then
-            objComp = objShape.Components(EyeShapeComponentTypes.CUSTOM_COMPONENT).Add
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count = 0 Then
+            objComp = objShape.Components(EyeShapeComponentTypes.triVariable).Add
         Else
-            objComp = objShape.Components(EyeShapeComponentTypes.CUSTOM_COMPONENT).Item(1)
+            objComp = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
         End If
 
         'Costruisci la variabile behavior
-        objComp.Variable(EyeVariableComponentVariables.VARIABLE_STRING, 0).Value = "IronPRO"
-        objComp.Variable(EyeVariableComponentVariables.VARIABLE_STRING, 1).Value = "IPThrustBearing"
+        objComp.Variable(EyeVariableComponentVariables.triName, 0).Value = "IronPRO"
+        objComp.Variable(EyeVariableComponentVariables.triName, 1).Value = "IPThrustBearing"
         'Design code
-        objComp.Variable(EyeVariableComponentVariables.VARIABLE_STRING, 2).Value = m_strDesCode
+        objComp.Variable(EyeVariableComponentVariables.triName, 2).Value = m_strDesCode
 
-        objComp.Variable(EyeVariableComponentVariables.VARIABLE_DOUBLE, 0).Value = 2        'Code Version
+        objComp.Variable(EyeVariableComponentVariables.triNumber, 0).Value = 2        'Code Version
 
-        objComp.Variable(EyeVariableComponentVariables.VARIABLE_DOUBLE, 1).Value = m_iBearingType    'Bearing type
-        objComp.Variable(EyeVariableComponentVariables.VARIABLE_DOUBLE, 2).Value = CDbl(m_lngCompID)
-        objComp.Variable(EyeVariableComponentVariables.VARIABLE_DOUBLE, 4).Value = m_iAutoPartNumber
+        objComp.Variable(EyeVariableComponentVariables.triNumber, 1).Value = m_iBearingType    'Bearing type
+        objComp.Variable(EyeVariableComponentVariables.triNumber, 2).Value = CDbl(m_lngCompID)
+        objComp.Variable(EyeVariableComponentVariables.triNumber, 4).Value = m_iAutoPartNumber
         'idnormativa 
-        objComp.Variable(EyeVariableComponentVariables.VARIABLE_DOUBLE, 5).Value = m_iIDNorma
+        objComp.Variable(EyeVariableComponentVariables.triNumber, 5).Value = m_iIDNorma
 
         'Variables data
-        objComp.Variable(EyeVariableComponentVariables.VARIABLE_STRING, 7).value = m_dblBoreDiameter.ToString.Replace(",", ".")
+        objComp.Variable(EyeVariableComponentVariables.triName, 7).value = m_dblBoreDiameter.ToString.Replace(",", ".")
         ' Thickness is not stored; after reopening it comes back from the table row when
         ' LoadData calls CreateComponent.
-        objComp.Variable(EyeVariableComponentVariables.VARIABLE_STRING, 8).value = m_dblOutsideDiameter.ToString.Replace(",", ".")
+        objComp.Variable(EyeVariableComponentVariables.triName, 8).value = m_dblOutsideDiameter.ToString.Replace(",", ".")
         ' CInt(True) is -1, so a detailed model is stored as -1; GetData turns any nonzero
         ' value back into True.
-        objComp.Variable(EyeVariableComponentVariables.VARIABLE_DOUBLE, 10).Value = CInt(m_bIsFullDetailed)
+        objComp.Variable(EyeVariableComponentVariables.triNumber, 10).Value = CInt(m_bIsFullDetailed)
 
-        objComp.Variable(EyeVariableComponentVariables.VARIABLE_STRING, 13).Value = m_strNorma
-        objComp.Variable(EyeVariableComponentVariables.VARIABLE_STRING, 14).Value = m_strCodice
-        objComp.Variable(EyeVariableComponentVariables.VARIABLE_STRING, 15).Value = m_strDataFile
-        objComp.Variable(EyeVariableComponentVariables.VARIABLE_STRING, 16).Value = m_strMatCode
-        objComp.Variable(EyeVariableComponentVariables.VARIABLE_STRING, 17).Value = m_strFileMaterial
-        objComp.Variable(EyeVariableComponentVariables.VARIABLE_STRING, 18).Value = m_strNormDescr
+        objComp.Variable(EyeVariableComponentVariables.triName, 13).Value = m_strNorma
+        objComp.Variable(EyeVariableComponentVariables.triName, 14).Value = m_strCodice
+        objComp.Variable(EyeVariableComponentVariables.triName, 15).Value = m_strDataFile
+        objComp.Variable(EyeVariableComponentVariables.triName, 16).Value = m_strMatCode
+        objComp.Variable(EyeVariableComponentVariables.triName, 17).Value = m_strFileMaterial
+        objComp.Variable(EyeVariableComponentVariables.triName, 18).Value = m_strNormDescr
 
         'Prefix numbering
-        objComp.Variable(EyeVariableComponentVariables.VARIABLE_DOUBLE, 47).Value = CInt(m_bUsePNPrefix)
-        objComp.Variable(EyeVariableComponentVariables.VARIABLE_STRING, 47).Value = m_strPNPrefix
+        objComp.Variable(EyeVariableComponentVariables.triNumber, 47).Value = CInt(m_bUsePNPrefix)
+        objComp.Variable(EyeVariableComponentVariables.triName, 47).Value = m_strPNPrefix
 
-        objComp.Variable(EyeVariableComponentVariables.VARIABLE_DOUBLE, 50).Value = m_iUnit
+        objComp.Variable(EyeVariableComponentVariables.triNumber, 50).Value = m_iUnit
 
     End Sub
 
@@ -1317,48 +1317,48 @@ Public Class IPThrustBearing
     Private Function GetData(ByVal objShape As Object) As Boolean
 
 
-        If objShape.Components(EyeShapeComponentTypes.CUSTOM_COMPONENT).Count > 0 Then
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
 
-            Dim objComp As Object = objShape.Components(EyeShapeComponentTypes.CUSTOM_COMPONENT).Item(1)
+            Dim objComp As Object = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
 
             ' Only a custom component marked "IPThrustBearing" with code version 2 is read;
             ' any other shape or version returns False, and DblClick then opens nothing. Slot
             ' numbers here must stay the same as in SetData.
-            If objComp.Variable(EyeVariableComponentVariables.VARIABLE_STRING, 1).Value = "IPThrustBearing" And objComp.Variable(EyeVariableComponentVariables.VARIABLE_DOUBLE, 0).Value = 2 Then
+            If objComp.Variable(EyeVariableComponentVariables.triName, 1).Value = "IPThrustBearing" And objComp.Variable(EyeVariableComponentVariables.triNumber, 0).Value = 2 Then
 
                 'Design code
-                m_strDesCode = objComp.Variable(EyeVariableComponentVariables.VARIABLE_STRING, 2).Value
-                m_iBearingType = objComp.Variable(EyeVariableComponentVariables.VARIABLE_DOUBLE, 1).Value
-                m_lngCompID = objComp.Variable(EyeVariableComponentVariables.VARIABLE_DOUBLE, 2).Value
+                m_strDesCode = objComp.Variable(EyeVariableComponentVariables.triName, 2).Value
+                m_iBearingType = objComp.Variable(EyeVariableComponentVariables.triNumber, 1).Value
+                m_lngCompID = objComp.Variable(EyeVariableComponentVariables.triNumber, 2).Value
 
 
-                m_iIDNorma = objComp.Variable(EyeVariableComponentVariables.VARIABLE_DOUBLE, 5).Value
+                m_iIDNorma = objComp.Variable(EyeVariableComponentVariables.triNumber, 5).Value
 
-                m_iAutoPartNumber = objComp.Variable(EyeVariableComponentVariables.VARIABLE_DOUBLE, 4).Value
+                m_iAutoPartNumber = objComp.Variable(EyeVariableComponentVariables.triNumber, 4).Value
 
-                m_dblBoreDiameter = Val(objComp.Variable(EyeVariableComponentVariables.VARIABLE_STRING, 7).value)
-                m_dblOutsideDiameter = Val(objComp.Variable(EyeVariableComponentVariables.VARIABLE_STRING, 8).value)
-                m_bIsFullDetailed = objComp.Variable(EyeVariableComponentVariables.VARIABLE_DOUBLE, 10).Value
+                m_dblBoreDiameter = Val(objComp.Variable(EyeVariableComponentVariables.triName, 7).value)
+                m_dblOutsideDiameter = Val(objComp.Variable(EyeVariableComponentVariables.triName, 8).value)
+                m_bIsFullDetailed = objComp.Variable(EyeVariableComponentVariables.triNumber, 10).Value
 
-                m_strNorma = objComp.Variable(EyeVariableComponentVariables.VARIABLE_STRING, 13).Value
-                m_strCodice = objComp.Variable(EyeVariableComponentVariables.VARIABLE_STRING, 14).Value
-                m_strDataFile = objComp.Variable(EyeVariableComponentVariables.VARIABLE_STRING, 15).Value
-                m_strMatCode = objComp.Variable(EyeVariableComponentVariables.VARIABLE_STRING, 16).Value
-                m_strFileMaterial = objComp.Variable(EyeVariableComponentVariables.VARIABLE_STRING, 17).Value
-                m_strNormDescr = objComp.Variable(EyeVariableComponentVariables.VARIABLE_STRING, 18).Value
+                m_strNorma = objComp.Variable(EyeVariableComponentVariables.triName, 13).Value
+                m_strCodice = objComp.Variable(EyeVariableComponentVariables.triName, 14).Value
+                m_strDataFile = objComp.Variable(EyeVariableComponentVariables.triName, 15).Value
+                m_strMatCode = objComp.Variable(EyeVariableComponentVariables.triName, 16).Value
+                m_strFileMaterial = objComp.Variable(EyeVariableComponentVariables.triName, 17).Value
+                m_strNormDescr = objComp.Variable(EyeVariableComponentVariables.triName, 18).Value
 
-                m_bUsePNPrefix = objComp.Variable(EyeVariableComponentVariables.VARIABLE_DOUBLE, 47).Value
-                m_strPNPrefix = objComp.Variable(EyeVariableComponentVariables.VARIABLE_STRING, 47).Value
+                m_bUsePNPrefix = objComp.Variable(EyeVariableComponentVariables.triNumber, 47).Value
+                m_strPNPrefix = objComp.Variable(EyeVariableComponentVariables.triName, 47).Value
 
-                m_iUnit = objComp.Variable(EyeVariableComponentVariables.VARIABLE_DOUBLE, 50).Value
+                m_iUnit = objComp.Variable(EyeVariableComponentVariables.triNumber, 50).Value
 
                 ' Shapes stored without a unit are read as millimetres.
-                If m_iUnit = ICUnit.NONE Then m_iUnit = ICUnit.Milli
+                If m_iUnit = ICUnit.UNIT_UNDEFINED Then m_iUnit = ICUnit.UNIT_MILLIMETERS
 
                 m_bAuthoredState = objShape.AuthoredState
 
                 ' Part or assembly comes from the shape itself, not from a stored value.
-                If objShape.type = EyeShapeTypes.RUN_SHAPE Then m_iShapeType = 0 Else m_iShapeType = 1
+                If objShape.type = EyeShapeTypes.triCompoundShape Then m_iShapeType = 0 Else m_iShapeType = 1
 
                 Return True
 
@@ -1374,7 +1374,7 @@ Public Class IPThrustBearing
         Dim iTCSC As Integer
         Dim objCustProp As interop.ICApiIronCAD.IZCustomPropMgr
 
-        objCustProp = cIZElem.CustomProperties
+        objCustProp = cIZElem.CustomPropMgr(True)
 
         'Custom Data
         ReDim m_tDCustoms(objCustProp.Count)

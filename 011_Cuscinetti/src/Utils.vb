@@ -169,16 +169,16 @@ Module Utils
     'inizializzazione sizebox metallo
     Dim isize As Object
     ' Item is 1-based. The shape must already own a sizebox component, since none is added here.
-    isize = shape.Components(DordaTra.EyeShapeComponentTypes.eySizeboxComponent).Item(1)
+    isize = shape.Components(DordaTra.EyeShapeComponentTypes.triSizeBox).Item(1)
 
-    isize.Variable(DordaTra.EyeSizeboxComponentVariables.eySzbAnchorLength).Value = lung
-    isize.Variable(DordaTra.EyeSizeboxComponentVariables.eySzbAnchorWidth).Value = Width
-    isize.Variable(DordaTra.EyeSizeboxComponentVariables.eySzbAnchorHeight).Value = alt
-    isize.Variable(DordaTra.EyeSizeboxComponentVariables.eySzbDisplayLengths).Value = 1
-    isize.Variable(DordaTra.EyeSizeboxComponentVariables.eySzbApplyCStyle).Value = 1
-    isize.Variable(DordaTra.EyeSizeboxComponentVariables.eySzbAllowRotations).Value = 1
-    isize.Variable(DordaTra.EyeSizeboxComponentVariables.eySzbDisplayType).Value = DordaTra.EyeSizeboxDisplayTypes.eySzbDisplaySolid
-    isize.Variable(DordaTra.EyeSizeboxComponentVariables.eySzbLinkHandles).Value = DordaTra.EyeSizeboxLinkHandles.eySzbLinkHandleFixedSize
+    isize.Variable(DordaTra.EyeSizeboxComponentVariables.triLength).Value = lung
+    isize.Variable(DordaTra.EyeSizeboxComponentVariables.triWidth).Value = Width
+    isize.Variable(DordaTra.EyeSizeboxComponentVariables.triHeight).Value = alt
+    isize.Variable(DordaTra.EyeSizeboxComponentVariables.triHideLengthHandles).Value = 1
+    isize.Variable(DordaTra.EyeSizeboxComponentVariables.triHideWidthHandles).Value = 1
+    isize.Variable(DordaTra.EyeSizeboxComponentVariables.triHideHeightHandles).Value = 1
+    isize.Variable(DordaTra.EyeSizeboxComponentVariables.triDisplayType).Value = DordaTra.EyeSizeboxDisplayTypes.triBoxOnly
+    isize.Variable(DordaTra.EyeSizeboxComponentVariables.triLinkHandles).Value = DordaTra.EyeSizeboxLinkHandles.triLinkLengthToWidth
 
   End Sub
 
@@ -189,13 +189,13 @@ Module Utils
     Dim oCmpPos As Object
     ' Anchor rotation goes to the position-and-anchor component. SetShapeRotation writes the same
     ' variables on the position-only component, and GetShapeRotation reads that one.
-    oCmpPos = shape.Components(DordaTra.EyeShapeComponentTypes.eyePositionAndAnchorComponent).Item(1)
+    oCmpPos = shape.Components(DordaTra.EyeShapeComponentTypes.triAnchor).Item(1)
 
-    oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyeAxisAndAngleX).Value = RotX
-    oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyeAxisAndAngleY).Value = RotY
-    oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyeAxisAndAngleZ).Value = RotZ
+    oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotX).Value = RotX
+    oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotY).Value = RotY
+    oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotZ).Value = RotZ
     ' Rotation is an axis (X, Y, Z) plus an angle about it.
-    oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyeRotationAngle).Value = RotAngle
+    oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotAngle).Value = RotAngle
 
     Return
   End Sub
@@ -204,44 +204,44 @@ Module Utils
                               ByVal X As Double, ByVal y As Double, ByVal z As Double)
 
     Dim oCmpPos As Object
-    oCmpPos = shape.Components(DordaTra.EyeShapeComponentTypes.eyePositionOnlyComponent).Item(1)
+    oCmpPos = shape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
 
-    oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionX).Value = X
-    oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionY).Value = y
-    oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionZ).Value = z
+    oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Value = X
+    oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).Value = y
+    oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Value = z
 
     Return
   End Sub
 
   Sub GetShapePosition(ByVal shape As Object, ByRef X As Double, ByRef Y As Double, ByRef Z As Double)
     Dim oCmpPos As Object
-    oCmpPos = shape.Components(DordaTra.EyeShapeComponentTypes.eyePositionOnlyComponent).Item(1)
+    oCmpPos = shape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
 
-    X = oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionX).Value
-    Y = oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionY).Value
-    Z = oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionZ).Value
+    X = oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Value
+    Y = oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).Value
+    Z = oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Value
   End Sub
 
   Sub GetShapeRotation(ByVal shape As Object, ByRef RotX As Double, ByRef RotY As Double, _
                        ByRef RotZ As Double, ByRef RotAngle As Double)
     Dim oCmpPos As Object
-    oCmpPos = shape.Components(DordaTra.EyeShapeComponentTypes.eyePositionOnlyComponent).Item(1)
+    oCmpPos = shape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
 
-    RotX = oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyeAxisAndAngleX).Value
-    RotY = oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyeAxisAndAngleY).Value
-    RotZ = oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyeAxisAndAngleZ).Value
-    RotAngle = oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyeRotationAngle).Value
+    RotX = oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotX).Value
+    RotY = oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotY).Value
+    RotZ = oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotZ).Value
+    RotAngle = oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotAngle).Value
   End Sub
 
   Sub SetShapeAnchorPosition(ByVal shape As Object, _
                              ByVal X As Double, ByVal y As Double, ByVal z As Double)
 
     Dim oCmpPos As Object
-    oCmpPos = shape.Components(DordaTra.EyeShapeComponentTypes.eyePositionAndAnchorComponent).Item(1)
+    oCmpPos = shape.Components(DordaTra.EyeShapeComponentTypes.triAnchor).Item(1)
 
-    oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionX).Value = X
-    oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionY).Value = y
-    oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionZ).Value = z
+    oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Value = X
+    oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).Value = y
+    oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Value = z
   End Sub
 
   Sub SetShapeRotation(ByVal shape As Object, _
@@ -249,12 +249,12 @@ Module Utils
                        ByVal RotZ As Double, ByVal RotAngle As Double)
 
     Dim oCmpPos As Object
-    oCmpPos = shape.Components(DordaTra.EyeShapeComponentTypes.eyePositionOnlyComponent).Item(1)
+    oCmpPos = shape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
 
-    oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyeAxisAndAngleX).Value = RotX
-    oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyeAxisAndAngleY).Value = RotY
-    oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyeAxisAndAngleZ).Value = RotZ
-    oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyeRotationAngle).Value = RotAngle
+    oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotX).Value = RotX
+    oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotY).Value = RotY
+    oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotZ).Value = RotZ
+    oCmpPos.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotAngle).Value = RotAngle
   End Sub
 
   Function PageUnitsToCent(ByVal objPage As Object, ByVal dblValue As Double) As Double
@@ -264,8 +264,8 @@ Module Utils
     ' Converts scene units to centimetres; InchesToPageUnits and ConvertMMtoScene convert the
     ' other way.
     dblTemp = oUtils.ConvertUnits(objPage, dblValue, _
-                                       ICAOCommon.UnitUtils.ICUnit.eyeICUnitSceneCM, _
-                                       ICAOCommon.UnitUtils.ICUnit.eyeICUnitCM)
+                                       ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS, _
+                                       ICAOCommon.UnitUtils.ICUnit.UNIT_CENTIMETERS)
 
     PageUnitsToCent = dblTemp
     oUtils = Nothing
@@ -275,8 +275,8 @@ Module Utils
     'converte pollici in unita' di misura dellla scena attiva
     Dim oUtils As New ICAOCommon.UnitUtils
     InchesToPageUnits = oUtils.ConvertUnits(objPage, dblValue, _
-                                            ICAOCommon.UnitUtils.ICUnit.eyeICUnitInchDecimal,
-                                            ICAOCommon.UnitUtils.ICUnit.eyeICUnitSceneCM)
+                                            ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES,
+                                            ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
 
 
   End Function
@@ -287,26 +287,26 @@ Module Utils
     Dim oCmpAddOns As Object
 
     ' An existing component is reused, so repeated calls do not stack components.
-    If (objShape.Components(DordaTra.EyeShapeComponentTypes.eyeBehaviorComponent).Count = 0) Then
-      oCmpBehaviors = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeBehaviorComponent).Add
+    If (objShape.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Count = 0) Then
+      oCmpBehaviors = objShape.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Add
     Else
-      oCmpBehaviors = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeBehaviorComponent).Item(1)
+      oCmpBehaviors = objShape.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Item(1)
     End If
     ' Set the properties that you want.
-    oCmpBehaviors.Variable(DordaTra.EyeBehaviorComponentVariables.eyeBhvOpenAction).Value = DordaTra.EyeEventActions.eyeEventActionsNone
-    oCmpBehaviors.Variable(DordaTra.EyeBehaviorComponentVariables.eyeBhvCloseAction).Value = DordaTra.EyeEventActions.eyeEventActionsNone
-    oCmpBehaviors.Variable(DordaTra.EyeBehaviorComponentVariables.eyeBhvMovementType).Value = DordaTra.EyeMoveBehaviorTypes.eyeMoveBehaviorCustom
+    oCmpBehaviors.Variable(DordaTra.EyeBehaviorComponentVariables.triDoubleClickEvent).Value = DordaTra.EyeEventActions.triDefault
+    oCmpBehaviors.Variable(DordaTra.EyeBehaviorComponentVariables.triDropEvent).Value = DordaTra.EyeEventActions.triDefault
+    oCmpBehaviors.Variable(DordaTra.EyeBehaviorComponentVariables.triMoveControl).Value = DordaTra.EyeMoveBehaviorTypes.triMoveOnSurface
 
     '* Create an add-ins component and assign it to the behavior component.
-    If (objShape.Components(DordaTra.EyeShapeComponentTypes.eyeAddOnComponent).Count = 0) Then
-      oCmpAddOns = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeAddOnComponent).Add
+    If (objShape.Components(DordaTra.EyeShapeComponentTypes.triAddOn).Count = 0) Then
+      oCmpAddOns = objShape.Components(DordaTra.EyeShapeComponentTypes.triAddOn).Add
     Else
-      oCmpAddOns = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeAddOnComponent).Item(1)
+      oCmpAddOns = objShape.Components(DordaTra.EyeShapeComponentTypes.triAddOn).Item(1)
     End If
 
     '* Insert the classID from the .dll into the class ID property of
     'the add-ins component.
-    oCmpAddOns.Variable(DordaTra.EyeAddOnComponentVariables.eyeAddOnClassId).Value = strClassID
+    oCmpAddOns.Variable(DordaTra.EyeAddOnComponentVariables.triClassID).Value = strClassID
 
   End Sub
 
@@ -318,14 +318,14 @@ Module Utils
     Dim oCmpAddOns As Object
 
     ' Only the first behavior component and the first add-on component are removed.
-    If (objShape.Components(DordaTra.EyeShapeComponentTypes.eyeBehaviorComponent).Count > 0) Then
-      oCmpBehaviors = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeBehaviorComponent).Item(1)
-      objShape.Components(DordaTra.EyeShapeComponentTypes.eyeBehaviorComponent).remove(oCmpBehaviors)
+    If (objShape.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Count > 0) Then
+      oCmpBehaviors = objShape.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Item(1)
+      objShape.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).remove(oCmpBehaviors)
     End If
 
-    If (objShape.Components(DordaTra.EyeShapeComponentTypes.eyeAddOnComponent).Count > 0) Then
-      oCmpAddOns = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeAddOnComponent).Item(1)
-      objShape.Components(DordaTra.EyeShapeComponentTypes.eyeAddOnComponent).remove(oCmpAddOns)
+    If (objShape.Components(DordaTra.EyeShapeComponentTypes.triAddOn).Count > 0) Then
+      oCmpAddOns = objShape.Components(DordaTra.EyeShapeComponentTypes.triAddOn).Item(1)
+      objShape.Components(DordaTra.EyeShapeComponentTypes.triAddOn).remove(oCmpAddOns)
     End If
 
   End Sub
@@ -350,7 +350,7 @@ Module Utils
       zsm.RemoveAllFromSelection()
 
       zsm.AddElementToSelection(cIZElem, True)
-      vntPageSelection = objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.eySelectedElemPrim)
+      vntPageSelection = objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.triShape)
       If (vntPageSelection.Count > 0) Then
         objFirstShape = vntPageSelection.item(1)
       End If
@@ -388,7 +388,7 @@ Module Utils
 
     Dim objInstance As interop.ICApiIronCAD.IZElement = Nothing
 
-    vntPageSelection = objShape.application.activePage.SelectedItems(DordaTra.EyeSelectedItemsTypes.eySelectedElemPrim)
+    vntPageSelection = objShape.application.activePage.SelectedItems(DordaTra.EyeSelectedItemsTypes.triShape)
     ' Shapes are matched to tree rows by object identity, not by name.
     objShapeInstance = XFormShapeToTreeShape(objShape.application.activePage.shape.ChildShapes, objShape)
 
@@ -430,8 +430,8 @@ Module Utils
           Exit For
         Else
           If Not varRet Is Nothing Then Exit For
-          If pChildShapes.item(i).InstanceShape.Type = DordaTra.EyeShapeTypes.eyeTypeAssembly Or _
-             pChildShapes.item(i).InstanceShape.Type = DordaTra.EyeShapeTypes.eyeTypePart Then
+          If pChildShapes.item(i).InstanceShape.Type = DordaTra.EyeShapeTypes.triGroupShape Or _
+             pChildShapes.item(i).InstanceShape.Type = DordaTra.EyeShapeTypes.triCompoundShape Then
             varRet = XFormShapeToTreeShape(pChildShapes.item(i).ChildShapes, pShape)
             If Not varRet Is Nothing Then Exit For
           End If
@@ -520,7 +520,7 @@ Module Utils
     Dim oCmpSF As Object
 
     If (Not objShape Is Nothing) Then
-      colComponents = objShape.Components(DordaTra.EyeShapeComponentTypes.eySurfaceFinishComponent)
+      colComponents = objShape.Components(DordaTra.EyeShapeComponentTypes.triShapeFinish)
       If colComponents.Count = 0 Then
         oCmpSF = colComponents.Add
       Else
@@ -546,7 +546,7 @@ Module Utils
     Dim oCmpSF As Object
 
     If (Not objShape Is Nothing) Then
-      colComponents = objShape.Components(DordaTra.EyeShapeComponentTypes.eySurfaceFinishComponent)
+      colComponents = objShape.Components(DordaTra.EyeShapeComponentTypes.triShapeFinish)
       If colComponents.Count = 0 Then
         oCmpSF = colComponents.Add
       Else
@@ -567,10 +567,10 @@ Module Utils
     GetUniqueIDOfComponent = -1
 
 
-    If (objShape.Components(DordaTra.EyeShapeComponentTypes.eyeVariableComponent).count > 0) Then
-      oVarComponent = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeVariableComponent).Item(1)
+    If (objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).count > 0) Then
+      oVarComponent = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
       ' -1 means the shape has no variable component; otherwise this is the value at index 2.
-      GetUniqueIDOfComponent = oVarComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVccValue, 2).Value
+      GetUniqueIDOfComponent = oVarComponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 2).Value
 
     End If
   End Function
@@ -630,15 +630,15 @@ Module Utils
     Dim oCmpTriBall As Object
 
     ' A TriBall component is added when the shape has none.
-    If shape.Components(DordaTra.EyeShapeComponentTypes.eyeTriBall17TCComponent).Count > 0 Then
-      oCmpTriBall = shape.Components(DordaTra.EyeShapeComponentTypes.eyeTriBall17TCComponent).Item(1)
+    If shape.Components(DordaTra.EyeShapeComponentTypes.triBall).Count > 0 Then
+      oCmpTriBall = shape.Components(DordaTra.EyeShapeComponentTypes.triBall).Item(1)
     Else
-      oCmpTriBall = shape.Components(DordaTra.EyeShapeComponentTypes.eyeTriBall17TCComponent).Add
+      oCmpTriBall = shape.Components(DordaTra.EyeShapeComponentTypes.triBall).Add
     End If
 
-    oCmpTriBall.Variable(DordaTra.EyeTriBallComponentVariables.eyeTbcPositionX).value = x
-    oCmpTriBall.Variable(DordaTra.EyeTriBallComponentVariables.eyeTbcPositionY).value = Y
-    oCmpTriBall.Variable(DordaTra.EyeTriBallComponentVariables.eyeTbcPositionZ).value = z
+    oCmpTriBall.Variable(DordaTra.EyeTriBallComponentVariables.triBallX).value = x
+    oCmpTriBall.Variable(DordaTra.EyeTriBallComponentVariables.triBallY).value = Y
+    oCmpTriBall.Variable(DordaTra.EyeTriBallComponentVariables.triBallZ).value = z
 
   End Sub
 
@@ -710,8 +710,8 @@ Module Utils
   Public Function ConvertMMtoScene(ByVal objPage As Object, ByVal value As Double) As Double
     Dim oUtils As New ICAOCommon.UnitUtils
     ConvertMMtoScene = oUtils.ConvertUnits(objPage, value,
-                                           ICAOCommon.UnitUtils.ICUnit.eyeICUnitMillimeter,
-                                           ICAOCommon.UnitUtils.ICUnit.eyeICUnitSceneCM
+                                           ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS,
+                                           ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS
                                            )
     oUtils = Nothing
   End Function
@@ -774,25 +774,25 @@ Module Utils
     ' Both the part and the feature start at zero position and rotation.
     CurrentObject.Zero((ICAOCommon.ICPosition.ICZeroParameters.eyeICZeroPosition Or ICAOCommon.ICPosition.ICZeroParameters.eyeICZeroRotation))
     ShapeTo = GetShapeHistory(Assembly)
-    ShapeFrom = ShapeTo.Shapes(DordaTra.EyeShapeTypes.eyeTypePart).Add
+    ShapeFrom = ShapeTo.Shapes(DordaTra.EyeShapeTypes.triCompoundShape).Add
     CurrentObject.Shape = ShapeFrom
     CurrentObject.SetShapePosition()
 
     ' The feature is added to the new part's history, so the part must exist first.
     ShapeTo = GetShapeHistory(ShapeFrom)
-    ShapeSpin = ShapeTo.Shapes(DordaTra.EyeShapeTypes.eyeTypeFeature).Add
+    ShapeSpin = ShapeTo.Shapes(DordaTra.EyeShapeTypes.triTurnShape).Add
     CurrentObject.Shape = ShapeSpin
     CurrentObject.SetShapePosition()
 
-    If (ShapeSpin.components(DordaTra.EyeShapeComponentTypes.eyeRegionComponent).Count = 0) Then
-      regionFrom = ShapeSpin.components(DordaTra.EyeShapeComponentTypes.eyeRegionComponent).Add
+    If (ShapeSpin.components(DordaTra.EyeShapeComponentTypes.triProfile).Count = 0) Then
+      regionFrom = ShapeSpin.components(DordaTra.EyeShapeComponentTypes.triProfile).Add
     Else
-      regionFrom = ShapeSpin.components(DordaTra.EyeShapeComponentTypes.eyeRegionComponent).Item(1)
+      regionFrom = ShapeSpin.components(DordaTra.EyeShapeComponentTypes.triProfile).Item(1)
     End If
     profileFrom = regionFrom.Profile
     ' The returned path is an empty profile component for the caller to draw the spin profile
     ' into.
-    pathfrom = profileFrom.Components(DordaTra.EyeShapeComponentTypes.eyeProfileComponent).Add
+    pathfrom = profileFrom.Components(DordaTra.EyeShapeComponentTypes.triPath).Add
 
     tTemp.cPart.Shape = ShapeFrom
     tTemp.cSpin.Shape = ShapeSpin
@@ -842,10 +842,10 @@ Module Utils
     Dim SizeboxComponent As Object
 
     ShapeObject.Shape = Shape
-    SizeboxComponent = ShapeObject.Component(DordaTra.EyeShapeComponentTypes.eySizeboxComponent, True)
-    SizeboxComponent.Variable(DordaTra.EyeSizeboxComponentVariables.eySzbDisplayLengths).value = 1
-    SizeboxComponent.Variable(DordaTra.EyeSizeboxComponentVariables.eySzbApplyCStyle).value = 1
-    SizeboxComponent.Variable(DordaTra.EyeSizeboxComponentVariables.eySzbAllowRotations).value = 1
+    SizeboxComponent = ShapeObject.Component(DordaTra.EyeShapeComponentTypes.triSizeBox, True)
+    SizeboxComponent.Variable(DordaTra.EyeSizeboxComponentVariables.triHideLengthHandles).value = 1
+    SizeboxComponent.Variable(DordaTra.EyeSizeboxComponentVariables.triHideWidthHandles).value = 1
+    SizeboxComponent.Variable(DordaTra.EyeSizeboxComponentVariables.triHideHeightHandles).value = 1
     ShapeObject = Nothing
   End Sub
 
@@ -1016,16 +1016,16 @@ Module Utils
     Dim oCmpVariabile As Object
     GetFamilyOfComponent = -1
 
-    If (objShape.Components(DordaTra.EyeShapeComponentTypes.eyeVariableComponent).count > 0) Then
-      oCmpVariabile = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeVariableComponent).Item(1)
+    If (objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).count > 0) Then
+      oCmpVariabile = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
 
-      If (oCmpVariabile.Variable(DordaTra.EyeVariableComponentVariables.eyeVccName, 1).Value = "IPBallBearing" Or _
-         oCmpVariabile.Variable(DordaTra.EyeVariableComponentVariables.eyeVccName, 1).Value = "IPRollerBearing" Or _
-         oCmpVariabile.Variable(DordaTra.EyeVariableComponentVariables.eyeVccName, 1).Value = "IPThrustBearing") Then
+      If (oCmpVariabile.Variable(DordaTra.EyeVariableComponentVariables.triName, 1).Value = "IPBallBearing" Or _
+         oCmpVariabile.Variable(DordaTra.EyeVariableComponentVariables.triName, 1).Value = "IPRollerBearing" Or _
+         oCmpVariabile.Variable(DordaTra.EyeVariableComponentVariables.triName, 1).Value = "IPThrustBearing") Then
 
         ' Family is read from value index 0 only when the name at index 1 is one of the three
         ' bearing names; otherwise -1 is kept.
-        GetFamilyOfComponent = oCmpVariabile.Variable(DordaTra.EyeVariableComponentVariables.eyeVccValue, 0).Value
+        GetFamilyOfComponent = oCmpVariabile.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 0).Value
       End If
 
     End If
@@ -1038,7 +1038,7 @@ Module Utils
     'trova la corrispondenza tra Shape e Instance
     objShapeInstance = XFormShapeToTreeShape(objShape.application.activePage.shape.ChildShapes, objShape)
     If (Not objShapeInstance Is Nothing) Then
-      objShape.application.activePage.SelectItem(objShapeInstance, DordaTra.EyeSelectActionType.eySelectActionItem)
+      objShape.application.activePage.SelectItem(objShapeInstance, DordaTra.EyeSelectActionType.triSelectOnly)
       objShape.application.activePage.Update()
     End If
   End Sub
@@ -1046,16 +1046,16 @@ Module Utils
   Public Function isAnIronPROBearing(ByVal objShape As Object) As Boolean
     isAnIronPROBearing = False
 
-    If (objShape.Type = DordaTra.EyeShapeTypes.eyeTypePart) Then
+    If (objShape.Type = DordaTra.EyeShapeTypes.triCompoundShape) Then
 
-      If (objShape.Components(DordaTra.EyeShapeComponentTypes.eyeVariableComponent).count > 0) Then
+      If (objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).count > 0) Then
         Dim oCmpVariabile As Object
-        oCmpVariabile = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeVariableComponent).Item(1)
+        oCmpVariabile = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
 
         ' And evaluates both sides. The three names accepted by GetFamilyOfComponent all end with
         ' "Bearing", so they pass this suffix test too.
-        If (oCmpVariabile.Variable(DordaTra.EyeVariableComponentVariables.eyeVccName, 0).Value = "IronPRO" And _
-           oCmpVariabile.Variable(DordaTra.EyeVariableComponentVariables.eyeVccName, 1).Value.ToString.EndsWith("Bearing")) Then
+        If (oCmpVariabile.Variable(DordaTra.EyeVariableComponentVariables.triName, 0).Value = "IronPRO" And _
+           oCmpVariabile.Variable(DordaTra.EyeVariableComponentVariables.triName, 1).Value.ToString.EndsWith("Bearing")) Then
           isAnIronPROBearing = True
         End If
 
@@ -1068,7 +1068,7 @@ Module Utils
     Dim oUtils As New ICAOCommon.UnitUtils
     ' ConvertFromPageUnitToUnit performs the inverse conversion.
     ConvertToSceneUnit = oUtils.ConvertUnits(objPage, value, _
-                                             iUnit, ICAOCommon.UnitUtils.ICUnit.eyeICUnitSceneCM)
+                                             iUnit, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
     oUtils = Nothing
   End Function
 
@@ -1076,7 +1076,7 @@ Module Utils
                                             ByVal iUnit As ICAOCommon.UnitUtils.ICUnit) As Double
     Dim oUtils As New ICAOCommon.UnitUtils
     ConvertFromPageUnitToUnit = oUtils.ConvertUnits(objPage, value, _
-                                                    ICAOCommon.UnitUtils.ICUnit.eyeICUnitSceneCM, iUnit)
+                                                    ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS, iUnit)
     oUtils = Nothing
   End Function
 

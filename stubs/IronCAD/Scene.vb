@@ -154,6 +154,8 @@ Namespace IronCADStandIn
                 Items.Add(n) : Return n
             End If
             Dim p = m_owner.OwnerElement
+            ' Shapes.Add(shape type) adds a shape of that type; any other argument names the shape.
+            If m_type = 0 AndAlso arg IsNot Nothing AndAlso (arg.GetType().IsEnum OrElse TypeOf arg Is Integer) Then Return p.Doc.AddShape(p, CInt(arg), "Shape")
             Return p.Doc.AddShape(p, m_type, If(arg Is Nothing, "Shape", CStr(arg)))
         End Function
         Public Sub Remove(item As Object)
@@ -237,6 +239,25 @@ Namespace IronCADStandIn
             Dim r = pts.Max(Function(p) Math.Abs(p(0)))
             Box = {-r, -r, pts.Min(Function(p) p(1)), r, r, pts.Max(Function(p) p(1))}
         End Sub
+        ''' <summary>A copy of the shape beside it in its parent: type, name, box, transform, components and their
+        ''' variables (not profiles); withChildren copies the child shapes the same way.</summary>
+        Public Function Copy(Optional withChildren As Boolean = True) As Element
+            Return CopyInto(ParentElement, withChildren)
+        End Function
+        Private Function CopyInto(p As Element, withChildren As Boolean) As Element
+            Dim e = p.InsertShape(Me)
+            Dim src As New Node(Nothing, Type)
+            For Each kv In ComponentLists.Where(Function(c) c.Key <> 23)
+                src.ComponentLists(kv.Key) = kv.Value
+            Next
+            CopyComponents(src, e)
+            If withChildren Then
+                For Each c In Children.ToList()
+                    c.CopyInto(e, True)
+                Next
+            End If
+            Return e
+        End Function
         ''' <summary>Moves the shape by (dx, dy, dz).</summary>
         Public Sub Shift(dx As Double, dy As Double, dz As Double, Optional relative As Boolean = False)
             Transform.M(12) += dx : Transform.M(13) += dy : Transform.M(14) += dz
@@ -303,7 +324,7 @@ Namespace IronCADStandIn
         Public Function AddShape(parent As Element, shapeType As Integer, name As String) As Element
             Dim e = AddElement(parent, eZElementType.Z_ELEMENT_PART, name)
             e.Type = shapeType
-            If shapeType = 3 Then e.Components(23).Add()
+            If shapeType = 3 OrElse shapeType = 1 Then e.Components(23).Add()   ' parts and assemblies hold child shapes
             Return e
         End Function
     End Class

@@ -1,0 +1,241 @@
+Imports ICAOCommon
+
+''' <summary>
+''' Readers of the bearing tables (written after 019's and 023's DataUtils, only what 011 calls). Lines
+''' that start with "#" are comments; a missing file gives an empty list, False, "" or millimetres.
+''' Data rows: code | bore | outside diameter | thickness | dynamic load | static load | grease speed |
+''' oil speed | rolling elements | part-number data (last column).
+''' </summary>
+Module DataUtils
+
+    ''' <summary>
+    ''' The lines of a text file that are not comments, tabs removed; none when the file is missing.
+    ''' </summary>
+    Private Function ReadLines(strFile As String) As List(Of String)
+        Dim lstLines As New List(Of String)
+        If My.Computer.FileSystem.FileExists(strFile) Then
+            For Each strLine As String In System.IO.File.ReadAllLines(strFile, System.Text.Encoding.Default)
+                If Not strLine.StartsWith("#") Then lstLines.Add(strLine.Replace(vbTab, ""))
+            Next
+        End If
+        Return lstLines
+    End Function
+
+    ''' <summary>
+    ''' The data rows of a table split at "|": lines that are not empty and not tags such as &lt;UNIT&gt;.
+    ''' </summary>
+    Private Function DataRows(strFile As String) As List(Of String())
+        Return ReadLines(strFile).Where(Function(l) l.Trim() <> "" AndAlso Not l.StartsWith("<")).Select(Function(l) l.Split("|"c)).ToList()
+    End Function
+
+    ''' <summary>
+    ''' The norms: values "Norme#0", "Norme#1" ... of the Bearings key up to the first gap, or "UNI".
+    ''' </summary>
+    Public Function populateComboNorme(cCombo As ComboBox) As Boolean
+        cCombo.Items.Clear()
+        Try
+            Dim regKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\Bearings\\")
+            If regKey Is Nothing Then
+                cCombo.Items.Add("UNI")
+            Else
+                Dim idx As Integer = 0
+                While CStr(regKey.GetValue("Norme#" & idx)) <> ""
+                    cCombo.Items.Add(regKey.GetValue("Norme#" & idx))
+                    idx += 1
+                End While
+            End If
+            Return True
+        Catch ex As Exception
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' The normatives of section [family,type]: lines "data file|name|description|material file".
+    ''' </summary>
+    Public Function populateComboNormative(strPathFileINI As String, iIDFamily As Integer, iIDComp As Integer, cCombo As ComboBox) As Boolean
+        cCombo.Items.Clear()
+        Dim bInSection As Boolean = False
+        For Each strLine As String In ReadLines(strPathFileINI)
+            strLine = strLine.Trim()
+            If strLine.StartsWith("[") Then
+                bInSection = strLine.StartsWith("[" & iIDFamily & "," & iIDComp & "]")
+            ElseIf bInSection Then
+                Dim values As String() = strLine.Split("|"c)
+                If values.Length = 4 Then
+                    cCombo.Items.Add(New NormativeData(values(1), values(0), values(2), values(3)))
+                    populateComboNormative = True
+                End If
+            End If
+        Next
+    End Function
+
+    ''' <summary>
+    ''' The row of IPRO_BOM.INI for the normative file, family (-1: any) and type:
+    ''' "ini file;family;type;part-number template;description template[;custom file]".
+    ''' </summary>
+    Private Function GetBOMRow(strPathINIFile As String, strINIFile As String, iIDFamily As Integer, iIDComp As Integer) As String()
+        For Each strLine As String In ReadLines(strPathINIFile & "IPRO_BOM.INI")
+            Dim values As String() = strLine.Split(New Char() {";"c}, StringSplitOptions.RemoveEmptyEntries)
+            If values.Length > 4 AndAlso values(0).Trim().ToUpper = strINIFile.ToUpper AndAlso (iIDFamily < 0 OrElse Val(values(1)) = iIDFamily) AndAlso Val(values(2)) = iIDComp Then
+                Return values
+            End If
+        Next
+        Return Nothing
+    End Function
+
+    Public Function GetPartNumberAndDescription(strPathINIFile As String, strINIFile As String, iIDFamily As Integer, iIDComp As Integer, ByRef strPN As String, ByRef strDescr As String) As Boolean
+        Dim values As String() = GetBOMRow(strPathINIFile, strINIFile, iIDFamily, iIDComp)
+        If values Is Nothing Then Return False
+        strPN = values(3).Trim()
+        strDescr = values(4).Trim()
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Fills tCustoms from iStartIndex with the "title=value" lines of the custom file named by the first
+    ''' BOM row of the type (the callers name no family).
+    ''' </summary>
+    Public Function GetCustomDefined(strPathINIFile As String, strINIFile As String, iIDComp As Integer, tCustoms() As tCustomData, iStartIndex As Integer) As Boolean
+        Dim values As String() = GetBOMRow(strPathINIFile, strINIFile, -1, iIDComp)
+        If values Is Nothing OrElse values.Length < 6 Then Return False
+        For Each strLine As String In ReadLines(strPathINIFile & values(5).Trim())
+            Dim pair As String() = strLine.Split(New Char() {"="c}, StringSplitOptions.RemoveEmptyEntries)
+            If pair.Length > 1 AndAlso iStartIndex < tCustoms.Length Then
+                tCustoms(iStartIndex).strTitle = pair(0).Trim()
+                tCustoms(iStartIndex).strValue = pair(1).Trim()
+                iStartIndex += 1
+                GetCustomDefined = True
+            End If
+        Next
+    End Function
+
+    ''' <summary>
+    ''' The code and description of a material: lines "material;code;description".
+    ''' </summary>
+    Public Function GetMaterialInfo(strPathMatFile As String, strMaterial As String, ByRef strPN As String, ByRef strDescr As String) As Boolean
+        For Each strLine As String In ReadLines(strPathMatFile)
+            Dim values As String() = strLine.Split(";"c)
+            If values.Length = 3 AndAlso values(0) = strMaterial Then
+                strPN = values(1).Trim()
+                strDescr = values(2).Trim()
+                Return True
+            End If
+        Next
+        Return False
+    End Function
+
+    Private Function FillDistinct(lstRows As IEnumerable(Of String()), iColumn As Integer, cCombo As ComboBox) As Boolean
+        Dim strPrev As String = Nothing
+        For Each values As String() In lstRows
+            If values.Length > iColumn AndAlso values(iColumn).Trim() <> "" AndAlso values(iColumn).Trim() <> strPrev Then
+                strPrev = values(iColumn).Trim()
+                cCombo.Items.Add(strPrev)
+                FillDistinct = True
+            End If
+        Next
+    End Function
+
+    ''' <summary>
+    ''' The bores (column 1); rows are grouped by bore.
+    ''' </summary>
+    Public Function populateComboShaftDiameter(strFileData As String, cCombo As ComboBox) As Boolean
+        cCombo.Items.Clear()
+        Return FillDistinct(DataRows(strFileData), 1, cCombo)
+    End Function
+
+    ''' <summary>
+    ''' The outside diameters (column 2) of the rows with bore strShaftDiam.
+    ''' </summary>
+    Public Function populateComboTorusDiameter(strFileData As String, strShaftDiam As String, cCombo As ComboBox) As Boolean
+        cCombo.Items.Clear()
+        Return FillDistinct(DataRows(strFileData).Where(Function(v) v.Length > 2 AndAlso v(1).Trim() = strShaftDiam), 2, cCombo)
+    End Function
+
+    ''' <summary>
+    ''' The code of the row with both diameters; iIdx picks among equal rows (the last one when fewer).
+    ''' </summary>
+    Public Function FindCodeUsingDiameters(strFileData As String, strShaftDiam As String, strTorusDiam As String, iIdx As Integer) As String
+        Dim lstCodes As List(Of String) = DataRows(strFileData).Where(Function(v) v.Length > 2 AndAlso v(1).Trim() = strShaftDiam AndAlso v(2).Trim() = strTorusDiam).Select(Function(v) v(0).Trim()).ToList()
+        If lstCodes.Count = 0 Then Return ""
+        Return lstCodes(Math.Max(0, Math.Min(iIdx, lstCodes.Count - 1)))
+    End Function
+
+    ''' <summary>
+    ''' bEqual: the shaft diameter equal to dDiam (2 decimals); else the largest not above dDiam
+    ''' (rows in ascending order). "" when none.
+    ''' </summary>
+    Public Function FindShaftDiameter(strFileData As String, dDiam As Double, bEqual As Boolean) As String
+        Dim strFound As String = ""
+        For Each values As String() In DataRows(strFileData)
+            If values.Length < 2 Then Continue For
+            If bEqual Then
+                If Val(values(1)) = Math.Round(dDiam, 2) Then Return values(1).Trim()
+            ElseIf Val(values(1)) <= dDiam Then
+                strFound = values(1).Trim()
+            Else
+                Exit For
+            End If
+        Next
+        Return strFound
+    End Function
+
+    Private Function ParseUnit(strLine As String, iDefault As UnitUtils.ICUnit) As UnitUtils.ICUnit
+        Select Case strLine.Replace("<UNIT>", "").Trim()
+            Case "INCHES" : Return UnitUtils.ICUnit.UNIT_INCHES
+            Case "MILLIMETERS", "MM" : Return UnitUtils.ICUnit.UNIT_MILLIMETERS
+            Case "FEET" : Return UnitUtils.ICUnit.UNIT_FEET
+        End Select
+        Return iDefault
+    End Function
+
+    ''' <summary>
+    ''' The row whose code is strCode (whole split row, code at 0) and the unit of the &lt;UNIT&gt; lines above it.
+    ''' </summary>
+    Public Function GetComponentData(strPathFile As String, strCode As String, ByRef iUnit As UnitUtils.ICUnit, ByRef strValues() As String) As Boolean
+        iUnit = UnitUtils.ICUnit.UNIT_MILLIMETERS
+        For Each strLine As String In ReadLines(strPathFile)
+            If strLine.StartsWith("<UNIT>") Then
+                iUnit = ParseUnit(strLine, iUnit)
+            ElseIf strLine.Split("|"c)(0).Trim() = strCode Then
+                strValues = strLine.Split("|"c)
+                Return True
+            End If
+        Next
+        Return False
+    End Function
+
+    Public Function GetUnitOfMeasure(strPathFile As String) As UnitUtils.ICUnit
+        For Each strLine As String In ReadLines(strPathFile)
+            If strLine.StartsWith("<UNIT>") Then Return ParseUnit(strLine, UnitUtils.ICUnit.UNIT_MILLIMETERS)
+        Next
+        Return UnitUtils.ICUnit.UNIT_MILLIMETERS
+    End Function
+
+    ''' <summary>
+    ''' The loads and speeds (columns 4 to 7) of the row of strCode into column 2 of the tech grid's four rows;
+    ''' empty cells when the row is not found.
+    ''' </summary>
+    Public Sub PopulateGridTech(strFileData As String, strCode As String, cGrid As DataGridView)
+        Dim values As String() = DataRows(strFileData).FirstOrDefault(Function(v) v(0).Trim() = strCode)
+        For i As Integer = 0 To 3
+            cGrid.Rows(i).Cells(2).Value = If(values IsNot Nothing AndAlso values.Length > 4 + i, values(4 + i).Trim(), "")
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The custom property titles: first tab-separated field of PrefsDir\Customs\Titles.dat.
+    ''' </summary>
+    Public Function populateGridComboWithCustomNames(cCombo As ComboBox) As Boolean
+        cCombo.Items.Clear()
+        Dim strFolder As String = Utils.GetPrefsFolder()
+        If Not strFolder.EndsWith("\") Then strFolder &= "\"
+        Dim strFile As String = strFolder & "Customs\Titles.dat"
+        If Not My.Computer.FileSystem.FileExists(strFile) Then Return False
+        For Each strLine As String In System.IO.File.ReadAllLines(strFile, System.Text.Encoding.Default)
+            If Not strLine.StartsWith("#") Then cCombo.Items.Add(strLine.Split(CChar(vbTab))(0).Trim())
+        Next
+        Return True
+    End Function
+
+End Module

@@ -1,0 +1,136 @@
+Imports Microsoft.Win32
+Imports Xunit
+Imports IronCADStandIn
+Imports Cuscinetti
+
+''' <summary>011 Cuscinetti: bearings dropped on a shaft edge, one of each family, edited by double-click.</summary>
+Public Class Part011_Tests
+    Implements IDisposable
+
+    ' Spelled as 011's Utils spells them: Mono's registry keeps one cache per spelling of a key path.
+    Private Const Key As String = "Software\\Prirevo\\IronPROXT\\"
+    Private ReadOnly App As New StandInApp()
+    Private ReadOnly Shaft As Element
+
+    ''' <summary>A shaft of diameter 20, 50 high: the drop on its top edge picks bore 20.</summary>
+    Public Sub New()
+        Dim data = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "data"))
+        Using k = Registry.CurrentUser.CreateSubKey(Key)
+            k.SetValue("NormeDir", data)
+            k.SetValue("PrefsDir", IO.Path.Combine(data, "Prefs"))
+            k.Flush()
+        End Using
+        Using k = Registry.CurrentUser.CreateSubKey(Key & "Bearings\\")
+            k.SetValue("Norme#0", "UNI")
+            k.SetValue("Norme Dir#0", "\Norme\Bearings\UNI\")
+            k.SetValue("Data#0", "Data\")
+            k.SetValue("File INI#0", "Bearings.ini")
+            k.Flush()
+        End Using
+        Try
+            DeleteSetting("IronPROXT-Bearings")   ' the dialog's remembered choices
+        Catch
+        End Try
+        App.NewScene()
+        Shaft = HostDrops.AddCylinder(App.ActiveScene, "Shaft", 10, 50)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each f In Application.OpenForms.OfType(Of dlgBearings).ToList()
+            f.Close()
+        Next
+    End Sub
+
+    Private Shared Function Ctl(Of T As Control)(f As Form, name As String) As T
+        Return CType(f.Controls.Find(name, True).Single(), T)
+    End Function
+
+    Private Function Drop() As dlgBearings
+        HostDrops.Drop(App, "Cuscinetti.Placement", "OnDragDropCreateBearing", HostDrops.CylinderEdge(Shaft))
+        Return Application.OpenForms.OfType(Of dlgBearings).Single()
+    End Function
+
+    Private Function Bearings() As List(Of Element)
+        Return App.ActiveScene.Root.Children.Where(Function(c) c.Components(34).Count > 0 AndAlso
+            "IronPRO".Equals(c.Components(34).Item(1).Variable(2, 0).Value)).ToList()
+    End Function
+
+    Private Shared Function Slot(b As Element, kind As Integer, i As Integer) As Object
+        Return b.Components(34).Item(1).Variable(kind, i).Value
+    End Function
+
+    ''' <summary>The radii of the drawn section of the ring part named name.</summary>
+    Private Shared Function RingRadii(b As Element, name As String) As List(Of Double)
+        Dim ring = b.Children.Single(Function(c) c.Name = name)
+        Dim path As Node = CType(ring.Children.Single().Components(15).Item(1), Node).Profile.Components(3).Item(1)
+        Return path.Points.Select(Function(p) p(0)).ToList()
+    End Function
+
+    <Theory>
+    <InlineData(0, "IPBallBearing", "6204", "47", "Ball bearing UNI 6200 6204")>
+    <InlineData(1, "IPRollerBearing", "NU204", "47", "Roller bearing UNI NU 200 NU204")>
+    <InlineData(2, "IPThrustBearing", "51104", "35", "Thrust bearing UNI 51100 51104")>
+    Public Sub Drop_OnShaftEdge_PlacesEachFamilyWithTheCatalogueSizes(family As Integer, cls As String, code As String, od As String, descr As String)
+        Dim f = Drop()
+        Assert.False(Ctl(Of TabControl)(f, "TabData").Visible)     ' unlicensed: data tab hidden
+        Ctl(Of TabControl)(f, "TabTypes").SelectedIndex = family
+        Ctl(Of Button)(f, "btnOk").PerformClick()
+
+        Dim b = Bearings().Single()
+        Assert.Equal(cls, Slot(b, 2, 1))
+        Assert.Equal(family, CInt(Slot(b, 1, 0)))
+        Assert.Equal(code, Slot(b, 2, 14))
+        Assert.Equal("20", Slot(b, 2, 7))
+        Assert.Equal(od, Slot(b, 2, 8))
+        Assert.Equal(code, b.BOMPartNumber)
+        Assert.Equal(descr, b.BOMDescription)
+        Assert.Equal(50.0, CDbl(b.Components(4).Item(1).Variable(3).Value), 6)   ' on the top edge
+    End Sub
+
+    <Fact>
+    Public Sub BallBearing_RingsSpanBoreToOutsideDiameter_WithBallsAndCustomProperties()
+        Dim f = Drop()
+        Ctl(Of CheckBox)(f, "ToggleDetailed1").Checked = True
+        Ctl(Of Button)(f, "btnOk").PerformClick()
+        Dim b = Bearings().Single()
+        Assert.Equal(10.0, RingRadii(b, "Inside Ring").Min(), 6)
+        Assert.Equal(23.5, RingRadii(b, "Outside Ring").Max(), 6)
+        Assert.Equal(8, b.Children.Single(Function(c) c.Name = "Balls").Children.Count)
+        Dim props = b.CustomProps.Items.ToDictionary(Function(p) p.Key, Function(p) CStr(p.Value))
+        Assert.Equal("6204", props("Size"))
+        Assert.Equal("Grease", props("Lubrication"))
+    End Sub
+
+    <Fact>
+    Public Sub Close_WithoutApply_DeletesThePreview()
+        Dim f = Drop()
+        Assert.Single(Bearings())
+        Ctl(Of Button)(f, "btnCancel").PerformClick()
+        Assert.Empty(Bearings())
+    End Sub
+
+    <Fact>
+    Public Sub DoubleClick_EditsTheBearing_ToTheNextSize()
+        Ctl(Of Button)(Drop(), "btnOk").PerformClick()
+        HostDrops.DblClick(Bearings().Single())
+        Dim f = Application.OpenForms.OfType(Of dlgBearings).Single()
+        Dim bore = Ctl(Of ComboBox)(f, "ComboDiamInt")
+        Assert.Equal("20", bore.Text)
+        bore.SelectedItem = "25"
+        Assert.Equal("6205", Ctl(Of TextBox)(f, "txtCode").Text)
+        Ctl(Of Button)(f, "btnOk").PerformClick()
+
+        Dim b = Bearings().Single()
+        Assert.Equal("6205", Slot(b, 2, 14))
+        Assert.Equal("52", Slot(b, 2, 8))
+        Assert.Equal(26.0, RingRadii(b, "Outside Ring").Max(), 6)
+    End Sub
+
+    <Fact>
+    Public Sub TechGrid_ShowsTheLoadsAndSpeedsOfTheCode()
+        Dim f = Drop()
+        Dim grid = Ctl(Of DataGridView)(f, "GridTech")
+        Assert.Equal("13500", grid.Rows(0).Cells(2).Value)
+        Assert.Equal("20000", grid.Rows(3).Cells(2).Value)
+    End Sub
+End Class
