@@ -66,9 +66,9 @@ Public Class IPROActivePart
             ' Only a trial or permanent add-in licence sets bVerified. Every other result leaves
             ' it False, so the dialog never opens.
             Select Case cIPROLic.VerifyIronCADAddInLicense(m_cIZBaseApp)
-                Case IPROLic.LicenseAddinType.LicAddinTrial
+                Case IPROLic.LicenseAddinType.Trial
                     bVerified = True
-                Case IPROLic.LicenseAddinType.LicAddinPermanent
+                Case IPROLic.LicenseAddinType.Full
                     bVerified = True
             End Select
         Else
@@ -145,9 +145,9 @@ Public Class IPROActivePart
             cIPROLic.SilentMode = False
             eLicAdd = cIPROLic.VerifyIronCADAddInLicense(m_cIZBaseApp)
             Select Case eLicAdd
-                Case IPROLic.LicenseAddinType.LicAddinTrial
+                Case IPROLic.LicenseAddinType.Trial
                     bVerified = True
-                Case IPROLic.LicenseAddinType.LicAddinPermanent
+                Case IPROLic.LicenseAddinType.Full
                     bVerified = True
             End Select
         Else
@@ -524,8 +524,8 @@ Public Class IPROActivePart
         Dim cIBase As interop.ICApiIronCAD.IZBaseApp
 
         Dim guidRayContext As System.Guid = New Guid("A4F89174-451E-478D-824C-9B2A3CBFD67F")
-        ' The ray-test context is created through COM from its CLSID.
-        cRayCntxt = Activator.CreateInstance(System.Type.GetTypeFromCLSID(guidRayContext))
+        ' The ray-test context is the host's coclass (CLSID above).
+        cRayCntxt = New interop.ICApiIronCAD.ZRayTestContext
         cRayTestResult = Nothing
         cMathUtil = Nothing
         cVector = New ICAOCommon.ICVector4d
@@ -559,9 +559,9 @@ Public Class IPROActivePart
         ' The point is first built from the raw translation, then each coordinate is replaced with
         ' its value converted from page units.
         cRayPoint = cMathUtil.CreateMathPoint(dblStart)
-        cRayPoint.X = ConvertFromPageUnitToUnit(objActPart.page, dX, ICAOCommon.UnitUtils.ICUnit.ICUnit_PageUnit)
-        cRayPoint.Y = ConvertFromPageUnitToUnit(objActPart.page, dY, ICAOCommon.UnitUtils.ICUnit.ICUnit_PageUnit)
-        cRayPoint.Z = ConvertFromPageUnitToUnit(objActPart.page, dZ, ICAOCommon.UnitUtils.ICUnit.ICUnit_PageUnit)
+        cRayPoint.X = ConvertFromPageUnitToUnit(objActPart.page, dX, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+        cRayPoint.Y = ConvertFromPageUnitToUnit(objActPart.page, dY, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+        cRayPoint.Z = ConvertFromPageUnitToUnit(objActPart.page, dZ, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
         objActPart.GetNormal(dGX, dGY, dGZ)
         dblStart(0) = dGX
         dblStart(1) = dGY
@@ -607,7 +607,7 @@ Public Class IPROActivePart
                 cZrayResults.Count(lCount)
                 Debug.Print("*******")
                 dLineDist = 0
-                For lH = 1 To lCount - 1
+                For lH = 0 To lCount - 1
                     cZrayResults.Get(lH, cRayTestResult)
                     Dim objPart As Object = XformIZElementToTShape(objActPart.application.activePage, cRayTestResult.HitElement)
                     GetRayResultGlobalPosition(objActPart.application.activepage, cRayTestResult, dHitX, dHitY, dHitZ)
@@ -619,7 +619,7 @@ Public Class IPROActivePart
                         Dim cVectorConpare As ICAOCommon.ICVector4d
                         ' A hit is considered only when its normal is collinear with the part's
                         ' normal and its distance differs from the last accepted hit.
-                        If dTotDist <> dLineDist And cVector.GetColinearStatus(cVectorHit) = ICAOCommon.ICVector4d.ICColinearStatus.KICColinear Then
+                        If dTotDist <> dLineDist And cVector.GetColinearStatus(cVectorHit) = ICAOCommon.ICVector4d.ICColinearStatus.icColinearOppositeDirection Then
                             'should we not check cVectorHit to cVector?
                             ' the hit vector must ne added to the cVector and 
                             'if result is different then origin and origin->hit 
@@ -627,7 +627,7 @@ Public Class IPROActivePart
                             cVectorConpare = New ICAOCommon.ICVector4d
                             cVectorConpare.SetPositionFromPoints(dX, dHitX, dY, dHitY, dZ, dHitZ)
                             cVectorConpare.Normalize()
-                            If cVectorConpare.GetColinearStatus(cVector) = ICAOCommon.ICVector4d.ICColinearStatus.KICSameDirection Then
+                            If cVectorConpare.GetColinearStatus(cVector) = ICAOCommon.ICVector4d.ICColinearStatus.icColinearSameDirection Then
                                 'SAME DIRECTION, RAY IS GOING OUT OF THE PUNCH... NO GOOD
                             Else
                                 ' The part doing the drilling is never returned as its own hit.
@@ -683,9 +683,9 @@ Public Class IPROActivePart
         Dim idZ As Double
 
         cUtilUnit = New ICAOCommon.UnitUtils
-        idX = cUtilUnit.ConvertUnits(objPage, cZrayResult.HitPoint.X, ICAOCommon.UnitUtils.ICUnit.ICUnit_PageUnit, ICAOCommon.UnitUtils.ICUnit.ICUnit_SystemLength)
-        idY = cUtilUnit.ConvertUnits(objPage, cZrayResult.HitPoint.Y, ICAOCommon.UnitUtils.ICUnit.ICUnit_PageUnit, ICAOCommon.UnitUtils.ICUnit.ICUnit_SystemLength)
-        idZ = cUtilUnit.ConvertUnits(objPage, cZrayResult.HitPoint.Z, ICAOCommon.UnitUtils.ICUnit.ICUnit_PageUnit, ICAOCommon.UnitUtils.ICUnit.ICUnit_SystemLength)
+        idX = cUtilUnit.ConvertUnits(objPage, cZrayResult.HitPoint.X, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+        idY = cUtilUnit.ConvertUnits(objPage, cZrayResult.HitPoint.Y, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+        idZ = cUtilUnit.ConvertUnits(objPage, cZrayResult.HitPoint.Z, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
         cMtx = New ICAOCommon.ICMatrix4d
         cMtx.SetTranslation(idX, idY, idZ, False)
         cSceneElement = cZrayResult.HitElement
@@ -713,9 +713,9 @@ Public Class IPROActivePart
         Dim dRot As Double
 
         cUtilUnit = New ICAOCommon.UnitUtils
-        idX = cUtilUnit.ConvertUnits(objPage, cZrayResult.HitPoint.X, ICAOCommon.UnitUtils.ICUnit.ICUnit_PageUnit, ICAOCommon.UnitUtils.ICUnit.ICUnit_SystemLength)
-        idY = cUtilUnit.ConvertUnits(objPage, cZrayResult.HitPoint.Y, ICAOCommon.UnitUtils.ICUnit.ICUnit_PageUnit, ICAOCommon.UnitUtils.ICUnit.ICUnit_SystemLength)
-        idZ = cUtilUnit.ConvertUnits(objPage, cZrayResult.HitPoint.Z, ICAOCommon.UnitUtils.ICUnit.ICUnit_PageUnit, ICAOCommon.UnitUtils.ICUnit.ICUnit_SystemLength)
+        idX = cUtilUnit.ConvertUnits(objPage, cZrayResult.HitPoint.X, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+        idY = cUtilUnit.ConvertUnits(objPage, cZrayResult.HitPoint.Y, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+        idZ = cUtilUnit.ConvertUnits(objPage, cZrayResult.HitPoint.Z, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
         cICVector = New ICAOCommon.ICVector4d
         cICVector2 = New ICAOCommon.ICVector4d
         cICVector.SetPosition(cZrayResult.NormalDirection.X, cZrayResult.NormalDirection.Y, cZrayResult.NormalDirection.Z)
@@ -915,9 +915,9 @@ Public Class IPROActivePart
             cIPROLic.SilentMode = False
             eLicAdd = cIPROLic.VerifyIronCADAddInLicense(objIBase)
             Select Case eLicAdd
-                Case IPROLic.LicenseAddinType.LicAddinTrial
+                Case IPROLic.LicenseAddinType.Trial
                     bVerified = True
-                Case IPROLic.LicenseAddinType.LicAddinPermanent
+                Case IPROLic.LicenseAddinType.Full
                     bVerified = True
             End Select
         Else
@@ -946,8 +946,8 @@ Public Class IPROActivePart
             Dim bRightClicked As Boolean = pDragDropHook.RightButtonDown
             objTShape = Nothing
             ' A selected subassembly takes precedence over the element under the drop.
-            If pDragDropHook.Page.SelectedItems(DordaTra.EyeSelectedItemsTypes.EYE_SELECT_SUBASSEMBLY).Count > 0 Then
-                objTShape = pDragDropHook.Page.SelectedItems(DordaTra.EyeSelectedItemsTypes.EYE_SELECT_SUBASSEMBLY).item(1)
+            If pDragDropHook.Page.SelectedItems(DordaTra.EyeSelectedItemsTypes.triTreeShape).Count > 0 Then
+                objTShape = pDragDropHook.Page.SelectedItems(DordaTra.EyeSelectedItemsTypes.triTreeShape).item(1)
             ElseIf pDragDropHook.ShapePath.Count > 0 Then
                 objTShape = pDragDropHook.HitElement.Part(True)
             End If
@@ -1031,9 +1031,9 @@ Public Class IPROActivePart
             cIPROLic.SilentMode = False
             eLicAdd = cIPROLic.VerifyIronCADAddInLicense(objIBase)
             Select Case eLicAdd
-                Case IPROLic.LicenseAddinType.LicAddinTrial
+                Case IPROLic.LicenseAddinType.Trial
                     bVerified = True
-                Case IPROLic.LicenseAddinType.LicAddinPermanent
+                Case IPROLic.LicenseAddinType.Full
                     bVerified = True
             End Select
         Else
@@ -1788,9 +1788,9 @@ Public Class IPROActivePart
     End Function
 
     Private Sub UpdateLibraryElement(ByVal cIZElement As interop.ICApiIronCAD.IZElement)
-        Dim cUpdLib As IPROUpdateIPROLibraryElement
-        cUpdLib = New IPROUpdateIPROLibraryElement
-        cUpdLib.UpdateIPROLibraryElement(cIZElement, m_objPage)
+        Dim cUpdLib As IPROLibrary.IPROLibraryActions
+        cUpdLib = New IPROLibrary.IPROLibraryActions
+        cUpdLib.Update(XformIZElementToTShape(m_objPage, cIZElement).InstanceShape)
     End Sub
 
 End Class

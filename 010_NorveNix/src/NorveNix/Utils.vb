@@ -225,12 +225,12 @@ Module Utils
 
         ' Saves the user's current top-level selection so it can be restored once the lookup is
         ' done.
-        Selected = objShape.Page.SelectedItems(DordaTra.EyeSelectedItemsTypes.eyeSelectedItemsTop)
-        objShape.Page.SelectItem(strDescr, DordaTra.EyeSelectActionType.eyeSelectActionReplaceWith)
+        Selected = objShape.Page.SelectedItems(DordaTra.EyeSelectedItemsTypes.triShape)
+        objShape.Page.SelectItem(strDescr, DordaTra.EyeSelectActionType.triSelectOnly)
         objShape.name = strName
         ' After the replace-selection, item 1 is the shape just selected by its unique path. Its
         ' TSID is the id the scene document uses for the element.
-        shCurrent = objShape.Page.SelectedItems(DordaTra.EyeSelectedItemsTypes.eyeSelectedItemsTop).Item(1)
+        shCurrent = objShape.Page.SelectedItems(DordaTra.EyeSelectedItemsTypes.triShape).Item(1)
 
         If Not (shCurrent Is Nothing) Then
             lTSID = shCurrent.tsid
@@ -262,7 +262,7 @@ Module Utils
 
         If Not (Selected Is Nothing) Then
             For i = 1 To Selected.count
-                objShape.Page.SelectItem(Selected.item(i), DordaTra.EyeSelectActionType.eyeSelectActionAdd)
+                objShape.Page.SelectItem(Selected.item(i), DordaTra.EyeSelectActionType.triSelectAdd)
             Next
         End If
 
@@ -333,7 +333,7 @@ Module Utils
 
         strDescr = GetShapePathName(objShape)
 
-        objShape.Page.SelectItem(strDescr, DordaTra.EyeSelectActionType.eyeSelectActionReplaceWith)
+        objShape.Page.SelectItem(strDescr, DordaTra.EyeSelectActionType.triSelectOnly)
         objShape.name = strName
         objShape.Page.Update()
     End Sub
@@ -451,8 +451,8 @@ Module Utils
         Dim l As Integer
 
         ' Only the first parameters component of a shape is read.
-        If pShape.Components(DordaTra.EyeShapeComponentTypes.eyeParameters).Count > 0 Then
-            pShapeSCCompList = pShape.Components(DordaTra.EyeShapeComponentTypes.eyeParameters)
+        If pShape.Components(DordaTra.EyeShapeComponentTypes.triParameters).Count > 0 Then
+            pShapeSCCompList = pShape.Components(DordaTra.EyeShapeComponentTypes.triParameters)
             pParamSC = pShapeSCCompList.Item(1)
 
             ' A part or assembly component is collected only if it has at least one parameter. An
@@ -466,8 +466,8 @@ Module Utils
         End If
 
         If bTraverseTreeShape Then
-            If pShape.Components(DordaTra.EyeShapeComponentTypes.eyeIntlShapes).Count > 0 Then
-                pShapeSCCompList = pShape.Components(DordaTra.EyeShapeComponentTypes.eyeIntlShapes)
+            If pShape.Components(DordaTra.EyeShapeComponentTypes.triHistory).Count > 0 Then
+                pShapeSCCompList = pShape.Components(DordaTra.EyeShapeComponentTypes.triHistory)
                 pShapeIntl = pShapeSCCompList.Item(1).Shapes
 
                 For bX = 1 To pShapeIntl.Count
@@ -491,8 +491,8 @@ Module Utils
         Dim pShapePath As Object
         Dim pShapeIntl As Object
 
-        If objIntlShape.Components(DordaTra.EyeShapeComponentTypes.eyeParameters).Count > 0 Then
-            pShapeSCCompList = objIntlShape.Components(DordaTra.EyeShapeComponentTypes.eyeParameters)
+        If objIntlShape.Components(DordaTra.EyeShapeComponentTypes.triParameters).Count > 0 Then
+            pShapeSCCompList = objIntlShape.Components(DordaTra.EyeShapeComponentTypes.triParameters)
             pParamSC = pShapeSCCompList.Item(1)
             GetParamsInIntlShape = GetParamsInIntlShape + pParamSC.NumberOfParameters
             cArrayParam.Add(pParamSC)
@@ -500,13 +500,13 @@ Module Utils
         End If
 
         If bTraverseTreeShape Then
-            If objIntlShape.Components(DordaTra.EyeShapeComponentTypes.eyeSolidGeometries).Count > 0 Then
-                For idxIntCount = 1 To objIntlShape.Components(DordaTra.EyeShapeComponentTypes.eyeSolidGeometries).Count
-                    pShapeIntl = objIntlShape.Components(DordaTra.EyeShapeComponentTypes.eyeSolidGeometries).Item(idxIntCount)
+            If objIntlShape.Components(DordaTra.EyeShapeComponentTypes.triProfile).Count > 0 Then
+                For idxIntCount = 1 To objIntlShape.Components(DordaTra.EyeShapeComponentTypes.triProfile).Count
+                    pShapeIntl = objIntlShape.Components(DordaTra.EyeShapeComponentTypes.triProfile).Item(idxIntCount)
                     pShapeProfile = pShapeIntl.Profile
 
-                    If pShapeProfile.Components(DordaTra.EyeShapeComponentTypes.eyeParameters).Count > 0 Then
-                        pShapeSCCompList = pShapeProfile.Components(DordaTra.EyeShapeComponentTypes.eyeParameters)
+                    If pShapeProfile.Components(DordaTra.EyeShapeComponentTypes.triParameters).Count > 0 Then
+                        pShapeSCCompList = pShapeProfile.Components(DordaTra.EyeShapeComponentTypes.triParameters)
                         pParamSC = pShapeSCCompList.Item(1)
                         GetParamsInIntlShape = GetParamsInIntlShape + pParamSC.NumberOfParameters
                         cArrayParam.Add(pParamSC)
@@ -514,12 +514,12 @@ Module Utils
                     End If
                 Next
             End If
-            If objIntlShape.Components(DordaTra.EyeShapeComponentTypes.eyePathGeometries).Count > 0 Then
-                For idxIntCount = 1 To objIntlShape.Components(DordaTra.EyeShapeComponentTypes.eyePathGeometries).Count
-                    pShapeIntl = objIntlShape.Components(DordaTra.EyeShapeComponentTypes.eyePathGeometries).Item(idxIntCount)
+            If objIntlShape.Components(DordaTra.EyeShapeComponentTypes.triPathSweep).Count > 0 Then
+                For idxIntCount = 1 To objIntlShape.Components(DordaTra.EyeShapeComponentTypes.triPathSweep).Count
+                    pShapeIntl = objIntlShape.Components(DordaTra.EyeShapeComponentTypes.triPathSweep).Item(idxIntCount)
                     pShapePath = pShapeIntl.Profile
-                    If pShapePath.Components(DordaTra.EyeShapeComponentTypes.eyeParameters).Count > 0 Then
-                        pShapeSCCompList = pShapePath.Components(DordaTra.EyeShapeComponentTypes.eyeParameters)
+                    If pShapePath.Components(DordaTra.EyeShapeComponentTypes.triParameters).Count > 0 Then
+                        pShapeSCCompList = pShapePath.Components(DordaTra.EyeShapeComponentTypes.triParameters)
                         pParamSC = pShapeSCCompList.Item(1)
                         GetParamsInIntlShape = GetParamsInIntlShape + pParamSC.NumberOfParameters
                         cArrayParam.Add(pParamSC)
@@ -527,12 +527,12 @@ Module Utils
                     End If
                 Next
             End If
-            If objIntlShape.Components(DordaTra.EyeShapeComponentTypes.eyeProfileGeometries).Count > 0 Then
-                pShapeIntl = objIntlShape.Components(DordaTra.EyeShapeComponentTypes.eyeProfileGeometries).Item(1)
+            If objIntlShape.Components(DordaTra.EyeShapeComponentTypes.triProfileGroup).Count > 0 Then
+                pShapeIntl = objIntlShape.Components(DordaTra.EyeShapeComponentTypes.triProfileGroup).Item(1)
                 For idxIntCount = 1 To pShapeIntl.Shapes(9).Count
                     pShapeProfile = pShapeIntl.Shapes(9).Item(idxIntCount)
-                    If pShapeProfile.Components(DordaTra.EyeShapeComponentTypes.eyeParameters).Count > 0 Then
-                        pShapeSCCompList = pShapeProfile.Components(DordaTra.EyeShapeComponentTypes.eyeParameters)
+                    If pShapeProfile.Components(DordaTra.EyeShapeComponentTypes.triParameters).Count > 0 Then
+                        pShapeSCCompList = pShapeProfile.Components(DordaTra.EyeShapeComponentTypes.triParameters)
                         pParamSC = pShapeSCCompList.Item(1)
                         GetParamsInIntlShape = GetParamsInIntlShape + pParamSC.NumberOfParameters
                         cArrayParam.Add(pParamSC)
@@ -559,8 +559,8 @@ Module Utils
         lTotParameters = 0
         lX = 0
 
-        If pShape.Components(DordaTra.EyeShapeComponentTypes.eyeParameters).Count > 0 Then
-            pShapeSCCompList = pShape.Components(DordaTra.EyeShapeComponentTypes.eyeParameters)
+        If pShape.Components(DordaTra.EyeShapeComponentTypes.triParameters).Count > 0 Then
+            pShapeSCCompList = pShape.Components(DordaTra.EyeShapeComponentTypes.triParameters)
             pParamSC = pShapeSCCompList.Item(1)
 
             If pParamSC.NumberOfParameters > 0 Then
@@ -571,8 +571,8 @@ Module Utils
         End If
 
         If bTraverseTreeShape Then
-            If pShape.Components(DordaTra.EyeShapeComponentTypes.eyeAssemblies).Count > 0 Then
-                pShapeIntl = pShape.Components(DordaTra.EyeShapeComponentTypes.eyeAssemblies).item(1).Shapes
+            If pShape.Components(DordaTra.EyeShapeComponentTypes.triGroup).Count > 0 Then
+                pShapeIntl = pShape.Components(DordaTra.EyeShapeComponentTypes.triGroup).item(1).Shapes
 
                 For bX = 1 To pShapeIntl.Count
                     pShapePart = pShapeIntl.Item(bX)
@@ -1567,9 +1567,9 @@ Module Utils
 
         ' The array holds 16 values in row order. Only mtx(12) to mtx(14), the fourth row, are
         ' converted from millimeters to page units. The array must have at least 16 elements.
-        dblMatrix(3, 0) = cUnitUtils.ConvertUnits(Nothing, mtx(12), ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETER, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
-        dblMatrix(3, 1) = cUnitUtils.ConvertUnits(Nothing, mtx(13), ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETER, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
-        dblMatrix(3, 2) = cUnitUtils.ConvertUnits(Nothing, mtx(14), ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETER, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+        dblMatrix(3, 0) = cUnitUtils.ConvertUnits(Nothing, mtx(12), ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+        dblMatrix(3, 1) = cUnitUtils.ConvertUnits(Nothing, mtx(13), ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+        dblMatrix(3, 2) = cUnitUtils.ConvertUnits(Nothing, mtx(14), ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
         dblMatrix(3, 3) = mtx(15)
 
         cMatrix.SetMatrix(dblMatrix)
@@ -1580,12 +1580,12 @@ Module Utils
     Public Sub GetShapeRotation(ByVal shape As Object, ByRef RotX As Double, ByRef RotY As Double, ByRef RotZ As Double, ByRef RotAngle As Double)
         Dim position As Object
         ' Reads the rotation axis and angle of the first position-and-anchor component.
-        position = shape.Components(DordaTra.EyeShapeComponentTypes.eyePositionAndAnchor).Item(1)
+        position = shape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
 
-        RotX = position.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorRotationXAxis).Value
-        RotY = position.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorRotationYAxis).Value
-        RotZ = position.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorRotationZAxis).Value
-        RotAngle = position.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorRotationAngle).Value
+        RotX = position.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotX).Value
+        RotY = position.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotY).Value
+        RotZ = position.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotZ).Value
+        RotAngle = position.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotAngle).Value
     End Sub
 End Module
 End Namespace

@@ -333,7 +333,7 @@ Partial Public Class dlgSetData
                 End If
             Next
         Next
-        Dim cIZCustomPropMgr As IZCustomPropMgr = m_cIZElement.CustomProperties
+        Dim cIZCustomPropMgr As IZCustomPropMgr = m_cIZElement.CustomPropMgr(True)
 
         For i As Integer = 0 To cIZCustomPropMgr.Count - 1
             Dim sPropName As String = ""

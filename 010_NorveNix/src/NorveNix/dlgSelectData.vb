@@ -473,7 +473,7 @@ Public Class dlgSelectData
 
             If sParam <> "" Then
                 Try
-                    SetParamValueInShape(m_objShape, sParam, Val(sValue.Replace(",", ".")))
+                    SetLengthParamInShape(m_objShape, sParam, Val(sValue.Replace(",", ".")))
                 Catch ex As Exception
                 End Try
             End If

@@ -181,10 +181,9 @@ Partial Public Class dlgSetData
 
 			'add attribute with row data: attribute name is always Row ([row index])
 			If bValidData = True Then   'do not add empty rows
-				' Row names use the data-source row index, so skipped rows leave gaps, e.g. Row0
-				' and Row2 with no Row1. A row counts as empty only when every cell is DBNull; an
-				' empty string still keeps it.
-				cIZatSetColumn.Add("Row" & CStr(iCouRow), strRowData, False)
+				' Row names count the rows kept, Row0 to Row(Count - 1), as the reader expects. A
+				' row counts as empty only when every cell is DBNull; an empty string still keeps it.
+				cIZatSetColumn.Add("Row" & CStr(cIZatSetColumn.Count), strRowData, False)
 			End If
 		Next
 

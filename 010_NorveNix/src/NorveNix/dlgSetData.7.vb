@@ -52,20 +52,20 @@ Partial Public Class dlgSetData
             Try
                 ' Any exception from the lookup leaves attSet as Nothing, which is treated as "no
                 ' set yet".
-                attSet = m_cIZElement.AttributeMgr.GetAttributeSet("GARSAVIKActivePart_DrivedFields")
+                attSet = m_cIZElement.AttributeMgr.GetAttributeSet("IPROActivePart_DrivedFields")
             Catch ex As Exception
             End Try
             If attSet IsNot Nothing Then
-                m_cIZElement.AttributeMgr.RemoveAttributeSet("GARSAVIKActivePart_DrivedFields")
+                m_cIZElement.AttributeMgr.RemoveAttributeSet("IPROActivePart_DrivedFields")
             End If
         Else
             Try
-                attSet = m_cIZElement.AttributeMgr.GetAttributeSet("GARSAVIKActivePart_DrivedFields")
+                attSet = m_cIZElement.AttributeMgr.GetAttributeSet("IPROActivePart_DrivedFields")
             Catch ex As Exception
             End Try
 
             If attSet Is Nothing Then
-                attSet = m_cIZElement.AttributeMgr.CreateAttributeSet("GARSAVIKActivePart_DrivedFields")
+                attSet = m_cIZElement.AttributeMgr.CreateAttributeSet("IPROActivePart_DrivedFields")
             End If
 
             If attSet IsNot Nothing Then
@@ -113,7 +113,7 @@ Partial Public Class dlgSetData
         Dim attSet As interop.ICApiIronCAD.IZAttributeSet = Nothing
         Dim attOne As interop.ICApiIronCAD.IZAttribute = Nothing
         Try
-            attSet = m_cIZElement.AttributeMgr.GetAttributeSet("GARSAVIKActivePart_DrivedFields")
+            attSet = m_cIZElement.AttributeMgr.GetAttributeSet("IPROActivePart_DrivedFields")
         Catch ex As Exception
 
         End Try

@@ -1,0 +1,136 @@
+Imports Xunit
+Imports IronCADStandIn
+Imports System.Reflection
+
+''' <summary>010 NorveNix: PROActive parts driven by the size table kept in their attributes.</summary>
+Public Class Part010_Tests
+
+    Private Const Flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+
+    ''' <summary>A part P with parameters W (the key) and H and a table W|H|PartNumber|Description of two rows.</summary>
+    Private Class Scene
+        Public ReadOnly App As New StandInApp()
+        Public ReadOnly Doc As SceneDoc = App.NewScene()
+        Public ReadOnly P As Element
+        Public Sub New(keyW As Double)
+            P = Doc.AddPart("P")
+            P.Type = 3 : P.Components(73).Add()
+            P.Parameters.Add(New Parameter("W", interop.ICApiIronCAD.eZParamType.Z_PARAMETER_TYPE_LENGTH, keyW) With {.Notes = "Key"})
+            P.Parameters.Add(New Parameter("H", interop.ICApiIronCAD.eZParamType.Z_PARAMETER_TYPE_LENGTH, 0))
+            Dim root = P.AttributeMgr.CreateAttributeSet("IPROActivePart")
+            root.Add("IColumns", Nothing, True)
+            root.ByName("IColumns").AttributeSet.Add("ColData", "W;\W\;Parameter|H;\H\;Parameter|PN;\PN\;PartNumber|Descr;\Descr\;Description|", False)
+            root.ByName("IColumns").AttributeSet.Add("ColPosition", "0|1|2|3|", False)
+            root.Add("IRows", Nothing, True)
+            root.ByName("IRows").AttributeSet.Add("Row0", "10|1|PN10|Small|", False)
+            root.ByName("IRows").AttributeSet.Add("Row1", "20|2|PN20|Large|", False)
+        End Sub
+        Public Function H() As Double
+            Return P.Parameters.Single(Function(x) x.Name = "H").Value
+        End Function
+    End Class
+
+    Public Sub New()
+        SaveSetting("IronPROXT-PROActiveParts", "Dialog", "DropBehavior", "2")
+        SaveSetting("IronPROXT-PROActiveParts", "DialogSelect", "PartNameUsingDescr", "0")
+    End Sub
+
+    Private Shared Sub SetField(o As Object, name As String, value As Object)
+        o.GetType().GetField(name, Flags).SetValue(o, value)
+    End Sub
+
+    <Fact>
+    Public Sub DropTakesTheRowItsKeySelects()
+        Dim s As New Scene(20)
+        Dim part As New NorveNix.IPROActivePart()
+        ' Behind DropHook's licence check: the fields it sets, then its timer tick.
+        SetField(part, "m_objShape", s.P)
+        SetField(part, "m_cIZBaseApp", s.App)
+        Dim t As New Windows.Forms.Timer()
+        part.GetType().GetMethod("OnTimedEvent", Flags).Invoke(part, {t, EventArgs.Empty})
+        Assert.Equal(2.0, s.H())
+        Assert.Equal("PN20", s.P.BOMPartNumber)
+        Assert.Equal("Large", s.P.BOMDescription)
+        Assert.Equal("PN20", s.P.Name)
+        Assert.True(s.P.Extensions.ContainsKey("IPROActivePart.EDOMoveCopy"))
+    End Sub
+
+    <Fact>
+    Public Sub ReapplyByKeyLeavesThePartWhenNoRowMatches()
+        Dim s As New Scene(15)
+        Call New NorveNix.IPROActivePart().UpdateParamsUsingKey(s.P)
+        Assert.Equal(0.0, s.H())
+        Assert.Equal("P", s.P.Name)
+        s.P.Parameters(0).Value = 10
+        Call New NorveNix.IPROActivePart().UpdateParamsUsingKey(s.P)
+        Assert.Equal(1.0, s.H())
+        Assert.Equal("PN10", s.P.Name)
+    End Sub
+
+    <Fact>
+    Public Sub DropWithoutLicenceLeavesThePartAsItIs()
+        Dim s As New Scene(20)
+        Using c As New ModalCloser()
+            Call New NorveNix.IPROActivePart().DropHook(s.P, New DragDropHook(s.App, Nothing, 0))
+        End Using
+        Windows.Forms.Application.DoEvents()
+        Assert.Equal(0.0, s.H())
+        Assert.Equal("P", s.P.Name)
+    End Sub
+
+    <Fact>
+    Public Sub ExcelLinkRefreshWritesTheCellIntoThePart()
+        Dim s As New Scene(20)
+        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "p010_" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(dir)
+        Dim wb As New Infragistics.Documents.Excel.Workbook()
+        wb.Worksheets.Add("Sizes").GetCell("B2").Value = 10
+        wb.Save(IO.Path.Combine(dir, "sizes.xls"))
+        Dim links = s.P.AttributeMgr.CreateAttributeSet("IPROActivePart_DrivedFields")
+        links.Add("Field1", "W|Parameter|" & dir & "|sizes.xls|Sizes|B2", False)
+        Dim msg As String = ""
+        Dim row = New NorveNix.IPROActivePart().UpdateParametersDrivedByExcel(s.P, msg)
+        Assert.Equal("", msg)
+        Assert.Equal(0, row)
+        Assert.Equal(0.01, s.P.Parameters(0).Value, 6)   ' 10 page units (mm) in metres
+        Assert.Equal(0.001, s.H(), 9)                     ' and the row it now selects (1 mm in metres)
+        Assert.True(NorveNix.IPROActivePart.AreThereExcelFilesDefined(s.P))
+    End Sub
+
+    <Fact>
+    Public Sub ExcelLinkToAMissingFileIsReported()
+        Dim s As New Scene(20)
+        s.P.AttributeMgr.CreateAttributeSet("IPROActivePart_DrivedFields").Add("Field1", "W|Parameter|/nowhere|none.xls|Sizes|B2", False)
+        Dim msg As String = ""
+        Assert.Equal(-1, New NorveNix.IPROActivePart().UpdateParametersDrivedByExcel(s.P, msg))
+        Assert.Contains("File not found", msg)
+        Assert.Equal(20.0, s.P.Parameters(0).Value)
+    End Sub
+
+    Private Shared Function Ctl(o As Object, name As String) As Object
+        Return o.GetType().GetProperty(name, Flags Or BindingFlags.Public).GetValue(o)
+    End Function
+
+    Private Shared Function Rows(dlg As NorveNix.dlgSetData) As List(Of String)
+        Dim ds = CType(Ctl(dlg, "ultraGridData").DataSource, Infragistics.Win.UltraWinDataSource.UltraDataSource)
+        Dim w = ds.Band.Columns.IndexOf("\W\"), pn = ds.Band.Columns.IndexOf("\PN\")
+        Return Enumerable.Range(0, ds.Rows.Count).Select(Function(i) CStr(ds.Rows(i).GetCellValue(w)) & "/" & CStr(ds.Rows(i).GetCellValue(pn))).ToList()
+    End Function
+
+    <Fact>
+    Public Sub TableEditSavedAndReopenedShowsTheSameRows()
+        Dim s As New Scene(20)
+        Dim dlg As New NorveNix.dlgSetData With {.Shape = s.P}
+        dlg.Show()
+        Assert.Equal({"10/PN10", "20/PN20"}, Rows(dlg))
+        Dim ds = CType(Ctl(dlg, "ultraGridData").DataSource, Infragistics.Win.UltraWinDataSource.UltraDataSource)
+        Dim r = ds.Rows.Add()
+        r.SetCellValue("\W\", "30") : r.SetCellValue("\PN\", "PN30")
+        CType(Ctl(dlg, "btnApply"), Windows.Forms.Button).PerformClick()
+        dlg.Close()
+        Dim again As New NorveNix.dlgSetData With {.Shape = s.P}
+        again.Show()
+        Assert.Equal({"10/PN10", "20/PN20", "30/PN30"}, Rows(again))
+        again.Close()
+    End Sub
+End Class
