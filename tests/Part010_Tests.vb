@@ -133,4 +133,28 @@ Public Class Part010_Tests
         Assert.Equal({"10/PN10", "20/PN20", "30/PN30"}, Rows(again))
         again.Close()
     End Sub
+
+    <Fact>
+    Public Sub Export2DWritesOneFileARowInTheTickedFormat()
+        Dim s As New Scene(20)
+        Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "p010_" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(dir)
+        Dim icd = IO.Path.Combine(dir, "part.icd")
+        IO.File.WriteAllText(icd, "Sheet=A;420;297")
+        SaveSetting("IronPROXT-IPROExport2D", "DlgExport", "Type5", "True")          ' DXF R2000 ticked
+        SaveSetting("IronPROXT-IPROExport2D", "DlgExport5", "OutputDir", dir)
+        Dim data As New NorveNix.dlgSetData With {.Shape = s.P}
+        data.Show()
+        Dim dlg As New NorveNix.dlgExport2D With {.ParamGrid = CType(Ctl(data, "ultraGridData"), Infragistics.Win.UltraWinGrid.UltraGrid), .ParametricShape = s.P, .ParametricIZElement = s.P}
+        dlg.Show()
+        CType(Ctl(dlg, "txtICDFile"), Windows.Forms.TextBox).Text = icd
+        CType(Ctl(dlg, "ListFormat"), Windows.Forms.CheckedListBox).SelectedIndex = 5   ' enables Export
+        Using c As New ModalCloser()
+            CType(Ctl(dlg, "btnExport"), Windows.Forms.Button).PerformClick()
+            Assert.Empty(c.Texts)
+        End Using
+        data.Close()
+        Assert.Equal({"PN10(R2000).DXF", "PN20(R2000).DXF"}, IO.Directory.GetFiles(dir, "*.DXF").Select(Function(f) IO.Path.GetFileName(f)).OrderBy(Function(f) f))
+        Assert.Contains("LINE", IO.File.ReadAllText(IO.Path.Combine(dir, "PN10(R2000).DXF")))
+    End Sub
 End Class

@@ -680,6 +680,15 @@ Public Class dlgExport2D
     Private Sub populateListFormat()
         ' Tabs and list items must stay in the same order. Their index selects the registry
         ' section DlgExport<n> and the case in getExportSettings.
+        ListFormat.Items.Add("DWG R13")
+        ListFormat.Items.Add("DWG R14")
+        ListFormat.Items.Add("DWG R2000")
+        ListFormat.Items.Add("DXF R13")
+        ListFormat.Items.Add("DXF R14")
+        ListFormat.Items.Add("DXF R2000")
+        ListFormat.Items.Add("PDF")
+
+        ' The list is filled first: the first tab added selects index 0, whose handler selects that list item.
         TabFormat.TabPages.Clear()
         TabFormat.TabPages.Add("DWG R13")
         TabFormat.TabPages.Add("DWG R14")
@@ -688,14 +697,6 @@ Public Class dlgExport2D
         TabFormat.TabPages.Add("DXF R14")
         TabFormat.TabPages.Add("DXF R2000")
         TabFormat.TabPages.Add("PDF")
-
-        ListFormat.Items.Add("DWG R13")
-        ListFormat.Items.Add("DWG R14")
-        ListFormat.Items.Add("DWG R2000")
-        ListFormat.Items.Add("DXF R13")
-        ListFormat.Items.Add("DXF R14")
-        ListFormat.Items.Add("DXF R2000")
-        ListFormat.Items.Add("PDF")
 
         Try
             ' GET SETTING OF EXPORT TYPE
