@@ -109,7 +109,7 @@ Public Class GARSAVIKPlaceShapeAlongWire
 
         Dim cIZSceneDoc As interop.ICApiIronCAD.IZSceneDoc
         Dim cIZWire As interop.ICApiIronCAD.IZWire
-        Dim cUnits As GARSAVIKUnits
+        Dim cUnits As IPROUnits
         Dim dWireLen As Double
         Dim dLenBetweenElm As Double
         Dim cIZElmAssm As Array
@@ -138,7 +138,7 @@ Public Class GARSAVIKPlaceShapeAlongWire
         End If
 
         ' Create an instance of the units class to move with inches or mm independent 
-        cUnits = New GARSAVIKUnits(m_cIZWireElement)
+        cUnits = New IPROUnits(m_cIZWireElement)
         cIZWire = m_cIZWireElement
         cIZSceneElmWire = m_cIZWireElement
         cIZMathMatrixWP = cIZSceneElmWire.GetTransformToParent()
@@ -188,8 +188,8 @@ Public Class GARSAVIKPlaceShapeAlongWire
             ' Spacing is entered in page units but the wire is measured in system length
             ' units, so it is converted before stepping along the wire.
             dLenBetweenElm = cUnits.ConvertUnits(Nothing, dDist, _
-                                           GARSAVIKUnits.ICUnit.UNIT_PAGEUNITS, _
-                                           GARSAVIKUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+                                           IPROUnits.ICUnit.UNIT_PAGEUNITS, _
+                                           IPROUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
 
             dDist = 0
         End If
@@ -224,16 +224,16 @@ Public Class GARSAVIKPlaceShapeAlongWire
             cIZMathMatrixWPCopy.GetTranslation(dX, dY, dZ)
 
             dX = cUnits.ConvertUnits(Nothing, dX, _
-                                     GARSAVIKUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, _
-                                     GARSAVIKUnits.ICUnit.UNIT_PAGEUNITS)
+                                     IPROUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, _
+                                     IPROUnits.ICUnit.UNIT_PAGEUNITS)
 
             dY = cUnits.ConvertUnits(Nothing, dY, _
-                                     GARSAVIKUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, _
-                                     GARSAVIKUnits.ICUnit.UNIT_PAGEUNITS)
+                                     IPROUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, _
+                                     IPROUnits.ICUnit.UNIT_PAGEUNITS)
 
             dZ = cUnits.ConvertUnits(Nothing, dZ, _
-                                     GARSAVIKUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, _
-                                     GARSAVIKUnits.ICUnit.UNIT_PAGEUNITS)
+                                     IPROUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, _
+                                     IPROUnits.ICUnit.UNIT_PAGEUNITS)
 
             ' Move the element
             Utils.SetShapePosition(oInstShape, dX, dY, dZ)
@@ -283,11 +283,11 @@ Public Class GARSAVIKPlaceShapeAlongWire
             ' Extra rotations apply only when copies follow the tangent. They are given in
             ' degrees and converted to radians, and X is rotated before Z.
             If bAlongTangent And dAngleAroundX <> 0 Then
-                oInstShape.rotate(DordaTra.EyePositionAndAnchorComponentVariables.it_eyepos_and_achorpos_t_x, dAngleAroundX * (Math.PI / 180))
+                oInstShape.rotate(DordaTra.EyePositionAndAnchorComponentVariables.triRotX, dAngleAroundX * (Math.PI / 180))
             End If
 
             If bAlongTangent And dAngleAroundZ <> 0 Then
-                oInstShape.rotate(DordaTra.EyePositionAndAnchorComponentVariables.it_eyepos_and_achorpos_t_z, dAngleAroundZ * (Math.PI / 180))
+                oInstShape.rotate(DordaTra.EyePositionAndAnchorComponentVariables.triRotZ, dAngleAroundZ * (Math.PI / 180))
             End If
 
         Next iIndex

@@ -40,9 +40,9 @@ Partial Public Class ShapeUtils
             ' There is no Case Else, so any licence type other than these two leaves bOKToRun
             ' False and the sub exits below.
             Select Case objLic.VerifyIronCADAddInLicense(ICADApp)
-                Case IPROMain.IPROLic.LicenseAddinType.enumADDINIronPROXT
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     bOKToRun = True
-                Case IPROMain.IPROLic.LicenseAddinType.enumADDINLegacyIronPROXT 'legacy open
+                Case IPROMain.IPROLic.LicenseAddinType.Full 'legacy open
                     bOKToRun = True
 
             End Select
@@ -88,10 +88,10 @@ Partial Public Class ShapeUtils
         '    PAGE object has a GROUP object as the 'drop target'
         '  prepare the parameter dialog and show it.
 
-        If oPage.SelectedItems(EyeSelectedItemsTypes.eyeGroups).Count > 0 Then
+        If oPage.SelectedItems(EyeSelectedItemsTypes.triTreeShape).Count > 0 Then
             ' SelectedItems is 1-based; only the first selected group is edited, even when several
             ' are selected.
-            vItem = oPage.SelectedItems(EyeSelectedItemsTypes.eyeGroups).item(1)
+            vItem = oPage.SelectedItems(EyeSelectedItemsTypes.triTreeShape).item(1)
             oVarDlg = New dlgVariables()
             ' The owner window is taken from the shape's own application, not from the drop hook.
             oApp = vItem.application
@@ -143,9 +143,9 @@ Partial Public Class ShapeUtils
             'use the new method
             objLic.SilentMode = False
             Select Case objLic.VerifyIronCADAddInLicense(ICADApp)
-                Case IPROMain.IPROLic.LicenseAddinType.enumADDINIronPROXT
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     bOKToRun = True
-                Case IPROMain.IPROLic.LicenseAddinType.enumADDINLegacyIronPROXT 'legacy open
+                Case IPROMain.IPROLic.LicenseAddinType.Full 'legacy open
                     bOKToRun = True
 
             End Select
@@ -219,9 +219,9 @@ Partial Public Class ShapeUtils
             'use the new method
             objLic.SilentMode = False
             Select Case objLic.VerifyIronCADAddInLicense(ICADApp)
-                Case IPROMain.IPROLic.LicenseAddinType.enumADDINIronPROXT
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     bOKToRun = True
-                Case IPROMain.IPROLic.LicenseAddinType.enumADDINLegacyIronPROXT 'legacy open
+                Case IPROMain.IPROLic.LicenseAddinType.Full 'legacy open
                     bOKToRun = True
 
             End Select
@@ -264,8 +264,8 @@ Partial Public Class ShapeUtils
         '    PAGE object has a GROUP object as the 'drop target'
         '  prepare the parameter dialog and show it.
 
-        If oPage.SelectedItems(EyeSelectedItemsTypes.eyeGroups).Count > 0 Then
-            vItem = oPage.SelectedItems(EyeSelectedItemsTypes.eyeGroups).item(1)
+        If oPage.SelectedItems(EyeSelectedItemsTypes.triTreeShape).Count > 0 Then
+            vItem = oPage.SelectedItems(EyeSelectedItemsTypes.triTreeShape).item(1)
             oVarDlg = New dlgVariables()
             oApp = vItem.application
 

@@ -54,29 +54,29 @@ Partial Public Class ShapeUtils
                 For ind = 1 To cShapes.Count
                     ' Only the first variable component of an assembly is inspected. Assemblies
                     ' are not descended into; only parts are, through their ChildShapes.
-                    If cShapes.Item(ind).InstanceShape.Type = EyeShapeTypes.eyeShapeAssembly Then
+                    If cShapes.Item(ind).InstanceShape.Type = EyeShapeTypes.triGroupShape Then
                         cshape = cShapes.Item(ind).InstanceShape
-                        If cshape.Components(EyeShapeComponentTypes.eyeComponentVariable).Count > 0 Then
-                            componente = cshape.Components(EyeShapeComponentTypes.eyeComponentVariable).Item(1)
-                            Dim tipoShape As String = componente.Variable(EyeVariableComponentVariables.eyeVariableExternalName, 1).Value()
+                        If cshape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
+                            componente = cshape.Components(EyeShapeComponentTypes.triVariable).Item(1)
+                            Dim tipoShape As String = componente.Variable(EyeVariableComponentVariables.triName, 1).Value()
                             If tipoShape <> "" Then
                                 ' Or and And do not short-circuit in VB, so the transfer type is
                                 ' read for every non-empty name, even "Steel". A failure there
                                 ' ends the whole loop through the Catch.
-                                If tipoShape = "Steel" Or (tipoShape.StartsWith("Profil") And componente.Variable(EyeVariableComponentVariables.eyeVariableTransferType, 0).Value() = 0) Then
+                                If tipoShape = "Steel" Or (tipoShape.StartsWith("Profil") And componente.Variable(EyeVariableComponentVariables.triNumber, 0).Value() = 0) Then
                                     ' A "Steel" component is always given transfer type 1. A
                                     ' "Profil..." component gets it only while its transfer type
                                     ' is still 0, so a value already set is kept.
-                                    componente.Variable(EyeVariableComponentVariables.eyeVariableTransferType, 4).Value = 1
+                                    componente.Variable(EyeVariableComponentVariables.triNumber, 4).Value = 1
                                 End If
                             End If
                         End If
 
                         ' The kernel type is set for every assembly, whether or not it has a
                         ' matching steel or profile component.
-                        cshape.kerneltype = EyeShapeKernelTypes.eyeKernelIronCAD
+                        cshape.kerneltype = EyeShapeKernelTypes.triACIS
                     Else
-                        If cShapes.Item(ind).InstanceShape.Type = EyeShapeTypes.eyeShapePart Then
+                        If cShapes.Item(ind).InstanceShape.Type = EyeShapeTypes.triCompoundShape Then
                             Call Me.ConvertFormetalAssemblies(cShapes.Item(ind).ChildShapes)
                         End If
                     End If
@@ -123,9 +123,9 @@ Partial Public Class ShapeUtils
         If PLIC.IsIronCADAddinVersion() Then
             PLIC.SilentMode = False 'Muestro error si hubiere
             Select Case PLIC.VerifyIronCADAddInLicense(iCadApp)
-                Case IPROMain.IPROLic.LicenseAddinType.FULL_LICENSED
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     bHayLicencia = True
-                Case IPROMain.IPROLic.LicenseAddinType.STEEL_SHAPE_LICENSED
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     bHayLicencia = True
             End Select
         Else
@@ -335,9 +335,9 @@ Partial Public Class ShapeUtils
         If PLIC.IsIronCADAddinVersion() Then
             PLIC.SilentMode = False 'Muestro error si hubiere
             Select Case PLIC.VerifyIronCADAddInLicense(iCadApp)
-                Case IPROMain.IPROLic.LicenseAddinType.FULL_LICENSED
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     bHayLicencia = True
-                Case IPROMain.IPROLic.LicenseAddinType.STEEL_SHAPE_LICENSED
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     bHayLicencia = True
             End Select
         Else

@@ -309,9 +309,9 @@ Partial Public Class ShapeUtils
             objLic.SilentMode = False
             Dim nRetIroncadAddinCode As IPROMain.IPROLic.LicenseAddinType = objLic.VerifyIronCADAddInLicense(icApp)
             Select Case nRetIroncadAddinCode
-                Case IPROLic.LicenseAddinType.IronCADAddInLicensed
+                Case IPROLic.LicenseAddinType.Full
                     mResult = True
-                Case IPROLic.LicenseAddinType.DemoLicense
+                Case IPROLic.LicenseAddinType.Trial
                     mResult = True
             End Select
         Else
@@ -421,9 +421,9 @@ Partial Public Class ShapeUtils
             objLic.SilentMode = False
             Dim nRetIroncadAddinCode As IPROMain.IPROLic.LicenseAddinType = objLic.VerifyIronCADAddInLicense(icApp)
             Select Case nRetIroncadAddinCode
-                Case IPROLic.LicenseAddinType.IronCADAddInLicensed
+                Case IPROLic.LicenseAddinType.Full
                     mResult = True
-                Case IPROLic.LicenseAddinType.DemoLicense
+                Case IPROLic.LicenseAddinType.Trial
                     mResult = True
             End Select
         Else
@@ -563,9 +563,9 @@ Partial Public Class ShapeUtils
             objLic.SilentMode = False
             Dim nRetIroncadAddinCode As IPROMain.IPROLic.LicenseAddinType = objLic.VerifyIronCADAddInLicense(icApp)
             Select Case nRetIroncadAddinCode
-                Case IPROLic.LicenseAddinType.IronCADAddInLicensed
+                Case IPROLic.LicenseAddinType.Full
                     mResult = True
-                Case IPROLic.LicenseAddinType.DemoLicense
+                Case IPROLic.LicenseAddinType.Trial
                     mResult = True
             End Select
         Else

@@ -50,10 +50,10 @@ Partial Public Class ShapeUtils
             ' bIsLicensed False.
             Select Case lic.VerifyIronCADAddInLicense(zIronCADApp)
 
-                Case IPROMain.IPROLic.LicenseAddinType.LIC_ADDIN_COMMERCIAL
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     bIsLicensed = True
 
-                Case IPROMain.IPROLic.LicenseAddinType.LIC_ADDIN_FULL
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     bIsLicensed = True
             End Select
         Else
@@ -388,10 +388,10 @@ Partial Public Class ShapeUtils
             lic.SilentMode = False
             Select Case lic.VerifyIronCADAddInLicense(zIronCADApp)
 
-                Case IPROMain.IPROLic.LicenseAddinType.LIC_ADDIN_COMMERCIAL
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     bIsLicensed = True
 
-                Case IPROMain.IPROLic.LicenseAddinType.LIC_ADDIN_FULL
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     bIsLicensed = True
             End Select
         Else
@@ -546,10 +546,10 @@ Partial Public Class ShapeUtils
             lic.SilentMode = False
             Select Case lic.VerifyIronCADAddInLicense(zIronCADApp)
 
-                Case IPROMain.IPROLic.LicenseAddinType.LIC_ADDIN_COMMERCIAL
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     bIsLicensed = True
 
-                Case IPROMain.IPROLic.LicenseAddinType.LIC_ADDIN_FULL
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     bIsLicensed = True
             End Select
         Else
@@ -577,7 +577,7 @@ Partial Public Class ShapeUtils
                 bItemSelected = pDragDropHook.RightButtonDown
                 Dim nOutapplication As Object = pDragDropHook.application
 
-                Dim pShapeAlongWire As IPROPlaceShapeAlongWire = New IPROPlaceShapeAlongWire
+                Dim pShapeAlongWire As GARSAVIKPlaceShapeAlongWire = New GARSAVIKPlaceShapeAlongWire
                 If pShapeAlongWire.StartShapeAlongWireCmd(nOutapplication, pDragDropHook.Page.SelectedItems(CType(32, EyeSelectedItemsTypes))) Then
 
                 End If

@@ -24,21 +24,21 @@ Partial Public Class ShapeUtils
 
             If Not objShape Is Nothing Then
                 'Add-On
-                If objShape.Components(EyeShapeComponentTypes.eyeBehaviorComponent).Count > 0 Then
-                    objComp = objShape.Components(EyeShapeComponentTypes.eyeBehaviorComponent).Item(1)
+                If objShape.Components(EyeShapeComponentTypes.triUIBehavior).Count > 0 Then
+                    objComp = objShape.Components(EyeShapeComponentTypes.triUIBehavior).Item(1)
                     ' These behaviour settings are reset but never counted, so they alone do not
                     ' trigger the message.
-                    objComp.Variable(EyeBehaviorComponentVariables.eyeBehaviorComponentVariableDOCLSID).Value = EyeEventActions.eyeEventActionContinue
-                    objComp.Variable(EyeBehaviorComponentVariables.eyeBehaviorComponentVariableDOIID).Value = EyeEventActions.eyeEventActionContinue
-                    objComp.Variable(EyeBehaviorComponentVariables.eyeBehaviorComponentVariableDOProgID).Value = EyeEventActions.eyeEventActionContinue
+                    objComp.Variable(EyeBehaviorComponentVariables.triDropEvent).Value = EyeEventActions.triDefault
+                    objComp.Variable(EyeBehaviorComponentVariables.triDoubleClickEvent).Value = EyeEventActions.triDefault
+                    objComp.Variable(EyeBehaviorComponentVariables.triUpdateEvent).Value = EyeEventActions.triDefault
                 End If
 
                 'Remove extensibility object
-                If objShape.Components(EyeShapeComponentTypes.eyeExtensibilityObject).Count > 0 Then
-                    objEDO = objShape.Components(EyeShapeComponentTypes.eyeExtensibilityObject).Item(1)
+                If objShape.Components(EyeShapeComponentTypes.triAddOn).Count > 0 Then
+                    objEDO = objShape.Components(EyeShapeComponentTypes.triAddOn).Item(1)
                     ' Only the first extensibility object is removed, and each shape adds at most
                     ' one to the count.
-                    objShape.Components(EyeShapeComponentTypes.eyeExtensibilityObject).remove(objEDO)
+                    objShape.Components(EyeShapeComponentTypes.triAddOn).remove(objEDO)
                     lngShapeRemoved = lngShapeRemoved + 1
                 End If
 
@@ -69,7 +69,7 @@ Partial Public Class ShapeUtils
         End If
 
         If lngActivePartsRemoved > 0 Then
-            strMsgActiveParts = "GARSAVIKActivePart removed from " & lngActivePartsRemoved & " elements" & vbCrLf
+            strMsgActiveParts = "IPROActivePart removed from " & lngActivePartsRemoved & " elements" & vbCrLf
         End If
 
         ' When all three counts are zero, no message is shown.
@@ -132,8 +132,8 @@ Partial Public Class ShapeUtils
             Try
                 'Delete edo 3
                 Dim objExtensible3 As IZExtensibility = objZShape
-                If Not objExtensible3.GetExtensionObject("GARSAVIKActivePart.EDOMoveCopy", True) Is Nothing Then
-                    objExtensible3.RemoveExtensionObject("GARSAVIKActivePart.EDOMoveCopy", True)
+                If Not objExtensible3.GetExtensionObject("IPROActivePart.EDOMoveCopy", True) Is Nothing Then
+                    objExtensible3.RemoveExtensionObject("IPROActivePart.EDOMoveCopy", True)
                 End If
             Catch ex As Exception
 
@@ -160,7 +160,7 @@ Partial Public Class ShapeUtils
             'Recorrer todas
             Try
                 ' An exception here is treated the same as the set being absent.
-                objAttSet = objZShape.AttributeMgr.GetAttributeSet("GARSAVIKActivePart")
+                objAttSet = objZShape.AttributeMgr.GetAttributeSet("IPROActivePart")
             Catch ex As Exception
 
             End Try
@@ -173,7 +173,7 @@ Partial Public Class ShapeUtils
                     objAttSet.Delete(objAttSet.Item(i).AttributeName)
                 Next
 
-                objZShape.AttributeMgr.RemoveAttributeSet("GARSAVIKActivePart")
+                objZShape.AttributeMgr.RemoveAttributeSet("IPROActivePart")
                 blnRet = True
             Else
 
@@ -194,7 +194,7 @@ Partial Public Class ShapeUtils
     Public Sub OnDragDropSetParametricalPosition(ByVal pDragDropHook As Object)
 
         Dim blnUseAddin As Boolean
-        Dim objLicense As New GARSAVIKMain.GARSAVIKLic
+        Dim objLicense As New IPROMain.IPROLic
         Dim objApp As IZBaseApp
         Dim lngLicenseType As Long = 0
         Dim lngLicense As Long = 0
@@ -217,7 +217,7 @@ Partial Public Class ShapeUtils
         Catch ex As Exception
         End Try
 
-        Dim licenseResult As GARSAVIKMain.GARSAVIKLic.LicenseAddinType
+        Dim licenseResult As IPROMain.IPROLic.LicenseAddinType
 
         If objLicense.IsIronCADAddinVersion Then
             objLicense.SilentMode = False
@@ -225,9 +225,9 @@ Partial Public Class ShapeUtils
             ' Only FREELicense and IPROMXLicense enable the tool. Any other result leaves
             ' blnUseAddin False.
             Select Case licenseResult
-                Case GARSAVIKMain.GARSAVIKLic.LicenseAddinType.FREELicense
+                Case IPROMain.IPROLic.LicenseAddinType.FREELicense
                     blnUseAddin = True
-                Case GARSAVIKMain.GARSAVIKLic.LicenseAddinType.IPROMXLicense
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     blnUseAddin = True
             End Select
         Else
@@ -248,9 +248,9 @@ Partial Public Class ShapeUtils
         If Not blnUseAddin Then Exit Sub
 
         'SHOW PARAMETRICAL POSITION DIALOG
-        If pDragDropHook.page.SelectedItems(EyeSelectedItemsTypes.eyeSelectItemsTypeComponents).Count > 0 Then
+        If pDragDropHook.page.SelectedItems(EyeSelectedItemsTypes.triShape).Count > 0 Then
             ' Only the first selected component is passed to the dialog.
-            Dim shape = pDragDropHook.page.SelectedItems(EyeSelectedItemsTypes.eyeSelectItemsTypeComponents).item(1)
+            Dim shape = pDragDropHook.page.SelectedItems(EyeSelectedItemsTypes.triShape).item(1)
             Dim frmDlg As New dlgParametricalPosition
             app = shape.application
             ' The dialog is owned by the application's main window handle.
@@ -268,7 +268,7 @@ Partial Public Class ShapeUtils
     Public Sub OnDragDropToggleSolidToHole(ByVal pDragDropHook As Object)
 
         Dim blnUseAddin As Boolean
-        Dim objLicense As New GARSAVIKMain.GARSAVIKLic
+        Dim objLicense As New IPROMain.IPROLic
         Dim objApp As IZBaseApp
         Dim lngLicenseType As Long = 0
         Dim lngLicense As Long = 0
@@ -289,15 +289,15 @@ Partial Public Class ShapeUtils
         Catch ex As Exception
         End Try
 
-        Dim licenseResult As GARSAVIKMain.GARSAVIKLic.LicenseAddinType
+        Dim licenseResult As IPROMain.IPROLic.LicenseAddinType
 
         If objLicense.IsIronCADAddinVersion Then
             objLicense.SilentMode = False
             licenseResult = objLicense.VerifyIronCADAddInLicense((objApp))
             Select Case licenseResult
-                Case GARSAVIKMain.GARSAVIKLic.LicenseAddinType.FREELicense
+                Case IPROMain.IPROLic.LicenseAddinType.FREELicense
                     blnUseAddin = True
-                Case GARSAVIKMain.GARSAVIKLic.LicenseAddinType.IPROMXLicense
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     blnUseAddin = True
             End Select
         Else
@@ -318,10 +318,10 @@ Partial Public Class ShapeUtils
 
         'TOGGLE SOLID TO HOLE
         With pDragDropHook.page
-            If .SelectedItems(EyeSelectedItemsTypes.eyeSelectItemsTypeComponents).Count > 0 Then
+            If .SelectedItems(EyeSelectedItemsTypes.triShape).Count > 0 Then
                 ' All selected components are passed, together with whether the right button was
                 ' down. The page is updated afterwards so the change is redrawn.
-                TransformShapesSolidToHole(.SelectedItems(EyeSelectedItemsTypes.eyeSelectItemsTypeComponents), pDragDropHook.RightButtonDown)
+                TransformShapesSolidToHole(.SelectedItems(EyeSelectedItemsTypes.triShape), pDragDropHook.RightButtonDown)
 
                 'Refresh screen
                 .update()

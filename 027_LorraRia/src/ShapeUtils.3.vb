@@ -45,42 +45,42 @@ Partial Public Class ShapeUtils
                 ' Each shape type keeps its operation type on a different component kind, and only
                 ' the first component of that kind is changed. Shapes of any other type are left
                 ' untouched.
-                If objShape2.Type = EyeShapeTypes.eProfile Or objShape2.Type = EyeShapeTypes.eSketch Or objShape2.Type = EyeShapeTypes.eSurface Then
-                    objComponent = objShape2.Components(EyeShapeComponentTypes.eSolidComp).Item(1)
+                If objShape2.Type = EyeShapeTypes.triProfileShape Or objShape2.Type = EyeShapeTypes.triProfileShape Or objShape2.Type = EyeShapeTypes.triBrepShape Then
+                    objComponent = objShape2.Components(EyeShapeComponentTypes.triSweep).Item(1)
                     ' A stored value of zero switches to keep material; any other value switches
                     ' to remove material.
-                    j = (objComponent.Variable(EyeSolidComponentVariables.eSolTranOpType_lg)).value
+                    j = (objComponent.Variable(EyeSolidComponentVariables.triOperationType)).value
                     If j = 0 Then
-                        objComponent.Variable(EyeSolidComponentVariables.eSolTranOpType_lg).value = EyeShapeOperationTypes.eKeepMaterial
+                        objComponent.Variable(EyeSolidComponentVariables.triOperationType).value = EyeShapeOperationTypes.triSubtract
                     Else
-                        objComponent.Variable(EyeSolidComponentVariables.eSolTranOpType_lg).value = EyeShapeOperationTypes.eRemoveMaterial
+                        objComponent.Variable(EyeSolidComponentVariables.triOperationType).value = EyeShapeOperationTypes.triUnite
                     End If
                     objShape2.Update()
-                ElseIf objShape2.Type = EyeShapeTypes.eFasteners Then
-                    objComponent = objShape2.Components(EyeShapeComponentTypes.eFastenerComp).Item(1)
-                    j = (objComponent.Variable(EyeSolidComponentVariables.eSolTranOpType_lg)).value
+                ElseIf objShape2.Type = EyeShapeTypes.triComplexShape Then
+                    objComponent = objShape2.Components(EyeShapeComponentTypes.triSweep).Item(1)
+                    j = (objComponent.Variable(EyeSolidComponentVariables.triOperationType)).value
                     If j = 0 Then
-                        objComponent.Variable(EyeSolidComponentVariables.eSolTranOpType_lg).value = EyeShapeOperationTypes.eKeepMaterial
+                        objComponent.Variable(EyeSolidComponentVariables.triOperationType).value = EyeShapeOperationTypes.triSubtract
                     Else
-                        objComponent.Variable(EyeSolidComponentVariables.eSolTranOpType_lg).value = EyeShapeOperationTypes.eRemoveMaterial
+                        objComponent.Variable(EyeSolidComponentVariables.triOperationType).value = EyeShapeOperationTypes.triUnite
                     End If
                     objShape2.Update()
-                ElseIf objShape2.Type = EyeShapeTypes.eSolid Then
-                    objComponent = objShape2.Components(EyeShapeComponentTypes.ePrimSolidComp).Item(1)
-                    j = (objComponent.Variable(EyeSolidComponentVariables.eSolTranOpType_lg)).value
+                ElseIf objShape2.Type = EyeShapeTypes.triExtrudeShape Then
+                    objComponent = objShape2.Components(EyeShapeComponentTypes.triSweep).Item(1)
+                    j = (objComponent.Variable(EyeSolidComponentVariables.triOperationType)).value
                     If j = 0 Then
-                        objComponent.Variable(EyeSolidComponentVariables.eSolTranOpType_lg).value = EyeShapeOperationTypes.eKeepMaterial
+                        objComponent.Variable(EyeSolidComponentVariables.triOperationType).value = EyeShapeOperationTypes.triSubtract
                     Else
-                        objComponent.Variable(EyeSolidComponentVariables.eSolTranOpType_lg).value = EyeShapeOperationTypes.eRemoveMaterial
+                        objComponent.Variable(EyeSolidComponentVariables.triOperationType).value = EyeShapeOperationTypes.triUnite
                     End If
                     objShape2.Update()
-                ElseIf objShape2.Type = EyeShapeTypes.eSimpleSolid Then
-                    objComponent = objShape2.Components(EyeShapeComponentTypes.eSimpleSolidComp).Item(1)
-                    j = (objComponent.Variable(EyeSolidComponentVariables.eSolTranOpType_lg)).value
+                ElseIf objShape2.Type = EyeShapeTypes.triTurnShape Then
+                    objComponent = objShape2.Components(EyeShapeComponentTypes.triSweep).Item(1)
+                    j = (objComponent.Variable(EyeSolidComponentVariables.triOperationType)).value
                     If j = 0 Then
-                        objComponent.Variable(EyeSolidComponentVariables.eSolTranOpType_lg).value = EyeShapeOperationTypes.eKeepMaterial
+                        objComponent.Variable(EyeSolidComponentVariables.triOperationType).value = EyeShapeOperationTypes.triSubtract
                     Else
-                        objComponent.Variable(EyeSolidComponentVariables.eSolTranOpType_lg).value = EyeShapeOperationTypes.eRemoveMaterial
+                        objComponent.Variable(EyeSolidComponentVariables.triOperationType).value = EyeShapeOperationTypes.triUnite
                     End If
                     objShape2.Update()
                 End If
@@ -120,11 +120,11 @@ Partial Public Class ShapeUtils
             ' Any of the three add-in licence types is enough; any other result leaves bLicensed
             ' False.
             Select Case objLic.VerifyIronCADAddInLicense(ic)
-                Case IPROLic.LicenseAddinType.eIPROFastener
+                Case IPROLic.LicenseAddinType.Full
                     bLicensed = True
-                Case IPROLic.LicenseAddinType.eIPROSteelss
+                Case IPROLic.LicenseAddinType.Full
                     bLicensed = True
-                Case IPROLic.LicenseAddinType.eIPROStructural
+                Case IPROLic.LicenseAddinType.Full
                     bLicensed = True
             End Select
         Else
@@ -148,12 +148,12 @@ Partial Public Class ShapeUtils
         Dim page As Object, aSelectedItems As Object
 
         page = pDragDropHook.page
-        aSelectedItems = page.SelectedItems(EyeSelectedItemsTypes.eTopLevelItems)
+        aSelectedItems = page.SelectedItems(EyeSelectedItemsTypes.triTreeShape)
 
         If aSelectedItems.Count > 0 Then
             ' Only the first top-level item is type-checked, so a mixed selection starting with a
             ' solid is passed whole to JoinShapes.
-            If aSelectedItems.Item(1).Type = EyeShapeTypes.eSolid Then
+            If aSelectedItems.Item(1).Type = EyeShapeTypes.triExtrudeShape Then
                 ' The right-button state of the drop goes through unchanged for JoinShapes to act
                 ' on.
                 Call JoinShapes(aSelectedItems, pDragDropHook.RightButtonDown)

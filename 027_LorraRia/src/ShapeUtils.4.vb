@@ -28,7 +28,7 @@ Partial Public Class ShapeUtils
         ' placement of the new shape, so an empty selection fails here.
         objShapeParent = SceneUtils1.GetShapeParent(objShapesSelected.Item(1))
         objShapeHistory = SceneUtils1.GetShapeHistory(objShapeParent)
-        objNewIShape = objShapeHistory.Shapes(DordaTra.EyeShapeTypes.eIShape).Add()
+        objNewIShape = objShapeHistory.Shapes(DordaTra.EyeShapeTypes.triCompoundShape).Add()
 
         ' This position must be applied before ICPosition1 is reused and zeroed for each child.
         ICPosition1.GetPositionFromShape(objShapesSelected.Item(1))
@@ -38,18 +38,18 @@ Partial Public Class ShapeUtils
         '***** added to write the current legend to the newly 'created' shape. Other behaviors are copied too
         Call copyMoveBehavior(objShapesSelected.Item(1), objNewIShape)
 
-        objShapeComponent = objNewIShape.Components(DordaTra.EyeShapeComponentTypes.eMultiSelectShapeSelect).Item(1)
+        objShapeComponent = objNewIShape.Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1)
 
         ' Selections that are not IShapes add no children, but they are still deleted below when
         ' bCopy is False.
         For iCurrentShape = 1 To objShapesSelected.Count
             ' Join only IShapes.
-            If objShapesSelected.Item(iCurrentShape).Type = DordaTra.EyeShapeTypes.eIShape Then
+            If objShapesSelected.Item(iCurrentShape).Type = DordaTra.EyeShapeTypes.triCompoundShape Then
 
                 iSolidState = getShapeSolidState(objShapesSelected.Item(iCurrentShape))
 
 
-                objShapeComponent2 = objShapesSelected.Item(iCurrentShape).Components(DordaTra.EyeShapeComponentTypes.eMultiSelectShapeSelect).Item(1)
+                objShapeComponent2 = objShapesSelected.Item(iCurrentShape).Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1)
 
                 For iChildShape = 1 To objShapeComponent2.Shapes.Count
 
@@ -62,7 +62,7 @@ Partial Public Class ShapeUtils
                         ' Clears the position left by the first selection or the previous child,
                         ' so a failed setShapePosition cannot carry stale values into the next
                         ' one.
-                        ICPosition1.Zero(ICAOCommon.ICPosition.ICZeroParameters.eZeroBoth)
+                        ICPosition1.Zero(ICAOCommon.ICPosition.ICZeroParameters.eyeICZeroBoth)
 
                         ' The placement is written only when setShapePosition returns True;
                         ' otherwise the inserted shape keeps whatever position InsertShape gave
@@ -70,15 +70,15 @@ Partial Public Class ShapeUtils
                         If setShapePosition(objShapesSelected.Item(iCurrentShape), objNewIShape, objShapeComponent2.Shapes.Item(iChildShape), ICPosition1) Then
                             'Get position/anchor component and update variables
 
-                            objPositionComponent = objShape.Components(DordaTra.EyeShapeComponentTypes.ePositionAndAnchor).Item(1)
-                            objPositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.ePositionX).Value = ICPosition1.PosX
-                            objPositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.ePositionY).Value = ICPosition1.PosY
-                            objPositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.ePositionZ).Value = ICPosition1.PosZ
-                            objPositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eRotationX).Value = ICPosition1.RotX
-                            objPositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eRotationY).Value = ICPosition1.RotY
-                            objPositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eRotationZ).Value = ICPosition1.RotZ
-                            objPositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eRotationAngle).Value = ICPosition1.RotAngle
-                            objPositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eMirror).Value = ICPosition1.Mirror
+                            objPositionComponent = objShape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
+                            objPositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Value = ICPosition1.PosX
+                            objPositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).Value = ICPosition1.PosY
+                            objPositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Value = ICPosition1.PosZ
+                            objPositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotX).Value = ICPosition1.RotX
+                            objPositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotY).Value = ICPosition1.RotY
+                            objPositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotZ).Value = ICPosition1.RotZ
+                            objPositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotAngle).Value = ICPosition1.RotAngle
+                            objPositionComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triMirror).Value = ICPosition1.Mirror
 
                         End If
                     End If
@@ -115,15 +115,15 @@ Partial Public Class ShapeUtils
 
         ' Nothing is copied if the source has no user-variables behavior; an existing destination
         ' behavior is reused rather than a second one being added.
-        If objSrcShape.Components(DordaTra.EyeShapeComponentTypes.eUserShapeVariablesBehavior).Count > 0 Then
-            objBehaviorComponent1 = objSrcShape.Components(DordaTra.EyeShapeComponentTypes.eUserShapeVariablesBehavior).Item(1)
-            If objDestShape.Components(DordaTra.EyeShapeComponentTypes.eUserShapeVariablesBehavior).Count = 0 Then
-                objBehaviorComponent2 = objDestShape.Components(DordaTra.EyeShapeComponentTypes.eUserShapeVariablesBehavior).Add()
+        If objSrcShape.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Count > 0 Then
+            objBehaviorComponent1 = objSrcShape.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Item(1)
+            If objDestShape.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Count = 0 Then
+                objBehaviorComponent2 = objDestShape.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Add()
             Else
-                objBehaviorComponent2 = objDestShape.Components(DordaTra.EyeShapeComponentTypes.eUserShapeVariablesBehavior).Item(1)
+                objBehaviorComponent2 = objDestShape.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Item(1)
             End If
             ' Only the evaluator variable is carried over.
-            objBehaviorComponent2.Variable(DordaTra.EyeBehaviorComponentVariables.eEvaluator).Value = objBehaviorComponent1.Variable(DordaTra.EyeBehaviorComponentVariables.eEvaluator).Value
+            objBehaviorComponent2.Variable(DordaTra.EyeBehaviorComponentVariables.triUpdateEvent).Value = objBehaviorComponent1.Variable(DordaTra.EyeBehaviorComponentVariables.triUpdateEvent).Value
         End If
     End Sub
 

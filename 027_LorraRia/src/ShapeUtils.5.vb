@@ -35,18 +35,18 @@ Partial Public Class ShapeUtils
 
         ' Only the first component of the matching kind (Item(1)) is read. Keep this type list in
         ' step with setShapeSolidState and isThisIShapeValid.
-        If objShape.Type = EyeShapeTypes.eyeExtrusionShape Or objShape.Type = EyeShapeTypes.eyeRevolutionShape Or objShape.Type = EyeShapeTypes.eyeSweptShape Then
-            objCompVar = objShape.Components(EyeShapeComponentTypes.eyeGeneralExtrudedSolidComponent).Item(1)
-        ElseIf objShape.Type = EyeShapeTypes.eyeIntelliShape Then
-            objCompVar = objShape.Components(EyeShapeComponentTypes.eyeSolidIntelliShapeComponent).Item(1)
-        ElseIf objShape.Type = EyeShapeTypes.eyeLoftedShape Then
-            objCompVar = objShape.Components(EyeShapeComponentTypes.eyeGeneralLoftedSolidComponent).Item(1)
-        ElseIf objShape.Type = EyeShapeTypes.eyeTubeShape Then
-            objCompVar = objShape.Components(EyeShapeComponentTypes.eyeGeneralTubeSolidComponent).Item(1)
+        If objShape.Type = EyeShapeTypes.triExtrudeShape Or objShape.Type = EyeShapeTypes.triTurnShape Or objShape.Type = EyeShapeTypes.triGeneralSweepShape Then
+            objCompVar = objShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
+        ElseIf objShape.Type = EyeShapeTypes.triBrepShape Then
+            objCompVar = objShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
+        ElseIf objShape.Type = EyeShapeTypes.triLoftShape Then
+            objCompVar = objShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
+        ElseIf objShape.Type = EyeShapeTypes.triGeneralSweepShape Then
+            objCompVar = objShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
         End If
 
         If Not (objCompVar Is Nothing) Then
-            getShapeSolidState = objCompVar.Variable(EyeSolidComponentVariables.eyeSolidComponentVariableSolid).value
+            getShapeSolidState = objCompVar.Variable(EyeSolidComponentVariables.triOperationType).value
         End If
 
     End Function
@@ -56,17 +56,17 @@ Partial Public Class ShapeUtils
     Private Sub setShapeSolidState(ByVal objShape As Object, ByVal iSolid As Integer)
         Dim objCompVar As Object = Nothing
 
-        If objShape.Type = EyeShapeTypes.eyeExtrusionShape Or objShape.Type = EyeShapeTypes.eyeRevolutionShape Or objShape.Type = EyeShapeTypes.eyeSweptShape Then
-            objCompVar = objShape.Components(EyeShapeComponentTypes.eyeGeneralExtrudedSolidComponent).Item(1)
-        ElseIf objShape.Type = EyeShapeTypes.eyeIntelliShape Then
-            objCompVar = objShape.Components(EyeShapeComponentTypes.eyeSolidIntelliShapeComponent).Item(1)
-        ElseIf objShape.Type = EyeShapeTypes.eyeLoftedShape Then
-            objCompVar = objShape.Components(EyeShapeComponentTypes.eyeGeneralLoftedSolidComponent).Item(1)
-        ElseIf objShape.Type = EyeShapeTypes.eyeTubeShape Then
-            objCompVar = objShape.Components(EyeShapeComponentTypes.eyeGeneralTubeSolidComponent).Item(1)
+        If objShape.Type = EyeShapeTypes.triExtrudeShape Or objShape.Type = EyeShapeTypes.triTurnShape Or objShape.Type = EyeShapeTypes.triGeneralSweepShape Then
+            objCompVar = objShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
+        ElseIf objShape.Type = EyeShapeTypes.triBrepShape Then
+            objCompVar = objShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
+        ElseIf objShape.Type = EyeShapeTypes.triLoftShape Then
+            objCompVar = objShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
+        ElseIf objShape.Type = EyeShapeTypes.triGeneralSweepShape Then
+            objCompVar = objShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
         End If
         If Not (objCompVar Is Nothing) Then
-            objCompVar.Variable(EyeSolidComponentVariables.eyeSolidComponentVariableSolid).value = iSolid
+            objCompVar.Variable(EyeSolidComponentVariables.triOperationType).value = iSolid
         End If
 
     End Sub
@@ -75,8 +75,8 @@ Partial Public Class ShapeUtils
     ''' branch there reads as 0 and cannot be set.
     ''' </summary>
     Private Function isThisIShapeValid(ByVal objShape As Object) As Boolean
-        If (objShape.Type = EyeShapeTypes.eyeExtrusionShape Or objShape.Type = EyeShapeTypes.eyeRevolutionShape Or objShape.Type = EyeShapeTypes.eyeIntelliShape _
-            Or objShape.Type = EyeShapeTypes.eyeLoftedShape Or objShape.Type = EyeShapeTypes.eyeTubeShape Or objShape.Type = EyeShapeTypes.eyeSweptShape) Then
+        If (objShape.Type = EyeShapeTypes.triExtrudeShape Or objShape.Type = EyeShapeTypes.triTurnShape Or objShape.Type = EyeShapeTypes.triBrepShape _
+            Or objShape.Type = EyeShapeTypes.triLoftShape Or objShape.Type = EyeShapeTypes.triGeneralSweepShape Or objShape.Type = EyeShapeTypes.triGeneralSweepShape) Then
             Return True
         Else
             Return False
@@ -241,10 +241,10 @@ Partial Public Class ShapeUtils
             ' Only these two add-in licence types enable splitting. Any other result leaves
             ' b_Licensed False.
             Select Case LicensedType
-                Case IPROMain.IPROLic.LicenseAddinType.eIMBoxCrate
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     b_Licensed = True
 
-                Case IPROMain.IPROLic.LicenseAddinType.eIMTruckTrailer
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     b_Licensed = True
 
             End Select
@@ -266,7 +266,7 @@ Partial Public Class ShapeUtils
             Exit Sub
         Else
             Dim objOpenPart As Object = pDragDropHook.page
-            Dim objShapes As Object = objOpenPart.SelectedItems(EyeSelectedItemsTypes.eyeSelectedShapes)
+            Dim objShapes As Object = objOpenPart.SelectedItems(EyeSelectedItemsTypes.triShape)
 
             If objShapes.Count > 0 Then
                 ' Only the first selected shape's type is checked. The other selected shapes go to

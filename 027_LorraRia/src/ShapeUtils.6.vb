@@ -19,13 +19,13 @@ Partial Public Class ShapeUtils
         objAssemblyShape = objSceneUtils.GetShapeParent(objParentShape)
         objFeatureShape = objSceneUtils.GetShapeHistory(objAssemblyShape)
         ' The new feature shape goes into the history of the parent's own parent.
-        objAutoShape = objFeatureShape.Shapes(EyeShapeTypes.eyeFeatureShape).Add()
+        objAutoShape = objFeatureShape.Shapes(EyeShapeTypes.triCompoundShape).Add()
 
         SetEqualPosition(objParentShape, objAutoShape)
         setMoveBehavior(objAutoShape)
 
         Dim objSweepComponent As Object
-        objSweepComponent = objAutoShape.Components(EyeShapeComponentTypes.eyeSweepComponent).item(1)
+        objSweepComponent = objAutoShape.Components(EyeShapeComponentTypes.triHistory).item(1)
 
         For iIndex = 1 To objShapesSelected.Count
             If (isThisIShapeValid(objShapesSelected.Item(iIndex))) Then
@@ -43,7 +43,7 @@ Partial Public Class ShapeUtils
             Next
 
             ' The parent is removed only when its sweep component holds no shapes.
-            If objParentShape.Components(EyeShapeComponentTypes.eyeSweepComponent).item(1).Shapes.Count = 0 Then
+            If objParentShape.Components(EyeShapeComponentTypes.triHistory).item(1).Shapes.Count = 0 Then
                 objSceneUtils.DeleteShape(objParentShape)
             End If
         End If
@@ -56,13 +56,13 @@ Partial Public Class ShapeUtils
     Private Sub setMoveBehavior(ByVal objShape As Object)
         Dim objBehavior As Object
 
-        If objShape.Components(EyeShapeComponentTypes.eyeBehaviorComponent).Count = 0 Then
-            objBehavior = objShape.Components(EyeShapeComponentTypes.eyeBehaviorComponent).add()
+        If objShape.Components(EyeShapeComponentTypes.triUIBehavior).Count = 0 Then
+            objBehavior = objShape.Components(EyeShapeComponentTypes.triUIBehavior).add()
         Else
-            objBehavior = objShape.Components(EyeShapeComponentTypes.eyeBehaviorComponent).item(1)
+            objBehavior = objShape.Components(EyeShapeComponentTypes.triUIBehavior).item(1)
         End If
 
-        objBehavior.Variable(EyeBehaviorComponentVariables.eyeMoveBehaviorMoveBehavior).Value = EyeMoveBehaviorTypes.eyeMoveInPlace
+        objBehavior.Variable(EyeBehaviorComponentVariables.triMoveControl).Value = EyeMoveBehaviorTypes.triMoveInSpace
 
     End Sub
 

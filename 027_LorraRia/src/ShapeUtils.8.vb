@@ -54,7 +54,7 @@ Partial Public Class ShapeUtils
     If theICLic.IsIronCADAddinVersion = True Then
         theICLic.SilentMode = False
         Select Case theICLic.VerifyIronCADAddInLicense(pIronCAD)
-            Case IPROMain.IPROLic.LicenseAddinType.IRONCADXTND
+            Case IPROMain.IPROLic.LicenseAddinType.Full
                 blnCADValidation = True
 
             Case IPROMain.IPROLic.LicenseAddinType.OEM
@@ -79,13 +79,13 @@ Partial Public Class ShapeUtils
     System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
 
     pCurrentPage = pDragDropHook.page
-    pAppShape = pCurrentPage.SelectedItems(EyeSelectedItemsTypes.eCompleteShapes)
+    pAppShape = pCurrentPage.SelectedItems(EyeSelectedItemsTypes.triTreeShape)
     ' With a selection, only a TriBall or AccuTriad as the first item is used; anything else ends
     ' here.
     If pAppShape.Count > 0 Then
-        If pAppShape.Item(1).InstanceShape.Type = EyeShapeTypes.eTriBallShape Then
+        If pAppShape.Item(1).InstanceShape.Type = EyeShapeTypes.triFacetShape Then
             pAppShape = pAppShape.Item(1)
-        ElseIf pAppShape.Item(1).InstanceShape.Type = EyeShapeTypes.eAccuTriadShape Then
+        ElseIf pAppShape.Item(1).InstanceShape.Type = EyeShapeTypes.triFacetShape Then
             pAppShape = pAppShape.Item(1)
         Else
             Exit Sub
@@ -93,7 +93,7 @@ Partial Public Class ShapeUtils
     Else
         ' With nothing selected, the part under the drop is used and selected.
         pAppShape = pDragDropHook.HitElement.Part(True)
-        pCurrentPage.SelectItem(pAppShape, EyeSelectActionType.eInsertSelection)
+        pCurrentPage.SelectItem(pAppShape, EyeSelectActionType.triSelectAdd)
         pCurrentPage.Update()
     End If
 
@@ -102,7 +102,7 @@ Partial Public Class ShapeUtils
         x = pAppShape.InstanceShape.AnalysisData.CenterOfGravityX
         Y = pAppShape.InstanceShape.AnalysisData.CenterOfGravityY
         Z = pAppShape.InstanceShape.AnalysisData.CenterOfGravityZ
-        If pAppShape.instanceshape.type = EyeShapeTypes.eAccuTriadShape Then
+        If pAppShape.instanceshape.type = EyeShapeTypes.triFacetShape Then
         End If
         Dim theX As Double
         Dim theY As Double
@@ -146,14 +146,14 @@ End Sub
     Private Sub SetTriBallPosition(shape As Object, x As Double, Y As Double, z As Double)
         Dim component
         ' Reuse the first variable component so that repeated drops do not add more.
-        If shape.Components(EyeShapeComponentTypes.eVariableComponent).Count > 0 Then
-            component = shape.Components(EyeShapeComponentTypes.eVariableComponent).Item(1)
+        If shape.Components(EyeShapeComponentTypes.triBall).Count > 0 Then
+            component = shape.Components(EyeShapeComponentTypes.triBall).Item(1)
         Else
-            component = shape.Components(EyeShapeComponentTypes.eVariableComponent).Add
+            component = shape.Components(EyeShapeComponentTypes.triBall).Add
         End If
-        component.Variable(EyeTriBallComponentVariables.eRotatableTriBallPosX).Value = x
-        component.Variable(EyeTriBallComponentVariables.eRotatableTriBallPosY).Value = Y
-        component.Variable(EyeTriBallComponentVariables.eRotatableTriBallposZ).Value = z
+        component.Variable(EyeTriBallComponentVariables.triBallX).Value = x
+        component.Variable(EyeTriBallComponentVariables.triBallY).Value = Y
+        component.Variable(EyeTriBallComponentVariables.triBallZ).Value = z
     End Sub
 #End Region 'API functions
 

@@ -48,7 +48,7 @@ Partial Public Class ShapeUtils
         If oLic.IsIronCADAddinVersion = True Then
             oLic.SilentMode = False
             Select Case oLic.VerifyIronCADAddInLicense(objAppIC)
-                Case LicenseAddinType.Lic_Fabricate, LicenseAddinType.Lic_Inovate
+                Case LicenseAddinType.Full, LicenseAddinType.Full
                     bValidLic = True
             End Select
         Else
@@ -74,20 +74,20 @@ Partial Public Class ShapeUtils
 
         objEyePage = pDragDropHook.page
 
-        objTShape = objEyePage.SelectedItems(EyeSelectedItemsTypes.eyeSelectedItemsTypesShapes)
+        objTShape = objEyePage.SelectedItems(EyeSelectedItemsTypes.triShape)
         ' Only the first selected shape is used, and it must be a part or a subassembly. With
         ' nothing selected, the part under the drop point becomes the sole selection.
         If objTShape.Count > 0 Then
-            If objTShape.Item(1).InstanceShape.Type = EyeShapeTypes.eyeShapePart Then
+            If objTShape.Item(1).InstanceShape.Type = EyeShapeTypes.triCompoundShape Then
                 objTShape = objTShape.Item(1)
-            ElseIf objTShape.Item(1).InstanceShape.Type = EyeShapeTypes.eyeShapeSubAssembly Then
+            ElseIf objTShape.Item(1).InstanceShape.Type = EyeShapeTypes.triGroupShape Then
                 objTShape = objTShape.Item(1)
             Else
                 Exit Sub
             End If
         Else
             objTShape = pDragDropHook.HitElement.Part(True)
-            objEyePage.SelectItem(objTShape, EyeSelectActionType.eyeSelectActionTypeReplace)
+            objEyePage.SelectItem(objTShape, EyeSelectActionType.triSelectOnly)
             objEyePage.Update()
         End If
 
@@ -102,7 +102,7 @@ Partial Public Class ShapeUtils
             ' centre of gravity.
             deleteCenterOfGravityShape(objTShape)
             objTShape.instanceshape.update()
-            If objTShape.InstanceShape.Type = EyeShapeTypes.eyeShapeSubAssembly Then
+            If objTShape.InstanceShape.Type = EyeShapeTypes.triGroupShape Then
                 Dim dMass As Object = Nothing, dCenterGrav As Object = Nothing
                 Dim dGeomVol As Double, dGeomArea As Double
                 Dim objMParent As interop.ICApiIronCAD.IZElement
@@ -113,19 +113,19 @@ Partial Public Class ShapeUtils
                 ' and Z.
                 objAssyProp.GetMassProperties(0, False, 0.00001, dGeomVol, dGeomArea, dMass, dCenterGrav)
 
-                objColl = objTShape.instanceshape.Page.shape.Components(EyeShapeComponentTypes.eyeShapeComponentVariables).Item(1)
+                objColl = objTShape.instanceshape.Page.shape.Components(EyeShapeComponentTypes.triHistory).Item(1)
                 ' The marker becomes a new part in the page's variable component collection.
-                objCGShape = objColl.Shapes(EyeShapeTypes.eyeShapePart).Add
+                objCGShape = objColl.Shapes(EyeShapeTypes.triCompoundShape).Add
                 objCGShape.name = "CenterOfGravity"
                 Dim objUU As ICAOCommon.UnitUtils = New ICAOCommon.UnitUtils()
                 Dim dX As Double, dy As Double, dz As Double
-                dX = objUU.ConvertUnits(objEyePage, dMass(0), ICUnit.icMetersToInches, ICSystemUnit.icimperialunits)
-                dy = objUU.ConvertUnits(objEyePage, dMass(1), ICUnit.icMetersToInches, ICSystemUnit.icimperialunits)
-                dz = objUU.ConvertUnits(objEyePage, dMass(2), ICUnit.icMetersToInches, ICSystemUnit.icimperialunits)
+                dX = objUU.ConvertUnits(objEyePage, dCenterGrav(0), ICUnit.UNIT_SYSTEM_LENGTH_UNITS, ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+                dy = objUU.ConvertUnits(objEyePage, dCenterGrav(1), ICUnit.UNIT_SYSTEM_LENGTH_UNITS, ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+                dz = objUU.ConvertUnits(objEyePage, dCenterGrav(2), ICUnit.UNIT_SYSTEM_LENGTH_UNITS, ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
                 Utils.SetShapePosition(objCGShape, dX, dy, dz)
 
                 ' The 5 is a length in the document's own units, converted to imperial before use.
-                Dim dSphereRadius As Double = objUU.ConvertUnits(objEyePage, dRADIUS, ICUnit.icChLength, ICSystemUnit.icimperialunits)
+                Dim dSphereRadius As Double = objUU.ConvertUnits(objEyePage, dRADIUS, ICUnit.UNIT_PAGEUNITS, ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
 
                 objCenterOfGrav = CreateShapeSphere(objCGShape, dSphereRadius)
 
@@ -158,7 +158,7 @@ Partial Public Class ShapeUtils
                 oVector.RotateAboutArbitraryAxis(objAxis, -dRW)
 
                 Dim objUU As ICAOCommon.UnitUtils = New ICAOCommon.UnitUtils()
-                Dim dSphereRadius As Double = objUU.ConvertUnits(objEyePage, dRADIUS, ICUnit.icChLength, ICSystemUnit.icimperialunits)
+                Dim dSphereRadius As Double = objUU.ConvertUnits(objEyePage, dRADIUS, ICUnit.UNIT_PAGEUNITS, ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
 
 
                 objCenterOfGrav = CreateShapeSphere(objCGShape, dSphereRadius)
@@ -217,11 +217,11 @@ Partial Public Class ShapeUtils
     Private Function isCenterOfGravityShape(ByVal objShape As Object) As Integer
         Dim iResult As Int32
 
-        If objShape.Components(EyeShapeComponentTypes.eyeShapeComponentLabels).Count > 0 Then
-            Dim objLabel As Object = objShape.Components(EyeShapeComponentTypes.eyeShapeComponentLabels).Item(1)
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
+            Dim objLabel As Object = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
 
-            If objLabel.Variable(EyeVariableComponentVariables.eyeVariableComponentVariablesText, 0).Value = "CenterOfGravity" Then
-                iResult = objLabel.Variable(EyeVariableComponentVariables.eyeVariableComponentVariablesInteger, 0).Value
+            If objLabel.Variable(EyeVariableComponentVariables.triName, 0).Value = "CenterOfGravity" Then
+                iResult = objLabel.Variable(EyeVariableComponentVariables.triNumber, 0).Value
             End If
         End If
 
@@ -233,15 +233,15 @@ Partial Public Class ShapeUtils
 
         ' Reuses the first existing label rather than adding another, so isCenterOfGravityShape,
         ' which reads only the first label, sees this text.
-        If objShape.Components(EyeShapeComponentTypes.eyeShapeComponentLabels).Count > 0 Then
-            objLabel = objShape.Components(EyeShapeComponentTypes.eyeShapeComponentLabels).Item(1)
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
+            objLabel = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
         Else
-            objLabel = objShape.Components(EyeShapeComponentTypes.eyeShapeComponentLabels).Add
+            objLabel = objShape.Components(EyeShapeComponentTypes.triVariable).Add
         End If
 
         If Not objLabel Is Nothing Then
-            objLabel.Variable(EyeVariableComponentVariables.eyeVariableComponentVariablesText, 0).Value = "CenterOfGravity"
-            objLabel.Variable(EyeVariableComponentVariables.eyeVariableComponentVariablesInteger, 0).Value = 3
+            objLabel.Variable(EyeVariableComponentVariables.triName, 0).Value = "CenterOfGravity"
+            objLabel.Variable(EyeVariableComponentVariables.triNumber, 0).Value = 3
         End If
 
     End Sub

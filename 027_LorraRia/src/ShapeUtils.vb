@@ -23,7 +23,7 @@ Partial Public Class ShapeUtils
    ''' This handler runs without the licence and open-dialog checks used by the other drop actions.
    ''' </summary>
    Public Sub OnDragDropDisplayCoordinates(ByVal pDragDropHook As Object)
-      Dim objCoords As New IPROSceneCoordinates
+      Dim objCoords As New IPROGetCoordinates.IPROGetCoordinates
       objCoords.OnDragDropGetCoordinates(pDragDropHook)
    End Sub
 
@@ -68,9 +68,9 @@ Partial Public Class ShapeUtils
             ' Only the trial and licensed results set bLicOk. Any other result leaves it False, so
             ' the action exits.
             Select Case objLic.VerifyIronCADAddInLicense(App)
-               Case IPROMain.IPROLic.LicenseAddinType.ivTryAddIn
+               Case IPROMain.IPROLic.LicenseAddinType.Trial
                   bLicOk = True
-               Case IPROMain.IPROLic.LicenseAddinType.ivLicensedAddIn
+               Case IPROMain.IPROLic.LicenseAddinType.Full
                   bLicOk = True
             End Select
          Else
@@ -156,9 +156,9 @@ Partial Public Class ShapeUtils
             'in case where the license server is on a real server this line is forced
             objLic.SilentMode = False 'Make license messages appear and perform floating license count
             Select Case objLic.VerifyIronCADAddInLicense(App)
-               Case IPROMain.IPROLic.LicenseAddinType.ivTryAddIn
+               Case IPROMain.IPROLic.LicenseAddinType.Trial
                   bLicOk = True
-               Case IPROMain.IPROLic.LicenseAddinType.ivLicensedAddIn
+               Case IPROMain.IPROLic.LicenseAddinType.Full
                   bLicOk = True
             End Select
          Else
@@ -284,9 +284,9 @@ Partial Public Class ShapeUtils
          'in case where the license server is on a real server this line is forced
          objLic.SilentMode = False 'Make license messages appear and perform floating license count
          Select Case objLic.VerifyIronCADAddInLicense(App)
-            Case IPROMain.IPROLic.LicenseAddinType.ivTryAddIn
+            Case IPROMain.IPROLic.LicenseAddinType.Trial
                bLicOk = True
-            Case IPROMain.IPROLic.LicenseAddinType.ivLicensedAddIn
+            Case IPROMain.IPROLic.LicenseAddinType.Full
                bLicOk = True
          End Select
       Else
@@ -308,8 +308,8 @@ Partial Public Class ShapeUtils
       objShapeSel = pDragDropHook.page
       ' Selected groups take precedence. The part under the drop point is used only when no group
       ' is selected, and any error while reaching it is swallowed.
-      If objShapeSel.SelectedItems(DordaTra.EyeSelectedItemsTypes.eyeSelectedItemsGroups).Count > 0 Then
-         RemoveAddOnFromSelection(objShapeSel.SelectedItems(DordaTra.EyeSelectedItemsTypes.eyeSelectedItemsGroups))
+      If objShapeSel.SelectedItems(DordaTra.EyeSelectedItemsTypes.triTreeShape).Count > 0 Then
+         RemoveAddOnFromSelection(objShapeSel.SelectedItems(DordaTra.EyeSelectedItemsTypes.triTreeShape))
       Else
          Try
             objShapeSel = pDragDropHook.HitElement.Part(False)
@@ -331,17 +331,17 @@ Partial Public Class ShapeUtils
       If Not objShapeSel Is Nothing Then
          ' The event behaviour itself is kept. Only its click, double-click and mouse-over actions
          ' are set to none, and this change is not counted in the message.
-         If objShapeSel.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentEventBehavior).Count > 0 Then
-            objEvent = objShapeSel.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentEventBehavior).Item(1)
-            objEvent.Variable(DordaTra.EyeBehaviorComponentVariables.eyeVarEventOnClick).Value = DordaTra.EyeEventActions.eyeEventActionNone
-            objEvent.Variable(DordaTra.EyeBehaviorComponentVariables.eyeVarEventOnDoubleClick).Value = DordaTra.EyeEventActions.eyeEventActionNone
-            objEvent.Variable(DordaTra.EyeBehaviorComponentVariables.eyeVarEventOnMouseOver).Value = DordaTra.EyeEventActions.eyeEventActionNone
+         If objShapeSel.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Count > 0 Then
+            objEvent = objShapeSel.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Item(1)
+            objEvent.Variable(DordaTra.EyeBehaviorComponentVariables.triDropEvent).Value = DordaTra.EyeEventActions.triDefault
+            objEvent.Variable(DordaTra.EyeBehaviorComponentVariables.triDoubleClickEvent).Value = DordaTra.EyeEventActions.triDefault
+            objEvent.Variable(DordaTra.EyeBehaviorComponentVariables.triUpdateEvent).Value = DordaTra.EyeEventActions.triDefault
          End If
          ' Only the first proactive component is removed per call; Item(1) reflects 1-based
          ' collections.
-         If objShapeSel.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentElementProactive).Count > 0 Then
-            objAddOn = objShapeSel.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentElementProactive).Item(1)
-            objShapeSel.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentElementProactive).remove(objAddOn)
+         If objShapeSel.Components(DordaTra.EyeShapeComponentTypes.triAddOn).Count > 0 Then
+            objAddOn = objShapeSel.Components(DordaTra.EyeShapeComponentTypes.triAddOn).Item(1)
+            objShapeSel.Components(DordaTra.EyeShapeComponentTypes.triAddOn).remove(objAddOn)
             nbrRemoved += 1
          End If
 

@@ -106,15 +106,15 @@ Friend Module Utils
     ''' </summary>
     Public Sub InitializeSizebox(ByVal shape As Object, ByVal lung As Double, ByVal Width As Double, ByVal alt As Double)
         Dim sizeboxComponent As Object
-        sizeboxComponent = shape.Components(eyeSizeboxShapeComponent).Item(1)
-        sizeboxComponent.Variable(eyeSizeboxLength).Value = lung
-        sizeboxComponent.Variable(eyeSizeboxWidth).Value = Width
-        sizeboxComponent.Variable(eyeSizeboxHeight).Value = alt
-        sizeboxComponent.Variable(eyeSizeboxLengthScale).Value = 1
-        sizeboxComponent.Variable(eyeSizeboxWidthScale).Value = 1
-        sizeboxComponent.Variable(eyeSizeboxHeightScale).Value = 1
-        sizeboxComponent.Variable(eyeSizeboxDisplayType).Value = eyeSizeboxDisplayAll
-        sizeboxComponent.Variable(eyeSizeboxHandles).Value = eyeSizeboxUp
+        sizeboxComponent = shape.Components(DordaTra.EyeShapeComponentTypes.triSizeBox).Item(1)
+        sizeboxComponent.Variable(DordaTra.EyeSizeboxComponentVariables.triLength).Value = lung
+        sizeboxComponent.Variable(DordaTra.EyeSizeboxComponentVariables.triWidth).Value = Width
+        sizeboxComponent.Variable(DordaTra.EyeSizeboxComponentVariables.triHeight).Value = alt
+        sizeboxComponent.Variable(DordaTra.EyeSizeboxComponentVariables.triLengthFixedPt).Value = 1
+        sizeboxComponent.Variable(DordaTra.EyeSizeboxComponentVariables.triWidthFixedPt).Value = 1
+        sizeboxComponent.Variable(DordaTra.EyeSizeboxComponentVariables.triHeightFixedPt).Value = 1
+        sizeboxComponent.Variable(DordaTra.EyeSizeboxComponentVariables.triDisplayType).Value = DordaTra.EyeSizeboxDisplayTypes.triBoxAndHandles
+        sizeboxComponent.Variable(DordaTra.EyeSizeboxComponentVariables.triLinkHandles).Value = DordaTra.EyeSizeboxLinkHandles.triNoLink
     End Sub 'InitializeSizebox
 
 
@@ -123,10 +123,10 @@ Friend Module Utils
     '=============================================================
     Public Sub GetShapePosition(ByVal shape As Object, ByRef X As Double, ByRef Y As Double, ByRef Z As Double)
         Dim psc As Object ''Position Shape Component
-        psc = shape.Components(eyePositionAndAnchorShapeComponent).Item(1)
-        X = psc.Variable(eyePositionAndAnchorX).Value
-        Y = psc.Variable(eyePositionAndAnchorY).Value
-        Z = psc.Variable(eyePositionAndAnchorZ).Value
+        psc = shape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
+        X = psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Value
+        Y = psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).Value
+        Z = psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Value
     End Sub
 
     ''' <summary>
@@ -134,38 +134,38 @@ Friend Module Utils
     ''' </summary>
     Public Sub LockShapePosition(ByVal shape As Object, ByVal bLock As Boolean)
         Dim psc As Object ''Position Shape Component
-        psc = shape.Components(eyePositionAndAnchorShapeComponent).Item(1)
-        psc.Variable(eyePositionAndAnchorX).Lock = bLock
-        psc.Variable(eyePositionAndAnchorY).Lock = bLock
-        psc.Variable(eyePositionAndAnchorZ).Lock = bLock
-        psc.Variable(eyePositionAndAnchorAxisX).Lock = bLock
-        psc.Variable(eyePositionAndAnchorAxisY).Lock = bLock
-        psc.Variable(eyePositionAndAnchorAxisZ).Lock = bLock
-        psc.Variable(eyePositionAndAnchorAngle).Lock = bLock
+        psc = shape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
+        psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Lock = bLock
+        psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).Lock = bLock
+        psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Lock = bLock
+        psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotX).Lock = bLock
+        psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotY).Lock = bLock
+        psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotZ).Lock = bLock
+        psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotAngle).Lock = bLock
     End Sub
 
     Public Sub SetShapePosition(ByVal shape As Object, ByVal X As Double, ByVal y As Double, ByVal z As Double)
         Dim psc As Object ''Position Shape Component
-        psc = shape.Components(eyePositionAndAnchorShapeComponent).Item(1)
-        psc.Variable(eyePositionAndAnchorX).Value = X
-        psc.Variable(eyePositionAndAnchorY).Value = y
-        psc.Variable(eyePositionAndAnchorZ).Value = z
+        psc = shape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
+        psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Value = X
+        psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).Value = y
+        psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Value = z
     End Sub
 
     Public Sub GetShapePositionExpression(ByVal shape As Object, ByRef strX As String, ByRef strY As String, ByRef strZ As String)
         Dim psc As Object ''Position Shape Component
-        psc = shape.Components(eyePositionAndAnchorShapeComponent).Item(1)
-        strX = psc.Variable(eyePositionAndAnchorX).expression
-        strY = psc.Variable(eyePositionAndAnchorY).expression
-        strZ = psc.Variable(eyePositionAndAnchorZ).expression
+        psc = shape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
+        strX = psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).expression
+        strY = psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).expression
+        strZ = psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).expression
     End Sub
 
     Public Sub GetShapePositionLocks(ByVal shape As Object, ByRef bX As Boolean, ByRef bY As Boolean, ByRef bZ As Boolean)
         Dim psc As Object ''Position Shape Component
-        psc = shape.Components(eyePositionAndAnchorShapeComponent).Item(1)
-        bX = psc.Variable(eyePositionAndAnchorX).lock
-        bY = psc.Variable(eyePositionAndAnchorY).lock
-        bZ = psc.Variable(eyePositionAndAnchorZ).lock
+        psc = shape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
+        bX = psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).lock
+        bY = psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).lock
+        bZ = psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).lock
     End Sub
 
     ''' <summary>
@@ -174,18 +174,18 @@ Friend Module Utils
     ''' </summary>
     Public Sub GetShapeAnchorPosition(ByVal shape As Object, ByRef X As Double, ByRef y As Double, ByRef z As Double)
         Dim asc As Object ''Anchor Shape Component
-        asc = shape.Components(eyeAnchorShapeComponent).Item(1)
-        X = asc.Variable(eyePositionAndAnchorX).Value
-        y = asc.Variable(eyePositionAndAnchorY).Value
-        z = asc.Variable(eyePositionAndAnchorZ).Value
+        asc = shape.Components(DordaTra.EyeShapeComponentTypes.triAnchor).Item(1)
+        X = asc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Value
+        y = asc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).Value
+        z = asc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Value
     End Sub
 
     Public Sub SetShapeAnchorPosition(ByVal shape As Object, ByVal X As Double, ByVal y As Double, ByVal z As Double)
         Dim asc As Object ''Anchor Shape Component
-        asc = shape.Components(eyeAnchorShapeComponent).Item(1)
-        asc.Variable(eyePositionAndAnchorX).Value = X
-        asc.Variable(eyePositionAndAnchorY).Value = y
-        asc.Variable(eyePositionAndAnchorZ).Value = z
+        asc = shape.Components(DordaTra.EyeShapeComponentTypes.triAnchor).Item(1)
+        asc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Value = X
+        asc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).Value = y
+        asc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Value = z
     End Sub
 
     ''' <summary>
@@ -198,18 +198,18 @@ Friend Module Utils
         Dim psc As Object ''Position Shape Component
         Dim strOldExpression As String
         Dim bResult As Boolean
-        psc = Shape.Components(eyePositionAndAnchorShapeComponent).Item(1)
-        bLock = psc.Variable(eyePositionAndAnchorX).Lock
-        strOldExpression = psc.Variable(eyePositionAndAnchorX).Expression
-        dValue = psc.Variable(eyePositionAndAnchorX).Value
+        psc = Shape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
+        bLock = psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Lock
+        strOldExpression = psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Expression
+        dValue = psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Value
         If strx <> "" Then
-            psc.Variable(eyePositionAndAnchorX).Lock = False
+            psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Lock = False
             ' The expression is cleared first so that a rejected string cannot leave the old
             ' expression in place and be mistaken for success.
-            psc.Variable(eyePositionAndAnchorX).Expression = ""
-            psc.Variable(eyePositionAndAnchorX).Expression = strx
+            psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Expression = ""
+            psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Expression = strx
             ' Accepted means the variable still holds a non-empty expression after assignment.
-            If psc.Variable(eyePositionAndAnchorX).Expression <> "" Then
+            If psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Expression <> "" Then
                 bResult = True
             Else
                 bResult = False
@@ -217,11 +217,11 @@ Friend Module Utils
             ' Restores the earlier state: the old expression if there was one, otherwise the plain
             ' value. The original lock is restored last.
             If strOldExpression <> "" Then
-                psc.Variable(eyePositionAndAnchorX).Expression = strOldExpression
+                psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Expression = strOldExpression
             Else
-                psc.Variable(eyePositionAndAnchorX).Value = dValue
+                psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Value = dValue
             End If
-            psc.Variable(eyePositionAndAnchorX).Lock = bLock
+            psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Lock = bLock
         End If
         Return bResult
     End Function
@@ -231,38 +231,38 @@ Friend Module Utils
     '=============================================================
     Public Sub GetShapeRotation(ByVal shape As Object, ByRef RotX As Double, ByRef RotY As Double, ByRef RotZ As Double, ByRef RotAngle As Double)
         Dim psc As Object ''Position Shape Component
-        psc = shape.Components(eyePositionAndAnchorShapeComponent).Item(1)
-        RotX = psc.Variable(eyePositionAndAnchorAxisX).Value
-        RotY = psc.Variable(eyePositionAndAnchorAxisY).Value
-        RotZ = psc.Variable(eyePositionAndAnchorAxisZ).Value
-        RotAngle = psc.Variable(eyePositionAndAnchorAngle).Value
+        psc = shape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
+        RotX = psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotX).Value
+        RotY = psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotY).Value
+        RotZ = psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotZ).Value
+        RotAngle = psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotAngle).Value
     End Sub
 
     Public Sub SetShapeRotation(ByVal shape As Object, ByVal RotX As Double, ByVal RotY As Double, ByVal RotZ As Double, ByVal RotAngle As Double)
         Dim psc As Object ''Position Shape Component
-        psc = shape.Components(eyePositionAndAnchorShapeComponent).Item(1)
-        psc.Variable(eyePositionAndAnchorAxisX).Value = RotX
-        psc.Variable(eyePositionAndAnchorAxisY).Value = RotY
-        psc.Variable(eyePositionAndAnchorAxisZ).Value = RotZ
-        psc.Variable(eyePositionAndAnchorAngle).Value = RotAngle
+        psc = shape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
+        psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotX).Value = RotX
+        psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotY).Value = RotY
+        psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotZ).Value = RotZ
+        psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotAngle).Value = RotAngle
     End Sub
 
     Public Sub GetShapeRotationExpression(ByVal shape As Object, ByRef strX As String, ByRef strY As String, ByRef strZ As String, ByRef strAngle As String)
         Dim psc As Object ''Position Shape Component
-        psc = shape.Components(eyePositionAndAnchorShapeComponent).Item(1)
-        strX = psc.Variable(eyePositionAndAnchorAxisX).expression
-        strY = psc.Variable(eyePositionAndAnchorAxisY).expression
-        strZ = psc.Variable(eyePositionAndAnchorAxisZ).expression
-        strAngle = psc.Variable(eyePositionAndAnchorAngle).expression
+        psc = shape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
+        strX = psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotX).expression
+        strY = psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotY).expression
+        strZ = psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotZ).expression
+        strAngle = psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotAngle).expression
     End Sub
 
     Public Sub GetShapeRotationLocks(ByVal shape As Object, ByRef bX As Boolean, ByRef bY As Boolean, ByRef bZ As Boolean, ByRef bAngle As Boolean)
         Dim psc As Object ''Position Shape Component
-        psc = shape.Components(eyePositionAndAnchorShapeComponent).Item(1)
-        bX = psc.Variable(eyePositionAndAnchorAxisX).lock
-        bY = psc.Variable(eyePositionAndAnchorAxisY).lock
-        bZ = psc.Variable(eyePositionAndAnchorAxisZ).lock
-        bAngle = psc.Variable(eyePositionAndAnchorAngle).lock
+        psc = shape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
+        bX = psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotX).lock
+        bY = psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotY).lock
+        bZ = psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotZ).lock
+        bAngle = psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotAngle).lock
     End Sub
 
     '=============================================================
@@ -318,8 +318,8 @@ Friend Module Utils
 
     Private Function isShapeMirrored(ByVal ctShape As Object) As Boolean
         Dim psc As Object ''Position Shape Component
-        psc = ctShape.InstanceShape.Components(eyePositionAndAnchorShapeComponent).Item(1)
-        Return CBool(psc.Variable(eyePositionAndAnchorMirror))
+        psc = ctShape.InstanceShape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
+        Return CBool(psc.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triMirror))
     End Function
 
     ''' <summary>
@@ -368,7 +368,7 @@ Friend Module Utils
         Dim strPathName As String
         objShape.name = System.Guid.NewGuid().ToString()
         strPathName = GetShapePathName(objShape)
-        objShape.Page.SelectItem(strPathName, eyeSelectNew)
+        objShape.Page.SelectItem(strPathName, DordaTra.EyeSelectActionType.triSelectOnly)
         objShape.name = strOldName
         objShape.Page.Update()
     End Sub
@@ -441,10 +441,10 @@ Friend Module Utils
         Dim i As Integer
         objShape.name = System.Guid.NewGuid().ToString()
         strPathName = GetShapePathName(objShape)
-        objSelected = objShape.Page.SelectedItems(eyeSelectedTreeShapes)
-        objShape.Page.SelectItem(strPathName, eyeSelectNew)
+        objSelected = objShape.Page.SelectedItems(DordaTra.EyeSelectedItemsTypes.triTreeShape)
+        objShape.Page.SelectItem(strPathName, DordaTra.EyeSelectActionType.triSelectOnly)
         objShape.name = strOldName
-        objTShape = objShape.Page.SelectedItems(eyeSelectedTreeShapes).Item(1)
+        objTShape = objShape.Page.SelectedItems(DordaTra.EyeSelectedItemsTypes.triTreeShape).Item(1)
         If Not objTShape Is Nothing Then
             lID = objTShape.tsid
             On Error Resume Next
@@ -466,7 +466,7 @@ Friend Module Utils
         objShape.Page.ClearSelectedItems()
         If Not objSelected Is Nothing Then
             For i = 1 To objSelected.count
-                objShape.Page.SelectItem(objSelected.item(i), eyeSelectAdd)
+                objShape.Page.SelectItem(objSelected.item(i), DordaTra.EyeSelectActionType.triSelectAdd)
             Next
         End If
     End Function
@@ -493,16 +493,16 @@ Friend Module Utils
         Dim cSelectionMgr As IZSelectionMgr
         Dim objSelected As Object, objTShape As Object
         Dim i As Integer
-        objSelected = objPage.SelectedItems(eyeSelectedTreeShapes)
+        objSelected = objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.triTreeShape)
         cSceneDoc = CType(cIZElem.Application.ActiveDoc, IZSceneDoc)
         cSelectionMgr = cSceneDoc.SelectionMgr
         cSelectionMgr.RemoveAllFromSelection()
         cSelectionMgr.AddElementToSelection(cIZElem, True)
-        objTShape = objPage.SelectedItems(eyeSelectedTreeShapes).Item(1)
+        objTShape = objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.triTreeShape).Item(1)
         objPage.ClearSelectedItems()
         If Not objSelected Is Nothing Then
             For i = 1 To objSelected.count
-                objPage.SelectItem(objSelected.item(i), eyeSelectAdd)
+                objPage.SelectItem(objSelected.item(i), DordaTra.EyeSelectActionType.triSelectAdd)
             Next
         End If
         Return objTShape
@@ -527,7 +527,7 @@ Friend Module Utils
                     objFound = pChildShapes.Item(i)
                     Exit For
                 End If
-                If pChildShapes.Item(i).InstanceShape.Type = eyeShapeTypeAssembly Or pChildShapes.Item(i).InstanceShape.Type = eyeShapeTypeGroup Then
+                If pChildShapes.Item(i).InstanceShape.Type = DordaTra.EyeShapeTypes.triGroupShape Or pChildShapes.Item(i).InstanceShape.Type = DordaTra.EyeShapeTypes.triCompoundShape Then
                     objFound = findTShapeInScene(pChildShapes.Item(i).ChildShapes, lID)
                 End If
                 If Not objFound Is Nothing Then Exit For
@@ -549,7 +549,7 @@ Friend Module Utils
                     objFound = pChildShapes.Item(i)
                     Exit For
                 End If
-                If pChildShapes.Item(i).InstanceShape.Type = eyeShapeTypeAssembly Or pChildShapes.Item(i).InstanceShape.Type = eyeShapeTypeGroup Then
+                If pChildShapes.Item(i).InstanceShape.Type = DordaTra.EyeShapeTypes.triGroupShape Or pChildShapes.Item(i).InstanceShape.Type = DordaTra.EyeShapeTypes.triCompoundShape Then
                     objFound = XFormShapeToTreeShape(pChildShapes.Item(i).ChildShapes, pShape)
                     If Not objFound Is Nothing Then Exit For
                 End If

@@ -1,4 +1,4 @@
-Imports interop = Interop
+Imports interop
 
 
 Public Class dlgMgrSuppressed
@@ -309,7 +309,7 @@ Public Class dlgMgrSuppressed
     ''' Mirrors the tree selection into the scene while ToggleSelect is checked, and shows either a
     ''' count or the element path in the status bar.
     ''' </summary>
-    Private Sub TreeSuppressed_AfterSelect(ByVal sender As System.Object, ByVal e As Infragistics.Win.UltraWinTree.SelectEventArgs)
+    Private Sub TreeSuppressed_AfterSelect(ByVal sender As System.Object, ByVal e As Infragistics.Win.UltraWinTree.SelectEventArgs) Handles TreeSuppressed.AfterSelect
         Dim cIZSceneDoc As interop.ICApiIronCAD.IZSceneDoc = m_cIZBaseApp.ActiveDoc
         Dim cIZSceneDocUtility As interop.ICApiIronCAD.IZSceneDocUtility = m_cIZBaseApp.ActiveDoc
         Dim cIZElem As interop.ICApiIronCAD.IZElement

@@ -63,8 +63,8 @@ Public Class dlgParametricalPosition
                 Dim objSelectedItem As Object
                 ' The collection is 1-based, so Item(1) is the first selected item. Only that item
                 ' is compared with the edited shape.
-                If m_objShape.page.SelectedItems(DordaTra.EyeSelectedItemsTypes.eyeSelectedItemsTypeSelectables).Count > 0 Then
-                    objSelectedItem = m_objShape.Page.SelectedItems(DordaTra.EyeSelectedItemsTypes.eyeSelectedItemsTypeSelectables).Item(1)
+                If m_objShape.page.SelectedItems(DordaTra.EyeSelectedItemsTypes.triShape).Count > 0 Then
+                    objSelectedItem = m_objShape.Page.SelectedItems(DordaTra.EyeSelectedItemsTypes.triShape).Item(1)
                     If objSelectedItem IsNot m_objShape Then
                         Call Utils.SelectShapeInScene(m_objShape)
                     End If
@@ -219,48 +219,48 @@ Public Class dlgParametricalPosition
     Private Sub SetPosition()
 
         ' Item(1) is the first matrix component, and the whole method writes only to that one.
-        Dim objMatrix As Object = m_objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponent4x4Matrix).Item(1)
+        Dim objMatrix As Object = m_objShape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
 
         If Not txtParPosX.Text = "" Then
             ' The lock is cleared before anything is written. It is set again from the check box
             ' only after all three axes are done, so the lock applies to the final values.
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentPositionX).Lock = False
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentPositionX).Expression = ""
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentPositionX).Expression = txtParPosX.Text
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Lock = False
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Expression = ""
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Expression = txtParPosX.Text
         Else
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentPositionX).Lock = False
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentPositionX).Expression = ""
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Lock = False
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Expression = ""
             ' Val reads only "." as a decimal point, so commas are turned into points first. For
             ' example, "1,5" becomes 1.5. Val stops at the first character it cannot read, so
             ' "12abc" gives 12 and an empty field gives 0.
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentPositionX).Value = Val(txtPosX.Text.Replace(",", "."))
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Value = Val(txtPosX.Text.Replace(",", "."))
         End If
 
         If Not txtParPosY.Text = "" Then
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentPositionY).Lock = False
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentPositionY).Expression = ""
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentPositionY).Expression = txtParPosY.Text
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).Lock = False
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).Expression = ""
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).Expression = txtParPosY.Text
         Else
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentPositionY).Lock = False
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentPositionY).Expression = ""
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentPositionY).Value = Val(txtPosY.Text.Replace(",", "."))
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).Lock = False
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).Expression = ""
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).Value = Val(txtPosY.Text.Replace(",", "."))
         End If
 
         If Not txtParPosZ.Text = "" Then
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentPositionZ).Lock = False
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentPositionZ).Expression = ""
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentPositionZ).Expression = txtParPosZ.Text
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Lock = False
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Expression = ""
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Expression = txtParPosZ.Text
         Else
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentPositionZ).Lock = False
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentPositionZ).Expression = ""
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentPositionZ).Value = Val(txtPosZ.Text.Replace(",", "."))
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Lock = False
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Expression = ""
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Value = Val(txtPosZ.Text.Replace(",", "."))
         End If
 
         ' The check box states are applied only here, after every value and formula on this tab
         ' has been written.
-        objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentPositionX).Lock = ToggleLockPosX.Checked
-        objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentPositionY).Lock = ToggleLockPosY.Checked
-        objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentPositionZ).Lock = ToggleLockPosZ.Checked
+        objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Lock = ToggleLockPosX.Checked
+        objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).Lock = ToggleLockPosY.Checked
+        objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Lock = ToggleLockPosZ.Checked
 
         m_objShape.update()
         m_objShape.page.update()
@@ -272,53 +272,53 @@ Public Class dlgParametricalPosition
     ''' </summary>
     Private Sub SetRotation()
 
-        Dim objMatrix As Object = m_objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponent4x4Matrix).Item(1)
+        Dim objMatrix As Object = m_objShape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
 
         If Not txtParRotX.Text = "" Then
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentAngleU).Lock = False
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentAngleU).Expression = ""
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentAngleU).Expression = txtParRotX.Text
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotX).Lock = False
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotX).Expression = ""
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotX).Expression = txtParRotX.Text
         Else
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentAngleU).Lock = False
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentAngleU).Expression = ""
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentAngleU).Value = Val(txtRotX.Text.Replace(",", "."))
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotX).Lock = False
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotX).Expression = ""
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotX).Value = Val(txtRotX.Text.Replace(",", "."))
         End If
 
         If Not txtParRotY.Text = "" Then
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentAngleV).Lock = False
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentAngleV).Expression = ""
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentAngleV).Expression = txtParRotY.Text
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotY).Lock = False
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotY).Expression = ""
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotY).Expression = txtParRotY.Text
         Else
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentAngleV).Lock = False
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentAngleV).Expression = ""
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentAngleV).Value = Val(txtRotY.Text.Replace(",", "."))
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotY).Lock = False
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotY).Expression = ""
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotY).Value = Val(txtRotY.Text.Replace(",", "."))
         End If
 
         If Not txtParRotZ.Text = "" Then
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentAngleW).Lock = False
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentAngleW).Expression = ""
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentAngleW).Expression = txtParRotZ.Text
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotZ).Lock = False
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotZ).Expression = ""
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotZ).Expression = txtParRotZ.Text
         Else
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentAngleW).Lock = False
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentAngleW).Expression = ""
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentAngleW).Value = Val(txtRotZ.Text.Replace(",", "."))
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotZ).Lock = False
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotZ).Expression = ""
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotZ).Value = Val(txtRotZ.Text.Replace(",", "."))
         End If
 
         If Not txtParRotAngle.Text = "" Then
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentAngleS).Lock = False
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentAngleS).Expression = ""
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentAngleS).Expression = txtParRotAngle.Text
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotAngle).Lock = False
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotAngle).Expression = ""
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotAngle).Expression = txtParRotAngle.Text
         Else
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentAngleS).Lock = False
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentAngleS).Expression = ""
-            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentAngleS).Value = Val(txtRotAngle.Text.Replace(",", "."))
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotAngle).Lock = False
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotAngle).Expression = ""
+            objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotAngle).Value = Val(txtRotAngle.Text.Replace(",", "."))
         End If
 
         ' The locks are restored last, as in SetPosition.
-        objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentAngleU).Lock = ToggleLockRotX.Checked
-        objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentAngleV).Lock = ToggleLockRotY.Checked
-        objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentAngleW).Lock = ToggleLockRotZ.Checked
-        objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentAngleS).Lock = ToggleLockRotAngle.Checked
+        objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotX).Lock = ToggleLockRotX.Checked
+        objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotY).Lock = ToggleLockRotY.Checked
+        objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotZ).Lock = ToggleLockRotZ.Checked
+        objMatrix.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotAngle).Lock = ToggleLockRotAngle.Checked
 
         m_objShape.update()
         m_objShape.page.update()

@@ -73,8 +73,8 @@ Public Class dlgParams
         ' list instead of appending to it.
         InitGrid()
 
-        If m_objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.eyeComponents).Count > 0 Then
-            objFromPos = m_objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.eyeComponents).item(1)
+        If m_objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.triShape).Count > 0 Then
+            objFromPos = m_objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.triShape).item(1)
             aryAllParams = New ArrayList()
             ParamUtils.GetParamsInShape(objFromPos, aryAllParams, False)
             count = 0
@@ -103,8 +103,8 @@ Public Class dlgParams
         Dim value As Double
         Dim strParamName As String
 
-        If m_objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.eyeComponents).Count > 0 Then
-            objToPos = m_objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.eyeComponents).item(1)
+        If m_objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.triShape).Count > 0 Then
+            objToPos = m_objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.triShape).item(1)
 
             ' This loop includes the empty new-row placeholder, whose Nothing name compares equal
             ' to "" and is skipped. A cell that cannot convert to Double throws, only that row is

@@ -129,24 +129,24 @@ Public Class dlgProfileVariables
         Dim objVariable As Object
         Dim index As Integer
 
-        If m_objShape.Components(EyeShapeComponentTypes.EyeComponentTypeDimensionVariables).Count > 0 Then
+        If m_objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
 
             ' Only the first item of the component collection is read. Row index i maps to
             ' variable index i.
-            objVariable = m_objShape.Components(EyeShapeComponentTypes.EyeComponentTypeDimensionVariables).Item(1)
+            objVariable = m_objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
 
             For index = 0 To Me.GridData.RowCount - 1
                 'assigns to the row number the blank cell
                 Me.GridData.Rows(index).Cells(0).Value = index
 
                 'assigns to Column A the variable name
-                Me.GridData.Rows(index).Cells(1).Value = objVariable.Variable(EyeVariableComponentVariables.EyeVariableComponentDescription, index).Value
+                Me.GridData.Rows(index).Cells(1).Value = objVariable.Variable(EyeVariableComponentVariables.triName, index).Value
 
                 ' A value of 0 leaves the cell blank. On OK a blank cell is skipped, so the stored
                 ' 0 is kept.
-                If objVariable.Variable(EyeVariableComponentVariables.EyeVariableComponentValue, index).Value <> 0 Then
+                If objVariable.Variable(EyeVariableComponentVariables.triNumber, index).Value <> 0 Then
                     'assigns to Column B the variable value
-                    Me.GridData.Rows(index).Cells(2).Value = objVariable.Variable(EyeVariableComponentVariables.EyeVariableComponentValue, index).Value
+                    Me.GridData.Rows(index).Cells(2).Value = objVariable.Variable(EyeVariableComponentVariables.triNumber, index).Value
                 End If
             Next index
         End If
@@ -173,22 +173,22 @@ Public Class dlgProfileVariables
         If emptyVariable = False Then
 
             'Remove all variables altrimenti le variabili vengono aggiunte invece di essere sostituite
-            If Me.m_objShape.Components(EyeShapeComponentTypes.EyeComponentTypeDimensionVariables).Count > 0 Then
+            If Me.m_objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
 
-                projectVariable = Me.m_objShape.Components(EyeShapeComponentTypes.EyeComponentTypeDimensionVariables).Item(1)
+                projectVariable = Me.m_objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
                 ' Only the first set is removed.
-                Me.m_objShape.Components(EyeShapeComponentTypes.EyeComponentTypeDimensionVariables).remove(projectVariable)
+                Me.m_objShape.Components(EyeShapeComponentTypes.triVariable).remove(projectVariable)
             End If
         Else
 
             objVariable = Nothing
 
-            If Me.m_objShape.Components(EyeShapeComponentTypes.EyeComponentTypeDimensionVariables).Count > 0 Then
+            If Me.m_objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
                 ' The first existing set is reused so values replace earlier ones. Otherwise a new
                 ' set is added.
-                objVariable = Me.m_objShape.Components(EyeShapeComponentTypes.EyeComponentTypeDimensionVariables).Item(1)
+                objVariable = Me.m_objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
             Else
-                objVariable = Me.m_objShape.Components(EyeShapeComponentTypes.EyeComponentTypeDimensionVariables).add()
+                objVariable = Me.m_objShape.Components(EyeShapeComponentTypes.triVariable).add()
             End If
 
             For index = 0 To Me.GridData.RowCount - 1
@@ -196,13 +196,13 @@ Public Class dlgProfileVariables
                 ' A cell that is Nothing is skipped, so the shape keeps its existing entry at that
                 ' index.
                 If Me.GridData.Rows(index).Cells(1).Value IsNot Nothing Then
-                    objVariable.Variable(EyeVariableComponentVariables.EyeVariableComponentDescription, index).Value = Me.GridData.Rows(index).Cells(1).Value
+                    objVariable.Variable(EyeVariableComponentVariables.triName, index).Value = Me.GridData.Rows(index).Cells(1).Value
                 End If
 
                 If Me.GridData.Rows(index).Cells(2).Value IsNot Nothing Then
                     ' Val only reads a dot as the decimal separator, so a comma is swapped first:
                     ' "2,5" becomes 2.5. Text that does not start with a number gives 0.
-                    objVariable.Variable(EyeVariableComponentVariables.EyeVariableComponentValue, index).Value = Val(Me.GridData.Rows(index).Cells(2).Value.ToString.Replace(",", "."))
+                    objVariable.Variable(EyeVariableComponentVariables.triNumber, index).Value = Val(Me.GridData.Rows(index).Cells(2).Value.ToString.Replace(",", "."))
                 End If
             Next index
         End If

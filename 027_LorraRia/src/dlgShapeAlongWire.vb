@@ -1,5 +1,5 @@
 Public Class dlgShapeAlongWire
-    Private m_cPlaceShapeAlongWire As IPROPlaceShapeAlongWire
+    Private m_cPlaceShapeAlongWire As GARSAVIKPlaceShapeAlongWire
 
     Private m_bDataChanged As Boolean
     Private m_dRotOnX As Double
@@ -13,8 +13,8 @@ Public Class dlgShapeAlongWire
         Call InitializeComponent()
     End Sub
 
-    Public WriteOnly Property PlaceShapeTool As IPROPlaceShapeAlongWire
-        Set(ByVal value As IPROPlaceShapeAlongWire)
+    Public WriteOnly Property PlaceShapeTool As GARSAVIKPlaceShapeAlongWire
+        Set(ByVal value As GARSAVIKPlaceShapeAlongWire)
             m_cPlaceShapeAlongWire = value
         End Set
     End Property

@@ -135,16 +135,16 @@ Public Class dlgVariables
 
     Private Sub PopulateGrid()
         ' Only the first item of the collection is read. COM collections start at 1.
-        If m_objShape.Components(DordaTra.EyeShapeComponentTypes.eyeComponentVariable).Count > 0 Then
-            Dim Variables As Object = m_objShape.Components(DordaTra.EyeShapeComponentTypes.eyeComponentVariable).Item(1)
+        If m_objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
+            Dim Variables As Object = m_objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
             Dim nbVar As Integer = 0
             For nbVar = 0 To GridData.RowCount - 1
                 GridData.Rows(nbVar).Cells(0).Value = nbVar
-                GridData.Rows(nbVar).Cells(1).Value = Variables.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableText, nbVar).Value
+                GridData.Rows(nbVar).Cells(1).Value = Variables.Variable(DordaTra.EyeVariableComponentVariables.triName, nbVar).Value
                 ' A value of 0 stays blank, so a zero and an unset slot look the same. A blank is
                 ' saved back as 0.
-                If Variables.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableValue, nbVar).Value <> 0 Then
-                    GridData.Rows(nbVar).Cells(2).Value = Variables.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableValue, nbVar).Value
+                If Variables.Variable(DordaTra.EyeVariableComponentVariables.triNumber, nbVar).Value <> 0 Then
+                    GridData.Rows(nbVar).Cells(2).Value = Variables.Variable(DordaTra.EyeVariableComponentVariables.triNumber, nbVar).Value
                 End If
             Next
         End If
@@ -165,36 +165,36 @@ Public Class dlgVariables
 
         If Not VariablesEmpty Then
             '---Supprimer le component variable s'il existe
-            If m_objShape.Components(DordaTra.EyeShapeComponentTypes.eyeComponentVariable).Count > 0 Then
-                Dim Vars As Object = m_objShape.Components(DordaTra.EyeShapeComponentTypes.eyeComponentVariable).Item(1)
+            If m_objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
+                Dim Vars As Object = m_objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
                 ' Removed through the internal component collection, not the variable collection
                 ' it was read from.
-                m_objShape.Components(DordaTra.EyeShapeComponentTypes.eyeComponentInternal).remove(Vars)
+                m_objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).remove(Vars)
             End If
             Exit Sub
         End If
 
         '---Réecriture
         Dim objVariable As Object = Nothing
-        If m_objShape.Components(DordaTra.EyeShapeComponentTypes.eyeComponentVariable).Count > 0 Then
-            objVariable = m_objShape.Components(DordaTra.EyeShapeComponentTypes.eyeComponentVariable).Item(1)
+        If m_objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
+            objVariable = m_objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
         Else
-            objVariable = m_objShape.Components(DordaTra.EyeShapeComponentTypes.eyeComponentVariable).add
+            objVariable = m_objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).add
         End If
 
         ' Every row is written, so cleared cells reset their slots to "" and 0.
         For nbVar = 0 To GridData.RowCount - 1
             If GridData.Rows(nbVar).Cells(1).Value IsNot Nothing Then
-                objVariable.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableText, nbVar).Value = GridData.Rows(nbVar).Cells(1).Value
+                objVariable.Variable(DordaTra.EyeVariableComponentVariables.triName, nbVar).Value = GridData.Rows(nbVar).Cells(1).Value
             Else
-                objVariable.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableText, nbVar).Value = ""
+                objVariable.Variable(DordaTra.EyeVariableComponentVariables.triName, nbVar).Value = ""
             End If
             If GridData.Rows(nbVar).Cells(2).Value IsNot Nothing Then
                 ' Val reads only "." as the decimal sign, so "2,5" becomes 2.5. Reading stops at
                 ' the first invalid character: "12abc" gives 12, "abc" gives 0.
-                objVariable.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableValue, nbVar).Value = Val(GridData.Rows(nbVar).Cells(2).Value.ToString.Replace(",", "."))
+                objVariable.Variable(DordaTra.EyeVariableComponentVariables.triNumber, nbVar).Value = Val(GridData.Rows(nbVar).Cells(2).Value.ToString.Replace(",", "."))
             Else
-                objVariable.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableValue, nbVar).Value = 0
+                objVariable.Variable(DordaTra.EyeVariableComponentVariables.triNumber, nbVar).Value = 0
             End If
         Next
 

@@ -163,7 +163,7 @@ Namespace ICAOCommon
         End Sub
 
         ''' <summary>bMultiply: append the translation; else replace the translation row.</summary>
-        Public Sub SetTranslation(ByVal dX As Double, ByVal dY As Double, ByVal dZ As Double, ByVal bMultiply As Boolean)
+        Public Sub SetTranslation(ByVal dX As Double, ByVal dY As Double, ByVal dZ As Double, Optional ByVal bMultiply As Boolean = False)
             If bMultiply Then
                 m(3, 0) += dX : m(3, 1) += dY : m(3, 2) += dZ
             Else

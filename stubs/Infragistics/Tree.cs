@@ -63,7 +63,7 @@ namespace Infragistics.Win.UltraWinTree
         internal LeftImagesCollection(UltraTreeNode node) { this.node = node; }
         public object Tag { get; set; }
         public int Count => list.Count;
-        public object this[int index] => list[index];
+        public object this[int index] { get => list[index]; set { if (index == list.Count) list.Add(value); else list[index] = value; node.ApplyImage(); } }
         public int Add(object image) { list.Add(image); node.ApplyImage(); return list.Count - 1; }
         public void Clear() { list.Clear(); node.ApplyImage(); }
         public IEnumerator GetEnumerator() => list.GetEnumerator();

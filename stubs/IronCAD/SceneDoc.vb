@@ -217,6 +217,7 @@ Namespace IronCADStandIn
         End Property
         Public Function CreateConfiguration(name As String, a As Boolean, b As Boolean, c As Boolean) As ZConfiguration Implements IZConfigurationMgr.CreateConfiguration
             Dim cfg As New Configuration(Me, name, Configurations.Count + 1)
+            cfg.SuppressedIds.AddRange(ById.Values.Where(Function(x) x.Suppressed).Select(Function(x) x.Id))
             Configurations.Add(cfg) : Return cfg
         End Function
         Public Function GetConfigurationByName(name As String) As ZConfiguration Implements IZConfigurationMgr.GetConfigurationByName
@@ -268,6 +269,8 @@ Namespace IronCADStandIn
         Private ReadOnly m_doc As SceneDoc
         Public ReadOnly Name As String
         Public Property Active As Boolean
+        ''' <summary>The elements suppressed when the configuration was created.</summary>
+        Public ReadOnly SuppressedIds As New List(Of Integer)
         Public ReadOnly Property Id As Integer Implements IZConfiguration.Id
         Public Sub New(doc As SceneDoc, name As String, id As Integer)
             m_doc = doc : Me.Name = name : Me.Id = id

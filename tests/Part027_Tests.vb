@@ -1,0 +1,101 @@
+Imports Xunit
+Imports IronCADStandIn
+
+''' <summary>027 LorraRia: the catalogue drop tools' work on shapes, each called just behind its licence check.</summary>
+Public Class Part027_Tests
+    Private ReadOnly App As New StandInApp()
+    Private ReadOnly Doc As SceneDoc = App.NewScene()
+    Private ReadOnly Tools As New LorraRia.ShapeUtils()
+
+    ''' <summary>Calls the ShapeUtils member the drop runs behind its licence check; returns args (ByRef results).</summary>
+    Private Function Behind(name As String, ParamArray args As Object()) As Object()
+        Using New ModalCloser()
+            GetType(LorraRia.ShapeUtils).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).Invoke(Tools, args)
+        End Using
+        Return args
+    End Function
+
+    ''' <summary>A part holding one extruded shape (type 5) of the given box in its history.</summary>
+    Private Function PartWithBlock(name As String, box As Double()) As Element
+        Dim part = Doc.AddShape(Doc.Root, 3, name)
+        Dim block = Doc.AddShape(part, 5, name & "Block")
+        block.Box = box
+        Return part
+    End Function
+
+    <Fact>
+    Public Sub ToggleSolidToHole_TurnsASolidIntoAHoleAndBack()
+        Dim block = Doc.AddShape(Doc.Root, 5, "Block")
+        Dim sel As New ItemList({block})
+        Behind("TransformShapesSolidToHole", sel, False)
+        Assert.Equal(1, CInt(block.Components(14).Item(1).Variable(1).Value))      ' triSubtract
+        Behind("TransformShapesSolidToHole", sel, False)
+        Assert.Equal(0, CInt(block.Components(14).Item(1).Variable(1).Value))      ' triUnite
+    End Sub
+
+    <Fact>
+    Public Sub JoinShapes_PutsTheSelectedPartsShapesIntoOneNewPart()
+        Dim a = PartWithBlock("A", {0, 0, 0, 1, 1, 1}), b = PartWithBlock("B", {2, 0, 0, 3, 1, 1})
+        Behind("JoinShapes", New ItemList({a, b}), False)
+        Dim joined = Doc.Root.Children.Single(Function(c) c IsNot a AndAlso c IsNot b AndAlso c.Type = 3)
+        Assert.Equal({"ABlock", "BBlock"}, joined.Children.Select(Function(c) c.Name).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub SplitShapes_MovesEachSelectedShapeIntoAPartOfItsOwn()
+        Dim a = PartWithBlock("A", {0, 0, 0, 1, 1, 1})
+        Dim blk = a.Children.Single()
+        Behind("SplitIntelliShapes", New ItemList({blk}), False)
+        Assert.Contains(Doc.Root.Children, Function(c) c IsNot a AndAlso c.Children.Any(Function(x) x.Name = "ABlock"))
+    End Sub
+
+    <Fact>
+    Public Sub RemoveAddOn_RemovesTheShapesAddOn()
+        Dim p = Doc.AddPart("P")
+        p.Components(43).Item(1).Variable(1).Value = "Some.AddOn"
+        Behind("RemoveAddon", p)
+        Assert.Equal(0, p.Components(43).Count)
+    End Sub
+
+    <Fact>
+    Public Sub SetSmoothness_ReachesEveryPartOfAnAssembly()
+        Dim asm = Doc.AddAssembly("Asm"), p1 = Doc.AddPart("P1", asm), p2 = Doc.AddPart("P2", asm)
+        Dim r = Behind("ApplySmoothness", asm, 70, 0)
+        Assert.Equal(2, CInt(r(2)))
+        Assert.Equal({70, 70}, {p1.FacetSurfaceSmoothness, p2.FacetSurfaceSmoothness})
+    End Sub
+
+    <Fact>
+    Public Sub SetIncludeInBOM_ExcludesTheAssemblyAndItsParts()
+        Dim asm = Doc.AddAssembly("Asm"), p1 = Doc.AddPart("P1", asm)
+        Dim r = Behind("SetIncludeInBOMStatus", asm, False, 0L)
+        Assert.Equal(2L, CLng(r(2)))
+        Assert.False(asm.IncludedInBOM Or p1.IncludedInBOM)
+    End Sub
+
+    <Fact>
+    Public Sub ResetSizeBox_FitsEachPartsSizeboxToItsShape()
+        Dim asm = Doc.AddAssembly("Asm"), p = Doc.AddPart("P", asm)
+        p.Box = {0, 0, 0, 0.1, 0.2, 0.3}
+        Dim r = Behind("ResetSizebox", asm, 0L)
+        Assert.Equal(1L, CLng(r(1)))
+        Assert.Equal(0.3, CDbl(p.Components(1).Item(1).Variable(3).Value), 9)
+    End Sub
+
+    <Fact>
+    Public Sub PlaceTriBallOnCOG_PutsTheTriBallAtTheCentreInTheShapesFrame()
+        Dim p = Doc.AddPart("P")
+        p.Box = {0, 0, 0, 2, 4, 6}
+        Behind("SetTriBallPosition", p, 1.0, 2.0, 3.0)
+        Assert.Equal({1.0, 2.0, 3.0}, Enumerable.Range(1, 3).Select(Function(i) CDbl(p.Components(17).Item(1).Variable(i).Value)).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub ConfigUsingCustomData_LeavesOnlyTheListedPartsUnsuppressedAndNamesTheConfiguration()
+        Dim asm = Doc.AddAssembly("Asm"), p1 = Doc.AddPart("P1", asm), p2 = Doc.AddPart("P2", asm)
+        Behind("CreateConfigUsingCustomData", Doc, "Steel only", New Integer() {p1.Id})
+        Dim cfg = Doc.Configurations.Single(Function(c) c.Name = "Steel only")
+        Assert.Equal({p2.Id}, cfg.SuppressedIds.ToArray())
+        Assert.False(p2.Suppressed)                                            ' the scene is shown as before
+    End Sub
+End Class
