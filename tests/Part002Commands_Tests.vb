@@ -224,11 +224,15 @@ Public Class Part002Commands_Tests
     End Sub
 
     <Fact>
-    Public Sub LiveUpdateInstallsTheDownloadedFiles()
+    Public Sub LiveUpdateInstallsTheDownloadedFilesWhen002Closes()
         WriteFile("dl/Norme/new.dat", "x")
         SetSetting("LiveUpdateDownloadFolder", IO.Path.Combine(Dir, "dl"), "\LiveUpdate")
         SetSetting("ApplDir", IO.Path.Combine(Dir, "appl"))
-        Call New IPROLiveUpdate.IPROLUpd().StartLiveUpdate()
+        Using k = Registry.CurrentUser.CreateSubKey("Software\\Prirevo\\IronPROXT\\LiveUpdate") ' the spelling 002 reads
+            k.SetValue("EnableLiveUpdate", "True") : k.Flush()
+        End Using
+        m_Site = HostDrops.LoadAddin(App, "TalroFen.IPROStartup")
+        CType(m_Site.Server, IZAddinServer).DeInitSelf()
         Assert.Equal("x", IO.File.ReadAllText(IO.Path.Combine(Dir, "appl", "Norme", "new.dat")).Trim())
     End Sub
 
