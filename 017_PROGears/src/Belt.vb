@@ -108,10 +108,10 @@ Public Class Belt
         isPulley = False
 
         Dim objScript As Object
-        If (objShape.Type = EyeShapeTypes.eyeShapePart) Then   'PPR 7568
-            If objShape.Components(EyeShapeComponentTypes.eyeShapeScriptComponent).Count > 0 Then
-                objScript = objShape.Components(EyeShapeComponentTypes.eyeShapeScriptComponent).Item(1)
-                If objScript.Variable(EyeVariableComponentVariables.eyeVariableScript, 1).Value = "PROGears.Pulley" Then
+        If (objShape.Type = EyeShapeTypes.triCompoundShape) Then   'PPR 7568
+            If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
+                objScript = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
+                If objScript.Variable(EyeVariableComponentVariables.triName, 1).Value = "PROGears.Pulley" Then
                     isPulley = True
                 End If
             End If
@@ -160,7 +160,7 @@ Public Class Belt
         Dim objHistory As Object
         objHistory = cSceneUtils.GetShapeHistory(objParent)
 
-        m_objShapePart = objHistory.Shapes(EyeShapeTypes.eyeShapePart).Add()
+        m_objShapePart = objHistory.Shapes(EyeShapeTypes.triCompoundShape).Add()
 
         Utils.SetShapePosition(m_objShapePart, m_cVecPos.X, m_cVecPos.Y, m_cVecPos.Z)
         Utils.SetShapeRotation(m_objShapePart, m_cVecRot.X, m_cVecRot.Y, m_cVecRot.Z, m_dRotAngle)
@@ -225,26 +225,26 @@ Public Class Belt
         Dim cursorPosY As Double
         Dim cursorPosZ As Double
 
-        cComponent = m_objShapePart.Components(EyeShapeComponentTypes.eyeShapeComponent).Item(1)
-        cBelt = cComponent.Shapes(EyeShapeTypes.eyeShapeProfile).Add()
+        cComponent = m_objShapePart.Components(EyeShapeComponentTypes.triHistory).Item(1)
+        cBelt = cComponent.Shapes(EyeShapeTypes.triExtrudeShape).Add()
         cBelt.Name = "Belt"
         Dim cVarComp As Object
-        cVarComp = cBelt.Components(EyeShapeComponentTypes.eyeShapeScriptComponent).Add()
+        cVarComp = cBelt.Components(EyeShapeComponentTypes.triVariable).Add()
         ' This script variable tags the profile as a belt.
-        cVarComp.Variable(EyeVariableComponentVariables.eyeVariableScript, 100).Value = "Belt"
+        cVarComp.Variable(EyeVariableComponentVariables.triName, 100).Value = "Belt"
 
         'costruisce l'involucro 
         Utils.SetShapeAnchorPosition(cBelt, 0, 0, 0)
         Utils.SetShapePosition(cBelt, 0, 0, 0)
 
-        cSketchExt = cBelt.Components(EyeShapeComponentTypes.eyeShapeSketchComponent).Item(1)
+        cSketchExt = cBelt.Components(EyeShapeComponentTypes.triProfile).Item(1)
         cSketchFlange = cSketchExt.Profile
         ' Removes the default curves in reverse order so the sketch holds only the pulley circles.
-        For iTotRef = cSketchFlange.Components(EyeShapeComponentTypes.eyeShapeCurve2dComponent).Count To 1 Step -1
-            cSketchFlange.Components(EyeShapeComponentTypes.eyeShapeCurve2dComponent).Remove(iTotRef)
+        For iTotRef = cSketchFlange.Components(EyeShapeComponentTypes.triPath).Count To 1 Step -1
+            cSketchFlange.Components(EyeShapeComponentTypes.triPath).Remove(iTotRef)
         Next
 
-        cSketchRef = cSketchFlange.Components(EyeShapeComponentTypes.eyeShapeCurve2dComponent).Add()
+        cSketchRef = cSketchFlange.Components(EyeShapeComponentTypes.triPath).Add()
 
         'determina il diametro della prima puleggia che si suppone di diametro maggiore
         Dim cFirstPulley As New Pulley(m_objPulleys(0))
@@ -288,18 +288,18 @@ Public Class Belt
             pointX = cPosPulley.X
             pointY = cPosPulley.Y
 
-            cSketchRef = cSketchFlange.Components(EyeShapeComponentTypes.eyeShapeCurve2dComponent).Add()
+            cSketchRef = cSketchFlange.Components(EyeShapeComponentTypes.triPath).Add()
             cSketchRef.SetStartPoint(pointX, pointY)
             ' Each pulley gets its own curve, a circle of half its outer diameter. For example, a
             ' diameter of 80 gives radius 40.
             cSketchRef.AddEllipse(pointX, pointY, dDiamEst / 2)
         Next
 
-        cSketchExt = cBelt.Components(EyeShapeComponentTypes.eyeShapeExtrudeComponent).Item(1)
-        cSketchExt.Variable(EyeSolidComponentVariables.eyeVariableActivatedEditHandles).Value = EyeActivatedEditHandles.eyeActivatedEditHandlesNone
+        cSketchExt = cBelt.Components(EyeShapeComponentTypes.triSweep).Item(1)
+        cSketchExt.Variable(EyeSolidComponentVariables.triActivatedEditHandles).Value = EyeActivatedEditHandles.triNoEditHandles
         ' Only pulley 0's width and flange are used. For example, width 30 and flange height 2
         ' give a belt 26 long.
-        cSketchExt.Variable(EyeSolidComponentVariables.eyeVariableLength).Value = cFirstPulley.LarghezzaPuleggia - hTotFlan * 2
+        cSketchExt.Variable(EyeSolidComponentVariables.triExtrudeDistUp).Value = cFirstPulley.LarghezzaPuleggia - hTotFlan * 2
 
         cBelt.Update()
         cBelt.ResetSizeBox()

@@ -1,6 +1,6 @@
 Imports System.Runtime.InteropServices
-Imports ZALRIDORCommon.UnitUtils
-Imports ZALRIDORCommon
+Imports ICAOCommon.UnitUtils
+Imports ICAOCommon
 
 ''' <summary>
 ''' This Guid must stay equal to CLASS_ID, which is passed to SetGearBehavior.
@@ -378,9 +378,9 @@ Public Class Bevel
     ''' </summary>
     Public Function IsBevelShape(ByVal objShape As Object) As Boolean
 
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentVariable).Count > 0 Then
-            Dim comp = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentVariable).Item(1)
-            If comp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentProgId, 1).Value = "PROGears.Bevel" Then
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
+            Dim comp = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
+            If comp.Variable(DordaTra.EyeVariableComponentVariables.triName, 1).Value = "PROGears.Bevel" Then
                 IsBevelShape = True
             End If
         End If
@@ -391,58 +391,58 @@ Public Class Bevel
     ''' </summary>
     Public Function GetTeethNumbers(ByVal objShape As Object) As Integer
 
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentVariable).Count > 0 Then
-            Dim comp = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentVariable).Item(1)
-            GetTeethNumbers = comp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 1).Value
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
+            Dim comp = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
+            GetTeethNumbers = comp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 1).Value
         End If
     End Function
 
     Public Function GetPrimitiveDiameter(ByVal objShape As Object) As Double
 
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentVariable).Count > 0 Then
-            Dim comp = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentVariable).Item(1)
-            GetPrimitiveDiameter = comp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 10).Value
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
+            Dim comp = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
+            GetPrimitiveDiameter = comp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10).Value
         End If
     End Function
     Public Function GetModule(ByVal objShape As Object) As Double
 
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentVariable).Count > 0 Then
-            Dim comp = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentVariable).Item(1)
-            GetModule = comp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 2).Value
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
+            Dim comp = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
+            GetModule = comp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 2).Value
         End If
     End Function
     Public Function GetIDType(ByVal objShape As Object) As Long
 
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentVariable).Count > 0 Then
-            Dim comp = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentVariable).Item(1)
-            GetIDType = comp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 0).Value
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
+            Dim comp = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
+            GetIDType = comp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 0).Value
         End If
 
     End Function
     Public Function GetFastMode(ByVal objShape As Object) As Boolean
 
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentVariable).Count > 0 Then
-            Dim comp = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentVariable).Item(1)
-            GetFastMode = comp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 30).Value
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
+            Dim comp = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
+            GetFastMode = comp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 30).Value
         End If
 
     End Function
     Public Function GetAssociateBevelID(ByVal objShape As Object) As Long
 
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentVariable).Count > 0 Then
-            Dim comp = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentVariable).Item(1)
-            GetAssociateBevelID = comp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 20).Value
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
+            Dim comp = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
+            GetAssociateBevelID = comp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 20).Value
         End If
 
     End Function
     Public Function GetAssociateBevelShape(ByVal objShape As Object) As Object
         GetAssociateBevelShape = Nothing
 
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentVariable).Count > 0 Then
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
 
-            Dim comp = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentVariable).Item(1)
+            Dim comp = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
             ' The ID comes from number slot 20, which SetAssociateBevel writes.
-            Dim lVal As Long = CLng(comp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 20).Value)
+            Dim lVal As Long = CLng(comp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 20).Value)
             Dim oApp As Object = Nothing
             ' ZInovateApp is tried only when reading ZIronCADApp throws.
             Try
@@ -483,10 +483,10 @@ Public Class Bevel
     ''' </summary>
     Public Sub SetAssociateBevel(ByVal objShape As Object, ByVal lID As Double)
 
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentVariable).Count > 0 Then
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
 
-            Dim comp = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentVariable).Item(1)
-            comp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 20).Value = lID
+            Dim comp = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
+            comp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 20).Value = lID
 
         End If
 
@@ -524,7 +524,7 @@ Public Class Bevel
 
             objLicense.SilentMode = False
             Select Case objLicense.VerifyIronCADAddInLicense(oIronCADApp)
-                Case IPROMain.IPROLic.LicenseAddinType.IsPremium, IPROMain.IPROLic.LicenseAddinType.IsValid
+                Case IPROMain.IPROLic.LicenseAddinType.Full, IPROMain.IPROLic.LicenseAddinType.Full
                     bStatus = True
             End Select
 
@@ -562,7 +562,7 @@ Public Class Bevel
         ' The new part is added under the shape history of objParent, not under objParent
         ' itself.
         objParent = objUtils.GetShapeHistory(objParent)
-        m_objShapePart = objParent.Shapes(DordaTra.EyeShapeTypes.eyeShapeTypePart).Add
+        m_objShapePart = objParent.Shapes(DordaTra.EyeShapeTypes.triCompoundShape).Add
 
         CreateInPart(m_objShapePart)
 
@@ -647,7 +647,7 @@ Public Class Bevel
 
         'Pulisco tutti i custom data inseriti
         Dim lCount As Integer
-        cColl = m_cIZElement.GetCustomPropMgr(True)
+        cColl = m_cIZElement.CustomPropMgr(True)
         lCount = cColl.Count
         ' The same index is removed Count times. Each call therefore takes the next remaining
         ' property until the manager is empty.
@@ -712,7 +712,7 @@ Public Class Bevel
 
             Try
 
-                cColl = m_cIZElement.GetCustomPropMgr(True)
+                cColl = m_cIZElement.CustomPropMgr(True)
 
                 'Se c'è più di 25 custom data
                 ReDim m_tDCustoms(25)
@@ -827,11 +827,11 @@ Public Class Bevel
         If objComp Is Nothing Then
 
             'Creo la shape
-            objComponents = objParent.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentShapes).Item(1)
-            objComp = objComponents.Shapes(DordaTra.EyeShapeTypes.eyeShapeTypeUser).Add
+            objComponents = objParent.Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1)
+            objComp = objComponents.Shapes(DordaTra.EyeShapeTypes.triLoftShape).Add
             objComp.Name = "Bevel Gear"
-            objCompRes = objComp.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentVariable).Add
-            objCompRes.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentProgId, 100).Value = "Bevel Gear"
+            objCompRes = objComp.Components(DordaTra.EyeShapeComponentTypes.triVariable).Add
+            objCompRes.Variable(DordaTra.EyeVariableComponentVariables.triName, 100).Value = "Bevel Gear"
             bExists = False
         Else
 
@@ -844,14 +844,14 @@ Public Class Bevel
         Call Utils.SetShapePosition(objComp, 0, 0, 0)
         Call Utils.SetShapeAnchorPosition(objComp, 0, 0, 0)
 
-        objComponents = objComp.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentBevel).Item(1)
+        objComponents = objComp.Components(DordaTra.EyeShapeComponentTypes.triLoft).Item(1)
         ' All existing 2D sections are removed, counting down so each removal leaves the
         ' remaining indices valid. They are then rebuilt from the current parameters.
-        For lIndex = objComponents.Shapes(DordaTra.EyeShapeTypes.eyeShapeType2DGroup).Count To 1 Step -1
-            objComponents.Shapes(DordaTra.EyeShapeTypes.eyeShapeType2DGroup).Remove(lIndex)
+        For lIndex = objComponents.Shapes(DordaTra.EyeShapeTypes.triProfileShape).Count To 1 Step -1
+            objComponents.Shapes(DordaTra.EyeShapeTypes.triProfileShape).Remove(lIndex)
         Next
-        objBevel = objComponents.Shapes(DordaTra.EyeShapeTypes.eyeShapeType2DGroup).Add
-        objCompsNew = objBevel.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentSection).Add
+        objBevel = objComponents.Shapes(DordaTra.EyeShapeTypes.triProfileShape).Add
+        objCompsNew = objBevel.Components(DordaTra.EyeShapeComponentTypes.triLoftSection).Add
         ' Alfa1 is the angle of the line from (-AltezzaIntersezioneAssoc, 0) to (0,
         ' AltezzaIntersezione). The conversions below treat it as degrees.
         dblAlfa1 = Utils.GetAngleBetweenTwoPoints(-(dblAltIP), 0, 0, dblAltI)
@@ -878,12 +878,12 @@ Public Class Bevel
         ' toothed loft therefore spans from AltezzaMozzo to AltezzaTotale.
         Utils.SetShapePosition(objBevel, 0, 0, dblHHub)
 
-        objCurves = objBevel.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentCurves).Add
+        objCurves = objBevel.Components(DordaTra.EyeShapeComponentTypes.triPath).Add
 
         GearUtils.CreateSpurProfile(objCurves, FastMode, NumeroDenti, dblXP1, dblXP)
 
-        objBevel = objComponents.Shapes(DordaTra.EyeShapeTypes.eyeShapeType2DGroup).Add
-        objCompsNew = objBevel.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentSection).Add
+        objBevel = objComponents.Shapes(DordaTra.EyeShapeTypes.triProfileShape).Add
+        objCompsNew = objBevel.Components(DordaTra.EyeShapeComponentTypes.triLoftSection).Add
 
         ' The top section uses AltezzaIntersezione where the bottom one used dblM. Its size
         ' therefore follows the intersection height, not the pitch diameter.
@@ -908,14 +908,14 @@ Public Class Bevel
                 Utils.SetShapeRotation(objBevel, 0, 0, 1, -10)
             End If
         End If
-        objCurves = objBevel.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentCurves).Add
+        objCurves = objBevel.Components(DordaTra.EyeShapeComponentTypes.triPath).Add
 
         GearUtils.CreateSpurProfile(objCurves, FastMode, NumeroDenti, dblXP1, dblXP)
 
         ' The middle section is inserted as loft section 2, between bottom and top. Its base
         ' size is the mean of the two end sizes, and it sits halfway between hub height and
         ' total height.
-        objLoft = objComp.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentLoft).Item(1)
+        objLoft = objComp.Components(DordaTra.EyeShapeComponentTypes.triLoft).Item(1)
         'Controllo 1-2 function alla fine
         objBevel = objLoft.InsertSection(2)
 
@@ -940,7 +940,7 @@ Public Class Bevel
             End If
         End If
 
-        objCurves = objBevel.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentCurves).Add
+        objCurves = objBevel.Components(DordaTra.EyeShapeComponentTypes.triPath).Add
 
         GearUtils.CreateSpurProfile(objCurves, FastMode, NumeroDenti, dblXP1, dblXP)
 
@@ -951,16 +951,16 @@ Public Class Bevel
             For i As Integer = 1 To 2
 
                 objBevel = objComponents.Shapes.Item(i)
-                objCurves = objBevel.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentCurves).Item(1)
+                objCurves = objBevel.Components(DordaTra.EyeShapeComponentTypes.triPath).Item(1)
                 objCurves.SetMatchPoint(1, 1)
-                objCurves = objBevel.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentCurves).Item(2)
+                objCurves = objBevel.Components(DordaTra.EyeShapeComponentTypes.triPath).Item(2)
                 objCurves.SetMatchPoint(2, 1)
 
             Next i
-            If objComp.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentExtrude).Count > 0 Then
-                objHistComp = objComp.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentExtrude).Item(1)
+            If objComp.Components(DordaTra.EyeShapeComponentTypes.triProfile).Count > 0 Then
+                objHistComp = objComp.Components(DordaTra.EyeShapeComponentTypes.triProfile).Item(1)
             Else
-                objHistComp = objComp.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentExtrude).Add
+                objHistComp = objComp.Components(DordaTra.EyeShapeComponentTypes.triProfile).Add
             End If
 
             objProfile = objHistComp.Profile
@@ -968,7 +968,7 @@ Public Class Bevel
             ' The path starts at hub height and rises by AltezzaTotale minus AltezzaMozzo, the
             ' same span as the loft sections.
             Call Utils.SetShapePosition(objProfile, 0, 0, dblHHub)
-            objCompsNew = objProfile.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentCurves).Add
+            objCompsNew = objProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Add
             objCompsNew.SetStartPoint(0, 0)
             objCompsNew.AddLineTo(0, dblAltTot - dblHHub)
 
@@ -1036,11 +1036,11 @@ Public Class Bevel
         If objRecess Is Nothing Then
 
             'Creo la shape
-            objComponents = objParent.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentShapes).Item(1)
-            objRecess = objComponents.Shapes(DordaTra.EyeShapeTypes.eyeShapeTypeSpaceDiv).Add
+            objComponents = objParent.Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1)
+            objRecess = objComponents.Shapes(DordaTra.EyeShapeTypes.triExtrudeShape).Add
             objRecess.Name = "GearRecess"
-            objCompRes = objRecess.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentVariable).Add
-            objCompRes.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentProgId, 100).Value = "Bevel GearRecess"
+            objCompRes = objRecess.Components(DordaTra.EyeShapeComponentTypes.triVariable).Add
+            objCompRes.Variable(DordaTra.EyeVariableComponentVariables.triName, 100).Value = "Bevel GearRecess"
             Utils.SetShapeAnchorPosition(objRecess, 0, 0, 0)
             bExists = False
 
@@ -1054,7 +1054,7 @@ Public Class Bevel
         Call Utils.InitializeSizebox(objRecess, dblDA, dblDA, dblAltTot - dblHHub)
         Call Utils.SetShapePosition(objRecess, 0, 0, 0)
 
-        objComp = objRecess.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentExtrude).Item(1)
+        objComp = objRecess.Components(DordaTra.EyeShapeComponentTypes.triProfile).Item(1)
         objProfile = objComp.Profile
 
         ' The profile position is set only for a new shape. The curves, though, are cleared
@@ -1078,11 +1078,11 @@ Public Class Bevel
         End If
         Dim DBLDELTA As Double = dblXScavo1 * 1
         Dim i As Integer
-        For i = objProfile.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentCurves).Count To 1 Step -1
-            objProfile.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentCurves).Remove(i)
+        For i = objProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Count To 1 Step -1
+            objProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Remove(i)
         Next 'i
 
-        objComponents = objProfile.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentCurves).Add
+        objComponents = objProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Add
         ' This draws a closed outline. It goes from the inner top corner down to the hub
         ' plane, out by dblXScavo1 along that plane, and up to the total height. It then comes
         ' back in to dblXP/1.5 and closes at the start point.
@@ -1096,20 +1096,20 @@ Public Class Bevel
         ' always in millimetres whatever m_iUnit is. It then drops at 45° by AltezzaScavo to
         ' its floor and returns to the axis.
         If AltezzaScavo > 0 Then
-            objComponents = objProfile.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentCurves).Add
+            objComponents = objProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Add
             objComponents.SetStartPoint(0, dblAltTot)
-            objComponents.AddLineTo(dblXP / 2.0# - Utils.ConvertToSceneUnit(m_objShapePart.page, 0.1, ICUnit.Millimeter), dblAltTot)
+            objComponents.AddLineTo(dblXP / 2.0# - Utils.ConvertToSceneUnit(m_objShapePart.page, 0.1, ICUnit.UNIT_MILLIMETERS), dblAltTot)
             objComponents.AddLineTo(dblXP / 2.0# - dblDiamScavo, dblAltTot - dblDiamScavo)
             objComponents.AddLineTo(0, dblAltTot - dblDiamScavo)
             objComponents.AddLineTo(0, dblAltTot)
         End If
 
         Dim objVariables As Object
-        objVariables = objRecess.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentSolid).Item(1)
+        objVariables = objRecess.Components(DordaTra.EyeShapeComponentTypes.triSweep).Item(1)
         ' The recess is a subtract shape, so its outline is cut from the part rather than
         ' added. Edit handles are cleared.
-        objVariables.Variable(DordaTra.EyeSolidComponentVariables.eyeBooleanActivatedEditHandles).Value = DordaTra.EyeActivatedEditHandles.eyeAllClear
-        objVariables.Variable(DordaTra.EyeSolidComponentVariables.eyeIntSolidOperationType) = DordaTra.EyeShapeOperationTypes.eyeShapeSubtract
+        objVariables.Variable(DordaTra.EyeSolidComponentVariables.triActivatedEditHandles).Value = DordaTra.EyeActivatedEditHandles.triNoEditHandles
+        objVariables.Variable(DordaTra.EyeSolidComponentVariables.triOperationType).Value = DordaTra.EyeShapeOperationTypes.triSubtract
 
         objRecess.Update() ' "regen"
         objRecess.ResetSizeBox()
@@ -1156,11 +1156,11 @@ Public Class Bevel
         If objComp Is Nothing Then
 
             'Creo la shape
-            objComponents = objParent.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentShapes).Item(1)
-            objComp = objComponents.Shapes(DordaTra.EyeShapeTypes.eyeShapeTypeExtrude).Add
+            objComponents = objParent.Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1)
+            objComp = objComponents.Shapes(DordaTra.EyeShapeTypes.triExtrudeShape).Add
             objComp.Name = "Side Hub"
-            objCompRes = objComp.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentVariable).Add
-            objCompRes.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentProgId, 100).Value = "Bevel Side Hub"
+            objCompRes = objComp.Components(DordaTra.EyeShapeComponentTypes.triVariable).Add
+            objCompRes.Variable(DordaTra.EyeVariableComponentVariables.triName, 100).Value = "Bevel Side Hub"
             Utils.SetShapeAnchorPosition(objComp, 0, 0, 0)
             bExists = False
 
@@ -1174,20 +1174,20 @@ Public Class Bevel
         Call Utils.InitializeSizebox(objComp, dblDMType, dblDMType, dblXP)
         Call Utils.SetShapePosition(objComp, 0, 0, 0)
 
-        objExtComp = objComp.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentExtrude).Item(1)
+        objExtComp = objComp.Components(DordaTra.EyeShapeComponentTypes.triProfile).Item(1)
         objProf = objExtComp.Profile
         Dim i As Integer
-        For i = objProf.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentCurves).Count To 1 Step -1
-            objProf.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentCurves).Remove(i)
+        For i = objProf.Components(DordaTra.EyeShapeComponentTypes.triPath).Count To 1 Step -1
+            objProf.Components(DordaTra.EyeShapeComponentTypes.triPath).Remove(i)
         Next 'i
-        objComponent = objProf.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentCurves).Add
+        objComponent = objProf.Components(DordaTra.EyeShapeComponentTypes.triPath).Add
         objComponent.SetStartPoint(0, 0)
         ' The hub is a full cylinder of diameter DiametroMozzo. No operation type is set here,
         ' unlike the recess and the bore, which subtract.
         objComponent.AddEllipse(0, 0, dblDMType / 2.0#)
         Dim objVariables As Object
-        objVariables = objComp.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentSolid).Item(1)
-        objVariables.Variable(DordaTra.EyeSolidComponentVariables.eyeBooleanActivatedEditHandles).Value = DordaTra.EyeActivatedEditHandles.eyeAllClear
+        objVariables = objComp.Components(DordaTra.EyeShapeComponentTypes.triSweep).Item(1)
+        objVariables.Variable(DordaTra.EyeSolidComponentVariables.triActivatedEditHandles).Value = DordaTra.EyeActivatedEditHandles.triNoEditHandles
 
         objComp.Update() ' "regen"
         objComp.ResetSizeBox()
@@ -1214,11 +1214,11 @@ Public Class Bevel
         If objComp Is Nothing Then
 
             'Creo la shape
-            objComponents = objParent.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentShapes).Item(1)
-            objComp = objComponents.Shapes(DordaTra.EyeShapeTypes.eyeShapeTypeExtrude).Add
+            objComponents = objParent.Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1)
+            objComp = objComponents.Shapes(DordaTra.EyeShapeTypes.triExtrudeShape).Add
             objComp.Name = "Hole"
-            objCompRes = objComp.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentVariable).Add
-            objCompRes.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentProgId, 100).Value = "Bevel Hole"
+            objCompRes = objComp.Components(DordaTra.EyeShapeComponentTypes.triVariable).Add
+            objCompRes.Variable(DordaTra.EyeVariableComponentVariables.triName, 100).Value = "Bevel Hole"
             Utils.SetShapeAnchorPosition(objComp, 0, 0, 0)
             bExists = False
 
@@ -1232,22 +1232,22 @@ Public Class Bevel
         Call Utils.InitializeSizebox(objComp, dblDiamH, dblDiamH, dblAltTot)
         Call Utils.SetShapePosition(objComp, 0, 0, 0)
 
-        objExtComp = objComp.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentExtrude).Item(1)
+        objExtComp = objComp.Components(DordaTra.EyeShapeComponentTypes.triProfile).Item(1)
         objProf = objExtComp.Profile
         Dim i As Integer
-        For i = objProf.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentCurves).Count To 1 Step -1
-            objProf.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentCurves).Remove(i)
+        For i = objProf.Components(DordaTra.EyeShapeComponentTypes.triPath).Count To 1 Step -1
+            objProf.Components(DordaTra.EyeShapeComponentTypes.triPath).Remove(i)
         Next 'i
-        objComponent = objProf.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentCurves).Add
+        objComponent = objProf.Components(DordaTra.EyeShapeComponentTypes.triPath).Add
         objComponent.SetStartPoint(0, 0)
         ' The bore runs the full AltezzaTotale with radius DiamForo/2.
         objComponent.AddEllipse(0, 0, dblDiamH / 2.0#)
 
         Dim objVariables As Object
-        objVariables = objComp.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentSolid).Item(1)
-        objVariables.Variable(DordaTra.EyeSolidComponentVariables.eyeBooleanActivatedEditHandles).Value = DordaTra.EyeActivatedEditHandles.eyeAllClear
+        objVariables = objComp.Components(DordaTra.EyeShapeComponentTypes.triSweep).Item(1)
+        objVariables.Variable(DordaTra.EyeSolidComponentVariables.triActivatedEditHandles).Value = DordaTra.EyeActivatedEditHandles.triNoEditHandles
         ' Set to subtract, so the bore is cut from the part.
-        objVariables.Variable(DordaTra.EyeSolidComponentVariables.eyeIntSolidOperationType) = DordaTra.EyeShapeOperationTypes.eyeShapeSubtract
+        objVariables.Variable(DordaTra.EyeSolidComponentVariables.triOperationType).Value = DordaTra.EyeShapeOperationTypes.triSubtract
 
         objComp.Update() ' "regen"
         objComp.ResetSizeBox()
@@ -1260,41 +1260,41 @@ Public Class Bevel
 
         Dim objVarComp As Object
 
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentVariable).Count = 0 Then
-            objVarComp = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentVariable).Add
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count = 0 Then
+            objVarComp = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Add
         Else
-            objVarComp = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentVariable).Item(1)
+            objVarComp = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
         End If
-        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentProgId, 0).Value = "IronPRO"
+        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triName, 0).Value = "IronPRO"
         ' IsBevelShape recognises a bevel only by this exact string in ProgId slot 1, so
         ' shapes stored with another value are not recognised.
-        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentProgId, 1).Value = "PROGears.Bevel"
-        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentProgId, 2).Value = m_strDesCode
+        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triName, 1).Value = "PROGears.Bevel"
+        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triName, 2).Value = m_strDesCode
         ' Number slot layout, shared with GetData and the Get* readers: 0 IDTypeComponent, 1
         ' NumeroDenti, 2 Modulo, 3 AngPressione, 4 AltezzaMozzo, 5 DiametroMozzo, 6 DiamForo,
         ' 7 AltezzaTotale, 8 RatioID, 9 RapportoTrasmissione, 10 DiamPrimitivo, 11 DiamTesta,
         ' 12 AltezzaIntersezione, 13 AltezzaScavo, 14 LarghezzaDentatura, 25 IsCorona, 30
         ' FastMode, 34 PartNumberAuto. Moving a slot breaks reading of shapes already stored.
-        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 0).Value = m_lIDType
-        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 1).Value = NumeroDenti
-        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 2).Value = Modulo
-        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 3).Value = AngPressione
-        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 4).Value = AltezzaMozzo
-        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 5).Value = DiametroMozzo
-        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 6).Value = DiamForo
-        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 7).Value = AltezzaTotale
-        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 8).Value = RatioID
-        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 9).Value = RapportoTrasmissione
-        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 10).Value = DiamPrimitivo
-        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 11).Value = DiamTesta
-        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 12).Value = AltezzaIntersezione
-        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 13).Value = AltezzaScavo
-        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 14).Value = LarghezzaDentatura
+        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 0).Value = m_lIDType
+        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 1).Value = NumeroDenti
+        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 2).Value = Modulo
+        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 3).Value = AngPressione
+        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 4).Value = AltezzaMozzo
+        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 5).Value = DiametroMozzo
+        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 6).Value = DiamForo
+        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 7).Value = AltezzaTotale
+        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 8).Value = RatioID
+        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 9).Value = RapportoTrasmissione
+        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10).Value = DiamPrimitivo
+        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 11).Value = DiamTesta
+        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 12).Value = AltezzaIntersezione
+        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 13).Value = AltezzaScavo
+        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 14).Value = LarghezzaDentatura
         ' CInt on a Boolean gives -1 for True and 0 for False. GetData assigns these back to
         ' Boolean fields, where any non-zero value reads as True.
-        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 25).Value = CInt(m_bIsCorona)
-        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 30).Value = CInt(m_bFastMode)
-        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 34).Value = m_iAutoPartNumber
+        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 25).Value = CInt(m_bIsCorona)
+        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 30).Value = CInt(m_bFastMode)
+        objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 34).Value = m_iAutoPartNumber
 
     End Sub
 
@@ -1303,31 +1303,31 @@ Public Class Bevel
         Dim objVarComp As Object
 
         ' With no variable component nothing is read, and every field keeps its current value.
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentVariable).Count > 0 Then
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
 
-            objVarComp = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentVariable).Item(1)
-            m_strDesCode = objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentProgId, 2).Value
-            m_lIDType = objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 0).Value
-            m_intZ = objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 1).Value
-            m_dblM = objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 2).Value
-            m_dblAp = objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 3).Value
-            m_dblHMozzo = objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 4).Value
-            m_dblDMozzo = objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 5).Value
-            m_dblForo = objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 6).Value
-            m_dblAltTot = objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 7).Value
-            m_lIDRatio = objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 8).Value
-            m_dblI = objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 9).Value
-            m_dblD = objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 10).Value
-            m_dblDa = objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 11).Value
-            m_dblV = objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 12).Value
-            m_dblS = objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 13).Value
-            m_dblB = objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 14).Value
-            m_bFastMode = objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 30).Value
+            objVarComp = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
+            m_strDesCode = objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triName, 2).Value
+            m_lIDType = objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 0).Value
+            m_intZ = objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 1).Value
+            m_dblM = objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 2).Value
+            m_dblAp = objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 3).Value
+            m_dblHMozzo = objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 4).Value
+            m_dblDMozzo = objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 5).Value
+            m_dblForo = objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 6).Value
+            m_dblAltTot = objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 7).Value
+            m_lIDRatio = objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 8).Value
+            m_dblI = objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 9).Value
+            m_dblD = objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10).Value
+            m_dblDa = objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 11).Value
+            m_dblV = objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 12).Value
+            m_dblS = objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 13).Value
+            m_dblB = objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 14).Value
+            m_bFastMode = objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 30).Value
             ' Slot 20 is written only by SetAssociateBevel and never by SetData, so rebuilding
             ' a part keeps its stored associate ID.
-            m_lIDAssBevel = objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 20).Value
-            m_bIsCorona = objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 25).Value
-            m_iAutoPartNumber = objVarComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentNumber, 34).Value
+            m_lIDAssBevel = objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 20).Value
+            m_bIsCorona = objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 25).Value
+            m_iAutoPartNumber = objVarComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 34).Value
 
             ' AuthoredState is read only here. It is written back in CreateComponent and
             ' setBOMInformations.

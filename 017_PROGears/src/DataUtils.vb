@@ -31,7 +31,7 @@ Friend Module DataUtils
 						' The row is trimmed first, so an indented "#" line still counts as a
 						' comment.
 						If (Not (objRow.StartsWith("#"))) Then
-							objRow.Replace(Chr(9), "")
+							objRow = objRow.Replace(Chr(9), "")
 							' StringSplitOptions.None keeps empty fields, so column positions stay
 							' fixed: "a||b" gives three fields, not two.
 							objFields = objRow.Split(splitterRow, StringSplitOptions.None)
@@ -78,7 +78,7 @@ Friend Module DataUtils
 					If (Not (objRow Is Nothing)) Then
 						objRow = objRow.Trim
 						If (Not (objRow.StartsWith("#"))) Then
-							objRow.Replace(Chr(9), "")
+							objRow = objRow.Replace(Chr(9), "")
 							objFields = objRow.Split(splitterRow, StringSplitOptions.None)
 							If (objFields.Length = 5) Then
 								cCombo.Items.Add(New NormativeDataRack(objFields(1), objFields(0), objFields(2), objFields(3), Val(objFields(4))))
@@ -116,7 +116,7 @@ Friend Module DataUtils
 					If (Not (objRow Is Nothing)) Then
 						objRow = objRow.Trim
 						If (Not (objRow.StartsWith("#"))) Then
-							objRow.Replace(Chr(9), "")
+							objRow = objRow.Replace(Chr(9), "")
 							objFields = objRow.Split(splitterRow, StringSplitOptions.None)
 							If (objFields.Length = 6) Then
 								' CInt rounds half to even, so a sixth field of "2.5" gives 2 and
@@ -150,7 +150,7 @@ Friend Module DataUtils
 					If (Not (objRow Is Nothing)) Then
 						objRow = objRow.Trim
 						If (Not (objRow.StartsWith("#"))) Then
-							objRow.Replace(Chr(9), "")
+							objRow = objRow.Replace(Chr(9), "")
 							objFields = objRow.Split(splitterRow, StringSplitOptions.None)
 							If (objFields.Length = 11) Then
 								' Only rows whose last field equals iNumCorone are listed. The
@@ -195,7 +195,7 @@ Friend Module DataUtils
 						' Each subfolder name is a family. populateComboPulleyType appends it to
 						' the same Pulleys path to find that family's Main_Pulleys.ini.
 						' GetDirectories returns folders in no guaranteed order.
-						cCombo.Items.Add(strName)
+						cCombo.Items.Add(strName) : bRet = True
 					Next
 				Catch ex As Exception
 					bRet = False
@@ -226,7 +226,7 @@ Friend Module DataUtils
 					If (Not (objRow Is Nothing)) Then
 						objRow = objRow.Trim
 						If (Not (objRow.StartsWith("#"))) Then
-							objRow.Replace(Chr(9), "")
+							objRow = objRow.Replace(Chr(9), "")
 							objFields = objRow.Split(splitterRow, StringSplitOptions.None)
 							If (objFields.Length = 5) Then
 								cCombo.Items.Add(New NormativeDataPulley(objFields(1), objFields(0), objFields(2), objFields(3), Val(objFields(4))))
@@ -261,7 +261,7 @@ Friend Module DataUtils
 					If (Not (objRow Is Nothing)) Then
 						objRow = objRow.Trim
 						If (Not (objRow.StartsWith("#"))) Then
-							objRow.Replace(Chr(9), "")
+							objRow = objRow.Replace(Chr(9), "")
 							objFields = objRow.Split(splitterRow, StringSplitOptions.None)
 							If (objFields.Length = 3) Then
 								cCombo.Items.Add(New DimRatioBevel(objFields(1), objFields(0), Val(objFields(2))))
@@ -283,7 +283,7 @@ Friend Module DataUtils
 	''' </summary>
 	Public Function populateCombo(ByVal cCombo As ComboBox, ByVal strPathFile As String, ByVal iFieldIndex As Integer, ByRef iUnit As ICUnit) As Boolean
 		' Millimeters is the default when the file has no <UNIT> line or the file is missing.
-		iUnit = ICUnit.IC_MILLIMETERS
+		iUnit = ICUnit.UNIT_MILLIMETERS
 		cCombo.Items.Clear()
 		Dim bRet As Boolean
 		'Test if we can read the file
@@ -304,14 +304,14 @@ Friend Module DataUtils
 							Dim strU As String
 							strU = objRow.Replace("<UNIT>", "")
 							If (strU.Trim = "INCHES") Then
-								iUnit = ICUnit.IC_INCHES
+								iUnit = ICUnit.UNIT_INCHES
 							ElseIf (strU.Trim = "MILLIMETERS" Or strU.Trim = "MM") Then
-								iUnit = ICUnit.IC_MILLIMETERS
+								iUnit = ICUnit.UNIT_MILLIMETERS
 							ElseIf (strU.Trim = "FEET") Then
-								iUnit = ICUnit.IC_FEET
+								iUnit = ICUnit.UNIT_FEET
 							End If
 						ElseIf (Not (objRow.StartsWith("#")) And (Not (objRow.StartsWith("<")))) Then
-							objRow.Replace(Chr(9), "")
+							objRow = objRow.Replace(Chr(9), "")
 							objFields = objRow.Split(splitterRow, StringSplitOptions.None)
 							Dim strD As String = ""
 							' A row with too few fields for iFieldIndex throws here and only that
@@ -357,7 +357,7 @@ Friend Module DataUtils
 					If (Not (objRow Is Nothing)) Then
 						objRow = objRow.Trim
 						If (Not (objRow.StartsWith("#"))) Then
-							objRow.Replace(Chr(9), "")
+							objRow = objRow.Replace(Chr(9), "")
 							objFields = objRow.Split(splitterRow, StringSplitOptions.None)
 							' A row with only one field matches on field 0 and then throws on
 							' field 1. The row is skipped.
@@ -399,7 +399,7 @@ Friend Module DataUtils
 					If (Not (objRow Is Nothing)) Then
 						objRow = objRow.Trim
 						If (Not (objRow.StartsWith("#"))) Then
-							objRow.Replace(Chr(9), "")
+							objRow = objRow.Replace(Chr(9), "")
 							objFields = objRow.Split(splitterRow, StringSplitOptions.None)
 							Try
 								If (Val(objFields(0)) = dblM) Then
@@ -438,7 +438,7 @@ Friend Module DataUtils
 					If (Not (objRow Is Nothing)) Then
 						objRow = objRow.Trim
 						If (Not (objRow.StartsWith("#"))) Then
-							objRow.Replace(Chr(9), "")
+							objRow = objRow.Replace(Chr(9), "")
 							objFields = objRow.Split(splitterRow, StringSplitOptions.None)
 							' If a matching row is too short, outputs up to the missing field are
 							' already written and the result stays False.
@@ -487,7 +487,7 @@ Friend Module DataUtils
 					If (Not (objRow Is Nothing)) Then
 						objRow = objRow.Trim
 						If (Not (objRow.StartsWith("#"))) Then
-							objRow.Replace(Chr(9), "")
+							objRow = objRow.Replace(Chr(9), "")
 							objFields = objRow.Split(splitterRow, StringSplitOptions.None)
 							Try
 								' All three keys must match exactly as parsed Doubles.
@@ -526,7 +526,7 @@ Friend Module DataUtils
 					If (Not (objRow Is Nothing)) Then
 						objRow = objRow.Trim
 						If (Not (objRow.StartsWith("#"))) Then
-							objRow.Replace(Chr(9), "")
+							objRow = objRow.Replace(Chr(9), "")
 							objFields = objRow.Split(splitterRow, StringSplitOptions.None)
 							Try
 								' Fields 2 to 10 map in order to d1 to d9. A matching row needs
@@ -574,7 +574,7 @@ Friend Module DataUtils
 					If (Not (objRow Is Nothing)) Then
 						objRow = objRow.Trim
 						If (Not (objRow.StartsWith("#"))) Then
-							objRow.Replace(Chr(9), "")
+							objRow = objRow.Replace(Chr(9), "")
 							objFields = objRow.Split(splitterRow, StringSplitOptions.None)
 							Try
 								' Fields 1 to 3 are required. Fields 4 to 8 are optional.
@@ -626,7 +626,7 @@ Friend Module DataUtils
 					If (Not (objRow Is Nothing)) Then
 						objRow = objRow.Trim
 						If (Not (objRow.StartsWith("#"))) Then
-							objRow.Replace(Chr(9), "")
+							objRow = objRow.Replace(Chr(9), "")
 							objFields = objRow.Split(splitterRow, StringSplitOptions.None)
 							Try
 								If (Val(objFields(0)) = dblZ) Then
@@ -681,7 +681,7 @@ Friend Module DataUtils
 					If (Not (objRow Is Nothing)) Then
 						objRow = objRow.Trim
 						If (Not (objRow.StartsWith("#"))) Then
-							objRow.Replace(Chr(9), "")
+							objRow = objRow.Replace(Chr(9), "")
 							objFields = objRow.Split(splitterRow, StringSplitOptions.None)
 							Try
 								' The Integer key is compared with the parsed Double, so "3" and
@@ -725,7 +725,7 @@ Friend Module DataUtils
 					If (Not (objRow Is Nothing)) Then
 						' This row is not trimmed before the "#" test, so here an indented "#"
 						' line is read as data.
-						objRow = objRow.Replace(Chr(9), "")
+						objRow = objRow = objRow.Replace(Chr(9), "")
 						If (Not (objRow Is Nothing)) Then
 							If (Not (objRow.StartsWith("#"))) Then
 								objFields = objRow.Split(splitterRow, StringSplitOptions.None)

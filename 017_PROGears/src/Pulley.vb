@@ -378,11 +378,11 @@ Public Class Pulley
         Dim bIsPulley As Boolean
         Dim objComp As Object
 
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_SpreadsheetVariable).Count > 0 Then
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
 
-            objComp = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_SpreadsheetVariable).Item(1)
+            objComp = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
 
-            If objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_VariableName, 1).Value = "PROGears.Pulley" Then
+            If objComp.Variable(DordaTra.EyeVariableComponentVariables.triName, 1).Value = "PROGears.Pulley" Then
                 bIsPulley = True
             End If
 
@@ -398,10 +398,10 @@ Public Class Pulley
     Public Function GetTeethNumbers(ByVal objShape As Object) As Integer
         Dim objComp As Object, iNumberTeethOnPulley As Integer
 
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_SpreadsheetVariable).Count > 0 Then
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
 
-            objComp = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_SpreadsheetVariable).Item(1)
-            iNumberTeethOnPulley = objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_InternalName, 1).Value
+            objComp = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
+            iNumberTeethOnPulley = objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 1).Value
         End If
 
         GetTeethNumbers = iNumberTeethOnPulley
@@ -414,10 +414,10 @@ Public Class Pulley
     Public Function GetPrimitiveDiameter(ByVal objShape As Object) As Double
         Dim objComp As Object, dblPrimaryDiameter As Double
 
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_SpreadsheetVariable).Count > 0 Then
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
 
-            objComp = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_SpreadsheetVariable).Item(1)
-            dblPrimaryDiameter = objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_InternalName, 10).Value
+            objComp = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
+            dblPrimaryDiameter = objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10).Value
         End If
 
         GetPrimitiveDiameter = dblPrimaryDiameter
@@ -430,10 +430,10 @@ Public Class Pulley
     Public Function GetIDType(ByVal objShape As Object) As Long
         Dim objComp As Object, lIDType As Long
 
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_SpreadsheetVariable).Count > 0 Then
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
 
-            objComp = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_SpreadsheetVariable).Item(1)
-            lIDType = objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_InternalName, 0).Value
+            objComp = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
+            lIDType = objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 0).Value
         End If
 
         GetIDType = lIDType
@@ -446,10 +446,10 @@ Public Class Pulley
     Public Function GetFastMode(ByVal objShape As Object) As Boolean
         Dim objComp As Object, bFastMode As Boolean
 
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_SpreadsheetVariable).Count > 0 Then
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
 
-            objComp = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_SpreadsheetVariable).Item(1)
-            bFastMode = objComp.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_InternalName, 30).Value
+            objComp = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
+            bFastMode = objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 30).Value
         End If
 
         GetFastMode = bFastMode
@@ -504,9 +504,9 @@ Public Class Pulley
             licSoft.SilentMode = False
             licenseActive = licSoft.VerifyIronCADAddInLicense(objBaseApp)
             Select Case licenseActive
-                Case IPROMain.IPROLic.LicenseAddinType.eAddinTrialLicense
+                Case IPROMain.IPROLic.LicenseAddinType.Trial
                     bPermit = True
-                Case IPROMain.IPROLic.LicenseAddinType.eAddinValidLicense
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     bPermit = True
             End Select
         Else
@@ -553,7 +553,7 @@ Continue1:
         Dim shapeHistory As Object = sceneHelper.GetShapeHistory(objParent)
 
         'Create shape on the same page of the parent (calls CreateInPart)
-        m_objShapePart = shapeHistory.Shapes(DordaTra.EyeShapeTypes.eyeShpSolid).Add
+        m_objShapePart = shapeHistory.Shapes(DordaTra.EyeShapeTypes.triCompoundShape).Add
         ' Adds a new solid to the parent's shape history and builds the pulley inside it. The
         ' returned object is the new shape.
         Call CreateInPart(m_objShapePart)
@@ -662,7 +662,7 @@ Continue1:
         End If
 
         'Get properties manager
-        objZCustomPropMgr = m_cIZElement.PartProperties(True)
+        objZCustomPropMgr = m_cIZElement.CustomPropMgr(True)
 
         'first step: cancel all iPros User Data.
         For indexProp As Integer = 1 To objZCustomPropMgr.Count
@@ -784,7 +784,7 @@ Continue1:
             'Get properties manager
             Try
 
-                objZCustomPropMgr = objElement.PartProperties(True)
+                objZCustomPropMgr = objElement.CustomPropMgr(True)
 
                 'set max length of udl array
                 ReDim m_tDCustoms(25)
@@ -907,11 +907,11 @@ Err_Sub:
         objPulleyShape = Utils.GetIShapeByVarName(objParent, "Pulley")
         If objPulleyShape Is Nothing Then
             'Create shape and sketch placed on YZ plane
-            objPulleyComp = objParent.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_Plane).Item(1)
-            objPulleyShape = objPulleyComp.Shapes(DordaTra.EyeShapeTypes.eyeShpSketch).Add
+            objPulleyComp = objParent.Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1)
+            objPulleyShape = objPulleyComp.Shapes(DordaTra.EyeShapeTypes.triExtrudeShape).Add
             objPulleyShape.Name = "Pulley"
-            ish = objPulleyShape.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_SpreadsheetVariable).Add
-            ish.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_VariableName, 100).Value = "Pulley"
+            ish = objPulleyShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Add
+            ish.Variable(DordaTra.EyeVariableComponentVariables.triName, 100).Value = "Pulley"
             ' The anchor is placed only when the shape is created, so an edited part keeps its
             ' existing anchor.
             Utils.SetShapeAnchorPosition(objPulleyShape, 0, 0, 0)
@@ -931,17 +931,17 @@ Err_Sub:
         'HERE PARAMETER
         Utils.SetShapePosition(objPulleyShape, 0, 0, 0)
 
-        objPulleyComp = objPulleyShape.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_SolidCylinder).Item(1)
+        objPulleyComp = objPulleyShape.Components(DordaTra.EyeShapeComponentTypes.triProfile).Item(1)
         objPulleyProfile = objPulleyComp.Profile
 
         'Save number of Profile Components
-        lCount = objPulleyProfile.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_Arc).Count
+        lCount = objPulleyProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Count
 
         'reset all Profile component before insert again...
         For dblNComponent = lCount To 1 Step -1
             ' Removing from the last index to the first keeps the remaining indices valid while
             ' the list shrinks.
-            objPulleyProfile.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_Arc).Remove(dblNComponent)
+            objPulleyProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Remove(dblNComponent)
         Next dblNComponent
 
         ' A newly created profile is positioned at the origin. An existing one keeps its position.
@@ -954,20 +954,20 @@ Err_Sub:
         'Disegno Pulegge
         Select Case strBeltType
             Case "3M"
-                dblParamBeltHeight = Utils.ConvertToSceneUnit(m_objShapePart.page, 2.41#, ICAOCommon.UnitUtils.ICUnit.eUnit_mm)
+                dblParamBeltHeight = Utils.ConvertToSceneUnit(m_objShapePart.page, 2.41#, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
             Case "5M"
-                dblParamBeltHeight = Utils.ConvertToSceneUnit(m_objShapePart.page, 3.8#, ICAOCommon.UnitUtils.ICUnit.eUnit_mm)
+                dblParamBeltHeight = Utils.ConvertToSceneUnit(m_objShapePart.page, 3.8#, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
             Case "8M"
-                dblParamBeltHeight = Utils.ConvertToSceneUnit(m_objShapePart.page, 5.6#, ICAOCommon.UnitUtils.ICUnit.eUnit_mm)
+                dblParamBeltHeight = Utils.ConvertToSceneUnit(m_objShapePart.page, 5.6#, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
             Case "14M"
-                dblParamBeltHeight = Utils.ConvertToSceneUnit(m_objShapePart.page, 6.1#, ICAOCommon.UnitUtils.ICUnit.eUnit_mm)
+                dblParamBeltHeight = Utils.ConvertToSceneUnit(m_objShapePart.page, 6.1#, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
             Case "20M"
-                dblParamBeltHeight = Utils.ConvertToSceneUnit(m_objShapePart.page, 8.4#, ICAOCommon.UnitUtils.ICUnit.eUnit_mm)
+                dblParamBeltHeight = Utils.ConvertToSceneUnit(m_objShapePart.page, 8.4#, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
             Case Else
-                dblParamBeltHeight = Utils.ConvertToSceneUnit(m_objShapePart.page, 1.0#, ICAOCommon.UnitUtils.ICUnit.eUnit_mm)
+                dblParamBeltHeight = Utils.ConvertToSceneUnit(m_objShapePart.page, 1.0#, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
         End Select
 
-        objPulleyComp = objPulleyProfile.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_Arc).Add
+        objPulleyComp = objPulleyProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Add
         dblParamBeltWidth = Utils.ConvertToSceneUnit(m_objShapePart.page, DiamEsterno, m_iUnit)
 
         If Not m_bFastMode Then
@@ -1005,8 +1005,8 @@ Err_Sub:
             objPulleyComp.AddEllipse(0, 0, DiamPrimitivo / 2)
         End If
 
-        objPulleyProfile = objPulleyShape.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_ParameterList).Item(1)
-        objPulleyProfile.Variable(DordaTra.EyeSolidComponentVariables.eyeSolidVariables_BackGroundSolid).Value = DordaTra.EyeActivatedEditHandles.eyeActivatedEditHandle_None
+        objPulleyProfile = objPulleyShape.Components(DordaTra.EyeShapeComponentTypes.triSweep).Item(1)
+        objPulleyProfile.Variable(DordaTra.EyeSolidComponentVariables.triActivatedEditHandles).Value = DordaTra.EyeActivatedEditHandles.triNoEditHandles
 
         'NOW update shape
         objPulleyShape.Update()
@@ -1037,11 +1037,11 @@ Err_Sub:
         ' The existing hub keeps its anchor; only a new one is anchored at the origin.
         If objPulleyShape Is Nothing Then
             'Create shape and sketch placed on YZ plane
-            objPulleyComp = objParent.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_Plane).Item(1)
-            objPulleyShape = objPulleyComp.Shapes(DordaTra.EyeShapeTypes.eyeShpSketch).Add
+            objPulleyComp = objParent.Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1)
+            objPulleyShape = objPulleyComp.Shapes(DordaTra.EyeShapeTypes.triExtrudeShape).Add
             objPulleyShape.Name = "Side Hub"
-            ish = objPulleyShape.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_SpreadsheetVariable).Add
-            ish.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_VariableName, 100).Value = "Pulley Side Hub"
+            ish = objPulleyShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Add
+            ish.Variable(DordaTra.EyeVariableComponentVariables.triName, 100).Value = "Pulley Side Hub"
             Utils.SetShapeAnchorPosition(objPulleyShape, 0, 0, 0)
             bAlreadyExist = False
         Else
@@ -1057,23 +1057,23 @@ Err_Sub:
         'HERE PARAMETER
         Call Utils.SetShapePosition(objPulleyShape, 0, 0, 0)
 
-        objPulleyComp = objPulleyShape.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_SolidCylinder).Item(1)
+        objPulleyComp = objPulleyShape.Components(DordaTra.EyeShapeComponentTypes.triProfile).Item(1)
         objPulleyProfile = objPulleyComp.Profile
 
         'Salvo il numeri di Componenti di Profile
-        lCount = objPulleyProfile.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_Arc).Count
+        lCount = objPulleyProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Count
 
         'Resetto tutti i Componenti di Profile prima di inserirli. 
         For dblNComponent = lCount To 1 Step -1
-            objPulleyProfile.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_Arc).Remove(dblNComponent)
+            objPulleyProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Remove(dblNComponent)
         Next dblNComponent
 
-        objPulleyComp = objPulleyProfile.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_Arc).Add
+        objPulleyComp = objPulleyProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Add
         objPulleyComp.SetStartPoint(0, 0)
         objPulleyComp.AddEllipse(0, 0, dDiameter / 2)
 
-        objPulleyProfile = objPulleyShape.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_ParameterList).Item(1)
-        objPulleyProfile.Variable(DordaTra.EyeSolidComponentVariables.eyeSolidVariables_BackGroundSolid).Value = DordaTra.EyeActivatedEditHandles.eyeActivatedEditHandle_None
+        objPulleyProfile = objPulleyShape.Components(DordaTra.EyeShapeComponentTypes.triSweep).Item(1)
+        objPulleyProfile.Variable(DordaTra.EyeSolidComponentVariables.triActivatedEditHandles).Value = DordaTra.EyeActivatedEditHandles.triNoEditHandles
 
         objPulleyShape.Update()
         objPulleyShape.ResetSizeBox()
@@ -1101,12 +1101,12 @@ Err_Sub:
 
         If objKeyShape Is Nothing Then
             'Creo la shape e sketch posizionandolo sul piano XY
-            objKeyComp = objParent.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_Plane).Item(1)
-            objKeyShape = objKeyComp.Shapes(DordaTra.EyeShapeTypes.eyeShpSketch).Add
+            objKeyComp = objParent.Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1)
+            objKeyShape = objKeyComp.Shapes(DordaTra.EyeShapeTypes.triExtrudeShape).Add
             objKeyShape.Name = "Hole"
 
-            ish = objKeyShape.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_SpreadsheetVariable).Add
-            ish.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_VariableName, 100).Value = "Pulley Hole"
+            ish = objKeyShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Add
+            ish.Variable(DordaTra.EyeVariableComponentVariables.triName, 100).Value = "Pulley Hole"
 
             Utils.SetShapeAnchorPosition(objKeyShape, 0, 0, 0)
 
@@ -1133,25 +1133,25 @@ Err_Sub:
         'qui parametri
         Call Utils.SetShapePosition(objKeyShape, 0, 0, 0)
 
-        objKeyComp = objKeyShape.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_SolidCylinder).Item(1)
+        objKeyComp = objKeyShape.Components(DordaTra.EyeShapeComponentTypes.triProfile).Item(1)
         objKeyProfile = objKeyComp.Profile
 
         'Salvo il numeri di Componenti di Profile
-        lCount = objKeyProfile.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_Arc).Count
+        lCount = objKeyProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Count
 
         'Resetto tutti i Componenti di Profile prima di inserirli. 
         For dblNComponent = lCount To 1 Step -1
-            objKeyProfile.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_Arc).Remove(dblNComponent)
+            objKeyProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Remove(dblNComponent)
         Next dblNComponent
 
-        objKeyComp = objKeyProfile.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_Arc).Add
+        objKeyComp = objKeyProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Add
         objKeyComp.SetStartPoint(0, 0)
         objKeyComp.AddEllipse(0, 0, dDiameter / 2)
 
-        objKeyProfile = objKeyShape.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_ParameterList).Item(1)
-        objKeyProfile.Variable(DordaTra.EyeSolidComponentVariables.eyeSolidVariables_BackGroundSolid).Value = DordaTra.EyeActivatedEditHandles.eyeActivatedEditHandle_None
+        objKeyProfile = objKeyShape.Components(DordaTra.EyeShapeComponentTypes.triSweep).Item(1)
+        objKeyProfile.Variable(DordaTra.EyeSolidComponentVariables.triActivatedEditHandles).Value = DordaTra.EyeActivatedEditHandles.triNoEditHandles
         ' Remove turns this cylinder into a cut.
-        objKeyProfile.Variable(DordaTra.EyeSolidComponentVariables.eyeSolidVariables_Operation) = DordaTra.EyeShapeOperationTypes.eyeOperation_Remove
+        objKeyProfile.Variable(DordaTra.EyeSolidComponentVariables.triOperationType).Value = DordaTra.EyeShapeOperationTypes.triSubtract
 
         objKeyShape.Update()
         objKeyShape.ResetSizeBox()
@@ -1176,12 +1176,12 @@ Err_Sub:
         objHollowShape = Utils.GetIShapeByVarName(objParent, "Pulley Hollows")
         If objHollowShape Is Nothing Then
             'Creo la shape e sketch posizionandolo sul piano XY
-            objParamList = objParent.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_Plane).Item(1)
+            objParamList = objParent.Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1)
             objHollowShape = objParamList.Shapes(CType(6, DordaTra.EyeShapeTypes)).Add
             objHollowShape.Name = "Hollows"
 
-            objHollowProfile = objHollowShape.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_SpreadsheetVariable).Add
-            objHollowProfile.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_VariableName, 100).Value = "Pulley Hollows"
+            objHollowProfile = objHollowShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Add
+            objHollowProfile.Variable(DordaTra.EyeVariableComponentVariables.triName, 100).Value = "Pulley Hollows"
 
             Utils.SetShapeAnchorPosition(objHollowShape, 0, 0, 0)
 
@@ -1203,15 +1203,15 @@ Err_Sub:
         'qui parametri
         Call Utils.SetShapePosition(objHollowShape, 0, 0, 0)
 
-        objHollowComp = objHollowShape.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_SolidCylinder).Item(1)
+        objHollowComp = objHollowShape.Components(DordaTra.EyeShapeComponentTypes.triProfile).Item(1)
         objHollowProfile = objHollowComp.Profile
 
         'Salvo il numeri di Componenti di Profile
-        lCount = objHollowProfile.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_Arc).Count
+        lCount = objHollowProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Count
 
         'Resetto tutti i Componenti di Profile prima di inserirli. 
         For dblNComponent = lCount To 1 Step -1
-            objHollowProfile.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_Arc).Remove(dblNComponent)
+            objHollowProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Remove(dblNComponent)
         Next dblNComponent
 
         'Setto la posizione del Profile
@@ -1220,7 +1220,7 @@ Err_Sub:
             Call Utils.SetShapePosition(objHollowProfile, 0, 0, 0)
         End If
 
-        objHollowComp = objHollowProfile.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_Arc).Add
+        objHollowComp = objHollowProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Add
         ' First ring, from 0 to F/3. With F = 30 it spans 0 to 10.
         objHollowComp.SetStartPoint(dblParamDepth / 2, 0)
         objHollowComp.AddLineTo(dDiameter / 2, 0)
@@ -1228,7 +1228,7 @@ Err_Sub:
         objHollowComp.AddLineTo(dblParamDepth / 2, FlangeDiameter / 3)
         objHollowComp.AddLineTo(dblParamDepth / 2, 0)
 
-        objHollowComp = objHollowProfile.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_Arc).Add
+        objHollowComp = objHollowProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Add
         ' Second ring, from F down to 2F/3. With F = 30 it spans 20 to 30, leaving the middle
         ' third intact.
         objHollowComp.SetStartPoint(dblParamDepth / 2, FlangeDiameter)
@@ -1237,9 +1237,9 @@ Err_Sub:
         objHollowComp.AddLineTo(dblParamDepth / 2, FlangeDiameter / 3 * 2)
         objHollowComp.AddLineTo(dblParamDepth / 2, FlangeDiameter)
 
-        objHollowProfile = objHollowShape.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_ParameterList).Item(1)
-        objHollowProfile.Variable(DordaTra.EyeSolidComponentVariables.eyeSolidVariables_BackGroundSolid).Value = DordaTra.EyeActivatedEditHandles.eyeActivatedEditHandle_None
-        objHollowProfile.Variable(DordaTra.EyeSolidComponentVariables.eyeSolidVariables_Operation) = DordaTra.EyeShapeOperationTypes.eyeOperation_Remove
+        objHollowProfile = objHollowShape.Components(DordaTra.EyeShapeComponentTypes.triSweep).Item(1)
+        objHollowProfile.Variable(DordaTra.EyeSolidComponentVariables.triActivatedEditHandles).Value = DordaTra.EyeActivatedEditHandles.triNoEditHandles
+        objHollowProfile.Variable(DordaTra.EyeSolidComponentVariables.triOperationType).Value = DordaTra.EyeShapeOperationTypes.triSubtract
 
         objHollowShape.Update()
         objHollowShape.ResetSizeBox()
@@ -1276,12 +1276,12 @@ Err_Sub:
                 'Creo la shape e sketch posizionandolo sul piano XY
                 Dim objParamList, objFlanges2 As Object
 
-                objParamList = objParent.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_Plane).Item(1)
+                objParamList = objParent.Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1)
                 objFlanges = objParamList.Shapes(CType(6, DordaTra.EyeShapeTypes)).Add
                 objFlanges.Name = "Flanges"
 
-                objFlanges2 = objFlanges.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_SpreadsheetVariable).Add
-                objFlanges2.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_VariableName, 100).Value = "Pulley Flanges"
+                objFlanges2 = objFlanges.Components(DordaTra.EyeShapeComponentTypes.triVariable).Add
+                objFlanges2.Variable(DordaTra.EyeVariableComponentVariables.triName, 100).Value = "Pulley Flanges"
 
                 Utils.SetShapeAnchorPosition(objFlanges, 0, 0, 0)
 
@@ -1306,15 +1306,15 @@ Err_Sub:
             'qui parametri
             Call Utils.SetShapePosition(objFlanges, 0, 0, 0)
 
-            objPulleyComp = objFlanges.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_SolidCylinder).Item(1)
+            objPulleyComp = objFlanges.Components(DordaTra.EyeShapeComponentTypes.triProfile).Item(1)
             objPulleyProfile = objPulleyComp.Profile
 
             'Salvo il numeri di Componenti di Profile
-            lCount = objPulleyProfile.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_Arc).Count
+            lCount = objPulleyProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Count
 
             'Resetto tutti i Componenti di Profile prima di inserirli. 
             For dblNComponent = lCount To 1 Step -1
-                objPulleyProfile.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_Arc).Remove(dblNComponent)
+                objPulleyProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Remove(dblNComponent)
             Next dblNComponent
 
             'Setto la posizione del Profile
@@ -1323,7 +1323,7 @@ Err_Sub:
                 Call Utils.SetShapePosition(objPulleyProfile, 0, 0, 0)
             End If
 
-            objPulleyComp = objPulleyProfile.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_Arc).Add
+            objPulleyComp = objPulleyProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Add
             ' Inner radius of each ring is flangeDiameter2 / 2.
             objPulleyComp.SetStartPoint(flangeDiameter2 / 2, 0)
             ' Outer radius simplifies to flangeDiameter1 / 2. E.g. D1 = 40, H = 36, D2 = 30 give
@@ -1333,7 +1333,7 @@ Err_Sub:
             objPulleyComp.AddLineTo(flangeDiameter2 / 2, flangeDepth)
             objPulleyComp.AddLineTo(flangeDiameter2 / 2, 0)
 
-            objPulleyComp = objPulleyProfile.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_Arc).Add
+            objPulleyComp = objPulleyProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Add
             ' Second ring, mirrored from the far face at F down to F - flangeDepth.
             objPulleyComp.SetStartPoint(flangeDiameter2 / 2, flangePosition)
             objPulleyComp.AddLineTo(flangeDiameter2 / 2 + (flangeHeight - flangeDiameter2) / 2 + (flangeDiameter1 - flangeHeight) / 2, flangePosition)
@@ -1341,8 +1341,8 @@ Err_Sub:
             objPulleyComp.AddLineTo(flangeDiameter2 / 2, flangePosition - flangeDepth)
             objPulleyComp.AddLineTo(flangeDiameter2 / 2, flangePosition)
 
-            objPulleyProfile = objFlanges.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_ParameterList).Item(1)
-            objPulleyProfile.Variable(DordaTra.EyeSolidComponentVariables.eyeSolidVariables_BackGroundSolid).Value = DordaTra.EyeActivatedEditHandles.eyeActivatedEditHandle_None
+            objPulleyProfile = objFlanges.Components(DordaTra.EyeShapeComponentTypes.triSweep).Item(1)
+            objPulleyProfile.Variable(DordaTra.EyeSolidComponentVariables.triActivatedEditHandles).Value = DordaTra.EyeActivatedEditHandles.triNoEditHandles
 
             objFlanges.Update()
             objFlanges.ResetSizeBox()
@@ -1360,41 +1360,41 @@ Err_Sub:
     Private Sub SetData(ByVal objShape As Object)
         Dim objFTCmponent As Object
 
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_SpreadsheetVariable).Count = 0 Then
-            objFTCmponent = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_SpreadsheetVariable).Add
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count = 0 Then
+            objFTCmponent = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Add
         Else
-            objFTCmponent = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_SpreadsheetVariable).Item(1)
+            objFTCmponent = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
         End If
         ' Name slot 1 holds the marker that IsPulleyShape looks for.
-        objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_VariableName, 0).Value = "IronPRO"
-        objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_VariableName, 1).Value = "PROGears.Pulley"
-        objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_VariableName, 2).Value = m_strDesCode
-        objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_VariableName, 3).Value = m_strType
+        objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.triName, 0).Value = "IronPRO"
+        objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.triName, 1).Value = "PROGears.Pulley"
+        objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.triName, 2).Value = m_strDesCode
+        objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.triName, 3).Value = m_strType
 
         ' Internal slots: 0 type ID, 1 teeth, 2 bore D, 3 hub Dm, 4 total L, 5 width F, 6 Df, 7
         ' Di, 8 flange count, 10 pitch Dp, 11 outer De. Name slot 15 holds the pitch and internal
         ' slot 16 the belt width.
-        objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_InternalName, 0).Value = m_lIDType
-        objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_InternalName, 1).Value = m_intZ
-        objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_InternalName, 2).Value = m_dblD
-        objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_InternalName, 3).Value = m_dblDm
-        objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_InternalName, 4).Value = m_dblL
-        objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_InternalName, 5).Value = m_dblF
-        objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_InternalName, 6).Value = m_dblDf
-        objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_InternalName, 7).Value = m_dblDi
-        objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_InternalName, 8).Value = m_iNumFlangia
+        objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 0).Value = m_lIDType
+        objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 1).Value = m_intZ
+        objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 2).Value = m_dblD
+        objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 3).Value = m_dblDm
+        objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 4).Value = m_dblL
+        objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 5).Value = m_dblF
+        objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 6).Value = m_dblDf
+        objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 7).Value = m_dblDi
+        objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 8).Value = m_iNumFlangia
 
-        objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_InternalName, 10).Value = m_dblDp
-        objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_InternalName, 11).Value = m_dblDe
+        objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10).Value = m_dblDp
+        objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 11).Value = m_dblDe
 
-        objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_VariableName, 15).Value = m_strPasso
-        objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_InternalName, 16).Value = m_iLargCinghia
+        objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.triName, 15).Value = m_strPasso
+        objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 16).Value = m_iLargCinghia
 
         'FastMode
-        objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_InternalName, 30).Value = CInt(m_bFastMode)
+        objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 30).Value = CInt(m_bFastMode)
 
         'Number par
-        objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_InternalName, 34).Value = m_iAutoPartNumber
+        objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 34).Value = m_iAutoPartNumber
 
     End Sub
 
@@ -1406,38 +1406,38 @@ Err_Sub:
     Public Sub GetData(ByVal objShape As Object)
         Dim objFTCmponent As Object
 
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_SpreadsheetVariable).Count > 0 Then
-            objFTCmponent = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShpComponent_SpreadsheetVariable).Item(1)
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
+            objFTCmponent = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
 
-            m_strDesCode = objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_VariableName, 2).Value
-            m_strType = objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_VariableName, 3).Value
+            m_strDesCode = objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.triName, 2).Value
+            m_strType = objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.triName, 3).Value
 
             ' An empty type defaults to "HTD".
             If m_strType = "" Then
                 m_strType = "HTD"
             End If
 
-            m_lIDType = objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_InternalName, 0).Value
-            m_intZ = objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_InternalName, 1).Value
-            m_dblD = objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_InternalName, 2).Value
-            m_dblDm = objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_InternalName, 3).Value
-            m_dblL = objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_InternalName, 4).Value
-            m_dblF = objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_InternalName, 5).Value
-            m_dblDf = objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_InternalName, 6).Value
-            m_dblDi = objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_InternalName, 7).Value
-            m_iNumFlangia = objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_InternalName, 8).Value
+            m_lIDType = objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 0).Value
+            m_intZ = objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 1).Value
+            m_dblD = objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 2).Value
+            m_dblDm = objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 3).Value
+            m_dblL = objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 4).Value
+            m_dblF = objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 5).Value
+            m_dblDf = objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 6).Value
+            m_dblDi = objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 7).Value
+            m_iNumFlangia = objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 8).Value
 
-            m_dblDp = objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_InternalName, 10).Value
-            m_dblDe = objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_InternalName, 11).Value
+            m_dblDp = objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10).Value
+            m_dblDe = objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 11).Value
 
-            m_strPasso = objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_VariableName, 15).Value
-            m_iLargCinghia = objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_InternalName, 16).Value
+            m_strPasso = objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.triName, 15).Value
+            m_iLargCinghia = objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 16).Value
 
             ' The slot holds -1 or 0 (CInt of a Boolean). Any nonzero value reads back as True.
-            m_bFastMode = objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_InternalName, 30).Value
+            m_bFastMode = objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 30).Value
 
             'Get autopartnumber
-            m_iAutoPartNumber = objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableVariables_InternalName, 34).Value
+            m_iAutoPartNumber = objFTCmponent.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 34).Value
 
             ' Read from the shape itself, not from the spreadsheet variables. setBOMInformations
             ' and CreateComponent write it back unchanged unless the property is set in between.

@@ -385,9 +385,9 @@ Public Class Rack
     Public Function IsRackShape(ByVal objShape As Object) As Boolean
         ' Only the first describer component is checked. Its named slot 1 is the text SetData
         ' writes. With no describer the result is False.
-        If objShape.Components(EyeShapeComponentTypes.eComponentTypeDescriber).Count > 0 Then
-            Dim objComp As Object = objShape.Components(EyeShapeComponentTypes.eComponentTypeDescriber).Item(1)
-            If objComp.Variable(EyeVariableComponentVariables.eVariableNamedValue, 1).Value = "PROGears.Rack" Then 'PR 6854
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
+            Dim objComp As Object = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
+            If objComp.Variable(EyeVariableComponentVariables.triName, 1).Value = "PROGears.Rack" Then 'PR 6854
                 IsRackShape = True
             End If
         End If
@@ -395,37 +395,37 @@ Public Class Rack
 
     'Legge l'altezza primitiva dalle variabili della shape
     Public Function GetPrimitiveHeight(ByVal objShape As Object) As Double
-        If objShape.Components(EyeShapeComponentTypes.eComponentTypeDescriber).Count > 0 Then
-            Dim objComp As Object = objShape.Components(EyeShapeComponentTypes.eComponentTypeDescriber).Item(1)
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
+            Dim objComp As Object = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
             ' Slot numbers must match SetData: 0 ID type, 2 module, 10 primitive height, 30
             ' fast mode. With no describer these return 0 or False.
-            GetPrimitiveHeight = objComp.Variable(EyeVariableComponentVariables.eVariableValue, 10).Value
+            GetPrimitiveHeight = objComp.Variable(EyeVariableComponentVariables.triNumber, 10).Value
         End If
     End Function
 
     'Legge il modulo dalle variabili della shape
     Public Function GetModule(ByVal objShape As Object) As Double
-        If objShape.Components(EyeShapeComponentTypes.eComponentTypeDescriber).Count > 0 Then
-            Dim objComp As Object = objShape.Components(EyeShapeComponentTypes.eComponentTypeDescriber).Item(1)
-            GetModule = objComp.Variable(EyeVariableComponentVariables.eVariableValue, 2).Value
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
+            Dim objComp As Object = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
+            GetModule = objComp.Variable(EyeVariableComponentVariables.triNumber, 2).Value
         End If
     End Function
 
     'FastMode
     Public Function GetFastMode(ByVal objShape As Object) As Boolean
-        If objShape.Components(EyeShapeComponentTypes.eComponentTypeDescriber).Count > 0 Then
-            Dim objComp As Object = objShape.Components(EyeShapeComponentTypes.eComponentTypeDescriber).Item(1)
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
+            Dim objComp As Object = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
             ' SetData stores CInt(Boolean), so True is saved as -1 and any nonzero value reads
             ' back as True.
-            GetFastMode = objComp.Variable(EyeVariableComponentVariables.eVariableValue, 30).Value
+            GetFastMode = objComp.Variable(EyeVariableComponentVariables.triNumber, 30).Value
         End If
     End Function
 
     'Legge il tipo di componente dalle variabili della shape
     Public Function GetIDType(ByVal objShape As Object) As Long
-        If objShape.Components(EyeShapeComponentTypes.eComponentTypeDescriber).Count > 0 Then
-            Dim objComp As Object = objShape.Components(EyeShapeComponentTypes.eComponentTypeDescriber).Item(1)
-            GetIDType = objComp.Variable(EyeVariableComponentVariables.eVariableValue, 0).Value
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
+            Dim objComp As Object = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
+            GetIDType = objComp.Variable(EyeVariableComponentVariables.triNumber, 0).Value
         End If
     End Function
     'DblClick
@@ -468,10 +468,10 @@ Public Class Rack
             ' Only the three listed result codes set bResult; any other code leaves it False
             ' and no dialog opens.
             Select Case LIC.VerifyIronCADAddInLicense(zapp)
-                Case IPROMain.IPROLic.LicenseAddinType.iLIC_ADDIN_XT_TD_OK, _
-                    IPROMain.IPROLic.LicenseAddinType.iLIC_ADDIN_XT_RT_OK
+                Case IPROMain.IPROLic.LicenseAddinType.Trial, _
+                    IPROMain.IPROLic.LicenseAddinType.Full
                     bResult = True
-                Case IPROMain.IPROLic.LicenseAddinType.iLIC_ADDIN_RT_OK
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     bResult = True
             End Select
         Else    'Versione Stand-Alone
@@ -512,7 +512,7 @@ Public Class Rack
         Dim part As Object = m_oUtil.GetShapeHistory(objParent)
         ' The new assembly shape is added under the shape history of objParent and returned
         ' whatever CreateInPart reports.
-        m_objShapePart = part.Shapes(EyeShapeTypes.eShapeAssembly).Add
+        m_objShapePart = part.Shapes(EyeShapeTypes.triCompoundShape).Add
 
         CreateInPart(m_objShapePart)
 
@@ -626,12 +626,12 @@ Public Class Rack
         ' The lookup text must stay equal to the name and describer value set below, or a
         ' rebuild adds a second shape instead of reusing this one.
         If objShapeNew Is Nothing Then
-            objComp3 = objParent.Components(EyeShapeComponentTypes.eComponentShape).Item(1)
-            objShapeNew = objComp3.Shapes(EyeShapeTypes.eShapeAllow).Add
+            objComp3 = objParent.Components(EyeShapeComponentTypes.triHistory).Item(1)
+            objShapeNew = objComp3.Shapes(EyeShapeTypes.triExtrudeShape).Add
 
             objShapeNew.Name = "SpurGear Rack"
-            objTD = objShapeNew.Components(EyeShapeComponentTypes.eComponentTypeDescriber).Add
-            objTD.Variable(EyeVariableComponentVariables.eVariableNamedValue, 100).Value = "SpurGear Rack"
+            objTD = objShapeNew.Components(EyeShapeComponentTypes.triVariable).Add
+            objTD.Variable(EyeVariableComponentVariables.triName, 100).Value = "SpurGear Rack"
             Utils.SetShapeAnchorPosition(objShapeNew, 0, 0, 0)
             bShapeExists = False
         Else
@@ -645,12 +645,12 @@ Public Class Rack
         Utils.SetShapePosition(objShapeNew, 0, 0, 0)
         '-
         'Aggiunta profilo componente allow
-        Dim objProfile2 As Object = objShapeNew.Components(EyeShapeComponentTypes.eComponentSolid).Item(1)
+        Dim objProfile2 As Object = objShapeNew.Components(EyeShapeComponentTypes.triProfile).Item(1)
         Dim objProfileDTH2 As Object = objProfile2.Profile
 
         'Search only at level 0
-        For lCount = objProfileDTH2.Components(EyeShapeComponentTypes.eComponentProfile).Count To 1 Step -1
-            objProfileDTH2.Components(EyeShapeComponentTypes.eComponentProfile).Remove(lCount)
+        For lCount = objProfileDTH2.Components(EyeShapeComponentTypes.triPath).Count To 1 Step -1
+            objProfileDTH2.Components(EyeShapeComponentTypes.triPath).Remove(lCount)
         Next
 
         'Profile position and rotation at level 0
@@ -658,7 +658,7 @@ Public Class Rack
         Utils.SetShapeRotation(objProfileDTH2, 0, 0, 0, 0)
 
         'Componente Profile: Sagoma bandella
-        objSweep2 = objProfileDTH2.Components(EyeShapeComponentTypes.eComponentProfile).Add
+        objSweep2 = objProfileDTH2.Components(EyeShapeComponentTypes.triPath).Add
         ' Body height under the teeth is Altezza minus the full tooth height. For example,
         ' Altezza 20 and standard module 2 (AltDente 4.5) give 15.5.
         dblHo = dblHeight - dblAddendum
@@ -708,7 +708,7 @@ Public Class Rack
             objSweep2.AddLineTo(0, 0)
 
             'Blocco profilo
-            objSweep3 = objProfileDTH2.Components(EyeShapeComponentTypes.eComponentProfile).Add
+            objSweep3 = objProfileDTH2.Components(EyeShapeComponentTypes.triPath).Add
             ' The tooth block starts 0.01 above dblHo, so the two closed profiles do not share
             ' the dblHo edge.
             objSweep3.SetStartPoint(0, dblHo + 0.01)
@@ -719,15 +719,15 @@ Public Class Rack
         End If
 
         'Gear face
-        objSolid = objShapeNew.Components(EyeShapeComponentTypes.eComponentSurface).Item(1)
-        objSolid.Variable(EyeSolidComponentVariables.eSolidSurfaceFinish).Value = EyeActivatedEditHandles.eActivatedEditHandlesNone
+        objSolid = objShapeNew.Components(EyeShapeComponentTypes.triSweep).Item(1)
+        objSolid.Variable(EyeSolidComponentVariables.triActivatedEditHandles).Value = EyeActivatedEditHandles.triNoEditHandles
 
         'Profile Sizebox
         If m_bFastMode Then
             ' In fast mode the size box is hidden and drawn as a silhouette.
-            objSweep1 = objShapeNew.Components(EyeShapeComponentTypes.eComponentSizeBox).Item(1)
-            objSweep1.Variable(EyeSizeboxComponentVariables.eSizeboxVisible).Value = 0
-            objSweep1.Variable(EyeSizeboxComponentVariables.eSizeboxDisplayType).Value = EyeSizeboxDisplayTypes.eSizeboxDisplaySilhouette2
+            objSweep1 = objShapeNew.Components(EyeShapeComponentTypes.triSizeBox).Item(1)
+            objSweep1.Variable(EyeSizeboxComponentVariables.triDisplayType).Value = 0
+            objSweep1.Variable(EyeSizeboxComponentVariables.triDisplayType).Value = EyeSizeboxDisplayTypes.triNoDisplay
         End If
 
         objShapeNew.Update()
@@ -953,47 +953,47 @@ Public Class Rack
         Dim objComp As Object
         ' Creates the describer when it is missing, otherwise reuses the first one. The slot
         ' indexes below are the ones every reader uses.
-        If objShape.Components(EyeShapeComponentTypes.eComponentTypeDescriber).Count = 0 Then
-            objComp = objShape.Components(EyeShapeComponentTypes.eComponentTypeDescriber).Add
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count = 0 Then
+            objComp = objShape.Components(EyeShapeComponentTypes.triVariable).Add
         Else
-            objComp = objShape.Components(EyeShapeComponentTypes.eComponentTypeDescriber).Item(1)
+            objComp = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
         End If
 
-        objComp.Variable(EyeVariableComponentVariables.eVariableNamedValue, 0).Value = "IronPRO"
-        objComp.Variable(EyeVariableComponentVariables.eVariableNamedValue, 1).Value = "PROGears.Rack"
-        objComp.Variable(EyeVariableComponentVariables.eVariableNamedValue, 2).Value = m_strDesCode    'PR  6997
-        objComp.Variable(EyeVariableComponentVariables.eVariableValue, 0).Value = m_lIDType        'Codice Gear Type (Rack Not Hide, Hide)
-        objComp.Variable(EyeVariableComponentVariables.eVariableValue, 2).Value = Modulo
-        objComp.Variable(EyeVariableComponentVariables.eVariableValue, 3).Value = AngPressione
-        objComp.Variable(EyeVariableComponentVariables.eVariableValue, 10).Value = AltezzaPrimitiva
-        objComp.Variable(EyeVariableComponentVariables.eVariableValue, 11).Value = Me.Altezza
-        objComp.Variable(EyeVariableComponentVariables.eVariableValue, 12).Value = Spessore
-        objComp.Variable(EyeVariableComponentVariables.eVariableValue, 13).Value = Lunghezza
-        objComp.Variable(EyeVariableComponentVariables.eVariableValue, 30).Value = CInt(m_bFastMode)
+        objComp.Variable(EyeVariableComponentVariables.triName, 0).Value = "IronPRO"
+        objComp.Variable(EyeVariableComponentVariables.triName, 1).Value = "PROGears.Rack"
+        objComp.Variable(EyeVariableComponentVariables.triName, 2).Value = m_strDesCode    'PR  6997
+        objComp.Variable(EyeVariableComponentVariables.triNumber, 0).Value = m_lIDType        'Codice Gear Type (Rack Not Hide, Hide)
+        objComp.Variable(EyeVariableComponentVariables.triNumber, 2).Value = Modulo
+        objComp.Variable(EyeVariableComponentVariables.triNumber, 3).Value = AngPressione
+        objComp.Variable(EyeVariableComponentVariables.triNumber, 10).Value = AltezzaPrimitiva
+        objComp.Variable(EyeVariableComponentVariables.triNumber, 11).Value = Me.Altezza
+        objComp.Variable(EyeVariableComponentVariables.triNumber, 12).Value = Spessore
+        objComp.Variable(EyeVariableComponentVariables.triNumber, 13).Value = Lunghezza
+        objComp.Variable(EyeVariableComponentVariables.triNumber, 30).Value = CInt(m_bFastMode)
         'Stringa di codice per uso futuro!
-        objComp.Variable(EyeVariableComponentVariables.eVariableValue, 34).Value = m_iAutoPartNumber
+        objComp.Variable(EyeVariableComponentVariables.triNumber, 34).Value = m_iAutoPartNumber
 
     End Sub
 
     '- Get data from schelton group
     Public Sub GetData(ByVal objShape As Object)
         ' With no describer the fields keep their current values.
-        If objShape.Components(EyeShapeComponentTypes.eComponentTypeDescriber).Count > 0 Then
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
             'Componenti
-            Dim objComp As Object = objShape.Components(EyeShapeComponentTypes.eComponentTypeDescriber).Item(1)
+            Dim objComp As Object = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
 
             'Ricerca la stringa di Codice
-            m_strDesCode = objComp.Variable(EyeVariableComponentVariables.eVariableNamedValue, 2).Value  'PR 6997
-            m_lIDType = objComp.Variable(EyeVariableComponentVariables.eVariableValue, 0).Value
+            m_strDesCode = objComp.Variable(EyeVariableComponentVariables.triName, 2).Value  'PR 6997
+            m_lIDType = objComp.Variable(EyeVariableComponentVariables.triNumber, 0).Value
 
-            m_dblM = objComp.Variable(EyeVariableComponentVariables.eVariableValue, 2).Value
-            m_dblAp = objComp.Variable(EyeVariableComponentVariables.eVariableValue, 3).Value
-            m_dblHo = objComp.Variable(EyeVariableComponentVariables.eVariableValue, 10).Value
-            m_dblH = objComp.Variable(EyeVariableComponentVariables.eVariableValue, 11).Value
-            m_dblB = objComp.Variable(EyeVariableComponentVariables.eVariableValue, 12).Value
-            m_dblL = objComp.Variable(EyeVariableComponentVariables.eVariableValue, 13).Value
-            m_bFastMode = objComp.Variable(EyeVariableComponentVariables.eVariableValue, 30).Value
-            m_iAutoPartNumber = objComp.Variable(EyeVariableComponentVariables.eVariableValue, 34).Value 'Stringa Codice
+            m_dblM = objComp.Variable(EyeVariableComponentVariables.triNumber, 2).Value
+            m_dblAp = objComp.Variable(EyeVariableComponentVariables.triNumber, 3).Value
+            m_dblHo = objComp.Variable(EyeVariableComponentVariables.triNumber, 10).Value
+            m_dblH = objComp.Variable(EyeVariableComponentVariables.triNumber, 11).Value
+            m_dblB = objComp.Variable(EyeVariableComponentVariables.triNumber, 12).Value
+            m_dblL = objComp.Variable(EyeVariableComponentVariables.triNumber, 13).Value
+            m_bFastMode = objComp.Variable(EyeVariableComponentVariables.triNumber, 30).Value
+            m_iAutoPartNumber = objComp.Variable(EyeVariableComponentVariables.triNumber, 34).Value 'Stringa Codice
 
             'NEw PR7091 
             m_bAuthoredState = objShape.AuthoredState
@@ -1009,17 +1009,17 @@ Public Class Rack
         AreDataChanged = True
         Dim objComp As Object
 
-        If objShape.Components(EyeShapeComponentTypes.eComponentTypeDescriber).Count > 0 Then
-            objComp = objShape.Components(EyeShapeComponentTypes.eComponentTypeDescriber).Item(1)
-            If m_lIDType = objComp.Variable(EyeVariableComponentVariables.eVariableValue, 0).Value Then 'Codice Type
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
+            objComp = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
+            If m_lIDType = objComp.Variable(EyeVariableComponentVariables.triNumber, 0).Value Then 'Codice Type
                 'Stoc
-                If m_dblM = objComp.Variable(EyeVariableComponentVariables.eVariableValue, 2).Value Then
-                    If m_dblAp = objComp.Variable(EyeVariableComponentVariables.eVariableValue, 3).Value Then
-                        If m_dblHo = objComp.Variable(EyeVariableComponentVariables.eVariableValue, 10).Value Then
-                            If m_dblH = objComp.Variable(EyeVariableComponentVariables.eVariableValue, 11).Value Then
-                                If m_dblB = objComp.Variable(EyeVariableComponentVariables.eVariableValue, 12).Value Then
-                                    If m_dblL = objComp.Variable(EyeVariableComponentVariables.eVariableValue, 13).Value Then
-                                        If m_bFastMode = CBool(objComp.Variable(EyeVariableComponentVariables.eVariableValue, 30).Value) Then
+                If m_dblM = objComp.Variable(EyeVariableComponentVariables.triNumber, 2).Value Then
+                    If m_dblAp = objComp.Variable(EyeVariableComponentVariables.triNumber, 3).Value Then
+                        If m_dblHo = objComp.Variable(EyeVariableComponentVariables.triNumber, 10).Value Then
+                            If m_dblH = objComp.Variable(EyeVariableComponentVariables.triNumber, 11).Value Then
+                                If m_dblB = objComp.Variable(EyeVariableComponentVariables.triNumber, 12).Value Then
+                                    If m_dblL = objComp.Variable(EyeVariableComponentVariables.triNumber, 13).Value Then
+                                        If m_bFastMode = CBool(objComp.Variable(EyeVariableComponentVariables.triNumber, 30).Value) Then
                                             'Non ha cambiato nulla
                                             AreDataChanged = False
                                         End If

@@ -389,9 +389,9 @@ Public Class Sprocket
     ''' shape has no variable component.
     ''' </summary>
     Public Function IsSprocketShape(ByVal objShape As Object) As Boolean
-        If objShape.Components(EyeShapeComponentTypes.eyeVariableComponentType).Count > 0 Then
-            Dim pComp As Object = objShape.Components(EyeShapeComponentTypes.eyeVariableComponentType).Item(1)
-            If pComp.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableString, 1).Value = "PROGears.Sprocket" Then
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
+            Dim pComp As Object = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
+            If pComp.Variable(EyeVariableComponentVariables.triName, 1).Value = "PROGears.Sprocket" Then
                 IsSprocketShape = True
             End If
         End If
@@ -402,44 +402,44 @@ Public Class Sprocket
     ''' or False when the shape has no variable component.
     ''' </summary>
     Public Function GetTeethNumbers(ByVal objShape As Object) As Integer
-        If objShape.Components(EyeShapeComponentTypes.eyeVariableComponentType).Count > 0 Then
-            Dim pComp As Object = objShape.Components(EyeShapeComponentTypes.eyeVariableComponentType).Item(1)
-            GetTeethNumbers = pComp.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 1).Value
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
+            Dim pComp As Object = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
+            GetTeethNumbers = pComp.Variable(EyeVariableComponentVariables.triNumber, 1).Value
         End If
     End Function
 
     Public Function GetPrimitiveDiameter(ByVal objShape As Object) As Double
-        If objShape.Components(EyeShapeComponentTypes.eyeVariableComponentType).Count > 0 Then
-            Dim pComp As Object = objShape.Components(EyeShapeComponentTypes.eyeVariableComponentType).Item(1)
-            GetPrimitiveDiameter = pComp.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 10).Value
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
+            Dim pComp As Object = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
+            GetPrimitiveDiameter = pComp.Variable(EyeVariableComponentVariables.triNumber, 10).Value
         End If
     End Function
 
     Public Function GetPassoCatena(ByVal objShape As Object) As Double
-        If objShape.Components(EyeShapeComponentTypes.eyeVariableComponentType).Count > 0 Then
-            Dim pComp As Object = objShape.Components(EyeShapeComponentTypes.eyeVariableComponentType).Item(1)
-            GetPassoCatena = pComp.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 15).Value
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
+            Dim pComp As Object = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
+            GetPassoCatena = pComp.Variable(EyeVariableComponentVariables.triNumber, 15).Value
         End If
     End Function
 
     Public Function GetLargCatena(ByVal objShape As Object) As Double
-        If objShape.Components(EyeShapeComponentTypes.eyeVariableComponentType).Count > 0 Then
-            Dim pComp As Object = objShape.Components(EyeShapeComponentTypes.eyeVariableComponentType).Item(1)
-            GetLargCatena = pComp.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 16).Value
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
+            Dim pComp As Object = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
+            GetLargCatena = pComp.Variable(EyeVariableComponentVariables.triNumber, 16).Value
         End If
     End Function
     Public Function GetIDType(ByVal objShape As Object) As Long
-        If objShape.Components(EyeShapeComponentTypes.eyeVariableComponentType).Count > 0 Then
-            Dim pComp As Object = objShape.Components(EyeShapeComponentTypes.eyeVariableComponentType).Item(1)
-            GetIDType = pComp.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 0).Value
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
+            Dim pComp As Object = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
+            GetIDType = pComp.Variable(EyeVariableComponentVariables.triNumber, 0).Value
         End If
     End Function
 
     Public Function GetFastMode(ByVal objShape As Object) As Boolean
-        If objShape.Components(EyeShapeComponentTypes.eyeVariableComponentType).Count > 0 Then
-            Dim pComp As Object = objShape.Components(EyeShapeComponentTypes.eyeVariableComponentType).Item(1)
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
+            Dim pComp As Object = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
             ' The stored -1 reads back as True.
-            GetFastMode = pComp.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 30).Value
+            GetFastMode = pComp.Variable(EyeVariableComponentVariables.triNumber, 30).Value
         End If
     End Function
 
@@ -527,7 +527,7 @@ Public Class Sprocket
         'using a preview mechanism
         Dim objSceneUtils As New ICAOCommon.SceneUtils
         Dim objSketchFolder As Object = objSceneUtils.GetShapeHistory(objParent)
-        m_objShapePart = objSketchFolder.Shapes(EyeShapeTypes.eyeSolidShapeType).Add
+        m_objShapePart = objSketchFolder.Shapes(EyeShapeTypes.triCompoundShape).Add
         CreateInPart(m_objShapePart)
         objSceneUtils = Nothing
         Create = m_objShapePart
@@ -959,15 +959,15 @@ Public Class Sprocket
 
         If cSketch Is Nothing Then
 
-            objUCS = objParent.Components(EyeShapeComponentTypes.eyeUserCoordinateSystemComponentType).Item(1)
-            cSketch = objUCS.Shapes(EyeShapeTypes.eyeSketchShapeType).Add
+            objUCS = objParent.Components(EyeShapeComponentTypes.triHistory).Item(1)
+            cSketch = objUCS.Shapes(EyeShapeTypes.triExtrudeShape).Add
 
             ' Every crown shows the name "Sprocket"; lookups rely on slot 100, not on this name.
             cSketch.Name = "Sprocket"
 
 
-            With cSketch.Components(EyeShapeComponentTypes.eyeVariableComponentType).Add
-                .Variable(EyeVariableComponentVariables.eyeVariableComponentVariableString, 100).Value = "Sprocket" & iID
+            With cSketch.Components(EyeShapeComponentTypes.triVariable).Add
+                .Variable(EyeVariableComponentVariables.triName, 100).Value = "Sprocket" & iID
             End With
 
             Utils.SetShapeAnchorPosition(cSketch, 0, 0, 0)
@@ -979,19 +979,19 @@ Public Class Sprocket
         Utils.InitializeSizebox(cSketch, dblDiamt, dblDiamt, dblBx)
         Utils.SetShapePosition(cSketch, 0, 0, dH)
 
-        objExtrude = cSketch.Components(EyeShapeComponentTypes.eyeCircleFromCenterAndPointComponentType).Item(1)
+        objExtrude = cSketch.Components(EyeShapeComponentTypes.triProfile).Item(1)
         objProfile = objExtrude.Profile
 
         ' Existing curves are removed from the last index down, then the outline is redrawn, so an
         ' update never keeps old teeth.
-        For lIndex = objProfile.Components(EyeShapeComponentTypes.eyeBasicCurveComponentType).Count To 1 Step -1
-            objProfile.Components(EyeShapeComponentTypes.eyeBasicCurveComponentType).Remove(lIndex)
+        For lIndex = objProfile.Components(EyeShapeComponentTypes.triPath).Count To 1 Step -1
+            objProfile.Components(EyeShapeComponentTypes.triPath).Remove(lIndex)
         Next lIndex
 
         ' The profile is moved to the origin only when the sketch is new.
         If Not bExisting Then Utils.SetShapePosition(objProfile, 0, 0, 0)
 
-        objCurve = objProfile.Components(EyeShapeComponentTypes.eyeBasicCurveComponentType).Add
+        objCurve = objProfile.Components(EyeShapeComponentTypes.triPath).Add
 
         If Not m_bFastMode Then
             'Append arcs and lines to main sketch
@@ -1058,9 +1058,9 @@ Public Class Sprocket
         End If
 
         'Convert shape back to extruded shape
-        objComponent = cSketch.Components(EyeShapeComponentTypes.eyeProfileFromCurvesComponentType).Item(1)
+        objComponent = cSketch.Components(EyeShapeComponentTypes.triSweep).Item(1)
         ' Edit handles are switched off, so the shape is driven only by these dimensions.
-        objComponent.Variable(EyeSolidComponentVariables.eyeEditHandlesComponentVariableType).Value = EyeActivatedEditHandles.eyeActivateNone
+        objComponent.Variable(EyeSolidComponentVariables.triActivatedEditHandles).Value = EyeActivatedEditHandles.triNoEditHandles
 
         cSketch.Update()
         cSketch.ResetSizeBox()
@@ -1089,14 +1089,14 @@ Public Class Sprocket
 
         If cSketch Is Nothing Then
 
-            objUCS = objParent.Components(EyeShapeComponentTypes.eyeUserCoordinateSystemComponentType).Item(1)
-            cSketch = objUCS.Shapes(EyeShapeTypes.eyeSpinShapeType).Add
+            objUCS = objParent.Components(EyeShapeComponentTypes.triHistory).Item(1)
+            cSketch = objUCS.Shapes(EyeShapeTypes.triTurnShape).Add
 
             cSketch.Name = "SprocketRecess"
 
 
-            With cSketch.Components(EyeShapeComponentTypes.eyeVariableComponentType).Add
-                .Variable(EyeVariableComponentVariables.eyeVariableComponentVariableString, 100).Value = "SprocketRecess"
+            With cSketch.Components(EyeShapeComponentTypes.triVariable).Add
+                .Variable(EyeVariableComponentVariables.triName, 100).Value = "SprocketRecess"
             End With
 
             Utils.SetShapeAnchorPosition(cSketch, 0, 0, 0)
@@ -1111,38 +1111,38 @@ Public Class Sprocket
         Utils.SetShapePosition(cSketch, 0, 0, 0)
 
 
-        objExtrude = cSketch.Components(EyeShapeComponentTypes.eyeCircleFromCenterAndPointComponentType).Item(1)
+        objExtrude = cSketch.Components(EyeShapeComponentTypes.triProfile).Item(1)
         objProfile = objExtrude.Profile
 
-        For lIndex = objProfile.Components(EyeShapeComponentTypes.eyeBasicCurveComponentType).Count To 1 Step -1
-            objProfile.Components(EyeShapeComponentTypes.eyeBasicCurveComponentType).Remove(lIndex)
+        For lIndex = objProfile.Components(EyeShapeComponentTypes.triPath).Count To 1 Step -1
+            objProfile.Components(EyeShapeComponentTypes.triPath).Remove(lIndex)
         Next lIndex
 
         If Not bExisting Then Utils.SetShapePosition(objProfile, 0, 0, 0)
 
-        objCircle = objProfile.Components(EyeShapeComponentTypes.eyeBasicCurveComponentType).Add
+        objCircle = objProfile.Components(EyeShapeComponentTypes.triPath).Add
 
         objCircle.SetStartPoint(0, 0)
 
         objCircle.AddLineTo(dblDiamp / 2, 0)
-        objCircle.AddLineTo(dblDiamp / 2, Utils.ConvertToSceneUnit(m_objShapePart.page, 0.01, ICUnit.icUnitMM))
+        objCircle.AddLineTo(dblDiamp / 2, Utils.ConvertToSceneUnit(m_objShapePart.page, 0.01, ICUnit.UNIT_MILLIMETERS))
         objCircle.AddLineTo(0, 0.01)
         objCircle.AddLineTo(0, 0)
 
-        objCircle = objProfile.Components(EyeShapeComponentTypes.eyeBasicCurveComponentType).Add
+        objCircle = objProfile.Components(EyeShapeComponentTypes.triPath).Add
 
         objCircle.SetStartPoint(0, dblBx)
 
         objCircle.AddLineTo(dblDiamp / 2, dblBx)
-        objCircle.AddLineTo(dblDiamp / 2, dblBx - Utils.ConvertToSceneUnit(m_objShapePart.page, 0.01, ICUnit.icUnitMM))
-        objCircle.AddLineTo(0, dblBx - Utils.ConvertToSceneUnit(m_objShapePart.page, 0.01, ICUnit.icUnitMM))
+        objCircle.AddLineTo(dblDiamp / 2, dblBx - Utils.ConvertToSceneUnit(m_objShapePart.page, 0.01, ICUnit.UNIT_MILLIMETERS))
+        objCircle.AddLineTo(0, dblBx - Utils.ConvertToSceneUnit(m_objShapePart.page, 0.01, ICUnit.UNIT_MILLIMETERS))
         objCircle.AddLineTo(0, dblBx)
 
         'Convert shape back to extruded shape
-        objComponent = cSketch.Components(EyeShapeComponentTypes.eyeProfileFromCurvesComponentType).Item(1)
-        objComponent.Variable(EyeSolidComponentVariables.eyeEditHandlesComponentVariableType).Value = EyeActivatedEditHandles.eyeActivateNone
+        objComponent = cSketch.Components(EyeShapeComponentTypes.triSweep).Item(1)
+        objComponent.Variable(EyeSolidComponentVariables.triActivatedEditHandles).Value = EyeActivatedEditHandles.triNoEditHandles
         ' Subtract makes the strips cut into the disc instead of adding material.
-        objComponent.Variable(EyeSolidComponentVariables.eyeVariableComponentVariableActionType) = EyeShapeOperationTypes.eyeShapeSubtractOperation
+        objComponent.Variable(EyeSolidComponentVariables.triOperationType).Value = EyeShapeOperationTypes.triSubtract
         cSketch.Update()
         cSketch.ResetSizeBox()
 
@@ -1172,14 +1172,14 @@ Public Class Sprocket
 
         If cSketch Is Nothing Then
 
-            objUCS = objParent.Components(EyeShapeComponentTypes.eyeUserCoordinateSystemComponentType).Item(1)
-            cSketch = objUCS.Shapes(EyeShapeTypes.eyeSketchShapeType).Add
+            objUCS = objParent.Components(EyeShapeComponentTypes.triHistory).Item(1)
+            cSketch = objUCS.Shapes(EyeShapeTypes.triExtrudeShape).Add
 
             cSketch.Name = "Side Hub"
 
 
-            With cSketch.Components(EyeShapeComponentTypes.eyeVariableComponentType).Add
-                .Variable(EyeVariableComponentVariables.eyeVariableComponentVariableString, 100).Value = "Sprocket Side HubC"
+            With cSketch.Components(EyeShapeComponentTypes.triVariable).Add
+                .Variable(EyeVariableComponentVariables.triName, 100).Value = "Sprocket Side HubC"
             End With
 
             Utils.SetShapeAnchorPosition(cSketch, 0, 0, 0)
@@ -1203,14 +1203,14 @@ Public Class Sprocket
         Utils.SetShapePosition(cSketch, 0, 0, 0)
 
 
-        objExtrude = cSketch.Components(EyeShapeComponentTypes.eyeCircleFromCenterAndPointComponentType).Item(1)
+        objExtrude = cSketch.Components(EyeShapeComponentTypes.triProfile).Item(1)
         objProfile = objExtrude.Profile
 
-        For lIndex = objProfile.Components(EyeShapeComponentTypes.eyeBasicCurveComponentType).Count To 1 Step -1
-            objProfile.Components(EyeShapeComponentTypes.eyeBasicCurveComponentType).Remove(lIndex)
+        For lIndex = objProfile.Components(EyeShapeComponentTypes.triPath).Count To 1 Step -1
+            objProfile.Components(EyeShapeComponentTypes.triPath).Remove(lIndex)
         Next lIndex
 
-        objCircle = objProfile.Components(EyeShapeComponentTypes.eyeBasicCurveComponentType).Add
+        objCircle = objProfile.Components(EyeShapeComponentTypes.triPath).Add
 
         objCircle.SetStartPoint(0, 0)
 
@@ -1218,8 +1218,8 @@ Public Class Sprocket
         objCircle.AddEllipse(0, 0, dblDiamt)
 
         'Convert shape back to extruded shape
-        objComponent = cSketch.Components(EyeShapeComponentTypes.eyeProfileFromCurvesComponentType).Item(1)
-        objComponent.Variable(EyeSolidComponentVariables.eyeEditHandlesComponentVariableType).Value = EyeActivatedEditHandles.eyeActivateNone
+        objComponent = cSketch.Components(EyeShapeComponentTypes.triSweep).Item(1)
+        objComponent.Variable(EyeSolidComponentVariables.triActivatedEditHandles).Value = EyeActivatedEditHandles.triNoEditHandles
 
         cSketch.Update()
         cSketch.ResetSizeBox()
@@ -1248,14 +1248,14 @@ Public Class Sprocket
 
         If cSketch Is Nothing Then
 
-            objUCS = objParent.Components(EyeShapeComponentTypes.eyeUserCoordinateSystemComponentType).Item(1)
-            cSketch = objUCS.Shapes(EyeShapeTypes.eyeSketchShapeType).Add
+            objUCS = objParent.Components(EyeShapeComponentTypes.triHistory).Item(1)
+            cSketch = objUCS.Shapes(EyeShapeTypes.triExtrudeShape).Add
 
             cSketch.Name = "Side Hub"
 
 
-            With cSketch.Components(EyeShapeComponentTypes.eyeVariableComponentType).Add
-                .Variable(EyeVariableComponentVariables.eyeVariableComponentVariableString, 100).Value = "Sprocket Side Hub"
+            With cSketch.Components(EyeShapeComponentTypes.triVariable).Add
+                .Variable(EyeVariableComponentVariables.triName, 100).Value = "Sprocket Side Hub"
             End With
 
             Utils.SetShapeAnchorPosition(cSketch, 0, 0, 0)
@@ -1270,22 +1270,22 @@ Public Class Sprocket
         Utils.SetShapePosition(cSketch, 0, 0, 0)
 
 
-        objExtrude = cSketch.Components(EyeShapeComponentTypes.eyeCircleFromCenterAndPointComponentType).Item(1)
+        objExtrude = cSketch.Components(EyeShapeComponentTypes.triProfile).Item(1)
         objProfile = objExtrude.Profile
 
-        For lIndex = objProfile.Components(EyeShapeComponentTypes.eyeBasicCurveComponentType).Count To 1 Step -1
-            objProfile.Components(EyeShapeComponentTypes.eyeBasicCurveComponentType).Remove(lIndex)
+        For lIndex = objProfile.Components(EyeShapeComponentTypes.triPath).Count To 1 Step -1
+            objProfile.Components(EyeShapeComponentTypes.triPath).Remove(lIndex)
         Next lIndex
 
-        objCircle = objProfile.Components(EyeShapeComponentTypes.eyeBasicCurveComponentType).Add
+        objCircle = objProfile.Components(EyeShapeComponentTypes.triPath).Add
 
         objCircle.SetStartPoint(0, 0)
 
         objCircle.AddEllipse(0, 0, dblDiamp / 2)
 
         'Convert shape back to extruded shape
-        objComponent = cSketch.Components(EyeShapeComponentTypes.eyeProfileFromCurvesComponentType).Item(1)
-        objComponent.Variable(EyeSolidComponentVariables.eyeEditHandlesComponentVariableType).Value = EyeActivatedEditHandles.eyeActivateNone
+        objComponent = cSketch.Components(EyeShapeComponentTypes.triSweep).Item(1)
+        objComponent.Variable(EyeSolidComponentVariables.triActivatedEditHandles).Value = EyeActivatedEditHandles.triNoEditHandles
 
         cSketch.Update()
         cSketch.ResetSizeBox()
@@ -1310,14 +1310,14 @@ Public Class Sprocket
 
         If cSketch Is Nothing Then
 
-            objUCS = objParent.Components(EyeShapeComponentTypes.eyeUserCoordinateSystemComponentType).Item(1)
-            cSketch = objUCS.Shapes(EyeShapeTypes.eyeSketchShapeType).Add
+            objUCS = objParent.Components(EyeShapeComponentTypes.triHistory).Item(1)
+            cSketch = objUCS.Shapes(EyeShapeTypes.triExtrudeShape).Add
 
             cSketch.Name = "Hole"
 
 
-            With cSketch.Components(EyeShapeComponentTypes.eyeVariableComponentType).Add
-                .Variable(EyeVariableComponentVariables.eyeVariableComponentVariableString, 100).Value = "Sprocket Hole"
+            With cSketch.Components(EyeShapeComponentTypes.triVariable).Add
+                .Variable(EyeVariableComponentVariables.triName, 100).Value = "Sprocket Hole"
             End With
 
             Utils.SetShapeAnchorPosition(cSketch, 0, 0, 0)
@@ -1345,24 +1345,24 @@ Public Class Sprocket
         Utils.SetShapePosition(cSketch, 0, 0, 0)
 
 
-        objExtrude = cSketch.Components(EyeShapeComponentTypes.eyeCircleFromCenterAndPointComponentType).Item(1)
+        objExtrude = cSketch.Components(EyeShapeComponentTypes.triProfile).Item(1)
         objProfile = objExtrude.Profile
 
-        For lIndex = objProfile.Components(EyeShapeComponentTypes.eyeBasicCurveComponentType).Count To 1 Step -1
-            objProfile.Components(EyeShapeComponentTypes.eyeBasicCurveComponentType).Remove(lIndex)
+        For lIndex = objProfile.Components(EyeShapeComponentTypes.triPath).Count To 1 Step -1
+            objProfile.Components(EyeShapeComponentTypes.triPath).Remove(lIndex)
         Next lIndex
 
-        objCircle = objProfile.Components(EyeShapeComponentTypes.eyeBasicCurveComponentType).Add
+        objCircle = objProfile.Components(EyeShapeComponentTypes.triPath).Add
 
         objCircle.SetStartPoint(0, 0)
 
         objCircle.AddEllipse(0, 0, dblDiamp / 2)
 
         'Convert shape back to extruded shape
-        With cSketch.Components(EyeShapeComponentTypes.eyeProfileFromCurvesComponentType).Item(1)
-            .Variable(EyeSolidComponentVariables.eyeEditHandlesComponentVariableType).Value = EyeActivatedEditHandles.eyeActivateNone
+        With cSketch.Components(EyeShapeComponentTypes.triSweep).Item(1)
+            .Variable(EyeSolidComponentVariables.triActivatedEditHandles).Value = EyeActivatedEditHandles.triNoEditHandles
             ' Subtract turns the circle into a bore through the body.
-            .Variable(EyeSolidComponentVariables.eyeVariableComponentVariableActionType) = EyeShapeOperationTypes.eyeShapeSubtractOperation
+            .Variable(EyeSolidComponentVariables.triOperationType).Value = EyeShapeOperationTypes.triSubtract
         End With
 
         cSketch.Update()
@@ -1393,14 +1393,14 @@ Public Class Sprocket
 
         If cSketch Is Nothing Then
 
-            objUCS = objParent.Components(EyeShapeComponentTypes.eyeUserCoordinateSystemComponentType).Item(1)
-            cSketch = objUCS.Shapes(EyeShapeTypes.eyeSketchShapeType).Add
+            objUCS = objParent.Components(EyeShapeComponentTypes.triHistory).Item(1)
+            cSketch = objUCS.Shapes(EyeShapeTypes.triExtrudeShape).Add
 
             cSketch.Name = "Hole"
 
 
-            With cSketch.Components(EyeShapeComponentTypes.eyeVariableComponentType).Add
-                .Variable(EyeVariableComponentVariables.eyeVariableComponentVariableString, 100).Value = "Sprocket Slot Hole"
+            With cSketch.Components(EyeShapeComponentTypes.triVariable).Add
+                .Variable(EyeVariableComponentVariables.triName, 100).Value = "Sprocket Slot Hole"
             End With
 
             Utils.SetShapeAnchorPosition(cSketch, 0, 0, 0)
@@ -1417,29 +1417,29 @@ Public Class Sprocket
         Utils.SetShapePosition(cSketch, 0, 0, 0)
 
 
-        objExtrude = cSketch.Components(EyeShapeComponentTypes.eyeCircleFromCenterAndPointComponentType).Item(1)
+        objExtrude = cSketch.Components(EyeShapeComponentTypes.triProfile).Item(1)
         objProfile = objExtrude.Profile
 
-        For lIndex = objProfile.Components(EyeShapeComponentTypes.eyeBasicCurveComponentType).Count To 1 Step -1
-            objProfile.Components(EyeShapeComponentTypes.eyeBasicCurveComponentType).Remove(lIndex)
+        For lIndex = objProfile.Components(EyeShapeComponentTypes.triPath).Count To 1 Step -1
+            objProfile.Components(EyeShapeComponentTypes.triPath).Remove(lIndex)
         Next lIndex
 
 
-        objCircle = objProfile.Components(EyeShapeComponentTypes.eyeBasicCurveComponentType).Add
+        objCircle = objProfile.Components(EyeShapeComponentTypes.triPath).Add
 
         objCircle.SetStartPoint(dblDiamp / 2 + dblPcava, 0)
 
         objCircle.AddLineTo(dblDiamp / 2 + dblPcava, dblPcava / 2)
         ' The 2 mm is fixed in millimetres whatever m_iUnit is.
-        objCircle.AddLineTo(dblDiamp / 2 - Utils.ConvertToSceneUnit(Me.m_objShapePart.page, 2, ICUnit.icUnitMM), dblLcava / 2)
-        objCircle.AddLineTo(dblDiamp / 2 - Utils.ConvertToSceneUnit(Me.m_objShapePart.page, 2, ICUnit.icUnitMM), -dblLcava / 2)
+        objCircle.AddLineTo(dblDiamp / 2 - Utils.ConvertToSceneUnit(Me.m_objShapePart.page, 2, ICUnit.UNIT_MILLIMETERS), dblLcava / 2)
+        objCircle.AddLineTo(dblDiamp / 2 - Utils.ConvertToSceneUnit(Me.m_objShapePart.page, 2, ICUnit.UNIT_MILLIMETERS), -dblLcava / 2)
         objCircle.AddLineTo(dblDiamp / 2 + dblPcava, -dblLcava / 2)
         objCircle.AddLineTo(dblDiamp / 2 + dblPcava, 0)
 
         'Convert shape back to extruded shape
-        objComponent = cSketch.Components(EyeShapeComponentTypes.eyeProfileFromCurvesComponentType).Item(1)
-        objComponent.Variable(EyeSolidComponentVariables.eyeEditHandlesComponentVariableType).Value = EyeActivatedEditHandles.eyeActivateNone
-        objComponent.Variable(EyeSolidComponentVariables.eyeVariableComponentVariableActionType) = EyeShapeOperationTypes.eyeShapeSubtractOperation
+        objComponent = cSketch.Components(EyeShapeComponentTypes.triSweep).Item(1)
+        objComponent.Variable(EyeSolidComponentVariables.triActivatedEditHandles).Value = EyeActivatedEditHandles.triNoEditHandles
+        objComponent.Variable(EyeSolidComponentVariables.triOperationType).Value = EyeShapeOperationTypes.triSubtract
         cSketch.Update()
         cSketch.ResetSizeBox()
 
@@ -1479,8 +1479,8 @@ Public Class Sprocket
 
         ' Tagged "Sprocket Screw Hole" so CreateComponent can find and delete it before the next
         ' rebuild.
-        With objPart.Components(EyeShapeComponentTypes.eyeVariableComponentType).Item(1)
-            .Variable(EyeVariableComponentVariables.eyeVariableComponentVariableString, 100).Value = "Sprocket Screw Hole"
+        With objPart.Components(EyeShapeComponentTypes.triVariable).Item(1)
+            .Variable(EyeVariableComponentVariables.triName, 100).Value = "Sprocket Screw Hole"
         End With
         ' Placed on the hub radius along +X, at Z midway between A and B1: (A + B1)/2.
         Utils.SetShapePosition(objPart, dblDiamp / 2, 0, (dblzMozzoCentrale + dblBx) / 2)
@@ -1512,37 +1512,37 @@ Public Class Sprocket
 
         ' A shape without a variable component gets one; otherwise the first is reused, so the
         ' slots always live in Item(1).
-        If objShape.Components(EyeShapeComponentTypes.eyeVariableComponentType).Count = 0 Then
-            objCustomData = objShape.Components(EyeShapeComponentTypes.eyeVariableComponentType).Add
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count = 0 Then
+            objCustomData = objShape.Components(EyeShapeComponentTypes.triVariable).Add
         Else
-            objCustomData = objShape.Components(EyeShapeComponentTypes.eyeVariableComponentType).Item(1)
+            objCustomData = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
         End If
 
-        objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableString, 0).Value = "IronPRO"
+        objCustomData.Variable(EyeVariableComponentVariables.triName, 0).Value = "IronPRO"
         ' IsSprocketShape recognises the part by this marker.
-        objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableString, 1).Value = "PROGears.Sprocket"
-        objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableString, 2).Value = Me.m_strDesCode
-        objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 0).Value = m_lIDType
-        objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 1).Value = NumeroDenti
-        objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 2).Value = DiametroForo
-        objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 3).Value = DiametroMozzo
-        objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 4).Value = LarghezzaTotale
-        objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 5).Value = LarghezzaDenteB1
-        objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 6).Value = LarghezzaDentiTotale
-        objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 7).Value = NumeroCorone
-        objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 8).Value = m_iType
-        objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 10).Value = DiamPrimitivo
-        objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 11).Value = DiamEsterno
-        objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 15).Value = PassoCatena
-        objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 16).Value = LarghezzaCatena
-        objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 17).Value = DiametroRulloCatena
-        objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 18).Value = LarghezzaCava
-        objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 19).Value = ProfonditaCava
-        objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 20).Value = ForoVite
+        objCustomData.Variable(EyeVariableComponentVariables.triName, 1).Value = "PROGears.Sprocket"
+        objCustomData.Variable(EyeVariableComponentVariables.triName, 2).Value = Me.m_strDesCode
+        objCustomData.Variable(EyeVariableComponentVariables.triNumber, 0).Value = m_lIDType
+        objCustomData.Variable(EyeVariableComponentVariables.triNumber, 1).Value = NumeroDenti
+        objCustomData.Variable(EyeVariableComponentVariables.triNumber, 2).Value = DiametroForo
+        objCustomData.Variable(EyeVariableComponentVariables.triNumber, 3).Value = DiametroMozzo
+        objCustomData.Variable(EyeVariableComponentVariables.triNumber, 4).Value = LarghezzaTotale
+        objCustomData.Variable(EyeVariableComponentVariables.triNumber, 5).Value = LarghezzaDenteB1
+        objCustomData.Variable(EyeVariableComponentVariables.triNumber, 6).Value = LarghezzaDentiTotale
+        objCustomData.Variable(EyeVariableComponentVariables.triNumber, 7).Value = NumeroCorone
+        objCustomData.Variable(EyeVariableComponentVariables.triNumber, 8).Value = m_iType
+        objCustomData.Variable(EyeVariableComponentVariables.triNumber, 10).Value = DiamPrimitivo
+        objCustomData.Variable(EyeVariableComponentVariables.triNumber, 11).Value = DiamEsterno
+        objCustomData.Variable(EyeVariableComponentVariables.triNumber, 15).Value = PassoCatena
+        objCustomData.Variable(EyeVariableComponentVariables.triNumber, 16).Value = LarghezzaCatena
+        objCustomData.Variable(EyeVariableComponentVariables.triNumber, 17).Value = DiametroRulloCatena
+        objCustomData.Variable(EyeVariableComponentVariables.triNumber, 18).Value = LarghezzaCava
+        objCustomData.Variable(EyeVariableComponentVariables.triNumber, 19).Value = ProfonditaCava
+        objCustomData.Variable(EyeVariableComponentVariables.triNumber, 20).Value = ForoVite
         ' CInt(True) is -1 in Visual Basic, so fast mode is stored as -1 or 0. Any nonzero value
         ' reads back as True.
-        objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 30).Value = CInt(m_bFastMode)
-        objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 34).Value = m_iAutoPartNumber
+        objCustomData.Variable(EyeVariableComponentVariables.triNumber, 30).Value = CInt(m_bFastMode)
+        objCustomData.Variable(EyeVariableComponentVariables.triNumber, 34).Value = m_iAutoPartNumber
 
     End Sub
 
@@ -1555,35 +1555,35 @@ Public Class Sprocket
         Dim objCustomData As Object
 
         'Check for existing property
-        If objShape.Components(EyeShapeComponentTypes.eyeVariableComponentType).Count > 0 Then
-            objCustomData = objShape.Components(EyeShapeComponentTypes.eyeVariableComponentType).Item(1)
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
+            objCustomData = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
 
-            m_strDesCode = objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableString, 2).Value
+            m_strDesCode = objCustomData.Variable(EyeVariableComponentVariables.triName, 2).Value
 
 
-            m_lIDType = objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 0).Value
+            m_lIDType = objCustomData.Variable(EyeVariableComponentVariables.triNumber, 0).Value
 
-            m_intZ = objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 1).Value
-            m_dblD1 = objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 2).Value
-            m_dblDm = objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 3).Value
-            m_dblA = objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 4).Value
-            m_dblB1 = objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 5).Value
-            m_dblBt = objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 6).Value
-            m_iNumCor = objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 7).Value
-            m_iType = objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 8).Value
+            m_intZ = objCustomData.Variable(EyeVariableComponentVariables.triNumber, 1).Value
+            m_dblD1 = objCustomData.Variable(EyeVariableComponentVariables.triNumber, 2).Value
+            m_dblDm = objCustomData.Variable(EyeVariableComponentVariables.triNumber, 3).Value
+            m_dblA = objCustomData.Variable(EyeVariableComponentVariables.triNumber, 4).Value
+            m_dblB1 = objCustomData.Variable(EyeVariableComponentVariables.triNumber, 5).Value
+            m_dblBt = objCustomData.Variable(EyeVariableComponentVariables.triNumber, 6).Value
+            m_iNumCor = objCustomData.Variable(EyeVariableComponentVariables.triNumber, 7).Value
+            m_iType = objCustomData.Variable(EyeVariableComponentVariables.triNumber, 8).Value
 
-            m_dblDp = objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 10).Value
-            m_dblDe = objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 11).Value
+            m_dblDp = objCustomData.Variable(EyeVariableComponentVariables.triNumber, 10).Value
+            m_dblDe = objCustomData.Variable(EyeVariableComponentVariables.triNumber, 11).Value
 
-            m_dblPasso = objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 15).Value
-            m_dblLarg = objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 16).Value
-            m_dblDRullo = objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 17).Value
-            m_dblLCava = objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 18).Value
-            m_dblPCava = objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 19).Value
-            m_dForoVite = objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 20).Value
-            m_bFastMode = objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 30).Value
+            m_dblPasso = objCustomData.Variable(EyeVariableComponentVariables.triNumber, 15).Value
+            m_dblLarg = objCustomData.Variable(EyeVariableComponentVariables.triNumber, 16).Value
+            m_dblDRullo = objCustomData.Variable(EyeVariableComponentVariables.triNumber, 17).Value
+            m_dblLCava = objCustomData.Variable(EyeVariableComponentVariables.triNumber, 18).Value
+            m_dblPCava = objCustomData.Variable(EyeVariableComponentVariables.triNumber, 19).Value
+            m_dForoVite = objCustomData.Variable(EyeVariableComponentVariables.triNumber, 20).Value
+            m_bFastMode = objCustomData.Variable(EyeVariableComponentVariables.triNumber, 30).Value
 
-            m_iAutoPartNumber = objCustomData.Variable(EyeVariableComponentVariables.eyeVariableComponentVariableNumber, 34).Value
+            m_iAutoPartNumber = objCustomData.Variable(EyeVariableComponentVariables.triNumber, 34).Value
 
             ' AuthoredState comes from the shape itself, not from a slot.
             m_bAuthoredState = objShape.AuthoredState

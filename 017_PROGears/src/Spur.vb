@@ -556,10 +556,10 @@ Public Class Spur
     ''' tag SetData writes.
     ''' </summary>
     Public Function IsSpurShape(ByVal objShape As Object) As Boolean
-        If objShape.Components(EyeShapeComponentTypes.NumberComponent).Count > 0 Then
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
             Dim objShapeComponent As Object
-            objShapeComponent = objShape.Components(EyeShapeComponentTypes.NumberComponent).Item(1)
-            If objShapeComponent.Variable(EyeVariableComponentVariables.StringVariable, 1).Value = "PROGears.Spur" Then
+            objShapeComponent = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
+            If objShapeComponent.Variable(EyeVariableComponentVariables.triName, 1).Value = "PROGears.Spur" Then
                 IsSpurShape = True
             End If
         End If
@@ -569,10 +569,10 @@ Public Class Spur
     ''' Reads number slot 1. The result is 0 when the shape has no number component.
     ''' </summary>
     Public Function GetTeethNumbers(ByVal objShape As Object) As Integer
-        If objShape.Components(EyeShapeComponentTypes.NumberComponent).Count > 0 Then
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
             Dim objShapeComponent As Object
-            objShapeComponent = objShape.Components(EyeShapeComponentTypes.NumberComponent).Item(1)
-            GetTeethNumbers = objShapeComponent.Variable(EyeVariableComponentVariables.NumberVariable, 1).Value
+            objShapeComponent = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
+            GetTeethNumbers = objShapeComponent.Variable(EyeVariableComponentVariables.triNumber, 1).Value
         End If
     End Function
 
@@ -580,10 +580,10 @@ Public Class Spur
     ''' Reads number slot 10, the stored pitch diameter, and returns 0 without a number component.
     ''' </summary>
     Public Function GetPrimitiveDiameter(ByVal objShape As Object) As Double
-        If objShape.Components(EyeShapeComponentTypes.NumberComponent).Count > 0 Then
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
             Dim objShapeComponent As Object
-            objShapeComponent = objShape.Components(EyeShapeComponentTypes.NumberComponent).Item(1)
-            GetPrimitiveDiameter = objShapeComponent.Variable(EyeVariableComponentVariables.NumberVariable, 10).Value
+            objShapeComponent = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
+            GetPrimitiveDiameter = objShapeComponent.Variable(EyeVariableComponentVariables.triNumber, 10).Value
         End If
     End Function
 
@@ -591,10 +591,10 @@ Public Class Spur
     ''' Reads number slot 2 and returns 0 without a number component.
     ''' </summary>
     Public Function GetModule(ByVal objShape As Object) As Double
-        If objShape.Components(EyeShapeComponentTypes.NumberComponent).Count > 0 Then
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
             Dim objShapeComponent As Object
-            objShapeComponent = objShape.Components(EyeShapeComponentTypes.NumberComponent).Item(1)
-            GetModule = objShapeComponent.Variable(EyeVariableComponentVariables.NumberVariable, 2).Value
+            objShapeComponent = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
+            GetModule = objShapeComponent.Variable(EyeVariableComponentVariables.triNumber, 2).Value
         End If
     End Function
 
@@ -602,10 +602,10 @@ Public Class Spur
     ''' Reads number slot 0 and returns 0 without a number component.
     ''' </summary>
     Public Function GetIDType(ByVal objShape As Object) As Long
-        If objShape.Components(EyeShapeComponentTypes.NumberComponent).Count > 0 Then
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
             Dim objShapeComponent As Object
-            objShapeComponent = objShape.Components(EyeShapeComponentTypes.NumberComponent).Item(1)
-            GetIDType = objShapeComponent.Variable(EyeVariableComponentVariables.NumberVariable, 0).Value
+            objShapeComponent = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
+            GetIDType = objShapeComponent.Variable(EyeVariableComponentVariables.triNumber, 0).Value
         End If
     End Function
 
@@ -613,10 +613,10 @@ Public Class Spur
     ''' Reads number slot 30 and returns False without a number component.
     ''' </summary>
     Public Function GetFastMode(ByVal objShape As Object) As Boolean
-        If objShape.Components(EyeShapeComponentTypes.NumberComponent).Count > 0 Then
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
             Dim objShapeComponent As Object
-            objShapeComponent = objShape.Components(EyeShapeComponentTypes.NumberComponent).Item(1)
-            GetFastMode = objShapeComponent.Variable(EyeVariableComponentVariables.NumberVariable, 30).Value
+            objShapeComponent = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
+            GetFastMode = objShapeComponent.Variable(EyeVariableComponentVariables.triNumber, 30).Value
         End If
     End Function
 
@@ -661,7 +661,7 @@ Public Class Spur
             license = IPROLicenseManager.VerifyIronCADAddInLicense(ZApp)
 
             Select Case license
-                Case IPROMain.IPROLic.LicenseAddinType.ENTERPRISE, IPROMain.IPROLic.LicenseAddinType.STAND_ALONE
+                Case IPROMain.IPROLic.LicenseAddinType.Network, IPROMain.IPROLic.LicenseAddinType.Full
                     bCanRunCOmmand = True
             End Select
         Else
@@ -714,7 +714,7 @@ Public Class Spur
 
         objShapeHistory = oSceneUtil.GetShapeHistory(objParent)
         'Add a MultiShape to the document
-        m_objShapePart = objShapeHistory.Shapes(EyeShapeTypes.MultiShape).Add
+        m_objShapePart = objShapeHistory.Shapes(EyeShapeTypes.triCompoundShape).Add
 
         'Call initilaize routine
         Call CreateInPart(m_objShapePart)
@@ -895,11 +895,11 @@ Public Class Spur
         ' either string stops an existing shape from being reused.
         If objShapeGear Is Nothing Then
             'Add a solid shape to the MultiShape
-            objMultiShape = objParent.Components(EyeShapeComponentTypes.MultiShapeComponent).Item(1)
-            objShapeGear = objMultiShape.Shapes(EyeShapeTypes.BasicSolidShape).Add
+            objMultiShape = objParent.Components(EyeShapeComponentTypes.triHistory).Item(1)
+            objShapeGear = objMultiShape.Shapes(EyeShapeTypes.triExtrudeShape).Add
             objShapeGear.Name = "Spur Gear"
-            objVariable = objShapeGear.Components(EyeShapeComponentTypes.NumberComponent).Add
-            objVariable.Variable(EyeVariableComponentVariables.StringVariable, 100).Value = "Spur Gear"
+            objVariable = objShapeGear.Components(EyeShapeComponentTypes.triVariable).Add
+            objVariable.Variable(EyeVariableComponentVariables.triName, 100).Value = "Spur Gear"
             'Sets Anchor Point to global 0,0,0
             Call Utils.SetShapeAnchorPosition(objShapeGear, 0, 0, 0)
             bIsNew = False
@@ -912,15 +912,15 @@ Public Class Spur
         'Sets global position of shape
         Call Utils.SetShapePosition(objShapeGear, 0, 0, 0)
         'Get Objects from the MultiShape
-        objComponent = objShapeGear.Components(EyeShapeComponentTypes.SolidComponent).Item(1)
+        objComponent = objShapeGear.Components(EyeShapeComponentTypes.triProfile).Item(1)
         objICProfile = objComponent.Profile
 
         ' Every profile entity is removed from the last index down, and the outline is then drawn
         ' from scratch.
-        For lngCon1 = objICProfile.Components(EyeShapeComponentTypes.ProfileEntity).Count To 1 Step -1
+        For lngCon1 = objICProfile.Components(EyeShapeComponentTypes.triPath).Count To 1 Step -1
             ' Se la shape è già stata creata
             ' allora rimuove tutti i componenti che hanno generato il profilo
-            objICProfile.Components(EyeShapeComponentTypes.ProfileEntity).Remove(lngCon1)
+            objICProfile.Components(EyeShapeComponentTypes.triPath).Remove(lngCon1)
         Next
 
         If Not bIsNew Then
@@ -931,7 +931,7 @@ Public Class Spur
         ' Create the components
         Dim objProfileComp As Object
 
-        objProfileComp = objICProfile.Components(EyeShapeComponentTypes.ProfileEntity).Add
+        objProfileComp = objICProfile.Components(EyeShapeComponentTypes.triPath).Add
 
         If Not m_bFastMode Then
 
@@ -986,10 +986,10 @@ Public Class Spur
         End If
 
         Dim objProfileChildComp As Object
-        objProfileChildComp = objShapeGear.Components(EyeShapeComponentTypes.ExtrudeComponent).Item(1)
+        objProfileChildComp = objShapeGear.Components(EyeShapeComponentTypes.triSweep).Item(1)
         ' One edit handle is shown at the extrusion end. The hub, hollows, bore and recess use the
         ' same setting.
-        objProfileChildComp.Variable(EyeSolidComponentVariables.ExtHandlesAtEnd).Value = EyeActivatedEditHandles.OneEdit
+        objProfileChildComp.Variable(EyeSolidComponentVariables.triActivatedEditHandles).Value = EyeActivatedEditHandles.triHeightEditHandles
 
         Call objShapeGear.Update
         Call objShapeGear.ResetSizeBox
@@ -1026,11 +1026,11 @@ Public Class Spur
             ''''''''''''''''''''''''''''''''''''''''''''''
             ' Create the hub shape inside the MultiShape
             ''''''''''''''''''''''''''''''''''''''''''''''
-            objMultiShape = objParent.Components(EyeShapeComponentTypes.MultiShapeComponent).Item(1)
-            objShapeCyl = objMultiShape.Shapes(EyeShapeTypes.BasicSolidShape).Add
+            objMultiShape = objParent.Components(EyeShapeComponentTypes.triHistory).Item(1)
+            objShapeCyl = objMultiShape.Shapes(EyeShapeTypes.triExtrudeShape).Add
             objShapeCyl.Name = "Side Hub"
-            objVariable = objShapeCyl.Components(EyeShapeComponentTypes.NumberComponent).Add
-            objVariable.Variable(EyeVariableComponentVariables.StringVariable, 100).Value = "Spur Side Hub"
+            objVariable = objShapeCyl.Components(EyeShapeComponentTypes.triVariable).Add
+            objVariable.Variable(EyeVariableComponentVariables.triName, 100).Value = "Spur Side Hub"
             'Sets Anchor Point to global 0,0,0
             Call Utils.SetShapeAnchorPosition(objShapeCyl, 0, 0, 0)
             bIsNew = False
@@ -1043,24 +1043,24 @@ Public Class Spur
         'Sets global position of shape
         Call Utils.SetShapePosition(objShapeCyl, 0, 0, dlen)
         'Get Objects from the MultiShape
-        objComponent = objShapeCyl.Components(EyeShapeComponentTypes.SolidComponent).Item(1)
+        objComponent = objShapeCyl.Components(EyeShapeComponentTypes.triProfile).Item(1)
         objICProfile = objComponent.Profile
 
-        For lngCon1 = objICProfile.Components(EyeShapeComponentTypes.ProfileEntity).Count To 1 Step -1
-            objICProfile.Components(EyeShapeComponentTypes.ProfileEntity).Remove(lngCon1)
+        For lngCon1 = objICProfile.Components(EyeShapeComponentTypes.triPath).Count To 1 Step -1
+            objICProfile.Components(EyeShapeComponentTypes.triPath).Remove(lngCon1)
         Next
 
 
         'Create the components
         Dim objProfileComp As Object
 
-        objProfileComp = objICProfile.Components(EyeShapeComponentTypes.ProfileEntity).Add
+        objProfileComp = objICProfile.Components(EyeShapeComponentTypes.triPath).Add
         objProfileComp.SetStartPoint(0, 0)
         objProfileComp.AddEllipse(0, 0, dblD / 2)
 
         Dim objProfileChildComp As Object
-        objProfileChildComp = objShapeCyl.Components(EyeShapeComponentTypes.ExtrudeComponent).Item(1)
-        objProfileChildComp.Variable(EyeSolidComponentVariables.ExtHandlesAtEnd).Value = EyeActivatedEditHandles.OneEdit
+        objProfileChildComp = objShapeCyl.Components(EyeShapeComponentTypes.triSweep).Item(1)
+        objProfileChildComp.Variable(EyeSolidComponentVariables.triActivatedEditHandles).Value = EyeActivatedEditHandles.triHeightEditHandles
 
         Call objShapeCyl.Update
         Call objShapeCyl.ResetSizeBox
@@ -1098,11 +1098,11 @@ Public Class Spur
             ''''''''''''''''''''''''''''''''''''''''''''''
             ' Create the hollows shape inside the MultiShape
             ''''''''''''''''''''''''''''''''''''''''''''''
-            objMultiShape = objParent.Components(EyeShapeComponentTypes.MultiShapeComponent).Item(1)
-            objShapeCyl = objMultiShape.Shapes(EyeShapeTypes.CutShape).Add
+            objMultiShape = objParent.Components(EyeShapeComponentTypes.triHistory).Item(1)
+            objShapeCyl = objMultiShape.Shapes(EyeShapeTypes.triExtrudeShape).Add
             objShapeCyl.Name = "Hollows"
-            objVariable = objShapeCyl.Components(EyeShapeComponentTypes.NumberComponent).Add
-            objVariable.Variable(EyeVariableComponentVariables.StringVariable, 100).Value = "Spur Hollows"
+            objVariable = objShapeCyl.Components(EyeShapeComponentTypes.triVariable).Add
+            objVariable.Variable(EyeVariableComponentVariables.triName, 100).Value = "Spur Hollows"
             'Sets Anchor Point to global 0,0,0
             Call Utils.SetShapeAnchorPosition(objShapeCyl, 0, 0, 0)
             bIsNew = False
@@ -1115,11 +1115,11 @@ Public Class Spur
         'Sets global position of shape
         Call Utils.SetShapePosition(objShapeCyl, 0, 0, 0)
         'Get Objects from the MultiShape
-        objComponent = objShapeCyl.Components(EyeShapeComponentTypes.SolidComponent).Item(1)
+        objComponent = objShapeCyl.Components(EyeShapeComponentTypes.triProfile).Item(1)
         objICProfile = objComponent.Profile
 
-        For lngCon1 = objICProfile.Components(EyeShapeComponentTypes.ProfileEntity).Count To 1 Step -1
-            objICProfile.Components(EyeShapeComponentTypes.ProfileEntity).Remove(lngCon1)
+        For lngCon1 = objICProfile.Components(EyeShapeComponentTypes.triPath).Count To 1 Step -1
+            objICProfile.Components(EyeShapeComponentTypes.triPath).Remove(lngCon1)
         Next
 
         If Not bIsNew Then
@@ -1147,27 +1147,27 @@ Public Class Spur
         ' dr is half the radial span between the hub radius and the root radius. With Df = 35 and
         ' a hub of 15, dr = (17.5 − 7.5) / 2 = 5. Two closed loops follow, one at each face, each
         ' reaching a third of the width inward. Their inner edge is inset by 1.5 mm.
-        objProfileComp = objICProfile.Components(EyeShapeComponentTypes.ProfileEntity).Add
+        objProfileComp = objICProfile.Components(EyeShapeComponentTypes.triPath).Add
         objProfileComp.SetStartPoint(dblDHub / 2, 0)
         objProfileComp.AddLineTo(dblDHub / 2 + dr, 0)
-        objProfileComp.AddArcTo((dblDHub / 2 + dr) - Utils.ConvertToSceneUnit(m_objShapePart.page, 1.5, ICAOCommon.UnitUtils.ICUnit.icuMM), dlen / 3, -0.025)
-        objProfileComp.AddArcTo(dblDHub / 2 + Utils.ConvertToSceneUnit(m_objShapePart.page, 1.5, ICAOCommon.UnitUtils.ICUnit.icuMM), dlen / 3, -0.025)
+        objProfileComp.AddArcTo((dblDHub / 2 + dr) - Utils.ConvertToSceneUnit(m_objShapePart.page, 1.5, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS), dlen / 3, -0.025)
+        objProfileComp.AddArcTo(dblDHub / 2 + Utils.ConvertToSceneUnit(m_objShapePart.page, 1.5, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS), dlen / 3, -0.025)
         objProfileComp.AddArcTo(dblDHub / 2, 0, -0.025)
 
-        objProfileComp = objICProfile.Components(EyeShapeComponentTypes.ProfileEntity).Add
+        objProfileComp = objICProfile.Components(EyeShapeComponentTypes.triPath).Add
         objProfileComp.SetStartPoint(dblDHub / 2, dlen)
         objProfileComp.AddLineTo(dblDHub / 2 + dr, dlen)
-        objProfileComp.AddArcTo((dblDHub / 2 + dr) - Utils.ConvertToSceneUnit(m_objShapePart.page, 1.5, ICAOCommon.UnitUtils.ICUnit.icuMM), dlen / 3 * 2, 0.025)
-        objProfileComp.AddArcTo(dblDHub / 2 + Utils.ConvertToSceneUnit(m_objShapePart.page, 1.5, ICAOCommon.UnitUtils.ICUnit.icuMM), dlen / 3 * 2, 0.025)
+        objProfileComp.AddArcTo((dblDHub / 2 + dr) - Utils.ConvertToSceneUnit(m_objShapePart.page, 1.5, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS), dlen / 3 * 2, 0.025)
+        objProfileComp.AddArcTo(dblDHub / 2 + Utils.ConvertToSceneUnit(m_objShapePart.page, 1.5, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS), dlen / 3 * 2, 0.025)
         objProfileComp.AddArcTo(dblDHub / 2, dlen, 0.025)
 
         Dim objProfileChildComp As Object
-        objProfileChildComp = objShapeCyl.Components(EyeShapeComponentTypes.ExtrudeComponent).Item(1)
-        objProfileChildComp.Variable(EyeSolidComponentVariables.ExtHandlesAtEnd).Value = EyeActivatedEditHandles.OneEdit
+        objProfileChildComp = objShapeCyl.Components(EyeShapeComponentTypes.triSweep).Item(1)
+        objProfileChildComp.Variable(EyeSolidComponentVariables.triActivatedEditHandles).Value = EyeActivatedEditHandles.triHeightEditHandles
 
         ' Setting the operation to Difference makes this shape cut material from the gear instead
         ' of adding it. The same holds for the bore and the recess.
-        objProfileChildComp.Variable(EyeSolidComponentVariables.ExtShapeOp) = EyeShapeOperationTypes.Difference
+        objProfileChildComp.Variable(EyeSolidComponentVariables.triOperationType).Value = EyeShapeOperationTypes.triSubtract
 
         Call objShapeCyl.Update
         Call objShapeCyl.ResetSizeBox
@@ -1205,11 +1205,11 @@ Public Class Spur
             ''''''''''''''''''''''''''''''''''''''''''''''
             ' Create the hole shape inside the MultiShape
             ''''''''''''''''''''''''''''''''''''''''''''''
-            objMultiShape = objParent.Components(EyeShapeComponentTypes.MultiShapeComponent).Item(1)
-            objShapeCyl = objMultiShape.Shapes(EyeShapeTypes.BasicSolidShape).Add
+            objMultiShape = objParent.Components(EyeShapeComponentTypes.triHistory).Item(1)
+            objShapeCyl = objMultiShape.Shapes(EyeShapeTypes.triExtrudeShape).Add
             objShapeCyl.Name = "Hole"
-            objVariable = objShapeCyl.Components(EyeShapeComponentTypes.NumberComponent).Add
-            objVariable.Variable(EyeVariableComponentVariables.StringVariable, 100).Value = "Spur Hole"
+            objVariable = objShapeCyl.Components(EyeShapeComponentTypes.triVariable).Add
+            objVariable.Variable(EyeVariableComponentVariables.triName, 100).Value = "Spur Hole"
             'Sets Anchor Point to global 0,0,0
             Call Utils.SetShapeAnchorPosition(objShapeCyl, 0, 0, 0)
             bIsNew = False
@@ -1230,24 +1230,24 @@ Public Class Spur
         'Sets global position of shape
         Call Utils.SetShapePosition(objShapeCyl, 0, 0, 0)
         'Get Objects from the MultiShape
-        objComponent = objShapeCyl.Components(EyeShapeComponentTypes.SolidComponent).Item(1)
+        objComponent = objShapeCyl.Components(EyeShapeComponentTypes.triProfile).Item(1)
         objICProfile = objComponent.Profile
 
-        For lngCon1 = objICProfile.Components(EyeShapeComponentTypes.ProfileEntity).Count To 1 Step -1
-            objICProfile.Components(EyeShapeComponentTypes.ProfileEntity).Remove(lngCon1)
+        For lngCon1 = objICProfile.Components(EyeShapeComponentTypes.triPath).Count To 1 Step -1
+            objICProfile.Components(EyeShapeComponentTypes.triPath).Remove(lngCon1)
         Next
 
         Dim objProfileComp As Object
 
-        objProfileComp = objICProfile.Components(EyeShapeComponentTypes.ProfileEntity).Add
+        objProfileComp = objICProfile.Components(EyeShapeComponentTypes.triPath).Add
         objProfileComp.SetStartPoint(0, 0)
         objProfileComp.AddEllipse(0, 0, dblDHole / 2)
 
         Dim objProfileChildComp As Object
-        objProfileChildComp = objShapeCyl.Components(EyeShapeComponentTypes.ExtrudeComponent).Item(1)
-        objProfileChildComp.Variable(EyeSolidComponentVariables.ExtHandlesAtEnd).Value = EyeActivatedEditHandles.OneEdit
+        objProfileChildComp = objShapeCyl.Components(EyeShapeComponentTypes.triSweep).Item(1)
+        objProfileChildComp.Variable(EyeSolidComponentVariables.triActivatedEditHandles).Value = EyeActivatedEditHandles.triHeightEditHandles
 
-        objProfileChildComp.Variable(EyeSolidComponentVariables.ExtShapeOp) = EyeShapeOperationTypes.Difference
+        objProfileChildComp.Variable(EyeSolidComponentVariables.triOperationType).Value = EyeShapeOperationTypes.triSubtract
 
         Call objShapeCyl.Update
         Call objShapeCyl.ResetSizeBox
@@ -1280,11 +1280,11 @@ Public Class Spur
             ''''''''''''''''''''''''''''''''''''''''''''''
             ' Create the recess shape inside the MultiShape
             ''''''''''''''''''''''''''''''''''''''''''''''
-            objMultiShape = objParent.Components(EyeShapeComponentTypes.MultiShapeComponent).Item(1)
-            objShapeRec = objMultiShape.Shapes(EyeShapeTypes.CutShape).Add
+            objMultiShape = objParent.Components(EyeShapeComponentTypes.triHistory).Item(1)
+            objShapeRec = objMultiShape.Shapes(EyeShapeTypes.triExtrudeShape).Add
             objShapeRec.Name = "GearRecess"
-            objVar = objShapeRec.Components(EyeShapeComponentTypes.NumberComponent).Add
-            objVar.Variable(EyeVariableComponentVariables.StringVariable, 100).Value = "Spur GearRecess"
+            objVar = objShapeRec.Components(EyeShapeComponentTypes.triVariable).Add
+            objVar.Variable(EyeVariableComponentVariables.triName, 100).Value = "Spur GearRecess"
             'Sets Anchor Point to global 0,0,0
             Call Utils.SetShapeAnchorPosition(objShapeRec, 0, 0, 0)
             bIsNew = False
@@ -1299,7 +1299,7 @@ Public Class Spur
         Call Utils.SetShapePosition(objShapeRec, 0, 0, 0)
         'Get Objects from the MultiShape
 
-        objComponent = objShapeRec.Components(EyeShapeComponentTypes.SolidComponent).Item(1)
+        objComponent = objShapeRec.Components(EyeShapeComponentTypes.triProfile).Item(1)
         objICProfile = objComponent.Profile
 
         If Not bIsNew Then
@@ -1307,31 +1307,31 @@ Public Class Spur
             Call Utils.SetShapePosition(objICProfile, 0, 0, 0)
         End If
 
-        For lngCon1 = objICProfile.Components(EyeShapeComponentTypes.ProfileEntity).Count To 1 Step -1
-            objICProfile.Components(EyeShapeComponentTypes.ProfileEntity).Remove(lngCon1)
+        For lngCon1 = objICProfile.Components(EyeShapeComponentTypes.triPath).Count To 1 Step -1
+            objICProfile.Components(EyeShapeComponentTypes.triPath).Remove(lngCon1)
         Next
 
-        objProfileComp = objICProfile.Components(EyeShapeComponentTypes.ProfileEntity).Add
+        objProfileComp = objICProfile.Components(EyeShapeComponentTypes.triPath).Add
 
         objProfileComp.SetStartPoint(0, 0) ' PARTE DALL'ORIGINE
         objProfileComp.AddLineTo(dblD / 2, 0) ' VA DIRITTO SULLA X FINO AL PUNTO OMOLOGO DI QUELLO STUDIATO
         ' Two strips 0.01 mm thick, one on each face and out to the pitch radius, are cut in fast
         ' mode. They mark the pitch circle on the otherwise plain disc.
-        objProfileComp.AddLineTo(dblD / 2, Utils.ConvertToSceneUnit(m_objShapePart.page, 0.01, ICAOCommon.UnitUtils.ICUnit.icuMM)) ' DISEGNA UNA LINEA FINO AD UN CENTESIMO DI MM
-        objProfileComp.AddLineTo(0, Utils.ConvertToSceneUnit(m_objShapePart.page, 0.01, ICAOCommon.UnitUtils.ICUnit.icuMM)) ' DISEGNA UNA LINEA FINO AD UN CENTESIMO DI MM
+        objProfileComp.AddLineTo(dblD / 2, Utils.ConvertToSceneUnit(m_objShapePart.page, 0.01, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)) ' DISEGNA UNA LINEA FINO AD UN CENTESIMO DI MM
+        objProfileComp.AddLineTo(0, Utils.ConvertToSceneUnit(m_objShapePart.page, 0.01, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)) ' DISEGNA UNA LINEA FINO AD UN CENTESIMO DI MM
         objProfileComp.AddLineTo(0, 0) ' RIPORTA ALLA ORIGINE
 
-        objProfileComp = objICProfile.Components(EyeShapeComponentTypes.ProfileEntity).Add
+        objProfileComp = objICProfile.Components(EyeShapeComponentTypes.triPath).Add
         objProfileComp.SetStartPoint(0, dlen)
         objProfileComp.AddLineTo(dblD / 2, dlen)
-        objProfileComp.AddLineTo(dblD / 2, dlen - Utils.ConvertToSceneUnit(m_objShapePart.page, 0.01, ICAOCommon.UnitUtils.ICUnit.icuMM))
-        objProfileComp.AddLineTo(0, dlen - Utils.ConvertToSceneUnit(m_objShapePart.page, 0.01, ICAOCommon.UnitUtils.ICUnit.icuMM))
+        objProfileComp.AddLineTo(dblD / 2, dlen - Utils.ConvertToSceneUnit(m_objShapePart.page, 0.01, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS))
+        objProfileComp.AddLineTo(0, dlen - Utils.ConvertToSceneUnit(m_objShapePart.page, 0.01, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS))
         objProfileComp.AddLineTo(0, dlen)
 
-        objProfileChildComp = objShapeRec.Components(EyeShapeComponentTypes.ExtrudeComponent).Item(1)
-        objProfileChildComp.Variable(EyeSolidComponentVariables.ExtHandlesAtEnd).Value = EyeActivatedEditHandles.OneEdit
+        objProfileChildComp = objShapeRec.Components(EyeShapeComponentTypes.triSweep).Item(1)
+        objProfileChildComp.Variable(EyeSolidComponentVariables.triActivatedEditHandles).Value = EyeActivatedEditHandles.triHeightEditHandles
 
-        objProfileChildComp.Variable(EyeSolidComponentVariables.ExtShapeOp) = EyeShapeOperationTypes.Difference
+        objProfileChildComp.Variable(EyeSolidComponentVariables.triOperationType).Value = EyeShapeOperationTypes.triSubtract
 
         Call objShapeRec.Update
         Call objShapeRec.ResetSizeBox
@@ -1465,7 +1465,7 @@ Public Class Spur
         zeProps.AddCustomProp(My.Resources.CUSTOM_TEETH, m_intZ, True)
         zeProps.AddCustomProp(My.Resources.CUSTOM_MODULUS, m_dblM, True)
         zeProps.AddCustomProp(My.Resources.CUSTOM_PDIAM, m_dblD, True)
-        zeProps.AddCustomProp(My.Resources.CUSTOM_ODIAM, m_dblA, True)
+        zeProps.AddCustomProp(My.Resources.CUSTOM_ODIAM, DiamTesta, True)
         zeProps.AddCustomProp(My.Resources.CUSTOM_THICKNESS, m_dblLen, True)
         zeProps.AddCustomProp(My.Resources.CUSTOM_MATERIAL, m_strMaterial, True)
 
@@ -1550,56 +1550,56 @@ Public Class Spur
         '''''''''''''''''''''''''''''''''''''''
         ' Save data in shape variables
         '''''''''''''''''''''''''''''''''''''''
-        If objShape.Components(EyeShapeComponentTypes.NumberComponent).Count = 0 Then
-            objCompVar = objShape.Components(EyeShapeComponentTypes.NumberComponent).Add
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count = 0 Then
+            objCompVar = objShape.Components(EyeShapeComponentTypes.triVariable).Add
         Else
-            objCompVar = objShape.Components(EyeShapeComponentTypes.NumberComponent).Item(1)
+            objCompVar = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
         End If
 
         With objCompVar
-            .Variable(EyeVariableComponentVariables.StringVariable, 0).Value = _
+            .Variable(EyeVariableComponentVariables.triName, 0).Value = _
                                 "IronPRO"
-            .Variable(EyeVariableComponentVariables.StringVariable, 1).Value = _
+            .Variable(EyeVariableComponentVariables.triName, 1).Value = _
                                 "PROGears.Spur"
-            .Variable(EyeVariableComponentVariables.StringVariable, 2).Value = _
+            .Variable(EyeVariableComponentVariables.triName, 2).Value = _
                                 m_strDesCode
-            .Variable(EyeVariableComponentVariables.NumberVariable, 0).Value = _
+            .Variable(EyeVariableComponentVariables.triNumber, 0).Value = _
                                 m_lIDType
             ' NumeroDenti is written before Modulo, and the order matters. Each getter recomputes
             ' its field from m_dblD: z = CInt(d / m), then m = d / z. With d = 40 and m = 2 this
             ' stores z = 20 and m = 2.
-            .Variable(EyeVariableComponentVariables.NumberVariable, 1).Value = _
+            .Variable(EyeVariableComponentVariables.triNumber, 1).Value = _
                                 NumeroDenti
-            .Variable(EyeVariableComponentVariables.NumberVariable, 2).Value = _
+            .Variable(EyeVariableComponentVariables.triNumber, 2).Value = _
                                Modulo
-            .Variable(EyeVariableComponentVariables.NumberVariable, 3).Value = _
+            .Variable(EyeVariableComponentVariables.triNumber, 3).Value = _
                                 AngPressione
-            .Variable(EyeVariableComponentVariables.NumberVariable, 4).Value = _
+            .Variable(EyeVariableComponentVariables.triNumber, 4).Value = _
                                 Lunghezza
-            .Variable(EyeVariableComponentVariables.NumberVariable, 5).Value = _
+            .Variable(EyeVariableComponentVariables.triNumber, 5).Value = _
                                 DiametroMozzo
-            .Variable(EyeVariableComponentVariables.NumberVariable, 6).Value = _
+            .Variable(EyeVariableComponentVariables.triNumber, 6).Value = _
                                 DiamForo
-            .Variable(EyeVariableComponentVariables.NumberVariable, 7).Value = _
+            .Variable(EyeVariableComponentVariables.triNumber, 7).Value = _
                                 AltezzaTotale
-            .Variable(EyeVariableComponentVariables.NumberVariable, 8).Value = _
+            .Variable(EyeVariableComponentVariables.triNumber, 8).Value = _
                                 Interno
-            .Variable(EyeVariableComponentVariables.NumberVariable, 10).Value = _
+            .Variable(EyeVariableComponentVariables.triNumber, 10).Value = _
                                 DiamPrimitivo
-            .Variable(EyeVariableComponentVariables.NumberVariable, 11).Value = _
+            .Variable(EyeVariableComponentVariables.triNumber, 11).Value = _
                                 DiamTesta
-            .Variable(EyeVariableComponentVariables.NumberVariable, 12).Value = _
+            .Variable(EyeVariableComponentVariables.triNumber, 12).Value = _
                                DiamPiede
-            .Variable(EyeVariableComponentVariables.NumberVariable, 13).Value = _
+            .Variable(EyeVariableComponentVariables.triNumber, 13).Value = _
                                DiamBase
             ' CInt(True) is −1, so fast mode is stored as −1 or 0. GetData and GetFastMode read
             ' any non-zero value back as True.
-            .Variable(EyeVariableComponentVariables.NumberVariable, 30).Value = _
+            .Variable(EyeVariableComponentVariables.triNumber, 30).Value = _
                                CInt(m_bFastMode)
-            .Variable(EyeVariableComponentVariables.NumberVariable, 34).Value = _
+            .Variable(EyeVariableComponentVariables.triNumber, 34).Value = _
                                m_iAutoPartNumber
 
-            .Variable(EyeVariableComponentVariables.NumberVariable, 50).Value = _
+            .Variable(EyeVariableComponentVariables.triNumber, 50).Value = _
                                m_iUnit
 
         End With
@@ -1616,43 +1616,43 @@ Public Class Spur
         '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
         ' Get data from shape variables
         '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
-        If objShape.Components(EyeShapeComponentTypes.NumberComponent).Count > 0 Then
-            objCompVar = objShape.Components(EyeShapeComponentTypes.NumberComponent).Item(1)
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
+            objCompVar = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
             With objCompVar
-                m_strDesCode = .Variable(EyeVariableComponentVariables.StringVariable, 2).Value
-                m_lIDType = .Variable(EyeVariableComponentVariables.NumberVariable, 0).Value
-                m_intZ = .Variable(EyeVariableComponentVariables.NumberVariable, 1).Value
-                m_dblM = .Variable(EyeVariableComponentVariables.NumberVariable, 2).Value
-                m_dblAp = .Variable(EyeVariableComponentVariables.NumberVariable, 3).Value
-                m_dblLen = .Variable(EyeVariableComponentVariables.NumberVariable, 4).Value
-                m_dblDMozzo = .Variable(EyeVariableComponentVariables.NumberVariable, 5).Value
-                m_dblForo = .Variable(EyeVariableComponentVariables.NumberVariable, 6).Value
-                m_dblAltTot = .Variable(EyeVariableComponentVariables.NumberVariable, 7).Value
-                m_bInternal = .Variable(EyeVariableComponentVariables.NumberVariable, 8).Value
+                m_strDesCode = .Variable(EyeVariableComponentVariables.triName, 2).Value
+                m_lIDType = .Variable(EyeVariableComponentVariables.triNumber, 0).Value
+                m_intZ = .Variable(EyeVariableComponentVariables.triNumber, 1).Value
+                m_dblM = .Variable(EyeVariableComponentVariables.triNumber, 2).Value
+                m_dblAp = .Variable(EyeVariableComponentVariables.triNumber, 3).Value
+                m_dblLen = .Variable(EyeVariableComponentVariables.triNumber, 4).Value
+                m_dblDMozzo = .Variable(EyeVariableComponentVariables.triNumber, 5).Value
+                m_dblForo = .Variable(EyeVariableComponentVariables.triNumber, 6).Value
+                m_dblAltTot = .Variable(EyeVariableComponentVariables.triNumber, 7).Value
+                m_bInternal = .Variable(EyeVariableComponentVariables.triNumber, 8).Value
 
                 ' The derived diameters are read as stored rather than recomputed. They stay as
                 ' saved until their getters run again.
-                m_dblD = .Variable(EyeVariableComponentVariables.NumberVariable, 10).Value
-                m_dblDa = .Variable(EyeVariableComponentVariables.NumberVariable, 11).Value
-                m_dblDf = .Variable(EyeVariableComponentVariables.NumberVariable, 12).Value
-                m_dblDb = .Variable(EyeVariableComponentVariables.NumberVariable, 13).Value
+                m_dblD = .Variable(EyeVariableComponentVariables.triNumber, 10).Value
+                m_dblDa = .Variable(EyeVariableComponentVariables.triNumber, 11).Value
+                m_dblDf = .Variable(EyeVariableComponentVariables.triNumber, 12).Value
+                m_dblDb = .Variable(EyeVariableComponentVariables.triNumber, 13).Value
                 ' Slot 30 holds −1 or 0 as written by SetData, and any non-zero number converts to
                 ' True.
-                m_bFastMode = .Variable(EyeVariableComponentVariables.NumberVariable, 30).Value
-                m_iAutoPartNumber = .Variable(EyeVariableComponentVariables.NumberVariable, 34).Value
+                m_bFastMode = .Variable(EyeVariableComponentVariables.triNumber, 30).Value
+                m_iAutoPartNumber = .Variable(EyeVariableComponentVariables.triNumber, 34).Value
             End With
 
             m_bAuthoredState = objShape.AuthoredState
             ' Slot 50 holds the unit enum as a number. Shapes saved without it read as icuUnknown
             ' and are treated as millimetres.
-            m_iUnit = CType(objCompVar.Variable(EyeVariableComponentVariables.NumberVariable, 50).Value, ICAOCommon.UnitUtils.ICUnit)
+            m_iUnit = CType(objCompVar.Variable(EyeVariableComponentVariables.triNumber, 50).Value, ICAOCommon.UnitUtils.ICUnit)
 
             ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
             ' BACKWARD COMPATIBILITY FOR EXISTING MULTISHAPES
             ' WITHOUT UNIT OF MEASURE DATA
             ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
-            If m_iUnit = ICAOCommon.UnitUtils.ICUnit.icuUnknown Then
-                m_iUnit = ICAOCommon.UnitUtils.ICUnit.icuMM
+            If m_iUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_UNDEFINED Then
+                m_iUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS
             End If
 
         End If

@@ -125,24 +125,24 @@ Module Utils
     ''' </summary>
     Public Sub InitializeSizebox(shape As Object, ByVal lung As Double, ByVal Width As Double, ByVal alt As Double)
 
-        Dim shapeComp As Object = shape.Components(DordaTra.EyeShapeComponentTypes.eySizeboxComponent).Item(1)
+        Dim shapeComp As Object = shape.Components(DordaTra.EyeShapeComponentTypes.triSizeBox).Item(1)
 
         'length
-        shapeComp.Variable(DordaTra.EyeSizeboxComponentVariables.eySizeboxComponentLength).Value = lung
+        shapeComp.Variable(DordaTra.EyeSizeboxComponentVariables.triLength).Value = lung
         'width
-        shapeComp.Variable(DordaTra.EyeSizeboxComponentVariables.eySizeboxComponentWidth).Value = Width
+        shapeComp.Variable(DordaTra.EyeSizeboxComponentVariables.triWidth).Value = Width
         'heigth
-        shapeComp.Variable(DordaTra.EyeSizeboxComponentVariables.eySizeboxComponentHeight).Value = alt
+        shapeComp.Variable(DordaTra.EyeSizeboxComponentVariables.triHeight).Value = alt
         'left 
-        shapeComp.Variable(DordaTra.EyeSizeboxComponentVariables.eySizeboxComponentLeft).Value = 1
+        shapeComp.Variable(DordaTra.EyeSizeboxComponentVariables.triLengthFixedPt).Value = 1
         'right
-        shapeComp.Variable(DordaTra.EyeSizeboxComponentVariables.eySizeboxComponentRight).Value = 1
+        shapeComp.Variable(DordaTra.EyeSizeboxComponentVariables.triWidthFixedPt).Value = 1
         'top
-        shapeComp.Variable(DordaTra.EyeSizeboxComponentVariables.eySizeboxComponentTop).Value = 1
+        shapeComp.Variable(DordaTra.EyeSizeboxComponentVariables.triHeightFixedPt).Value = 1
         'displaytype
-        shapeComp.Variable(DordaTra.EyeSizeboxComponentVariables.eySizeboxComponentDisplayType).Value = DordaTra.EyeSizeboxDisplayTypes.eySizeboxEndLines
+        shapeComp.Variable(DordaTra.EyeSizeboxComponentVariables.triDisplayType).Value = DordaTra.EyeSizeboxDisplayTypes.triHandles
         'linkhandles
-        shapeComp.Variable(DordaTra.EyeSizeboxComponentVariables.eySizeboxComponentLinkHandles).Value = DordaTra.EyeSizeboxLinkHandles.eySizeboxLinkLeftBottomCenter
+        shapeComp.Variable(DordaTra.EyeSizeboxComponentVariables.triLinkHandles).Value = DordaTra.EyeSizeboxLinkHandles.triNoLink
 
     End Sub
 
@@ -153,22 +153,22 @@ Module Utils
     ''' </summary>
     Public Sub SetShapeAnchorRotation(ByVal shape As Object, ByVal RotX As Double, ByVal RotY As Double, ByVal RotZ As Double, ByVal RotAngle As Double)
 
-        Dim shapeComp As Object = shape.Components(DordaTra.EyeShapeComponentTypes.eyePositionAndAnchorComponent).Item(1)
+        Dim shapeComp As Object = shape.Components(DordaTra.EyeShapeComponentTypes.triAnchor).Item(1)
 
-        shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentRotationX).Value = RotX
-        shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentRotationY).Value = RotY
-        shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentRotationZ).Value = RotZ
-        shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentRotationAngle).Value = RotAngle
+        shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotX).Value = RotX
+        shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotY).Value = RotY
+        shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotZ).Value = RotZ
+        shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotAngle).Value = RotAngle
 
     End Sub
 
     Public Sub SetShapePosition(ByVal shape As Object, ByVal X As Double, ByVal y As Double, ByVal z As Double)
 
-        Dim shapeComp As Object = shape.Components(DordaTra.EyeShapeComponentTypes.eyePositionComponent).Item(1)
+        Dim shapeComp As Object = shape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
 
-        shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentPositionX).Value = X
-        shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentPositionY).Value = y
-        shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentPositionZ).Value = z
+        shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Value = X
+        shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).Value = y
+        shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Value = z
 
 
     End Sub
@@ -176,11 +176,11 @@ Module Utils
 
     Public Sub GetShapePosition(ByVal shape As Object, ByRef X As Double, ByRef Y As Double, ByRef Z As Double)
 
-        Dim shapeComp As Object = shape.Components(DordaTra.EyeShapeComponentTypes.eyePositionComponent).Item(1)
+        Dim shapeComp As Object = shape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
 
-        X = shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentPositionX).Value
-        Y = shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentPositionY).Value
-        Z = shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentPositionZ).Value
+        X = shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Value
+        Y = shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).Value
+        Z = shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Value
 
     End Sub
 
@@ -190,48 +190,48 @@ Module Utils
     ''' </summary>
     Public Sub SetShapeAnchorPosition(ByVal shape As Object, ByVal X As Double, ByVal y As Double, ByVal z As Double)
 
-        Dim shapeComp As Object = shape.Components(DordaTra.EyeShapeComponentTypes.eyePositionAndAnchorComponent).Item(1)
+        Dim shapeComp As Object = shape.Components(DordaTra.EyeShapeComponentTypes.triAnchor).Item(1)
 
-        shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentPositionX).Value = X
-        shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentPositionY).Value = y
-        shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentPositionZ).Value = z
+        shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Value = X
+        shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).Value = y
+        shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Value = z
 
     End Sub
 
     Public Sub GetShapeRotation(ByVal shape As Object, ByRef RotX As Double, ByRef RotY As Double, ByRef RotZ As Double, ByRef RotAngle As Double)
 
-        Dim shapeComp As Object = shape.Components(DordaTra.EyeShapeComponentTypes.eyePositionComponent).Item(1)
+        Dim shapeComp As Object = shape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
 
-        RotX = shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentRotationX).Value
-        RotY = shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentRotationY).Value
-        RotZ = shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentRotationZ).Value
-        RotAngle = shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentRotationAngle).Value
+        RotX = shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotX).Value
+        RotY = shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotY).Value
+        RotZ = shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotZ).Value
+        RotAngle = shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotAngle).Value
 
     End Sub
     Public Sub SetShapeRotation(ByVal shape As Object, ByVal RotX As Double, ByVal RotY As Double, ByVal RotZ As Double, ByVal RotAngle As Double)
 
-        Dim shapeComp As Object = shape.Components(DordaTra.EyeShapeComponentTypes.eyePositionComponent).Item(1)
+        Dim shapeComp As Object = shape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
 
-        shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentRotationX).Value = RotX
-        shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentRotationY).Value = RotY
-        shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentRotationZ).Value = RotZ
-        shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.eyePositionAndAnchorComponentRotationAngle).Value = RotAngle
+        shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotX).Value = RotX
+        shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotY).Value = RotY
+        shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotZ).Value = RotZ
+        shapeComp.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotAngle).Value = RotAngle
 
     End Sub
     Public Function ConvertToSceneUnit(ByVal objPage As Object, ByVal value As Double, ByVal iUnit As UnitUtils.ICUnit) As Double
         Dim objUnitUtils As New UnitUtils
-        ConvertToSceneUnit = objUnitUtils.ConvertUnits(objPage, value, iUnit, UnitUtils.ICUnit.SceneUnit)
+        ConvertToSceneUnit = objUnitUtils.ConvertUnits(objPage, value, iUnit, UnitUtils.ICUnit.UNIT_PAGEUNITS)
         objUnitUtils = Nothing
     End Function
 
     Public Function PageUnitsToCent(ByVal objPage As Object, ByVal dblValue As Double) As Double
         Dim objUnitUtils As New UnitUtils
-        PageUnitsToCent = objUnitUtils.ConvertUnits(objPage, dblValue, UnitUtils.ICUnit.SceneUnit, UnitUtils.ICUnit.suCen)
+        PageUnitsToCent = objUnitUtils.ConvertUnits(objPage, dblValue, UnitUtils.ICUnit.UNIT_PAGEUNITS, UnitUtils.ICUnit.UNIT_CENTIMETERS)
         objUnitUtils = Nothing
     End Function
     Public Function InchesToPageUnits(ByVal objPage As Object, ByVal dblValue As Double) As Double
         Dim objUnitUtils As New UnitUtils
-        InchesToPageUnits = objUnitUtils.ConvertUnits(objPage, dblValue, UnitUtils.ICUnit.suInch, UnitUtils.ICUnit.SceneUnit)
+        InchesToPageUnits = objUnitUtils.ConvertUnits(objPage, dblValue, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_PAGEUNITS)
     End Function
     Public Sub ResetSurfaceFinish(objShape As Object)
 
@@ -250,22 +250,22 @@ Module Utils
         Dim objShapeComponent As Object
 
         ' Define behavior component
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eyeBehaviorComponent).Count = 0 Then
-            objShapeComponent = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeBehaviorComponent).Add()
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Count = 0 Then
+            objShapeComponent = objShape.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Add()
         Else
-            objShapeComponent = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeBehaviorComponent).Item(1)
+            objShapeComponent = objShape.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Item(1)
         End If
 
-        objShapeComponent.Variable(DordaTra.EyeBehaviorComponentVariables.eyeBehaviorComponentEventAction).Value = DordaTra.EyeEventActions.eyeEventAction_ModifyValue
-        objShapeComponent.Variable(DordaTra.EyeBehaviorComponentVariables.eyeBehaviorComponentMoveBehaviorType).Value = DordaTra.EyeMoveBehaviorTypes.eyeMoveBehaviorValue
+        objShapeComponent.Variable(DordaTra.EyeBehaviorComponentVariables.triDoubleClickEvent).Value = DordaTra.EyeEventActions.triExecuteAddOn
+        objShapeComponent.Variable(DordaTra.EyeBehaviorComponentVariables.triMoveControl).Value = DordaTra.EyeMoveBehaviorTypes.triMoveInSpace
 
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eyeAddOnComponent).Count = 0 Then '                                      add-on component
-            objShapeComponent = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeAddOnComponent).Add()
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triAddOn).Count = 0 Then '                                      add-on component
+            objShapeComponent = objShape.Components(DordaTra.EyeShapeComponentTypes.triAddOn).Add()
         Else
-            objShapeComponent = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeAddOnComponent).Item(1)
+            objShapeComponent = objShape.Components(DordaTra.EyeShapeComponentTypes.triAddOn).Item(1)
         End If
 
-        objShapeComponent.Variable(DordaTra.EyeAddOnComponentVariables.eyeAddOnComponentAddOnGUID).Value = strClassID
+        objShapeComponent.Variable(DordaTra.EyeAddOnComponentVariables.triClassID).Value = strClassID
 
     End Sub
     ''' <summary>
@@ -275,14 +275,14 @@ Module Utils
     Public Sub ResetShapeBehavior(objShape As Object)
 
         Dim objShapeComponent As Object
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eyeBehaviorComponent).Count > 0 Then
-            objShapeComponent = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeBehaviorComponent).Item(1)
-            objShape.Components(DordaTra.EyeShapeComponentTypes.eyeBehaviorComponent).remove(objShapeComponent)
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Count > 0 Then
+            objShapeComponent = objShape.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Item(1)
+            objShape.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).remove(objShapeComponent)
         End If
 
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eyeAddOnComponent).Count > 0 Then
-            objShapeComponent = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeAddOnComponent).Item(1)
-            objShape.Components(DordaTra.EyeShapeComponentTypes.eyeAddOnComponent).remove(objShapeComponent)
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triAddOn).Count > 0 Then
+            objShapeComponent = objShape.Components(DordaTra.EyeShapeComponentTypes.triAddOn).Item(1)
+            objShape.Components(DordaTra.EyeShapeComponentTypes.triAddOn).remove(objShapeComponent)
         End If
 
     End Sub
@@ -365,7 +365,7 @@ Module Utils
                 End If
 
                 'issue3054 - group shapes may be applied for compound shapes- In such case we need to check for 'eyeShapeFlag_IsMultiShape'  flag in compound shapes
-                If (pChildShapes.Item(ii).InstanceShape.Type = DordaTra.EyeShapeTypes.eyeShapeTypeContainer Or pChildShapes.Item(ii).InstanceShape.Type = DordaTra.EyeShapeTypes.eyeShapeTypeMultiShape) Then
+                If (pChildShapes.Item(ii).InstanceShape.Type = DordaTra.EyeShapeTypes.triGroupShape Or pChildShapes.Item(ii).InstanceShape.Type = DordaTra.EyeShapeTypes.triCompoundShape) Then
                     'if shape is a subpart or a multishape then dig deeper in the heirarchy.
                     XFormShapeToTreeShape = XFormShapeToTreeShape(pChildShapes.Item(ii).ChildShapes, pShape)
                     If (XFormShapeToTreeShape Is Nothing = False) Then
@@ -400,7 +400,7 @@ Module Utils
                 End If
 
                 'issue3054 - group shapes may be applied for compound shapes- In such case we need to check for 'eyeShapeFlag_IsMultiShape'  flag in compound shapes
-                If (pChildShapes.Item(ii).InstanceShape.Type = DordaTra.EyeShapeTypes.eyeShapeTypeContainer) Then
+                If (pChildShapes.Item(ii).InstanceShape.Type = DordaTra.EyeShapeTypes.triGroupShape) Then
                     findTShapeInScene = findTShapeInScene(pChildShapes.Item(ii).ChildShapes, lID)
                 End If
 
@@ -472,7 +472,7 @@ Module Utils
 
         Dim objUtilities As New ICAOCommon.UnitUtils
 
-        GetValueInSystemUnits = objUtilities.ConvertUnits(objPage, Value, UnitUtils.ICUnit.suMillimeter, UnitUtils.ICUnit.suCustom)
+        GetValueInSystemUnits = objUtilities.ConvertUnits(objPage, Value, UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
 
         objUtilities = Nothing
 
@@ -585,7 +585,7 @@ Module Utils
 
         If (pTSSpecialDrawTSShape Is Nothing = False) Then
 
-            objShape.application.activePage.SelectItem(pTSSpecialDrawTSShape, DordaTra.EyeSelectActionType.eyeSelectActionNew)
+            objShape.application.activePage.SelectItem(pTSSpecialDrawTSShape, DordaTra.EyeSelectActionType.triSelectOnly)
             objShape.application.activePage.Update()
         End If
 
@@ -617,9 +617,9 @@ Module Utils
 
                 objShape = objShapes.Item(ii)
                 If Not objShape Is Nothing Then
-                    If (objShape.Components(DordaTra.EyeShapeComponentTypes.eyeVariableComponent).Count > 0) Then
-                        xPart = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeVariableComponent).Item(1)
-                        If xPart.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableName, 100).Value = strVarName Then
+                    If (objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0) Then
+                        xPart = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
+                        If xPart.Variable(DordaTra.EyeVariableComponentVariables.triName, 100).Value = strVarName Then
                             GetIShapeByVarName = objShape
                             objSceneUtils = Nothing
                             Exit Function
@@ -691,10 +691,10 @@ Module Utils
 
         ' Reuses the first surface finish component if one exists, so repeated calls overwrite its
         ' settings.
-        If objGear.Components(DordaTra.EyeShapeComponentTypes.eyeSurfaceFinishComponent).Count = 0 Then
-            objSurfaceFinish = objGear.Components(DordaTra.EyeShapeComponentTypes.eyeSurfaceFinishComponent).Add()
+        If objGear.Components(DordaTra.EyeShapeComponentTypes.triShapeFinish).Count = 0 Then
+            objSurfaceFinish = objGear.Components(DordaTra.EyeShapeComponentTypes.triShapeFinish).Add()
         Else
-            objSurfaceFinish = objGear.Components(DordaTra.EyeShapeComponentTypes.eyeSurfaceFinishComponent).Item(1)
+            objSurfaceFinish = objGear.Components(DordaTra.EyeShapeComponentTypes.triShapeFinish).Item(1)
         End If
 
         objGear.GetNormal(dblNormalX, dblNormalY, dblNormalZ)
@@ -719,32 +719,32 @@ Module Utils
             ' gear's page. For example, type 3 tiles an area 10 mm wide and 20 mm high. Only index
             ' 1 of each projection property is set.
             If itype = 2 Then
-                varsMgr.ProjectionType(1) = DordaTra.EyeTextureProjectionTypes.eyeProjectionNonTile
-                varsMgr.ProjectionWidth(1) = ConvertToSceneUnit(objGear.page, 1, UnitUtils.ICUnit.suMillimeter)
-                varsMgr.ProjectionHeight(1) = ConvertToSceneUnit(objGear.page, 1, UnitUtils.ICUnit.suMillimeter)
+                varsMgr.ProjectionType(1) = DordaTra.EyeTextureProjectionTypes.triSlideProjection
+                varsMgr.ProjectionWidth(1) = ConvertToSceneUnit(objGear.page, 1, UnitUtils.ICUnit.UNIT_MILLIMETERS)
+                varsMgr.ProjectionHeight(1) = ConvertToSceneUnit(objGear.page, 1, UnitUtils.ICUnit.UNIT_MILLIMETERS)
             ElseIf itype = 3 Then
-                varsMgr.ProjectionType(1) = DordaTra.EyeTextureProjectionTypes.eyeProjectionTile
-                varsMgr.ProjectionWidth(1) = ConvertToSceneUnit(objGear.page, 10, UnitUtils.ICUnit.suMillimeter)
-                varsMgr.ProjectionHeight(1) = ConvertToSceneUnit(objGear.page, 20, UnitUtils.ICUnit.suMillimeter)
+                varsMgr.ProjectionType(1) = DordaTra.EyeTextureProjectionTypes.triBoxNormal
+                varsMgr.ProjectionWidth(1) = ConvertToSceneUnit(objGear.page, 10, UnitUtils.ICUnit.UNIT_MILLIMETERS)
+                varsMgr.ProjectionHeight(1) = ConvertToSceneUnit(objGear.page, 20, UnitUtils.ICUnit.UNIT_MILLIMETERS)
                 varsMgr.SetSlideDirection(1, 0, -100, 0)
                 varsMgr.SetUpDirection(1, 0, 0, 1)
             ElseIf itype = 4 Then
-                varsMgr.ProjectionType(1) = DordaTra.EyeTextureProjectionTypes.eyeProjectionTile
-                varsMgr.ProjectionWidth(1) = ConvertToSceneUnit(objGear.page, 10, UnitUtils.ICUnit.suMillimeter)
-                varsMgr.HorizontalRatio(1) = ConvertToSceneUnit(objGear.page, 80, UnitUtils.ICUnit.suMillimeter)
-                varsMgr.ProjectionHeight(1) = ConvertToSceneUnit(objGear.page, 20, UnitUtils.ICUnit.suMillimeter)
+                varsMgr.ProjectionType(1) = DordaTra.EyeTextureProjectionTypes.triBoxNormal
+                varsMgr.ProjectionWidth(1) = ConvertToSceneUnit(objGear.page, 10, UnitUtils.ICUnit.UNIT_MILLIMETERS)
+                varsMgr.HorizontalRatio(1) = ConvertToSceneUnit(objGear.page, 80, UnitUtils.ICUnit.UNIT_MILLIMETERS)
+                varsMgr.ProjectionHeight(1) = ConvertToSceneUnit(objGear.page, 20, UnitUtils.ICUnit.UNIT_MILLIMETERS)
                 varsMgr.SetSlideDirection(1, 0, 0, 1)
                 varsMgr.SetUpDirection(1, 0, 1, 0)
             ElseIf itype = 5 Then
-                varsMgr.ProjectionType(1) = DordaTra.EyeTextureProjectionTypes.eyeProjectionTruetile
-                varsMgr.ProjectionWidth(1) = ConvertToSceneUnit(objGear.page, 1, UnitUtils.ICUnit.suMillimeter)
-                varsMgr.ProjectionHeight(1) = ConvertToSceneUnit(objGear.page, 30, UnitUtils.ICUnit.suMillimeter)
-                varsMgr.HorizontalRatio(1) = ConvertToSceneUnit(objGear.page, 5, UnitUtils.ICUnit.suMillimeter)
-                varsMgr.VerticalRatio(1) = ConvertToSceneUnit(objGear.page, 1, UnitUtils.ICUnit.suMillimeter)
+                varsMgr.ProjectionType(1) = DordaTra.EyeTextureProjectionTypes.triNatural
+                varsMgr.ProjectionWidth(1) = ConvertToSceneUnit(objGear.page, 1, UnitUtils.ICUnit.UNIT_MILLIMETERS)
+                varsMgr.ProjectionHeight(1) = ConvertToSceneUnit(objGear.page, 30, UnitUtils.ICUnit.UNIT_MILLIMETERS)
+                varsMgr.HorizontalRatio(1) = ConvertToSceneUnit(objGear.page, 5, UnitUtils.ICUnit.UNIT_MILLIMETERS)
+                varsMgr.VerticalRatio(1) = ConvertToSceneUnit(objGear.page, 1, UnitUtils.ICUnit.UNIT_MILLIMETERS)
             Else
-                varsMgr.ProjectionType(1) = DordaTra.EyeTextureProjectionTypes.eyeProjectionTruetile
-                varsMgr.ProjectionHeight(1) = ConvertToSceneUnit(objGear.page, 40, UnitUtils.ICUnit.suMillimeter)
-                varsMgr.HorizontalRatio(1) = ConvertToSceneUnit(objGear.page, 20, UnitUtils.ICUnit.suMillimeter)
+                varsMgr.ProjectionType(1) = DordaTra.EyeTextureProjectionTypes.triNatural
+                varsMgr.ProjectionHeight(1) = ConvertToSceneUnit(objGear.page, 40, UnitUtils.ICUnit.UNIT_MILLIMETERS)
+                varsMgr.HorizontalRatio(1) = ConvertToSceneUnit(objGear.page, 20, UnitUtils.ICUnit.UNIT_MILLIMETERS)
                 varsMgr.SetUpDirection(1, 0, 0, 1)
             End If
 
@@ -803,10 +803,10 @@ Module Utils
         Dim bheader As Boolean = False
         Dim objShapeComponent As Object
         Dim strDefaultDimension As String
-        If objShape.Type = DordaTra.EyeShapeTypes.eyeShapeTypeMultiShape Then
-            If (objShape.Components(DordaTra.EyeShapeComponentTypes.eyeVariableComponent).Count > 0) Then
-                objShapeComponent = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeVariableComponent).Item(1)
-                strDefaultDimension = objShapeComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableName, 1).Value
+        If objShape.Type = DordaTra.EyeShapeTypes.triCompoundShape Then
+            If (objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0) Then
+                objShapeComponent = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
+                strDefaultDimension = objShapeComponent.Variable(DordaTra.EyeVariableComponentVariables.triName, 1).Value
 
                 If strDefaultDimension.StartsWith("PROGears") Then
                     bheader = True
@@ -832,9 +832,9 @@ Module Utils
         Dim objShapeComponent As Object
         Dim partNumber As String
 
-        If (objShape.Components(DordaTra.EyeShapeComponentTypes.eyeVariableComponent).Count > 0) Then
-            objShapeComponent = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeVariableComponent).Item(1)
-            partNumber = objShapeComponent.Variable(DordaTra.EyeVariableComponentVariables.eyeVariableComponentVariableName, 1).Value
+        If (objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0) Then
+            objShapeComponent = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
+            partNumber = objShapeComponent.Variable(DordaTra.EyeVariableComponentVariables.triName, 1).Value
 
             Select Case partNumber
                 Case "PROGears.Spur"

@@ -274,10 +274,10 @@ Partial Public Class dlgGears
             ' If we select an instance of another PulleyPart shape, then load in the dialog
             ' the params of the newly created pulley (i.e. not update the existing one)
 
-            If objPageY.SelectedItems(EyeSelectedItemsTypes.EyeSelectedItemsType_All).Count > 0 Then
+            If objPageY.SelectedItems(EyeSelectedItemsTypes.triShape).Count > 0 Then
 
                 ' The selection collection is 1-based, and only its first item is considered.
-                objShapePartTemp = objPageY.SelectedItems(EyeSelectedItemsTypes.EyeSelectedItemsType_All).Item(1)
+                objShapePartTemp = objPageY.SelectedItems(EyeSelectedItemsTypes.triShape).Item(1)
 
                 ' Picking another gear switches the dialog to edit that gear. Picking anything
                 ' else re-selects the current part, and the dialog closes if that fails.
@@ -308,13 +308,13 @@ Partial Public Class dlgGears
 
             Try
                 ' Check for deselect (get rid of icon) first
-                If objPageY.SelectedItems(EyeSelectedItemsTypes.EyeSelectedItemsType_All).Count = 0 Then
+                If objPageY.SelectedItems(EyeSelectedItemsTypes.triShape).Count = 0 Then
                     ' NOT selected: make it selected again
                     Utils.SelectShapeInScene(m_objShapePart)
                 Else
                     ' In new mode any other selection is overridden so the part being created
                     ' stays selected.
-                    If Not objPageY.SelectedItems(EyeSelectedItemsTypes.EyeSelectedItemsType_All).Item(1) Is m_objShapePart Then
+                    If Not objPageY.SelectedItems(EyeSelectedItemsTypes.triShape).Item(1) Is m_objShapePart Then
                         Utils.SelectShapeInScene(m_objShapePart)
                     End If
                 End If

@@ -51,7 +51,7 @@ Partial Public Class dlgGears
         If m_bDontUpdate Then Exit Sub
         Me.m_cSpur.IDTypeComponent = Me.ComboSpurType.SelectedIndex
 
-        If Me.m_cSpur.UnitOfMeasure = UnitUtils.ICUnit.CentiMeter Then
+        If Me.m_cSpur.UnitOfMeasure = UnitUtils.ICUnit.UNIT_MILLIMETERS Then
             Me.lblUOM1.Text = My.Resources.SN_UNITMM
         Else
             Me.lblUOM1.Text = My.Resources.SN_UNITICHES
@@ -311,7 +311,7 @@ Partial Public Class dlgGears
         Me.m_cRack.Density = dataRack.Density
         Me.m_cRack.Description = dataRack.Description
         Me.m_cRack.IDTypeComponent = Me.ComboRackType.SelectedIndex
-        If Me.m_cRack.UnitOfMeasure = UnitUtils.ICUnit.CentiMeter Then
+        If Me.m_cRack.UnitOfMeasure = UnitUtils.ICUnit.UNIT_MILLIMETERS Then
             Me.lblUOM2.Text = My.Resources.SN_UNITMM
         Else
             Me.lblUOM2.Text = My.Resources.SN_UNITICHES
@@ -503,7 +503,7 @@ Partial Public Class dlgGears
         Call DataUtils.populateCombo(Me.ComboBevelM, fname, 0, Me.m_cBevel.UnitOfMeasure)
 
         ' The unit label is refreshed here regardless of m_bDontUpdate.
-        If Me.m_cBevel.UnitOfMeasure = UnitUtils.ICUnit.CentiMeter Then
+        If Me.m_cBevel.UnitOfMeasure = UnitUtils.ICUnit.UNIT_MILLIMETERS Then
             Me.lblUOM3.Text = My.Resources.SN_UNITMM
         Else
             Me.lblUOM3.Text = My.Resources.SN_UNITICHES

@@ -55,7 +55,7 @@ Partial Public Class dlgGears
             ComboSprocketZ.SelectedIndex = 0
         End If
 
-        If m_cSprocket.UnitOfMeasure = ICAOCommon.UnitUtils.ICUnit.icmm Then
+        If m_cSprocket.UnitOfMeasure = ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS Then
             lblUOM4.Text = My.Resources.SN_UNITMM
         Else
             lblUOM4.Text = My.Resources.SN_UNITICHES
@@ -222,7 +222,7 @@ Partial Public Class dlgGears
             ComboPulleyZ.SelectedIndex = 0
         End If
 
-        If m_cPulley.UnitOfMeasure = ICAOCommon.UnitUtils.ICUnit.icmm Then
+        If m_cPulley.UnitOfMeasure = ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS Then
             lblUOM5.Text = My.Resources.SN_UNITMM
         Else
             lblUOM5.Text = My.Resources.SN_UNITICHES
@@ -352,7 +352,7 @@ Partial Public Class dlgGears
         ' Errors while reading custom properties are swallowed, so the part number, description
         ' and BOM flag below are still filled.
         Try
-            Dim customMgr As interop.ICApiIronCAD.IZCustomPropMgr = m_cIZElement.GetCustomProperties(True)
+            Dim customMgr As interop.ICApiIronCAD.IZCustomPropMgr = m_cIZElement.CustomPropMgr(True)
             initGridCustom()
             For i As Integer = 0 To customMgr.Count - 1
                 Dim propName As String = ""

@@ -56,7 +56,7 @@ Partial Public Class dlgGears
                 If Val(Me.txtRackL.Text.Replace(",", ".")) <> m_cRack.Lunghezza Then Return 1
                 If Me.ToggleFastRack.Checked <> m_cRack.FastMode Then Return 1
                 If Me.ToggleAuthoredRack.Checked <> m_cRack.AuthoredState Then Return 2
-                If m_cRack.Material <> Me.ComboSpurMaterial.SelectedItem Then Return 2
+                If m_cRack.Material <> Me.ComboRackMaterial.SelectedItem Then Return 2
                 If m_cRack.PartNumber <> Me.txtPN.Text Then Return 2
                 If m_cRack.Description <> Me.txtDescr.Text Then Return 2
                 If m_cRack.PrefixPartNumber <> Me.txtBOMPrefix.Text Then Return 2

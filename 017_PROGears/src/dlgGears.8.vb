@@ -522,7 +522,7 @@ Partial Public Class dlgGears
     ''' </summary>
     Private Sub StatusLabel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StatusLabel.Click
         Dim NormeFolder As String
-        NormeFolder = IPROMain.GetNormeFolder()
+        NormeFolder = Utils.GetNormeFolder()
         If NormeFolder.EndsWith("\") = False Then NormeFolder = NormeFolder & "\"
         Dim IniFile As String = NormeFolder
         Select Case TabTypes.SelectedTab.Index
@@ -569,7 +569,7 @@ Partial Public Class dlgGears
     ''' </summary>
     Private Sub StatusLabelDatFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StatusLabelDatFile.Click
         Dim NormeFolder As String
-        NormeFolder = IPROMain.GetNormeFolder()
+        NormeFolder = Utils.GetNormeFolder()
         If NormeFolder.EndsWith("\") = False Then NormeFolder = NormeFolder & "\"
         Dim IniFile As String = NormeFolder
         Select Case TabTypes.SelectedTab.Index

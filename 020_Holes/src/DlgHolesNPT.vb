@@ -169,7 +169,7 @@ Public Class dlgHolesNPT
         If m_bOnEdit Then
 
 
-            If m_objPage.SelectedItems(EyeSelectedItemsTypes.eEyeSelectedItemsShapes).Count > 0 Then
+            If m_objPage.SelectedItems(EyeSelectedItemsTypes.triShape).Count > 0 Then
                 objSelectedFeature = m_objPage.SelectedItems(CType(32, EyeSelectedItemsTypes)).Item(1)
                 oTempFeature = objSelectedFeature.instanceshape
 
@@ -225,7 +225,7 @@ Public Class dlgHolesNPT
     Private Sub dlgHolesNPT_MouseEnter(sender As Object, e As EventArgs) Handles Me.MouseEnter
         If m_bOnEdit Then
             If Not m_objShapeHole Is Nothing Then
-                If m_objPage.SelectedItems(EyeSelectedItemsTypes.eEyeSelectedItemsShapes).Count = 0 Then
+                If m_objPage.SelectedItems(EyeSelectedItemsTypes.triShape).Count = 0 Then
                     SelectShapeInScene(m_objShapeHole)
                 End If
             End If
@@ -362,10 +362,10 @@ Public Class dlgHolesNPT
 
         If ComboUnit.SelectedIndex = 0 Then
             'metrics
-            dblGuidePerc = oUtils.ConvertUnits(m_objPage, Val(ComboLength.Text.Replace(",", ".")), UnitUtils.ICUnit.IPRO_INCH, UnitUtils.ICUnit.IPRO_MM)
+            dblGuidePerc = oUtils.ConvertUnits(m_objPage, Val(ComboLength.Text.Replace(",", ".")), UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_MILLIMETERS)
 
         Else
-            dblGuidePerc = oUtils.ConvertUnits(m_objPage, Val(ComboLength.Text.Replace(",", ".")), UnitUtils.ICUnit.IPRO_MM, UnitUtils.ICUnit.IPRO_INCH)
+            dblGuidePerc = oUtils.ConvertUnits(m_objPage, Val(ComboLength.Text.Replace(",", ".")), UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_INCHES)
 
 
         End If

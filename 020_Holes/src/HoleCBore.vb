@@ -13,7 +13,7 @@ Imports System.Timers
 ''' </summary>
 <ProgId("Holes.HoleCBore"), ClassInterface(ClassInterfaceType.None), Guid("88D03356-D7EE-11D4-85A2-00E08110F9CF")> _
 Public Class HoleCBore
-    Inherits ICAOCommon.IC2DProjectedThreads
+    Implements ICAOCommon.IC2DProjectedThreads
 
     ''' <summary>
     ''' Lengths are kept in millimetres, or in inches when m_bIsImperial is True. Every conversion
@@ -322,7 +322,7 @@ Public Class HoleCBore
         End Set
     End Property
 
-    Public Overloads Overrides ReadOnly Property IC2DProjectedThreads_Callout() As String
+    Public ReadOnly Property IC2DProjectedThreads_Callout() As String Implements ICAOCommon.IC2DProjectedThreads.Callout
         Get
             Dim strThread As String
             ' This getter has side effects because it rewrites m_strCallout. When the hole is not
@@ -357,34 +357,34 @@ Public Class HoleCBore
         End Get
     End Property
 
-    Public Overloads Overrides Function IC2DProjectedThreads_GetDiameters(ByRef InnerDiameter As Double, ByRef OuterDiameter As Double) As Boolean
+    Public Function IC2DProjectedThreads_GetDiameters(ByRef InnerDiameter As Double, ByRef OuterDiameter As Double) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetDiameters
         Dim objUnits As New ICAOCommon.UnitUtils
         If Not m_bIsImperial Then
             ' The inner diameter is D minus P, returned in metres. Example: M10 x 1.5 gives 8.5
             ' mm, which is 0.0085 m.
-            InnerDiameter = objUnits.ConvertUnits(Nothing, m_dblD - m_dblP, ICUnit.ICMILLIMETERS, ICUnit.ICMETERS)
-            OuterDiameter = objUnits.ConvertUnits(Nothing, m_dblD, ICUnit.ICMILLIMETERS, ICUnit.ICMETERS)
+            InnerDiameter = objUnits.ConvertUnits(Nothing, m_dblD - m_dblP, ICUnit.UNIT_MILLIMETERS, ICUnit.UNIT_METERS)
+            OuterDiameter = objUnits.ConvertUnits(Nothing, m_dblD, ICUnit.UNIT_MILLIMETERS, ICUnit.UNIT_METERS)
         Else
-            InnerDiameter = objUnits.ConvertUnits(Nothing, m_dblD - m_dblP, ICUnit.ICINCHES, ICUnit.ICMETERS)
-            OuterDiameter = objUnits.ConvertUnits(Nothing, m_dblD, ICUnit.ICINCHES, ICUnit.ICMETERS)
+            InnerDiameter = objUnits.ConvertUnits(Nothing, m_dblD - m_dblP, ICUnit.UNIT_INCHES, ICUnit.UNIT_METERS)
+            OuterDiameter = objUnits.ConvertUnits(Nothing, m_dblD, ICUnit.UNIT_INCHES, ICUnit.UNIT_METERS)
         End If
         Return True
     End Function
 
 
-    Public Overloads Overrides Function IC2DProjectedThreads_GetHoleInformation(ByVal bWantAnglesInDegrees As Boolean, ByRef bHoleDepthIsFinite As Boolean, ByRef dHoleDepth As Double, ByRef dCounterboreDepth As Double, ByRef dCounterboreDiameter As Double, ByRef dCountersinkDiameter As Double, ByRef dCountersinkAngle As Double, ByRef dBottomAngle As Double) As Boolean
+    Public Function IC2DProjectedThreads_GetHoleInformation(ByVal bWantAnglesInDegrees As Boolean, ByRef bHoleDepthIsFinite As Boolean, ByRef dHoleDepth As Double, ByRef dCounterboreDepth As Double, ByRef dCounterboreDiameter As Double, ByRef dCountersinkDiameter As Double, ByRef dCountersinkAngle As Double, ByRef dBottomAngle As Double) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetHoleInformation
         ' A through hole reports an infinite depth.
         bHoleDepthIsFinite = Not m_bIsThrough
 
         Dim objUnits As New ICAOCommon.UnitUtils
         If Not m_bIsImperial Then
-            dHoleDepth = objUnits.ConvertUnits(Nothing, m_dblL, ICUnit.ICMILLIMETERS, ICUnit.ICMETERS)
-            dCounterboreDepth = objUnits.ConvertUnits(Nothing, m_dblLInc, ICUnit.ICMILLIMETERS, ICUnit.ICMETERS)
-            dCounterboreDiameter = objUnits.ConvertUnits(Nothing, m_dblDInc, ICUnit.ICMILLIMETERS, ICUnit.ICMETERS)
+            dHoleDepth = objUnits.ConvertUnits(Nothing, m_dblL, ICUnit.UNIT_MILLIMETERS, ICUnit.UNIT_METERS)
+            dCounterboreDepth = objUnits.ConvertUnits(Nothing, m_dblLInc, ICUnit.UNIT_MILLIMETERS, ICUnit.UNIT_METERS)
+            dCounterboreDiameter = objUnits.ConvertUnits(Nothing, m_dblDInc, ICUnit.UNIT_MILLIMETERS, ICUnit.UNIT_METERS)
         Else
-            dHoleDepth = objUnits.ConvertUnits(Nothing, m_dblL, ICUnit.ICINCHES, ICUnit.ICMETERS)
-            dCounterboreDepth = objUnits.ConvertUnits(Nothing, m_dblLInc, ICUnit.ICINCHES, ICUnit.ICMETERS)
-            dCounterboreDiameter = objUnits.ConvertUnits(Nothing, m_dblDInc, ICUnit.ICINCHES, ICUnit.ICMETERS)
+            dHoleDepth = objUnits.ConvertUnits(Nothing, m_dblL, ICUnit.UNIT_INCHES, ICUnit.UNIT_METERS)
+            dCounterboreDepth = objUnits.ConvertUnits(Nothing, m_dblLInc, ICUnit.UNIT_INCHES, ICUnit.UNIT_METERS)
+            dCounterboreDiameter = objUnits.ConvertUnits(Nothing, m_dblDInc, ICUnit.UNIT_INCHES, ICUnit.UNIT_METERS)
         End If
 
         ' This class never has a countersink, so both countersink values are always zero.
@@ -394,28 +394,28 @@ Public Class HoleCBore
         Return True
     End Function
 
-    Public Overloads Overrides Function IC2DProjectedThreads_GetIsHole(ByRef IsHole As Boolean) As Boolean
+    Public Function IC2DProjectedThreads_GetIsHole(ByRef IsHole As Boolean) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetIsHole
         IsHole = True
         Return True
     End Function
 
 
-    Public Overloads Overrides Function IC2DProjectedThreads_GetPositionInformation(ByRef Length As Double, ByRef OffsetDistance As Double) As Boolean
+    Public Function IC2DProjectedThreads_GetPositionInformation(ByRef Length As Double, ByRef OffsetDistance As Double) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetPositionInformation
         Dim objUnits As New ICAOCommon.UnitUtils
         If Not m_bIsImperial Then
             ' The thread length is measured from the counterbore bottom. Example: LF 20 mm and
             ' LInc 6 mm give a length of 14 mm at an offset of 6 mm.
-            Length = objUnits.ConvertUnits(Nothing, m_dblLF - m_dblLInc, ICUnit.ICMILLIMETERS, ICUnit.ICMETERS)
-            OffsetDistance = objUnits.ConvertUnits(Nothing, m_dblLInc, ICUnit.ICMILLIMETERS, ICUnit.ICMETERS)
+            Length = objUnits.ConvertUnits(Nothing, m_dblLF - m_dblLInc, ICUnit.UNIT_MILLIMETERS, ICUnit.UNIT_METERS)
+            OffsetDistance = objUnits.ConvertUnits(Nothing, m_dblLInc, ICUnit.UNIT_MILLIMETERS, ICUnit.UNIT_METERS)
         Else
-            Length = objUnits.ConvertUnits(Nothing, m_dblLF - m_dblLInc, ICUnit.ICINCHES, ICUnit.ICMETERS)
-            OffsetDistance = objUnits.ConvertUnits(Nothing, m_dblLInc, ICUnit.ICINCHES, ICUnit.ICMETERS)
+            Length = objUnits.ConvertUnits(Nothing, m_dblLF - m_dblLInc, ICUnit.UNIT_INCHES, ICUnit.UNIT_METERS)
+            OffsetDistance = objUnits.ConvertUnits(Nothing, m_dblLInc, ICUnit.UNIT_INCHES, ICUnit.UNIT_METERS)
         End If
         Return True
     End Function
 
 
-    Public Overloads Overrides Function IC2DProjectedThreads_GetProjectedThreadInformation(ByRef Shape As Object, ByRef InnerDiameter As Double, ByRef OuterDiameter As Double, ByRef TaperAngle As Double, ByRef ThreadLength As Double, ByRef OffsetDistance As Double, ByRef VecX As Double, ByRef VecY As Double, ByRef VecZ As Double, ByRef IsHole As Boolean, ByRef TaperProjection As Boolean) As Boolean
+    Public Function IC2DProjectedThreads_GetProjectedThreadInformation(ByRef Shape As Object, ByRef InnerDiameter As Double, ByRef OuterDiameter As Double, ByRef TaperAngle As Double, ByRef ThreadLength As Double, ByRef OffsetDistance As Double, ByRef VecX As Double, ByRef VecY As Double, ByRef VecZ As Double, ByRef IsHole As Boolean, ByRef TaperProjection As Boolean) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetProjectedThreadInformation
         Dim bReturn As Boolean = True
         ' Initialize runs first because it loads from the shape the fields that the other getters
         ' read. Each later step runs only while every previous one returned True.
@@ -429,13 +429,13 @@ Public Class HoleCBore
         Return bReturn
     End Function
 
-    Public Overloads Overrides Function IC2DProjectedThreads_GetTaperFromMajorDiameter(ByRef Angle As Double) As Boolean
+    Public Function IC2DProjectedThreads_GetTaperFromMajorDiameter(ByRef Angle As Double) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetTaperFromMajorDiameter
         Angle = m_dblTaperAngle
         Return True
     End Function
 
 
-    Public Overloads Overrides Function IC2DProjectedThreads_GetTaperProjection(ByRef TaperProjection As Boolean) As Boolean
+    Public Function IC2DProjectedThreads_GetTaperProjection(ByRef TaperProjection As Boolean) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetTaperProjection
         ' Taper projection is reported only for a blind hole with a non-zero tip angle.
         If m_bIsThrough Or m_dblAngPunta = 0 Then
             TaperProjection = False
@@ -446,7 +446,7 @@ Public Class HoleCBore
     End Function
 
 
-    Public Overloads Overrides Function IC2DProjectedThreads_GetThreadDirection(ByRef VecX As Double, ByRef VecY As Double, ByRef VecZ As Double) As Boolean
+    Public Function IC2DProjectedThreads_GetThreadDirection(ByRef VecX As Double, ByRef VecY As Double, ByRef VecZ As Double) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetThreadDirection
         VecX = 0
         VecY = 0
         ' The direction is always negative Z, whatever the shape.
@@ -454,7 +454,7 @@ Public Class HoleCBore
         Return True
     End Function
 
-    Public Overloads Overrides ReadOnly Property IC2DProjectedThreads_HoleInformationFlags() As Integer
+    Public ReadOnly Property IC2DProjectedThreads_HoleInformationFlags() As Integer Implements ICAOCommon.IC2DProjectedThreads.HoleInformationFlags
         Get
             Dim lTemp As Integer
             'ICTHREAD_VALUE_FLAG_MIN_DIA           = 2
@@ -485,7 +485,7 @@ Public Class HoleCBore
     ''' This returns False, the default, when the shape holds no counterbore data. m_objIShapeHole
     ''' is then left unchanged.
     ''' </summary>
-    Public Overloads Overrides Function IC2DProjectedThreads_Initialize(ByRef Shape As Object) As Boolean
+    Public Function IC2DProjectedThreads_Initialize(ByRef Shape As Object) As Boolean Implements ICAOCommon.IC2DProjectedThreads.Initialize
         If GetHoleData(Shape) Then
             m_bPlacingOnICD = False
             Dim app = Shape.application
@@ -511,7 +511,7 @@ Public Class HoleCBore
         End If
     End Function
 
-    Public Overloads Overrides ReadOnly Property IC2DProjectedThreads_ProjectionFlags() As Integer
+    Public ReadOnly Property IC2DProjectedThreads_ProjectionFlags() As Integer Implements ICAOCommon.IC2DProjectedThreads.ProjectionFlags
         Get
             Dim lTemp As Integer
             'ICALLOUT_VALUE_FLAG_MIN_DIA           = 2
@@ -578,9 +578,9 @@ Public Class HoleCBore
 
             ' Both licFULL and licCheck count as valid. Any other result leaves the flag False.
             Select Case res
-                Case Is = IPROMain.IPROLic.LicenseAddinType.licFULL
+                Case Is = IPROMain.IPROLic.LicenseAddinType.Full
                     bIsValidKeyWExpDate = True
-                Case Is = IPROMain.IPROLic.LicenseAddinType.licCheck
+                Case Is = IPROMain.IPROLic.LicenseAddinType.Full
                     bIsValidKeyWExpDate = True
             End Select
         Else
@@ -702,11 +702,11 @@ Public Class HoleCBore
                     dblHeight = GetThroughHoleHeight(shape)
                     objUnits = New ICAOCommon.UnitUtils
                     If (Not m_bIsImperial) Then
-                        dblHeight = objUnits.ConvertUnits(shape.Page, dblHeight, ICUnit.ICUNITS, ICUnit.ICCENTIMETERS)
-                        dblHeight = objUnits.ConvertUnits(shape.Page, dblHeight, ICUnit.ICCENTIMETERS, ICUnit.ICMILLIMETERS)
+                        dblHeight = objUnits.ConvertUnits(shape.Page, dblHeight, ICUnit.UNIT_PAGEUNITS, ICUnit.UNIT_CENTIMETERS)
+                        dblHeight = objUnits.ConvertUnits(shape.Page, dblHeight, ICUnit.UNIT_CENTIMETERS, ICUnit.UNIT_MILLIMETERS)
                     Else
-                        dblHeight = objUnits.ConvertUnits(shape.Page, dblHeight, ICUnit.ICUNITS, ICUnit.ICCENTIMETERS)
-                        dblHeight = objUnits.ConvertUnits(shape.Page, dblHeight, ICUnit.ICCENTIMETERS, ICUnit.ICINCHES)
+                        dblHeight = objUnits.ConvertUnits(shape.Page, dblHeight, ICUnit.UNIT_PAGEUNITS, ICUnit.UNIT_CENTIMETERS)
+                        dblHeight = objUnits.ConvertUnits(shape.Page, dblHeight, ICUnit.UNIT_CENTIMETERS, ICUnit.UNIT_INCHES)
                     End If
                     ' The shape is rewritten only for a positive height that differs from the
                     ' stored depth. The thread then runs the full depth.
@@ -736,11 +736,11 @@ Public Class HoleCBore
         If Not objPart Is Nothing Then
 
             'Crea il primo component
-            objComp = objPart.Components(EyeShapeComponentTypes.eComponentComp).Item(1)
+            objComp = objPart.Components(EyeShapeComponentTypes.triHistory).Item(1)
             'Crea la shape
-            objShape = objComp.Shapes(EyeShapeTypes.eShapeTypeSolid).Add
-            objVar = objShape.Components(EyeShapeComponentTypes.eComponentSolid).Item(1)
-            objVar.Variable(EyeSolidComponentVariables.eValue) = EyeShapeOperationTypes.eShapeOperationAdd
+            objShape = objComp.Shapes(EyeShapeTypes.triTurnShape).Add
+            objVar = objShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
+            objVar.Variable(EyeSolidComponentVariables.triOperationType).Value = EyeShapeOperationTypes.triSubtract
 
             'Aggiorna la shape
             UpdateShape(objShape)
@@ -916,14 +916,14 @@ Public Class HoleCBore
             Me.m_dblLF = Me.m_dblL
         End If
 
-        objParentObj = objShape.Components(EyeShapeComponentTypes.eComponentSpin).Item(1)
+        objParentObj = objShape.Components(EyeShapeComponentTypes.triProfile).Item(1)
         objShapeEx = objParentObj.Profile
 
         ' The loop stops on the first line that is not ON, SINGLE or GHOST, or that has more than
         ' 6 curves. If no line matches, objComp keeps the last line.
-        For i = 1 To objShapeEx.Components(EyeShapeComponentTypes.eComponentLine).Count
-            objComp = objShapeEx.Components(EyeShapeComponentTypes.eComponentLine).Item(i)
-            If (((objComp.Construction <> EyeScalarBTypes.eON) And (objComp.Construction <> EyeScalarBTypes.eSINGLE))) And (objComp.Construction <> EyeScalarBTypes.eGHOST) Or (objComp.NumberOfCurves > 6) Then
+        For i = 1 To objShapeEx.Components(EyeShapeComponentTypes.triPath).Count
+            objComp = objShapeEx.Components(EyeShapeComponentTypes.triPath).Item(i)
+            If (((objComp.Construction <> EyeScalarBTypes.triConstructionGeometry) And (objComp.Construction <> EyeScalarBTypes.triInfiniteConstruction))) And (objComp.Construction <> EyeScalarBTypes.triReferencePath) Or (objComp.NumberOfCurves > 6) Then
                 Exit For
             End If
         Next i
@@ -936,21 +936,21 @@ Public Class HoleCBore
         pC = New UnitUtils
 
         If Not (m_bIsImperial) Then 'Converte nelle unita' di misura del documento
-            dblDiam = pC.ConvertUnits(objShape.page, Me.m_dblD, ICUnit.ICMILLIMETERS, ICUnit.ICUNITS)
-            dblDiamCBLF = pC.ConvertUnits(objShape.page, Me.m_dblL, ICUnit.ICMILLIMETERS, ICUnit.ICUNITS)
-            dblDiamCBH = pC.ConvertUnits(objShape.page, Me.m_dblLF, ICUnit.ICMILLIMETERS, ICUnit.ICUNITS)
-            dblDiamCBP = pC.ConvertUnits(objShape.page, Me.m_dblP, ICUnit.ICMILLIMETERS, ICUnit.ICUNITS)
-            dblDiamCB2 = pC.ConvertUnits(objShape.page, Me.m_dblHToll, ICUnit.ICMILLIMETERS, ICUnit.ICUNITS)
-            dblDiamCB = pC.ConvertUnits(objShape.page, Me.m_dblDInc, ICUnit.ICMILLIMETERS, ICUnit.ICUNITS)
-            dblPosX = pC.ConvertUnits(objShape.page, Me.m_dblLInc, ICUnit.ICMILLIMETERS, ICUnit.ICUNITS)
+            dblDiam = pC.ConvertUnits(objShape.page, Me.m_dblD, ICUnit.UNIT_MILLIMETERS, ICUnit.UNIT_PAGEUNITS)
+            dblDiamCBLF = pC.ConvertUnits(objShape.page, Me.m_dblL, ICUnit.UNIT_MILLIMETERS, ICUnit.UNIT_PAGEUNITS)
+            dblDiamCBH = pC.ConvertUnits(objShape.page, Me.m_dblLF, ICUnit.UNIT_MILLIMETERS, ICUnit.UNIT_PAGEUNITS)
+            dblDiamCBP = pC.ConvertUnits(objShape.page, Me.m_dblP, ICUnit.UNIT_MILLIMETERS, ICUnit.UNIT_PAGEUNITS)
+            dblDiamCB2 = pC.ConvertUnits(objShape.page, Me.m_dblHToll, ICUnit.UNIT_MILLIMETERS, ICUnit.UNIT_PAGEUNITS)
+            dblDiamCB = pC.ConvertUnits(objShape.page, Me.m_dblDInc, ICUnit.UNIT_MILLIMETERS, ICUnit.UNIT_PAGEUNITS)
+            dblPosX = pC.ConvertUnits(objShape.page, Me.m_dblLInc, ICUnit.UNIT_MILLIMETERS, ICUnit.UNIT_PAGEUNITS)
         Else
-            dblDiam = pC.ConvertUnits(objShape.page, Me.m_dblD, ICUnit.ICINCHES, ICUnit.ICUNITS)
-            dblDiamCBLF = pC.ConvertUnits(objShape.page, Me.m_dblL, ICUnit.ICINCHES, ICUnit.ICUNITS)
-            dblDiamCBH = pC.ConvertUnits(objShape.page, Me.m_dblLF, ICUnit.ICINCHES, ICUnit.ICUNITS)
-            dblDiamCBP = pC.ConvertUnits(objShape.page, Me.m_dblP, ICUnit.ICINCHES, ICUnit.ICUNITS)
-            dblDiamCB2 = pC.ConvertUnits(objShape.page, Me.m_dblHToll, ICUnit.ICINCHES, ICUnit.ICUNITS)
-            dblDiamCB = pC.ConvertUnits(objShape.page, Me.m_dblDInc, ICUnit.ICINCHES, ICUnit.ICUNITS)
-            dblPosX = pC.ConvertUnits(objShape.page, Me.m_dblLInc, ICUnit.ICINCHES, ICUnit.ICUNITS)
+            dblDiam = pC.ConvertUnits(objShape.page, Me.m_dblD, ICUnit.UNIT_INCHES, ICUnit.UNIT_PAGEUNITS)
+            dblDiamCBLF = pC.ConvertUnits(objShape.page, Me.m_dblL, ICUnit.UNIT_INCHES, ICUnit.UNIT_PAGEUNITS)
+            dblDiamCBH = pC.ConvertUnits(objShape.page, Me.m_dblLF, ICUnit.UNIT_INCHES, ICUnit.UNIT_PAGEUNITS)
+            dblDiamCBP = pC.ConvertUnits(objShape.page, Me.m_dblP, ICUnit.UNIT_INCHES, ICUnit.UNIT_PAGEUNITS)
+            dblDiamCB2 = pC.ConvertUnits(objShape.page, Me.m_dblHToll, ICUnit.UNIT_INCHES, ICUnit.UNIT_PAGEUNITS)
+            dblDiamCB = pC.ConvertUnits(objShape.page, Me.m_dblDInc, ICUnit.UNIT_INCHES, ICUnit.UNIT_PAGEUNITS)
+            dblPosX = pC.ConvertUnits(objShape.page, Me.m_dblLInc, ICUnit.UNIT_INCHES, ICUnit.UNIT_PAGEUNITS)
         End If
 
         'Raggio del foro rispetto al riferimento lasciato al centro del cerchio
@@ -1030,16 +1030,16 @@ Public Class HoleCBore
 
         ' A variable component is added when the shape has none. Otherwise the first one is
         ' reused.
-        If (objShape.Components(EyeShapeComponentTypes.eComponentVariable).Count = 0) Then
-            o = objShape.Components(EyeShapeComponentTypes.eComponentVariable).Add
+        If (objShape.Components(EyeShapeComponentTypes.triVariable).Count = 0) Then
+            o = objShape.Components(EyeShapeComponentTypes.triVariable).Add
         Else
-            o = objShape.Components(EyeShapeComponentTypes.eComponentVariable).Item(1)
+            o = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
         End If
 
         ' An ID already in memory wins. Otherwise the ID stored in slot 2 is reused, and a new one
         ' is generated only when that slot is 0. Rewriting a shape therefore keeps its ID.
         If m_lngCompID = 0 Then
-            m_lngCompID = o.Variable(EyeVariableComponentVariables.eVALUE, 2).Value
+            m_lngCompID = o.Variable(EyeVariableComponentVariables.triNumber, 2).Value
 
             'Se non esiste il componente con l' ID salvato
             'Crealo
@@ -1050,70 +1050,70 @@ Public Class HoleCBore
 
         'Imposta il codice della shapes
         'Questa parte deve rimanere la prima per funzionare correttamente	
-        o.Variable(EyeVariableComponentVariables.eDESC, 0).Value = "IronPRO"         'Holes Data
-        o.Variable(EyeVariableComponentVariables.eVALUE, 0).Value = 2009             'Holes ID
-        o.Variable(EyeVariableComponentVariables.eDESC, 1).Value = "HoleCounterbore" 'Holes Data
-        o.Variable(EyeVariableComponentVariables.eDESC, 2).Value = ""                'Data
-        o.Variable(EyeVariableComponentVariables.eVALUE, 0).Value = 2009             'Holes ID
+        o.Variable(EyeVariableComponentVariables.triName, 0).Value = "IronPRO"         'Holes Data
+        o.Variable(EyeVariableComponentVariables.triNumber, 0).Value = 2009             'Holes ID
+        o.Variable(EyeVariableComponentVariables.triName, 1).Value = "HoleCounterbore" 'Holes Data
+        o.Variable(EyeVariableComponentVariables.triName, 2).Value = ""                'Data
+        o.Variable(EyeVariableComponentVariables.triNumber, 0).Value = 2009             'Holes ID
         ' GetHoleData recognises this class's data only when slot 1 holds 2. Changing this value
         ' makes existing shapes unreadable by GetHoleData.
-        o.Variable(EyeVariableComponentVariables.eVALUE, 1).Value = 2                'Holes Type
-        o.Variable(EyeVariableComponentVariables.eVALUE, 2).Value = CDbl(m_lngCompID) ' Identificativo univoco del componente
-        o.Variable(EyeVariableComponentVariables.eVALUE, 3).Value = CInt(m_bTypeGAS) 'Dimensione filetto tipo GAS
-        o.Variable(EyeVariableComponentVariables.eVALUE, 4).Value = Me.m_iTypeThread 'Filettatura esterna o interna
-        o.Variable(EyeVariableComponentVariables.eVALUE, 5).Value = Me.m_iTypeToll   'Tipo tolleranza foro M6,M7,M6G, M6H ecc...
-        o.Variable(EyeVariableComponentVariables.eVALUE, 19).Value = Me.m_dblTaperAngle	'Angolo di conicita' diametro maggiore
+        o.Variable(EyeVariableComponentVariables.triNumber, 1).Value = 2                'Holes Type
+        o.Variable(EyeVariableComponentVariables.triNumber, 2).Value = CDbl(m_lngCompID) ' Identificativo univoco del componente
+        o.Variable(EyeVariableComponentVariables.triNumber, 3).Value = CInt(m_bTypeGAS) 'Dimensione filetto tipo GAS
+        o.Variable(EyeVariableComponentVariables.triNumber, 4).Value = Me.m_iTypeThread 'Filettatura esterna o interna
+        o.Variable(EyeVariableComponentVariables.triNumber, 5).Value = Me.m_iTypeToll   'Tipo tolleranza foro M6,M7,M6G, M6H ecc...
+        o.Variable(EyeVariableComponentVariables.triNumber, 19).Value = Me.m_dblTaperAngle	'Angolo di conicita' diametro maggiore
         If (Me.m_bIsThread) Then                            'Se si tratta di un filetto
             If (Me.m_bCallout) Then
                 ' Slot 6 holds 0 for a plain hole, 1 for a thread without callout and 3 for a
                 ' thread with callout. GetHoleData treats any value above 0 as a thread, treats 3
                 ' as a callout, and loads the value into m_lDwgTransferFlags.
-                o.Variable(EyeVariableComponentVariables.eVALUE, 6).Value = 3           'Tipo di quotatura
+                o.Variable(EyeVariableComponentVariables.triNumber, 6).Value = 3           'Tipo di quotatura
             Else
-                o.Variable(EyeVariableComponentVariables.eVALUE, 6).Value = 1           'Tipo di quotatura				
+                o.Variable(EyeVariableComponentVariables.triNumber, 6).Value = 1           'Tipo di quotatura				
             End If
-            o.Variable(EyeVariableComponentVariables.eDESC, 6).Value = m_strCallout  'Stringa della quotatura
+            o.Variable(EyeVariableComponentVariables.triName, 6).Value = m_strCallout  'Stringa della quotatura
             ' Slots 11 and 12 change meaning with the hole type. For a thread they hold LF and
             ' pitch, with L in slot 9. For a plain hole they hold L and HToll. GetHoleData reads
             ' them back through the same branch, so both methods must change together.
-            o.Variable(EyeVariableComponentVariables.eVALUE, 11).Value = Me.m_dblLF  'lLF
-            o.Variable(EyeVariableComponentVariables.eVALUE, 12).Value = Me.m_dblP   'dblPitch
-            o.Variable(EyeVariableComponentVariables.eVALUE, 9).Value = Me.m_dblL    'L
+            o.Variable(EyeVariableComponentVariables.triNumber, 11).Value = Me.m_dblLF  'lLF
+            o.Variable(EyeVariableComponentVariables.triNumber, 12).Value = Me.m_dblP   'dblPitch
+            o.Variable(EyeVariableComponentVariables.triNumber, 9).Value = Me.m_dblL    'L
         Else
             'Salva l' informazione che quella shape non contiene un filetto
-            o.Variable(EyeVariableComponentVariables.eVALUE, 6).Value = 0           'Tipo di quotatura
-            o.Variable(EyeVariableComponentVariables.eDESC, 6).Value = ""           'Stringa della quotatura
-            o.Variable(EyeVariableComponentVariables.eVALUE, 11).Value = Me.m_dblL  'L
-            o.Variable(EyeVariableComponentVariables.eVALUE, 12).Value = Me.m_dblHToll   'dblPitch
+            o.Variable(EyeVariableComponentVariables.triNumber, 6).Value = 0           'Tipo di quotatura
+            o.Variable(EyeVariableComponentVariables.triName, 6).Value = ""           'Stringa della quotatura
+            o.Variable(EyeVariableComponentVariables.triNumber, 11).Value = Me.m_dblL  'L
+            o.Variable(EyeVariableComponentVariables.triNumber, 12).Value = Me.m_dblHToll   'dblPitch
 
         End If
 
         If (Me.m_bIsThrough) Then
-            o.Variable(EyeVariableComponentVariables.eVALUE, 7).Value = 1                   ' Foro passante
+            o.Variable(EyeVariableComponentVariables.triNumber, 7).Value = 1                   ' Foro passante
             ' The ray-test hit count is stored as text by Str and read back with Val.
-            o.Variable(EyeVariableComponentVariables.eDESC, 7).Value = Str(Me.m_MaxHitNumberInRayTest)
+            o.Variable(EyeVariableComponentVariables.triName, 7).Value = Str(Me.m_MaxHitNumberInRayTest)
         Else
-            o.Variable(EyeVariableComponentVariables.eVALUE, 7).Value = 0
-            o.Variable(EyeVariableComponentVariables.eDESC, 7).Value = ""
+            o.Variable(EyeVariableComponentVariables.triNumber, 7).Value = 0
+            o.Variable(EyeVariableComponentVariables.triName, 7).Value = ""
         End If
-        o.Variable(EyeVariableComponentVariables.eVALUE, 8).Value = Me.m_dblAngPunta	'Angolo sulla punta del foro
-        o.Variable(EyeVariableComponentVariables.eVALUE, 10).Value = Me.m_dblD			'Diametro foro
-        o.Variable(EyeVariableComponentVariables.eDESC, 13).Value = Me.m_strNorma		'Descrizione della norma utilizzata
-        o.Variable(EyeVariableComponentVariables.eDESC, 14).Value = Me.m_strCodice 	'Codice del componente della norma utilizzata
-        o.Variable(EyeVariableComponentVariables.eDESC, 15).Value = Me.m_strDataFile 	'Optional data to save
-        o.Variable(EyeVariableComponentVariables.eVALUE, 16).Value = Me.m_dblDInc		'Diametro svasatura
-        o.Variable(EyeVariableComponentVariables.eVALUE, 17).Value = Me.m_dblLInc		'Profondita' svasatura
+        o.Variable(EyeVariableComponentVariables.triNumber, 8).Value = Me.m_dblAngPunta	'Angolo sulla punta del foro
+        o.Variable(EyeVariableComponentVariables.triNumber, 10).Value = Me.m_dblD			'Diametro foro
+        o.Variable(EyeVariableComponentVariables.triName, 13).Value = Me.m_strNorma		'Descrizione della norma utilizzata
+        o.Variable(EyeVariableComponentVariables.triName, 14).Value = Me.m_strCodice 	'Codice del componente della norma utilizzata
+        o.Variable(EyeVariableComponentVariables.triName, 15).Value = Me.m_strDataFile 	'Optional data to save
+        o.Variable(EyeVariableComponentVariables.triNumber, 16).Value = Me.m_dblDInc		'Diametro svasatura
+        o.Variable(EyeVariableComponentVariables.triNumber, 17).Value = Me.m_dblLInc		'Profondita' svasatura
 
         ' CInt stores True as -1 and False as 0. GetHoleData reads any non-zero value back as
         ' True.
-        o.Variable(EyeVariableComponentVariables.eVALUE, 25).Value = CInt(Me.m_bCallP)
-        o.Variable(EyeVariableComponentVariables.eVALUE, 26).Value = CInt(Me.m_bCallTd)
-        o.Variable(EyeVariableComponentVariables.eVALUE, 27).Value = CInt(Me.m_bCallH)
-        o.Variable(EyeVariableComponentVariables.eVALUE, 28).Value = CInt(Me.m_bCallD1)
-        o.Variable(EyeVariableComponentVariables.eVALUE, 29).Value = CInt(Me.m_bCallC)
+        o.Variable(EyeVariableComponentVariables.triNumber, 25).Value = CInt(Me.m_bCallP)
+        o.Variable(EyeVariableComponentVariables.triNumber, 26).Value = CInt(Me.m_bCallTd)
+        o.Variable(EyeVariableComponentVariables.triNumber, 27).Value = CInt(Me.m_bCallH)
+        o.Variable(EyeVariableComponentVariables.triNumber, 28).Value = CInt(Me.m_bCallD1)
+        o.Variable(EyeVariableComponentVariables.triNumber, 29).Value = CInt(Me.m_bCallC)
 
-        o.Variable(EyeVariableComponentVariables.eVALUE, 50).Value = CInt(Me.m_bIsImperial)
-        o.Variable(EyeVariableComponentVariables.eVALUE, 51).Value = m_iThreadPerInch
+        o.Variable(EyeVariableComponentVariables.triNumber, 50).Value = CInt(Me.m_bIsImperial)
+        o.Variable(EyeVariableComponentVariables.triNumber, 51).Value = m_iThreadPerInch
     End Sub
 
     ''' <summary>
@@ -1122,59 +1122,59 @@ Public Class HoleCBore
     ''' </summary>
     Private Function GetHoleData(ByVal objShape As Object) As Boolean
         Dim o As Object
-        If (objShape.Components(EyeShapeComponentTypes.eComponentVariable).Count > 0) Then
-            o = objShape.Components(EyeShapeComponentTypes.eComponentVariable).Item(1)
+        If (objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0) Then
+            o = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
 
-            If (o.Variable(EyeVariableComponentVariables.eVALUE, 1).Value = 2) Then
-                m_lngCompID = o.Variable(EyeVariableComponentVariables.eVALUE, 2).Value
-                Me.m_bTypeGAS = (o.Variable(EyeVariableComponentVariables.eVALUE, 3).Value)	'Dimensione filetto GAS
-                Me.m_iTypeThread = (o.Variable(EyeVariableComponentVariables.eVALUE, 4).Value)						'Filettatura esterna o interna
-                Me.m_iTypeToll = (o.Variable(EyeVariableComponentVariables.eVALUE, 5).Value)						'Tipo tolleranza foro M6,M7,M6G, M6H ecc...
-                Me.m_dblTaperAngle = (o.Variable(EyeVariableComponentVariables.eVALUE, 19).Value)					'Angolo di conicita' diametro maggiore
-                If (o.Variable(EyeVariableComponentVariables.eVALUE, 6).Value > 0) Then 'Se si tratta di un FILETTO
+            If (o.Variable(EyeVariableComponentVariables.triNumber, 1).Value = 2) Then
+                m_lngCompID = o.Variable(EyeVariableComponentVariables.triNumber, 2).Value
+                Me.m_bTypeGAS = (o.Variable(EyeVariableComponentVariables.triNumber, 3).Value)	'Dimensione filetto GAS
+                Me.m_iTypeThread = (o.Variable(EyeVariableComponentVariables.triNumber, 4).Value)						'Filettatura esterna o interna
+                Me.m_iTypeToll = (o.Variable(EyeVariableComponentVariables.triNumber, 5).Value)						'Tipo tolleranza foro M6,M7,M6G, M6H ecc...
+                Me.m_dblTaperAngle = (o.Variable(EyeVariableComponentVariables.triNumber, 19).Value)					'Angolo di conicita' diametro maggiore
+                If (o.Variable(EyeVariableComponentVariables.triNumber, 6).Value > 0) Then 'Se si tratta di un FILETTO
                     Me.m_bIsThread = True
-                    Me.m_lDwgTransferFlags = o.Variable(EyeVariableComponentVariables.eVALUE, 6).Value
+                    Me.m_lDwgTransferFlags = o.Variable(EyeVariableComponentVariables.triNumber, 6).Value
 
-                    If (o.Variable(EyeVariableComponentVariables.eVALUE, 6).Value = 3) Then
+                    If (o.Variable(EyeVariableComponentVariables.triNumber, 6).Value = 3) Then
                         Me.m_bCallout = True
                     Else
                         Me.m_bCallout = False
                     End If
 
-                    Me.m_strCallout = (o.Variable(EyeVariableComponentVariables.eDESC, 6).Value)					 'Stringa della quotatura
-                    Me.m_dblLF = (o.Variable(EyeVariableComponentVariables.eVALUE, 11).Value)					     'lLF
-                    Me.m_dblP = (o.Variable(EyeVariableComponentVariables.eVALUE, 12).Value)						 'dblPitch
-                    Me.m_dblL = (o.Variable(EyeVariableComponentVariables.eVALUE, 9).Value)						     'L
+                    Me.m_strCallout = (o.Variable(EyeVariableComponentVariables.triName, 6).Value)					 'Stringa della quotatura
+                    Me.m_dblLF = (o.Variable(EyeVariableComponentVariables.triNumber, 11).Value)					     'lLF
+                    Me.m_dblP = (o.Variable(EyeVariableComponentVariables.triNumber, 12).Value)						 'dblPitch
+                    Me.m_dblL = (o.Variable(EyeVariableComponentVariables.triNumber, 9).Value)						     'L
                 Else
                     Me.m_bIsThread = False
                     Me.m_bCallout = False
                     m_strCallout = ""					 'Stringa della quotatura
-                    Me.m_dblL = (o.Variable(EyeVariableComponentVariables.eVALUE, 11).Value)					     'lLF
-                    Me.m_dblP = (o.Variable(EyeVariableComponentVariables.eVALUE, 12).Value)						 'dblPitch
+                    Me.m_dblL = (o.Variable(EyeVariableComponentVariables.triNumber, 11).Value)					     'lLF
+                    Me.m_dblP = (o.Variable(EyeVariableComponentVariables.triNumber, 12).Value)						 'dblPitch
                     ' For a plain hole, slot 12 holds HToll, so the value read as pitch is copied
                     ' into m_dblHToll.
                     m_dblHToll = m_dblP
                 End If
-                Me.m_bIsThrough = CBool((o.Variable(EyeVariableComponentVariables.eVALUE, 7).Value))	'Foro passante
+                Me.m_bIsThrough = CBool((o.Variable(EyeVariableComponentVariables.triNumber, 7).Value))	'Foro passante
 
                 ' An empty description gives 0 through Val.
-                Me.m_MaxHitNumberInRayTest = CInt(Val(o.Variable(EyeVariableComponentVariables.eDESC, 7).Value))
+                Me.m_MaxHitNumberInRayTest = CInt(Val(o.Variable(EyeVariableComponentVariables.triName, 7).Value))
 
-                Me.m_dblAngPunta = CDbl(o.Variable(EyeVariableComponentVariables.eVALUE, 8).Value)				    'Angolo sulla punta del foro
-                Me.m_dblD = o.Variable(EyeVariableComponentVariables.eVALUE, 10).Value				            		'Diametro foro
-                Me.m_strNorma = o.Variable(EyeVariableComponentVariables.eDESC, 13).Value						            'Descrizione della norma utilizzata
-                Me.m_strCodice = o.Variable(EyeVariableComponentVariables.eDESC, 14).Value					                'Codice del componente della norma utilizzata
-                Me.m_strDataFile = o.Variable(EyeVariableComponentVariables.eDESC, 15).Value					                'Optional data
-                Me.m_dblDInc = o.Variable(EyeVariableComponentVariables.eVALUE, 16).Value				            		'Diametro svasatura
-                Me.m_dblLInc = o.Variable(EyeVariableComponentVariables.eVALUE, 17).Value				            		'Profondita' svasatura
-                Me.m_bCallP = o.Variable(EyeVariableComponentVariables.eVALUE, 25).Value
-                Me.m_bCallTd = o.Variable(EyeVariableComponentVariables.eVALUE, 26).Value
-                Me.m_bCallH = o.Variable(EyeVariableComponentVariables.eVALUE, 27).Value
-                Me.m_bCallD1 = o.Variable(EyeVariableComponentVariables.eVALUE, 28).Value
-                Me.m_bCallC = o.Variable(EyeVariableComponentVariables.eVALUE, 29).Value
+                Me.m_dblAngPunta = CDbl(o.Variable(EyeVariableComponentVariables.triNumber, 8).Value)				    'Angolo sulla punta del foro
+                Me.m_dblD = o.Variable(EyeVariableComponentVariables.triNumber, 10).Value				            		'Diametro foro
+                Me.m_strNorma = o.Variable(EyeVariableComponentVariables.triName, 13).Value						            'Descrizione della norma utilizzata
+                Me.m_strCodice = o.Variable(EyeVariableComponentVariables.triName, 14).Value					                'Codice del componente della norma utilizzata
+                Me.m_strDataFile = o.Variable(EyeVariableComponentVariables.triName, 15).Value					                'Optional data
+                Me.m_dblDInc = o.Variable(EyeVariableComponentVariables.triNumber, 16).Value				            		'Diametro svasatura
+                Me.m_dblLInc = o.Variable(EyeVariableComponentVariables.triNumber, 17).Value				            		'Profondita' svasatura
+                Me.m_bCallP = o.Variable(EyeVariableComponentVariables.triNumber, 25).Value
+                Me.m_bCallTd = o.Variable(EyeVariableComponentVariables.triNumber, 26).Value
+                Me.m_bCallH = o.Variable(EyeVariableComponentVariables.triNumber, 27).Value
+                Me.m_bCallD1 = o.Variable(EyeVariableComponentVariables.triNumber, 28).Value
+                Me.m_bCallC = o.Variable(EyeVariableComponentVariables.triNumber, 29).Value
 
-                Me.m_bIsImperial = o.Variable(EyeVariableComponentVariables.eVALUE, 50).Value
-                m_iThreadPerInch = o.Variable(EyeVariableComponentVariables.eVALUE, 51).Value
+                Me.m_bIsImperial = o.Variable(EyeVariableComponentVariables.triNumber, 50).Value
+                m_iThreadPerInch = o.Variable(EyeVariableComponentVariables.triNumber, 51).Value
                 GetHoleData = True
             End If
         End If

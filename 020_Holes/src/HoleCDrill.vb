@@ -4,7 +4,7 @@ Imports ICAOCommon
 
 <ProgId("Holes.HoleCDrill"), ClassInterface(ClassInterfaceType.None), Guid("88D0335A-D7EE-11D4-85A2-00E08110F9CF")> _
 Public Class HoleCDrill
-    Inherits IC2DProjectedThreads
+    Implements IC2DProjectedThreads
 
     Dim m_dblD As Double
     Dim m_dblL As Double
@@ -324,7 +324,7 @@ Public Class HoleCDrill
         End Set
     End Property
 
-    Public Overrides ReadOnly Property IC2DProjectedThreads_Callout() As String
+    Public ReadOnly Property IC2DProjectedThreads_Callout() As String Implements ICAOCommon.IC2DProjectedThreads.Callout
         Get
             Dim strUnit As String
             ' This getter rewrites m_strCallout as a side effect. A plain hole or a disabled
@@ -351,48 +351,48 @@ Public Class HoleCDrill
         End Get
     End Property
 
-    Public Overrides Function IC2DProjectedThreads_GetDiameters(ByRef InnerDiameter As Double, ByRef OuterDiameter As Double) As Boolean
+    Public Function IC2DProjectedThreads_GetDiameters(ByRef InnerDiameter As Double, ByRef OuterDiameter As Double) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetDiameters
         Dim myUnits As New UnitUtils
         If m_bIsImperial = False Then
             ' The inner diameter is D minus pitch. Both results go out in metres, for example D =
             ' 10 mm and P = 1.5 mm give 0.0085 and 0.01.
-            InnerDiameter = myUnits.ConvertUnits(Nothing, m_dblD - m_dblP, UnitUtils.ICUnit.icuMilliMeters, UnitUtils.ICUnit.icuMeters)
-            OuterDiameter = myUnits.ConvertUnits(Nothing, m_dblD, UnitUtils.ICUnit.icuMilliMeters, UnitUtils.ICUnit.icuMeters)
+            InnerDiameter = myUnits.ConvertUnits(Nothing, m_dblD - m_dblP, UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_METERS)
+            OuterDiameter = myUnits.ConvertUnits(Nothing, m_dblD, UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_METERS)
         Else
-            InnerDiameter = myUnits.ConvertUnits(Nothing, m_dblD - m_dblP, UnitUtils.ICUnit.icuInches, UnitUtils.ICUnit.icuMeters)
-            OuterDiameter = myUnits.ConvertUnits(Nothing, m_dblD, UnitUtils.ICUnit.icuInches, UnitUtils.ICUnit.icuMeters)
+            InnerDiameter = myUnits.ConvertUnits(Nothing, m_dblD - m_dblP, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_METERS)
+            OuterDiameter = myUnits.ConvertUnits(Nothing, m_dblD, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_METERS)
         End If
         Return True
     End Function
 
-    Public Overrides Function IC2DProjectedThreads_GetHoleInformation(ByVal bWantAnglesInDegrees As Boolean, ByRef bHoleDepthIsFinite As Boolean, _
+    Public Function IC2DProjectedThreads_GetHoleInformation(ByVal bWantAnglesInDegrees As Boolean, ByRef bHoleDepthIsFinite As Boolean, _
                                                                        ByRef dHoleDepth As Double, ByRef dCounterboreDepth As Double, _
                                                                        ByRef dCounterboreDiameter As Double, ByRef dCountersinkDiameter As Double, _
-                                                                       ByRef dCountersinkAngle As Double, ByRef dBottomAngle As Double) As Boolean
+                                                                       ByRef dCountersinkAngle As Double, ByRef dBottomAngle As Double) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetHoleInformation
         bHoleDepthIsFinite = Not m_bIsThrough
         Dim myUnits As New UnitUtils
         If m_bIsImperial = False Then
-            dHoleDepth = myUnits.ConvertUnits(Nothing, m_dblL, UnitUtils.ICUnit.icuMilliMeters, UnitUtils.ICUnit.icuMeters)
-            dCounterboreDepth = myUnits.ConvertUnits(Nothing, m_dblLInc, UnitUtils.ICUnit.icuMilliMeters, UnitUtils.ICUnit.icuMeters)
-            dCounterboreDiameter = myUnits.ConvertUnits(Nothing, m_dblDInc, UnitUtils.ICUnit.icuMilliMeters, UnitUtils.ICUnit.icuMeters)
-            dCountersinkDiameter = myUnits.ConvertUnits(Nothing, m_dblLInc, UnitUtils.ICUnit.icuMilliMeters, UnitUtils.ICUnit.icuMeters)
+            dHoleDepth = myUnits.ConvertUnits(Nothing, m_dblL, UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_METERS)
+            dCounterboreDepth = myUnits.ConvertUnits(Nothing, m_dblLInc, UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_METERS)
+            dCounterboreDiameter = myUnits.ConvertUnits(Nothing, m_dblDInc, UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_METERS)
+            dCountersinkDiameter = myUnits.ConvertUnits(Nothing, m_dblLInc, UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_METERS)
         Else
-            dHoleDepth = myUnits.ConvertUnits(Nothing, m_dblL, UnitUtils.ICUnit.icuInches, UnitUtils.ICUnit.icuMeters)
-            dCounterboreDepth = myUnits.ConvertUnits(Nothing, m_dblLInc, UnitUtils.ICUnit.icuInches, UnitUtils.ICUnit.icuMeters)
-            dCounterboreDiameter = myUnits.ConvertUnits(Nothing, m_dblDInc, UnitUtils.ICUnit.icuInches, UnitUtils.ICUnit.icuMeters)
-            dCountersinkDiameter = myUnits.ConvertUnits(Nothing, m_dblLInc, UnitUtils.ICUnit.icuInches, UnitUtils.ICUnit.icuMeters)
+            dHoleDepth = myUnits.ConvertUnits(Nothing, m_dblL, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_METERS)
+            dCounterboreDepth = myUnits.ConvertUnits(Nothing, m_dblLInc, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_METERS)
+            dCounterboreDiameter = myUnits.ConvertUnits(Nothing, m_dblDInc, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_METERS)
+            dCountersinkDiameter = myUnits.ConvertUnits(Nothing, m_dblLInc, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_METERS)
         End If
         dCountersinkAngle = m_dblAInc
         dBottomAngle = m_dblAngPunta
         Return True
     End Function
 
-    Public Overrides Function IC2DProjectedThreads_GetIsHole(ByRef IsHole As Boolean) As Boolean
+    Public Function IC2DProjectedThreads_GetIsHole(ByRef IsHole As Boolean) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetIsHole
         IsHole = True
         Return True
     End Function
 
-    Public Overrides Function IC2DProjectedThreads_GetPositionInformation(ByRef Length As Double, ByRef OffsetDistance As Double) As Boolean
+    Public Function IC2DProjectedThreads_GetPositionInformation(ByRef Length As Double, ByRef OffsetDistance As Double) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetPositionInformation
         ' If this guard fails, both outputs are left untouched but True is still returned.
         If m_dblD > 0 And m_dblP < m_dblD Then
             Dim MajorRadius, Offset As Double
@@ -404,21 +404,21 @@ Public Class HoleCDrill
             If m_bIsImperial = False Then
                 ' Length and OffsetDistance add up to the thread depth. With Offset 5.75, LInc 2
                 ' and LF 20, they are 12.25 and 7.75.
-                Length = myUnits.ConvertUnits(Nothing, m_dblLF - Offset - m_dblLInc, UnitUtils.ICUnit.icuMilliMeters, UnitUtils.ICUnit.icuMeters)
-                OffsetDistance = myUnits.ConvertUnits(Nothing, Offset + m_dblLInc, UnitUtils.ICUnit.icuMilliMeters, UnitUtils.ICUnit.icuMeters)
+                Length = myUnits.ConvertUnits(Nothing, m_dblLF - Offset - m_dblLInc, UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_METERS)
+                OffsetDistance = myUnits.ConvertUnits(Nothing, Offset + m_dblLInc, UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_METERS)
             Else
-                Length = myUnits.ConvertUnits(Nothing, m_dblLF - Offset - m_dblLInc, UnitUtils.ICUnit.icuInches, UnitUtils.ICUnit.icuMeters)
-                OffsetDistance = myUnits.ConvertUnits(Nothing, Offset + m_dblLInc, UnitUtils.ICUnit.icuInches, UnitUtils.ICUnit.icuMeters)
+                Length = myUnits.ConvertUnits(Nothing, m_dblLF - Offset - m_dblLInc, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_METERS)
+                OffsetDistance = myUnits.ConvertUnits(Nothing, Offset + m_dblLInc, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_METERS)
             End If
         End If
         Return True
     End Function
 
-    Public Overrides Function IC2DProjectedThreads_GetProjectedThreadInformation(ByRef Shape As Object, ByRef InnerDiameter As Double, _
+    Public Function IC2DProjectedThreads_GetProjectedThreadInformation(ByRef Shape As Object, ByRef InnerDiameter As Double, _
                                                                      ByRef OuterDiameter As Double, ByRef TaperAngle As Double, _
                                                                      ByRef ThreadLength As Double, ByRef OffsetDistance As Double, _
                                                                      ByRef VecX As Double, ByRef VecY As Double, ByRef VecZ As Double, _
-                                                                     ByRef IsHole As Boolean, ByRef TaperProjection As Boolean) As Boolean
+                                                                     ByRef IsHole As Boolean, ByRef TaperProjection As Boolean) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetProjectedThreadInformation
         IC2DProjectedThreads_GetProjectedThreadInformation = True
         ' Initialize must run first because it loads every field from Shape. Each later step runs
         ' only while the previous ones returned True.
@@ -431,12 +431,12 @@ Public Class HoleCDrill
         If IC2DProjectedThreads_GetProjectedThreadInformation Then IC2DProjectedThreads_GetProjectedThreadInformation = IC2DProjectedThreads_GetTaperProjection(TaperProjection)
     End Function
 
-    Public Overrides Function IC2DProjectedThreads_GetTaperFromMajorDiameter(ByRef Angle As Double) As Boolean
+    Public Function IC2DProjectedThreads_GetTaperFromMajorDiameter(ByRef Angle As Double) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetTaperFromMajorDiameter
         Angle = m_dblTaperAngle
         IC2DProjectedThreads_GetTaperFromMajorDiameter = True
     End Function
 
-    Public Overrides Function IC2DProjectedThreads_GetTaperProjection(ByRef TaperProjection As Boolean) As Boolean
+    Public Function IC2DProjectedThreads_GetTaperProjection(ByRef TaperProjection As Boolean) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetTaperProjection
         ' Through holes and flat-bottomed holes report no taper projection.
         If m_bIsThrough Or (m_dblAngPunta = 0) Then
             TaperProjection = False
@@ -446,13 +446,13 @@ Public Class HoleCDrill
         Return True
     End Function
 
-    Public Overrides Function IC2DProjectedThreads_GetThreadDirection(ByRef VecX As Double, ByRef VecY As Double, ByRef VecZ As Double) As Boolean
+    Public Function IC2DProjectedThreads_GetThreadDirection(ByRef VecX As Double, ByRef VecY As Double, ByRef VecZ As Double) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetThreadDirection
         ' The thread runs along negative Z, into the part.
         VecX = 0 : VecY = 0 : VecZ = -1
         Return True
     End Function
 
-    Public Overrides ReadOnly Property IC2DProjectedThreads_HoleInformationFlags() As Integer
+    Public ReadOnly Property IC2DProjectedThreads_HoleInformationFlags() As Integer Implements ICAOCommon.IC2DProjectedThreads.HoleInformationFlags
         Get
             IC2DProjectedThreads_HoleInformationFlags = 3
             ' Bit 64 is added to the base value 3 only when a bottom angle is set.
@@ -460,7 +460,7 @@ Public Class HoleCDrill
         End Get
     End Property
 
-    Public Overrides Function IC2DProjectedThreads_Initialize(ByRef Shape As Object) As Boolean
+    Public Function IC2DProjectedThreads_Initialize(ByRef Shape As Object) As Boolean Implements ICAOCommon.IC2DProjectedThreads.Initialize
         ' If the shape carries no hole data this returns False, its default, and nothing is
         ' loaded.
         If Me.GetHoleData(Shape) = True Then
@@ -484,7 +484,7 @@ Public Class HoleCDrill
         End If
     End Function
 
-    Public Overrides ReadOnly Property IC2DProjectedThreads_ProjectionFlags() As Integer
+    Public ReadOnly Property IC2DProjectedThreads_ProjectionFlags() As Integer Implements ICAOCommon.IC2DProjectedThreads.ProjectionFlags
         Get
             If m_dblTaperAngle <> 0 Then IC2DProjectedThreads_ProjectionFlags = (m_lDwgTransferFlags Or 8)
             ' When bit 2 of the transfer flags is set, bit 4 is added. Otherwise the flags pass
@@ -538,7 +538,7 @@ Public Class HoleCDrill
                     enableHoles = True
                 Case IPROMain.IPROLic.LicenseAddinType.INVALID
                     enableHoles = True
-                Case IPROMain.IPROLic.LicenseAddinType.TIME_BOMB
+                Case IPROMain.IPROLic.LicenseAddinType.Trial
                     enableHoles = True
                 Case Else
                     enableHoles = False
@@ -654,15 +654,15 @@ Public Class HoleCDrill
                     Dim myUnits As New UnitUtils
                     If m_bIsImperial = False Then
                         dblHeight = myUnits.ConvertUnits(shape.Page, dblHeight, _
-                                                         UnitUtils.ICUnit.icuLength, UnitUtils.ICUnit.icuCentimeters)
+                                                         UnitUtils.ICUnit.UNIT_PAGEUNITS, UnitUtils.ICUnit.UNIT_CENTIMETERS)
                         'Now convert to the units the thread block uses
                         dblHeight = myUnits.ConvertUnits(shape.Page, dblHeight, _
-                                                         UnitUtils.ICUnit.icuCentimeters, UnitUtils.ICUnit.icuMilliMeters)
+                                                         UnitUtils.ICUnit.UNIT_CENTIMETERS, UnitUtils.ICUnit.UNIT_MILLIMETERS)
                     Else
                         dblHeight = myUnits.ConvertUnits(shape.Page, dblHeight, _
-                                                         UnitUtils.ICUnit.icuLength, UnitUtils.ICUnit.icuCentimeters)
+                                                         UnitUtils.ICUnit.UNIT_PAGEUNITS, UnitUtils.ICUnit.UNIT_CENTIMETERS)
                         dblHeight = myUnits.ConvertUnits(shape.Page, dblHeight, _
-                                                         UnitUtils.ICUnit.icuCentimeters, UnitUtils.ICUnit.icuInches)
+                                                         UnitUtils.ICUnit.UNIT_CENTIMETERS, UnitUtils.ICUnit.UNIT_INCHES)
                     End If
                     ' The data is rewritten only for a positive height that differs from the
                     ' stored depth. The thread depth is then reset to the full depth and the
@@ -691,7 +691,7 @@ Public Class HoleCDrill
             objIComponent = objPart.Components(CType(23, EyeShapeComponentTypes)).Item(1)
             objIShape = objIComponent.Shapes(CType(6, EyeShapeTypes)).Add
             objICompSketch = objIShape.Components(CType(14, EyeShapeComponentTypes)).Item(1)
-            objICompSketch.Variable(CType(1, EyeSolidComponentVariables)) = CType(1, EyeShapeOperationTypes)
+            objICompSketch.Variable(CType(1, EyeSolidComponentVariables)).Value = CType(1, EyeShapeOperationTypes)
             Me.UpdateShape(objIShape)
             CreateInPart = objIShape
         End If
@@ -803,24 +803,24 @@ Public Class HoleCDrill
         ' Stored values are millimetres or inches depending on m_bIsImperial. They are converted
         ' to the page's internal length unit before going into the profile.
         If m_bIsImperial = False Then
-            dX = myUnits.ConvertUnits(objShape.page, m_dblD, UnitUtils.ICUnit.icuMilliMeters, UnitUtils.ICUnit.icuLength)
-            dblLx = myUnits.ConvertUnits(objShape.page, m_dblL, UnitUtils.ICUnit.icuMilliMeters, UnitUtils.ICUnit.icuLength)
-            dblLyt = myUnits.ConvertUnits(objShape.page, m_dblLF, UnitUtils.ICUnit.icuMilliMeters, UnitUtils.ICUnit.icuLength)
-            dbl1 = myUnits.ConvertUnits(objShape.page, m_dblP, UnitUtils.ICUnit.icuMilliMeters, UnitUtils.ICUnit.icuLength)
-            dblLx2 = myUnits.ConvertUnits(objShape.page, m_dblHToll, UnitUtils.ICUnit.icuMilliMeters, UnitUtils.ICUnit.icuLength)
+            dX = myUnits.ConvertUnits(objShape.page, m_dblD, UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_PAGEUNITS)
+            dblLx = myUnits.ConvertUnits(objShape.page, m_dblL, UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_PAGEUNITS)
+            dblLyt = myUnits.ConvertUnits(objShape.page, m_dblLF, UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_PAGEUNITS)
+            dbl1 = myUnits.ConvertUnits(objShape.page, m_dblP, UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_PAGEUNITS)
+            dblLx2 = myUnits.ConvertUnits(objShape.page, m_dblHToll, UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_PAGEUNITS)
 
-            dY = myUnits.ConvertUnits(objShape.page, m_dblDInc, UnitUtils.ICUnit.icuMilliMeters, UnitUtils.ICUnit.icuLength)
-            dblLy = myUnits.ConvertUnits(objShape.page, m_dblLInc, UnitUtils.ICUnit.icuMilliMeters, UnitUtils.ICUnit.icuLength)
+            dY = myUnits.ConvertUnits(objShape.page, m_dblDInc, UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_PAGEUNITS)
+            dblLy = myUnits.ConvertUnits(objShape.page, m_dblLInc, UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_PAGEUNITS)
         Else
 
-            dX = myUnits.ConvertUnits(objShape.page, m_dblD, UnitUtils.ICUnit.icuInches, UnitUtils.ICUnit.icuLength)
-            dblLx = myUnits.ConvertUnits(objShape.page, m_dblL, UnitUtils.ICUnit.icuInches, UnitUtils.ICUnit.icuLength)
-            dblLyt = myUnits.ConvertUnits(objShape.page, m_dblLF, UnitUtils.ICUnit.icuInches, UnitUtils.ICUnit.icuLength)
-            dbl1 = myUnits.ConvertUnits(objShape.page, m_dblP, UnitUtils.ICUnit.icuInches, UnitUtils.ICUnit.icuLength)
-            dblLx2 = myUnits.ConvertUnits(objShape.page, m_dblHToll, UnitUtils.ICUnit.icuInches, UnitUtils.ICUnit.icuLength)
+            dX = myUnits.ConvertUnits(objShape.page, m_dblD, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_PAGEUNITS)
+            dblLx = myUnits.ConvertUnits(objShape.page, m_dblL, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_PAGEUNITS)
+            dblLyt = myUnits.ConvertUnits(objShape.page, m_dblLF, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_PAGEUNITS)
+            dbl1 = myUnits.ConvertUnits(objShape.page, m_dblP, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_PAGEUNITS)
+            dblLx2 = myUnits.ConvertUnits(objShape.page, m_dblHToll, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_PAGEUNITS)
 
-            dY = myUnits.ConvertUnits(objShape.page, m_dblDInc, UnitUtils.ICUnit.icuInches, UnitUtils.ICUnit.icuLength)
-            dblLy = myUnits.ConvertUnits(objShape.page, m_dblLInc, UnitUtils.ICUnit.icuInches, UnitUtils.ICUnit.icuLength)
+            dY = myUnits.ConvertUnits(objShape.page, m_dblDInc, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_PAGEUNITS)
+            dblLy = myUnits.ConvertUnits(objShape.page, m_dblLInc, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_PAGEUNITS)
         End If
 
         Dim dblAxisRadius, dbl3, dbl3T, dbl6, dblRAz As Double

@@ -15,7 +15,7 @@ Imports IPROMain.IPROLic
 ''' </summary>
 <System.Runtime.InteropServices.ProgId("Holes.HoleCSink"), System.Runtime.InteropServices.Guid("88D03358-D7EE-11D4-85A2-00E08110F9CF"), System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None)> _
 Public Class HoleCSink
-    Inherits ICAOCommon.IC2DProjectedThreads
+    Implements ICAOCommon.IC2DProjectedThreads
 
     'membri privati
     Private m_dblD As Double 'diametro foro (valore nominale)
@@ -345,7 +345,7 @@ Public Class HoleCSink
     ''' This getter also rewrites m_strCallout. It clears it when the hole is unthreaded or the
     ''' callout is off, and builds it when it is blank.
     ''' </summary>
-    Public Overrides ReadOnly Property IC2DProjectedThreads_Callout() As String
+    Public ReadOnly Property IC2DProjectedThreads_Callout() As String Implements ICAOCommon.IC2DProjectedThreads.Callout
         Get
             Dim prefix As String
             If m_bIsThread And m_bCallout Then
@@ -380,31 +380,31 @@ Public Class HoleCSink
     ''' Inner diameter is nominal minus pitch. Example: M10x1.5 gives 8.5 mm inner, about 0.3346
     ''' in, and 10 mm outer, about 0.3937 in.
     ''' </summary>
-    Public Overrides Function IC2DProjectedThreads_GetDiameters(ByRef InnerDiameter As Double, ByRef OuterDiameter As Double) As Boolean
+    Public Function IC2DProjectedThreads_GetDiameters(ByRef InnerDiameter As Double, ByRef OuterDiameter As Double) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetDiameters
         'Here, the shape is a countersink or a counterbore but is using the 2D Thread Block. Thus all diameters are in X, not Y
         Dim CX_Unit As New ICAOCommon.UnitUtils
         If (m_bIsImperial = False) Then
-            InnerDiameter = CX_Unit.ConvertUnits(Nothing, m_dblD - m_dblP, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.icInches)
-            OuterDiameter = CX_Unit.ConvertUnits(Nothing, m_dblD, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.icInches)
+            InnerDiameter = CX_Unit.ConvertUnits(Nothing, m_dblD - m_dblP, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
+            OuterDiameter = CX_Unit.ConvertUnits(Nothing, m_dblD, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
         Else
-            InnerDiameter = CX_Unit.ConvertUnits(Nothing, m_dblD - m_dblP, ICAOCommon.UnitUtils.ICUnit.icUSMeasure, ICAOCommon.UnitUtils.ICUnit.icInches)
-            OuterDiameter = CX_Unit.ConvertUnits(Nothing, m_dblD, ICAOCommon.UnitUtils.ICUnit.icUSMeasure, ICAOCommon.UnitUtils.ICUnit.icInches)
+            InnerDiameter = CX_Unit.ConvertUnits(Nothing, m_dblD - m_dblP, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
+            OuterDiameter = CX_Unit.ConvertUnits(Nothing, m_dblD, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
         End If
         IC2DProjectedThreads_GetDiameters = True
     End Function
 
 
-    Public Overrides Function IC2DProjectedThreads_GetHoleInformation(ByVal bWantAnglesInDegrees As Boolean, ByRef bHoleDepthIsFinite As Boolean, ByRef dHoleDepth As Double, ByRef dCounterboreDepth As Double, ByRef dCounterboreDiameter As Double, ByRef dCountersinkDiameter As Double, ByRef dCountersinkAngle As Double, ByRef dBottomAngle As Double) As Boolean
+    Public Function IC2DProjectedThreads_GetHoleInformation(ByVal bWantAnglesInDegrees As Boolean, ByRef bHoleDepthIsFinite As Boolean, ByRef dHoleDepth As Double, ByRef dCounterboreDepth As Double, ByRef dCounterboreDiameter As Double, ByRef dCountersinkDiameter As Double, ByRef dCountersinkAngle As Double, ByRef dBottomAngle As Double) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetHoleInformation
         'If IC2DProjectedThreads_HoleInformationFlags = GET_ALL_DATA, this function will be called in order to enquire if it is possible to extract the geometric properties of the hole without using an IShape
         'Here, the shape is a countersink or a counterbore but is using the 2D Thread Block.
         bHoleDepthIsFinite = Not (m_bIsThrough)
         Dim CX_Unit As New ICAOCommon.UnitUtils
         If (m_bIsImperial = False) Then
-            dHoleDepth = CX_Unit.ConvertUnits(Nothing, m_dblL, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.icInches)
-            dCountersinkDiameter = CX_Unit.ConvertUnits(Nothing, m_dblDInc, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.icInches)
+            dHoleDepth = CX_Unit.ConvertUnits(Nothing, m_dblL, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
+            dCountersinkDiameter = CX_Unit.ConvertUnits(Nothing, m_dblDInc, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
         Else
-            dHoleDepth = CX_Unit.ConvertUnits(Nothing, m_dblL, ICAOCommon.UnitUtils.ICUnit.icUSMeasure, ICAOCommon.UnitUtils.ICUnit.icInches)
-            dCountersinkDiameter = CX_Unit.ConvertUnits(Nothing, m_dblDInc, ICAOCommon.UnitUtils.ICUnit.icUSMeasure, ICAOCommon.UnitUtils.ICUnit.icInches)
+            dHoleDepth = CX_Unit.ConvertUnits(Nothing, m_dblL, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
+            dCountersinkDiameter = CX_Unit.ConvertUnits(Nothing, m_dblDInc, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
         End If
         ' This class only builds countersinks, so the counterbore values are always zero.
         dCounterboreDepth = 0
@@ -415,7 +415,7 @@ Public Class HoleCSink
     End Function
 
 
-    Public Overrides Function IC2DProjectedThreads_GetIsHole(ByRef IsHole As Boolean) As Boolean
+    Public Function IC2DProjectedThreads_GetIsHole(ByRef IsHole As Boolean) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetIsHole
         'This callback routine is called in order to determine if the ICAO object is a hole or a boss
         'Here, we always answer that it is a hole, since this object calculates data only for holes!
         IsHole = True
@@ -423,7 +423,7 @@ Public Class HoleCSink
     End Function
 
 
-    Public Overrides Function IC2DProjectedThreads_GetPositionInformation(ByRef Length As Double, ByRef OffsetDistance As Double) As Boolean
+    Public Function IC2DProjectedThreads_GetPositionInformation(ByRef Length As Double, ByRef OffsetDistance As Double) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetPositionInformation
         'Here, the shape is a hole (is either a thread or a countersink or a counterbore).  Hole detection code is required in order to prepare the correct data from this callback routine.
         'First of all, the information contained in the Y point of the diameter determines the required length of the threads
         'In fact PointIC2DProjectedThreads.Y contains the full length of the possible thread length.
@@ -453,18 +453,18 @@ Public Class HoleCSink
 
             Dim CX_Unit As New ICAOCommon.UnitUtils
             If (m_bIsImperial = False) Then
-                Length = CX_Unit.ConvertUnits(Nothing, m_dblLF - offSert, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.icInches)
-                OffsetDistance = CX_Unit.ConvertUnits(Nothing, offSert, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.icInches)
+                Length = CX_Unit.ConvertUnits(Nothing, m_dblLF - offSert, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
+                OffsetDistance = CX_Unit.ConvertUnits(Nothing, offSert, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
             Else
-                Length = CX_Unit.ConvertUnits(Nothing, m_dblLF - offSert, ICAOCommon.UnitUtils.ICUnit.icUSMeasure, ICAOCommon.UnitUtils.ICUnit.icInches)
-                OffsetDistance = CX_Unit.ConvertUnits(Nothing, offSert, ICAOCommon.UnitUtils.ICUnit.icUSMeasure, ICAOCommon.UnitUtils.ICUnit.icInches)
+                Length = CX_Unit.ConvertUnits(Nothing, m_dblLF - offSert, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
+                OffsetDistance = CX_Unit.ConvertUnits(Nothing, offSert, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
             End If
         End If
 
         IC2DProjectedThreads_GetPositionInformation = True
     End Function
 
-    Public Overrides Function IC2DProjectedThreads_GetProjectedThreadInformation(ByRef Shape As Object, ByRef InnerDiameter As Double, ByRef OuterDiameter As Double, ByRef TaperAngle As Double, ByRef ThreadLength As Double, ByRef OffsetDistance As Double, ByRef VecX As Double, ByRef VecY As Double, ByRef VecZ As Double, ByRef IsHole As Boolean, ByRef TaperProjection As Boolean) As Boolean
+    Public Function IC2DProjectedThreads_GetProjectedThreadInformation(ByRef Shape As Object, ByRef InnerDiameter As Double, ByRef OuterDiameter As Double, ByRef TaperAngle As Double, ByRef ThreadLength As Double, ByRef OffsetDistance As Double, ByRef VecX As Double, ByRef VecY As Double, ByRef VecZ As Double, ByRef IsHole As Boolean, ByRef TaperProjection As Boolean) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetProjectedThreadInformation
         'This callback routine is called after Initialize and before Terminate and it is used in ICAO V3 and better.
         Dim boolRtn As Boolean = True
         ' Initialize must run first. It loads the hole record from the shape, and every later
@@ -481,13 +481,13 @@ Public Class HoleCSink
     End Function
 
 
-    Public Overrides Function IC2DProjectedThreads_GetTaperFromMajorDiameter(ByRef Angle As Double) As Boolean
+    Public Function IC2DProjectedThreads_GetTaperFromMajorDiameter(ByRef Angle As Double) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetTaperFromMajorDiameter
         Angle = m_dblTaperAngle
         IC2DProjectedThreads_GetTaperFromMajorDiameter = True
     End Function
 
 
-    Public Overrides Function IC2DProjectedThreads_GetTaperProjection(ByRef TaperProjection As Boolean) As Boolean
+    Public Function IC2DProjectedThreads_GetTaperProjection(ByRef TaperProjection As Boolean) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetTaperProjection
         'Bools projection active if the hole is not a through hole and has a bottom angle
         If m_bIsThrough = True Or m_dblAngPunta = 0 Then
             TaperProjection = False
@@ -498,7 +498,7 @@ Public Class HoleCSink
         IC2DProjectedThreads_GetTaperProjection = True
     End Function
 
-    Public Overrides Function IC2DProjectedThreads_GetThreadDirection(ByRef VecX As Double, ByRef VecY As Double, ByRef VecZ As Double) As Boolean
+    Public Function IC2DProjectedThreads_GetThreadDirection(ByRef VecX As Double, ByRef VecY As Double, ByRef VecZ As Double) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetThreadDirection
         'This function returns the direction where to project. Must be a unit vector
         VecX = 0
         VecY = 0
@@ -506,7 +506,7 @@ Public Class HoleCSink
         IC2DProjectedThreads_GetThreadDirection = True
     End Function
 
-    Public Overrides ReadOnly Property IC2DProjectedThreads_HoleInformationFlags() As Integer
+    Public ReadOnly Property IC2DProjectedThreads_HoleInformationFlags() As Integer Implements ICAOCommon.IC2DProjectedThreads.HoleInformationFlags
         'Contains the part of information to return to the ICAD program
         Get
             ' Base value 3. The 64 bit is added only when a bottom angle is set, so 118 gives
@@ -518,7 +518,7 @@ Public Class HoleCSink
     End Property
 
 
-    Public Overrides Function IC2DProjectedThreads_Initialize(ByRef Shape As Object) As Boolean
+    Public Function IC2DProjectedThreads_Initialize(ByRef Shape As Object) As Boolean Implements ICAOCommon.IC2DProjectedThreads.Initialize
         'The only argument is a Shape which can be also the assembly object
         If GetHoleData(Shape) = True Then
             Dim CXObject As Object, CX As interop.ICApiIronCAD.IZBaseApp
@@ -546,7 +546,7 @@ Public Class HoleCSink
     End Function
 
 
-    Public Overrides ReadOnly Property IC2DProjectedThreads_ProjectionFlags() As Integer
+    Public ReadOnly Property IC2DProjectedThreads_ProjectionFlags() As Integer Implements ICAOCommon.IC2DProjectedThreads.ProjectionFlags
         'Values passed to ICAO to tune projections
         Get
             If (m_dblTaperAngle <> 0) Then
@@ -619,9 +619,9 @@ Public Class HoleCSink
 
             LicenseMgr.SilentMode = False
             Select Case LicenseMgr.VerifyIronCADAddInLicense(objApp)
-                Case IPROMain.IPROLic.LicenseAddinType.IrcCurrentUserValidLicense
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     IRFlag = True
-                Case IPROMain.IPROLic.LicenseAddinType.IrcNetwork
+                Case IPROMain.IPROLic.LicenseAddinType.Network
                     IRFlag = True
             End Select
         Else
@@ -740,11 +740,11 @@ Public Class HoleCSink
                     If (m_bIsImperial = False) Then
                         ' The measured height arrives in meters and is converted through
                         ' centimetres to the hole's own unit. Example: 0.025 m becomes 25 mm.
-                        offset = CX_Unit.ConvertUnits(shape.Page, offset, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icCentimeters)
-                        offset = CX_Unit.ConvertUnits(shape.Page, offset, ICAOCommon.UnitUtils.ICUnit.icCentimeters, ICAOCommon.UnitUtils.ICUnit.icMillimeters)
+                        offset = CX_Unit.ConvertUnits(shape.Page, offset, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS, ICAOCommon.UnitUtils.ICUnit.UNIT_CENTIMETERS)
+                        offset = CX_Unit.ConvertUnits(shape.Page, offset, ICAOCommon.UnitUtils.ICUnit.UNIT_CENTIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
                     Else
-                        offset = CX_Unit.ConvertUnits(shape.Page, offset, ICAOCommon.UnitUtils.ICUnit.icMeters, ICAOCommon.UnitUtils.ICUnit.icCentimeters)
-                        offset = CX_Unit.ConvertUnits(shape.Page, offset, ICAOCommon.UnitUtils.ICUnit.icCentimeters, ICAOCommon.UnitUtils.ICUnit.icUSMeasure)
+                        offset = CX_Unit.ConvertUnits(shape.Page, offset, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS, ICAOCommon.UnitUtils.ICUnit.UNIT_CENTIMETERS)
+                        offset = CX_Unit.ConvertUnits(shape.Page, offset, ICAOCommon.UnitUtils.ICUnit.UNIT_CENTIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES)
                     End If
 
 
@@ -775,12 +775,12 @@ Public Class HoleCSink
         If objPart Is Nothing Then
             Exit Function
         End If
-        objSubPart = objPart.Components(DordaTra.EyeShapeComponentTypes.eZSUBPARTS).Item(1)
+        objSubPart = objPart.Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1)
         ' The cylinder is added in the part's first subpart. Its taper component is set to
         ' remove material so the shape cuts the part.
-        objShape = objSubPart.Shapes(DordaTra.EyeShapeTypes.eZCYLINDER).Add
-        objTapCompo = objShape.Components(DordaTra.EyeShapeComponentTypes.eZTAPER).Item(1)
-        objTapCompo.Variable(DordaTra.EyeSolidComponentVariables.eZSolidMaterial) = DordaTra.EyeShapeOperationTypes.eZSolidRemove
+        objShape = objSubPart.Shapes(DordaTra.EyeShapeTypes.triTurnShape).Add
+        objTapCompo = objShape.Components(DordaTra.EyeShapeComponentTypes.triSweep).Item(1)
+        objTapCompo.Variable(DordaTra.EyeSolidComponentVariables.triOperationType).Value = DordaTra.EyeShapeOperationTypes.triSubtract
         UpdateShape(objShape)
         CreateInPart = objShape
     End Function
@@ -892,36 +892,36 @@ Public Class HoleCSink
         profile = Nothing
 
         'disimpegno e verifica exptrude
-        objProfile = objShape.Components(DordaTra.EyeShapeComponentTypes.eZExtrude).Item(1)
+        objProfile = objShape.Components(DordaTra.EyeShapeComponentTypes.triProfile).Item(1)
 
         'attiva il profilo
         objEx = objProfile.Profile
 
         ' Picks the first sketch that is not a construction sketch, or that has more than 6
         ' curves. If none qualifies, the last sketch is used.
-        For intProfile = 1 To objEx.Components(DordaTra.EyeShapeComponentTypes.eZPROFILE_SKETCH).Count
-            profile = objEx.Components(DordaTra.EyeShapeComponentTypes.eZPROFILE_SKETCH).Item(intProfile)
+        For intProfile = 1 To objEx.Components(DordaTra.EyeShapeComponentTypes.triPath).Count
+            profile = objEx.Components(DordaTra.EyeShapeComponentTypes.triPath).Item(intProfile)
 
-            If ((profile.Construction <> DordaTra.EyeScalarBTypes.eZTrue) And (profile.Construction <> DordaTra.EyeScalarBTypes.eZWeeded) And (profile.Construction <> DordaTra.EyeScalarBTypes.eZForced)) Or profile.NumberOfCurves > 6 Then Exit For
+            If ((profile.Construction <> DordaTra.EyeScalarBTypes.triConstructionGeometry) And (profile.Construction <> DordaTra.EyeScalarBTypes.triInfiniteConstruction) And (profile.Construction <> DordaTra.EyeScalarBTypes.triReferencePath)) Or profile.NumberOfCurves > 6 Then Exit For
         Next
 
 
         Dim UTL As New ICAOCommon.UnitUtils
         If (m_bIsImperial = False) Then
             ' The sketch variables take meters, so every dimension is converted first.
-            dimA = UTL.ConvertUnits(objShape.page, m_dblD, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.icMeters) 'holeDiameter
-            dimL = UTL.ConvertUnits(objShape.page, m_dblL, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.icMeters) 'holeDepth
-            dimLF = UTL.ConvertUnits(objShape.page, m_dblLF, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.icMeters) 'threadDepth
-            dimP = UTL.ConvertUnits(objShape.page, m_dblP, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
-            dimL1 = UTL.ConvertUnits(objShape.page, m_dblHToll, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
-            dimD1 = UTL.ConvertUnits(objShape.page, m_dblDInc, ICAOCommon.UnitUtils.ICUnit.icMillimeters, ICAOCommon.UnitUtils.ICUnit.icMeters)
+            dimA = UTL.ConvertUnits(objShape.page, m_dblD, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS) 'holeDiameter
+            dimL = UTL.ConvertUnits(objShape.page, m_dblL, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS) 'holeDepth
+            dimLF = UTL.ConvertUnits(objShape.page, m_dblLF, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS) 'threadDepth
+            dimP = UTL.ConvertUnits(objShape.page, m_dblP, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+            dimL1 = UTL.ConvertUnits(objShape.page, m_dblHToll, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+            dimD1 = UTL.ConvertUnits(objShape.page, m_dblDInc, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
         Else
-            dimA = UTL.ConvertUnits(objShape.page, m_dblD, ICAOCommon.UnitUtils.ICUnit.icUSMeasure, ICAOCommon.UnitUtils.ICUnit.icMeters)
-            dimL = UTL.ConvertUnits(objShape.page, m_dblL, ICAOCommon.UnitUtils.ICUnit.icUSMeasure, ICAOCommon.UnitUtils.ICUnit.icMeters)
-            dimLF = UTL.ConvertUnits(objShape.page, m_dblLF, ICAOCommon.UnitUtils.ICUnit.icUSMeasure, ICAOCommon.UnitUtils.ICUnit.icMeters)
-            dimP = UTL.ConvertUnits(objShape.page, m_dblP, ICAOCommon.UnitUtils.ICUnit.icUSMeasure, ICAOCommon.UnitUtils.ICUnit.icMeters)
-            dimL1 = UTL.ConvertUnits(objShape.page, m_dblHToll, ICAOCommon.UnitUtils.ICUnit.icUSMeasure, ICAOCommon.UnitUtils.ICUnit.icMeters)
-            dimD1 = UTL.ConvertUnits(objShape.page, m_dblDInc, ICAOCommon.UnitUtils.ICUnit.icUSMeasure, ICAOCommon.UnitUtils.ICUnit.icMeters)
+            dimA = UTL.ConvertUnits(objShape.page, m_dblD, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+            dimL = UTL.ConvertUnits(objShape.page, m_dblL, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+            dimLF = UTL.ConvertUnits(objShape.page, m_dblLF, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+            dimP = UTL.ConvertUnits(objShape.page, m_dblP, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+            dimL1 = UTL.ConvertUnits(objShape.page, m_dblHToll, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+            dimD1 = UTL.ConvertUnits(objShape.page, m_dblDInc, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
         End If
 
         If Not Me.m_bIsThread Then
@@ -1001,137 +1001,137 @@ Public Class HoleCSink
     Private Sub SetHoleData(ByVal objShape As Object)
         Dim objHoleVarCompo As Object
         ' The first variable component holds the record; one is added when the shape has none.
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eZVARIABLE).Count = 0 Then
-            objHoleVarCompo = objShape.Components(DordaTra.EyeShapeComponentTypes.eZVARIABLE).Add
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count = 0 Then
+            objHoleVarCompo = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Add
         Else
-            objHoleVarCompo = objShape.Components(DordaTra.EyeShapeComponentTypes.eZVARIABLE).Item(1)
+            objHoleVarCompo = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
         End If
         ' An existing ID in slot 2 is reused before a new one is generated, so a rewrite keeps
         ' the hole's identity.
         If m_lngCompID = 0 Then
-            m_lngCompID = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 2).Value
+            m_lngCompID = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 2).Value
             If m_lngCompID = 0 Then
                 m_lngCompID = Utils.GenerateUniqueID()
             End If
         End If
-        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableDescription, 0).Value = "IronPRO"
-        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 0).Value = 2009
-        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableDescription, 1).Value = "HoleCounterSink"
-        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableDescription, 2).Value = ""
-        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 0).Value = 2009
+        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triName, 0).Value = "IronPRO"
+        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 0).Value = 2009
+        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triName, 1).Value = "HoleCounterSink"
+        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triName, 2).Value = ""
+        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 0).Value = 2009
         ' Slot 1 = 3 is the marker GetHoleData requires. The slot layout here must match
         ' GetHoleData exactly.
-        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 1).Value = 3 'tag
-        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 2).Value = CDbl(m_lngCompID) 'tag
+        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 1).Value = 3 'tag
+        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 2).Value = CDbl(m_lngCompID) 'tag
         ' CInt(True) is -1. GetHoleData reads any nonzero value back as True.
-        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 3).Value = CInt(m_bTypeGAS) 'tag
-        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 4).Value = m_iTypeThread 'tag
-        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 5).Value = m_iTypeToll 'tag
-        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 19).Value = m_dblTaperAngle
+        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 3).Value = CInt(m_bTypeGAS) 'tag
+        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 4).Value = m_iTypeThread 'tag
+        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 5).Value = m_iTypeToll 'tag
+        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 19).Value = m_dblTaperAngle
         If (m_bIsThread) Then
             If m_bCallout Then
                 ' Slot 6: 0 unthreaded, 1 threaded without callout, 3 threaded with callout.
                 ' GetHoleData also loads this value as the drawing transfer flags.
-                objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 6).Value = 3
+                objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 6).Value = 3
             Else
-                objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 6).Value = 1
+                objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 6).Value = 1
             End If
-            objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableDescription, 6).Value = m_strCallout
-            objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 11).Value = m_dblLF
-            objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 12).Value = m_dblP
-            objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 9).Value = m_dblL
+            objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triName, 6).Value = m_strCallout
+            objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 11).Value = m_dblLF
+            objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 12).Value = m_dblP
+            objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 9).Value = m_dblL
         Else
-            objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 6).Value = 0
-            objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableDescription, 6).Value = ""
+            objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 6).Value = 0
+            objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triName, 6).Value = ""
             ' For unthreaded holes, slot 11 holds the depth and slot 12 holds HToll. Slot 9 is
             ' written only for threaded holes.
-            objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 11).Value = m_dblL
-            objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 12).Value = m_dblHToll
+            objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 11).Value = m_dblL
+            objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 12).Value = m_dblHToll
         End If
         If m_bIsThrough = True Then
-            objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 7).Value = 1
+            objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 7).Value = 1
             ' The ray-test hit count is stored as text. Str adds a leading space, and Val
             ' reads it back.
-            objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableDescription, 7).Value = Str(m_MaxHitNumberInRayTest) ' tag
+            objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triName, 7).Value = Str(m_MaxHitNumberInRayTest) ' tag
         Else
-            objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 7).Value = 0
-            objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableDescription, 7).Value = ""
+            objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 7).Value = 0
+            objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triName, 7).Value = ""
         End If
-        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 8).Value = m_dblAngPunta
-        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 10).Value = m_dblD
-        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableDescription, 13).Value = m_strNorma
-        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableDescription, 14).Value = m_strCodice
-        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableDescription, 15).Value = m_strDataFile
-        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 16).Value = m_dblDInc 'diametro smusso
-        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 18).Value = m_dblAInc
-        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 25).Value = CInt(m_bCallP) 'tag
-        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 26).Value = CInt(m_bCallTd) 'tag
-        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 27).Value = CInt(m_bCallH) 'tag
-        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 28).Value = CInt(m_bCallD1) 'tag
-        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 29).Value = CInt(m_bCallC) 'tag
+        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 8).Value = m_dblAngPunta
+        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10).Value = m_dblD
+        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triName, 13).Value = m_strNorma
+        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triName, 14).Value = m_strCodice
+        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triName, 15).Value = m_strDataFile
+        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 16).Value = m_dblDInc 'diametro smusso
+        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 18).Value = m_dblAInc
+        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 25).Value = CInt(m_bCallP) 'tag
+        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 26).Value = CInt(m_bCallTd) 'tag
+        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 27).Value = CInt(m_bCallH) 'tag
+        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 28).Value = CInt(m_bCallD1) 'tag
+        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 29).Value = CInt(m_bCallC) 'tag
 
-        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 50).Value = CInt(m_bIsImperial) 'tag
-        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 51).Value = m_iThreadPerInch 'tag
+        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 50).Value = CInt(m_bIsImperial) 'tag
+        objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 51).Value = m_iThreadPerInch 'tag
     End Sub
 
     'ottiene i dimensionali del foro/filettatura nel model builder. I dati sono irrecuperabili e quindi la funzione ritorna False
     'se non ci sono informazioni sul foro/filettatura.
     Private Function GetHoleData(ByVal objShape As Object) As Boolean
         Dim objHoleVarCompo As Object
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eZVARIABLE).Count > 0 Then
-            objHoleVarCompo = objShape.Components(DordaTra.EyeShapeComponentTypes.eZVARIABLE).Item(1)
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
+            objHoleVarCompo = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
             ' Returns False, with no field changed, when there is no variable component or
             ' slot 1 is not 3.
-            If objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 1).Value = 3 Then
-                m_lngCompID = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 2).Value 'tag id univoco componente
-                m_bTypeGAS = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 3).Value
-                m_iTypeThread = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 4).Value
-                m_iTypeToll = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 5).Value
-                m_dblTaperAngle = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 19).Value
+            If objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 1).Value = 3 Then
+                m_lngCompID = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 2).Value 'tag id univoco componente
+                m_bTypeGAS = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 3).Value
+                m_iTypeThread = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 4).Value
+                m_iTypeToll = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 5).Value
+                m_dblTaperAngle = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 19).Value
                 ' Any positive slot 6 marks a threaded hole. Only 3 restores the stored
                 ' callout text.
-                If (objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 6).Value > 0) Then
+                If (objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 6).Value > 0) Then
                     m_bIsThread = True
-                    m_lDwgTransferFlags = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 6).Value
-                    If (objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 6).Value = 3) Then
+                    m_lDwgTransferFlags = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 6).Value
+                    If (objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 6).Value = 3) Then
                         m_bCallout = True
-                        m_strCallout = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableDescription, 6).Value
+                        m_strCallout = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triName, 6).Value
                     Else
                         m_bCallout = False
                         m_strCallout = ""
                     End If
-                    m_dblLF = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 11).Value 'LF
-                    m_dblP = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 12).Value 'P
-                    m_dblL = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 9).Value 'L
+                    m_dblLF = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 11).Value 'LF
+                    m_dblP = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 12).Value 'P
+                    m_dblL = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 9).Value 'L
 
                 Else
                     m_bIsThread = False
                     m_bCallout = False
                     m_strCallout = ""
-                    m_dblL = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 11).Value 'L
-                    m_dblP = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 12).Value
+                    m_dblL = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 11).Value 'L
+                    m_dblP = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 12).Value
                     ' Slot 12 holds HToll for unthreaded holes, so the pitch field gets the
                     ' same value.
                     m_dblHToll = m_dblP
                 End If
-                m_bIsThrough = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 7).Value
-                m_MaxHitNumberInRayTest = Val(objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableDescription, 7).Value)
-                m_dblAngPunta = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 8).Value
-                m_dblD = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 10).Value
-                m_strNorma = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableDescription, 13).Value
-                m_strCodice = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableDescription, 14).Value
-                m_strDataFile = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableDescription, 15).Value
-                m_dblDInc = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 16).Value 'diametro smusso
-                m_dblAInc = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 18).Value
+                m_bIsThrough = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 7).Value
+                m_MaxHitNumberInRayTest = Val(objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triName, 7).Value)
+                m_dblAngPunta = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 8).Value
+                m_dblD = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10).Value
+                m_strNorma = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triName, 13).Value
+                m_strCodice = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triName, 14).Value
+                m_strDataFile = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triName, 15).Value
+                m_dblDInc = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 16).Value 'diametro smusso
+                m_dblAInc = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 18).Value
 
-                m_bCallP = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 25).Value
-                m_bCallTd = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 26).Value
-                m_bCallH = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 27).Value
-                m_bCallD1 = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 28).Value
-                m_bCallC = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 29).Value
+                m_bCallP = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 25).Value
+                m_bCallTd = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 26).Value
+                m_bCallH = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 27).Value
+                m_bCallD1 = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 28).Value
+                m_bCallC = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 29).Value
 
-                m_bIsImperial = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 50).Value
-                m_iThreadPerInch = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.eZVariableSubType, 51).Value
+                m_bIsImperial = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 50).Value
+                m_iThreadPerInch = objHoleVarCompo.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 51).Value
                 GetHoleData = True
             End If
         End If

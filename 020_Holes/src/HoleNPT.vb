@@ -5,7 +5,7 @@ Imports ICAOCommon.Utils
 <Guid("A29D69B1-77A0-4aa8-A174-03450CDF6BD2"), ProgId("Holes.HoleNPT"), ClassInterface(ClassInterfaceType.None)> _
 Public Class HoleNPT
 
-    Inherits ICAOCommon.IC2DProjectedThreads
+    Implements ICAOCommon.IC2DProjectedThreads
     Private m_dblD As Double
     Private m_dblL As Double
     Private m_dblLF As Double
@@ -204,7 +204,7 @@ Public Class HoleNPT
     ''' give "NPT1/2 x 1.814". The result is cached in m_strCallout, so later calls return it
     ''' unchanged.
     ''' </summary>
-    Public Overrides ReadOnly Property IC2DProjectedThreads_Callout() As String
+    Public ReadOnly Property IC2DProjectedThreads_Callout() As String Implements ICAOCommon.IC2DProjectedThreads.Callout
         Get
             Dim stringaPre As String = "NPT"
             If m_strCallout = "" Then
@@ -223,7 +223,7 @@ Public Class HoleNPT
         End Get
     End Property
 
-    Public Overrides Function IC2DProjectedThreads_GetDiameters(ByRef InnerDiameter As Double, ByRef OuterDiameter As Double) As Boolean
+    Public Function IC2DProjectedThreads_GetDiameters(ByRef InnerDiameter As Double, ByRef OuterDiameter As Double) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetDiameters
         ' The inner and outer diameters are one pitch either side of the nominal diameter. For
         ' example, D 21.3 and P 1.814 give 19.486 and 23.114 before conversion. These two use
         ' IsImperial, while depths use UnitLenght.
@@ -232,7 +232,7 @@ Public Class HoleNPT
         Return True
     End Function
 
-    Public Overrides Function IC2DProjectedThreads_GetHoleInformation(ByVal bWantAnglesInDegrees As Boolean, ByRef bHoleDepthIsFinite As Boolean, ByRef dHoleDepth As Double, ByRef dCounterboreDepth As Double, ByRef dCounterboreDiameter As Double, ByRef dCountersinkDiameter As Double, ByRef dCountersinkAngle As Double, ByRef dBottomAngle As Double) As Boolean
+    Public Function IC2DProjectedThreads_GetHoleInformation(ByVal bWantAnglesInDegrees As Boolean, ByRef bHoleDepthIsFinite As Boolean, ByRef dHoleDepth As Double, ByRef dCounterboreDepth As Double, ByRef dCounterboreDiameter As Double, ByRef dCountersinkDiameter As Double, ByRef dCountersinkAngle As Double, ByRef dBottomAngle As Double) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetHoleInformation
         bHoleDepthIsFinite = False
         If m_iUnitLenght = 0 Then
             dHoleDepth = ConvertUserToSystem(Me.m_dblL, False)
@@ -250,12 +250,12 @@ Public Class HoleNPT
         Return True
     End Function
 
-    Public Overrides Function IC2DProjectedThreads_GetIsHole(ByRef IsHole As Boolean) As Boolean
+    Public Function IC2DProjectedThreads_GetIsHole(ByRef IsHole As Boolean) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetIsHole
         IsHole = True
         Return True
     End Function
 
-    Public Overrides Function IC2DProjectedThreads_GetPositionInformation(ByRef Length As Double, ByRef OffsetDistance As Double) As Boolean
+    Public Function IC2DProjectedThreads_GetPositionInformation(ByRef Length As Double, ByRef OffsetDistance As Double) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetPositionInformation
         If m_iUnitLenght = 0 Then
             Length = ConvertUserToSystem(m_dblLF, False)
         Else
@@ -267,7 +267,7 @@ Public Class HoleNPT
     ''' The calls run in order and stop at the first False. Initialize must come first because every
     ''' later getter reads the fields it loads from Shape.
     ''' </summary>
-    Public Overrides Function IC2DProjectedThreads_GetProjectedThreadInformation(ByRef Shape As Object, ByRef InnerDiameter As Double, ByRef OuterDiameter As Double, ByRef TaperAngle As Double, ByRef ThreadLength As Double, ByRef OffsetDistance As Double, ByRef VecX As Double, ByRef VecY As Double, ByRef VecZ As Double, ByRef IsHole As Boolean, ByRef TaperProjection As Boolean) As Boolean
+    Public Function IC2DProjectedThreads_GetProjectedThreadInformation(ByRef Shape As Object, ByRef InnerDiameter As Double, ByRef OuterDiameter As Double, ByRef TaperAngle As Double, ByRef ThreadLength As Double, ByRef OffsetDistance As Double, ByRef VecX As Double, ByRef VecY As Double, ByRef VecZ As Double, ByRef IsHole As Boolean, ByRef TaperProjection As Boolean) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetProjectedThreadInformation
         Dim bSuccess As Boolean = True
         If bSuccess Then bSuccess = IC2DProjectedThreads_Initialize(Shape)
         If bSuccess Then bSuccess = IC2DProjectedThreads_GetDiameters(InnerDiameter, OuterDiameter)
@@ -279,12 +279,12 @@ Public Class HoleNPT
         Return bSuccess
     End Function
 
-    Public Overrides Function IC2DProjectedThreads_GetTaperFromMajorDiameter(ByRef Angle As Double) As Boolean
+    Public Function IC2DProjectedThreads_GetTaperFromMajorDiameter(ByRef Angle As Double) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetTaperFromMajorDiameter
         Angle = m_dblTaperAngle
         Return True
     End Function
 
-    Public Overrides Function IC2DProjectedThreads_GetTaperProjection(ByRef TaperProjection As Boolean) As Boolean
+    Public Function IC2DProjectedThreads_GetTaperProjection(ByRef TaperProjection As Boolean) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetTaperProjection
         TaperProjection = True
         Return True
     End Function
@@ -293,14 +293,14 @@ Public Class HoleNPT
     ''' The thread runs along -Z, the same direction in which setProfileDimensions places the
     ''' profile depths.
     ''' </summary>
-    Public Overrides Function IC2DProjectedThreads_GetThreadDirection(ByRef VecX As Double, ByRef VecY As Double, ByRef VecZ As Double) As Boolean
+    Public Function IC2DProjectedThreads_GetThreadDirection(ByRef VecX As Double, ByRef VecY As Double, ByRef VecZ As Double) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetThreadDirection
         VecX = 0.0
         VecY = 0.0
         VecZ = -1.0
         Return True
     End Function
 
-    Public Overrides ReadOnly Property IC2DProjectedThreads_HoleInformationFlags() As Integer
+    Public ReadOnly Property IC2DProjectedThreads_HoleInformationFlags() As Integer Implements ICAOCommon.IC2DProjectedThreads.HoleInformationFlags
         Get
             Dim Flags As Integer = 1
             Return Flags
@@ -313,7 +313,7 @@ Public Class HoleNPT
     ''' is a drawing. Any COM error while checking leaves it False. On failure the previous shape
     ''' and flag are kept.
     ''' </summary>
-    Public Overrides Function IC2DProjectedThreads_Initialize(ByRef Shape As Object) As Boolean
+    Public Function IC2DProjectedThreads_Initialize(ByRef Shape As Object) As Boolean Implements ICAOCommon.IC2DProjectedThreads.Initialize
         If GetHoleData(Shape) Then
             m_bPlacingOnICD = False
             Dim oApp = Shape.application
@@ -342,7 +342,7 @@ Public Class HoleNPT
     ''' Only bit 2 of the stored flags decides the result. When it is set, bit 4 is added, so 3
     ''' becomes 7. Otherwise the stored flags are returned unchanged, so 1 stays 1.
     ''' </summary>
-    Public Overrides ReadOnly Property IC2DProjectedThreads_ProjectionFlags() As Integer
+    Public ReadOnly Property IC2DProjectedThreads_ProjectionFlags() As Integer Implements ICAOCommon.IC2DProjectedThreads.ProjectionFlags
         Get
             Dim Flags As Integer
             If m_dblTaperAngle <> 0 Then
@@ -362,9 +362,9 @@ Public Class HoleNPT
         Dim DC As New ICAOCommon.UnitUtils
 
         If bIsImperial = False Then
-            ConvertUserToSystem = DC.ConvertUnits(Nothing, Value, ICAOCommon.UnitUtils.ICUnit.eUnitTypeLinear1, CType(11, ICAOCommon.UnitUtils.ICUnit))
+            ConvertUserToSystem = DC.ConvertUnits(Nothing, Value, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, CType(11, ICAOCommon.UnitUtils.ICUnit))
         Else
-            ConvertUserToSystem = DC.ConvertUnits(Nothing, Value, ICAOCommon.UnitUtils.ICUnit.eUnitTypeLinear4, CType(11, ICAOCommon.UnitUtils.ICUnit))
+            ConvertUserToSystem = DC.ConvertUnits(Nothing, Value, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, CType(11, ICAOCommon.UnitUtils.ICUnit))
         End If
 
         DC = Nothing
@@ -402,9 +402,9 @@ Public Class HoleNPT
         If Lic.IsIronCADAddinVersion Then
             Lic.SilentMode = False
             Select Case Lic.VerifyIronCADAddInLicense(app)
-                Case IPROMain.IPROLic.LicenseAddinType.PRO_ADDIN_TEMPORARY_LICENSED
+                Case IPROMain.IPROLic.LicenseAddinType.Trial
                     bSuccess = True
-                Case IPROMain.IPROLic.LicenseAddinType.PRO_ADDIN_LICENSED
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     bSuccess = True
             End Select
         Else
@@ -469,9 +469,9 @@ Public Class HoleNPT
         If Lic.IsIronCADAddinVersion Then
             Lic.SilentMode = False
             Select Case Lic.VerifyIronCADAddInLicense(app)
-                Case IPROMain.IPROLic.LicenseAddinType.PRO_ADDIN_TEMPORARY_LICENSED
+                Case IPROMain.IPROLic.LicenseAddinType.Trial
                     bSuccess = True
-                Case IPROMain.IPROLic.LicenseAddinType.PRO_ADDIN_LICENSED
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     bSuccess = True
             End Select
         Else
@@ -522,7 +522,7 @@ Public Class HoleNPT
                 Dim dblRadius As Double = 0.0
                 Dim profC As Object
 
-                Dim objComponent = shape.Components(DordaTra.EyeShapeComponentTypes.eyeSolidComponent).Item(1)
+                Dim objComponent = shape.Components(DordaTra.EyeShapeComponentTypes.triProfile).Item(1)
                 profC = objComponent.Profile
 
 
@@ -543,19 +543,19 @@ Public Class HoleNPT
                     Dim DC As New ICAOCommon.UnitUtils
 
                     If m_bIsImperial Then
-                        dbD = DC.ConvertUnits(shape.page, m_dblD, ICAOCommon.UnitUtils.ICUnit.eUnitTypeLinear4, ICAOCommon.UnitUtils.ICUnit.eUnitTypeLinear7)
-                        dbP = DC.ConvertUnits(shape.page, m_dblP, ICAOCommon.UnitUtils.ICUnit.eUnitTypeLinear4, ICAOCommon.UnitUtils.ICUnit.eUnitTypeLinear7)
+                        dbD = DC.ConvertUnits(shape.page, m_dblD, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+                        dbP = DC.ConvertUnits(shape.page, m_dblP, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
                     Else
-                        dbD = DC.ConvertUnits(shape.page, m_dblD, ICAOCommon.UnitUtils.ICUnit.eUnitTypeLinear1, ICAOCommon.UnitUtils.ICUnit.eUnitTypeLinear7)
-                        dbP = DC.ConvertUnits(shape.page, m_dblP, ICAOCommon.UnitUtils.ICUnit.eUnitTypeLinear1, ICAOCommon.UnitUtils.ICUnit.eUnitTypeLinear7)
+                        dbD = DC.ConvertUnits(shape.page, m_dblD, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+                        dbP = DC.ConvertUnits(shape.page, m_dblP, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
                     End If
                     ' Only 1 selects inch lengths here, and any other value converts as metric.
                     If m_iUnitLenght = 1 Then
-                        dbH = DC.ConvertUnits(shape.page, m_dblL, ICAOCommon.UnitUtils.ICUnit.eUnitTypeLinear4, ICAOCommon.UnitUtils.ICUnit.eUnitTypeLinear7)
-                        dbF = DC.ConvertUnits(shape.page, m_dblLF, ICAOCommon.UnitUtils.ICUnit.eUnitTypeLinear4, ICAOCommon.UnitUtils.ICUnit.eUnitTypeLinear7)
+                        dbH = DC.ConvertUnits(shape.page, m_dblL, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+                        dbF = DC.ConvertUnits(shape.page, m_dblLF, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
                     Else
-                        dbH = DC.ConvertUnits(shape.page, m_dblL, ICAOCommon.UnitUtils.ICUnit.eUnitTypeLinear1, ICAOCommon.UnitUtils.ICUnit.eUnitTypeLinear7)
-                        dbF = DC.ConvertUnits(shape.page, m_dblLF, ICAOCommon.UnitUtils.ICUnit.eUnitTypeLinear1, ICAOCommon.UnitUtils.ICUnit.eUnitTypeLinear7)
+                        dbH = DC.ConvertUnits(shape.page, m_dblL, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+                        dbF = DC.ConvertUnits(shape.page, m_dblLF, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
                     End If
 
                     If Not bHasDimensionChange Then
@@ -596,10 +596,10 @@ Public Class HoleNPT
         Dim objVarComp
 
         If Not objPart Is Nothing Then
-            objComp = objPart.Components(DordaTra.EyeShapeComponentTypes.eyeHoleComponent).Item(1)
-            objIShapeTmp = objComp.Shapes(DordaTra.EyeShapeTypes.eyeSplineCurve2D).Add
-            objVarComp = objIShapeTmp.Components(DordaTra.EyeShapeComponentTypes.eyeVariableComponent).Item(1)
-            objVarComp.Variable(CType(1, DordaTra.EyeSolidComponentVariables)) = DordaTra.EyeShapeOperationTypes.eyeShapeOperationCreateShape
+            objComp = objPart.Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1)
+            objIShapeTmp = objComp.Shapes(DordaTra.EyeShapeTypes.triTurnShape).Add
+            objVarComp = objIShapeTmp.Components(DordaTra.EyeShapeComponentTypes.triSweep).Item(1)
+            objVarComp.Variable(CType(1, DordaTra.EyeSolidComponentVariables)).Value = DordaTra.EyeShapeOperationTypes.triSubtract
             ' Crea l'elemento Hole scrivendo le variabili standard e i valori di proprieta utente
             UpdateShape(objIShapeTmp)
             objIShape = objIShapeTmp
@@ -619,7 +619,7 @@ Public Class HoleNPT
         Dim bFounded As Boolean
         Dim lnks As Object
 
-        pProfileCyl = objIShape.Components(DordaTra.EyeShapeComponentTypes.eyeSolidComponent).Item(1).Profile
+        pProfileCyl = objIShape.Components(DordaTra.EyeShapeComponentTypes.triProfile).Item(1).Profile
         If Not pProfileCyl Is Nothing Then
             If (Utils.GetParamInShape(pProfileCyl, "Radius", dblR, "") > 0) Then
 
@@ -706,19 +706,19 @@ Public Class HoleNPT
 
         Dim compPre As Object
         Dim compHoleTmp As Object
-        compHoleTmp = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeSolidComponent).Item(1)
+        compHoleTmp = objShape.Components(DordaTra.EyeShapeComponentTypes.triProfile).Item(1)
 
 
         compPre = compHoleTmp.Profile
 
-        For iType As Integer = 1 To compPre.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentCircle).Count
+        For iType As Integer = 1 To compPre.Components(DordaTra.EyeShapeComponentTypes.triPath).Count
 
-            var = compPre.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentCircle).Item(iType)
+            var = compPre.Components(DordaTra.EyeShapeComponentTypes.triPath).Item(iType)
             ' VB evaluates And before Or, so this stops at the first circle whose construction is
             ' none of 3P, centre-radius or waist-5P, or at any circle with more than six curves.
             ' If none matches, var is left on the last circle examined.
-            If var.Construction <> DordaTra.EyeScalarBTypes.eyeBCircle3P And var.Construction <> DordaTra.EyeScalarBTypes.eyeBCircleCenterRadius And _
-                var.Construction <> DordaTra.EyeScalarBTypes.eyeBCircleWaist5P Or var.NumberOfCurves > 6 Then
+            If var.Construction <> DordaTra.EyeScalarBTypes.triConstructionGeometry And var.Construction <> DordaTra.EyeScalarBTypes.triInfiniteConstruction And _
+                var.Construction <> DordaTra.EyeScalarBTypes.triReferencePath Or var.NumberOfCurves > 6 Then
 
 
                 Exit For
@@ -733,19 +733,19 @@ Public Class HoleNPT
 
         DC = New ICAOCommon.UnitUtils
         If m_bIsImperial Then
-            dbH = DC.ConvertUnits(objShape.page, m_dblD, ICAOCommon.UnitUtils.ICUnit.eUnitTypeLinear4, ICAOCommon.UnitUtils.ICUnit.eUnitTypeLinear7)
-            dbP = DC.ConvertUnits(objShape.page, m_dblP, ICAOCommon.UnitUtils.ICUnit.eUnitTypeLinear4, ICAOCommon.UnitUtils.ICUnit.eUnitTypeLinear7)
+            dbH = DC.ConvertUnits(objShape.page, m_dblD, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+            dbP = DC.ConvertUnits(objShape.page, m_dblP, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
         Else
-            dbH = DC.ConvertUnits(objShape.page, m_dblD, ICAOCommon.UnitUtils.ICUnit.eUnitTypeLinear1, ICAOCommon.UnitUtils.ICUnit.eUnitTypeLinear7)
-            dbP = DC.ConvertUnits(objShape.page, m_dblP, ICAOCommon.UnitUtils.ICUnit.eUnitTypeLinear1, ICAOCommon.UnitUtils.ICUnit.eUnitTypeLinear7)
+            dbH = DC.ConvertUnits(objShape.page, m_dblD, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+            dbP = DC.ConvertUnits(objShape.page, m_dblP, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
         End If
 
         If m_iUnitLenght = 1 Then
-            dbDx = DC.ConvertUnits(objShape.page, m_dblL, ICAOCommon.UnitUtils.ICUnit.eUnitTypeLinear4, ICAOCommon.UnitUtils.ICUnit.eUnitTypeLinear7)
-            dbDr = DC.ConvertUnits(objShape.page, m_dblLF, ICAOCommon.UnitUtils.ICUnit.eUnitTypeLinear4, ICAOCommon.UnitUtils.ICUnit.eUnitTypeLinear7)
+            dbDx = DC.ConvertUnits(objShape.page, m_dblL, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+            dbDr = DC.ConvertUnits(objShape.page, m_dblLF, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
         Else
-            dbDx = DC.ConvertUnits(objShape.page, m_dblL, ICAOCommon.UnitUtils.ICUnit.eUnitTypeLinear1, ICAOCommon.UnitUtils.ICUnit.eUnitTypeLinear7)
-            dbDr = DC.ConvertUnits(objShape.page, m_dblLF, ICAOCommon.UnitUtils.ICUnit.eUnitTypeLinear1, ICAOCommon.UnitUtils.ICUnit.eUnitTypeLinear7)
+            dbDx = DC.ConvertUnits(objShape.page, m_dblL, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+            dbDr = DC.ConvertUnits(objShape.page, m_dblLF, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
         End If
 
         ' dbH holds the converted diameter here, not a depth. The base radius is the thread root,
@@ -810,10 +810,10 @@ Public Class HoleNPT
 
     Private Sub SetHoleData(ByVal objShape As Object)
         Dim btf As Object
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentVariableTable).Count = 0 Then
-            btf = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentVariableTable).Add
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count = 0 Then
+            btf = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Add
         Else
-            btf = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentVariableTable).Item(1)
+            btf = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
         End If
         ' An ID already in memory is kept. Otherwise the one stored on the shape is reused, and
         ' only a shape without one gets a new ID, so editing never renumbers a hole.
@@ -872,9 +872,9 @@ Public Class HoleNPT
     ''' </summary>
     Private Function GetHoleData(ByVal objShape As Object) As Boolean
 
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentVariableTable).Count > 0 Then
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
             Dim compTablevar As Object
-            compTablevar = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeShapeComponentVariableTable).Item(1)
+            compTablevar = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
             If compTablevar.Variable(CType(1, DordaTra.EyeVariableComponentVariables), 1).value = 1 Then
                 m_lngCompID = compTablevar.Variable(CType(1, DordaTra.EyeVariableComponentVariables), 2).Value
                 m_dblTaperAngle = compTablevar.Variable(CType(1, DordaTra.EyeVariableComponentVariables), 19).Value
@@ -905,7 +905,7 @@ Public Class HoleNPT
                 Dim dblR As Double = 0.0
                 Dim objProfileCyl
                 Dim shapeComponent As Object
-                shapeComponent = objShape.Components(DordaTra.EyeShapeComponentTypes.eyeSolidComponent).Item(1)
+                shapeComponent = objShape.Components(DordaTra.EyeShapeComponentTypes.triProfile).Item(1)
                 objProfileCyl = shapeComponent.Profile
 
                 ' Live profile parameters override the stored values. The Radius parameter is half

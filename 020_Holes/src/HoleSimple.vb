@@ -323,11 +323,11 @@ Public Class HoleSimple
 
         'Return the sizes, converted to drawing units
         If Not m_bIsImperial Then
-            InnerDiameter = utl.ConvertUnits(Nothing, m_dblD - m_dblP, ICAOCommon.UnitUtils.ICUnit.kI18N_Units_mm, ICAOCommon.UnitUtils.ICUnit.kDrawingUnits)
-            OuterDiameter = utl.ConvertUnits(Nothing, m_dblD, ICAOCommon.UnitUtils.ICUnit.kI18N_Units_mm, ICAOCommon.UnitUtils.ICUnit.kDrawingUnits)
+            InnerDiameter = utl.ConvertUnits(Nothing, m_dblD - m_dblP, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            OuterDiameter = utl.ConvertUnits(Nothing, m_dblD, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
         Else
-            InnerDiameter = utl.ConvertUnits(Nothing, m_dblD - m_dblP, ICAOCommon.UnitUtils.ICUnit.kI18N_Units_in, ICAOCommon.UnitUtils.ICUnit.kDrawingUnits)
-            OuterDiameter = utl.ConvertUnits(Nothing, m_dblD, ICAOCommon.UnitUtils.ICUnit.kI18N_Units_in, ICAOCommon.UnitUtils.ICUnit.kDrawingUnits)
+            InnerDiameter = utl.ConvertUnits(Nothing, m_dblD - m_dblP, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+            OuterDiameter = utl.ConvertUnits(Nothing, m_dblD, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
 
         End If
         Return True 'always
@@ -340,9 +340,9 @@ Public Class HoleSimple
         bHoleDepthIsFinite = Not m_bIsThrough
         Dim utl As New ICAOCommon.UnitUtils    'doesnt raise events
         If Not m_bIsImperial Then
-            dHoleDepth = utl.ConvertUnits(Nothing, m_dblL, ICAOCommon.UnitUtils.ICUnit.kI18N_Units_mm, ICAOCommon.UnitUtils.ICUnit.kDrawingUnits)
+            dHoleDepth = utl.ConvertUnits(Nothing, m_dblL, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
         Else
-            dHoleDepth = utl.ConvertUnits(Nothing, m_dblL, ICAOCommon.UnitUtils.ICUnit.kI18N_Units_in, ICAOCommon.UnitUtils.ICUnit.kDrawingUnits)
+            dHoleDepth = utl.ConvertUnits(Nothing, m_dblL, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
         End If
 
         dCounterboreDepth = 0
@@ -364,9 +364,9 @@ Public Class HoleSimple
     Function IC2DProjectedThreads_GetPositionInformation(ByRef Length As Double, ByRef OffsetDistance As Double) As Boolean Implements ICAOCommon.IC2DProjectedThreads.GetPositionInformation
         Dim utl As New ICAOCommon.UnitUtils    'doesnt raise events
         If Not m_bIsImperial Then
-            Length = utl.ConvertUnits(Nothing, m_dblLF, ICAOCommon.UnitUtils.ICUnit.kI18N_Units_mm, ICAOCommon.UnitUtils.ICUnit.kDrawingUnits)
+            Length = utl.ConvertUnits(Nothing, m_dblLF, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
         Else
-            Length = utl.ConvertUnits(Nothing, m_dblLF, ICAOCommon.UnitUtils.ICUnit.kI18N_Units_in, ICAOCommon.UnitUtils.ICUnit.kDrawingUnits)
+            Length = utl.ConvertUnits(Nothing, m_dblLF, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
         End If
         OffsetDistance = 0
         Return True 'always
@@ -536,7 +536,7 @@ Public Class HoleSimple
             lic.SilentMode = False
             licAddin = lic.VerifyIronCADAddInLicense(zApp)
             Select Case licAddin
-                Case IPROMain.IPROLic.LicenseAddinType.Valid
+                Case IPROMain.IPROLic.LicenseAddinType.Full
                     bValid = True
                 Case IPROMain.IPROLic.LicenseAddinType.WarningValid
                     bValid = True
@@ -567,6 +567,42 @@ Public Class HoleSimple
 
         dlg.Show(hWnd)
 
+    End Sub
+
+    ''' <summary>
+    ''' A catalogue drop of a hole: the dropped shape becomes the new hole, shaped by dlgHoles (any of
+    ''' the four kinds). As HoleNPT.DropHook, without a valid licence the shape is deleted.
+    ''' </summary>
+    Public Sub DropHook(ByVal objHole As Object, ByVal pDragDropHook As Object)
+        Dim lic As New IPROMain.IPROLic
+        Dim zApp As interop.ICApiIronCAD.IZBaseApp = pDragDropHook.application.ZIronCADApp
+        Dim lngControl As Long = 0
+        Dim bValid As Boolean
+        If lic.IsIronCADAddinVersion Then
+            lic.SilentMode = False
+            Dim licAddin = lic.VerifyIronCADAddInLicense(zApp)
+            bValid = licAddin = IPROMain.IPROLic.LicenseAddinType.Full Or licAddin = IPROMain.IPROLic.LicenseAddinType.WarningValid
+        Else
+            lic.SilentMode = False
+            bValid = lic.verifyLicense(Utils.GetAppFolder & "\IronPROXT.lic", "", lngControl) - lngControl = 15061985
+        End If
+        If Not bValid Then
+            Call New ICAOCommon.SceneUtils().DeleteShape(objHole)
+            Exit Sub
+        End If
+
+        Dim mtx As Object = Nothing
+        pDragDropHook.GetFastenerParent(mtx)
+        Dim cParent As New ICAOCommon.ICMatrix4d
+        For i As Integer = 0 To 15
+            cParent(i \ 4, i Mod 4) = mtx(i)
+        Next
+        Dim dlg As New dlgHoles
+        dlg.IZBaseApp = zApp
+        dlg.ShapeHole = objHole
+        dlg.ParentMatrix = cParent
+        dlg.OnEdit = False
+        dlg.Show(New Win32HWNDWrapper(CType(CInt(pDragDropHook.application.hwnd), IntPtr)))
     End Sub
     ''' <summary>
     ''' Runs after the host updates a shape. Reading the data is bracketed by the update locks. A
@@ -657,11 +693,11 @@ Public Class HoleSimple
                     If Not m_bIsImperial Then
                         ' The measured height comes in internal units and is passed through meters
                         ' to reach mm or inches.
-                        dblNewDepth = utl.ConvertUnits(shape.Page, dblNewDepth, ICAOCommon.UnitUtils.ICUnit.kUnknownUnits, ICAOCommon.UnitUtils.ICUnit.kI18N_Units_m)
-                        dblNewDepth = utl.ConvertUnits(shape.Page, dblNewDepth, ICAOCommon.UnitUtils.ICUnit.kI18N_Units_m, ICAOCommon.UnitUtils.ICUnit.kI18N_Units_mm)
+                        dblNewDepth = utl.ConvertUnits(shape.Page, dblNewDepth, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
+                        dblNewDepth = utl.ConvertUnits(shape.Page, dblNewDepth, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
                     Else
-                        dblNewDepth = utl.ConvertUnits(shape.Page, dblNewDepth, ICAOCommon.UnitUtils.ICUnit.kUnknownUnits, ICAOCommon.UnitUtils.ICUnit.kI18N_Units_m)
-                        dblNewDepth = utl.ConvertUnits(shape.Page, dblNewDepth, ICAOCommon.UnitUtils.ICUnit.kI18N_Units_m, ICAOCommon.UnitUtils.ICUnit.kI18N_Units_in)
+                        dblNewDepth = utl.ConvertUnits(shape.Page, dblNewDepth, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
+                        dblNewDepth = utl.ConvertUnits(shape.Page, dblNewDepth, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES)
                         dblNewDepth += 0.0001
                     End If
                     If dblNewDepth > 0 Then
@@ -690,12 +726,12 @@ Public Class HoleSimple
 
         If Not (objPart Is Nothing) Then
             'Add a Shape into the Part to hold the Holes
-            objComponents = objPart.Components(DordaTra.EyeShapeComponentTypes.eSCT_Shape).item(1)
-            objIShape = objComponents.Shapes(DordaTra.EyeShapeTypes.eST_IShape).Add
+            objComponents = objPart.Components(DordaTra.EyeShapeComponentTypes.triHistory).item(1)
+            objIShape = objComponents.Shapes(DordaTra.EyeShapeTypes.triTurnShape).Add
             'Insert a Profile to host the Hole
 
-            objCircleComponent = objIShape.Components(DordaTra.EyeShapeComponentTypes.eSCT_Profile).item(1)
-            objCircleComponent.Variable(DordaTra.EyeSolidComponentVariables.eSoCV_ShapeOp) = DordaTra.EyeShapeOperationTypes.eShOT_Cutout
+            objCircleComponent = objIShape.Components(DordaTra.EyeShapeComponentTypes.triSweep).item(1)
+            objCircleComponent.Variable(DordaTra.EyeSolidComponentVariables.triOperationType).Value = DordaTra.EyeShapeOperationTypes.triSubtract
             UpdateShape(objIShape)
             Return (objIShape)
         End If
@@ -824,36 +860,36 @@ Public Class HoleSimple
         Dim dblHToll As Double
         Dim dblThroughHoleHeight As Double
         Dim dblBendingHeight As Double = 0.0
-        iProfile = objShape.Components(DordaTra.EyeShapeComponentTypes.eSCT_Embossing).item(1)
+        iProfile = objShape.Components(DordaTra.EyeShapeComponentTypes.triProfile).item(1)
         objProf = iProfile.Profile
 
         ' Stops at the first curve that is not construction, axis or locator, or that has more
         ' than six curves. When none matches, objComp is left at the last curve. With no curves it
         ' stays Nothing and the vertex writes below throw.
-        For iCurrCircle = 1 To objProf.Components(DordaTra.EyeShapeComponentTypes.eSCT_ProfileCurve).Count
-            objComp = objProf.Components(DordaTra.EyeShapeComponentTypes.eSCT_ProfileCurve).item(iCurrCircle)
-            If (objComp.Construction <> DordaTra.EyeScalarBTypes.eSBT_Construction And _
-                objComp.Construction <> DordaTra.EyeScalarBTypes.eSBT_Axis And _
-                 objComp.Construction <> DordaTra.EyeScalarBTypes.eSBT_Locator) Or _
+        For iCurrCircle = 1 To objProf.Components(DordaTra.EyeShapeComponentTypes.triPath).Count
+            objComp = objProf.Components(DordaTra.EyeShapeComponentTypes.triPath).item(iCurrCircle)
+            If (objComp.Construction <> DordaTra.EyeScalarBTypes.triConstructionGeometry And _
+                objComp.Construction <> DordaTra.EyeScalarBTypes.triInfiniteConstruction And _
+                 objComp.Construction <> DordaTra.EyeScalarBTypes.triReferencePath) Or _
                 objComp.NumberOfCurves > 6 Then Exit For
         Next
 
 
         utl = New ICAOCommon.UnitUtils
         If Not m_bIsImperial Then
-            dblAttuatoreDiamCalc = utl.ConvertUnits(objShape.page, m_dblD, ICAOCommon.UnitUtils.ICUnit.kI18N_Units_mm, ICAOCommon.UnitUtils.ICUnit.kUnknownUnits)
-            dblThroughHoleHeight = utl.ConvertUnits(objShape.page, m_dblL, ICAOCommon.UnitUtils.ICUnit.kI18N_Units_mm, ICAOCommon.UnitUtils.ICUnit.kUnknownUnits)
-            dblThreadedL = utl.ConvertUnits(objShape.page, m_dblLF, ICAOCommon.UnitUtils.ICUnit.kI18N_Units_mm, ICAOCommon.UnitUtils.ICUnit.kUnknownUnits)
-            dblWrenchDisp = utl.ConvertUnits(objShape.page, m_dblP, ICAOCommon.UnitUtils.ICUnit.kI18N_Units_mm, ICAOCommon.UnitUtils.ICUnit.kUnknownUnits)
-            dblHToll = utl.ConvertUnits(objShape.page, m_dblHToll, ICAOCommon.UnitUtils.ICUnit.kI18N_Units_mm, ICAOCommon.UnitUtils.ICUnit.kUnknownUnits)
+            dblAttuatoreDiamCalc = utl.ConvertUnits(objShape.page, m_dblD, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+            dblThroughHoleHeight = utl.ConvertUnits(objShape.page, m_dblL, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+            dblThreadedL = utl.ConvertUnits(objShape.page, m_dblLF, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+            dblWrenchDisp = utl.ConvertUnits(objShape.page, m_dblP, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+            dblHToll = utl.ConvertUnits(objShape.page, m_dblHToll, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
         Else
 
 
-            dblAttuatoreDiamCalc = utl.ConvertUnits(objShape.page, m_dblD, ICAOCommon.UnitUtils.ICUnit.kI18N_Units_in, ICAOCommon.UnitUtils.ICUnit.kUnknownUnits)
-            dblThroughHoleHeight = utl.ConvertUnits(objShape.page, m_dblL, ICAOCommon.UnitUtils.ICUnit.kI18N_Units_in, ICAOCommon.UnitUtils.ICUnit.kUnknownUnits)
-            dblThreadedL = utl.ConvertUnits(objShape.page, m_dblLF, ICAOCommon.UnitUtils.ICUnit.kI18N_Units_in, ICAOCommon.UnitUtils.ICUnit.kUnknownUnits)
-            dblWrenchDisp = utl.ConvertUnits(objShape.page, m_dblP, ICAOCommon.UnitUtils.ICUnit.kI18N_Units_in, ICAOCommon.UnitUtils.ICUnit.kUnknownUnits)
-            dblHToll = utl.ConvertUnits(objShape.page, m_dblHToll, ICAOCommon.UnitUtils.ICUnit.kI18N_Units_in, ICAOCommon.UnitUtils.ICUnit.kUnknownUnits)
+            dblAttuatoreDiamCalc = utl.ConvertUnits(objShape.page, m_dblD, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+            dblThroughHoleHeight = utl.ConvertUnits(objShape.page, m_dblL, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+            dblThreadedL = utl.ConvertUnits(objShape.page, m_dblLF, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+            dblWrenchDisp = utl.ConvertUnits(objShape.page, m_dblP, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+            dblHToll = utl.ConvertUnits(objShape.page, m_dblHToll, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
         End If
 
 
@@ -931,81 +967,81 @@ Public Class HoleSimple
     ''' </summary>
     Private Sub SetHoleData(ByVal objShape As Object)
         Dim objCmp As Object
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eSCT_Variable).Count = 0 Then
-            objCmp = objShape.Components(DordaTra.EyeShapeComponentTypes.eSCT_Variable).add
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count = 0 Then
+            objCmp = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).add
         Else
-            objCmp = objShape.Components(DordaTra.EyeShapeComponentTypes.eSCT_Variable).Item(1)
+            objCmp = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
         End If
         ' An ID of zero means none assigned yet. The ID already stored in the shape is reused
         ' first, and a new one is generated only when the shape has none, so rewriting a shape
         ' keeps its ID.
         If m_lngCompID = 0 Then
-            m_lngCompID = objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 2).Value
+            m_lngCompID = objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 2).Value
             If m_lngCompID = 0 Then m_lngCompID = Utils.GenerateUniqueID
         End If
-        objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxString, 0).Value = "IronPRO"
-        objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 0).Value = 2009
+        objCmp.Variable(DordaTra.EyeVariableComponentVariables.triName, 0).Value = "IronPRO"
+        objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 0).Value = 2009
 
         'Aux 1 contiene il codice di IRONPRO corrente
-        objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxString, 1).Value = "HoleSimple"
+        objCmp.Variable(DordaTra.EyeVariableComponentVariables.triName, 1).Value = "HoleSimple"
         'Aux 2 contiene la versione IRONPRO --- La utilizzeremo poi per eventuali incompatibilità tra versioni
-        objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxString, 2).Value = ""
+        objCmp.Variable(DordaTra.EyeVariableComponentVariables.triName, 2).Value = ""
         'Settiamo i parametri
-        objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 0).Value = 2009
-        objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 1).Value = 1
-        objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 2).Value = CDbl(m_lngCompID)
+        objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 0).Value = 2009
+        objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 1).Value = 1
+        objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 2).Value = CDbl(m_lngCompID)
         ' CInt(True) is -1, so flags are stored as -1 or 0. GetHoleData turns any non-zero value
         ' back into True.
-        objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 3).Value = CInt(m_bTypeGAS)
-        objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 4).Value = m_iTypeThread
-        objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 5).Value = m_iTypeToll
-        objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 19).Value = m_dblTaperAngle
+        objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 3).Value = CInt(m_bTypeGAS)
+        objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 4).Value = m_iTypeThread
+        objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 5).Value = m_iTypeToll
+        objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 19).Value = m_dblTaperAngle
 
         If m_bIsThread Then
             If m_bCallout Then
-                objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 6).Value = 3
+                objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 6).Value = 3
             Else
                 'Da non passare in disegno
-                objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 6).Value = 1
+                objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 6).Value = 1
             End If
-            objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxString, 6).Value = m_strCallout
-            objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 11).Value = m_dblLF
-            objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 12).Value = m_dblP
-            objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 9).Value = m_dblL
+            objCmp.Variable(DordaTra.EyeVariableComponentVariables.triName, 6).Value = m_strCallout
+            objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 11).Value = m_dblLF
+            objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 12).Value = m_dblP
+            objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 9).Value = m_dblL
         Else
-            objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 6).Value = 0
-            objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxString, 6).Value = ""
+            objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 6).Value = 0
+            objCmp.Variable(DordaTra.EyeVariableComponentVariables.triName, 6).Value = ""
 
-            objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 11).Value = m_dblL
-            objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 12).Value = m_dblHToll
+            objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 11).Value = m_dblL
+            objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 12).Value = m_dblHToll
         End If
 
         If m_bIsThrough Then
-            objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 7).Value = 1
+            objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 7).Value = 1
             ' Str puts a leading space before a non-negative number, so 5 becomes " 5".
             ' GetHoleData reads it back with Val, which skips the space.
-            objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxString, 7).Value = Str(m_MaxHitNumberInRayTest)
+            objCmp.Variable(DordaTra.EyeVariableComponentVariables.triName, 7).Value = Str(m_MaxHitNumberInRayTest)
         Else
-            objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 7).Value = 0
-            objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxString, 7).Value = ""
+            objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 7).Value = 0
+            objCmp.Variable(DordaTra.EyeVariableComponentVariables.triName, 7).Value = ""
         End If
 
-        objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 8).Value = m_dblAngPunta
-        objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 10).Value = m_dblD
-        objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxString, 13).Value = m_strNorma
-        objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxString, 14).Value = m_strCodice
-        objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxString, 15).Value = m_strDataFile
+        objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 8).Value = m_dblAngPunta
+        objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10).Value = m_dblD
+        objCmp.Variable(DordaTra.EyeVariableComponentVariables.triName, 13).Value = m_strNorma
+        objCmp.Variable(DordaTra.EyeVariableComponentVariables.triName, 14).Value = m_strCodice
+        objCmp.Variable(DordaTra.EyeVariableComponentVariables.triName, 15).Value = m_strDataFile
 
         'PPR 8965
-        objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 25).Value = CInt(m_bCallP)
-        objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 26).Value = CInt(m_bCallTd)
-        objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 27).Value = CInt(m_bCallH)
-        objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 28).Value = CInt(m_bCallD1)
-        objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 29).Value = CInt(m_bCallC)
+        objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 25).Value = CInt(m_bCallP)
+        objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 26).Value = CInt(m_bCallTd)
+        objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 27).Value = CInt(m_bCallH)
+        objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 28).Value = CInt(m_bCallD1)
+        objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 29).Value = CInt(m_bCallC)
 
         'PPR 10889
-        objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 50).Value = CInt(m_bIsImperial)
-        objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 51).Value = m_iThreadPerInch
+        objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 50).Value = CInt(m_bIsImperial)
+        objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 51).Value = m_iThreadPerInch
     End Sub
 
     ''' <summary>
@@ -1018,65 +1054,65 @@ Public Class HoleSimple
     Private Function GetHoleData(ByVal objShape As Object) As Boolean
         Dim objCmp As Object
 
-        If objShape.Components(DordaTra.EyeShapeComponentTypes.eSCT_Variable).Count > 0 Then
-            objCmp = objShape.Components(DordaTra.EyeShapeComponentTypes.eSCT_Variable).Item(1)
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
+            objCmp = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
 
             'The Inov8 Property is object key
-            If objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 1).Value = 1 Then
+            If objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 1).Value = 1 Then
                 'PPR 7155
 
-                m_lngCompID = objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 2).Value
-                m_bTypeGAS = objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 3).Value
-                m_iTypeThread = objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 4).Value
-                m_iTypeToll = objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 5).Value
+                m_lngCompID = objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 2).Value
+                m_bTypeGAS = objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 3).Value
+                m_iTypeThread = objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 4).Value
+                m_iTypeToll = objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 5).Value
 
-                m_dblTaperAngle = objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 19).Value
+                m_dblTaperAngle = objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 19).Value
                 ' Aux number 6 is 3 for a thread with callout, 1 for a thread without, and 0 for a
                 ' plain hole. Any positive value is also taken as the drawing transfer flags.
-                If objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 6).Value > 0 Then
+                If objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 6).Value > 0 Then
                     m_bIsThread = True
-                    m_lDwgTransferFlags = objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 6).Value
-                    If objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 6).Value = 3 Then
+                    m_lDwgTransferFlags = objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 6).Value
+                    If objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 6).Value = 3 Then
                         m_bCallout = True
                     Else
                         m_bCallout = False
                     End If
-                    m_strCallout = objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxString, 6).Value
-                    m_dblLF = objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 11).Value
-                    m_dblP = objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 12).Value
+                    m_strCallout = objCmp.Variable(DordaTra.EyeVariableComponentVariables.triName, 6).Value
+                    m_dblLF = objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 11).Value
+                    m_dblP = objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 12).Value
 
-                    m_dblL = objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 9).Value
+                    m_dblL = objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 9).Value
                 Else
 
                     m_bIsThread = False
                     m_bCallout = False
                     m_strCallout = ""
-                    m_dblL = objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 11).Value
+                    m_dblL = objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 11).Value
 
-                    m_dblP = objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 12).Value
+                    m_dblP = objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 12).Value
                     ' A plain hole keeps its tolerance in the pitch field as well, so GetDiameters
                     ' reports D minus tolerance as its inner diameter.
                     m_dblHToll = m_dblP
 
                 End If
-                m_bIsThrough = objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 7).Value
+                m_bIsThrough = objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 7).Value
 
-                m_MaxHitNumberInRayTest = CInt(Val(objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxString, 7).Value))
-                m_dblAngPunta = objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 8).Value
+                m_MaxHitNumberInRayTest = CInt(Val(objCmp.Variable(DordaTra.EyeVariableComponentVariables.triName, 7).Value))
+                m_dblAngPunta = objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 8).Value
 
-                m_dblD = objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 10).Value
-                m_strNorma = objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxString, 13).Value
-                m_strCodice = objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxString, 14).Value
-                m_strDataFile = objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxString, 15).Value
+                m_dblD = objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10).Value
+                m_strNorma = objCmp.Variable(DordaTra.EyeVariableComponentVariables.triName, 13).Value
+                m_strCodice = objCmp.Variable(DordaTra.EyeVariableComponentVariables.triName, 14).Value
+                m_strDataFile = objCmp.Variable(DordaTra.EyeVariableComponentVariables.triName, 15).Value
                 'PPR 8965
-                m_bCallP = objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 25).Value
-                m_bCallTd = objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 26).Value
-                m_bCallH = objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 27).Value
-                m_bCallD1 = objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 28).Value
-                m_bCallC = objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 29).Value
+                m_bCallP = objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 25).Value
+                m_bCallTd = objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 26).Value
+                m_bCallH = objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 27).Value
+                m_bCallD1 = objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 28).Value
+                m_bCallC = objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 29).Value
                 'PPR 10889
-                m_bIsImperial = objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 50).Value
-                m_iThreadPerInch = objCmp.Variable(DordaTra.EyeVariableComponentVariables.eVaCV_AuxNumber, 51).Value
+                m_bIsImperial = objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 50).Value
+                m_iThreadPerInch = objCmp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 51).Value
                 Return True
 
             End If

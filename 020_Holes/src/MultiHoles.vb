@@ -72,9 +72,9 @@ Module MultiHoles
         objRayPoint = objMathUtil.CreateMathPoint(vDimension)
         ' These assignments replace the coordinates passed to CreateMathPoint with values
         ' converted to millimetres.
-        objRayPoint.X = Utils.ConvertFromPageUnitToUnit(objHole.page, dx, ICAOCommon.UnitUtils.ICUnit.ICU_MilliMeter)
-        objRayPoint.Y = Utils.ConvertFromPageUnitToUnit(objHole.page, dy, ICAOCommon.UnitUtils.ICUnit.ICU_MilliMeter)
-        objRayPoint.Z = Utils.ConvertFromPageUnitToUnit(objHole.page, dz, ICAOCommon.UnitUtils.ICUnit.ICU_MilliMeter)
+        objRayPoint.X = Utils.ConvertFromPageUnitToUnit(objHole.page, dx, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
+        objRayPoint.Y = Utils.ConvertFromPageUnitToUnit(objHole.page, dy, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
+        objRayPoint.Z = Utils.ConvertFromPageUnitToUnit(objHole.page, dz, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
 
         Dim dNx As Double, dNy As Double, dNz As Double
         objHole.GetNormal(dNx, dNy, dNz)
@@ -295,9 +295,9 @@ Module MultiHoles
         hole.Diameter = dDiam
         newHole = hole.CreateInPart(objPart)
         unUtilPart = New ICAOCommon.UnitUtils
-        dx = unUtilPart.ConvertUnits(objPart.Page, cIZPoint.X, ICAOCommon.UnitUtils.ICUnit.ICU_MilliMeter, ICAOCommon.UnitUtils.ICUnit.ICU_Meter)
-        dy = unUtilPart.ConvertUnits(objPart.Page, cIZPoint.Y, ICAOCommon.UnitUtils.ICUnit.ICU_MilliMeter, ICAOCommon.UnitUtils.ICUnit.ICU_Meter)
-        dz = unUtilPart.ConvertUnits(objPart.Page, cIZPoint.Z, ICAOCommon.UnitUtils.ICUnit.ICU_MilliMeter, ICAOCommon.UnitUtils.ICUnit.ICU_Meter)
+        dx = unUtilPart.ConvertUnits(objPart.Page, cIZPoint.X, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
+        dy = unUtilPart.ConvertUnits(objPart.Page, cIZPoint.Y, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
+        dz = unUtilPart.ConvertUnits(objPart.Page, cIZPoint.Z, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
 
         Utils.SetShapePosition(newHole, dx, dy, dz)
         getHoleRotation(objPart.page, cIZPoint, cIZDir, dRX, dRY, dRZ, dAngle)
@@ -349,9 +349,9 @@ Module MultiHoles
         hole.Diameter = dDiam
         objNewHole = hole.CreateInPart(objPart)
         unUtilPart = New ICAOCommon.UnitUtils
-        dx = unUtilPart.ConvertUnits(objPart.Page, cIZPoint.X, ICAOCommon.UnitUtils.ICUnit.ICU_MilliMeter, ICAOCommon.UnitUtils.ICUnit.ICU_Meter)
-        dy = unUtilPart.ConvertUnits(objPart.Page, cIZPoint.Y, ICAOCommon.UnitUtils.ICUnit.ICU_MilliMeter, ICAOCommon.UnitUtils.ICUnit.ICU_Meter)
-        dz = unUtilPart.ConvertUnits(objPart.Page, cIZPoint.Z, ICAOCommon.UnitUtils.ICUnit.ICU_MilliMeter, ICAOCommon.UnitUtils.ICUnit.ICU_Meter)
+        dx = unUtilPart.ConvertUnits(objPart.Page, cIZPoint.X, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
+        dy = unUtilPart.ConvertUnits(objPart.Page, cIZPoint.Y, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
+        dz = unUtilPart.ConvertUnits(objPart.Page, cIZPoint.Z, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
 
         Utils.SetShapePosition(objNewHole, dx, dy, dz)
         getHoleRotation(objPart.Page, cIZPoint, cIZDir, drx, dry, drz, daxisangle)
@@ -378,9 +378,9 @@ Module MultiHoles
         Dim unUtilPart As ICAOCommon.UnitUtils
         Dim dx As Double, dy As Double, dz As Double
         unUtilPart = New ICAOCommon.UnitUtils
-        dx = unUtilPart.ConvertUnits(objPage, cIZPoint.X, ICAOCommon.UnitUtils.ICUnit.ICU_MilliMeter, ICAOCommon.UnitUtils.ICUnit.ICU_Meter)
-        dy = unUtilPart.ConvertUnits(objPage, cIZPoint.Y, ICAOCommon.UnitUtils.ICUnit.ICU_MilliMeter, ICAOCommon.UnitUtils.ICUnit.ICU_Meter)
-        dz = unUtilPart.ConvertUnits(objPage, cIZPoint.Z, ICAOCommon.UnitUtils.ICUnit.ICU_MilliMeter, ICAOCommon.UnitUtils.ICUnit.ICU_Meter)
+        dx = unUtilPart.ConvertUnits(objPage, cIZPoint.X, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
+        dy = unUtilPart.ConvertUnits(objPage, cIZPoint.Y, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
+        dz = unUtilPart.ConvertUnits(objPage, cIZPoint.Z, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
         vecPoint1.SetPosition(0, 0, 1)
         vecOrigine.SetPosition(0, 0, 0)
         vecDir.SetPosition(cIZDir.X, cIZDir.Y, cIZDir.Z)
@@ -610,9 +610,9 @@ Module MultiHoles
         objPart = tmpTS.instanceshape
 
         unUtil = New ICAOCommon.UnitUtils
-        dLx = unUtil.ConvertUnits(objPage, cZrayResult.HitPoint.X, ICAOCommon.UnitUtils.ICUnit.ICU_MilliMeter, ICAOCommon.UnitUtils.ICUnit.ICU_Meter)
-        dLy = unUtil.ConvertUnits(objPage, cZrayResult.HitPoint.Y, ICAOCommon.UnitUtils.ICUnit.ICU_MilliMeter, ICAOCommon.UnitUtils.ICUnit.ICU_Meter)
-        dLz = unUtil.ConvertUnits(objPage, cZrayResult.HitPoint.Z, ICAOCommon.UnitUtils.ICUnit.ICU_MilliMeter, ICAOCommon.UnitUtils.ICUnit.ICU_Meter)
+        dLx = unUtil.ConvertUnits(objPage, cZrayResult.HitPoint.X, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
+        dLy = unUtil.ConvertUnits(objPage, cZrayResult.HitPoint.Y, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
+        dLz = unUtil.ConvertUnits(objPage, cZrayResult.HitPoint.Z, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
 
         cItrf = New ICAOCommon.ICTransform
         cItrf.SetPosition(dLx, dLy, dLz)

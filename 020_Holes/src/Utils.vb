@@ -68,25 +68,25 @@ Module Utils
     Public Sub SetShapePosition(ByVal shape As Object, ByVal X As Double, ByVal y As Double, ByVal z As Double)
         ' The setters and getters all use the first position-and-anchor component, which the shape
         ' must have.
-        Dim iShape As Object = shape.Components(EyeShapeComponentTypes.EyePositionAndAnchorComponent)(1)
-        iShape.Variable(EyePositionAndAnchorComponentVariables.EyePositionAndAnchorComponentVariable_xPosition).Value = X
-        iShape.Variable(EyePositionAndAnchorComponentVariables.EyePositionAndAnchorComponentVariable_yPosition).Value = y
-        iShape.Variable(EyePositionAndAnchorComponentVariables.EyePositionAndAnchorComponentVariable_zPosition).Value = z
+        Dim iShape As Object = shape.Components(EyeShapeComponentTypes.triPosition)(1)
+        iShape.Variable(EyePositionAndAnchorComponentVariables.triX).Value = X
+        iShape.Variable(EyePositionAndAnchorComponentVariables.triY).Value = y
+        iShape.Variable(EyePositionAndAnchorComponentVariables.triZ).Value = z
     End Sub
 
     Public Sub SetShapeRotation(ByVal shape As Object, ByVal RotX As Double, ByVal RotY As Double, ByVal RotZ As Double, ByVal RotAngle As Double)
-        Dim iShape As Object = shape.Components(EyeShapeComponentTypes.EyePositionAndAnchorComponent)(1)
-        iShape.Variable(EyePositionAndAnchorComponentVariables.EyePositionAndAnchorComponentVariable_xRotation).Value = RotX
-        iShape.Variable(EyePositionAndAnchorComponentVariables.EyePositionAndAnchorComponentVariable_yRotation).Value = RotY
-        iShape.Variable(EyePositionAndAnchorComponentVariables.EyePositionAndAnchorComponentVariable_zRotation).Value = RotZ
-        iShape.Variable(EyePositionAndAnchorComponentVariables.EyePositionAndAnchorComponentVariable_rotationAngle).Value = RotAngle
+        Dim iShape As Object = shape.Components(EyeShapeComponentTypes.triPosition)(1)
+        iShape.Variable(EyePositionAndAnchorComponentVariables.triRotX).Value = RotX
+        iShape.Variable(EyePositionAndAnchorComponentVariables.triRotY).Value = RotY
+        iShape.Variable(EyePositionAndAnchorComponentVariables.triRotZ).Value = RotZ
+        iShape.Variable(EyePositionAndAnchorComponentVariables.triRotAngle).Value = RotAngle
     End Sub
 
     Public Sub GetShapePosition(ByVal shape As Object, ByRef X As Double, ByRef y As Double, ByRef z As Double)
-        Dim iShape As Object = shape.Components(EyeShapeComponentTypes.EyePositionAndAnchorComponent)(1)
-        X = iShape.Variable(EyePositionAndAnchorComponentVariables.EyePositionAndAnchorComponentVariable_xPosition).Value
-        y = iShape.Variable(EyePositionAndAnchorComponentVariables.EyePositionAndAnchorComponentVariable_yPosition).Value
-        z = iShape.Variable(EyePositionAndAnchorComponentVariables.EyePositionAndAnchorComponentVariable_zPosition).Value
+        Dim iShape As Object = shape.Components(EyeShapeComponentTypes.triPosition)(1)
+        X = iShape.Variable(EyePositionAndAnchorComponentVariables.triX).Value
+        y = iShape.Variable(EyePositionAndAnchorComponentVariables.triY).Value
+        z = iShape.Variable(EyePositionAndAnchorComponentVariables.triZ).Value
     End Sub
 
     Public Function CalcValueOfThrough(ByVal shape As Object) As Double
@@ -197,13 +197,13 @@ Module Utils
         Dim hVersion As Integer
         Dim iShape As Object
         Dim iSolid As Object
-        If objHole.Components(EyeShapeComponentTypes.EyeVariableComponent).Count > 0 Then
-            iShape = objHole.Components(EyeShapeComponentTypes.EyeVariableComponent)(1)
-            hVersion = iShape.Variable(EyeVariableComponentVariables.EyeVariableComponentVariable_value, 0).Value
-            iSolid = objHole.Components(EyeShapeComponentTypes.EyeSolidComponent)(1)
+        If objHole.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
+            iShape = objHole.Components(EyeShapeComponentTypes.triVariable)(1)
+            hVersion = iShape.Variable(EyeVariableComponentVariables.triNumber, 0).Value
+            iSolid = objHole.Components(EyeShapeComponentTypes.triSweep)(1)
             ' Activated handles override the stored value, and the version reads as 0. A shape
             ' with no variable component also reads as 0.
-            If iSolid.Variable(EyeSolidComponentVariables.EyeSolidComponentVariable_activatedHandles).Value <> 0 Then
+            If iSolid.Variable(EyeSolidComponentVariables.triActivatedEditHandles).Value <> 0 Then
                 hVersion = 0
             Else
 
@@ -218,19 +218,19 @@ Module Utils
         ' Auto update is off while the profile is rebuilt, so the shape regenerates once when it
         ' is turned back on.
         shape.AutoUpdate = False
-        iLoop = shape.Components(EyeShapeComponentTypes.EyeProfileSweepComponent)(1)
+        iLoop = shape.Components(EyeShapeComponentTypes.triProfile)(1)
         iProfile = iLoop.Profile
-        If iProfile.Components(EyeShapeComponentTypes.EyeProfileComponent).Count > 0 Then
+        If iProfile.Components(EyeShapeComponentTypes.triPath).Count > 0 Then
             ' Count is read once when the loop starts and item 1 is removed on every pass, so
             ' every existing profile is deleted without index shifting.
-            For i As Integer = 1 To iProfile.Components(EyeShapeComponentTypes.EyeProfileComponent).Count
-                ix = iProfile.Components(EyeShapeComponentTypes.EyeProfileComponent)(1)
-                iProfile.Components(EyeShapeComponentTypes.EyeProfileComponent).Remove(ix)
+            For i As Integer = 1 To iProfile.Components(EyeShapeComponentTypes.triPath).Count
+                ix = iProfile.Components(EyeShapeComponentTypes.triPath)(1)
+                iProfile.Components(EyeShapeComponentTypes.triPath).Remove(ix)
             Next
         End If
         ' Closed outline. Worked for Radius 5, lung 20: a step 10 wide and 1 deep, narrowing to x
         ' = 5 at depth 1, straight down to depth 20, then back up along x = 0.
-        ix = iProfile.Components(EyeShapeComponentTypes.EyeProfileComponent).Add
+        ix = iProfile.Components(EyeShapeComponentTypes.triPath).Add
         ix.SetStartPoint(0, 0)
         ix.AddLineTo(Radius * 2, 0)
         ix.AddLineTo(Radius * 2, -1)
@@ -239,17 +239,17 @@ Module Utils
         ix.AddLineTo(Radius, -lung)
         ix.AddLineTo(0, -lung)
         ix.AddLineTo(0, 0)
-        iSolid = shape.Components(EyeShapeComponentTypes.EyeSolidComponent)(1)
+        iSolid = shape.Components(EyeShapeComponentTypes.triSweep)(1)
         ' Handles switched off together with slot 0 = 6 make getHoleVersion report 6 for this
         ' shape.
-        iSolid.Variable(EyeSolidComponentVariables.EyeSolidComponentVariable_activatedHandles).Value = 0
-        If shape.Components(EyeShapeComponentTypes.EyeVariableComponent).Count = 0 Then
-            iRev = shape.Components(EyeShapeComponentTypes.EyeVariableComponent).Add
+        iSolid.Variable(EyeSolidComponentVariables.triActivatedEditHandles).Value = 0
+        If shape.Components(EyeShapeComponentTypes.triVariable).Count = 0 Then
+            iRev = shape.Components(EyeShapeComponentTypes.triVariable).Add
         Else
-            iRev = shape.Components(EyeShapeComponentTypes.EyeVariableComponent)(1)
+            iRev = shape.Components(EyeShapeComponentTypes.triVariable)(1)
         End If
 
-        iRev.Variable(EyeVariableComponentVariables.EyeVariableComponentVariable_value, 0).Value = 6
+        iRev.Variable(EyeVariableComponentVariables.triNumber, 0).Value = 6
         shape.AutoUpdate = True
     End Sub
 
@@ -266,22 +266,22 @@ Module Utils
 
     Public Sub SetShapeBehavior(ByVal objShape As Object, ByVal strClassID As String)
         Dim iFace As Object
-        If objShape.Components(EyeShapeComponentTypes.EyeBehaviorComponent).Count = 0 Then
-            iFace = objShape.Components(EyeShapeComponentTypes.EyeBehaviorComponent).Add
+        If objShape.Components(EyeShapeComponentTypes.triUIBehavior).Count = 0 Then
+            iFace = objShape.Components(EyeShapeComponentTypes.triUIBehavior).Add
         Else
-            iFace = objShape.Components(EyeShapeComponentTypes.EyeBehaviorComponent).Item(1)
+            iFace = objShape.Components(EyeShapeComponentTypes.triUIBehavior).Item(1)
         End If
         ' Drag, left click and double click are all set to no action. The first existing component
         ' of each kind is reused, so a repeat call overwrites values instead of adding components.
-        iFace.Variable(EyeBehaviorComponentVariables.EyeBehaviorComponentVariable_dragAction).Value = EyeEventActions.EyeEventAction_none
-        iFace.Variable(EyeBehaviorComponentVariables.EyeBehaviorComponentVariable_leftClickAction).Value = EyeEventActions.EyeEventAction_none
-        iFace.Variable(EyeBehaviorComponentVariables.EyeBehaviorComponentVariable_doubleClickAction).Value = EyeEventActions.EyeEventAction_none
-        If objShape.Components(EyeShapeComponentTypes.EyeAddOnComponent).Count = 0 Then
-            iFace = objShape.Components(EyeShapeComponentTypes.EyeAddOnComponent).Add
+        iFace.Variable(EyeBehaviorComponentVariables.triMoveControl).Value = EyeEventActions.triDefault
+        iFace.Variable(EyeBehaviorComponentVariables.triDropEvent).Value = EyeEventActions.triDefault
+        iFace.Variable(EyeBehaviorComponentVariables.triDoubleClickEvent).Value = EyeEventActions.triDefault
+        If objShape.Components(EyeShapeComponentTypes.triAddOn).Count = 0 Then
+            iFace = objShape.Components(EyeShapeComponentTypes.triAddOn).Add
         Else
-            iFace = objShape.Components(EyeShapeComponentTypes.EyeAddOnComponent).Item(1)
+            iFace = objShape.Components(EyeShapeComponentTypes.triAddOn).Item(1)
         End If
-        iFace.Variable(EyeAddOnComponentVariables.EyeAddOnComponentVariable_classId).Value = strClassID
+        iFace.Variable(EyeAddOnComponentVariables.triClassID).Value = strClassID
     End Sub
 
     Public Sub ResetThreadImage(ByVal pHole As Object, ByVal dblRadius As Double, ByVal dblHeight As Double)
@@ -325,10 +325,10 @@ Module Utils
         End If
         ' Reuses the outline's surface-finish component or adds one. Its finish supplies the
         ' color, intensity and transparency copied onto the probed faces.
-        If objOutline.Components(EyeShapeComponentTypes.EyeSurfaceFinishComponent).Count = 0 Then
-            objOutTShape = objOutline.Components(EyeShapeComponentTypes.EyeSurfaceFinishComponent).Add()
+        If objOutline.Components(EyeShapeComponentTypes.triShapeFinish).Count = 0 Then
+            objOutTShape = objOutline.Components(EyeShapeComponentTypes.triShapeFinish).Add()
         Else
-            objOutTShape = objOutline.Components(EyeShapeComponentTypes.EyeSurfaceFinishComponent)(1)
+            objOutTShape = objOutline.Components(EyeShapeComponentTypes.triShapeFinish)(1)
         End If
         iFaceTemp = objOutTShape.SurfaceFinish
 
@@ -336,13 +336,13 @@ Module Utils
         objTransform.SetPosition(pos.PosX, pos.PosY, pos.PosZ)
         objTransform.SetRotation(pos.RotX, pos.RotY, pos.RotZ, pos.RotAngle)
 
-        If objOutline.Components(EyeShapeComponentTypes.EyeStockComponent).Count = 0 Then
-            waferFace = objOutline.Components(EyeShapeComponentTypes.EyeStockComponent).Add
+        If objOutline.Components(EyeShapeComponentTypes.triFaceFinish).Count = 0 Then
+            waferFace = objOutline.Components(EyeShapeComponentTypes.triFaceFinish).Add
         Else
             ' If fetching the existing stock component fails, waferFace is Nothing and the search
             ' is skipped.
             On Error Resume Next
-            waferFace = objOutline.Components(EyeShapeComponentTypes.EyeStockComponent)(1)
+            waferFace = objOutline.Components(EyeShapeComponentTypes.triFaceFinish)(1)
             If Err.Number <> 0 Then
                 waferFace = Nothing
             End If
@@ -366,9 +366,9 @@ Module Utils
                 iUtils = New UnitUtils()
                 ' The stock's point lookup is given meters, so each probe coordinate is converted
                 ' from page units.
-                nBox(1) = iUtils.ConvertUnits(pHole.Page, bBox(1), ICAOCommon.UnitUtils.ICUnit.icUnitPage, ICAOCommon.UnitUtils.ICUnit.icUnitMeters)
-                nBox(2) = iUtils.ConvertUnits(pHole.Page, bBox(2), ICAOCommon.UnitUtils.ICUnit.icUnitPage, ICAOCommon.UnitUtils.ICUnit.icUnitMeters)
-                nBox(3) = iUtils.ConvertUnits(pHole.Page, bBox(3), ICAOCommon.UnitUtils.ICUnit.icUnitPage, ICAOCommon.UnitUtils.ICUnit.icUnitMeters)
+                nBox(1) = iUtils.ConvertUnits(pHole.Page, bBox(1), ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
+                nBox(2) = iUtils.ConvertUnits(pHole.Page, bBox(2), ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
+                nBox(3) = iUtils.ConvertUnits(pHole.Page, bBox(3), ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
                 iUtils = Nothing
                 ' Errors from the lookup and from setting face properties are ignored until the On
                 ' Error GoTo 0 below. A failed lookup counts as a miss.
@@ -460,7 +460,7 @@ Module Utils
             pgWidth = New UnitUtils()
             Call pHole.GetNormal(bBox(1), bBox(2), bBox(3))
             iFACE0.TextureFile = texturePathName
-            iFACE0.ProjectionType(1) = EyeTextureProjectionTypes.eyeTextureProjectionTypesCylindrical
+            iFACE0.ProjectionType(1) = EyeTextureProjectionTypes.triCylindrical
             iFACE0.VerticalRatio(1) = 1
             iFACE0.HorizontalRatio(1) = 1
             iFACE0.ProjectionWidth(1) = 2 * Math.PI * dblRadius
@@ -524,10 +524,10 @@ Module Utils
         If objOutline Is Nothing Then
             Exit Sub
         End If
-        If objOutline.Components(EyeShapeComponentTypes.EyeSurfaceFinishComponent).Count = 0 Then
-            objOutTShape = objOutline.Components(EyeShapeComponentTypes.EyeSurfaceFinishComponent).Add()
+        If objOutline.Components(EyeShapeComponentTypes.triShapeFinish).Count = 0 Then
+            objOutTShape = objOutline.Components(EyeShapeComponentTypes.triShapeFinish).Add()
         Else
-            objOutTShape = objOutline.Components(EyeShapeComponentTypes.EyeSurfaceFinishComponent)(1)
+            objOutTShape = objOutline.Components(EyeShapeComponentTypes.triShapeFinish)(1)
         End If
         iFaceTemp = objOutTShape.SurfaceFinish
 
@@ -535,11 +535,11 @@ Module Utils
         objTransform.SetPosition(pos.PosX, pos.PosY, pos.PosZ)
         objTransform.SetRotation(pos.RotX, pos.RotY, pos.RotZ, pos.RotAngle)
 
-        If objOutline.Components(EyeShapeComponentTypes.EyeStockComponent).Count = 0 Then
-            waferFace = objOutline.Components(EyeShapeComponentTypes.EyeStockComponent).Add
+        If objOutline.Components(EyeShapeComponentTypes.triFaceFinish).Count = 0 Then
+            waferFace = objOutline.Components(EyeShapeComponentTypes.triFaceFinish).Add
         Else
             On Error Resume Next
-            waferFace = objOutline.Components(EyeShapeComponentTypes.EyeStockComponent)(1)
+            waferFace = objOutline.Components(EyeShapeComponentTypes.triFaceFinish)(1)
             If Err.Number <> 0 Then
                 waferFace = Nothing
             End If
@@ -557,9 +557,9 @@ Module Utils
                 objTransform.ShiftLocal(xPos, yPos, 0)
                 objTransform.GetPosition(bBox(1), bBox(2), bBox(3))
                 iUtils = New UnitUtils()
-                nBox(1) = iUtils.ConvertUnits(pHole.Page, bBox(1), ICAOCommon.UnitUtils.ICUnit.icUnitPage, ICAOCommon.UnitUtils.ICUnit.icUnitMeters)
-                nBox(2) = iUtils.ConvertUnits(pHole.Page, bBox(2), ICAOCommon.UnitUtils.ICUnit.icUnitPage, ICAOCommon.UnitUtils.ICUnit.icUnitMeters)
-                nBox(3) = iUtils.ConvertUnits(pHole.Page, bBox(3), ICAOCommon.UnitUtils.ICUnit.icUnitPage, ICAOCommon.UnitUtils.ICUnit.icUnitMeters)
+                nBox(1) = iUtils.ConvertUnits(pHole.Page, bBox(1), ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
+                nBox(2) = iUtils.ConvertUnits(pHole.Page, bBox(2), ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
+                nBox(3) = iUtils.ConvertUnits(pHole.Page, bBox(3), ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
                 iUtils = Nothing
                 On Error Resume Next
                 iFace = Nothing
@@ -579,11 +579,11 @@ Module Utils
                 End If
                 If setProp Then
                     iUtils = New UnitUtils()
-                    objLength = iUtils.ConvertUnits(pHole.Page, (6.25 / dblThreadsPerInch), ICAOCommon.UnitUtils.ICUnit.icUnitInches, ICAOCommon.UnitUtils.ICUnit.icUnitPage)
+                    objLength = iUtils.ConvertUnits(pHole.Page, (6.25 / dblThreadsPerInch), ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
                     iUtils = Nothing
                     pHole.GetNormal(elemNormal(1), elemNormal(2), elemNormal(3))
                     iFace.TextureFile = texturePathName
-                    iFace.ProjectionType(1) = EyeTextureProjectionTypes.eyeTextureProjectionTypesCylindrical
+                    iFace.ProjectionType(1) = EyeTextureProjectionTypes.triCylindrical
                     iFace.VerticalRatio(1) = 1
                     iFace.HorizontalRatio(1) = 1
                     ' One texture width wraps exactly once around the hole's circumference.
@@ -614,38 +614,38 @@ Module Utils
         Debug.Print("Utils.InchesToPage(" & dblValue & ")")
         Dim iUtils As UnitUtils
         iUtils = New UnitUtils()
-        InchesToPageUnits = iUtils.ConvertUnits(objPage, dblValue, ICAOCommon.UnitUtils.ICUnit.icUnitInches, ICAOCommon.UnitUtils.ICUnit.icUnitPage)
+        InchesToPageUnits = iUtils.ConvertUnits(objPage, dblValue, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
     End Function
 
 
     Public Function GetHoleType(ByVal objIShape As Object) As Integer
         Dim iUpd As Object
-        If objIShape.Components(EyeShapeComponentTypes.EyeVariableComponent).Count > 0 Then
-            iUpd = objIShape.Components(EyeShapeComponentTypes.EyeVariableComponent)(1)
+        If objIShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
+            iUpd = objIShape.Components(EyeShapeComponentTypes.triVariable)(1)
             ' Without a variable component, the function returns the default 0.
-            GetHoleType = iUpd.Variable(EyeVariableComponentVariables.EyeVariableComponentVariable_value, 1).Value
+            GetHoleType = iUpd.Variable(EyeVariableComponentVariables.triNumber, 1).Value
         End If
     End Function
 
     Public Function IsHoleThread(ByVal objIShape As Object) As Integer
         Dim iUpd As Object
-        If objIShape.Components(EyeShapeComponentTypes.EyeVariableComponent).Count > 0 Then
-            iUpd = objIShape.Components(EyeShapeComponentTypes.EyeVariableComponent)(1)
-            IsHoleThread = iUpd.Variable(EyeVariableComponentVariables.EyeVariableComponentVariable_value, 6).Value
+        If objIShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
+            iUpd = objIShape.Components(EyeShapeComponentTypes.triVariable)(1)
+            IsHoleThread = iUpd.Variable(EyeVariableComponentVariables.triNumber, 6).Value
         End If
     End Function
 
     Public Function GetHoleLength(ByVal objShape As Object) As Double
         Dim iVariable As Object
         GetHoleLength = 0
-        If objShape.Components(EyeShapeComponentTypes.EyeVariableComponent).Count > 0 Then
-            iVariable = objShape.Components(EyeShapeComponentTypes.EyeVariableComponent)(1)
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
+            iVariable = objShape.Components(EyeShapeComponentTypes.triVariable)(1)
             ' A nonzero slot 6 (the value IsHoleThread returns) makes slot 9 the length; otherwise
             ' slot 11 is used. No variable component gives 0.
-            If iVariable.Variable(EyeVariableComponentVariables.EyeVariableComponentVariable_value, 6).Value > 0 Then
-                GetHoleLength = iVariable.Variable(EyeVariableComponentVariables.EyeVariableComponentVariable_value, 9).Value
+            If iVariable.Variable(EyeVariableComponentVariables.triNumber, 6).Value > 0 Then
+                GetHoleLength = iVariable.Variable(EyeVariableComponentVariables.triNumber, 9).Value
             Else
-                GetHoleLength = iVariable.Variable(EyeVariableComponentVariables.EyeVariableComponentVariable_value, 11).Value
+                GetHoleLength = iVariable.Variable(EyeVariableComponentVariables.triNumber, 11).Value
             End If
         End If
     End Function
@@ -699,10 +699,10 @@ Module Utils
         pathName = GetShapePathName(objShape)
         ' The current selection is saved so it can be rebuilt after the temporary selection used
         ' for the lookup.
-        Dim selItems = objShape.Page.SelectedItems(EyeSelectedItemsTypes.EyeSelectedItemsTarget)
-        objShape.Page.SelectItem(pathName, EyeSelectActionType.eyeSelectActionToggle)
+        Dim selItems = objShape.Page.SelectedItems(EyeSelectedItemsTypes.triTreeShape)
+        objShape.Page.SelectItem(pathName, EyeSelectActionType.triSelectAdd)
         objShape.name = dblName
-        Dim p1 = objShape.Page.SelectedItems(EyeSelectedItemsTypes.EyeSelectedItemsTarget)
+        Dim p1 = objShape.Page.SelectedItems(EyeSelectedItemsTypes.triTreeShape)
         Dim p2 = p1.Item(1)
 
         If (Not p2 Is Nothing) Then
@@ -730,7 +730,7 @@ Module Utils
         objShape.Page.ClearSelectedItems()
         If Not selItems Is Nothing Then
             For T = 1 To selItems.count
-                objShape.Page.SelectItem(selItems.item(T), EyeSelectActionType.eyeSelectActionAdd)
+                objShape.Page.SelectItem(selItems.item(T), EyeSelectActionType.triSelectAdd)
             Next
         End If
         XformShapeToIZElement = retElem
@@ -810,7 +810,7 @@ Module Utils
                     ' Depth-first search that descends into parts, assemblies and type 0 nodes
                     ' with children. A node matches only if its InstanceShape is the same object
                     ' as pShape.
-                    If (objTmp1.InstanceShape.Type = EyeShapeTypes.eyeShapeTypePart) Or (objTmp1.InstanceShape.Type = EyeShapeTypes.eyeShapeTypeAssembly) Then
+                    If (objTmp1.InstanceShape.Type = EyeShapeTypes.triCompoundShape) Or (objTmp1.InstanceShape.Type = EyeShapeTypes.triGroupShape) Then
                         XFormShapeToTreeShape = XFormShapeToTreeShape(objTmp1.ChildShapes, pShape)
                         If Not XFormShapeToTreeShape Is Nothing Then
                             Exit Function
@@ -882,10 +882,10 @@ Module Utils
         surorhole = objHole.Parent
         ' A sheet-metal parent with a positive thickness returns that thickness directly, with no
         ' ray casting.
-        If surorhole.Type = EyeShapeTypes.eyeShapeTypeAssembly Then
-            If surorhole.Components(EyeShapeComponentTypes.EyeSheetMetalComponent).Count <> 0 Then
-                If surorhole.Components(EyeShapeComponentTypes.EyeSheetMetalComponent).Item(1).SheetThickness > 0 Then
-                    GetThroughHoleHeight = surorhole.Components(EyeShapeComponentTypes.EyeSheetMetalComponent).Item(1).SheetThickness
+        If surorhole.Type = EyeShapeTypes.triGroupShape Then
+            If surorhole.Components(EyeShapeComponentTypes.triSMPart).Count <> 0 Then
+                If surorhole.Components(EyeShapeComponentTypes.triSMPart).Item(1).SheetThickness > 0 Then
+                    GetThroughHoleHeight = surorhole.Components(EyeShapeComponentTypes.triSMPart).Item(1).SheetThickness
                     Exit Function
                 End If
             End If
@@ -894,10 +894,10 @@ Module Utils
         If surorhole Is Nothing Then
             Exit Function
         Else
-            If surorhole.Components(EyeShapeComponentTypes.EyeSizeBoxComponent).Count = 0 Then
+            If surorhole.Components(EyeShapeComponentTypes.triSizeBox).Count = 0 Then
                 Exit Function
             Else
-                pl = surorhole.Components(EyeShapeComponentTypes.EyeSizeBoxComponent).Item(1)
+                pl = surorhole.Components(EyeShapeComponentTypes.triSizeBox).Item(1)
                 If (pl Is Nothing) Then
                     Exit Function
                 End If
@@ -918,12 +918,12 @@ Module Utils
         ' against every sibling.
         offsetParentVector = UPParentVector.MultiplyByVector(offsetParentVector)
 
-        If objHole.Components(EyeShapeComponentTypes.EyeVariableComponent).count > 0 Then
-            Dim iUpd1 = objHole.Components(EyeShapeComponentTypes.EyeVariableComponent)(1)
-            holeDiameter = iUpd1.Variable(EyeVariableComponentVariables.EyeVariableComponentVariable_value, 10).Value
+        If objHole.Components(EyeShapeComponentTypes.triVariable).count > 0 Then
+            Dim iUpd1 = objHole.Components(EyeShapeComponentTypes.triVariable)(1)
+            holeDiameter = iUpd1.Variable(EyeVariableComponentVariables.triNumber, 10).Value
             ' Slot 10 is read as a value in centimeters and halved, then converted to page units
             ' for the slant correction. With no variable component the offset stays 0.
-            surSurfaceDistance = uu.ConvertUnits(objHole.Page, holeDiameter / 2, ICAOCommon.UnitUtils.ICUnit.icUnitCentimeters, ICAOCommon.UnitUtils.ICUnit.icUnitPage)
+            surSurfaceDistance = uu.ConvertUnits(objHole.Page, holeDiameter / 2, ICAOCommon.UnitUtils.ICUnit.UNIT_CENTIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
         End If
 
         For fi = 1 To pl.Shapes.count
@@ -932,11 +932,11 @@ Module Utils
             Dim tcplShape As Object
             tcplShape = pl.Shapes.Item(fi)
             On Error Resume Next
-            Dim iBody As Object = tcplShape.components(EyeShapeComponentTypes.EyeSolidComponent)(1)
+            Dim iBody As Object = tcplShape.components(EyeShapeComponentTypes.triSweep)(1)
             If Not iBody Is Nothing Then
                 ' Solids that add material are not tested, nor is the hole itself or any
                 ' suppressed shape.
-                If iBody.Variable(EyeSolidComponentVariables.eyeSolidComponentVariable_operation).Value = EyeShapeOperationTypes.eyeShapeOperationBooleanAdd Then
+                If iBody.Variable(EyeSolidComponentVariables.triOperationType).Value = EyeShapeOperationTypes.triUnite Then
                     Continue For
                 End If
             End If
@@ -997,7 +997,7 @@ Module Utils
                             ' Only hits ahead of the hole along its drill direction and on the
                             ' outward side of that face count, because FindRayPlaneIntersection
                             ' also returns points behind the ray start.
-                            If nbDist < minDist And offset.GetColinearStatus(intersectionPoint(loji)) = ICAOCommon.ICVector4d.ICColinearStatus.eyeSameDirection And intersectionPoint(loji).Dot(vecRay(loji)) > 0 Then
+                            If nbDist < minDist And offset.GetColinearStatus(intersectionPoint(loji)) = ICAOCommon.ICVector4d.ICColinearStatus.icColinearSameDirection And intersectionPoint(loji).Dot(vecRay(loji)) > 0 Then
                                 minDist = nbDist
                                 minDistIdx = loji
                             End If
@@ -1083,21 +1083,21 @@ Module Utils
         If Not objTShape Is Nothing Then
             objShape.Page.clearselecteditems()
             ' The tree-shape node is selected, not the scene shape, and then the page is redrawn.
-            objShape.Page.SelectItem(objTShape, EyeSelectActionType.eyeSelectActionNormal)
+            objShape.Page.SelectItem(objTShape, EyeSelectActionType.triSelectOnly)
             objShape.Page.Update()
         End If
     End Sub
 
     Public Function isAnIronPROHole(ByVal objShape As Object) As Boolean
         isAnIronPROHole = False
-        If objShape.Type = EyeShapeTypes.eyeShapeTypeSolid Then
-            If objShape.Components(EyeShapeComponentTypes.EyeVariableComponent).Count > 0 Then
+        If objShape.Type = EyeShapeTypes.triTurnShape Then
+            If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
                 Dim oIcon As Object
-                oIcon = objShape.Components(EyeShapeComponentTypes.EyeVariableComponent).Item(1)
+                oIcon = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
                 ' Matches a solid whose first variable component holds the tag in string slot 0
                 ' and a slot 1 value starting with "Hole". "HoleNPT" shapes pass this check too.
-                If ((oIcon.Variable(EyeVariableComponentVariables.EyeVariableComponentVariable_stringValue, 0).Value = "IronPRO" _
-                And Left(oIcon.Variable(EyeVariableComponentVariables.EyeVariableComponentVariable_stringValue, 1).Value, 4) = "Hole") _
+                If ((oIcon.Variable(EyeVariableComponentVariables.triName, 0).Value = "IronPRO" _
+                And Left(oIcon.Variable(EyeVariableComponentVariables.triName, 1).Value, 4) = "Hole") _
                   ) Then
                     isAnIronPROHole = True
                 End If
@@ -1107,12 +1107,12 @@ Module Utils
 
     Public Function isAnIronPRONPTHole(ByVal objShape As Object) As Boolean
         isAnIronPRONPTHole = False
-        If objShape.Type = EyeShapeTypes.eyeShapeTypeSolid Then
-            If objShape.Components(EyeShapeComponentTypes.EyeVariableComponent).Count > 0 Then
+        If objShape.Type = EyeShapeTypes.triTurnShape Then
+            If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
                 Dim oIcon As Object
-                oIcon = objShape.Components(EyeShapeComponentTypes.EyeVariableComponent).Item(1)
-                If ((oIcon.Variable(EyeVariableComponentVariables.EyeVariableComponentVariable_stringValue, 0).Value = "IronPRO" _
-                And Left(oIcon.Variable(EyeVariableComponentVariables.EyeVariableComponentVariable_stringValue, 1).Value, 7) = "HoleNPT") _
+                oIcon = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
+                If ((oIcon.Variable(EyeVariableComponentVariables.triName, 0).Value = "IronPRO" _
+                And Left(oIcon.Variable(EyeVariableComponentVariables.triName, 1).Value, 7) = "HoleNPT") _
                   ) Then
                     isAnIronPRONPTHole = True
                 End If
@@ -1251,9 +1251,9 @@ Module Utils
         ' Rows 0 to 2 are copied as they are. Only the translation row (elements 12 to 14) is
         ' converted from millimeters to page units. The input must hold at least 16 values in
         ' row-major order.
-        dblMtx(3, 0) = objUtils.ConvertUnits(Nothing, mtx(12), ICAOCommon.UnitUtils.ICUnit.icUnitMillimeters, ICAOCommon.UnitUtils.ICUnit.icUnitPage)
-        dblMtx(3, 1) = objUtils.ConvertUnits(Nothing, mtx(13), ICAOCommon.UnitUtils.ICUnit.icUnitMillimeters, ICAOCommon.UnitUtils.ICUnit.icUnitPage)
-        dblMtx(3, 2) = objUtils.ConvertUnits(Nothing, mtx(14), ICAOCommon.UnitUtils.ICUnit.icUnitMillimeters, ICAOCommon.UnitUtils.ICUnit.icUnitPage)
+        dblMtx(3, 0) = objUtils.ConvertUnits(Nothing, mtx(12), ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+        dblMtx(3, 1) = objUtils.ConvertUnits(Nothing, mtx(13), ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+        dblMtx(3, 2) = objUtils.ConvertUnits(Nothing, mtx(14), ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
         dblMtx(3, 3) = mtx(15)
         objMtx.SetMatrix(dblMtx)
 
@@ -1285,7 +1285,7 @@ Module Utils
                     objTmp1 = pChildShapes.Item(x)
                     ' Only parts are descended into, not assemblies, so tree shapes under an
                     ' assembly are not found here.
-                    If objTmp1.InstanceShape.Type = EyeShapeTypes.eyeShapeTypePart Then
+                    If objTmp1.InstanceShape.Type = EyeShapeTypes.triCompoundShape Then
                         findTShapeInScene = findTShapeInScene(objTmp1.ChildShapes, lID)
                     End If
                     If Not findTShapeInScene Is Nothing Then
@@ -1299,17 +1299,17 @@ Module Utils
     Public Function ConvertFromPageUnitToUnit(ByVal objPage As Object, ByVal value As Double, ByVal iUnit As ICAOCommon.UnitUtils.ICUnit) As Double
         Dim uu As ICAOCommon.UnitUtils
         uu = New ICAOCommon.UnitUtils
-        ConvertFromPageUnitToUnit = uu.ConvertUnits(objPage, value, ICAOCommon.UnitUtils.ICUnit.icUnitPage, iUnit)
+        ConvertFromPageUnitToUnit = uu.ConvertUnits(objPage, value, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS, iUnit)
         uu = Nothing
     End Function
 
     Public Function isAnIronPROCustomSteel(ByVal objShape As Object) As Boolean
         isAnIronPROCustomSteel = False
-        If objShape.Type = EyeShapeTypes.eyeShapeTypeAssembly Then
-            If objShape.Components(EyeShapeComponentTypes.EyeVariableComponent).Count > 0 Then
+        If objShape.Type = EyeShapeTypes.triGroupShape Then
+            If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
                 Dim oIcon As Object
-                oIcon = objShape.Components(EyeShapeComponentTypes.EyeVariableComponent).Item(1)
-                If (oIcon.Variable(EyeVariableComponentVariables.EyeVariableComponentVariable_stringValue, 1).Value = "CustomSteel") Then
+                oIcon = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
+                If (oIcon.Variable(EyeVariableComponentVariables.triName, 1).Value = "CustomSteel") Then
                     isAnIronPROCustomSteel = True
                 End If
             End If
@@ -1322,10 +1322,10 @@ Module Utils
         Dim iPar As Long
         Dim dblParameter As Integer
         SetLengthParamInShape = -1
-        If objShape.Components(EyeShapeComponentTypes.EyeParameterListComponent).Count = 0 Then
-            jVariable = objShape.Components(EyeShapeComponentTypes.EyeParameterListComponent).Add()
+        If objShape.Components(EyeShapeComponentTypes.triParameters).Count = 0 Then
+            jVariable = objShape.Components(EyeShapeComponentTypes.triParameters).Add()
         Else
-            jVariable = objShape.Components(EyeShapeComponentTypes.EyeParameterListComponent)(1)
+            jVariable = objShape.Components(EyeShapeComponentTypes.triParameters)(1)
         End If
         If Not jVariable Is Nothing Then
             For dblParameter = 1 To jVariable.NumberOfParameters
@@ -1346,7 +1346,7 @@ Module Utils
             ' When no name matches, a new length parameter is created with dValue, then given the
             ' expression if one was passed. -1 is returned only when no parameter list component
             ' could be obtained.
-            iPar = jVariable.CreateNewParameter(EyeParameterTypes.EyeParameterLength, strParName, dValue)
+            iPar = jVariable.CreateNewParameter(EyeParameterTypes.triParameterTypeLength, strParName, dValue)
             If Not dExpression = "" Then
                 jVariable.ParameterExpression(iPar) = dExpression
             End If
@@ -1360,8 +1360,8 @@ Module Utils
         Dim osParameters As Object
         Dim dblParameter As Integer
         GetParamInShape = -1
-        If objShape.Components(EyeShapeComponentTypes.EyeParameterListComponent).Count > 0 Then
-            osParameters = objShape.Components(EyeShapeComponentTypes.EyeParameterListComponent)(1)
+        If objShape.Components(EyeShapeComponentTypes.triParameters).Count > 0 Then
+            osParameters = objShape.Components(EyeShapeComponentTypes.triParameters)(1)
             For dblParameter = 1 To osParameters.NumberOfParameters
                 idPar = osParameters.GetParameterAt(dblParameter)
                 ' Case-insensitive; the first match wins. Returns -1 and leaves dValue and

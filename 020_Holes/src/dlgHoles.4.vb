@@ -43,7 +43,7 @@ Partial Public Class dlgHoles
                 If m_bOnEdit = False Then
                     ' 0.0001 inch converts to 0.00254 mm. It is applied only to new holes, so
                     ' reopening an existing hole does not shift it again.
-                    Dim dblZOffset As Double = (New UnitUtils).ConvertUnits(m_objPage, 0.0001, UnitUtils.ICUnit.icuInches, UnitUtils.ICUnit.icuMillimeters)
+                    Dim dblZOffset As Double = (New UnitUtils).ConvertUnits(m_objPage, 0.0001, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_MILLIMETERS)
                     m_objShapeHole.shift(0, 0, dblZOffset)
                 End If
             End If
@@ -257,10 +257,10 @@ Partial Public Class dlgHoles
             'Procedura per mostrare le modifiche in vista 3d
             If m_bOnEdit Then
 
-                If m_objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.EyeSelectedItemsType_All).Count > 0 Then
+                If m_objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.triShape).Count > 0 Then
                     Try
 
-                        Dim objPart As Object = m_objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.EyeSelectedItemsType_Instances).Item(1)
+                        Dim objPart As Object = m_objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.triTreeShape).Item(1)
 
                         Dim objHole As Object = objPart.InstanceShape
 
@@ -326,7 +326,7 @@ Partial Public Class dlgHoles
                 If Not m_objShapeHole Is Nothing Then
                     ' The edited hole is selected again whenever the scene selection is empty, on
                     ' entering the form or the Apply and OK buttons.
-                    If m_objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.EyeSelectedItemsType_All).Count = 0 Then
+                    If m_objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.triShape).Count = 0 Then
                         SelectShapeInScene(m_objShapeHole)
                     End If
                 End If

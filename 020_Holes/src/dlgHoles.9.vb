@@ -309,9 +309,9 @@ Partial Public Class dlgHoles
             Dim unitConv As New UnitUtils
 
             If Me.ComboUOM.SelectedIndex = 0 Then
-                m_dblLungPartUOM = unitConv.ConvertUnits(m_objPage, m_dblLungPart, UnitUtils.ICUnit.ICLinear, UnitUtils.ICUnit.Millimeter)
+                m_dblLungPartUOM = unitConv.ConvertUnits(m_objPage, m_dblLungPart, UnitUtils.ICUnit.UNIT_PAGEUNITS, UnitUtils.ICUnit.UNIT_MILLIMETERS)
             Else
-                m_dblLungPartUOM = unitConv.ConvertUnits(m_objPage, m_dblLungPart, UnitUtils.ICUnit.ICLinear, UnitUtils.ICUnit.Inch)
+                m_dblLungPartUOM = unitConv.ConvertUnits(m_objPage, m_dblLungPart, UnitUtils.ICUnit.UNIT_PAGEUNITS, UnitUtils.ICUnit.UNIT_INCHES)
             End If
 
         Catch ex As Exception
@@ -328,9 +328,9 @@ Partial Public Class dlgHoles
         Dim unitConv As New UnitUtils
 
         If Me.ComboUOM.SelectedIndex = 0 Then
-            Return unitConv.ConvertUnits(m_objPage, dVal, UnitUtils.ICUnit.Millimeter, UnitUtils.ICUnit.Millimeter)
+            Return unitConv.ConvertUnits(m_objPage, dVal, UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_MILLIMETERS)
         Else
-            Return unitConv.ConvertUnits(m_objPage, dVal, UnitUtils.ICUnit.Millimeter, UnitUtils.ICUnit.Inch)
+            Return unitConv.ConvertUnits(m_objPage, dVal, UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_INCHES)
         End If
     End Function
 

@@ -23,36 +23,6 @@ Partial Public Class dlgHoles
     'Richiesto da Progettazione Windows Form
     Private components As System.ComponentModel.IContainer
 
-    Friend WithEvents btnInfo As Button
-    Friend WithEvents btnApply As Button
-    Friend WithEvents btnCancel As Button
-    Friend WithEvents btnTriBall As Button
-    Friend WithEvents TabSimple As TabPage
-    Friend WithEvents TabThread As TabPage
-    Friend WithEvents OptHoleCDrill As RadioButton
-    Friend WithEvents OptHoleCSink As RadioButton
-    Friend WithEvents ComboToll As ComboBox
-    Friend WithEvents comboGasDim As ComboBox
-    Friend WithEvents lblDiam As Label
-    Friend WithEvents lblLength As Label
-    Friend WithEvents ComboLength As ComboBox
-    Friend WithEvents ComboSTDDim As ComboBox
-    Friend WithEvents ToggleBottomFlat As CheckBox
-    Friend WithEvents lblBottom As Label
-    Friend WithEvents ComboBottomAngle As ComboBox
-    Friend WithEvents ToggleApplyTaper As CheckBox
-    Friend WithEvents lblTaperAngle As Label
-    Friend WithEvents lblDrillParts As Label
-    Friend WithEvents ComboDrillParts As ComboBox
-    Friend WithEvents lblCouterDiam As Label
-    Friend WithEvents lblB As Label
-    Friend WithEvents ComboCounterAngle As ComboBox
-    Friend WithEvents lblC As Label
-    Friend WithEvents ComboCounterDepth As ComboBox
-    Friend WithEvents lblD1 As Label
-    Friend WithEvents ComboCounterDiameter As ComboBox
-    Friend WithEvents ToggleSetC As CheckBox
-    Friend WithEvents lblTD As Label
     Friend WithEvents lblThreadDepth As Label
     Friend WithEvents txtThreadDepth As TextBox
     Friend WithEvents PicThreadPreview As PictureBox

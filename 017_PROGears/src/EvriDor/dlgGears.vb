@@ -1,42 +1,7 @@
 Imports PROGears
-Namespace Global.EvriDor
 Partial Public Class dlgGears
     Inherits System.Windows.Forms.Form
 
-    Private m_bUpdateComponent As Boolean  'Diventa True quando e-Gears ha aggiornato il componente
-    Private m_cPlacement As Placement
-    Private m_objShapePart As Object
-    Private m_objShapePart1 As Object
-    Private m_cIZElement As interop.ICApiIronCAD.IZElement
-    Private m_cSpur As Spur
-    Private m_cRack As Rack
-
-    Friend WithEvents txtDescr As System.Windows.Forms.TextBox
-    Friend WithEvents txtBOMPrefix As System.Windows.Forms.TextBox
-    Friend WithEvents txtPN As System.Windows.Forms.TextBox
-    Friend WithEvents ComboPNMode As System.Windows.Forms.ComboBox
-    Friend WithEvents ToggleBOM As System.Windows.Forms.CheckBox
-    Friend WithEvents TogglePNPrefix As System.Windows.Forms.CheckBox
-    Friend WithEvents ComboSpurType As System.Windows.Forms.ComboBox
-    Friend WithEvents ComboSpurZ As System.Windows.Forms.ComboBox
-    Friend WithEvents ComboSpurM As System.Windows.Forms.ComboBox
-    Friend WithEvents txtSpurI As System.Windows.Forms.TextBox
-    Friend WithEvents ComboSpurMaterial As System.Windows.Forms.ComboBox
-    Friend WithEvents txtSpurA As System.Windows.Forms.TextBox
-    Friend WithEvents txtSpurB As System.Windows.Forms.TextBox
-    Friend WithEvents txtSpurDM As System.Windows.Forms.TextBox
-    Friend WithEvents txtSpurD1 As System.Windows.Forms.TextBox
-    Friend WithEvents ComboRackType As System.Windows.Forms.ComboBox
-    Friend WithEvents txtRackLength As System.Windows.Forms.TextBox
-    Friend WithEvents ComboRackMaterial As System.Windows.Forms.ComboBox
-    Friend WithEvents txtRackB As System.Windows.Forms.TextBox
-    Friend WithEvents txtRackA As System.Windows.Forms.TextBox
-    Friend WithEvents txtRackHo As System.Windows.Forms.TextBox
-    Friend WithEvents ToggleAuthoredSpur As System.Windows.Forms.CheckBox
-    Friend WithEvents ToggleFastSpur As System.Windows.Forms.CheckBox
-    Friend WithEvents ToggleAuthoredRack As System.Windows.Forms.CheckBox
-    Friend WithEvents ToggleFastRack As System.Windows.Forms.CheckBox
-    Friend WithEvents GridCustom As System.Windows.Forms.DataGridView
 
 
     ''' <summary>
@@ -177,7 +142,7 @@ Partial Public Class dlgGears
                         ' it.
                         For dRot As Double = 0 To 360 / m_cSpur.NumeroDenti * 3 Step 0.1
                             If m_objShapePart.Page.CheckInterference(Obj, m_cPlacement.PartOverDrop) Then
-                                m_objShapePart.Rotate(DordaTra.EyePositionAndAnchorComponentVariables.RotationYAxis_, dRot * (Math.PI / 180))
+                                m_objShapePart.Rotate(DordaTra.EyePositionAndAnchorComponentVariables.triZ, dRot * (Math.PI / 180))
                             Else
                                 Exit For
                             End If
@@ -208,7 +173,7 @@ Partial Public Class dlgGears
                             Dim Obj As Object = Utils.XFormShapeToTreeShape(m_objShapePart.application.activePage.shape.ChildShapes, m_objShapePart) 'Recupera il puntatore TSCK e automaticamente assegna l'oggetto del componente corrente da verificare
                             For dRot As Double = 0 To 360 / m_cSpur.NumeroDenti * 3 Step 0.1
                                 If m_objShapePart.Page.CheckInterference(Obj, m_cPlacement.PartOverDrop) Then
-                                    m_objShapePart.Rotate(DordaTra.EyePositionAndAnchorComponentVariables.RotationYAxis_, dRot * (Math.PI / 180))
+                                    m_objShapePart.Rotate(DordaTra.EyePositionAndAnchorComponentVariables.triZ, dRot * (Math.PI / 180))
                                 Else
                                     Exit For
                                 End If
@@ -288,4 +253,3 @@ Partial Public Class dlgGears
     End Sub
 
 End Class
-End Namespace

@@ -1,0 +1,179 @@
+Imports Microsoft.Win32
+Imports Xunit
+Imports IronCADStandIn
+Imports PROGears
+
+''' <summary>017 PROGears: gears of each family placed from the catalogue tables, meshing, edit by double-click.</summary>
+Public Class Part017_Tests
+    Implements IDisposable
+
+    Private Const Key As String = "Software\\Prirevo\\IronPROXT\\"
+    Private ReadOnly App As New StandInApp()
+
+    Public Sub New()
+        Using k = Registry.CurrentUser.CreateSubKey(Key)
+            Dim data = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "data"))
+            k.SetValue("NormeDir", data)
+            k.SetValue("PrefsDir", IO.Path.Combine(data, "Prefs"))
+            k.Flush()
+        End Using
+        Try
+            DeleteSetting("IronPROXT-Gears")
+        Catch
+        End Try
+        App.NewScene()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each f In Application.OpenForms.OfType(Of Form).Where(Function(x) x.GetType().Assembly Is GetType(dlgGears).Assembly).ToList()
+            f.Close()
+        Next
+    End Sub
+
+    Private Shared Function Ctl(Of T As Control)(f As Form, name As String) As T
+        Return CType(f.Controls.Find(name, True).Single(), T)
+    End Function
+
+    Private Shared Sub Invoke(f As dlgGears, name As String)
+        GetType(dlgGears).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {Nothing, Nothing})
+    End Sub
+
+    ''' <summary>Runs the dialog's Load; under Mono it ends in the user32 SetFocus call (the code's own error path), after all its work.</summary>
+    Private Shared Function Load(f As dlgGears) As dlgGears
+        Try
+            Invoke(f, "dlgGears_Load")
+        Catch ex As Reflection.TargetInvocationException When TypeOf ex.InnerException Is EntryPointNotFoundException
+        End Try
+        Return f
+    End Function
+
+    ''' <summary>The drop's work behind its licence check (Placement.Place) with the family's tab remembered, then the dialog's Load.</summary>
+    Private Function Drop(tab As Integer, target As DragDropHook) As dlgGears
+        SaveSetting("IronPROXT-Gears", "Gears", "GearType", CStr(tab))
+        Dim p As New Placement()
+        Return Load(CType(GetType(Placement).GetMethod("Place", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(p, {target}), dlgGears))
+    End Function
+
+    Private Function Gears(kind As String) As List(Of Element)
+        Return App.ActiveScene.Root.Children.Where(Function(c) c.Components(34).Count > 0 AndAlso
+            ("PROGears." & kind).Equals(c.Components(34).Item(1).Variable(2, 1).Value)).ToList()
+    End Function
+
+    Private Shared Function Num(e As Element, slot As Integer) As Double
+        Return CDbl(e.Components(34).Item(1).Variable(1, slot).Value)
+    End Function
+
+    ''' <summary>The curves of the profile paths of the gear's shape named name (drawn teeth: 2 to 4 curves each).</summary>
+    Private Shared Function Curves(gear As Element, name As String) As Integer
+        Dim all As New List(Of Element) From {gear}
+        For i = 0 To Integer.MaxValue
+            If i >= all.Count Then Exit For
+            all.AddRange(all(i).Children)
+        Next
+        Dim s = all.First(Function(e) e.Name = name)
+        Return CType(s.Components(15).Item(1), Node).Profile.Components(3).Items.Cast(Of Node).Sum(Function(n) n.NumberOfCurves)
+    End Function
+
+    ''' <summary>A new gear of the tab's family in empty space, teeth drawn (fast mode off), OK pressed.</summary>
+    Private Function Place(tab As Integer, fastToggle As String, kind As String) As Element
+        Dim f = Drop(tab, HostDrops.EmptySpace(App, 0, 0, 0))
+        Ctl(Of CheckBox)(f, fastToggle).Checked = False
+        Invoke(f, "btnOk_Click")
+        Return Gears(kind).Single()
+    End Function
+
+    <Fact>
+    Public Sub Spur_PlacedFromTheTable_AndCloseWithoutApplyDeletesThePreview()
+        Dim f = Drop(0, HostDrops.EmptySpace(App, 10, 20, 0))
+        Assert.Single(Gears("Spur"))
+        Invoke(f, "dlgGears_FormClosed")   ' closed without Apply
+        Assert.Empty(Gears("Spur"))
+
+        f = Drop(0, HostDrops.EmptySpace(App, 10, 20, 0))
+        Ctl(Of CheckBox)(f, "ToggleFastSpur").Checked = False
+        Invoke(f, "btnOk_Click")
+        Dim spur = Gears("Spur").Single()
+        Assert.Equal(20, Num(spur, 1))
+        Assert.Equal(2, Num(spur, 2))
+        Assert.Equal(40, Num(spur, 10))
+        Assert.Equal("SPUR-M2-Z20", spur.BOMPartNumber)
+        Assert.Equal(4 * 20 + 1, Curves(spur, "Spur Gear"))   ' 4 curves a tooth, closed
+    End Sub
+    ''' <summary>A spur dropped on a spur (both fast: no interference turning) takes ratio x teeth and sits at the centre distance.</summary>
+    <Fact>
+    Public Sub Spur_DroppedOnASpur_MeshesAtTheCentreDistance()
+        Dim f = Drop(0, HostDrops.EmptySpace(App, 0, 0, 0))
+        Ctl(Of CheckBox)(f, "ToggleFastSpur").Checked = True
+        Invoke(f, "btnOk_Click")
+        Dim first = Gears("Spur").Single()
+        Dim hook = HostDrops.BlockTopFace(first)
+        hook.HitPoint = {100, 0, 0}
+        f = Drop(0, hook)
+        Ctl(Of CheckBox)(f, "ToggleFastSpur").Checked = True
+        Ctl(Of TextBox)(f, "txtSpurI").Text = "2"
+        GetType(dlgGears).GetMethod("txtSpurI_Validating", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {Nothing, New ComponentModel.CancelEventArgs()})
+        Invoke(f, "btnOk_Click")
+        Dim driven = Gears("Spur").Single(Function(g) g IsNot first)
+        Assert.Equal(40, Num(driven, 1))
+        Dim x = CDbl(driven.Components(4).Item(1).Variable(1).Value), y = CDbl(driven.Components(4).Item(1).Variable(2).Value)
+        Assert.Equal(60, Math.Sqrt(x * x + y * y), 6)   ' m (z1 + z2) / 2 = 2 (20 + 40) / 2
+    End Sub
+
+
+    <Fact>
+    Public Sub Rack_PlacedFromTheTable()
+        Dim rack = Place(1, "ToggleFastRack", "Rack")
+        Assert.Equal({2.0, 18, 20, 20, 100}, {Num(rack, 2), Num(rack, 10), Num(rack, 11), Num(rack, 12), Num(rack, 13)})   ' m, Ho, H, B, L
+        Assert.Equal("RACK-M2-20X20-L100", rack.BOMPartNumber)
+        Assert.Equal(4 * 15 + 4, Curves(rack, "SpurGear Rack"))   ' 15 whole pitches (2 pi) in 100
+    End Sub
+
+    <Fact>
+    Public Sub BevelPair_CrownAndPinionPlacedAndLinked()
+        Dim f = Drop(2, HostDrops.EmptySpace(App, 0, 0, 0))
+        Ctl(Of CheckBox)(f, "ToggleFastBevel").Checked = False
+        Invoke(f, "btnOk_Click")
+        Dim pair = Gears("Bevel")
+        Dim crown = pair.Single(Function(g) Num(g, 25) <> 0), pinion = pair.Single(Function(g) Num(g, 25) = 0)
+        Assert.Equal({20.0, 2, 40, 42.8}, {Num(crown, 1), Num(crown, 2), Num(crown, 10), Num(crown, 11)})   ' ratio 1:1
+        Assert.Equal(20, Num(pinion, 1))
+        Assert.Same(pinion, New Bevel().GetAssociateBevelShape(crown))
+        Assert.Same(crown, New Bevel().GetAssociateBevelShape(pinion))
+        Assert.Equal("BEVEL-M2-Z20", crown.BOMPartNumber)
+        Dim loft = crown.Children.Single(Function(c) c.Name = "Bevel Gear")
+        Assert.All(loft.Children, Sub(sec) Assert.Equal(4 * 20 + 1, sec.Components(3).Items.Cast(Of Node).Sum(Function(n) n.NumberOfCurves)))
+    End Sub
+
+    <Fact>
+    Public Sub Sprocket_PlacedFromTheTable()
+        Dim s = Place(3, "ToggleFastSprocket", "Sprocket")
+        Assert.Equal({15.0, 66.5, 61.08, 1, 12.7}, {Num(s, 1), Num(s, 11), Num(s, 10), Num(s, 7), Num(s, 15)})   ' z, De, Dp, plates, pitch
+        Assert.Equal("PIN-08B-Z15", s.BOMPartNumber)
+        Assert.Equal(3 * 15 + 1, Curves(s, "Sprocket"))
+    End Sub
+
+    <Fact>
+    Public Sub Pulley_PlacedFromTheTable_WithItsFlanges()
+        Dim p = Place(4, "ToggleFastPulley", "Pulley")
+        Assert.Equal({24.0, 61.12, 70, 2}, {Num(p, 1), Num(p, 10), Num(p, 6), Num(p, 8)})   ' z, Dp, flange D, flanges
+        Assert.Equal("HTD-24-8M-20", p.BOMPartNumber)
+        Assert.Equal(2 * 24, Curves(p, "Pulley"))
+        Assert.Contains(p.Children, Function(c) c.Name = "Flanges")
+    End Sub
+
+    ''' <summary>DblClick's work behind its licence check: the dialog in edit mode shows only the spur tab; 40 teeth + Apply rebuilds the same part.</summary>
+    <Fact>
+    Public Sub Spur_EditedByDoubleClick_Rebuilds()
+        Dim spur = Place(0, "ToggleFastSpur", "Spur")
+        Dim f = Load(New dlgGears With {.OnEdit = True, .PartToEdit = spur})
+        Dim tabs = Ctl(Of Infragistics.Win.UltraWinTabControl.UltraTabControl)(f, "TabTypes").Tabs
+        Assert.Equal({True, False, False, False, False}, Enumerable.Range(0, 5).Select(Function(i) tabs(i).Visible).ToArray())
+        Dim z = Ctl(Of ComboBox)(f, "ComboSpurZ")
+        z.SelectedIndex = z.FindStringExact("40")
+        Invoke(f, "btnApply_Click")
+        Assert.Same(spur, Gears("Spur").Single())
+        Assert.Equal(40, Num(spur, 1))
+        Assert.Equal("SPUR-M2-Z40", spur.BOMPartNumber)
+        Assert.Equal(4 * 40 + 1, Curves(spur, "Spur Gear"))
+    End Sub
+End Class
