@@ -1,4 +1,5 @@
 Imports ICAOCommon
+Imports IPROMain.TableFiles
 
 ''' <summary>
 ''' Readers of the bearing tables (written after 019's and 023's DataUtils, only what 011 calls). Lines
@@ -7,26 +8,6 @@ Imports ICAOCommon
 ''' oil speed | rolling elements | part-number data (last column).
 ''' </summary>
 Module DataUtils
-
-    ''' <summary>
-    ''' The lines of a text file that are not comments, tabs removed; none when the file is missing.
-    ''' </summary>
-    Private Function ReadLines(strFile As String) As List(Of String)
-        Dim lstLines As New List(Of String)
-        If My.Computer.FileSystem.FileExists(strFile) Then
-            For Each strLine As String In System.IO.File.ReadAllLines(strFile, System.Text.Encoding.Default)
-                If Not strLine.StartsWith("#") Then lstLines.Add(strLine.Replace(vbTab, ""))
-            Next
-        End If
-        Return lstLines
-    End Function
-
-    ''' <summary>
-    ''' The data rows of a table split at "|": lines that are not empty and not tags such as &lt;UNIT&gt;.
-    ''' </summary>
-    Private Function DataRows(strFile As String) As List(Of String())
-        Return ReadLines(strFile).Where(Function(l) l.Trim() <> "" AndAlso Not l.StartsWith("<")).Select(Function(l) l.Split("|"c)).ToList()
-    End Function
 
     ''' <summary>
     ''' The norms: values "Norme#0", "Norme#1" ... of the Bearings key up to the first gap, or "UNI".
@@ -125,17 +106,6 @@ Module DataUtils
         Return False
     End Function
 
-    Private Function FillDistinct(lstRows As IEnumerable(Of String()), iColumn As Integer, cCombo As ComboBox) As Boolean
-        Dim strPrev As String = Nothing
-        For Each values As String() In lstRows
-            If values.Length > iColumn AndAlso values(iColumn).Trim() <> "" AndAlso values(iColumn).Trim() <> strPrev Then
-                strPrev = values(iColumn).Trim()
-                cCombo.Items.Add(strPrev)
-                FillDistinct = True
-            End If
-        Next
-    End Function
-
     ''' <summary>
     ''' The bores (column 1); rows are grouped by bore.
     ''' </summary>
@@ -161,55 +131,17 @@ Module DataUtils
         Return lstCodes(Math.Max(0, Math.Min(iIdx, lstCodes.Count - 1)))
     End Function
 
-    ''' <summary>
-    ''' bEqual: the shaft diameter equal to dDiam (2 decimals); else the largest not above dDiam
-    ''' (rows in ascending order). "" when none.
-    ''' </summary>
+    ' The shaft diameter, the row of a code and the table's unit are read by IPROMain.TableFiles.
     Public Function FindShaftDiameter(strFileData As String, dDiam As Double, bEqual As Boolean) As String
-        Dim strFound As String = ""
-        For Each values As String() In DataRows(strFileData)
-            If values.Length < 2 Then Continue For
-            If bEqual Then
-                If Val(values(1)) = Math.Round(dDiam, 2) Then Return values(1).Trim()
-            ElseIf Val(values(1)) <= dDiam Then
-                strFound = values(1).Trim()
-            Else
-                Exit For
-            End If
-        Next
-        Return strFound
+        Return IPROMain.TableFiles.FindShaftDiameter(strFileData, dDiam, bEqual)
     End Function
 
-    Private Function ParseUnit(strLine As String, iDefault As UnitUtils.ICUnit) As UnitUtils.ICUnit
-        Select Case strLine.Replace("<UNIT>", "").Trim()
-            Case "INCHES" : Return UnitUtils.ICUnit.UNIT_INCHES
-            Case "MILLIMETERS", "MM" : Return UnitUtils.ICUnit.UNIT_MILLIMETERS
-            Case "FEET" : Return UnitUtils.ICUnit.UNIT_FEET
-        End Select
-        Return iDefault
-    End Function
-
-    ''' <summary>
-    ''' The row whose code is strCode (whole split row, code at 0) and the unit of the &lt;UNIT&gt; lines above it.
-    ''' </summary>
     Public Function GetComponentData(strPathFile As String, strCode As String, ByRef iUnit As UnitUtils.ICUnit, ByRef strValues() As String) As Boolean
-        iUnit = UnitUtils.ICUnit.UNIT_MILLIMETERS
-        For Each strLine As String In ReadLines(strPathFile)
-            If strLine.StartsWith("<UNIT>") Then
-                iUnit = ParseUnit(strLine, iUnit)
-            ElseIf strLine.Split("|"c)(0).Trim() = strCode Then
-                strValues = strLine.Split("|"c)
-                Return True
-            End If
-        Next
-        Return False
+        Return IPROMain.TableFiles.GetComponentData(strPathFile, strCode, iUnit, strValues)
     End Function
 
     Public Function GetUnitOfMeasure(strPathFile As String) As UnitUtils.ICUnit
-        For Each strLine As String In ReadLines(strPathFile)
-            If strLine.StartsWith("<UNIT>") Then Return ParseUnit(strLine, UnitUtils.ICUnit.UNIT_MILLIMETERS)
-        Next
-        Return UnitUtils.ICUnit.UNIT_MILLIMETERS
+        Return IPROMain.TableFiles.GetUnitOfMeasure(strPathFile)
     End Function
 
     ''' <summary>
