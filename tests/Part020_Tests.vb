@@ -37,16 +37,19 @@ Public Class Part020_Tests
     End Sub
 
     ''' <summary>What DropHook does behind its licence check (the licence is always refused here): the dropped shape
-    ''' on the block's top face, in the part, handed to a new dialog.</summary>
-    Private Function NewHole(Of T As Form)(dlg As T) As Element
-        Dim hook = HostDrops.BlockTopFace(Block)
-        Dim hole = App.ActiveScene.AddShape(hook.FastenerParent, 6, "Hole")
+    ''' on the block's top face, in the part, handed to a new dialog. A new hole's Load ends at the TriBall key press
+    ''' (user32, missing under Mono), on which Mono drops the form: so the form is shown as for an edit (no key
+    ''' press), then Load runs again as for a new hole and its key-press failure is caught here.</summary>
+    Private Function NewHole(dlg As Form) As Element
+        Dim hole = App.ActiveScene.AddShape(HostDrops.BlockTopFace(Block).FastenerParent, 6, "Hole")
         CallByName(dlg, "IZBaseApp", CallType.Let, App)
         CallByName(dlg, "ShapeHole", CallType.Let, hole)
-        CallByName(dlg, "OnEdit", CallType.Let, False)
-        ' Set only to skip the TriBall key press (user32, missing under Mono) that ends the load of a new hole.
-        If TypeOf dlg Is Holes.dlgHoles Then CallByName(dlg, "LicenseExpired", CallType.Let, True)
+        CallByName(dlg, "OnEdit", CallType.Let, True)
         dlg.Show()
+        CallByName(dlg, "OnEdit", CallType.Let, False)
+        Dim load = dlg.GetType().GetMethod(dlg.GetType().Name & "_Load", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Dim ex = Assert.Throws(Of Reflection.TargetInvocationException)(Function() load.Invoke(dlg, {dlg, EventArgs.Empty}))
+        Assert.IsAssignableFrom(Of TypeLoadException)(ex.InnerException)
         Return hole
     End Function
 
@@ -54,6 +57,13 @@ Public Class Part020_Tests
     Private Shared Function Ctl(Of T As Control)(f As Form, name As String) As T
         Return CType(f.Controls.Find(name, True).Single(), T)
     End Function
+
+    ''' <summary>Picks an entry of a combo's list (filled from the data tables) as the user does.</summary>
+    Private Shared Sub Pick(f As Form, name As String, item As String)
+        Dim c = Ctl(Of ComboBox)(f, name)
+        c.SelectedIndex = c.Items.Cast(Of Object).Select(Function(o) o.ToString()).ToList().IndexOf(item)
+        Assert.Equal(item, c.Text)
+    End Sub
 
     Private Shared Function Num(shape As Element, slot As Integer) As Double
         Return CDbl(shape.Components(34).Item(1).Variable(1, slot).Value)
@@ -66,9 +76,8 @@ Public Class Part020_Tests
     Public Sub SimpleHoleTakesTheTableSizes()
         Dim dlg As New Holes.dlgHoles
         Dim hole = NewHole(dlg)
-        Assert.Equal("3", Ctl(Of ComboBox)(dlg, "ComboSTDDim").Items(0))
-        Ctl(Of ComboBox)(dlg, "ComboSTDDim").Text = "10"
-        Ctl(Of ComboBox)(dlg, "ComboLength").Text = "20"
+        Pick(dlg, "ComboSTDDim", "10")
+        Pick(dlg, "ComboLength", "20")
         Ctl(Of Button)(dlg, "btnOk").PerformClick()
         Assert.Equal("Hole  10", hole.Name)
         Assert.Equal({1.0, 10.0, 20.0, 118.0}, {Num(hole, 1), Num(hole, 10), Num(hole, 11), Num(hole, 8)})
@@ -76,18 +85,14 @@ Public Class Part020_Tests
         Assert.Contains(hole, Part.Children)
     End Sub
 
-    ''' <summary>Picks the kind in the dialog, sizes the hole 10 x 20, presses Apply.</summary>
+    ''' <summary>Picks the kind, has the dialog load the standard counter sizes, picks d 10 x 20, presses Apply.</summary>
     Private Function HoleOfKind(kind As String) As Element
         Dim dlg As New Holes.dlgHoles
         Dim hole = NewHole(dlg)
         Ctl(Of RadioButton)(dlg, kind).Checked = True
-        Ctl(Of ComboBox)(dlg, "ComboSTDDim").Text = "10"
-        Ctl(Of ComboBox)(dlg, "ComboLength").Text = "20"
-        If kind <> "OptHoleSimple" Then ' the counter sizes of CDiameters.dat for d 10
-            Assert.Contains("18", Ctl(Of ComboBox)(dlg, "ComboCounterDiameter").Items.Cast(Of String))
-            Ctl(Of ComboBox)(dlg, "ComboCounterDiameter").Text = "18"
-            Ctl(Of ComboBox)(dlg, "ComboCounterDepth").Text = "10.6"
-        End If
+        Ctl(Of CheckBox)(dlg, "ToggleLoadStandardAuto").Checked = kind <> "OptHoleSimple"
+        Pick(dlg, "ComboSTDDim", "10")
+        Pick(dlg, "ComboLength", "20")
         Ctl(Of Button)(dlg, "btnApply").PerformClick()
         Return hole
     End Function
@@ -96,19 +101,22 @@ Public Class Part020_Tests
     Public Sub CounterboreHoleTakesTheCounterboreTable()
         Dim hole = HoleOfKind("OptHoleCBore")
         Assert.Equal("CBHole  10", hole.Name)
-        Assert.Equal({2.0, 10.0, 20.0}, {Num(hole, 1), Num(hole, 10), Num(hole, 11)})
+        ' CDiameters.dat, d 10: counterbore 18 x 10.6
+        Assert.Equal({2.0, 10.0, 20.0, 18.0, 10.6}, {Num(hole, 1), Num(hole, 10), Num(hole, 11), Num(hole, 16), Num(hole, 17)})
     End Sub
 
     <Fact>
-    Public Sub CountersinkHole()
+    Public Sub CountersinkHoleTakesTheTableDiameterAndAngle()
         Dim hole = HoleOfKind("OptHoleCSink")
-        Assert.Equal({3.0, 10.0, 90.0}, {Num(hole, 1), Num(hole, 10), Num(hole, 18)})
+        ' counter diameter 18 of CDiameters.dat, first angle of CounterAngle.dat
+        Assert.Equal({3.0, 10.0, 20.0, 18.0, 90.0}, {Num(hole, 1), Num(hole, 10), Num(hole, 11), Num(hole, 16), Num(hole, 18)})
     End Sub
 
     <Fact>
-    Public Sub CounterdrilledHole()
+    Public Sub CounterdrilledHoleTakesTheTableDiameter()
         Dim hole = HoleOfKind("OptHoleCDrill")
-        Assert.Equal({4.0, 10.0}, {Num(hole, 1), Num(hole, 10)})
+        ' diameter 18 of the table; the depth follows from it at 90 degrees: 18 / 2 - 10 / 2 = 4
+        Assert.Equal({4.0, 10.0, 20.0, 18.0, 4.0, 90.0}, {Num(hole, 1), Num(hole, 10), Num(hole, 11), Num(hole, 16), Num(hole, 17), Num(hole, 18)})
     End Sub
 
     <Fact>
@@ -116,9 +124,9 @@ Public Class Part020_Tests
         Dim dlg As New Holes.dlgHoles
         Dim hole = NewHole(dlg)
         Ctl(Of TabControl)(dlg, "TabType").SelectedIndex = 1
-        Ctl(Of ComboBox)(dlg, "ComboSTDDim").Text = "10"
-        Ctl(Of ComboBox)(dlg, "ComboLength").Text = "20"
-        Ctl(Of ComboBox)(dlg, "ComboPitch").SelectedIndex = 1
+        Pick(dlg, "ComboSTDDim", "10")
+        Pick(dlg, "ComboLength", "20")
+        Ctl(Of ComboBox)(dlg, "ComboPitch").SelectedIndex = 1 ' coarse: 1.5 in ThreadDiameters.dat
         Ctl(Of TextBox)(dlg, "txtThreadDepth").Text = "15"
         Ctl(Of CheckBox)(dlg, "ToggleCallout").Checked = True
         Ctl(Of Button)(dlg, "btnOk").PerformClick()
@@ -133,19 +141,21 @@ Public Class Part020_Tests
     End Sub
 
     <Fact>
-    Public Sub NptHoleIsEditedFromTheStandardsTable()
-        ' Under Mono a new hole's dialog fails at its closing TriBall key press (user32) and, closing, removes
-        ' its preview: the hole is made here as other parts make one, with CreateInPart.
-        Dim npt As New Holes.HoleNPT With {.Norme = "NPT", .Code = "1/8", .IsImperial = True, .Diameter = 0.405,
-            .ThreadPitch = 0.037, .Depth = 0.5, .ThreadDepth = 0.5, .TaperAngle = 1.7899}
-        Dim hole As Element = npt.CreateInPart(Part)
-        Assert.Equal({0.405, 0.037, 1.0}, {Num(hole, 10), Num(hole, 12), Num(hole, 1)})
-        ' DblClick opens the editor only with a licence: the test starts behind that check.
-        Dim dlg As New Holes.dlgHolesNPT With {.IZBaseApp = App, .ShapeHole = hole, .OnEdit = True}
-        dlg.Show()
-        Assert.Equal("1/8", Ctl(Of ComboBox)(dlg, "comboNPTDim").Text)
-        Ctl(Of ComboBox)(dlg, "comboNPTDim").SelectedIndex = 1
+    Public Sub NptHoleTakesTheStandardsTableAndIsEdited()
+        Dim dlg As New Holes.dlgHolesNPT
+        Dim hole = NewHole(dlg)
+        Assert.Equal("NPT", Ctl(Of ComboBox)(dlg, "ComboNormative").Text)
+        Pick(dlg, "comboNPTDim", "1/8")
         Ctl(Of Button)(dlg, "btnOk").PerformClick()
+        ' NPT.dat, 1/8: diameter 0.405, pitch 0.037, thread length 0.2639, taper 1.7899
+        Assert.Equal({1.0, 0.405, 0.037, 0.2639, 1.7899}, {Num(hole, 1), Num(hole, 10), Num(hole, 12), Num(hole, 9), Num(hole, 19)})
+        Assert.Contains(hole, Part.Children)
+        ' DblClick opens the editor only with a licence: the edit starts behind that check.
+        Dim edit As New Holes.dlgHolesNPT With {.IZBaseApp = App, .ShapeHole = hole, .OnEdit = True}
+        edit.Show()
+        Assert.Equal("1/8", Ctl(Of ComboBox)(edit, "comboNPTDim").Text)
+        Pick(edit, "comboNPTDim", "1/4")
+        Ctl(Of Button)(edit, "btnOk").PerformClick()
         Assert.Equal({0.54, 0.0556}, {Num(hole, 10), Num(hole, 12)})
         Assert.Equal("1/4", Str(hole, 14))
     End Sub
