@@ -182,4 +182,42 @@ Public Class Part030_Tests
         Assert.Equal(WW.Cad.Model.DrawingUnits.Millimeters, Sk(dlg).Units)
         dlg.Close()
     End Sub
+
+    ''' <summary>The room built in the host's viewer variant: the wall goes through the 3D viewport with its door opening
+    ''' cut out, and the viewport's OBJ writer gives back the solid 030 added (its volume by the divergence theorem).</summary>
+    <Fact>
+    Public Sub ViewerCutsTheDoorOutOfTheWall()
+        m_app.Title = "IRONCAD COMPOSE"
+        Dim dlg = Open(m_app.NewScene())
+        C(dlg, "btnWall").PerformClick()
+        C(dlg, "ComboWallH").Text = "2700"
+        C(dlg, "ComboWallTh").Text = "200"
+        Click(dlg, 0, 0)
+        Click(dlg, 4000, 0)
+        Click(dlg, 0, 0, MouseButtons.Right)
+        C(dlg, "btnDoor").PerformClick()
+        C(dlg, "ComboWinDoorW").Text = "900"
+        C(dlg, "ComboWinDoorH").Text = "2100"
+        CType(C(dlg, "LVWinDoor1"), ListView).Items(0).Selected = True
+        Click(dlg, 1000, 0)
+        Click(dlg, 1500, 0)
+        Sk(dlg).Refresh()
+        Dim w = CType(Sk(dlg).WallList(0), Wall)
+        Dim obj = IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.Temp, "GARDENIAWall.obj")
+        IO.File.Delete(obj)
+        C(dlg, "tsBtnCrea3D").PerformClick()
+        Dim v As New List(Of Double())
+        Dim vol = 0.0
+        For Each l In IO.File.ReadAllLines(obj).Select(Function(s) s.Split(" "c))
+            If l(0) = "v" Then v.Add(l.Skip(1).Select(Function(x) Double.Parse(x, Globalization.CultureInfo.InvariantCulture)).ToArray())
+            If l(0) = "f" Then
+                Dim f = l.Skip(1).Select(Function(i) v(CInt(i) - 1)).ToList()
+                For k = 1 To f.Count - 2
+                    Dim a = f(0), b = f(k), c = f(k + 1)
+                    vol += (a(0) * (b(1) * c(2) - b(2) * c(1)) - a(1) * (b(0) * c(2) - b(2) * c(0)) + a(2) * (b(0) * c(1) - b(1) * c(0))) / 6
+                Next
+            End If
+        Next
+        Assert.Equal(((w.P1.X - w.P0.X) * 2700 - 900 * 2100) * 200 / 1000000.0, vol / 1000000.0, 3)
+    End Sub
 End Class

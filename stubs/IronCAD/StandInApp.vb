@@ -52,11 +52,8 @@ Namespace IronCADStandIn
                 Return Me
             End Get
         End Property
-        Public ReadOnly Property Title As String Implements IZFrame.Title
-            Get
-                Return "CAD host stand-in"
-            End Get
-        End Property
+        ''' <summary>The frame's title bar text: the product name add-ins read.</summary>
+        Public Property Title As String = "CAD host stand-in" Implements IZFrame.Title
         Public ReadOnly Property ApiVersion As String Implements IZBaseApp.ApiVersion
             Get
                 Return "22.0"

@@ -1,5 +1,5 @@
 // Stand-in for devDept.Eyeshot.Entities (part of the devDept.Eyeshot library): lines, arcs, composite curves
-// and solids as plain polygon meshes. Nothing is rendered.
+// and solids as plain polygon meshes; a solid less a convex cutter (a box) is cut for real. Nothing is rendered.
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -88,6 +88,9 @@ namespace devDept.Eyeshot.Entities
             var s = new Solid();
             var pts = outline.Points;
             int n = pts.Count;
+            // Faces run counter-clockwise seen from outside: an outline turning the other way round the sweep is taken backwards.
+            var nw = Newell(pts);
+            if (nw.X * amount.X + nw.Y * amount.Y + nw.Z * amount.Z < 0) pts = pts.Reverse().ToList();
             foreach (var p in pts) s.Vertices.Add(new Point3D(p.X, p.Y, p.Z));
             foreach (var p in pts) s.Vertices.Add(new Point3D(p.X + amount.X, p.Y + amount.Y, p.Z + amount.Z));
             if (cap)
@@ -116,7 +119,115 @@ namespace devDept.Eyeshot.Entities
             }
         }
 
-        /// <summary>Boolean difference. The stand-in does no solid booleans: it answers Nothing (the boolean failed).</summary>
-        public static T[] Difference<T>(Solid a, Solid b) where T : Solid { return null; }
+        /// <summary>Boolean difference a - b for a convex b (a box cutter): the parts of a's faces outside b and,
+        /// turned round, the parts of b's faces inside a, as one solid.</summary>
+        public static T[] Difference<T>(Solid a, Solid b) where T : Solid, new()
+        {
+            const double eps = 1e-6;
+            var r = new T();
+            var bPlanes = b.Polygons().Select(Plane).ToList();
+            foreach (var f in a.Polygons())
+            {
+                var fn = Plane(f).Item1;
+                var rest = f;
+                foreach (var pl in bPlanes)
+                {
+                    List<Point3D> front, back;
+                    if (!Split(rest, pl, eps, out front, out back))
+                    {
+                        // On b's face: kept where a lies on the other side of it, dropped where both lie behind it.
+                        if (Dot(fn, pl.Item1) > 0) continue;
+                        front = rest; back = null;
+                    }
+                    r.AddFace(front);
+                    rest = back;
+                    if (rest == null) break;
+                }
+            }
+            var aPlanes = a.Polygons().Select(Plane).ToList();
+            foreach (var g in b.Polygons())
+            {
+                var pieces = new List<List<Point3D>> { g };
+                foreach (var pl in aPlanes)
+                    pieces = pieces.SelectMany(q =>
+                    {
+                        List<Point3D> front, back;
+                        return Split(q, pl, eps, out front, out back) ? new[] { front, back }.Where(x => x != null) : new[] { q };
+                    }).ToList();
+                foreach (var q in pieces)
+                    if (a.Winding(new Point3D(q.Average(p => p.X), q.Average(p => p.Y), q.Average(p => p.Z))) > 0.75)
+                        r.AddFace(Enumerable.Reverse(q).ToList());
+            }
+            return new[] { r };
+        }
+
+        IEnumerable<List<Point3D>> Polygons() { return Faces.Select(f => f.Select(i => Vertices[i]).ToList()); }
+
+        void AddFace(List<Point3D> poly)
+        {
+            if (poly == null || poly.Count < 3) return;
+            Faces.Add(Enumerable.Range(Vertices.Count, poly.Count).ToArray());
+            foreach (var p in poly) Vertices.Add(new Point3D(p.X, p.Y, p.Z));
+        }
+
+        /// <summary>How many times the surface winds round the point: 1 inside, 0 outside.</summary>
+        double Winding(Point3D q)
+        {
+            double sum = 0;
+            foreach (var f in Polygons())
+                for (int i = 1; i + 1 < f.Count; i++)
+                {
+                    Vector3D u = new Vector3D(q, f[0]), v = new Vector3D(q, f[i]), w = new Vector3D(q, f[i + 1]);
+                    double lu = u.Length, lv = v.Length, lw = w.Length;
+                    sum += 2 * Math.Atan2(Dot(u, Vector3D.Cross(v, w)), lu * lv * lw + Dot(u, v) * lw + Dot(u, w) * lv + Dot(v, w) * lu);
+                }
+            return sum / (4 * Math.PI);
+        }
+
+        static double Dot(Vector3D a, Vector3D b) { return a.X * b.X + a.Y * b.Y + a.Z * b.Z; }
+
+        static Vector3D Newell(IList<Point3D> poly)
+        {
+            var n = new Vector3D(0, 0, 0);
+            for (int i = 0; i < poly.Count; i++)
+            {
+                Point3D p = poly[i], q = poly[(i + 1) % poly.Count];
+                n.X += (p.Y - q.Y) * (p.Z + q.Z); n.Y += (p.Z - q.Z) * (p.X + q.X); n.Z += (p.X - q.X) * (p.Y + q.Y);
+            }
+            return n;
+        }
+
+        /// <summary>The polygon's plane: unit normal (by its turning) and offset.</summary>
+        static Tuple<Vector3D, double> Plane(List<Point3D> poly)
+        {
+            var n = Newell(poly);
+            n.Length = 1;
+            return Tuple.Create(n, Dot(n, new Vector3D(poly[0].X, poly[0].Y, poly[0].Z)));
+        }
+
+        /// <summary>Cuts a convex polygon by the plane into its parts in front and behind (null where none);
+        /// false when it lies in the plane.</summary>
+        static bool Split(List<Point3D> poly, Tuple<Vector3D, double> pl, double eps, out List<Point3D> front, out List<Point3D> back)
+        {
+            var d = poly.Select(p => Dot(pl.Item1, new Vector3D(p.X, p.Y, p.Z)) - pl.Item2).ToList();
+            front = new List<Point3D>(); back = new List<Point3D>();
+            if (d.All(x => Math.Abs(x) <= eps)) return false;
+            for (int i = 0; i < poly.Count; i++)
+            {
+                int j = (i + 1) % poly.Count;
+                if (d[i] >= -eps) front.Add(poly[i]);
+                if (d[i] <= eps) back.Add(poly[i]);
+                if ((d[i] > eps && d[j] < -eps) || (d[i] < -eps && d[j] > eps))
+                {
+                    double t = d[i] / (d[i] - d[j]);
+                    Point3D p = poly[i], q = poly[j];
+                    var x = new Point3D(p.X + t * (q.X - p.X), p.Y + t * (q.Y - p.Y), p.Z + t * (q.Z - p.Z));
+                    front.Add(x); back.Add(x);
+                }
+            }
+            if (!d.Any(x => x > eps)) front = null;
+            if (!d.Any(x => x < -eps)) back = null;
+            return true;
+        }
     }
 }
