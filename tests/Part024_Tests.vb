@@ -5,6 +5,8 @@ Imports Microsoft.Win32
 Public Class Part024_Tests
 
     Private Const App As String = "IRONCAD 22.0"
+    ' Where the print queue "PDF" (cups-pdf, set up by .ci/run) writes its pages: Out in /etc/cups/cups-pdf.conf.
+    Private Const PdfOut As String = "/tmp/cups-pdf"
 
     ' The installed host as the registry names it: <Install>\Bin\IronCAD.exe is the stand-in's start. <Install> sits in
     ' the build folder, which the started program takes as its own folder (its path holds "\"), so it finds its assemblies.
@@ -42,7 +44,7 @@ Public Class Part024_Tests
         WW.Cad.IO.DxfWriter.Write(dxf, m, False)
         IO.File.WriteAllLines(IO.Path.Combine(IO.Path.GetTempPath(), "PrintList.log"), {"# list", icd, dxf})
 
-        Dim dlg As New IPROPrintExe.dlgPrintMgr
+        Dim dlg As New IPROPrintExe.dlgPrintMgr, started = Date.Now
         Using c As New ModalCloser()
             dlg.Show()
             Application.DoEvents()
@@ -52,13 +54,22 @@ Public Class Part024_Tests
             apps.SelectedIndex = apps.Items.Cast(Of String).ToList().FindIndex(Function(a) a.ToUpper() = App)
             Click(dlg, "btnPrint")
         End Using
-        Dim log = CType(Ctl(dlg, "txtLog"), TextBox).Text
+        Dim log = CType(Ctl(dlg, "txtLog"), TextBox).Text, printer = CStr(CType(Ctl(dlg, "ComboPrinters"), ComboBox).SelectedItem)
         dlg.Close()
         ' the drawing went through 001 in the started host, which ran the PRINT command and exited
         Assert.Contains("Closing   of " & icd, log)
         Assert.Equal(0, CInt(Registry.CurrentUser.OpenSubKey("Software\IronCAD\" & App & "\Applications\IronPROXT_BAM").GetValue("LoadOnStartup")))
         ' the DXF is printed directly: on a machine without printers the print system's refusal is reported
         Assert.Contains(If(System.Drawing.Printing.PrinterSettings.InstalledPrinters.Count > 0, "Print Completed   of :", "Error during elaboration of :") & dxf, log)
+        If printer <> "PDF" Then Return
+        ' the PDF queue wrote the DXF's page
+        Dim pdf As IO.FileInfo = Nothing
+        For i = 1 To 60
+            pdf = IO.Directory.CreateDirectory(PdfOut).GetFiles("*.pdf").FirstOrDefault(Function(f) f.LastWriteTime >= started.AddSeconds(-1))
+            If pdf IsNot Nothing Then Exit For
+            Threading.Thread.Sleep(500)
+        Next
+        Assert.NotNull(pdf)
     End Sub
 
     <Fact>
