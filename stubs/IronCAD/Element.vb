@@ -200,6 +200,7 @@ Namespace IronCADStandIn
             For Each c In Children.ToList()
                 AddChildTo(ParentElement, c)
             Next
+            Remove()
         End Sub
         Private Shared Sub AddChildTo(p As Element, c As Element)
             p.AddChild(c)

@@ -410,7 +410,7 @@ Namespace IronCADStandIn
             Return m_e.Extents()
         End Function
         Public Function GetEdges() As IZArray Implements IZBody.GetEdges
-            Return New ZArrayList(New List(Of Object))
+            Return New ZArrayList(m_e.WireEdges())
         End Function
         Public Function GetFaceIds() As Object Implements IZBody.GetFaceIds
             Return New Integer() {1}

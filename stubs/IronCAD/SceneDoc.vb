@@ -93,7 +93,8 @@ Namespace IronCADStandIn
             End Get
         End Property
         Public Function CreateAssembly() As IZAssembly Implements IZSceneDoc.CreateAssembly
-            Return AddElement(Nothing, eZElementType.Z_ELEMENT_ASSEMBLY, "Assembly")
+            Dim a = AddElement(Nothing, eZElementType.Z_ELEMENT_ASSEMBLY, "Assembly")
+            a.Type = 1 : Return a                   ' a group shape (triGroupShape) in the late-bound model
         End Function
         Public Function GetTopElement() As IZElement Implements IZSceneDoc.GetTopElement
             Return Root
