@@ -41,7 +41,10 @@ Public Class Part020_Tests
     ''' (user32, missing under Mono), on which Mono drops the form: so the form is shown as for an edit (no key
     ''' press), then Load runs again as for a new hole and its key-press failure is caught here.</summary>
     Private Function NewHole(dlg As Form) As Element
-        Dim hole = App.ActiveScene.AddShape(HostDrops.BlockTopFace(Block).FastenerParent, 6, "Hole")
+        Dim face = HostDrops.BlockTopFace(Block)
+        Dim hole = App.ActiveScene.AddShape(face.FastenerParent, 6, "Hole")
+        Dim pos = hole.Components(4).Item(1) ' placed at the drop point, as the host places a dropped shape
+        pos.Variable(1).Value = face.HitElement.PointX : pos.Variable(2).Value = face.HitElement.PointY : pos.Variable(3).Value = face.HitElement.PointZ
         CallByName(dlg, "IZBaseApp", CallType.Let, App)
         CallByName(dlg, "ShapeHole", CallType.Let, hole)
         CallByName(dlg, "OnEdit", CallType.Let, True)
@@ -186,5 +189,20 @@ Public Class Part020_Tests
         Dim hole = NewHole(dlg)
         Ctl(Of Button)(dlg, "btnCancel").PerformClick()
         Assert.DoesNotContain(hole, Part.Children)
+    End Sub
+
+    ''' <summary>The host calls Update after a change: a through hole takes the block's new height as its depth.</summary>
+    <Fact>
+    Public Sub ThroughHoleFollowsTheBlockHeight()
+        Part.Reset(True) : Block.Reset(True) ' the sizeboxes the host keeps on every shape
+        Dim dlg As New Holes.dlgHoles
+        Dim hole = NewHole(dlg)
+        Pick(dlg, "ComboSTDDim", "10")
+        Ctl(Of CheckBox)(dlg, "ToggleThrough").Checked = True
+        Ctl(Of Button)(dlg, "btnOk").PerformClick()
+        Assert.Equal(30.0, Num(hole, 11))
+        Block.Box = {0, 0, -20, 100, 60, 30} : Block.Reset(True) ' the user drags the bottom face 20 down
+        Call New Holes.HoleSimple().Update(hole)
+        Assert.Equal(50.0, Num(hole, 11))
     End Sub
 End Class

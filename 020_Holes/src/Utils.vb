@@ -934,9 +934,9 @@ Module Utils
             On Error Resume Next
             Dim iBody As Object = tcplShape.components(EyeShapeComponentTypes.triSweep)(1)
             If Not iBody Is Nothing Then
-                ' Solids that add material are not tested, nor is the hole itself or any
+                ' Only solids that add material are tested, not the hole itself nor any
                 ' suppressed shape.
-                If iBody.Variable(EyeSolidComponentVariables.triOperationType).Value = EyeShapeOperationTypes.triUnite Then
+                If iBody.Variable(EyeSolidComponentVariables.triOperationType).Value <> EyeShapeOperationTypes.triUnite Then
                     Continue For
                 End If
             End If
