@@ -189,7 +189,7 @@ Partial Public Class ShapeUtils
 
 
     ''' <summary>
-    ''' The licence check and dialog code match OnDragDropSetVariables; any change to one must be
+    ''' The licence check and the selection code match OnDragDropSetVariables; any change to one must be
     ''' made in all three handlers.
     ''' </summary>
     Sub OnDragDropSetProfileVariables(ByVal pDragDropHook As Object)
@@ -255,7 +255,7 @@ Partial Public Class ShapeUtils
 
         Dim oPage As Object
         Dim vItem As Object
-        Dim oVarDlg As dlgVariables
+        Dim oVarDlg As dlgProfileVariables
         Dim oWin32Win As Win32HWNDWrapper
         Dim iAppShellHwnd As Integer
 
@@ -266,7 +266,7 @@ Partial Public Class ShapeUtils
 
         If oPage.SelectedItems(EyeSelectedItemsTypes.triTreeShape).Count > 0 Then
             vItem = oPage.SelectedItems(EyeSelectedItemsTypes.triTreeShape).item(1)
-            oVarDlg = New dlgVariables()
+            oVarDlg = New dlgProfileVariables()
             oApp = vItem.application
 
             iAppShellHwnd = oApp.hwnd

@@ -167,8 +167,6 @@ Public Class dlgVariables
             '---Supprimer le component variable s'il existe
             If m_objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
                 Dim Vars As Object = m_objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
-                ' Removed through the internal component collection, not the variable collection
-                ' it was read from.
                 m_objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).remove(Vars)
             End If
             Exit Sub
