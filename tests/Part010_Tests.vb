@@ -98,6 +98,25 @@ Public Class Part010_Tests
     End Sub
 
     <Fact>
+    Public Sub ExcelLinkSetInTheDialogIsRefreshedIntoThePart()
+        Dim s As New Scene(20)
+        Dim dir = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "p010_" & Guid.NewGuid().ToString("N"))).FullName
+        Dim wb As New Infragistics.Documents.Excel.Workbook()
+        wb.Worksheets.Add("Sizes").GetCell("A1").Value = "PN-X"
+        wb.Save(IO.Path.Combine(dir, "sizes.xls"))
+        ' OnDragDropSetExcelDrivedParameters' work behind its licence check; row 0 is the part number
+        Dim dlg As New NorveNix.dlgSetExcelParams With {.IZElement = s.P}
+        dlg.Show()
+        Dim cells = CType(Ctl(dlg, "GridExcelFields"), Windows.Forms.DataGridView).Rows(0).Cells
+        cells(1).Value = dir : cells(2).Value = "sizes.xls" : cells(3).Value = "Sizes" : cells(4).Value = "A1"
+        CType(Ctl(dlg, "btnOk"), Windows.Forms.Button).PerformClick()
+        Dim msg As String = ""
+        Call New NorveNix.IPROActivePart().UpdateParametersDrivedByExcel(s.P, msg)
+        Assert.Equal("", msg)
+        Assert.Equal("PN-X", s.P.BOMPartNumber)
+    End Sub
+
+    <Fact>
     Public Sub ExcelLinkToAMissingFileIsReported()
         Dim s As New Scene(20)
         s.P.AttributeMgr.CreateAttributeSet("IPROActivePart_DrivedFields").Add("Field1", "W|Parameter|/nowhere|none.xls|Sizes|B2", False)
@@ -116,6 +135,25 @@ Public Class Part010_Tests
         Dim w = ds.Band.Columns.IndexOf("\W\"), pn = ds.Band.Columns.IndexOf("\PN\")
         Return Enumerable.Range(0, ds.Rows.Count).Select(Function(i) CStr(ds.Rows(i).GetCellValue(w)) & "/" & CStr(ds.Rows(i).GetCellValue(pn))).ToList()
     End Function
+
+    <Fact>
+    Public Sub ReopenedSizingDialogAppliesTheChosenRowAndMaterial()
+        Dim s As New Scene(20)
+        Dim mat = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "p010_" & Guid.NewGuid().ToString("N"))).FullName
+        IO.File.WriteAllText(IO.Path.Combine(mat, "Metals.dat"), "Steel|7,85|steel.bmp" & vbLf & "Aluminium|2,7|alu.bmp" & vbLf)
+        Using k = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\\Prirevo\\IronPROXT\\")
+            k.SetValue("MaterialDir", mat) : k.Flush()
+        End Using
+        ' DblClick's work behind its licence check
+        Dim dlg As New NorveNix.dlgSelectData With {.Shape = s.P, .OnEdit = True}
+        dlg.Show()
+        Ctl(dlg, "ComboCode").SelectedIndex = 1
+        Ctl(dlg, "txtMaterial").ButtonsRight(0).DropDown()
+        CType(Ctl(dlg, "TreeMaterial"), Infragistics.Win.UltraWinTree.UltraTree).Nodes(0).Nodes(1).Selected = True
+        CType(Ctl(dlg, "btnOK"), Windows.Forms.Button).PerformClick()
+        Assert.Equal({"1", "PN10", "Small", "Aluminium", "2700"}, {CStr(s.H()), s.P.BOMPartNumber, s.P.BOMDescription, s.P.MaterialName, CStr(s.P.MassDensity)})
+        Assert.Same(s.P, s.Doc.Root.Children.Single())
+    End Sub
 
     <Fact>
     Public Sub TableEditSavedAndReopenedShowsTheSameRows()

@@ -127,6 +127,14 @@ Public Class Part011_Tests
     End Sub
 
     <Fact>
+    Public Sub DataFileLink_NamesTheTableOfTheChosenType()
+        Dim f = Drop()
+        Dim lbl = CType(GetType(dlgBearings).GetProperty("StatusLabelDatFile", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), ToolStripItem)
+        Assert.EndsWith("\Data\Ball1.dat", lbl.ToolTipText)
+        Assert.True(My.Computer.FileSystem.FileExists(lbl.ToolTipText))
+    End Sub
+
+    <Fact>
     Public Sub TechGrid_ShowsTheLoadsAndSpeedsOfTheCode()
         Dim f = Drop()
         Dim grid = Ctl(Of DataGridView)(f, "GridTech")
