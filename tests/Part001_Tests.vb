@@ -1,7 +1,6 @@
 Imports Xunit
 Imports WW.Cad.Model
 Imports WW.Cad.Model.Entities
-Imports WW.Math
 Imports IronCADStandIn
 
 ''' <summary>001 IPROBatchAddIn: the batch add-in runs the command file when the host opens its first document.</summary>
@@ -36,14 +35,6 @@ Public Class Part001_Tests
         Return f
     End Function
 
-    Private Shared Sub WriteSheet(path As String, ParamArray lines As Double()())
-        Dim m As New DxfModel
-        For Each l In lines
-            m.Entities.Add(New DxfLine(New Point3D(l(0), l(1), 0), New Point3D(l(2), l(3), 0)))
-        Next
-        WW.Cad.IO.DxfWriter.Write(path, m, False)
-    End Sub
-
     <Fact>
     Public Sub PrintPrintsEverySheetAndExportsItsPdf()
         Dim dir = NewDir(), report As String = Nothing
@@ -62,8 +53,11 @@ Public Class Part001_Tests
         Dim dxf = {"2", "True", "1", "0", "96", "True", "False", "False", "True", "False", "DXF", "", "False", "1", "2", "True", "0", "False", "", "", "False", "False", ""}
         RunBatch(report, {"EXPORT2D", "1"}.Concat(dxf).Concat({icd}).ToArray())
         Assert.True(IO.File.Exists(IO.Path.Combine(dir, "Frame_S1_(2).DXF")))
-        Dim joined = WW.Cad.IO.DxfReader.Read(IO.Path.Combine(dir, "Frame(2).DXF"))
-        Assert.Equal(2, joined.Entities.OfType(Of DxfInsert)().Count())
+        ' one insert per sheet, side by side with a 100 gap, each block holding its sheet's outline
+        Dim ins = WW.Cad.IO.DxfReader.Read(IO.Path.Combine(dir, "Frame(2).DXF")).Entities.OfType(Of DxfInsert)().OrderBy(Function(i) i.InsertionPoint.X).ToList()
+        Assert.Equal(2, ins.Count)
+        Assert.Equal(If(ins(0).Block.Name.Contains("S1"), 520.0, 397.0), ins(1).InsertionPoint.X)
+        Assert.All(ins, Sub(i) Assert.Equal(4, i.Block.Entities.OfType(Of DxfLine)().Count()))
         Assert.Contains("Sheet: S2 Type: 2", report)
     End Sub
 
@@ -108,32 +102,6 @@ Public Class Part001_Tests
         Dim app = RunBatch(report, "UPDATE_SOURCE", icd & ";" & IO.Path.Combine(dir, "A.ics") & ";" & IO.Path.Combine(dir, "B.ics"))
         Assert.Contains(" Replaced with " & IO.Path.Combine(dir, "B.ics"), report)
         Assert.Contains(icd, app.FilesWritten)
-    End Sub
-
-    <Fact>
-    Public Sub SheetsJoinedByTheBatchAreReadBackWithTheirLines()
-        Dim dir = NewDir()
-        WriteSheet(IO.Path.Combine(dir, "A.dxf"), {0, 0, 420, 0}, {420, 0, 420, 297})
-        WriteSheet(IO.Path.Combine(dir, "B.dxf"), {0, 0, 297, 210})
-        Dim mgr = Activator.CreateInstance(Reflection.Assembly.Load("IPROBatchAddIn").GetType("IPROBatchAddIn.IPROBatchMgr"))
-        Dim join = mgr.GetType().GetMethod("joinSheetFiles", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-        Dim joined As String
-        Using New ModalCloser()
-            joined = CStr(join.Invoke(mgr, New Object() {"DXF", dir, "joined", 1, 2}))
-        End Using
-        Assert.NotEqual("", joined)
-
-        Dim dlg As New IxlaNix.dlgCADViewer With {.CADFile = joined & ".dxf"}
-        dlg.Show()
-        Dim ctl = dlg.Controls.OfType(Of IxlaNix.GARSAVIKCtrlCADViewer)().Single()
-        ' one insert per sheet, side by side with a 100 gap, each block holding its sheet's lines as written
-        Dim ins = ctl.DxfModel.Entities.Cast(Of DxfInsert)().OrderBy(Function(i) i.InsertionPoint.X).ToList()
-        Assert.Equal(2, ins.Count)
-        Assert.Equal(If(ins(0).Block.Name = "A.dxf", 520.0, 397.0), ins(1).InsertionPoint.X)
-        Dim a = ins.First(Function(i) i.Block.Name = "A.dxf").Block.Entities.Cast(Of DxfLine)().ToList()
-        Assert.Equal({New Point3D(0, 0, 0), New Point3D(420, 0, 0), New Point3D(420, 0, 0), New Point3D(420, 297, 0)}, {a(0).Start, a(0).End, a(1).Start, a(1).End})
-        Assert.Single(ins.First(Function(i) i.Block.Name = "B.dxf").Block.Entities.OfType(Of DxfLine)())
-        dlg.Close()
     End Sub
 
 End Class

@@ -68,9 +68,13 @@ Public Class Part002Commands_Tests
 
     ''' <summary>Presses the command button 002 (loaded by the host at start) created under that name.</summary>
     Private Sub Press(name As String)
-        If m_Site Is Nothing Then m_Site = HostDrops.LoadAddin(App, "TalroFen.IPROStartup")
-        m_Site.Commands.Single(Function(c) c.Name = name).Click()
+        Cmd(name).Click()
     End Sub
+
+    Private Function Cmd(name As String) As CommandHandler
+        If m_Site Is Nothing Then m_Site = HostDrops.LoadAddin(App, "TalroFen.IPROStartup")
+        Return m_Site.Commands.Single(Function(c) c.Name = name)
+    End Function
 
     <Fact>
     Public Sub ExplorerOpensInsertsAndSaves()
@@ -214,12 +218,13 @@ Public Class Part002Commands_Tests
     <Fact>
     Public Sub AttachmentIsAddedOnceAndReported()
         Dim part = Doc.AddPart("P")
-        Assert.False(IPROAttachment.IPROAttachment.AreThereAttachements(part))
+        Doc.AddElementToSelection(part, True)
+        Assert.False(Cmd("IPROOpenAttachment").Refresh())
         For i = 1 To 2
             IPROUserInput.ChosenFiles = {"/w/spec.pdf"}
-            Doc.AddElementToSelection(part, True) : Press("IPROAddAttachment")
+            Press("IPROAddAttachment")
         Next
-        Assert.True(IPROAttachment.IPROAttachment.AreThereAttachements(part))
+        Assert.True(Cmd("IPROOpenAttachment").Refresh())
         Assert.Equal(1, part.GetAttributeSet("IPROAttachment").Count)
     End Sub
 
@@ -234,6 +239,44 @@ Public Class Part002Commands_Tests
         m_Site = HostDrops.LoadAddin(App, "TalroFen.IPROStartup")
         CType(m_Site.Server, IZAddinServer).DeInitSelf()
         Assert.Equal("x", IO.File.ReadAllText(IO.Path.Combine(Dir, "appl", "Norme", "new.dat")).Trim())
+    End Sub
+
+    <Fact>
+    Public Sub SaveWritesASceneFileInPlaceAndANewSceneUnderThePickedName()
+        Doc.Name = WriteFile("Pump.ics")
+        IPROUserInput.ChosenFiles = {"/w/New.ics"}
+        Press("IPROSave")
+        Doc.Name = "Scene2"
+        Press("IPROSave")
+        Assert.Equal({IO.Path.Combine(Dir, "Pump.ics"), "/w/New.ics"}, App.FilesWritten)
+    End Sub
+
+    <Fact>
+    Public Sub ExternalLinkManagerRelinksTheTickedElement()
+        Doc.Root.AddChildFromExternalFile("/w/Old.ics", True)
+        IPROUserInput.ChosenFiles = {"/w/New.ics"}
+        Using Answer("External links", Tick("Old ["))
+            Press("IPROExtLinkMgr")
+        End Using
+        Assert.Equal("/w/New.ics", Doc.Root.Children.Single().ExternalLink)
+    End Sub
+
+    <Fact>
+    Public Sub SaveLinksIsOnWithLinksAndSavesTheSceneAndItsFilesIntoOneFolder()
+        Assert.False(Cmd("IPROSaveExtLinks").Refresh())
+        Doc.Root.AddChildFromExternalFile("/w/Shaft.ics", True)
+        Assert.True(Cmd("IPROSaveExtLinks").Refresh())
+        IPROUserInput.ChosenFiles = {"/pkg/Pump.ics"}
+        Press("IPROSaveExtLinks")
+        Assert.Equal({"/pkg\Shaft.ics", "/pkg/Pump.ics"}, App.FilesWritten)
+        Assert.Equal("/pkg\Shaft.ics", Doc.Root.Children.Single().ExternalLink)
+    End Sub
+
+    <Fact>
+    Public Sub NumberingIsOnlyOnWithAPartSelected()
+        Assert.False(Cmd("TalreNia").Refresh())
+        Doc.AddElementToSelection(Doc.AddPart("P"), True)
+        Assert.True(Cmd("TalreNia").Refresh())
     End Sub
 
 End Class

@@ -224,4 +224,46 @@ Public Class Part004_Tests
         Assert.Contains(m_Dir & "/appl/", IO.File.ReadAllText(user & "/values.xml"))
         Assert.Contains("EnableLiveUpdate", IO.File.ReadAllText(user & "/liveupdate/values.xml"))
     End Sub
+
+    ' Presses the default button (OK, Yes) of the message boxes the job opens, as a user confirms.
+    Private Shared Function Confirm() As Timer
+        Dim t As New Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal).ToList()
+                                   CType(f.AcceptButton, Button).PerformClick()
+                               Next
+                           End Sub
+        t.Start()
+        Return t
+    End Function
+
+    <Fact>
+    Public Sub DefaultProfileEmptiesTheVersionsFolders()
+        Dim roaming = m_Dir & "/roaming/IronCAD/IronCAD/2023"
+        IO.Directory.CreateDirectory(roaming & "/Settings")
+        IO.File.WriteAllText(roaming & "/Settings/a.cfg", "a")
+        IO.File.WriteAllText(roaming & "/top.cfg", "t")
+        Dim dlg = Open()
+        Ctl(Of Infragistics.Win.UltraWinTree.UltraTree)(dlg, "TreeProducts").Nodes(0).Nodes(0).Selected = True
+        Using Confirm()
+            Press(dlg, "btnDefaultIC")
+        End Using
+        dlg.Close()
+        Assert.False(IO.Directory.Exists(roaming & "/Settings"))
+        Assert.True(IO.File.Exists(roaming & "/top.cfg"))
+    End Sub
+
+    <Fact>
+    Public Sub EachBrowseButtonSetsItsOwnField()
+        IO.Directory.CreateDirectory(m_Dir & "/cat")
+        Dim dlg = Open()
+        Using Confirm()
+            For Each f In Fields   ' txtX is browsed by btnX; Mono's folder dialog hands back the folder it opens on
+                Ctl(Of TextBox)(dlg, f).Text = m_Dir & "/cat/"
+                Press(dlg, "btn" & f.Substring(3))
+                Assert.Equal(m_Dir & "/cat", Ctl(Of TextBox)(dlg, f).Text.TrimEnd("\"c))
+            Next
+        End Using
+        dlg.Close()
+    End Sub
 End Class

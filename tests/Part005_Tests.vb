@@ -150,13 +150,25 @@ Public Class Part005_Tests
     End Sub
 
     <Fact>
-    Public Sub ModifySelectionResizesEveryPipe()
+    Public Sub ModifySelectionResizesEveryPipeAndPROActivePart()
         Dim p1 = CataloguePipe(26.9, 2.6, "P1"), p2 = CataloguePipe(21.3, 2.6, "P2")
         Drop(p1) : Drop(p2)
+        ' a PROActive part (010): key D, its size table in its attributes
+        Dim part = Doc.AddPart("Flange")
+        part.Type = 3 : part.Components(73).Add() : part.Components(43).Add()
+        part.Components(43).Item(1).Variable(1).Value = "{FA748AB7-1C1B-4F4A-B29B-7779DD4C786A}"
+        part.Parameters.Add(New Parameter("D", interop.ICApiIronCAD.eZParamType.Z_PARAMETER_TYPE_LENGTH, 26.9) With {.Notes = "Key"})
+        part.Parameters.Add(New Parameter("H", interop.ICApiIronCAD.eZParamType.Z_PARAMETER_TYPE_LENGTH, 1))
+        Dim root = part.AttributeMgr.CreateAttributeSet("IPROActivePart")
+        root.Add("IColumns", Nothing, True) : root.Add("IRows", Nothing, True)
+        root.ByName("IColumns").AttributeSet.Add("ColData", "D;\D\;Parameter|H;\H\;Parameter|", False)
+        root.ByName("IColumns").AttributeSet.Add("ColPosition", "0|1|", False)
+        root.ByName("IRows").AttributeSet.Add("Row0", "26.9|1|", False)
+        root.ByName("IRows").AttributeSet.Add("Row1", "42.4|2|", False)
         Dim a As New IPROLibrary.IPROLibraryActions()
         SetField(a, "m_cIZBaseApp", App) : SetField(a, "m_objShape", p1)
         Invoke(a, "GetData", p1)
-        Dim dlg As New IPROLibrary.dlgModify With {.IPROActions = a, .ActiveSelection = New ItemList(New Object() {p1, p2})}
+        Dim dlg As New IPROLibrary.dlgModify With {.IPROActions = a, .ActiveSelection = New ItemList(New Object() {p1, p2, part})}
         dlg.Show()
         Ctl(Of ComboBox)(dlg, "ComboKey").SelectedItem = "DN32"
         Ctl(Of Button)(dlg, "btnOK").PerformClick()
@@ -165,6 +177,7 @@ Public Class Part005_Tests
             Assert.Equal("DN32", p.Components(34).Item(1).Variable(2, 14).Value)
             Assert.StartsWith("PDN32-", p.BOMPartNumber)
         Next
+        Assert.Equal({42.4, 2.0}, {part.Parameters(0).Value, part.Parameters(1).Value})
     End Sub
 
     <Fact>

@@ -144,4 +144,13 @@ Public Class Part006_Tests
         Assert.Empty(Doc.Root.Children)                  ' and the placeholder was taken out again
     End Sub
 
+    <Fact>
+    Public Sub LinkedInsertKeepsTheLinkToTheLibraryFile()
+        Dim dlg = Behind("InsertAtDrop", HostDrops.EmptySpace(App, 0, 0, 0))
+        CType(Ctl(dlg, "ToggleLinkStatus"), CheckBox).Checked = True
+        Pick(dlg, "Pipe.ics")
+        Press(dlg, "btnOk")
+        Assert.Equal(IO.Path.Combine(Pipes, "Pipe.ics"), Doc.Root.Children.Single().ExternalLink)
+    End Sub
+
 End Class
