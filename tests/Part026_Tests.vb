@@ -17,6 +17,11 @@ Public Class Part026_Tests
             key.SetValue("PrefsDir", prefs)
             key.Flush()
         End Using
+        Const FileExts = "Software\\Microsoft\\Windows\\CurrentVersion\\Explorer\\FileExts\\.t26a"  ' the Explorer's own choice, spelled as the code spells it
+        Using key = Registry.CurrentUser.CreateSubKey(FileExts & "\\UserChoice")
+            key.SetValue("Progid", "Other.File")
+            key.Flush()
+        End Using
         Using closer As New ModalCloser()
             Dim rc = RunMain("/opt/viewer/View.exe")
             Assert.True(rc = 0, String.Join("|", closer.Texts))
@@ -26,10 +31,19 @@ Public Class Part026_Tests
             Assert.Equal("/opt/viewer/View.exe ""%1""", Registry.ClassesRoot.OpenSubKey(cls & "\Shell\Open\Command").GetValue(""))
         Next
         Assert.Null(Registry.ClassesRoot.OpenSubKey(".t26c"))
+        Assert.Null(Registry.CurrentUser.OpenSubKey(FileExts))                                  ' reset
     End Sub
 
     <Fact>
-    Public Sub NoArgumentExitsWithMinusOne()
+    Public Sub NoArgumentOrNoListExitsWithMinusOne()
         Assert.Equal(-1, RunMain())
+        Using key = Registry.CurrentUser.CreateSubKey("Software\\Prirevo\\IronPROXT\\")
+            key.SetValue("PrefsDir", IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N")))   ' no ICExtensions.dat there
+            key.Flush()
+        End Using
+        Using closer As New ModalCloser()
+            Assert.Equal(-1, RunMain("/opt/viewer/View.exe"))
+            Assert.Contains(closer.Texts, Function(t) t.Contains("Error in SetAssociation for : /opt/viewer/View.exe"))
+        End Using
     End Sub
 End Class

@@ -73,12 +73,15 @@ Public Class Part028_Tests
 
     <Fact>
     Public Sub Compression_PlacedFromTheTable_WithItsCoils()
-        Invoke(Drop(0), "btnOk_Click")
+        Dim f = Drop(0)
+        Assert.Equal({"18", "22"}, {Fld(Of TextBox)(f, "txtDDCompression").Text, Fld(Of TextBox)(f, "txtDECompression").Text})   ' inner and outer diameter shown
+        Invoke(f, "btnOk_Click")
         Dim s = Springs().Single()
         Assert.Equal("ProSprings.SpringCompression", s.Components(34).Item(1).Variable(2, 1).Value)
         Assert.Equal({2.0, 20.0, 50.0, 5.0}, {Num(s, 1), Num(s, 2), Num(s, 5), Num(s, 6)})   ' wire, mean coil diameter, L0, pitch
         Assert.Equal(10.0, CDbl(s.Components(4).Item(1).Variable(1).Value))
         Assert.Equal("CS 2x20x50 Right", s.BOMPartNumber)
+        Assert.Equal("Wire diameter=2 Coil diameter=20 Pitch=5 Material=EN 10270-1 SH", String.Join(" ", s.CustomProps.Items.Select(Function(k) $"{k.Key}={k.Value}")))
         Assert.Equal(2, s.Children.Where(Function(c) c.Name = "SpringEnd").Count())
         Assert.Equal(9 * 8, Sections(s, "SpringBody"))          ' 9 turns of the 5 mm pitch between the ends
     End Sub
@@ -88,19 +91,40 @@ Public Class Part028_Tests
         Invoke(Drop(1), "btnOk_Click")
         Dim s = Springs().Single()
         Assert.Equal("ProSprings.SpringExtension", s.Components(34).Item(1).Variable(2, 1).Value)
-        Assert.Equal({2.0, 16.0}, {Num(s, 1), Num(s, 2)})
-        Assert.StartsWith("ES 2x16x", s.BOMPartNumber)
-        Assert.True(s.Children.Where(Function(c) c.Type = 7).Sum(Function(l) l.Children.Count) > 8)   ' the helix loft's wire sections
+        Assert.Equal({2.0, 16.0, 60.0, 44.0, 8.0}, {Num(s, 1), Num(s, 2), Num(s, 4), Num(s, 5), Num(s, 6)})   ' wire, D, L0, body, loop height
+        Assert.Equal("ES 2x16x60 Right", s.BOMPartNumber)
+        Assert.Equal(22 * 8 + 1, Sections(s, "SpringBody"))     ' the 44 mm body wound closed (pitch 2.01): 22 turns
     End Sub
 
     <Fact>
-    Public Sub Torsion_PlacedFromTheTable_WithItsCoilsAndLegs_AndEditedByDoubleClick()
+    Public Sub Torsion_PlacedFromTheTable_WithItsCoilsAndLegs()
         Invoke(Drop(2), "btnOk_Click")
         Dim s = Springs().Single()
         Assert.Equal("ProSprings.SpringTorsion", s.Components(34).Item(1).Variable(2, 1).Value)
         Assert.Equal(2, s.Children.Where(Function(c) c.Name = "Leg").Count())
-        Assert.True(Sections(s, "SpringBody") > 8)
-        Dim f = Load(New dlgSprings With {.OnEdit = True, .PartToEdit = s})
-        Assert.Equal("16", Fld(Of ComboBox)(f, "ComboDTorsion").Text)
+        Assert.Equal(9 * 8 + 1, Sections(s, "SpringBody"))      ' body 20 at pitch 2.2: 9 turns
+    End Sub
+
+    <Fact>
+    Public Sub Edit_RebuildsTheSameSpringAtTheNewTableSize()
+        Invoke(Drop(0), "btnOk_Click")
+        Dim s = Springs().Single()
+        Dim f = Load(New dlgSprings With {.OnEdit = True, .PartToEdit = s})   ' what DblClick opens behind its licence check
+        Assert.Equal("20", Fld(Of ComboBox)(f, "ComboDCompression").Text)
+        Dim dw = Fld(Of ComboBox)(f, "ComboDWCompression")
+        dw.SelectedIndex = dw.FindStringExact("1.5")                          ' the user picks another wire
+        Invoke(f, "btnOk_Click")
+        Assert.Same(s, Springs().Single())
+        Assert.Equal({1.5, 12.0, 30.0, 3.0}, {Num(s, 1), Num(s, 2), Num(s, 5), Num(s, 6)})   ' the table's 1.5 wire row
+        Assert.Equal("CS 1.5x12x30 Right", s.BOMPartNumber)
+        Assert.Equal(69, Sections(s, "SpringBody"))             ' was 72 at the 5 mm pitch
+    End Sub
+
+    <Fact>
+    Public Sub ClosingWithoutApply_DeletesThePreview()
+        Dim f = Drop(1)
+        Assert.Single(Springs())
+        Invoke(f, "dlgSprings_FormClosed")
+        Assert.Empty(Springs())
     End Sub
 End Class

@@ -36,10 +36,10 @@ Public Class Part029_Tests
     End Function
 
     ''' <summary>Just behind the drop's licence check: the drop state at (x, y, z) on the scene, the dialog opened as the drop opens it.</summary>
-    Private Function DropAt(x As Double, y As Double, z As Double) As dlgCustomSteels
+    Private Function DropAt(x As Double, y As Double, z As Double, Optional parent As Element = Nothing) As dlgCustomSteels
         Dim p As New Placement()
         Dim pos As New ICAOCommon.ICVector4d() : pos.SetPosition(x, y, z)
-        For Each kv In {New KeyValuePair(Of String, Object)("m_objShapeParent", Doc.Root), New KeyValuePair(Of String, Object)("m_objPage", Doc.Page),
+        For Each kv In {New KeyValuePair(Of String, Object)("m_objShapeParent", If(parent, Doc.Root)), New KeyValuePair(Of String, Object)("m_objPage", Doc.Page),
                         New KeyValuePair(Of String, Object)("m_cVecPosition", pos), New KeyValuePair(Of String, Object)("m_cVecRotation", New ICAOCommon.ICVector4d())}
             GetType(Placement).GetField(kv.Key, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(p, kv.Value)
         Next
@@ -94,11 +94,11 @@ Public Class Part029_Tests
         Assert.Equal(7850.0, part.MassDensity)
     End Sub
 
-    Private Function Create(model As String) As Element
-        Dim dlg = DropAt(0, 0, 0)
+    Private Function Create(model As String, Optional parent As Element = Nothing) As Element
+        Dim dlg = DropAt(0, 0, 0, parent)
         Pick(dlg, "IPE", model, "1000")
         Ctl(Of Button)(dlg, "btnOk").PerformClick()
-        Return Doc.Root.Children.Last()
+        Return If(parent, Doc.Root).Children.Last()
     End Function
 
     <Fact>
@@ -124,9 +124,12 @@ Public Class Part029_Tests
     End Sub
 
     <Fact>
-    Public Sub ActiveVariantIsAppliedToTheScene()
-        Dim a = Create("IPE120")
-        Dim b = Create("IPE120")
+    Public Sub ActiveVariantIsAppliedToTheSceneThenToTheAssembly()
+        Dim frame = CType(Doc.CreateAssembly(), Element)
+        frame.Components(23).Add()
+        Dim a = Create("IPE120", frame)
+        Dim b = Create("IPE120", frame)
+        Dim c = Create("IPE120")
         Dim comp As New SelreZo.SelreZo(a)
         Dim dlg As New dlgCustomSteels() With {.ICPage = Doc.Page, .OnEdit = True, .ComponentToEdit = comp, .PartToEdit = a}
         dlg.Show()
@@ -134,8 +137,14 @@ Public Class Part029_Tests
         Assert.Equal(2, combo.Items.Count)
         CType(GetType(dlgCustomSteels).GetProperty("tsApplyConfScene", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dlg), ToolStripMenuItem).PerformClick()
         combo.SelectedIndex = combo.FindStringExact("_IPE120 notched")
-        For Each p In {a, b}
-            Assert.Equal({True, False}, p.Children.Select(Function(c) c.Suppressed))
+        For Each p In {a, b, c}
+            Assert.Equal({True, False}, p.Children.Select(Function(s) s.Suppressed))
         Next
+        CType(GetType(dlgCustomSteels).GetProperty("tsApplyConfAss", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dlg), ToolStripMenuItem).PerformClick()
+        combo.SelectedIndex = combo.FindStringExact("_IPE120")
+        For Each p In {a, b}
+            Assert.Equal({False, True}, p.Children.Select(Function(s) s.Suppressed))
+        Next
+        Assert.Equal({True, False}, c.Children.Select(Function(s) s.Suppressed))           ' outside the frame: kept
     End Sub
 End Class

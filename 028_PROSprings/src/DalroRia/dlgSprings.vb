@@ -106,9 +106,9 @@ Partial Public Class dlgSprings
                 ComboLHExtension.Text = LK.ToString.Replace(",", ".")
                 m_cExtension.dW = dW
                 m_cExtension.D = D
+                m_cExtension.Lh = LK
                 m_cExtension.L0 = L0
                 m_cExtension.Ln = Ln
-                m_cExtension.Lh = LK
                 m_cExtension.m = M
                 dialogUpdateExtension()
                 m_bUpdateComponent = True

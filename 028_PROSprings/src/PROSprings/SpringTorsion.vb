@@ -527,6 +527,7 @@ Namespace PROSprings
                 bOK = True
             End If
         End If
+        If Not bOK Then Exit Sub
 
         m_objShapePart = objPart
 
