@@ -161,6 +161,21 @@ Public Class Part017_Tests
         Assert.Contains(p.Children, Function(c) c.Name = "Flanges")
     End Sub
 
+    ''' <summary>Two pulleys selected, right button: the belt holds a circle of De/2 a pulley, the first selected (at x 100) at 0.</summary>
+    <Fact>
+    Public Sub Belt_AroundTheSelectedPulleys()
+        Place(4, "ToggleFastPulley", "Pulley")
+        Invoke(Drop(4, HostDrops.EmptySpace(App, 100, 0, 0)), "btnOk_Click")
+        Dim page = App.ActiveScene.Page
+        For Each p In Gears("Pulley")
+            page.SelectItem(p, 1)
+        Next
+        Call New Belt With {.ICPage = page}.StartBeltPlacementCMD(page.SelectedItems(), True)
+        Dim belt = App.ActiveScene.Root.Children.SelectMany(Function(c) c.Children).Single(Function(c) c.Name = "Belt")
+        Dim paths = CType(belt.Components(15).Item(1), Node).Profile.Components(3).Items.Cast(Of Node).ToList()
+        Assert.Equal({"Ellipse(0,0,29.875)", "Ellipse(-100,0,29.875)"}, paths.Select(Function(n) n.Segments.Last()))
+    End Sub
+
     ''' <summary>DblClick's work behind its licence check: the dialog in edit mode shows only the spur tab; 40 teeth + Apply rebuilds the same part.</summary>
     <Fact>
     Public Sub Spur_EditedByDoubleClick_Rebuilds()

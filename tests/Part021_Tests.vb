@@ -13,7 +13,6 @@ Public Class Part021_Tests
     Private Const NUS As String = "Software\IronCAD\New User Settings\"
     Private Const CLSID As String = "CLSID\{407D716D-C16F-4FA7-8C5B-3AA8F26D9397}"
     Private ReadOnly m_Versions As String() = {"IRONCAD T21A" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper, "IRONCAD T21B" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper}
-    Private ReadOnly m_bMadeClsid As Boolean = Registry.ClassesRoot.OpenSubKey(CLSID) Is Nothing
     Private Shared ReadOnly m_Module As Type = Reflection.Assembly.Load("IPROInstallation").GetType("IPROInstallation.IPROInstallation")
 
     Public Sub New()
@@ -31,7 +30,6 @@ Public Class Part021_Tests
             Registry.LocalMachine.DeleteSubKeyTree(NUS & v, False)
             Registry.CurrentUser.DeleteSubKeyTree("Software\IronCAD\" & v, False)
         Next
-        If m_bMadeClsid Then Registry.ClassesRoot.DeleteSubKeyTree(CLSID, False)
     End Sub
 
     Private Shared Function RunMain(ParamArray args As String()) As Integer
@@ -106,5 +104,28 @@ Public Class Part021_Tests
         Assert.EndsWith("IronPRO_XT Arch.icc", CStr(ReadKey(Registry.CurrentUser, setKey, "Cat0004", 3500)))
         Assert.EndsWith("IronPRO_XT Extra.icc", CStr(ReadKey(Registry.CurrentUser, setKey, "Cat0005")))
         IO.Directory.Delete(appl, True)
+    End Sub
+
+    <Fact>
+    Public Sub InstallFromAPathCopiesTheLicenceAndEndsWithTheUserCopy()
+        Dim src = IO.Path.Combine(IO.Path.GetTempPath(), "p021_" & Guid.NewGuid().ToString("N")) & "/", appl = src & "appl/"
+        IO.Directory.CreateDirectory(appl)
+        IO.File.WriteAllText(src & "IronPROXT.lic", "licence")
+        Dim bMadeLicDir = Not IO.Directory.Exists("/usr/share/Prirevo")   ' the code's CommonApplicationData copy (Mono: /usr/share)
+        Dim keys = {"Software\Prirevo\IronPROXT", "Software\\Prirevo\\IronPROXT\\"}   ' both spellings the code reads
+        For Each k In keys
+            Registry.LocalMachine.CreateSubKey(k).SetValue("ApplDir", appl)
+        Next
+        Try
+            Assert.Equal(0, RunMain(src))   ' a path given: the silent install on every version found
+        Finally
+            For Each k In keys
+                Registry.LocalMachine.CreateSubKey(k).DeleteValue("ApplDir", False)
+            Next
+        End Try
+        Assert.Equal("licence", IO.File.ReadAllText(appl & "IronPROXT.lic"))
+        Assert.Equal(appl, ReadKey(Registry.CurrentUser, keys(1), "ApplDir", 3500))   ' HKLM's key copied to HKCU
+        IO.Directory.Delete(src, True)
+        If bMadeLicDir Then IO.Directory.Delete("/usr/share/Prirevo", True)
     End Sub
 End Class
