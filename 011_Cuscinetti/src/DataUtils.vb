@@ -9,26 +9,9 @@ Imports IPROMain.TableFiles
 ''' </summary>
 Module DataUtils
 
-    ''' <summary>
-    ''' The norms: values "Norme#0", "Norme#1" ... of the Bearings key up to the first gap, or "UNI".
-    ''' </summary>
+    ' The norms, the materials' codes and descriptions are read by IPROMain.TableFiles.
     Public Function populateComboNorme(cCombo As ComboBox) As Boolean
-        cCombo.Items.Clear()
-        Try
-            Dim regKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\Bearings\\")
-            If regKey Is Nothing Then
-                cCombo.Items.Add("UNI")
-            Else
-                Dim idx As Integer = 0
-                While CStr(regKey.GetValue("Norme#" & idx)) <> ""
-                    cCombo.Items.Add(regKey.GetValue("Norme#" & idx))
-                    idx += 1
-                End While
-            End If
-            Return True
-        Catch ex As Exception
-            Return False
-        End Try
+        Return IPROMain.TableFiles.populateComboNorme(cCombo, "Software\\Prirevo\\IronPROXT\\Bearings\\", "UNI")
     End Function
 
     ''' <summary>
@@ -91,19 +74,8 @@ Module DataUtils
         Next
     End Function
 
-    ''' <summary>
-    ''' The code and description of a material: lines "material;code;description".
-    ''' </summary>
     Public Function GetMaterialInfo(strPathMatFile As String, strMaterial As String, ByRef strPN As String, ByRef strDescr As String) As Boolean
-        For Each strLine As String In ReadLines(strPathMatFile)
-            Dim values As String() = strLine.Split(";"c)
-            If values.Length = 3 AndAlso values(0) = strMaterial Then
-                strPN = values(1).Trim()
-                strDescr = values(2).Trim()
-                Return True
-            End If
-        Next
-        Return False
+        Return IPROMain.TableFiles.GetMaterialInfo(strPathMatFile, strMaterial, strPN, strDescr)
     End Function
 
     ''' <summary>

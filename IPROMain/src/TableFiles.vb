@@ -2,8 +2,9 @@ Imports System.Windows.Forms
 Imports ICAOCommon
 
 ''' <summary>
-''' The parts' "|"-separated table files (bearings, O-rings): lines that start with "#" are comments, tags such as
-''' &lt;UNIT&gt; name the unit of the rows below them; a missing file reads as empty. The code is in column 0.
+''' The parts' "|"-separated table files (bearings, O-rings), their norms and materials: lines that start with "#"
+''' are comments, tags such as &lt;UNIT&gt; name the unit of the rows below them; a missing file reads as empty.
+''' The code is in column 0.
 ''' </summary>
 Public Module TableFiles
 
@@ -87,6 +88,43 @@ Public Module TableFiles
             If strLine.StartsWith("<UNIT>") Then Return ParseUnit(strLine, UnitUtils.ICUnit.UNIT_MILLIMETERS)
         Next
         Return UnitUtils.ICUnit.UNIT_MILLIMETERS
+    End Function
+
+    ''' <summary>
+    ''' The norms: values "Norme#0", "Norme#1" ... of the user's key strKey up to the first gap, or strDefault without the key.
+    ''' </summary>
+    Public Function populateComboNorme(cCombo As ComboBox, strKey As String, strDefault As String) As Boolean
+        cCombo.Items.Clear()
+        Try
+            Dim regKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(strKey)
+            If regKey Is Nothing Then
+                cCombo.Items.Add(strDefault)
+            Else
+                Dim idx As Integer = 0
+                While CStr(regKey.GetValue("Norme#" & idx)) <> ""
+                    cCombo.Items.Add(regKey.GetValue("Norme#" & idx))
+                    idx += 1
+                End While
+            End If
+            Return True
+        Catch ex As Exception
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' The code and description of a material: lines "material;code;description".
+    ''' </summary>
+    Public Function GetMaterialInfo(strPathMatFile As String, strMaterial As String, ByRef strPN As String, ByRef strDescr As String) As Boolean
+        For Each strLine As String In ReadLines(strPathMatFile)
+            Dim values As String() = strLine.Split(";"c)
+            If values.Length = 3 AndAlso values(0) = strMaterial Then
+                strPN = values(1).Trim()
+                strDescr = values(2).Trim()
+                Return True
+            End If
+        Next
+        Return False
     End Function
 
 End Module
