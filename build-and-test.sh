@@ -4,6 +4,8 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 dotnet build IronPROXT.sln -nologo -v q
+# the Windows calls' stand-in (stubs/Win32), where Mono looks for user32 and shell32
+for lib in user32 shell32; do cc -shared -fPIC -o "bin/lib$lib.so" stubs/Win32/Win32.c; done
 export RUNNER="$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 cd bin
 rm -rf TestResults && mkdir TestResults

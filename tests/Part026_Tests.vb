@@ -23,8 +23,8 @@ Public Class Part026_Tests
             key.Flush()
         End Using
         Using closer As New ModalCloser()
-            Dim rc = RunMain("/opt/viewer/View.exe")
-            Assert.True(rc = 0, String.Join("|", closer.Texts))
+            Assert.Equal(0, RunMain("/opt/viewer/View.exe"))
+            Assert.Empty(closer.Texts)                                                          ' no extension failed
         End Using
         For Each ext In {".t26a", ".t26b"}
             Dim cls = CStr(Registry.ClassesRoot.OpenSubKey(ext).GetValue(""))
