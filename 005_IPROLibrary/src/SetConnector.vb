@@ -2,7 +2,7 @@ Option Explicit On
 
 Imports interop.ICApiIronCAD
 
-Module SetConnector
+Public Module SetConnector
     ''Check if given and the target CI have a connector 
     ''make masterconnector and pairing CI connectornumber the children of the elements.
     Public Function setConnectorPosition(ByVal cIZMasterElm As IZElement, ByVal cIZSlaveElm As IZElement, ByVal iMasterIdx As Integer, ByVal iSlaveIdx As Integer) As Boolean

@@ -1,6 +1,6 @@
 Imports DordaTra
 
-Module ParamUtils
+Public Module ParamUtils
 
 #Region "Parametric Lookup Modules"
     Public Function EvaluateParameterExpression(ByVal objShape As Object, ByVal strExpr As String) As Double

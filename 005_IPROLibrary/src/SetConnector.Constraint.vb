@@ -1,6 +1,6 @@
 Imports interop.ICApiIronCAD
 
-''' <summary>006's calls into 005's connector placement (SetConnector.vb of 005 is linked into this project).</summary>
+''' <summary>The connector placement with a constraint that 006 (IPROInsert) calls when it inserts at matching connectors.</summary>
 Partial Module SetConnector
 
     ''' <summary>Moves the slave so its connector iSlaveIdx meets the master's connector iMasterIdx; with

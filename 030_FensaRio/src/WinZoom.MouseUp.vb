@@ -1,6 +1,6 @@
 ''' <summary>
-''' The release that ends a zoom-window drag (030's WinZoom.vb, linked into this project, has the
-''' press, move and paint). Corner1/Corner2 are the rectangle's screen corners, Corner1 the lower.
+''' The release that ends a zoom-window drag (WinZoom.vb has the press, move and paint; 014 links both
+''' files). Corner1/Corner2 are the rectangle's screen corners, Corner1 the lower.
 ''' </summary>
 Partial Class WinZoom
 
