@@ -91,7 +91,8 @@ Namespace ICAOStandard
                     Case BearingDimensions.InnerRingOuterDiameter : v = dp - 0.4 * h
                     Case BearingDimensions.OuterRingInnerDiameter : v = dp + 0.4 * h
                     Case BearingDimensions.BlendRadius, BearingDimensions.BlendRadius2 : v = 0.05 * h
-                    Case BearingDimensions.BallDiameter : v = Math.Min(0.6 * h, 0.8 * b)
+                    ' The double-row kind (7) holds two balls across its width.
+                    Case BearingDimensions.BallDiameter : v = Math.Min(0.6 * h, If(m_iTable Mod 100 = 7, 0.4, 0.8) * b)
                     Case BearingDimensions.ContactAngle : v = 40
                     Case BearingDimensions.ScrewsAreaDiameter : v = dp
                 End Select
@@ -106,19 +107,25 @@ Namespace ICAOStandard
                     Case BearingDimensions.J5 : v = 0.1 * h
                     Case BearingDimensions.R3 : v = b
                     Case BearingDimensions.Sr3 : v = 0.8 * b
-                    Case BearingDimensions.ax3 : v = bigD - 0.4 * h
+                    ' The outer ring's small bore: its raceway, ai3 degrees over Sr3, ends inside D.
+                    Case BearingDimensions.ax3 : v = bigD - 0.4 * h - 0.5 * b
                     Case BearingDimensions.ai3 : v = 15
                     Case BearingDimensions.A : v = 0.5 * b
                 End Select
             ElseIf kind = BearingTypes.ThrustBearings Then
                 ' The columns mean different sizes in each kind's table, as the kinds' builders read them.
+                ' A ball is wider than the raceway groove its washers leave (a quarter of D less the
+                ' bottom washer's bore); TDA's two rows share the height. TS: the top washer is thicker
+                ' at its bore than the bottom washer's raceway is high there, so the rollers tilt.
                 Dim t As MeasurementsTriBall = CType(m_iTable Mod 100, MeasurementsTriBall)
-                Dim ball As Double = Math.Min(0.3 * (bigD - d), If(t = MeasurementsTriBall.TDA, 0.3, 0.6) * b)
+                Dim ball As Double = Math.Min(0.3 * (bigD - d), If(t = MeasurementsTriBall.TDA, 0.4, 0.6) * b)
                 Select Case eDim
-                    Case BearingDimensions.CIRCLERADIUS : v = bigD - 0.05 * (bigD - d)
-                    Case BearingDimensions.STRIPCIRCLERADIUS : v = d + 0.05 * (bigD - d)
+                    Case BearingDimensions.CIRCLERADIUS : v = bigD - 0.1 * (bigD - d)
+                    Case BearingDimensions.STRIPCIRCLERADIUS : v = d + 0.2 * (bigD - d)
                     Case BearingDimensions.STRIPCIRCLERADIUS2 : v = If(t = MeasurementsTriBall.TP, bigD - 0.05 * (bigD - d), 0.2 * b)
-                    Case BearingDimensions.STRIPCIRCLERADIUS3, BearingDimensions.STRIPCIRCLERADIUS4, BearingDimensions.BEARINGHOUSE : v = 0.3 * b
+                    Case BearingDimensions.STRIPCIRCLERADIUS3 : v = 0.75 * b
+                    Case BearingDimensions.STRIPCIRCLERADIUS4 : v = 0.9 * b
+                    Case BearingDimensions.BEARINGHOUSE : v = 0.3 * b
                     Case BearingDimensions.HOLES, BearingDimensions.INNERDIAMHOLE : v = 0.05 * b
                     Case BearingDimensions.HOLEDIAMETER : v = ball
                     Case BearingDimensions.ROUNDDIAMETER : v = d + 0.05 * (bigD - d)
