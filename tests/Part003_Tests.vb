@@ -135,9 +135,13 @@ Public Class Part003_Tests
         Ctl(dlg, "tsBtnShowGlobal").PerformClick()
         Assert.True(Grid(dlg).DisplayLayout.Bands(0).Groups("Global").Hidden)
         Assert.False(Grid(dlg).DisplayLayout.Bands(0).Groups("Local").Hidden)
+        Pick(HostDrops.EmptySpace(App, 7, 8, 9))
+        Grid(dlg).Selected.Rows.Clear()
+        Grid(dlg).Selected.Rows.Add(Grid(dlg).Rows(0))
+        Grid(dlg).Selected.Rows.Add(Grid(dlg).Rows(1))
         Ctl(dlg, "tsBtnDeleteRows").PerformClick()
-        Assert.Equal(New Object() {1.0, 2.0, 3.0}, Row(dlg, 0).Take(3).ToArray())
         Assert.Equal(1, Grid(dlg).Rows.Count)
+        Assert.Equal(New Object() {7.0, 8.0, 9.0}, Row(dlg, 0).Take(3).ToArray())
     End Sub
 
     <Fact>

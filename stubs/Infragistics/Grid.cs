@@ -529,7 +529,9 @@ namespace Infragistics.Win.UltraWinGrid
             BeforeRowsDeleted?.Invoke(this, e);
             if (e.Cancel) return;
             if (e.DisplayPromptMsg && MessageBox.Show($"You have selected {rows.Length} row(s) for deletion. Delete them?", "Delete Rows", MessageBoxButtons.YesNo) != DialogResult.Yes) return;
-            foreach (var r in rows.OrderByDescending(r => r.Index)) base.Rows.Remove(r.Row);
+            // A bound row goes from its DataTable (Mono's DataGridView would drop the last row instead).
+            foreach (var o in rows.OrderByDescending(r => r.Index).Select(r => r.Row.DataBoundItem ?? r.Row).ToList())
+                if (o is System.Data.DataRowView v) v.Row.Table.Rows.Remove(v.Row); else base.Rows.Remove((DataGridViewRow)o);
         }
 
         internal UIElement HitTestElement(Point p)
