@@ -36,8 +36,10 @@ Public Class Part027_Tests
     <Fact>
     Public Sub JoinShapes_PutsTheSelectedPartsShapesIntoOneNewPart()
         Dim a = PartWithBlock("A", {0, 0, 0, 1, 1, 1}), b = PartWithBlock("B", {2, 0, 0, 3, 1, 1})
-        Behind("JoinShapes", New ItemList({a, b}), False)
-        Dim joined = Doc.Root.Children.Single(Function(c) c IsNot a AndAlso c IsNot b AndAlso c.Type = 3)
+        Doc.Page.SelectItem(a) : Doc.Page.SelectItem(b, 1)
+        Behind("JoinSelected", HostDrops.EmptySpace(App, 0, 0, 0))     ' the Join Shapes drop
+        Dim joined = Doc.Root.Children.Single()
+        Assert.Equal(3, joined.Type)
         Assert.Equal({"ABlock", "BBlock"}, joined.Children.Select(Function(c) c.Name).ToArray())
     End Sub
 

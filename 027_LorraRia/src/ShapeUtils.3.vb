@@ -143,7 +143,12 @@ Partial Public Class ShapeUtils
         If bLicensed = False Then
             Exit Sub
         End If
+        JoinSelected(pDragDropHook)
 
+    End Sub
+
+    ''' <summary>The join drop behind its licence check: the selected parts joined into one.</summary>
+    Private Sub JoinSelected(ByVal pDragDropHook As Object)
 
         Dim page As Object, aSelectedItems As Object
 
@@ -152,8 +157,8 @@ Partial Public Class ShapeUtils
 
         If aSelectedItems.Count > 0 Then
             ' Only the first top-level item is type-checked, so a mixed selection starting with a
-            ' solid is passed whole to JoinShapes.
-            If aSelectedItems.Item(1).Type = EyeShapeTypes.triExtrudeShape Then
+            ' part is passed whole to JoinShapes.
+            If aSelectedItems.Item(1).Type = EyeShapeTypes.triCompoundShape Then
                 ' The right-button state of the drop goes through unchanged for JoinShapes to act
                 ' on.
                 Call JoinShapes(aSelectedItems, pDragDropHook.RightButtonDown)
