@@ -103,16 +103,25 @@ Public Class Part010_Tests
         Dim dir = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "p010_" & Guid.NewGuid().ToString("N"))).FullName
         Dim wb As New Infragistics.Documents.Excel.Workbook()
         wb.Worksheets.Add("Sizes").GetCell("A1").Value = "PN-X"
+        wb.Worksheets("Sizes").GetCell("B2").Value = 5
         wb.Save(IO.Path.Combine(dir, "sizes.xls"))
-        ' OnDragDropSetExcelDrivedParameters' work behind its licence check; row 0 is the part number
+        ' OnDragDropSetExcelDrivedParameters' work behind its licence check; row 0 is the part number, then the parameters
         Dim dlg As New NorveNix.dlgSetExcelParams With {.IZElement = s.P}
         dlg.Show()
-        Dim cells = CType(Ctl(dlg, "GridExcelFields"), Windows.Forms.DataGridView).Rows(0).Cells
-        cells(1).Value = dir : cells(2).Value = "sizes.xls" : cells(3).Value = "Sizes" : cells(4).Value = "A1"
+        Dim rows = CType(Ctl(dlg, "GridExcelFields"), Windows.Forms.DataGridView).Rows
+        Assert.Equal({"W", "H"}, {rows(2).Cells(0).Value, rows(3).Cells(0).Value})
+        Dim link = Sub(row As Integer, cell As String)
+                       Dim c = rows(row).Cells
+                       c(1).Value = dir : c(2).Value = "sizes.xls" : c(3).Value = "Sizes" : c(4).Value = cell
+                   End Sub
+        link(0, "A1") : link(3, "B2")                               ' the part number and H
         CType(Ctl(dlg, "btnOk"), Windows.Forms.Button).PerformClick()
+        wb.Worksheets("Sizes").GetCell("B2").Value = 7           ' the cell changes in the workbook
+        wb.Save(IO.Path.Combine(dir, "sizes.xls"))
         Dim msg As String = ""
         Call New NorveNix.IPROActivePart().UpdateParametersDrivedByExcel(s.P, msg)
         Assert.Equal("", msg)
+        Assert.Equal(0.007, s.H(), 9)                              ' H takes the cell's new value (7 mm)
         Assert.Equal("PN-X", s.P.BOMPartNumber)
     End Sub
 

@@ -189,9 +189,8 @@ Public Class dlgSetExcelParams
         For lIndex As Integer = 0 To cIZPARAMS.Count - 1
             cIZParameter = cIZPARAMS.GetParameter(lIndex)
             sParamExpression = cIZParameter.Expression
-            ' Only parameters whose expression is exactly two quote characters (an empty string
-            ' literal) are listed.
-            If sParamExpression = Chr(34) & Chr(34) Then
+            ' Only parameters without an expression are listed (those the refresh writes).
+            If sParamExpression = "" Then
                 Dim Pname As String = cIZParameter.Name
 
                 If iProwInd > GridExcelFields.Rows.Count - 1 Then GridExcelFields.Rows.Add(1)
