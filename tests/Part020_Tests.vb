@@ -143,6 +143,19 @@ Public Class Part020_Tests
         Assert.NotEqual("", p.Callout)
     End Sub
 
+    ''' <summary>A threaded hole made by its creation path (as 017 makes its hub's), double-clicked and turned in its
+    ''' dialog into an M6 fine hole: its name carries the pitch with its leading zero.</summary>
+    <Fact>
+    Public Sub FineThreadHoleIsNamedWithItsPitch()
+        Dim hole As Element = New Holes.HoleSimple() With {.isThread = True, .Diameter = 10, .ThreadPitch = 1.5, .Depth = 20, .ThreadDepth = 15}.CreateInPart(Part)
+        HostDrops.DblClick(hole)
+        Dim dlg = Application.OpenForms.OfType(Of Holes.dlgHoles)().Last()
+        Pick(dlg, "ComboSTDDim", "6")
+        Ctl(Of ComboBox)(dlg, "ComboPitch").SelectedIndex = 0 ' fine: 0.75 in ThreadDiameters.dat
+        Ctl(Of Button)(dlg, "btnOk").PerformClick()
+        Assert.Equal("Hole M6x0.75", hole.Name)
+    End Sub
+
     <Fact>
     Public Sub NptHoleTakesTheStandardsTableAndIsEdited()
         Dim dlg As New Holes.dlgHolesNPT

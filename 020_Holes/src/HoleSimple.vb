@@ -773,14 +773,14 @@ Public Class HoleSimple
                     If m_dblP >= 1 Then
                         SetShapeAndLinkNames(objIShape, "Hole M" & Trim(Str(m_dblD)) & "x" & Trim(Str(m_dblP)))
                     Else
-                        SetShapeAndLinkNames(objIShape, "Hole M" & Trim(Str(m_dblD)) & "x" & Trim(Str(m_dblP)))
+                        SetShapeAndLinkNames(objIShape, "Hole M" & Trim(Str(m_dblD)) & "x0" & Trim(Str(m_dblP)))
 
                     End If
                 Else
                     If m_dblP >= 1 Then
                         SetShapeAndLinkNames(objIShape, "Hole G" & Trim(m_strGAS) & "x" & Trim(Str(m_dblP)))
                     Else
-                        SetShapeAndLinkNames(objIShape, "Hole G" & Trim(m_strGAS) & "x" & Trim(Str(m_dblP)))
+                        SetShapeAndLinkNames(objIShape, "Hole G" & Trim(m_strGAS) & "x0" & Trim(Str(m_dblP)))
                     End If
                 End If
             Else
