@@ -148,19 +148,13 @@ Public Class Part011_Tests
             Concat(e.Children.SelectMany(AddressOf SectionPoints))
     End Function
 
-    ''' <summary>Each type the dialog offers (its family's table listed for it in a copy of the norm), chosen from
-    ''' the family's drop-down: the rings lie between bore and outside diameter and within the width.</summary>
+    ''' <summary>Each type the dialog offers, chosen from the family's drop-down: the rings lie between bore and
+    ''' outside diameter and within the width.</summary>
     <Theory>
     <InlineData(0, "Ball", 1)> <InlineData(0, "Ball", 2)> <InlineData(0, "Ball", 3)> <InlineData(0, "Ball", 4)> <InlineData(0, "Ball", 5)> <InlineData(0, "Ball", 6)>
     <InlineData(1, "Roller", 1)> <InlineData(1, "Roller", 2)> <InlineData(1, "Roller", 3)> <InlineData(1, "Roller", 4)> <InlineData(1, "Roller", 5)> <InlineData(1, "Roller", 6)>
     <InlineData(2, "Thrust", 1)> <InlineData(2, "Thrust", 2)> <InlineData(2, "Thrust", 3)> <InlineData(2, "Thrust", 4)>
     Public Sub Drop_EachTypeOfTheDialog_PlacesRingsWithinBoreAndOutsideDiameter(family As Integer, name As String, type As Integer)
-        Dim norme = IO.Path.Combine(IO.Path.GetTempPath(), "p011_" & Guid.NewGuid().ToString("N"))
-        My.Computer.FileSystem.CopyDirectory(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "data", "Norme"), IO.Path.Combine(norme, "Norme"))
-        IO.File.AppendAllText(IO.Path.Combine(norme, "Norme", "Bearings", "UNI", "Bearings.ini"), $"[{family},{type}]{vbLf}{name}1.dat|{name} {type}|{name} type {type}|{vbLf}")
-        Using k = Registry.CurrentUser.CreateSubKey(Key)
-            k.SetValue("NormeDir", norme) : k.Flush()
-        End Using
         Dim f = Drop()
         Ctl(Of TabControl)(f, "TabTypes").SelectedIndex = family
         Dim opt = Ctl(Of RadioButton)(f, "Opt" & name & type)
