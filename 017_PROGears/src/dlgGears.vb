@@ -250,11 +250,10 @@ Partial Public Class dlgGears
     ''' </summary>
     Private Declare Function apiSetFocus Lib "user32" Alias "SetFocus" (ByVal hWnd As Integer) As Integer
     ''' <summary>
-    ''' The A suffix selects the ANSI entry point. A Declare with no Ansi/Unicode/Auto modifier also
-    ''' marshals the String lParam as ANSI. PostMessage only queues the message and returns without
+    ''' The A suffix selects the ANSI entry point. PostMessage only queues the message and returns without
     ''' waiting for it to be handled; a nonzero result means it was queued, not that it was
     ''' processed.
     ''' </summary>
-    Private Declare Function apiPostMessage Lib "user32" Alias "PostMessageA" (ByVal hWnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As String) As Integer
+    Private Declare Function apiPostMessage Lib "user32" Alias "PostMessageA" (ByVal hWnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
 
 End Class

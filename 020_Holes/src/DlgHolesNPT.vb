@@ -22,7 +22,7 @@ Public Class dlgHolesNPT
 
     Private Declare Function apiPostMessage Lib "user32" Alias _
     "PostMessageA" (ByVal hWnd As Integer, ByVal wMsg As Integer, _
-    ByVal wParam As Integer, ByVal lParam As String) As Integer
+    ByVal wParam As Integer, ByVal lParam As Integer) As Integer
     Private m_cIZBaseApp As interop.ICApiIronCAD.IZBaseApp
 
     ''' <summary>

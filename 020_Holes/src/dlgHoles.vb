@@ -101,6 +101,6 @@ Partial Public Class dlgHoles
     ''' PostMessageA is the ANSI entry point. It queues the message and returns without waiting, so
     ''' the target window handles the message only after the current handler finishes.
     ''' </summary>
-    Private Declare Function apiPostMessage Lib "user32" Alias "PostMessageA" (ByVal hWnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByRef lParam As String) As Integer
+    Private Declare Function apiPostMessage Lib "user32" Alias "PostMessageA" (ByVal hWnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
 
 End Class

@@ -17,7 +17,7 @@ Partial Public Class ShapeUtils
    Private Const WM_KEYUP As Integer = &H101
 
    Private Declare Ansi Function apiSetFocus Lib "user32" Alias "SetFocus" (ByVal hWnd As Integer) As Integer
-   Private Declare Ansi Function apiPostMessage Lib "user32" Alias "PostMessageA" (ByVal hWnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As String) As Integer
+   Private Declare Ansi Function apiPostMessage Lib "user32" Alias "PostMessageA" (ByVal hWnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByVal lParam As Integer) As Integer
 
    ''' <summary>
    ''' This handler runs without the licence and open-dialog checks used by the other drop actions.

@@ -69,7 +69,7 @@ Partial Public Class dlgSprings
     Private Declare Function apiPostMessage Lib "user32" _
       Alias "PostMessageA" (ByVal hWnd As Integer, _
       ByVal wMsg As Integer, ByVal wParam As Integer, _
-      ByRef lParam As String) As Integer
+      ByVal lParam As Integer) As Integer
 
     ''' <summary>
     ''' Standard Win32 key message identifiers. A simulated keystroke pairs a key-down with a later
