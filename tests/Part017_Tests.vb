@@ -34,24 +34,17 @@ Public Class Part017_Tests
         Return CType(f.Controls.Find(name, True).Single(), T)
     End Function
 
-    Private Shared Sub Invoke(f As dlgGears, name As String)
-        GetType(dlgGears).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {Nothing, Nothing})
-    End Sub
-
-    ''' <summary>Runs the dialog's Load; under Mono it ends in the user32 SetFocus call (the code's own error path), after all its work.</summary>
-    Private Shared Function Load(f As dlgGears) As dlgGears
-        Try
-            Invoke(f, "dlgGears_Load")
-        Catch ex As Reflection.TargetInvocationException When TypeOf ex.InnerException Is EntryPointNotFoundException
-        End Try
+    ''' <summary>Shows the dialog over the host's main window, as the drop and DblClick show it.</summary>
+    Private Function Shown(f As dlgGears) As dlgGears
+        f.Show(New IPROMain.Win32HWNDWrapper(New IntPtr(App.hwnd)))
         Return f
     End Function
 
-    ''' <summary>The drop's work behind its licence check (Placement.Place) with the family's tab remembered, then the dialog's Load.</summary>
+    ''' <summary>The drop's work behind its licence check (Placement.Place) with the family's tab remembered, then the dialog shown.</summary>
     Private Function Drop(tab As Integer, target As DragDropHook) As dlgGears
         SaveSetting("IronPROXT-Gears", "Gears", "GearType", CStr(tab))
         Dim p As New Placement()
-        Return Load(CType(GetType(Placement).GetMethod("Place", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(p, {target}), dlgGears))
+        Return Shown(CType(GetType(Placement).GetMethod("Place", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(p, {target}), dlgGears))
     End Function
 
     Private Function Gears(kind As String) As List(Of Element)
@@ -78,7 +71,7 @@ Public Class Part017_Tests
     Private Function Place(tab As Integer, fastToggle As String, kind As String) As Element
         Dim f = Drop(tab, HostDrops.EmptySpace(App, 0, 0, 0))
         Ctl(Of CheckBox)(f, fastToggle).Checked = False
-        Invoke(f, "btnOk_Click")
+        Ctl(Of Button)(f, "btnOk").PerformClick()
         Return Gears(kind).Single()
     End Function
 
@@ -86,12 +79,12 @@ Public Class Part017_Tests
     Public Sub Spur_PlacedFromTheTable_AndCloseWithoutApplyDeletesThePreview()
         Dim f = Drop(0, HostDrops.EmptySpace(App, 10, 20, 0))
         Assert.Single(Gears("Spur"))
-        Invoke(f, "dlgGears_FormClosed")   ' closed without Apply
+        Ctl(Of Button)(f, "btnCancel").PerformClick()   ' closed without Apply
         Assert.Empty(Gears("Spur"))
 
         f = Drop(0, HostDrops.EmptySpace(App, 10, 20, 0))
         Ctl(Of CheckBox)(f, "ToggleFastSpur").Checked = False
-        Invoke(f, "btnOk_Click")
+        Ctl(Of Button)(f, "btnOk").PerformClick()
         Dim spur = Gears("Spur").Single()
         Assert.Equal(20, Num(spur, 1))
         Assert.Equal(2, Num(spur, 2))
@@ -104,7 +97,7 @@ Public Class Part017_Tests
     Public Sub Spur_DroppedOnASpur_MeshesAtTheCentreDistance()
         Dim f = Drop(0, HostDrops.EmptySpace(App, 0, 0, 0))
         Ctl(Of CheckBox)(f, "ToggleFastSpur").Checked = True
-        Invoke(f, "btnOk_Click")
+        Ctl(Of Button)(f, "btnOk").PerformClick()
         Dim first = Gears("Spur").Single()
         Dim hook = HostDrops.BlockTopFace(first)
         hook.HitPoint = {100, 0, 0}
@@ -112,7 +105,7 @@ Public Class Part017_Tests
         Ctl(Of CheckBox)(f, "ToggleFastSpur").Checked = True
         Ctl(Of TextBox)(f, "txtSpurI").Text = "2"
         GetType(dlgGears).GetMethod("txtSpurI_Validating", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {Nothing, New ComponentModel.CancelEventArgs()})
-        Invoke(f, "btnOk_Click")
+        Ctl(Of Button)(f, "btnOk").PerformClick()
         Dim driven = Gears("Spur").Single(Function(g) g IsNot first)
         Assert.Equal(40, Num(driven, 1))
         Dim x = CDbl(driven.Components(4).Item(1).Variable(1).Value), y = CDbl(driven.Components(4).Item(1).Variable(2).Value)
@@ -132,7 +125,7 @@ Public Class Part017_Tests
     Public Sub BevelPair_CrownAndPinionPlacedAndLinked()
         Dim f = Drop(2, HostDrops.EmptySpace(App, 0, 0, 0))
         Ctl(Of CheckBox)(f, "ToggleFastBevel").Checked = False
-        Invoke(f, "btnOk_Click")
+        Ctl(Of Button)(f, "btnOk").PerformClick()
         Dim pair = Gears("Bevel")
         Dim crown = pair.Single(Function(g) Num(g, 25) <> 0), pinion = pair.Single(Function(g) Num(g, 25) = 0)
         Assert.Equal({20.0, 2, 40, 42.8}, {Num(crown, 1), Num(crown, 2), Num(crown, 10), Num(crown, 11)})   ' ratio 1:1
@@ -165,7 +158,7 @@ Public Class Part017_Tests
     <Fact>
     Public Sub Belt_AroundTheSelectedPulleys()
         Place(4, "ToggleFastPulley", "Pulley")
-        Invoke(Drop(4, HostDrops.EmptySpace(App, 100, 0, 0)), "btnOk_Click")
+        Ctl(Of Button)(Drop(4, HostDrops.EmptySpace(App, 100, 0, 0)), "btnOk").PerformClick()
         Dim page = App.ActiveScene.Page
         For Each p In Gears("Pulley")
             page.SelectItem(p, 1)
@@ -180,12 +173,12 @@ Public Class Part017_Tests
     <Fact>
     Public Sub Spur_EditedByDoubleClick_Rebuilds()
         Dim spur = Place(0, "ToggleFastSpur", "Spur")
-        Dim f = Load(New dlgGears With {.OnEdit = True, .PartToEdit = spur})
+        Dim f = Shown(New dlgGears With {.OnEdit = True, .PartToEdit = spur})
         Dim tabs = Ctl(Of Infragistics.Win.UltraWinTabControl.UltraTabControl)(f, "TabTypes").Tabs
         Assert.Equal({True, False, False, False, False}, Enumerable.Range(0, 5).Select(Function(i) tabs(i).Visible).ToArray())
         Dim z = Ctl(Of ComboBox)(f, "ComboSpurZ")
         z.SelectedIndex = z.FindStringExact("40")
-        Invoke(f, "btnApply_Click")
+        Ctl(Of Button)(f, "btnApply").PerformClick()
         Assert.Same(spur, Gears("Spur").Single())
         Assert.Equal(40, Num(spur, 1))
         Assert.Equal("SPUR-M2-Z40", spur.BOMPartNumber)

@@ -133,6 +133,8 @@ Partial Public Class dlgGears
 
 
     Private Sub txtSpurI_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtSpurI.Validating
+        ' Only a gear dropped on a spur enables the ratio; Mono's Close validates the disabled box too.
+        If Not Me.txtSpurI.Enabled Then Exit Sub
         Dim ratio As Double = Val(Me.txtSpurI.Text)
 
         ' The ratio text is not comma-converted, so Val reads "1,5" as 1. Zero, negative or
