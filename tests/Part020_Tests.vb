@@ -37,9 +37,8 @@ Public Class Part020_Tests
     End Sub
 
     ''' <summary>What DropHook does behind its licence check (the licence is always refused here): the dropped shape
-    ''' on the block's top face, in the part, handed to a new dialog. A new hole's Load ends at the TriBall key press
-    ''' (user32, missing under Mono), on which Mono drops the form: so the form is shown as for an edit (no key
-    ''' press), then Load runs again as for a new hole and its key-press failure is caught here.</summary>
+    ''' on the block's top face, in the part, handed to a new dialog (dlgHoles also takes the fastener parent's matrix)
+    ''' shown over the host's main window.</summary>
     Private Function NewHole(dlg As Form) As Element
         Dim face = HostDrops.BlockTopFace(Block)
         Dim hole = App.ActiveScene.AddShape(face.FastenerParent, 6, "Hole")
@@ -47,12 +46,17 @@ Public Class Part020_Tests
         pos.Variable(1).Value = face.HitElement.PointX : pos.Variable(2).Value = face.HitElement.PointY : pos.Variable(3).Value = face.HitElement.PointZ
         CallByName(dlg, "IZBaseApp", CallType.Let, App)
         CallByName(dlg, "ShapeHole", CallType.Let, hole)
-        CallByName(dlg, "OnEdit", CallType.Let, True)
-        dlg.Show()
+        If TypeOf dlg Is Holes.dlgHoles Then
+            Dim mtx As Object = Nothing
+            face.GetFastenerParent(mtx)
+            Dim parent As New ICAOCommon.ICMatrix4d
+            For i = 0 To 15
+                parent(i \ 4, i Mod 4) = mtx(i)
+            Next
+            CallByName(dlg, "ParentMatrix", CallType.Let, parent)
+        End If
         CallByName(dlg, "OnEdit", CallType.Let, False)
-        Dim load = dlg.GetType().GetMethod(dlg.GetType().Name & "_Load", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-        Dim ex = Assert.Throws(Of Reflection.TargetInvocationException)(Function() load.Invoke(dlg, {dlg, EventArgs.Empty}))
-        Assert.IsAssignableFrom(Of TypeLoadException)(ex.InnerException)
+        dlg.Show(New IPROMain.Win32HWNDWrapper(New IntPtr(App.hwnd)))
         Return hole
     End Function
 

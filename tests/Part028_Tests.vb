@@ -34,25 +34,23 @@ Public Class Part028_Tests
         Return CType(f.GetType().GetProperty(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), T)
     End Function
 
-    Private Shared Sub Invoke(f As dlgSprings, name As String)
-        GetType(dlgSprings).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {Nothing, Nothing})
-    End Sub
-
-    ''' <summary>Runs the dialog's Load; under Mono it ends in the user32 SetFocus call (the code's own error path), after all its work.</summary>
-    Private Shared Function Load(f As dlgSprings) As dlgSprings
-        Try
-            Invoke(f, "dlgSprings_Load")
-        Catch ex As Reflection.TargetInvocationException When TypeOf ex.InnerException Is EntryPointNotFoundException
-        End Try
+    ''' <summary>Shows the dialog over the host's main window, as the drop and DblClick show it.</summary>
+    Private Function Shown(f As dlgSprings) As dlgSprings
+        f.Show(New IPROMain.Win32HWNDWrapper(New IntPtr(App.hwnd)))
         Return f
     End Function
+
+    ''' <summary>Presses one of the dialog's buttons.</summary>
+    Private Shared Sub Press(f As dlgSprings, name As String)
+        Fld(Of Button)(f, name).PerformClick()
+    End Sub
 
     ''' <summary>The drop just behind its licence check (the stand-in refuses every licence), at (10, 20, 0) in empty space,
     ''' with the spring kind's tab remembered and its fast mode off (so the coils are drawn).</summary>
     Private Function Drop(kind As Integer) As dlgSprings
         SaveSetting("IronPROXT-Springs", "Springs", "SpringType", CStr(kind))
         Dim p As New Placement()
-        Dim f = Load(CType(GetType(Placement).GetMethod("Place", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(p, {HostDrops.EmptySpace(App, 10, 20, 0)}), dlgSprings))
+        Dim f = Shown(CType(GetType(Placement).GetMethod("Place", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(p, {HostDrops.EmptySpace(App, 10, 20, 0)}), dlgSprings))
         Fld(Of CheckBox)(f, {"ToggleFastCompression", "ToggleFastExtension", "ToggleFastTorsion"}(kind)).Checked = False
         Return f
     End Function
@@ -75,7 +73,7 @@ Public Class Part028_Tests
     Public Sub Compression_PlacedFromTheTable_WithItsCoils()
         Dim f = Drop(0)
         Assert.Equal({"18", "22"}, {Fld(Of TextBox)(f, "txtDDCompression").Text, Fld(Of TextBox)(f, "txtDECompression").Text})   ' inner and outer diameter shown
-        Invoke(f, "btnOk_Click")
+        Press(f, "btnOk")
         Dim s = Springs().Single()
         Assert.Equal("ProSprings.SpringCompression", s.Components(34).Item(1).Variable(2, 1).Value)
         Assert.Equal({2.0, 20.0, 50.0, 5.0}, {Num(s, 1), Num(s, 2), Num(s, 5), Num(s, 6)})   ' wire, mean coil diameter, L0, pitch
@@ -88,7 +86,7 @@ Public Class Part028_Tests
 
     <Fact>
     Public Sub Extension_PlacedFromTheTable_WithItsCoils()
-        Invoke(Drop(1), "btnOk_Click")
+        Press(Drop(1), "btnOk")
         Dim s = Springs().Single()
         Assert.Equal("ProSprings.SpringExtension", s.Components(34).Item(1).Variable(2, 1).Value)
         Assert.Equal({2.0, 16.0, 60.0, 44.0, 8.0}, {Num(s, 1), Num(s, 2), Num(s, 4), Num(s, 5), Num(s, 6)})   ' wire, D, L0, body, loop height
@@ -98,7 +96,7 @@ Public Class Part028_Tests
 
     <Fact>
     Public Sub Torsion_PlacedFromTheTable_WithItsCoilsAndLegs()
-        Invoke(Drop(2), "btnOk_Click")
+        Press(Drop(2), "btnOk")
         Dim s = Springs().Single()
         Assert.Equal("ProSprings.SpringTorsion", s.Components(34).Item(1).Variable(2, 1).Value)
         Assert.Equal(2, s.Children.Where(Function(c) c.Name = "Leg").Count())
@@ -107,13 +105,13 @@ Public Class Part028_Tests
 
     <Fact>
     Public Sub Edit_RebuildsTheSameSpringAtTheNewTableSize()
-        Invoke(Drop(0), "btnOk_Click")
+        Press(Drop(0), "btnOk")
         Dim s = Springs().Single()
-        Dim f = Load(New dlgSprings With {.OnEdit = True, .PartToEdit = s})   ' what DblClick opens behind its licence check
+        Dim f = Shown(New dlgSprings With {.OnEdit = True, .PartToEdit = s})   ' what DblClick opens behind its licence check
         Assert.Equal("20", Fld(Of ComboBox)(f, "ComboDCompression").Text)
         Dim dw = Fld(Of ComboBox)(f, "ComboDWCompression")
         dw.SelectedIndex = dw.FindStringExact("1.5")                          ' the user picks another wire
-        Invoke(f, "btnOk_Click")
+        Press(f, "btnOk")
         Assert.Same(s, Springs().Single())
         Assert.Equal({1.5, 12.0, 30.0, 3.0}, {Num(s, 1), Num(s, 2), Num(s, 5), Num(s, 6)})   ' the table's 1.5 wire row
         Assert.Equal("CS 1.5x12x30 Right", s.BOMPartNumber)
@@ -124,7 +122,7 @@ Public Class Part028_Tests
     Public Sub ClosingWithoutApply_DeletesThePreview()
         Dim f = Drop(1)
         Assert.Single(Springs())
-        Invoke(f, "dlgSprings_FormClosed")
+        Press(f, "btnCancel")
         Assert.Empty(Springs())
     End Sub
 End Class
