@@ -88,8 +88,9 @@ Public Class Part011_Tests
     End Sub
 
     <Fact>
-    Public Sub BallBearing_RingsSpanBoreToOutsideDiameter_WithBallsAndCustomProperties()
-        Dim f = Drop()
+    Public Sub Licensed_BallBearing_RingsSpanBoreToOutsideDiameter_WithBallsAndCustomProperties()
+        Dim f = LicensedDrop.Open(Of dlgBearings)(New Placement(), HostDrops.CylinderEdge(Shaft))
+        Assert.True(Ctl(Of TabControl)(f, "TabData").Visible)
         Ctl(Of CheckBox)(f, "ToggleDetailed1").Checked = True
         Ctl(Of Button)(f, "btnOk").PerformClick()
         Dim b = Bearings().Single()

@@ -155,14 +155,17 @@ Public Class Part019_Tests
     End Sub
 
     <Fact>
-    Public Sub CustomCombos_WriteIntoTheEnteredRow()
-        Dim f = Drop()
+    Public Sub Licensed_CustomCombos_WriteIntoTheEnteredRow_AndTheRingTakesIt()
+        Dim f = LicensedDrop.Open(Of dlgHolderRings)(New Placement(), HostDrops.CylinderEdge(Shaft))
+        Assert.True(Ctl(Of TabControl)(f, "TabData").Visible)
         Dim grid = Ctl(Of DataGridView)(f, "GridCustom")
         grid.CurrentCell = grid.Rows(5).Cells(1)
         Ctl(Of ComboBox)(f, "ComboCustomTitles").Text = "Colour"
         Ctl(Of ComboBox)(f, "ComboCustomValues").Text = "Black"
         Assert.Equal("Colour", grid.Rows(5).Cells(0).Value)
         Assert.Equal("Black", grid.Rows(5).Cells(1).Value)
+        Ctl(Of Button)(f, "btnOk").PerformClick()
+        Assert.Contains(New KeyValuePair(Of String, Object)("Colour", "Black"), Rings().Single().CustomProps.Items)
     End Sub
 
     ''' <summary>In an inch page the chamfer still follows D1 in millimetres: a 40 mm shaft takes 0.4 mm.</summary>
