@@ -86,7 +86,7 @@ Public Class Part027_Tests
     Public Sub PlaceTriBallOnCOG_PutsTheTriBallAtTheCentreInTheShapesFrame()
         Dim p = Doc.AddPart("P")
         p.Box = {0, 0, 0, 2, 4, 6}
-        Behind("SetTriBallPosition", p, 1.0, 2.0, 3.0)
+        Behind("PlaceTriBallOnCOG", HostDrops.BlockTopFace(p))   ' dropped on the part, nothing selected
         Assert.Equal({1.0, 2.0, 3.0}, Enumerable.Range(1, 3).Select(Function(i) CDbl(p.Components(17).Item(1).Variable(i).Value)).ToArray())
     End Sub
 

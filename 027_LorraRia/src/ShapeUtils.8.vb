@@ -17,11 +17,6 @@ Partial Public Class ShapeUtils
     'note we take in drag/drop hook object instead of breaking out to the values ourselves
     'this is so you can customize as you desire and not loose anything!
     Dim pIronCAD As interop.ICApiIronCAD.IZBaseApp
-    Dim pAppShape
-    Dim pCurrentPage
-    Dim x As Double
-    Dim Y As Double
-    Dim Z As Double
     Dim theICLic As IPROMain.IPROLic = New IPROMain.IPROLic
     Dim lCurr As Long
     Dim lPrev As Long
@@ -75,7 +70,16 @@ Partial Public Class ShapeUtils
     If blnCADValidation = False Then
         Exit Sub
     End If
+    PlaceTriBallOnCOG(pDragDropHook)
+End Sub
 
+    ''' <summary>The drop's work behind its licence check: the TriBall of the selected (or dropped-on) part at its centre of gravity.</summary>
+    Private Sub PlaceTriBallOnCOG(ByVal pDragDropHook As Object)
+    Dim pAppShape
+    Dim pCurrentPage
+    Dim x As Double
+    Dim Y As Double
+    Dim Z As Double
     System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
 
     pCurrentPage = pDragDropHook.page
