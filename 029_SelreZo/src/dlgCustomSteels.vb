@@ -129,10 +129,9 @@ Partial Public Class dlgCustomSteels
   ''' </summary>
   Private Declare Function apiSetFocus Lib "user32" Alias "SetFocus" (ByVal hWnd As Int32) As Int32
   ''' <summary>
-  ''' PostMessageA is the ANSI entry point. With lParam typed as String, the runtime passes a
-  ''' pointer to a marshalled ANSI buffer that lives only for this call. PostMessage only queues the
-  ''' message and returns at once, so the receiver must not keep that pointer. A nonzero result
+  ''' PostMessageA is the ANSI entry point. The callers pass no lParam (0). PostMessage only queues the
+  ''' message and returns at once. A nonzero result
   ''' means the message was queued; zero means it failed.
   ''' </summary>
-  Private Declare Function apiPostMessage Lib "user32" Alias "PostMessageA" (ByVal hWnd As Int32, ByVal wMsg As Int32, ByVal wParam As Int32, ByVal lParam As String) As Int32
+  Private Declare Function apiPostMessage Lib "user32" Alias "PostMessageA" (ByVal hWnd As Int32, ByVal wMsg As Int32, ByVal wParam As Int32, ByVal lParam As Int32) As Int32
 End Class

@@ -15,7 +15,7 @@ Public Class dlgSelectData
     Private Declare Ansi Function apiPostMessage Lib "user32" Alias "PostMessageA" (ByVal _
                 hWnd As Integer, ByVal wMsg As Integer, _
                 ByVal wParam As Integer, _
-                ByVal lParam As String) As Integer
+                ByVal lParam As Integer) As Integer
     Const WM_KEYDOWN As Integer = &H100
     Const WM_KEYUP As Integer = &H101
 
