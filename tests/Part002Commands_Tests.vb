@@ -144,7 +144,7 @@ Public Class Part002Commands_Tests
         Dim drawing = CType(App.OpenNewDoc(eZDocType.Z_DRAWING, False, True, ""), SceneDoc)
         drawing.Root.CustomProps.AddCustomProp("Title", "Old", True)
         Using Answer("Title block", SetCell(0, 1, "Shaft"))
-            Call New IPROTitleBlock.TitleBlockEditor().StartTitleBlockEditor(App)
+            Press("EditTitleBlock")
         End Using
         Assert.Equal("Shaft", drawing.Root.CustomProps.GetValueByName("Title"))
     End Sub

@@ -19,6 +19,7 @@ Namespace IronCADStandIn
             For Each e As eZEnvType In [Enum].GetValues(GetType(eZEnvType))
                 Environments(e) = New Environment(e)
             Next
+            RunningIronCAD = Me
         End Sub
 
         ''' <summary>Creates a new empty scene and makes it the active document.</summary>
