@@ -238,6 +238,17 @@ Public Class Part004_Tests
     End Function
 
     <Fact>
+    Public Sub ResetRemovesTheSuitesSettings()
+        SaveSetting("IronPROXT-Settings", "ExportFaceToDXF", "Separator", "2")
+        Dim dlg = Open()
+        Using Confirm()
+            Press(dlg, "btnResetSetting")
+        End Using
+        Assert.Null(Registry.CurrentUser.OpenSubKey("Software\VB and VBA Program Settings\IronPROXT-Settings"))
+        dlg.Close()   ' which saves the dialog's place again
+    End Sub
+
+    <Fact>
     Public Sub DefaultProfileEmptiesTheVersionsFolders()
         Dim roaming = m_Dir & "/roaming/IronCAD/IronCAD/2023"
         IO.Directory.CreateDirectory(roaming & "/Settings")

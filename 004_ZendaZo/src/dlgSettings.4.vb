@@ -687,7 +687,7 @@ Partial Public Class dlgSettings
 
     ''' <summary>
     ''' Removes every subkey under "VB and VBA Program Settings" whose name starts with the prefix.
-    ''' That key is where SaveSetting stores per-user values. StartsWith here is case-sensitive.
+    ''' That key is where SaveSetting stores per-user values. The names are compared in upper case.
     ''' </summary>
     Private Sub RemoveAppSettings()
 
@@ -699,7 +699,7 @@ Partial Public Class dlgSettings
             If currentReg Is Nothing = False Then
                 strSubKey = currentReg.GetSubKeyNames()
                 For i = 0 To strSubKey.Length - 1
-                    If strSubKey(i).StartsWith("IronPRO") = True Then
+                    If strSubKey(i).ToUpper.StartsWith("IRONPRO") = True Then
                         ' Each deletion has its own Try, so one subkey that cannot be deleted does
                         ' not stop the others.
                         Try
