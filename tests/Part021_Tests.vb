@@ -116,6 +116,7 @@ Public Class Part021_Tests
         For Each k In keys
             Registry.LocalMachine.CreateSubKey(k).SetValue("ApplDir", appl)
         Next
+        Registry.CurrentUser.DeleteSubKeyTree(keys(1), False)   ' a new user
         Try
             Assert.Equal(0, RunMain(src))   ' a path given: the silent install on every version found
         Finally
@@ -124,7 +125,8 @@ Public Class Part021_Tests
             Next
         End Try
         Assert.Equal("licence", IO.File.ReadAllText(appl & "IronPROXT.lic"))
-        Assert.Equal(appl, ReadKey(Registry.CurrentUser, keys(1), "ApplDir", 3500))   ' HKLM's key copied to HKCU
+        Assert.Equal(appl, ReadKey(Registry.CurrentUser, keys(0), "ApplDir", 3500))   ' HKLM's key copied to HKCU
+        Assert.Equal(0, ReadKey(Registry.CurrentUser, keys(0), "DontStartUpAddIn"))   ' beside the add-in's start flag
         IO.Directory.Delete(src, True)
         If bMadeLicDir Then IO.Directory.Delete("/usr/share/Prirevo", True)
     End Sub

@@ -1946,7 +1946,7 @@ Module IPROInstallation
             regKey.SetValue("DontStartUpAddIn", iValue)
 
         End If
-
+        regKey.Close()
 
     End Sub
 
