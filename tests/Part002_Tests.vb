@@ -16,10 +16,6 @@ Public Class Part002_Tests
             lm.SetValue("NormeDir", m_Appl & "/user")
         End Using
         Registry.CurrentUser.CreateSubKey(Key).SetValue("DontStartUpAddIn", dontStart)
-        ' ApplDir as an earlier start left it; GetAppFolder reads it key by key (the single-backslash spelling)
-        For Each k In {Key, "Software\Prirevo\IronPROXT"}
-            Registry.CurrentUser.CreateSubKey(k).SetValue("ApplDir", m_Appl)
-        Next
         Dim app As New IronCADStandIn.StandInApp()
         app.NewScene()
         Call New TalroFen.IPROStartup().InitSelf(New IronCADStandIn.AddinSite(app))
@@ -49,8 +45,9 @@ Public Class Part002_Tests
         Assert.All(app.Environments.Values, Sub(e) Assert.Empty(e.ControlBars))
     End Sub
 
+    ' The first start of a new user: the host's start in a process and registry of its own, the suite's machine key only.
     <Fact>
-    Public Sub FolderSyncCopiesMissingFilesAndForcesTheListedOnes()
+    Public Sub FirstStartSyncCopiesMissingFilesAndForcesTheListedOnes()
         Dim src = m_Appl & "/DataFiles/Norme/Holes"
         Dim dst = m_Appl & "/user/Norme/Holes"
         IO.Directory.CreateDirectory(src) : IO.Directory.CreateDirectory(dst)
@@ -60,7 +57,19 @@ Public Class Part002_Tests
         IO.File.WriteAllText(dst & "/b.dat", "old")
         IO.File.WriteAllText(dst & "/c.dat", "old")
         IO.File.WriteAllText(m_Appl & "/DataFiles/Norme/ToOverwrite.dat", "# forced" & vbLf & src & "/c.dat" & vbLf)
-        Start("0")
+        Dim machine = m_Appl & "/machine/LocalMachine/software/prirevo/ironproxt"
+        IO.Directory.CreateDirectory(machine)
+        IO.File.WriteAllText(machine & "/values.xml", "<values><value name=""ApplDir"" type=""string"">" & m_Appl & "</value><value name=""NormeDir"" type=""string"">" & m_Appl & "/user</value></values>")
+        Dim psi As New ProcessStartInfo("mono", """" & IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "IronCADHost.exe") & """") With {.UseShellExecute = False}
+        psi.EnvironmentVariables("HOME") = m_Appl & "/home"
+        psi.EnvironmentVariables("MONO_REGISTRY_PATH") = m_Appl & "/machine"
+        Using p = Process.Start(psi)
+            Dim t = Stopwatch.StartNew()
+            While Not IO.File.Exists(m_Appl & "/DataFiles/Norme/ToOverwrite.bak") AndAlso t.ElapsedMilliseconds < 30000 AndAlso Not p.HasExited
+                Threading.Thread.Sleep(200)
+            End While
+            If Not p.HasExited Then p.Kill()
+        End Using
         Assert.Equal({"new", "old", "new"}, {"a.dat", "b.dat", "c.dat"}.Select(Function(f) IO.File.ReadAllText(dst & "/" & f)).ToArray())
         Assert.True(IO.File.Exists(m_Appl & "/DataFiles/Norme/ToOverwrite.bak"))
     End Sub

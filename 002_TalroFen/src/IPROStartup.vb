@@ -1588,6 +1588,7 @@ Public Class IPROStartup
                     Keyc = Keyc.CreateSubKey("Prirevo\IronPROXT")
                 End If
                 CopyKey(Keyl, Keyc, bResetUndo)
+                Keyc.Close()
             End If
         Catch ex As Exception
         End Try
