@@ -41,6 +41,8 @@ Public Class Part024_Tests
         IO.File.WriteAllLines(icd, {"Sheet=S1;420;297"})
         Dim m As New WW.Cad.Model.DxfModel
         m.Entities.Add(New WW.Cad.Model.Entities.DxfLine(New WW.Math.Point3D(0, 0, 0), New WW.Math.Point3D(200, 100, 0)))
+        m.Entities.Add(New WW.Cad.Model.Entities.DxfCircle(New WW.Math.Point3D(100, 50, 0), 50))
+        m.Entities.Add(New WW.Cad.Model.Entities.DxfCircle(New WW.Math.Point3D(10, 90, 0), 10))
         WW.Cad.IO.DxfWriter.Write(dxf, m, False)
         IO.File.WriteAllLines(IO.Path.Combine(IO.Path.GetTempPath(), "PrintList.log"), {"# list", icd, dxf})
 
@@ -62,14 +64,20 @@ Public Class Part024_Tests
         ' the DXF is printed directly: on a machine without printers the print system's refusal is reported
         Assert.Contains(If(System.Drawing.Printing.PrinterSettings.InstalledPrinters.Count > 0, "Print Completed   of :", "Error during elaboration of :") & dxf, log)
         If printer <> "PDF" Then Return
-        ' the PDF queue wrote the DXF's page
-        Dim pdf As IO.FileInfo = Nothing
+        ' the PDF queue wrote the DXF's page (read back as a 20 dpi grey image by poppler's pdftoppm, which CUPS brings)
+        Dim pdf As IO.FileInfo = Nothing, pgm = IO.Path.Combine(dir, "page")
         For i = 1 To 60
             pdf = IO.Directory.CreateDirectory(PdfOut).GetFiles("*.pdf").FirstOrDefault(Function(f) f.LastWriteTime >= started.AddSeconds(-1))
-            If pdf IsNot Nothing Then Exit For
+            If pdf IsNot Nothing AndAlso Process.Start("pdftoppm", "-r 20 -gray -singlefile """ & pdf.FullName & """ " & pgm).WaitForExit(10000) AndAlso IO.File.Exists(pgm & ".pgm") Then Exit For
             Threading.Thread.Sleep(500)
         Next
         Assert.NotNull(pdf)
+        ' the page shows the whole drawing: its dark pixels span the drawing's 2:1 box, not cut by the margins
+        Dim px = IO.File.ReadAllBytes(pgm & ".pgm"), size = Text.Encoding.ASCII.GetString(px, 0, 20).Split(ChrW(10))(1).Split(" "c)
+        Dim w = CInt(size(0)), head = px.Length - w * CInt(size(1))
+        Dim dark = Enumerable.Range(0, px.Length - head).Where(Function(i) px(head + i) < 200).ToList()
+        Assert.NotEmpty(dark)
+        Assert.InRange((dark.Max(Function(i) i Mod w) - dark.Min(Function(i) i Mod w)) / (dark.Last() \ w - dark.First() \ w), 1.9, 2.1)
     End Sub
 
     <Fact>

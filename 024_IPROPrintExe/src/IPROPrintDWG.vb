@@ -118,7 +118,8 @@ Public Class IPROPrintDWG
         'for standard papaers is 1/100 of inch for both sized (the size are specified when you select the printer). 
         'so 1.000 is 10 inches so 254mm
         '1 unit logic is 0,01 inch = 3.7795 pixel
-        Dim x As Double = 0
+        ' the drawing is kept inside the margins, where Draw clips it
+        Dim x As Double = cPageSettings.Margins.Left
 
 
         'Create a transformation matrix
@@ -132,15 +133,15 @@ Public Class IPROPrintDWG
                 'define the paper size
                 cPaperSize = WW.Cad.Drawing.PaperSizes.GetPaperSize(System.Drawing.Printing.PaperKind.A4)
 
-                ' PrintableArea is in hundredths of an inch, so 0.01 gives inches, 25.4 gives mm
+                ' PaperSize is in hundredths of an inch, so 0.01 gives inches, 25.4 gives mm
                 ' and 3.779527559 gives pixels at 96 per inch; for example 827 becomes 8.27 in,
                 ' 210.06 mm and about 794 pixels.
-                Dim sx2 As Object = cPageSettings.PrintableArea.Width * 0.01F * 25.4F * dCorrectionFactor
-                Dim sy2 As Object = cPageSettings.PrintableArea.Height * 0.01F * 25.4F * dCorrectionFactor
+                Dim sx2 As Object = cPageSettings.PaperSize.Width * 0.01F * 25.4F * dCorrectionFactor
+                Dim sy2 As Object = cPageSettings.PaperSize.Height * 0.01F * 25.4F * dCorrectionFactor
 
                 'checj the landscape and exchange the value
                 If cPageSettings.Landscape Then
-                    ' PrintableArea keeps portrait width and height, so they are swapped to follow
+                    ' PaperSize keeps portrait width and height, so they are swapped to follow
                     ' the rotated page.
                     Dim sx3 As Double = sx2
                     sx2 = sy2
