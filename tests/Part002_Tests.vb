@@ -60,14 +60,7 @@ Public Class Part002_Tests
         Dim machine = m_Appl & "/machine/LocalMachine/software/prirevo/ironproxt"
         IO.Directory.CreateDirectory(machine)
         IO.File.WriteAllText(machine & "/values.xml", "<values><value name=""ApplDir"" type=""string"">" & m_Appl & "</value><value name=""NormeDir"" type=""string"">" & m_Appl & "/user</value></values>")
-        Dim psi As New ProcessStartInfo("mono", """" & IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "IronCADHost.exe") & """") With {.UseShellExecute = False}
-        psi.EnvironmentVariables("HOME") = m_Appl & "/home"
-        psi.EnvironmentVariables("MONO_REGISTRY_PATH") = m_Appl & "/machine"
-        Using p = Process.Start(psi)
-            Dim t = Stopwatch.StartNew()
-            While Not IO.File.Exists(m_Appl & "/DataFiles/Norme/ToOverwrite.bak") AndAlso t.ElapsedMilliseconds < 30000 AndAlso Not p.HasExited
-                Threading.Thread.Sleep(200)
-            End While
+        Using p = StartAsNewUser("IronCADHost.exe", m_Appl, Function() IO.File.Exists(m_Appl & "/DataFiles/Norme/ToOverwrite.bak"))
             If Not p.HasExited Then p.Kill()
         End Using
         Assert.Equal({"new", "old", "new"}, {"a.dat", "b.dat", "c.dat"}.Select(Function(f) IO.File.ReadAllText(dst & "/" & f)).ToArray())

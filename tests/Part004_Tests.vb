@@ -209,14 +209,7 @@ Public Class Part004_Tests
         IO.Directory.CreateDirectory(m_Dir & "/appl/Bin")
         IO.File.WriteAllText(machine & "/values.xml", "<values><value name=""ApplDir"" type=""string"">" & m_Dir & "/appl/</value></values>")
         IO.File.WriteAllText(machine & "/liveupdate/values.xml", "<values><value name=""EnableLiveUpdate"" type=""int"">1</value></values>")
-        Dim psi As New ProcessStartInfo("mono", """" & IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ZendaZo.exe") & """") With {.UseShellExecute = False}
-        psi.EnvironmentVariables("HOME") = m_Dir & "/home"
-        psi.EnvironmentVariables("MONO_REGISTRY_PATH") = m_Dir & "/machine"
-        Using p = Process.Start(psi)
-            Dim t = Stopwatch.StartNew()
-            While Not IO.File.Exists(user & "/liveupdate/values.xml") AndAlso t.ElapsedMilliseconds < 30000 AndAlso Not p.HasExited
-                Threading.Thread.Sleep(200)
-            End While
+        Using p = StartAsNewUser("ZendaZo.exe", m_Dir, Function() IO.File.Exists(user & "/liveupdate/values.xml"))
             Threading.Thread.Sleep(2000)
             Assert.False(p.HasExited)   ' the dialog is up
             p.Kill()
