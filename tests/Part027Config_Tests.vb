@@ -10,12 +10,19 @@ Public Class Part027Config_Tests
         Return CType(CObj(f.Controls.Find(name, True).Single()), T)
     End Function
 
+    ''' <summary>What each drop does behind its licence check: the dialog shown owned by the window its hook names.</summary>
+    Private Sub ShowAsTheDropDoes(dlg As Form)
+        Dim hook = HostDrops.EmptySpace(App, 0, 0, 0)
+        dlg.Show(New LorraRia.Win32HWNDWrapper(New IntPtr(hook.hwnd)))
+        Assert.Same(App.MainWindow, dlg.Owner)                                  ' the host window
+    End Sub
+
     <Fact>
     Public Sub ManageSuppressedParts_UnsuppressesAndDeletesThePickedParts()
         Dim asm = Doc.AddAssembly("Asm"), p1 = Doc.AddPart("P1", asm), p2 = Doc.AddPart("P2", asm)
         p1.Suppressed = True : p2.Suppressed = True
         Using dlg As New LorraRia.dlgMgrSuppressed With {.ICApplication = App}
-            dlg.Show()
+            ShowAsTheDropDoes(dlg)
             Dim tree = Ctl(Of Infragistics.Win.UltraWinTree.UltraTree)(dlg, "TreeSuppressed")
             Dim n1 = tree.Nodes(0).Nodes(p1.Id.ToString()), n2 = tree.Nodes(0).Nodes(p2.Id.ToString())
             n1.Selected = True
@@ -33,7 +40,7 @@ Public Class Part027Config_Tests
         p1.CustomProps.AddCustomProp("Material", "Steel S235", True)
         p2.CustomProps.AddCustomProp("Material", "Wood", True)
         Dim dlg As New LorraRia.dlgConfigUsingCustoms With {.ICSceneDoc = Doc, .LorraRia = New LorraRia.ShapeUtils()}
-        dlg.Show()
+        ShowAsTheDropDoes(dlg)
         Dim grid = Ctl(Of DataGridView)(dlg, "GridSearch")
         grid.Rows(0).Cells(1).Value = "mat" : grid.Rows(0).Cells(2).Value = "steel"
         Ctl(Of TextBox)(dlg, "txtConfigName").Text = "Steel parts"

@@ -509,9 +509,10 @@ Namespace IronCADStandIn
                 Return App.ActiveScene.Page
             End Get
         End Property
+        ''' <summary>The host window's handle: the add-ins own their dialogs with it.</summary>
         Public ReadOnly Property hwnd As Integer
             Get
-                Return 0
+                Return App.hwnd
             End Get
         End Property
         Public ReadOnly Property HitPointX(Optional level As Integer = 0) As Double
