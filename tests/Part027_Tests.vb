@@ -15,9 +15,9 @@ Public Class Part027_Tests
         Return args
     End Function
 
-    ''' <summary>A part holding one extruded shape (type 5) of the given box in its history.</summary>
-    Private Function PartWithBlock(name As String, box As Double()) As Element
-        Dim part = Doc.AddShape(Doc.Root, 3, name)
+    ''' <summary>A part holding one extruded shape (type 5) of the given box in its history (in the scene, or in parent).</summary>
+    Private Function PartWithBlock(name As String, box As Double(), Optional parent As Element = Nothing) As Element
+        Dim part = Doc.AddShape(If(parent, Doc.Root), 3, name)
         Dim block = Doc.AddShape(part, 5, name & "Block")
         block.Box = box
         Return part
@@ -43,10 +43,13 @@ Public Class Part027_Tests
 
     <Fact>
     Public Sub SplitShapes_MovesEachSelectedShapeIntoAPartOfItsOwn()
-        Dim a = PartWithBlock("A", {0, 0, 0, 1, 1, 1})
+        Dim asm = Doc.AddAssembly("Asm")
+        Dim a = PartWithBlock("A", {0, 0, 0, 1, 1, 1}, asm)
         Dim blk = a.Children.Single()
         Behind("SplitIntelliShapes", New ItemList({blk}), False)
-        Assert.Contains(Doc.Root.Children, Function(c) c IsNot a AndAlso c.Children.Any(Function(x) x.Name = "ABlock"))
+        Dim part = asm.Children.Single()                                        ' the emptied part goes
+        Assert.NotSame(a, part)
+        Assert.Equal("ABlock", part.Children.Single().Name)
     End Sub
 
     <Fact>

@@ -35,7 +35,9 @@ Namespace IronCADStandIn
         End Function
         ''' <summary>Adds a named assembly (IZElement/IZAssembly) under parent (the scene root when Nothing).</summary>
         Public Function AddAssembly(name As String, Optional parent As Element = Nothing) As Element
-            Return AddElement(parent, eZElementType.Z_ELEMENT_ASSEMBLY, name)
+            Dim a = AddElement(parent, eZElementType.Z_ELEMENT_ASSEMBLY, name)
+            a.Components(23).Add()                  ' its history holds its child shapes, as the scene's does
+            Return a
         End Function
         ''' <summary>Adds an element under parent (the scene root when Nothing).</summary>
         Public Function AddElement(parent As Element, kind As eZElementType, name As String) As Element
@@ -93,7 +95,7 @@ Namespace IronCADStandIn
             End Get
         End Property
         Public Function CreateAssembly() As IZAssembly Implements IZSceneDoc.CreateAssembly
-            Dim a = AddElement(Nothing, eZElementType.Z_ELEMENT_ASSEMBLY, "Assembly")
+            Dim a = AddAssembly("Assembly")
             a.Type = 1 : Return a                   ' a group shape (triGroupShape) in the late-bound model
         End Function
         Public Function GetTopElement() As IZElement Implements IZSceneDoc.GetTopElement
