@@ -207,7 +207,7 @@ Public Class Part002Commands_Tests
     <Fact>
     Public Sub ReplaceElementPutsTheFileInItsPlace()
         Dim old = Doc.AddPart("Old", Doc.AddAssembly("G"))
-        old.Transform.M(12) = 50
+        old.Shift(50, 0, 0)
         IPROUserInput.ChosenFiles = {"/w/New.ics"}
         Doc.AddElementToSelection(old, True) : Press("IPROReplaceElms")
         Dim replaced = old.ParentElement.Children.Single()

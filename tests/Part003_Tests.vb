@@ -68,7 +68,7 @@ Public Class Part003_Tests
         Dim blk = HostDrops.AddBlock(Doc, "Block", 100, 50, 20)
         Dim dlg = Pick(HostDrops.BlockTopFace(blk))
         Dim cyl = HostDrops.AddCylinder(Doc, "Cyl", 10, 30)
-        cyl.Transform.M(12) = 200
+        cyl.Shift(200, 0, 0)
         Pick(HostDrops.BlockTopFace(cyl))   ' its top face
         Assert.Equal(2, Grid(dlg).Rows.Count)
         Assert.Equal(New Object() {50.0, 25.0, 20.0, 50.0, 25.0, 20.0, "Scene1\Block"}, Row(dlg, 0))
@@ -103,7 +103,7 @@ Public Class Part003_Tests
     <Fact>
     Public Sub SphereFaceListsItsCentre()
         Dim sph = HostDrops.AddSphere(Doc, "Ball", 25)
-        sph.Transform.M(14) = 40
+        sph.Shift(0, 0, 40)
         Dim dlg = Pick(HostDrops.SphereFace(sph))
         Assert.Equal(New Object() {0.0, 0.0, 40.0, 0.0, 0.0, 40.0}, Row(dlg, 0).Take(6).ToArray())
     End Sub

@@ -11,15 +11,16 @@ Public Class Part018_Tests
     Private ReadOnly App As New StandInApp()
     Private ReadOnly Part, Bore As Element
 
-    ''' <summary>A housing part with a blind bore of diameter 25 (the bore feature carries its sizebox width).</summary>
+    ''' <summary>A housing part with a blind bore of diameter 25 (the bore feature carries its sizebox width), away from the origin.</summary>
     Public Sub New()
         Using k = Registry.CurrentUser.CreateSubKey(Key)
             k.SetValue("NormeDir", IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "data")))
             k.Flush()
         End Using
         Dim doc = App.NewScene()
-        Part = doc.AddShape(Nothing, 3, "Housing") : Part.Box = {-30, -30, -20, 30, 30, 40}
-        Bore = doc.AddShape(Part, 6, "Bore") : Bore.Box = {-12.5, -12.5, -10, 12.5, 12.5, 40}
+        Part = doc.AddShape(Nothing, 3, "Housing") : Part.Box = {70, -30, 60, 130, 30, 120}
+        Bore = doc.AddShape(Part, 6, "Bore") : Bore.Box = {-12.5, -12.5, 10, 12.5, 12.5, 60}
+        Bore.Shift(100, 0, 60)                                  ' its axis on the housing's bottom face, 10 below the bore
         Bore.Components(1).Item(1).Variable(2).Value = 25.0
         Bore.Components(14).Item(1).Variable(1).Value = 2       ' the operation the hollow-cylinder search looks for
     End Sub

@@ -89,7 +89,11 @@ Public Class Part027_Tests
     Public Sub PlaceTriBallOnCOG_PutsTheTriBallAtTheCentreInTheShapesFrame()
         Dim p = Doc.AddPart("P")
         p.Box = {0, 0, 0, 2, 4, 6}
-        Behind("SetTriBallPosition", p, 1.0, 2.0, 3.0)
+        Dim pos = p.Components(4).Item(1)                                       ' placed away from the origin
+        pos.Variable(1).Value = 100.0 : pos.Variable(2).Value = 50.0 : pos.Variable(3).Value = 20.0
+        ' behind the drop's licence check: the part's centre of gravity less its position, into the TriBall
+        Dim cog = p.AnalysisData
+        Behind("SetTriBallPosition", p, cog.CenterOfGravityX - pos.Variable(1).Value, cog.CenterOfGravityY - pos.Variable(2).Value, cog.CenterOfGravityZ - pos.Variable(3).Value)
         Assert.Equal({1.0, 2.0, 3.0}, Enumerable.Range(1, 3).Select(Function(i) CDbl(p.Components(17).Item(1).Variable(i).Value)).ToArray())
     End Sub
 

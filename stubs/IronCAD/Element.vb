@@ -18,7 +18,55 @@ Namespace IronCADStandIn
         Public ReadOnly Parameters As New List(Of Parameter)
         Public ReadOnly Extensions As New Dictionary(Of String, Object)
         Public ReadOnly Connectors As New List(Of KeyValuePair(Of String, MathMatrix))
-        Public Transform As New MathMatrix()
+        ''' <summary>The transform to the parent, kept in the shape's position component (type 4: X, Y, Z 1..3, rotation
+        ''' axis 4..6 and angle 7 in degrees, mirror 9 across the shape's own X, Y or Z plane): the one position the typed
+        ''' and late-bound views share. Setting it writes the component (the values that change).</summary>
+        Public Property Transform As MathMatrix
+            Get
+                Dim m As New MathMatrix(), l As ItemList = Nothing
+                If Not ComponentLists.TryGetValue(4, l) OrElse l.Count = 0 Then Return m
+                Dim p = CType(l.Item(1), Node)
+                Dim v = Function(i As Integer) Val(If(p.Variable(i).Value, 0))
+                Dim k = CInt(v(9))
+                If k >= 1 AndAlso k <= 3 Then m.M((k - 1) * 5) = -1
+                If v(7) <> 0 AndAlso v(4) ^ 2 + v(5) ^ 2 + v(6) ^ 2 > 0 Then m.MultiplyBy(Rotation(v(7) * Math.PI / 180, New MathPoint(), New MathVector(v(4), v(5), v(6))))
+                m.M(12) = v(1) : m.M(13) = v(2) : m.M(14) = v(3)
+                Return m
+            End Get
+            Set(m As MathMatrix)
+                Dim cur = Transform.M, a = CType(m.M.Clone(), Double())
+                Dim p = CType(Components(4).Item(1), Node)
+                Dim k = CInt(Val(If(p.Variable(9).Value, 0)))
+                If m.Mirrored Then
+                    If k < 1 OrElse k > 3 Then k = 3 : p.Variable(9).Value = k
+                    For j = 0 To 2
+                        a((k - 1) * 4 + j) = -a((k - 1) * 4 + j)
+                    Next
+                ElseIf k >= 1 AndAlso k <= 3 Then
+                    p.Variable(9).Value = 0
+                End If
+                For i = 0 To 2
+                    If a(12 + i) <> cur(12 + i) Then p.Variable(i + 1).Value = a(12 + i)
+                Next
+                If Enumerable.Range(0, 11).All(Function(i) Math.Abs(m.M(i) - cur(i)) < 0.000000001) Then Return
+                ' the rotation as axis and angle (a 180 degree turn takes its axis from the diagonal)
+                Dim c = Math.Max(-1.0, Math.Min(1.0, (a(0) + a(5) + a(10) - 1) / 2))
+                Dim x = a(6) - a(9), y = a(8) - a(2), z = a(1) - a(4)
+                If c < 0 AndAlso x * x + y * y + z * z < 0.000000000001 Then
+                    x = Math.Sqrt(Math.Max(0, (a(0) + 1) / 2)) : y = Math.Sqrt(Math.Max(0, (a(5) + 1) / 2)) : z = Math.Sqrt(Math.Max(0, (a(10) + 1) / 2))
+                    If x > 0.000001 Then
+                        If a(1) < 0 Then y = -y
+                        If a(2) < 0 Then z = -z
+                    ElseIf a(6) < 0 Then
+                        z = -z
+                    End If
+                End If
+                Dim l = Math.Sqrt(x * x + y * y + z * z)
+                If l = 0 Then x = 0 : y = 0 : z = 1 : l = 1
+                p.Variable(4).Value = x / l : p.Variable(5).Value = y / l : p.Variable(6).Value = z / l
+                p.Variable(7).Value = Math.Acos(c) * 180 / Math.PI
+            End Set
+        End Property
         Public Property ExternalLink As String
         Public AttachedTo As Element
         Public AttachedConnectorId As Integer
@@ -174,15 +222,7 @@ Namespace IronCADStandIn
         End Function
         ''' <summary>Copies this feature shape (type, name, box, transform, suppression, components and their variables) into part.</summary>
         Public Sub CopyFeatureTo(part As IZPart) Implements IZFeature.CopyFeatureTo
-            Dim e = CType(part, Element).InsertShape(Me)
-            For Each kv In ComponentLists
-                For Each n As Node In kv.Value.Items
-                    Dim c = CType(e.Components(kv.Key).Add(), Node)
-                    For Each v In n.Variables
-                        c.Variables(v.Key) = New VariableSlot() With {.Value = v.Value.Value, .Expression = v.Value.Expression, .Lock = v.Value.Lock}
-                    Next
-                Next
-            Next
+            CopyComponents(Me, CType(part, Element).InsertShape(Me))
         End Sub
 
         Public Function AddChild(e As IZElement) As IZElement Implements IZAssembly.AddChild
@@ -263,9 +303,9 @@ Namespace IronCADStandIn
             For i = 1 To n
                 t.MultiplyBy(m)
                 Dim c = Doc.AddElement(ParentElement, Kind, Name)
-                c.Transform = CType(t.Copy(), MathMatrix)
                 c.Type = Type : c.Box = CType(Box.Clone(), Double()) : c.FaceType = FaceType
                 CopyComponents(Me, c)
+                c.Transform = CType(t.Copy(), MathMatrix)
                 For Each p In Parameters
                     c.Parameters.Add(New Parameter(p.Name, p.Type, p.Value, p.Expression) With {.Notes = p.Notes})
                 Next
@@ -276,10 +316,15 @@ Namespace IronCADStandIn
             Next
             Return r.ToArray()
         End Function
+        ''' <summary>Copies the components and their variables into dst; a component dst already has (the position its
+        ''' transform was copied into) takes the values instead of a second one being added.</summary>
         Private Shared Sub CopyComponents(src As Node, dst As Node)
             For Each kv In src.ComponentLists
+                Dim i = 0
                 For Each n As Node In kv.Value.Items
-                    Dim c As Node = CType(dst.Components(kv.Key).Add(n.ClassID), Node)
+                    Dim l = dst.Components(kv.Key)
+                    i += 1
+                    Dim c As Node = CType(If(i <= l.Count, l.Item(i), l.Add(n.ClassID)), Node)
                     For Each v In n.Variables
                         c.Variables(v.Key) = New VariableSlot With {.Value = v.Value.Value, .Expression = v.Value.Expression, .Lock = v.Value.Lock}
                     Next

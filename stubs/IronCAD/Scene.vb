@@ -260,7 +260,9 @@ Namespace IronCADStandIn
         End Function
         ''' <summary>Moves the shape by (dx, dy, dz).</summary>
         Public Sub Shift(dx As Double, dy As Double, dz As Double, Optional relative As Boolean = False)
-            Transform.M(12) += dx : Transform.M(13) += dy : Transform.M(14) += dz
+            Dim m = Transform
+            m.M(12) += dx : m.M(13) += dy : m.M(14) += dz
+            Transform = m
         End Sub
         ''' <summary>Turns the shape about its parent's X (1), Y (2) or Z (3) axis by angle radians.</summary>
         Public Sub Rotate(axis As Integer, angle As Double)
@@ -268,13 +270,12 @@ Namespace IronCADStandIn
             Dim i = If(axis = 1, 1, 0), j = If(axis = 3, 1, 2)
             Dim r As New MathMatrix()
             r.M(i * 4 + i) = c : r.M(i * 4 + j) = s : r.M(j * 4 + i) = -s : r.M(j * 4 + j) = c
-            Transform.MultiplyBy(r)
+            Dim m = Transform
+            m.MultiplyBy(r)
+            Transform = m
         End Sub
         ''' <summary>Mirrors the shape across the plane normal to its X (1), Y (2) or Z (3) axis; the position keeps the mirror (variable 9).</summary>
         Public Sub Mirror(axis As Integer)
-            For k = 0 To 3
-                Transform.M(k * 4 + axis - 1) = -Transform.M(k * 4 + axis - 1)
-            Next
             Components(4).Item(1).Variable(9).Value = axis
         End Sub
         ''' <summary>The shape's local Z axis in global coordinates.</summary>
@@ -303,9 +304,11 @@ Namespace IronCADStandIn
                 Return Name
             End Get
         End Property
-        ''' <summary>The 16 values of the transform to the parent, row by row, translation at 12..14.</summary>
+        ''' <summary>The 16 values of the transform to the parent, row by row, translation at 12..14 in metres (the system unit).</summary>
         Public Sub GetLocalToParentXform(ByRef values As Object)
-            values = CType(Transform.M.Clone(), Double())
+            Dim m = Transform.M
+            m(12) /= 1000 : m(13) /= 1000 : m(14) /= 1000
+            values = m
         End Sub
         ''' <summary>Global axis-aligned extents: Box moved by the element's and its parents' translations.</summary>
         Public Function Extents() As Double()
