@@ -42,6 +42,11 @@ Public Class Part010_Tests
     <Fact>
     Public Sub DropTakesTheRowItsKeySelects()
         Dim s As New Scene(20)
+        ' P dropped on the top face of a plate away from the origin, its drill shape reaching down into the plate
+        Dim plate = s.Doc.AddShape(Nothing, 3, "Plate")
+        plate.Box = {0, 0, 0, 100, 60, 20} : plate.Shift(200, 100, 0)
+        s.Doc.AddShape(s.P, 6, "DRILL1").Box = {-4, -4, -20, 4, 4, 0}
+        s.P.Shift(250, 130, 20)
         Dim part As New NorveNix.IPROActivePart()
         ' Behind DropHook's licence check: the fields it sets, then its timer tick.
         SetField(part, "m_objShape", s.P)
@@ -53,6 +58,8 @@ Public Class Part010_Tests
         Assert.Equal("Large", s.P.BOMDescription)
         Assert.Equal("PN20", s.P.Name)
         Assert.True(s.P.Extensions.ContainsKey("IPROActivePart.EDOMoveCopy"))
+        Dim hole = plate.Children.Single(Function(c) c.Name = "Hole")                 ' the plate is drilled where the drill is
+        Assert.Equal({246.0, 126.0, 0.0, 254.0, 134.0, 20.0}, hole.Extents().Select(Function(v) Math.Round(v, 6)))
     End Sub
 
     <Fact>

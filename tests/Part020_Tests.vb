@@ -191,6 +191,30 @@ Public Class Part020_Tests
         Assert.DoesNotContain(hole, Part.Children)
     End Sub
 
+    ''' <summary>A through hole with "drill parts" ticked: the ray along the hole drills the part stacked under the block too.</summary>
+    <Fact>
+    Public Sub ThroughHoleDrillsThePartStackedUnderIt()
+        Dim under = App.ActiveScene.AddShape(Nothing, 3, "Under")
+        under.Box = {0, 0, -20, 100, 60, 0}
+        Part.Reset(True) : Block.Reset(True) : under.Reset(True)
+        Dim dlg As New Holes.dlgHoles
+        Dim hole = NewHole(dlg)
+        Dim mtx As Object = Nothing                                           ' as DropHook hands on the drop's parent
+        HostDrops.BlockTopFace(Block).GetFastenerParent(mtx)
+        Dim parent As New ICAOCommon.ICMatrix4d
+        For i = 0 To 15
+            parent(i \ 4, i Mod 4) = CDbl(mtx(i))
+        Next
+        CallByName(dlg, "ParentMatrix", CallType.Let, parent)
+        Pick(dlg, "ComboSTDDim", "10")
+        Ctl(Of CheckBox)(dlg, "ToggleThrough").Checked = True
+        Ctl(Of CheckBox)(dlg, "ToggleDrillParts").Checked = True              ' all parts
+        Ctl(Of Button)(dlg, "btnOk").PerformClick()
+        Assert.Equal(30.0, Num(hole, 11))
+        Dim drilled = under.Children.Single()
+        Assert.Equal({1.0, 10.0, 20.0}, {Num(drilled, 1), Num(drilled, 10), Num(drilled, 11)})   ' through its 20
+    End Sub
+
     ''' <summary>The host calls Update after a change: a through hole takes the block's new height as its depth.</summary>
     <Fact>
     Public Sub ThroughHoleFollowsTheBlockHeight()

@@ -12,7 +12,7 @@ Public Class Part023_Tests
     Private ReadOnly App As New StandInApp()
     Private ReadOnly Shaft As Element
 
-    ''' <summary>A shaft part of diameter 20 whose top edge lies at the origin.</summary>
+    ''' <summary>A shaft part of diameter 20 whose top edge lies at its origin, placed away from the scene's origin.</summary>
     Public Sub New()
         Using k = Registry.CurrentUser.CreateSubKey(Key)
             Dim data = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "data"))
@@ -28,6 +28,7 @@ Public Class Part023_Tests
         Shaft = App.ActiveScene.AddShape(Nothing, 3, "Shaft")
         Shaft.Box = {-10, -10, -50, 10, 10, 0}
         Shaft.FaceType = interop.ICApiIronCAD.eZSurfaceType.Z_SURFACE_CYLINDER
+        Shaft.Shift(200, 100, 30)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -91,9 +92,12 @@ Public Class Part023_Tests
     <Fact>
     Public Sub SeatModeCutsTheGrooveToTheTableDimensions()
         SaveSetting("IronPROXT-ORings", "ORings", "IDHollowMode", "1")   ' ring and seat, as chosen last time
+        Dim other = App.ActiveScene.AddShape(Nothing, 3, "Other")         ' another shaft, at the origin
+        other.Box = {-10, -10, -50, 10, 10, 0}
         Dim f = DropOnShaft()
         Ctl(Of Button)(f, "btnOk").PerformClick()
 
+        Assert.Empty(other.Children)
         Dim seat = Seats().Single()
         Assert.Equal("HORing 20", seat.Name)
         ' groove from the shaft radius 10 down to the groove diameter 16.4, width 3.2

@@ -320,6 +320,15 @@ Namespace IronCADStandIn
             Dim dx = m.M(12), dy = m.M(13), dz = m.M(14)
             Return {Box(0) + dx, Box(1) + dy, Box(2) + dz, Box(3) + dx, Box(4) + dy, Box(5) + dz}
         End Function
+        ''' <summary>The global extents of the shape and of each of its feature shapes, one box each.</summary>
+        Friend Function Boxes() As IEnumerable(Of Double())
+            Return Children.SelectMany(Function(c) c.Boxes()).Concat({Extents()})
+        End Function
+        ''' <summary>The parts an element stands for: itself, or the parts inside an assembly or group, however deep.</summary>
+        Friend Function Parts() As IEnumerable(Of Element)
+            If Kind <> eZElementType.Z_ELEMENT_ASSEMBLY AndAlso Type <> 1 Then Return {Me}
+            Return Children.SelectMany(Function(c) c.Parts())
+        End Function
     End Class
 
     Partial Public Class SceneDoc

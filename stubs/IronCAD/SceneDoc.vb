@@ -140,24 +140,31 @@ Namespace IronCADStandIn
             ById.TryGetValue(id, e)
             Return e
         End Function
-        ''' <summary>The unsuppressed parts whose global extents the ray's line (point in metres) passes through, nearest first.</summary>
+        ''' <summary>The unsuppressed parts whose global extents the ray meets ahead of its point (point and direction in
+        ''' the scene's units, those of the transforms), nearest first: for each part the hit where the ray enters (its
+        ''' point when it starts inside) and the hit where it leaves.</summary>
         Public Function RayTest(ctx As ZRayTestContext) As IZArray Implements IZSceneDocUtility.RayTest
-            Dim p = {ctx.RayPoint.X * 1000, ctx.RayPoint.Y * 1000, ctx.RayPoint.Z * 1000}
+            Dim p = {ctx.RayPoint.X, ctx.RayPoint.Y, ctx.RayPoint.Z}
             Dim d = {ctx.RayDirection.X, ctx.RayDirection.Y, ctx.RayDirection.Z}
-            Dim hits As New List(Of KeyValuePair(Of Double, Element))
-            For Each e In ById.Values.Where(Function(x) x.ParentElement IsNot Nothing AndAlso Not x.Suppressed AndAlso x.Kind = eZElementType.Z_ELEMENT_PART)
+            Dim hits As New List(Of KeyValuePair(Of Double, Object))
+            For Each e In Root.Parts().Where(Function(x) Not x.Suppressed AndAlso x.Kind = eZElementType.Z_ELEMENT_PART)
                 Dim b = e.Extents(), t0 = Double.NegativeInfinity, t1 = Double.PositiveInfinity
+                Dim n0(2), n1(2) As Double                   ' the outward normals of the faces the ray enters and leaves by
                 For i = 0 To 2
                     If Math.Abs(d(i)) < 0.000000001 Then
                         If p(i) < b(i) OrElse p(i) > b(i + 3) Then t0 = 1 : t1 = 0
                     Else
                         Dim a = (b(i) - p(i)) / d(i), c = (b(i + 3) - p(i)) / d(i)
-                        t0 = Math.Max(t0, Math.Min(a, c)) : t1 = Math.Min(t1, Math.Max(a, c))
+                        If Math.Min(a, c) > t0 Then t0 = Math.Min(a, c) : n0 = New Double(2) {} : n0(i) = -Math.Sign(d(i))
+                        If Math.Max(a, c) < t1 Then t1 = Math.Max(a, c) : n1 = New Double(2) {} : n1(i) = Math.Sign(d(i))
                     End If
                 Next
-                If t0 <= t1 Then hits.Add(New KeyValuePair(Of Double, Element)(Math.Max(0, t0), e))
+                If t0 > t1 OrElse t1 < 0 Then Continue For
+                For Each h In {New KeyValuePair(Of Double, Double())(Math.Max(0, t0), n0), New KeyValuePair(Of Double, Double())(t1, n1)}
+                    hits.Add(New KeyValuePair(Of Double, Object)(h.Key, New RayTestResult(e, {p(0) + h.Key * d(0), p(1) + h.Key * d(1), p(2) + h.Key * d(2)}, h.Value)))
+                Next
             Next
-            Return New ZArrayList(hits.OrderBy(Function(h) h.Key).Take(If(ctx.MaxHitNumber > 0, ctx.MaxHitNumber, Integer.MaxValue)).Select(Function(h) CObj(New RayTestResult(h.Value))).ToList())
+            Return New ZArrayList(hits.OrderBy(Function(h) h.Key).Take(If(ctx.MaxHitNumber > 0, ctx.MaxHitNumber, Integer.MaxValue)).Select(Function(h) h.Value).ToList())
         End Function
 
         ' ---- selection ----
@@ -296,17 +303,22 @@ Namespace IronCADStandIn
         End Sub
     End Class
 
-    ''' <summary>A host array (ZArray): Count(ByRef n), Get(i, ByRef obj), 0-based.</summary>
+    ''' <summary>A ray test hit: the part, and the point and the face's outward normal (given globally) in the part's own frame.</summary>
     Public Class RayTestResult
-        Implements IZRayTestResult
-        Public Sub New(e As Element)
+        Implements IZRayTestResult, IZRayTestEntityResult
+        Public Sub New(e As Element, p As Double(), n As Double())
             HitElement = e
+            Dim m = CType(e.GetTransformToGlobal(), MathMatrix)
+            m.Invert()
+            Dim a = MathMatrix.Apply(m, p(0), p(1), p(2), 1), v = MathMatrix.Apply(m, n(0), n(1), n(2), 0)
+            HitPoint = New MathPoint(a(0), a(1), a(2)) : NormalDirection = New MathVector(v(0), v(1), v(2))
         End Sub
         Public ReadOnly Property HitElement As IZElement Implements IZRayTestResult.HitElement
         Public ReadOnly Property HitPoint As ZMathPoint Implements IZRayTestResult.HitPoint
         Public ReadOnly Property NormalDirection As ZMathVector Implements IZRayTestResult.NormalDirection
     End Class
 
+    ''' <summary>A host array (ZArray): Count(ByRef n), Get(i, ByRef obj), 0-based.</summary>
     Public Class ZArrayList
         Implements ZArray
         Public ReadOnly Items As List(Of Object)
