@@ -4,7 +4,7 @@ Imports IronCADStandIn
 ''' <summary>016 IPRODrill: drill shapes cut holes into the parts they touch, and the holes are removed again.</summary>
 Public Class Part016_Tests
 
-    ''' <summary>A group G holding part A with a drill shape that runs through A into the parts B (+X) and C (-X).</summary>
+    ''' <summary>A group G holding part A with a drill shape that runs out of A into the parts B (+X) and C (-X), which only the drill touches.</summary>
     Private Class Scene
         Public ReadOnly App As New StandInApp()
         Public ReadOnly Doc As SceneDoc = App.NewScene()
@@ -12,8 +12,8 @@ Public Class Part016_Tests
         Public Sub New(Optional drillName As String = "DRILL1", Optional bName As String = "B")
             G = Doc.AddAssembly("G") : G.Type = 1
             A = AddPart("A", {0, 0, 0, 10, 10, 10})
-            B = AddPart(bName, {9, 0, 0, 20, 10, 10})
-            C = AddPart("C", {-10, 0, 0, 1, 10, 10})
+            B = AddPart(bName, {11, 0, 0, 20, 10, 10})
+            C = AddPart("C", {-10, 0, 0, -1, 10, 10})
             Drill = Doc.AddShape(A, 5, drillName) : Drill.Box = {-5, 4, 4, 15, 6, 6}
         End Sub
         Private Function AddPart(name As String, box As Double()) As Element
@@ -50,7 +50,7 @@ Public Class Part016_Tests
     <Fact>
     Public Sub DropDrillsBothTouchingPartsAndASecondDropRemovesTheHoles()
         Dim s As New Scene()
-        Dim dlg = Drop(s, s.G)
+        Dim dlg = Drop(s, s.Doc.Page.Shape)                                    ' nothing selected: the whole page
         Assert.Equal(1, dlg.NumberOfDrillingElements)
         Assert.Equal("2", dlg.lblHoles.Text)
         Assert.True(dlg.TimerAutoClose.Enabled)

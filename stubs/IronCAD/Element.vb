@@ -202,9 +202,12 @@ Namespace IronCADStandIn
         Public Function GetBody(Optional flag As Boolean = True) As IZBody Implements IZPart.GetBody
             Return New Body(Me)
         End Function
+        ''' <summary>The parts of other (itself, or the parts inside an assembly) that this part or one of its feature
+        ''' shapes touches.</summary>
         Private Sub CheckInterferenceTyped(other As IZElement, ByRef interfere As Boolean, ByRef arr As Object) Implements IZPart.CheckInterference
-            interfere = Page.Overlap(Me, CType(other, Element))
-            arr = If(interfere, New ZArrayList(New List(Of Object) From {other}), Nothing)
+            Dim hits = CType(other, Element).Parts().Where(Function(p) p IsNot Me AndAlso Boxes().Any(Function(a) p.Boxes().Any(Function(b) Page.Overlap(a, b)))).Cast(Of Object).ToList()
+            interfere = hits.Count > 0
+            arr = If(interfere, New ZArrayList(hits), Nothing)
         End Sub
         Private ReadOnly Property TypedSurfaceFinish As IZSurfaceFinish Implements IZPart.SurfaceFinish
             Get

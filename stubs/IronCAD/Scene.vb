@@ -402,7 +402,9 @@ Namespace IronCADStandIn
             Return Overlap(CType(a, Element), CType(b, Element))
         End Function
         Friend Shared Function Overlap(a As Element, b As Element) As Boolean
-            Dim x = a.Extents(), y = b.Extents()
+            Return Overlap(a.Extents(), b.Extents())
+        End Function
+        Friend Shared Function Overlap(x As Double(), y As Double()) As Boolean
             For i = 0 To 2
                 If x(i) >= y(i + 3) OrElse y(i) >= x(i + 3) Then Return False
             Next
