@@ -8,8 +8,10 @@ Imports FensaRio
 Public Class Part030_Tests
     Private ReadOnly m_app As New StandInApp()
 
-    ''' <summary>The sketcher's folder (dimension presets, door and texture pictures) as the user sets it.</summary>
+    ''' <summary>The sketcher's folder (dimension presets, door and texture pictures, light configurations) as the user
+    ''' sets it; each test starts with none of the sketcher's own settings kept.</summary>
     Public Sub New()
+        Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree("Software\VB and VBA Program Settings\Sketcher", False)
         Using k = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\Prirevo\IronPROXT")
             k.SetValue("ArchDir", IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "data", "Arch")) & "/")
             k.Flush()
@@ -60,7 +62,7 @@ Public Class Part030_Tests
         Mouse(Sk(dlg), "Up", p, b)
     End Sub
 
-    ''' <summary>Four walls 4 x 3 m (2.7 m high, 200 thick), a door in the first, a floor polygon on the room; then Create 3D.</summary>
+    ''' <summary>Four walls 4 x 3 m (2.7 m high, 200 thick), a door in the first, a floor polygon on the room, a light in its middle.</summary>
     Private Sub DrawRoom(dlg As dlgSketch)
         C(dlg, "btnWall").PerformClick()
         C(dlg, "ComboWallH").Text = "2700"
@@ -80,6 +82,8 @@ Public Class Part030_Tests
         For Each p In {(0, 0), (4000, 0), (4000, 3000), (0, 3000), (0, 0)}
             Click(dlg, p.Item1, p.Item2)
         Next
+        C(dlg, "btnLigth").PerformClick()
+        Click(dlg, 2000, 1500)
     End Sub
 
     <Fact>
@@ -90,6 +94,7 @@ Public Class Part030_Tests
         Assert.Equal(4, Sk(dlg).WallList.Count)
         Assert.Single(Sk(dlg).WinDoorsList)
         Assert.Single(Sk(dlg).PolyList)
+        Dim at = CType(Assert.Single(Sk(dlg).LightsList), Ligth).Position
         Using m As New ModalCloser()
             C(dlg, "tsBtnCrea3D").PerformClick()
             Assert.Empty(m.Texts)
@@ -104,6 +109,11 @@ Public Class Part030_Tests
         Assert.Single(Tagged(doc, "WINDOOR"))
         Dim poly = Assert.Single(Tagged(doc, "POLYGONAL"))
         Assert.Equal("150", poly.Components(34).item(1).Variable(1, 13).Value)
+        ' The light: made by the scene's light manager, its shape placed at the light's point, its configuration
+        ' (the first Lights.dat lists for the light and lamp type, "Warm") applied: colour, and power 80 scaled by 0.5.
+        Dim l = Assert.Single(doc.LightMgr.Lights)
+        Assert.Equal({RGB(255, 200, 120), 0.4, True}, {l.Color, Math.Round(l.Intensity, 6), l.On})
+        Assert.Equal({at.X, at.Y}, {1, 2}.Select(Function(i) CDbl(l.Shape.Components(4).item(1).Variable(i).Value)))
     End Sub
 
     Private Shared Function WallText(w As Wall) As String
@@ -137,31 +147,96 @@ Public Class Part030_Tests
         again.Close()
     End Sub
 
+    ''' <summary>Reflection and texture chosen in the wall panel go to the wall drawn and, the panel showing them still,
+    ''' to the next wall started with the wall button.</summary>
     <Fact>
     Public Sub WallPanelOptionsGoToTheWall()
         Dim dlg = Open(m_app.NewScene())
         C(dlg, "btnWall").PerformClick()
         C(dlg, "OptWallReflession2").Checked = True
-        Dim swatch = CType(C(dlg, "PC1"), Panel)
-        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(swatch, {EventArgs.Empty})
+        CType(C(dlg, "ComboWallPaint"), ComboBox).SelectedIndex = 1
+        Dim tex = CType(C(dlg, "LVWallTexture"), ListView).Items(0)
+        tex.Selected = True
         Click(dlg, 0, 0)
         Click(dlg, 4000, 0)
-        Dim w = CType(Sk(dlg).WallList(0), Wall)
-        Assert.Equal(40, w.Reflection)
-        Assert.Equal(swatch.BackColor.R & "," & swatch.BackColor.G & "," & swatch.BackColor.B, w.Texture)
+        Click(dlg, 0, 0, MouseButtons.Right)
+        C(dlg, "btnWall").PerformClick()
+        Click(dlg, 0, 3000)
+        Click(dlg, 4000, 3000)
+        Assert.Equal(2, Sk(dlg).WallList.Count)
+        Assert.All(Sk(dlg).WallList.Cast(Of Wall), Sub(w) Assert.Equal((40, tex.ImageKey), (w.Reflection, w.Texture)))
         dlg.Close()
     End Sub
 
+    ''' <summary>Outer and inner walls each keep the thickness last used with them: the panel opens again on the inner
+    ''' type with its thickness, and switching back to the outer type shows and draws the outer one's.</summary>
+    <Fact>
+    Public Sub InnerAndOuterWallsKeepTheirThickness()
+        Dim dlg = Open(m_app.NewScene())
+        C(dlg, "btnWall").PerformClick()
+        Assert.True(C(dlg, "OptWallExt").Checked)
+        C(dlg, "ComboWallTh").Text = "250"
+        C(dlg, "OptWallInt").Checked = True
+        C(dlg, "ComboWallTh").Text = "100"
+        Click(dlg, 0, 0)
+        Click(dlg, 4000, 0)
+        Click(dlg, 0, 0, MouseButtons.Right)
+        C(dlg, "btnWall").PerformClick()
+        Assert.True(C(dlg, "OptWallInt").Checked)
+        Click(dlg, 0, 1000)
+        Click(dlg, 4000, 1000)
+        Click(dlg, 0, 0, MouseButtons.Right)
+        C(dlg, "OptWallExt").Checked = True
+        Assert.Equal("250", C(dlg, "ComboWallTh").Text)
+        Click(dlg, 0, 3000)
+        Click(dlg, 4000, 3000)
+        Assert.Equal({100.0, 100.0, 250.0}, Sk(dlg).WallList.Cast(Of Wall).Select(Function(w) w.Thickness))
+        dlg.Close()
+    End Sub
+
+    ''' <summary>The settings dialog opens on the shipped data and its OK keeps the units, the roof and the floor's
+    ''' thickness (the first preset): the room built next has both, the floor 300 mm thick.</summary>
+    <Fact>
+    Public Sub SettingsOkKeepsUnitsRoofAndFloor()
+        Dim doc = m_app.NewScene()
+        Dim dlg = Open(doc)
+        Dim shown As Form = Nothing
+        Using t As New Timer With {.Interval = 50}
+            AddHandler t.Tick, Sub()
+                                   shown = Application.OpenForms.OfType(Of dlgSettings)().FirstOrDefault(Function(f) f.Visible)
+                                   If shown Is Nothing Then Exit Sub
+                                   t.Stop()
+                                   CType(C(shown, "OptUnitOfMeasure"), ComboBox).SelectedIndex = 1
+                                   CType(C(shown, "btnOk"), Button).PerformClick()
+                               End Sub
+            t.Start()
+            C(dlg, "tsBtnSettings").PerformClick()
+        End Using
+        Assert.NotNull(shown)
+        Assert.Equal(WW.Cad.Model.DrawingUnits.Centimeters, Sk(dlg).Units)
+        DrawRoom(dlg)
+        C(dlg, "tsBtnCrea3D").PerformClick()
+        Dim room = doc.Root.Children.Single(Function(e) e.Name = "Room")
+        Assert.Single(room.Children, Function(e) e.Name = "Roof")
+        Dim floor = room.Children.Single(Function(e) e.Name = "Floor")
+        Assert.Equal(300.0, CDbl(floor.Children.Single().Components(14).item(1).Variable(55).Value))
+    End Sub
+
+    ''' <summary>A light takes the panel's options and the configuration Lights.dat lists for its light and lamp type;
+    ''' a light of a type with none listed has none.</summary>
     <Fact>
     Public Sub LightTakesThePanelOptions()
         Dim dlg = Open(m_app.NewScene())
         C(dlg, "btnLigth").PerformClick()
+        Click(dlg, 1000, 1500)
         C(dlg, "OptLight2").Checked = True
         C(dlg, "OptLamp3").Checked = True
         C(dlg, "UDLampPower").Value = 150D
         Click(dlg, 2000, 1500)
-        Dim l = CType(Assert.Single(Sk(dlg).LightsList), Ligth)
-        Assert.Equal({1, 2, 150}, {l.TypeLight, l.TypeLamp, l.Power})
+        Dim l = Sk(dlg).LightsList.Cast(Of Ligth).ToList()
+        Assert.Equal({0, 0, 80}, {l(0).TypeLight, l(0).TypeLamp, l(0).Power})
+        Assert.Equal({1, 2, 150}, {l(1).TypeLight, l(1).TypeLamp, l(1).Power})
+        Assert.Equal({"Warm", ""}, l.Select(Function(x) x.Config))
         dlg.Close()
     End Sub
 

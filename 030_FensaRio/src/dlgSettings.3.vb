@@ -289,22 +289,22 @@ PR19.Click, PR20.Click, PR21.Click, PR22.Click, PR23.Click, PR24.Click, PR25.Cli
 
     Private Sub OptUnitOfMeasure_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OptUnitOfMeasure.SelectedIndexChanged
         Dim dUnits As DrawingUnits
-        ' Cases 0 to 5 must follow the order of the items in OptUnitOfMeasure. Any other index
-        ' leaves dUnits at the enum's zero value.
+        ' Cases 0 to 5 follow the order of the items in OptUnitOfMeasure, as Load and ApplyChanges
+        ' map them. Any other index leaves dUnits at the enum's zero value.
         Select Case OptUnitOfMeasure.SelectedIndex
 
             Case 0
-                dUnits = DrawingUnits.Inches
-            Case 1
-                dUnits = DrawingUnits.Feet
-            Case 2
-                dUnits = DrawingUnits.Feet
-            Case 3
-                dUnits = DrawingUnits.Meters
-            Case 4
-                dUnits = DrawingUnits.Centimeters
-            Case 5
                 dUnits = DrawingUnits.Millimeters
+            Case 1
+                dUnits = DrawingUnits.Centimeters
+            Case 2
+                dUnits = DrawingUnits.Meters
+            Case 3
+                dUnits = DrawingUnits.Inches
+            Case 4
+                dUnits = DrawingUnits.Feet
+            Case 5
+                dUnits = DrawingUnits.Yards
 
         End Select
 

@@ -439,8 +439,8 @@ Partial Public Class dlgSketch
         If Not (m_cActiveLigth Is Nothing) Then
             m_cActiveLigth.TypeLight = tlight
             m_cActiveLigth.TypeLamp = tlamp
-            ' With no selected config, the light keeps its previous Config.
-            If Not (ComboLigthConf.SelectedItem Is Nothing) Then m_cActiveLigth.Config = ComboLigthConf.SelectedItem.ToString
+            ' With no selected config (none listed for this light and lamp), the light has none.
+            m_cActiveLigth.Config = If(ComboLigthConf.SelectedItem Is Nothing, "", ComboLigthConf.SelectedItem.ToString)
             m_cActiveLigth.Power = Convert.ToInt32(UDLampPower.Value)
             If OptDir1.Checked Then m_cActiveLigth.Direction = 0 Else m_cActiveLigth.Direction = 1
 

@@ -27,32 +27,82 @@ Partial Public Class dlgSketch
         Return 0
     End Function
 
+    ''' <summary>The paint last chosen in the wall and polygon panels ("R,G,B" or a texture file): the next one gets it too.</summary>
+    Private m_strWallPaint As String = ""
+    Private m_strPolyPaint As String = ""
+
+    ''' <summary>The wall panel opens as it was left (its type with that type's sizes); what it shows goes to the wall about to be drawn.</summary>
     Private Sub DisplayPanelWall(ByVal dx As Integer, ByVal dy As Integer)
         m_bOnInit = True
         DataUtils.populateComboDimension(ComboWallH, "Wall_H", Me.SketcherCtrl.Units)
         DataUtils.populateComboDimension(ComboWallTh, "Wall_Th", Me.SketcherCtrl.Units)
-        If m_cActiveWall IsNot Nothing Then
-            ComboWallH.Text = CStr(m_cActiveWall.Height)
-            ComboWallTh.Text = CStr(m_cActiveWall.Thickness)
-        End If
+        ShowTypeSetting("Wall", {OptWallExt, OptWallInt}, ComboWallH, ComboWallTh)
         PanelWall.Location = New Point(dx, dy)
         PanelWall.Visible = True
         PanelWall.Focus()
         m_bOnInit = False
+        If m_cActiveWall Is Nothing Then Exit Sub
+        m_cActiveWall.Height = Val(ComboWallH.Text.Replace(",", "."))
+        m_cActiveWall.Thickness = Val(ComboWallTh.Text.Replace(",", "."))
+        m_cActiveWall.Reflection = CheckedReflection(OptWallReflession0, OptWallReflession1, OptWallReflession2, OptWallReflession3)
+        m_cActiveWall.Texture = m_strWallPaint
     End Sub
 
     Private Sub DisplayPanelPoly(ByVal dx As Integer, ByVal dy As Integer)
         m_bOnInit = True
         DataUtils.populateComboDimension(ComboPolyH, "Poly_H", Me.SketcherCtrl.Units)
         DataUtils.populateComboDimension(ComboPolyTh, "Poly_Th", Me.SketcherCtrl.Units)
-        If m_cActivePoly IsNot Nothing Then
-            ComboPolyH.Text = CStr(m_cActivePoly.ZPosition)
-            ComboPolyTh.Text = CStr(m_cActivePoly.Height)
-        End If
+        ShowTypeSetting("Poly", {OptPoly1, OptPoly2, OptPoly3}, ComboPolyH, ComboPolyTh)
         PanelPoly.Location = New Point(dx, dy)
         PanelPoly.Visible = True
         PanelPoly.Focus()
         m_bOnInit = False
+        If m_cActivePoly Is Nothing Then Exit Sub
+        m_cActivePoly.ZPosition = Val(ComboPolyH.Text.Replace(",", "."))
+        m_cActivePoly.Height = Val(ComboPolyTh.Text.Replace(",", "."))
+        m_cActivePoly.Reflection = CheckedReflection(OptPolyReflession0, OptPolyReflession1, OptPolyReflession2, OptPolyReflession3)
+        m_cActivePoly.Texture = m_strPolyPaint
+    End Sub
+
+    Private Shared Function CheckedReflection(opt0 As RadioButton, opt1 As RadioButton, opt2 As RadioButton, opt3 As RadioButton) As Integer
+        Return ReflectionOf({opt0, opt1, opt2, opt3}.First(Function(o) o.Checked), opt0, opt1, opt2)
+    End Function
+
+    ''' <summary>The type kept in the settings (the first one when none is) checked again, and its sizes shown.</summary>
+    Private Sub ShowTypeSetting(ByVal strSection As String, ByVal cTypes() As RadioButton, ByVal cH As ComboBox, ByVal cTh As ComboBox)
+        For Each o In cTypes
+            o.Checked = GetSetting("Sketcher", strSection, o.Name, If(o Is cTypes(0), "1", "0"))
+        Next
+        ShowType(strSection, cTypes.First(Function(o) o.Checked), cTypes, cH, cTh)
+    End Sub
+
+    ''' <summary>
+    ''' A wall type (outer, inner) or polygon type chosen: kept in the settings; the height and thickness last used with it
+    ''' in these units are shown again (a type with none keeps what the panel shows), and so go to the element drawn.
+    ''' </summary>
+    Private Sub ShowType(ByVal strSection As String, ByVal cOpt As RadioButton, ByVal cTypes() As RadioButton, ByVal cH As ComboBox, ByVal cTh As ComboBox)
+        For Each o In cTypes
+            SaveSetting("Sketcher", strSection, o.Name, If(o Is cOpt, "1", "0"))
+        Next
+        Dim strH As String = GetSetting("Sketcher", strSection, cOpt.Name & "_H_" & Me.SketcherCtrl.Units, "")
+        Dim strTh As String = GetSetting("Sketcher", strSection, cOpt.Name & "_Th_" & Me.SketcherCtrl.Units, "")
+        If strH <> "" Then cH.Text = strH
+        If strTh <> "" Then cTh.Text = strTh
+    End Sub
+
+    ''' <summary>A size typed or picked in a panel is kept for its checked type, in these units.</summary>
+    Private Sub SaveTypeSize(ByVal strSection As String, ByVal cTypes() As RadioButton, ByVal strSize As String, ByVal cCombo As ComboBox)
+        SaveSetting("Sketcher", strSection, cTypes.First(Function(o) o.Checked).Name & "_" & strSize & "_" & Me.SketcherCtrl.Units, cCombo.Text.Replace(",", "."))
+    End Sub
+
+    Private Sub OptWallType_CheckedChanged(sender As Object, e As EventArgs) Handles OptWallExt.CheckedChanged, OptWallInt.CheckedChanged
+        If m_cActiveWall Is Nothing OrElse m_bOnInit OrElse Not CType(sender, RadioButton).Checked Then Exit Sub
+        ShowType("Wall", CType(sender, RadioButton), {OptWallExt, OptWallInt}, ComboWallH, ComboWallTh)
+    End Sub
+
+    Private Sub OptPolyType_CheckedChanged(sender As Object, e As EventArgs) Handles OptPoly1.CheckedChanged, OptPoly2.CheckedChanged, OptPoly3.CheckedChanged
+        If m_cActivePoly Is Nothing OrElse m_bOnInit OrElse Not CType(sender, RadioButton).Checked Then Exit Sub
+        ShowType("Poly", CType(sender, RadioButton), {OptPoly1, OptPoly2, OptPoly3}, ComboPolyH, ComboPolyTh)
     End Sub
 
     Private Sub HidePanelWall()
@@ -78,22 +128,26 @@ Partial Public Class dlgSketch
     Private Sub ComboWallH_TextChanged(sender As Object, e As EventArgs) Handles ComboWallH.TextChanged
         If m_cActiveWall Is Nothing OrElse m_bOnInit Then Exit Sub
         m_cActiveWall.Height = Val(ComboWallH.Text.Replace(",", "."))
+        SaveTypeSize("Wall", {OptWallExt, OptWallInt}, "H", ComboWallH)
     End Sub
 
     Private Sub ComboWallTh_TextChanged(sender As Object, e As EventArgs) Handles ComboWallTh.TextChanged
         If m_cActiveWall Is Nothing OrElse m_bOnInit Then Exit Sub
         m_cActiveWall.Thickness = Val(ComboWallTh.Text.Replace(",", "."))
+        SaveTypeSize("Wall", {OptWallExt, OptWallInt}, "Th", ComboWallTh)
     End Sub
 
     ''' <summary>The polygon's height is its base level; its thickness is the height of the solid built on it.</summary>
     Private Sub ComboPolyH_TextChanged(sender As Object, e As EventArgs) Handles ComboPolyH.TextChanged
         If m_cActivePoly Is Nothing OrElse m_bOnInit Then Exit Sub
         m_cActivePoly.ZPosition = Val(ComboPolyH.Text.Replace(",", "."))
+        SaveTypeSize("Poly", {OptPoly1, OptPoly2, OptPoly3}, "H", ComboPolyH)
     End Sub
 
     Private Sub ComboPolyTh_TextChanged(sender As Object, e As EventArgs) Handles ComboPolyTh.TextChanged
         If m_cActivePoly Is Nothing OrElse m_bOnInit Then Exit Sub
         m_cActivePoly.Height = Val(ComboPolyTh.Text.Replace(",", "."))
+        SaveTypeSize("Poly", {OptPoly1, OptPoly2, OptPoly3}, "Th", ComboPolyTh)
     End Sub
 
     Private Sub populateLVWallTextures()
@@ -115,16 +169,9 @@ Partial Public Class dlgSketch
         Next
     End Sub
 
-    ''' <summary>The light configurations of a light and lamp type: one per line of the arch folder's Ligth\Config&lt;light&gt;_&lt;lamp&gt;.dat.</summary>
+    ''' <summary>The light configurations Lights.dat lists for a light and lamp type (the names ApplyLightConfig applies).</summary>
     Private Sub populateComboLigthConfig(ByVal iLight As Integer, ByVal iLamp As Integer, ByVal strConfig As String)
-        ComboLigthConf.Items.Clear()
-        Dim strFile As String = GetArchFolder() & "Ligth\Config" & iLight & "_" & iLamp & ".dat"
-        If System.IO.File.Exists(strFile) Then
-            For Each strLine In System.IO.File.ReadAllLines(strFile)
-                If strLine.Trim() <> "" Then ComboLigthConf.Items.Add(strLine.Trim())
-            Next
-        End If
-        If ComboLigthConf.Items.Contains(strConfig) Then ComboLigthConf.SelectedItem = strConfig
+        Utils.populateComboLigthConfigs(ComboLigthConf, iLight, iLamp, strConfig)
     End Sub
 
     Private Function SelectFile(ByVal dlg As FileDialog, ByVal strFilter As String, ByVal strFile As String) As String
@@ -177,11 +224,21 @@ Partial Public Class dlgSketch
 
     ''' <summary>A colour swatch paints the wall (or polygon) "R,G,B", as dlgWall stores a colour.</summary>
     Private Sub WallSwatch_Click(sender As Object, e As EventArgs) Handles PC1.Click, PC2.Click, PC3.Click, PC4.Click, PC5.Click, PC6.Click, PC7.Click, PC8.Click, PC9.Click, PC10.Click, PC11.Click, PC12.Click, PC13.Click, PC14.Click, PC15.Click, PC16.Click, PC17.Click, PC18.Click, PC19.Click, PC20.Click, PC21.Click, PC22.Click, PC23.Click, PC24.Click, PC25.Click
-        If m_cActiveWall IsNot Nothing Then m_cActiveWall.Texture = ColorText(CType(sender, Panel).BackColor)
+        SetWallPaint(ColorText(CType(sender, Panel).BackColor))
     End Sub
 
     Private Sub PolySwatch_Click(sender As Object, e As EventArgs) Handles PP1.Click, PP2.Click, PP3.Click, PP4.Click, PP5.Click, PP6.Click, PP7.Click, PP8.Click, PP9.Click, PP10.Click, PP11.Click, PP12.Click, PP13.Click, PP14.Click, PP15.Click, PP16.Click, PP17.Click, PP18.Click, PP19.Click, PP20.Click, PP21.Click, PP22.Click, PP23.Click, PP24.Click, PP25.Click
-        If m_cActivePoly IsNot Nothing Then m_cActivePoly.Texture = ColorText(CType(sender, Panel).BackColor)
+        SetPolyPaint(ColorText(CType(sender, Panel).BackColor))
+    End Sub
+
+    Private Sub SetWallPaint(ByVal strPaint As String)
+        m_strWallPaint = strPaint
+        If m_cActiveWall IsNot Nothing Then m_cActiveWall.Texture = strPaint
+    End Sub
+
+    Private Sub SetPolyPaint(ByVal strPaint As String)
+        m_strPolyPaint = strPaint
+        If m_cActivePoly IsNot Nothing Then m_cActivePoly.Texture = strPaint
     End Sub
 
     Private Shared Function ColorText(c As Color) As String
@@ -207,13 +264,13 @@ Partial Public Class dlgSketch
 
     Private Sub btnWallOtherColors_Click(sender As Object, e As EventArgs) Handles btnWallOtherColors.Click
         Using dlg As New ColorDialog
-            If dlg.ShowDialog(Me) = DialogResult.OK AndAlso m_cActiveWall IsNot Nothing Then m_cActiveWall.Texture = ColorText(dlg.Color)
+            If dlg.ShowDialog(Me) = DialogResult.OK Then SetWallPaint(ColorText(dlg.Color))
         End Using
     End Sub
 
     Private Sub btnPolyOtherColors_Click(sender As Object, e As EventArgs) Handles btnPolyOtherColors.Click
         Using dlg As New ColorDialog
-            If dlg.ShowDialog(Me) = DialogResult.OK AndAlso m_cActivePoly IsNot Nothing Then m_cActivePoly.Texture = ColorText(dlg.Color)
+            If dlg.ShowDialog(Me) = DialogResult.OK Then SetPolyPaint(ColorText(dlg.Color))
         End Using
     End Sub
 
@@ -234,11 +291,11 @@ Partial Public Class dlgSketch
     End Sub
 
     Private Sub LVWallTexture_SelectedIndexChanged(sender As Object, e As EventArgs) Handles LVWallTexture.SelectedIndexChanged
-        If m_cActiveWall IsNot Nothing AndAlso LVWallTexture.SelectedItems.Count > 0 Then m_cActiveWall.Texture = LVWallTexture.SelectedItems(0).ImageKey
+        If LVWallTexture.SelectedItems.Count > 0 Then SetWallPaint(LVWallTexture.SelectedItems(0).ImageKey)
     End Sub
 
     Private Sub LVPolyTexture_SelectedIndexChanged(sender As Object, e As EventArgs) Handles LVPolyTexture.SelectedIndexChanged
-        If m_cActivePoly IsNot Nothing AndAlso LVPolyTexture.SelectedItems.Count > 0 Then m_cActivePoly.Texture = LVPolyTexture.SelectedItems(0).ImageKey
+        If LVPolyTexture.SelectedItems.Count > 0 Then SetPolyPaint(LVPolyTexture.SelectedItems(0).ImageKey)
     End Sub
 
     ''' <summary>Shows or hides the panel's texture list, as btnExpandDoor does.</summary>

@@ -82,9 +82,11 @@ Namespace IronCADStandIn
                 Return Me
             End Get
         End Property
-        Public ReadOnly Property LightMgr As IZLightMgr Implements IZSceneDoc.LightMgr
+        ''' <summary>The scene's lights.</summary>
+        Public ReadOnly Property LightMgr As New LightMgr(Me)
+        Private ReadOnly Property TypedLightMgr As IZLightMgr Implements IZSceneDoc.LightMgr
             Get
-                Return Nothing
+                Return LightMgr
             End Get
         End Property
         Public ReadOnly Property WindowMgr As IZWindowMgr Implements IZSceneDoc.WindowMgr
