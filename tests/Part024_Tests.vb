@@ -65,17 +65,20 @@ Public Class Part024_Tests
         Assert.Contains(If(System.Drawing.Printing.PrinterSettings.InstalledPrinters.Count > 0, "Print Completed   of :", "Error during elaboration of :") & dxf, log)
         If printer <> "PDF" Then Return
         ' the PDF queue wrote the DXF's page (read back as a 20 dpi grey image by poppler's pdftoppm, which CUPS brings)
-        Dim pdf As IO.FileInfo = Nothing, pgm = IO.Path.Combine(dir, "page")
-        For i = 1 To 60
-            pdf = IO.Directory.CreateDirectory(PdfOut).GetFiles("*.pdf").FirstOrDefault(Function(f) f.LastWriteTime >= started.AddSeconds(-1))
-            If pdf IsNot Nothing AndAlso Process.Start("pdftoppm", "-r 20 -gray -singlefile """ & pdf.FullName & """ " & pgm).WaitForExit(10000) AndAlso IO.File.Exists(pgm & ".pgm") Then Exit For
+        Dim pdf As IO.FileInfo = Nothing, pgm = IO.Path.Combine(dir, "page"), w = 0, dark As New List(Of Integer)
+        For i = 1 To 60     ' the newest page, read again until the queue has written it whole
+            pdf = IO.Directory.CreateDirectory(PdfOut).GetFiles("*.pdf").Where(Function(f) f.LastWriteTime >= started.AddSeconds(-1)).OrderBy(Function(f) f.LastWriteTime).LastOrDefault()
+            If pdf IsNot Nothing AndAlso Process.Start("pdftoppm", "-r 20 -gray -singlefile """ & pdf.FullName & """ " & pgm).WaitForExit(10000) AndAlso IO.File.Exists(pgm & ".pgm") Then
+                Dim px = IO.File.ReadAllBytes(pgm & ".pgm"), size = Text.Encoding.ASCII.GetString(px, 0, 20).Split(ChrW(10))(1).Split(" "c)
+                Dim head = px.Length - CInt(size(0)) * CInt(size(1))
+                w = CInt(size(0))
+                dark = Enumerable.Range(0, px.Length - head).Where(Function(k) px(head + k) < 200).ToList()
+                If dark.Count > 0 Then Exit For
+            End If
             Threading.Thread.Sleep(500)
         Next
         Assert.NotNull(pdf)
         ' the page shows the whole drawing: its dark pixels span the drawing's 2:1 box, not cut by the margins
-        Dim px = IO.File.ReadAllBytes(pgm & ".pgm"), size = Text.Encoding.ASCII.GetString(px, 0, 20).Split(ChrW(10))(1).Split(" "c)
-        Dim w = CInt(size(0)), head = px.Length - w * CInt(size(1))
-        Dim dark = Enumerable.Range(0, px.Length - head).Where(Function(i) px(head + i) < 200).ToList()
         Assert.NotEmpty(dark)
         Assert.InRange((dark.Max(Function(i) i Mod w) - dark.Min(Function(i) i Mod w)) / (dark.Last() \ w - dark.First() \ w), 1.9, 2.1)
     End Sub
