@@ -264,15 +264,14 @@ Namespace IronCADStandIn
             m.M(12) += dx : m.M(13) += dy : m.M(14) += dz
             Transform = m
         End Sub
-        ''' <summary>Turns the shape about its parent's X (1), Y (2) or Z (3) axis by angle radians.</summary>
+        ''' <summary>Turns the shape about its own anchor's X (1), Y (2) or Z (3) axis by angle radians: it stays where it is.</summary>
         Public Sub Rotate(axis As Integer, angle As Double)
             Dim c = Math.Cos(angle), s = Math.Sin(angle)
             Dim i = If(axis = 1, 1, 0), j = If(axis = 3, 1, 2)
             Dim r As New MathMatrix()
             r.M(i * 4 + i) = c : r.M(i * 4 + j) = s : r.M(j * 4 + i) = -s : r.M(j * 4 + j) = c
-            Dim m = Transform
-            m.MultiplyBy(r)
-            Transform = m
+            r.MultiplyBy(Transform)
+            Transform = r
         End Sub
         ''' <summary>Mirrors the shape across the plane normal to its X (1), Y (2) or Z (3) axis; the position keeps the mirror (variable 9).</summary>
         Public Sub Mirror(axis As Integer)
