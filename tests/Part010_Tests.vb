@@ -63,6 +63,21 @@ Public Class Part010_Tests
     End Sub
 
     <Fact>
+    Public Sub DropAsksForTheRowWhenTheSettingSaysSo()
+        SaveSetting("IronPROXT-PROActiveParts", "Dialog", "DropBehavior", "0")
+        Dim s As New Scene(20)
+        Dim part As New NorveNix.IPROActivePart()
+        SetField(part, "m_objShape", s.P)
+        SetField(part, "m_cIZBaseApp", s.App)
+        part.GetType().GetMethod("OnTimedEvent", Flags).Invoke(part, {New Windows.Forms.Timer(), EventArgs.Empty})
+        Dim dlg = Windows.Forms.Application.OpenForms.OfType(Of NorveNix.dlgSelectData).Single()   ' shown, its TriBall started
+        Assert.True(dlg.Visible)
+        Ctl(dlg, "ComboCode").SelectedIndex = 1
+        CType(Ctl(dlg, "btnOK"), Windows.Forms.Button).PerformClick()
+        Assert.Equal({"1", "PN10"}, {CStr(s.H()), s.P.BOMPartNumber})
+    End Sub
+
+    <Fact>
     Public Sub ReapplyByKeyLeavesThePartWhenNoRowMatches()
         Dim s As New Scene(15)
         Call New NorveNix.IPROActivePart().UpdateParamsUsingKey(s.P)
