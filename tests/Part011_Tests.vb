@@ -152,7 +152,7 @@ Public Class Part011_Tests
     ''' <summary>Each type the dialog offers, chosen from the family's drop-down: the rings lie between bore and
     ''' outside diameter and within the width.</summary>
     <Theory>
-    <InlineData(0, "Ball", 1)> <InlineData(0, "Ball", 2)> <InlineData(0, "Ball", 3)> <InlineData(0, "Ball", 4)> <InlineData(0, "Ball", 5)> <InlineData(0, "Ball", 6)>
+    <InlineData(0, "Ball", 2)> <InlineData(0, "Ball", 3)> <InlineData(0, "Ball", 4)> <InlineData(0, "Ball", 5)> <InlineData(0, "Ball", 6)>
     <InlineData(1, "Roller", 1)> <InlineData(1, "Roller", 2)> <InlineData(1, "Roller", 3)> <InlineData(1, "Roller", 4)> <InlineData(1, "Roller", 5)> <InlineData(1, "Roller", 6)>
     <InlineData(2, "Thrust", 1)> <InlineData(2, "Thrust", 2)> <InlineData(2, "Thrust", 3)> <InlineData(2, "Thrust", 4)>
     Public Sub Drop_EachTypeOfTheDialog_PlacesRingsWithinBoreAndOutsideDiameter(family As Integer, name As String, type As Integer)

@@ -216,13 +216,6 @@ Public Class Part020_Tests
         Part.Reset(True) : Block.Reset(True) : under.Reset(True)
         Dim dlg As New Holes.dlgHoles
         Dim hole = NewHole(dlg)
-        Dim mtx As Object = Nothing                                           ' as DropHook hands on the drop's parent
-        HostDrops.BlockTopFace(Block).GetFastenerParent(mtx)
-        Dim parent As New ICAOCommon.ICMatrix4d
-        For i = 0 To 15
-            parent(i \ 4, i Mod 4) = CDbl(mtx(i))
-        Next
-        CallByName(dlg, "ParentMatrix", CallType.Let, parent)
         Pick(dlg, "ComboSTDDim", "10")
         Ctl(Of CheckBox)(dlg, "ToggleThrough").Checked = True
         Ctl(Of CheckBox)(dlg, "ToggleDrillParts").Checked = True              ' all parts

@@ -74,11 +74,11 @@ Namespace ICAOCommon
             Return Nothing
         End Function
 
-        ''' <summary>Sizebox extents: 1..6 min X, Y, Z and max X, Y, Z in the shape's own frame (the host shape's Box),
-        ''' 7 length, 8 width, 9 height.</summary>
+        ''' <summary>Sizebox extents: 1..6 min X, Y, Z and max X, Y, Z in the shape's own frame (the host shape's box, a
+        ''' part's covering its shapes), 7 length, 8 width, 9 height.</summary>
         Public ReadOnly Property BoundingBox(ByVal index As Integer) As Double
             Get
-                If index >= 1 AndAlso index <= 6 Then Return Shape.Box(index - 1)
+                If index >= 1 AndAlso index <= 6 Then Return Shape.LocalBox()(index - 1)
                 Dim sb As Object = Component(1)
                 If sb Is Nothing OrElse index < 7 OrElse index > 9 Then Return 0
                 Return sb.Variable(index - 6).Value

@@ -235,7 +235,7 @@ Namespace IronCADStandIn
             Return c
         End Function
         Public Function AddChildFromExternalFile(fileName As String, asLinked As Boolean) As IZElement Implements IZAssembly.AddChildFromExternalFile
-            Dim c = Doc.AddElement(Me, eZElementType.Z_ELEMENT_PART, IO.Path.GetFileNameWithoutExtension(fileName))
+            Dim c = Doc.AddShape(Me, 3, IO.Path.GetFileNameWithoutExtension(fileName))
             c.ReadFile(fileName, asLinked)
             Return c
         End Function

@@ -55,19 +55,22 @@ Namespace IronCADStandIn
             Return site
         End Function
 
-        ''' <summary>A plain block part (sizes along X, Y, Z) at the origin, as a drop target.</summary>
+        ''' <summary>A plain block part (sizes along X, Y, Z) at the origin, as a drop target: a part whose history holds
+        ''' one extruded block shape, as the host makes a block dropped in the scene.</summary>
         Public Function AddBlock(scene As SceneDoc, name As String, dx As Double, dy As Double, dz As Double) As Element
-            Dim e = scene.AddShape(Nothing, 5, name)
-            e.Box = {0, 0, 0, dx, dy, dz}
-            Return e
+            Dim p = scene.AddShape(Nothing, 3, name)
+            scene.AddShape(p, 5, "Block").Box = {0, 0, 0, dx, dy, dz}
+            Return p
         End Function
 
-        ''' <summary>A plain cylinder part (radius, height along Z, axis through the origin), as a drop target.</summary>
+        ''' <summary>A plain cylinder part (radius, height along Z, axis through the origin), as a drop target: a part
+        ''' holding one turned cylinder shape.</summary>
         Public Function AddCylinder(scene As SceneDoc, name As String, radius As Double, height As Double) As Element
-            Dim e = scene.AddShape(Nothing, 6, name)
+            Dim p = scene.AddShape(Nothing, 3, name)
+            Dim e = scene.AddShape(p, 6, "Cylinder")
             e.Box = {-radius, -radius, 0, radius, radius, height}
             e.FaceType = eZSurfaceType.Z_SURFACE_CYLINDER
-            Return e
+            Return p
         End Function
 
         ''' <summary>A plain sphere part (radius, centre at the origin), as a drop target.</summary>
@@ -78,60 +81,91 @@ Namespace IronCADStandIn
             Return e
         End Function
 
-        ''' <summary>Drop target: the top of a sphere made by AddSphere (spherical face, normal +Z).</summary>
-        Public Function SphereFace(sphere As Element) As DragDropHook
-            Dim b = sphere.Extents()
-            Dim h As New HitElement With {.Shape = sphere, .GeometryType = 3, .MajorRadius = (b(3) - b(0)) / 2,
-                .PointX = (b(0) + b(3)) / 2, .PointY = (b(1) + b(4)) / 2, .PointZ = (b(2) + b(5)) / 2,
-                .NormalX = 0, .NormalY = 0, .NormalZ = 1, .PickPointX = (b(0) + b(3)) / 2, .PickPointY = (b(1) + b(4)) / 2, .PickPointZ = b(5)}
-            Return New DragDropHook(sphere.Doc.App, h, 3)
+        ''' <summary>A hit on target (a shape, or a part holding its shape): the hit shape, its box and the matrix that
+        ''' carries its frame into the hit part's, where the hook's points are given.</summary>
+        Private Function Hit(target As Element, geometryType As Integer, ByRef b As Double(), ByRef m As MathMatrix) As HitElement
+            Dim s = If(target.Box.All(Function(v) v = 0) AndAlso target.Children.Count > 0, target.Children(0), target)
+            Dim h As New HitElement With {.Shape = s, .GeometryType = geometryType}
+            b = s.Box : m = s.TransformTo(h.Part())
+            Return h
         End Function
 
-        ''' <summary>Drop target: empty space at (x, y, z).</summary>
+        ''' <summary>Sets the hit's point, direction, normal and pick point: shape-frame values carried by m.</summary>
+        Private Function Place(h As HitElement, m As MathMatrix, pt As Double(), dir As Double(), n As Double(), pick As Double()) As HitElement
+            Dim a = MathMatrix.Apply(m, pt(0), pt(1), pt(2), 1), d = MathMatrix.Apply(m, dir(0), dir(1), dir(2), 0)
+            Dim v = MathMatrix.Apply(m, n(0), n(1), n(2), 0), k = MathMatrix.Apply(m, pick(0), pick(1), pick(2), 1)
+            h.PointX = a(0) : h.PointY = a(1) : h.PointZ = a(2) : h.DirectionX = d(0) : h.DirectionY = d(1) : h.DirectionZ = d(2)
+            h.NormalX = v(0) : h.NormalY = v(1) : h.NormalZ = v(2) : h.PickPointX = k(0) : h.PickPointY = k(1) : h.PickPointZ = k(2)
+            Return h
+        End Function
+
+        ''' <summary>Drop target: the top of a sphere made by AddSphere (spherical face, normal along its Z).</summary>
+        Public Function SphereFace(sphere As Element) As DragDropHook
+            Dim b As Double() = Nothing, m As MathMatrix = Nothing
+            Dim h = Hit(sphere, 3, b, m)
+            h.MajorRadius = (b(3) - b(0)) / 2
+            Dim cx = (b(0) + b(3)) / 2, cy = (b(1) + b(4)) / 2
+            Return New DragDropHook(sphere.Doc.App, Place(h, m, {cx, cy, (b(2) + b(5)) / 2}, {0, 0, 1}, {0, 0, 1}, {cx, cy, b(5)}), 3)
+        End Function
+
+        ''' <summary>Drop target: empty space at (x, y, z) in the scene.</summary>
         Public Function EmptySpace(app As StandInApp, x As Double, y As Double, z As Double) As DragDropHook
-            Dim h As New HitElement With {.PickPointX = x, .PickPointY = y, .PickPointZ = z, .PointX = x, .PointY = y, .PointZ = z}
             Dim hook As New DragDropHook(app, Nothing, 0)
             hook.HitPoint = {x, y, z}
             Return hook
         End Function
 
-        ''' <summary>Drop target: the top circular edge of a cylinder made by AddCylinder (radius, centre, axis).</summary>
+        ''' <summary>Drop target: the top circular edge of a cylinder made by AddCylinder (radius, centre, axis), the pick
+        ''' point on its +X side.</summary>
         Public Function CylinderEdge(cyl As Element) As DragDropHook
-            Dim b = cyl.Extents()
+            Dim b As Double() = Nothing, m As MathMatrix = Nothing
+            Dim h = Hit(cyl, 11, b, m)
+            h.MajorRadius = (b(3) - b(0)) / 2
             Dim cx = (b(0) + b(3)) / 2, cy = (b(1) + b(4)) / 2
-            Dim h As New HitElement With {.Shape = cyl, .GeometryType = 11, .MajorRadius = (b(3) - b(0)) / 2,
-                .PointX = cx, .PointY = cy, .PointZ = b(5), .DirectionX = 0, .DirectionY = 0, .DirectionZ = 1,
-                .NormalX = 0, .NormalY = 0, .NormalZ = 1, .PickPointX = b(3), .PickPointY = cy, .PickPointZ = b(5)}
-            Return New DragDropHook(cyl.Doc.App, h, 2)
+            Return New DragDropHook(cyl.Doc.App, Place(h, m, {cx, cy, b(5)}, {0, 0, 1}, {0, 0, 1}, {b(3), cy, b(5)}), 2)
         End Function
 
         ''' <summary>Drop target: the side (revolved) face of a cylinder made by AddCylinder: a point half way up
         ''' on the +X side, radial normal, the axis as direction, the radius as MajorRadius.</summary>
         Public Function CylinderFace(cyl As Element) As DragDropHook
-            Dim b = cyl.Extents()
-            Dim cx = (b(0) + b(3)) / 2, cy = (b(1) + b(4)) / 2, z = (b(2) + b(5)) / 2
-            Dim h As New HitElement With {.Shape = cyl, .GeometryType = 2, .MajorRadius = (b(3) - b(0)) / 2,
-                .PointX = cx, .PointY = cy, .PointZ = b(2), .DirectionX = 0, .DirectionY = 0, .DirectionZ = 1,
-                .NormalX = 1, .NormalY = 0, .NormalZ = 0, .PickPointX = b(3), .PickPointY = cy, .PickPointZ = z}
-            Return New DragDropHook(cyl.Doc.App, h, 3)
+            Dim b As Double() = Nothing, m As MathMatrix = Nothing
+            Dim h = Hit(cyl, 2, b, m)
+            h.MajorRadius = (b(3) - b(0)) / 2
+            Dim cx = (b(0) + b(3)) / 2, cy = (b(1) + b(4)) / 2
+            Return New DragDropHook(cyl.Doc.App, Place(h, m, {cx, cy, b(2)}, {0, 0, 1}, {1, 0, 0}, {b(3), cy, (b(2) + b(5)) / 2}), 3)
         End Function
 
-        ''' <summary>Drop target: the top planar face of a block (point = face centre, normal +Z).</summary>
+        ''' <summary>Drop target: the top planar face of a block (point = face centre, normal along its Z).</summary>
         Public Function BlockTopFace(block As Element) As DragDropHook
-            Dim b = block.Extents()
-            Dim cx = (b(0) + b(3)) / 2, cy = (b(1) + b(4)) / 2
-            Dim h As New HitElement With {.Shape = block, .GeometryType = 1, .PointX = cx, .PointY = cy, .PointZ = b(5),
-                .NormalX = 0, .NormalY = 0, .NormalZ = 1, .PickPointX = cx, .PickPointY = cy, .PickPointZ = b(5)}
-            Return New DragDropHook(block.Doc.App, h, 3)
+            Dim b As Double() = Nothing, m As MathMatrix = Nothing
+            Dim h = Hit(block, 1, b, m)
+            Dim c = {(b(0) + b(3)) / 2, (b(1) + b(4)) / 2, b(5)}
+            Return New DragDropHook(block.Doc.App, Place(h, m, c, {0, 0, 1}, {0, 0, 1}, c), 3)
+        End Function
+
+        ''' <summary>The catalogue's feature entries (holes): dropped on a part they go into it; every other entry is a part.</summary>
+        Public ReadOnly FeatureEntries As String() = {"Holes.HoleSimple", "Holes.HoleNPT"}
+
+        ''' <summary>The shape a catalogue drop adds for progId, at the drop point: a feature (a turned shape) in the part
+        ''' it was dropped on, or a part beside the target, in the hit part's parent.</summary>
+        Public Function DroppedShape(app As StandInApp, progId As String, target As DragDropHook) As Element
+            Dim part = If(target.HitElement Is Nothing OrElse target.HitElement.Shape Is Nothing, Nothing, target.HitElement.Part())
+            Dim feature = part IsNot Nothing AndAlso FeatureEntries.Contains(progId, StringComparer.OrdinalIgnoreCase)
+            Dim mtx As Object = Nothing
+            Dim parent = If(feature, part, target.GetFastenerParent(mtx))
+            Dim shape = app.ActiveScene.AddShape(parent, If(feature, 6, 3), progId)
+            Dim p = If(feature, target.HitPoint, MathMatrix.Apply(New MathMatrix(mtx), target.HitPoint(0), target.HitPoint(1), target.HitPoint(2), 1))
+            shape.Shift(p(0), p(1), p(2))
+            Return shape
         End Function
 
         ''' <summary>A catalogue drop: creates the ProgId's class and calls methodName(hook), or DropHook(shape, hook)
-        ''' with a new shape in the scene when methodName is "DropHook". Returns the created object.</summary>
+        ''' with the dropped shape (DroppedShape) when methodName is "DropHook". Returns the created object.</summary>
         Public Function Drop(app As StandInApp, progId As String, methodName As String, target As DragDropHook) As Object
             Dim o = HostTypes.Create(progId)
             If o Is Nothing Then Throw New ArgumentException("No class for " & progId)
             If String.Equals(methodName, "DropHook", StringComparison.OrdinalIgnoreCase) Then
-                Dim shape = app.ActiveScene.AddShape(If(target.FastenerParent, Nothing), 3, progId)
+                Dim shape = DroppedShape(app, progId, target)
                 shape.Components(43).Item(1).Variable(1).Value = progId
                 CallByName(o, methodName, CallType.Method, shape, target)
             Else

@@ -22,7 +22,7 @@ Namespace IronCADStandIn
         Public Function Add(eType As eZLightType) As IZLight Implements IZLightMgr.Add
             Dim shape = m_doc.AddShape(m_doc.Root, 0, "Light")
             shape.Components(8).Add()
-            Dim l As New Light(eType, shape)
+            Dim l As New Light(shape)
             Lights.Add(l)
             Return l
         End Function
@@ -33,15 +33,14 @@ Namespace IronCADStandIn
         End Sub
     End Class
 
-    ''' <summary>A light: its type, shape and the values set on it (the Set* calls' arguments under the call's name).</summary>
+    ''' <summary>A light: its shape and the values set on it (the Set* calls' arguments under the call's name).</summary>
     Public Class Light
         Implements IZLight
-        Public ReadOnly Kind As eZLightType
         Public ReadOnly Shape As Element
         Public ReadOnly Settings As New Dictionary(Of String, Object())
 
-        Public Sub New(kind As eZLightType, shape As Element)
-            Me.Kind = kind : Me.Shape = shape
+        Public Sub New(shape As Element)
+            Me.Shape = shape
         End Sub
         Public Property Color As Integer Implements IZLight.Color
         Public Property Intensity As Double Implements IZLight.Intensity

@@ -284,11 +284,12 @@ Namespace IronCADStandIn
         End Sub
         ''' <summary>The surface type (eZSurfaceType) of the shape's one face in the stand-in's body.</summary>
         Public Property FaceType As eZSurfaceType = eZSurfaceType.Z_SURFACE_PLANE
-        ''' <summary>Mass analysis: the centre of gravity is the centre of the global extents.</summary>
+        ''' <summary>Mass analysis: the centre of gravity is the centre of the shape's box, in its parent's frame.</summary>
         Public ReadOnly Property AnalysisData As Object
             Get
-                Dim x = Extents()
-                Return New With {.CenterOfGravityX = (x(0) + x(3)) / 2, .CenterOfGravityY = (x(1) + x(4)) / 2, .CenterOfGravityZ = (x(2) + x(5)) / 2}
+                Dim b = LocalBox()
+                Dim c = MathMatrix.Apply(Transform, (b(0) + b(3)) / 2, (b(1) + b(4)) / 2, (b(2) + b(5)) / 2, 1)
+                Return New With {.CenterOfGravityX = c(0), .CenterOfGravityY = c(1), .CenterOfGravityZ = c(2)}
             End Get
         End Property
         ''' <summary>Shape kernel (EyeShapeKernelTypes: 1 Parasolid, 2 ACIS).</summary>
@@ -309,15 +310,34 @@ Namespace IronCADStandIn
             m(12) /= 1000 : m(13) /= 1000 : m(14) /= 1000
             values = m
         End Sub
-        ''' <summary>Global axis-aligned extents: Box moved by the element's and its parents' translations.</summary>
+        ''' <summary>Global axis-aligned extents: the shape's box carried by its transform to global, turns included.</summary>
         Public Function Extents() As Double()
-            If Box.All(Function(v) v = 0) AndAlso Children.Count > 0 Then
-                Dim all = Children.Select(Function(c) c.Extents()).ToList()
-                Return Enumerable.Range(0, 6).Select(Function(i) If(i < 3, all.Min(Function(x) x(i)), all.Max(Function(x) x(i)))).ToArray()
-            End If
-            Dim m = CType(GetTransformToGlobal(), MathMatrix)
-            Dim dx = m.M(12), dy = m.M(13), dz = m.M(14)
-            Return {Box(0) + dx, Box(1) + dy, Box(2) + dz, Box(3) + dx, Box(4) + dy, Box(5) + dz}
+            Return BoxThrough(LocalBox(), CType(GetTransformToGlobal(), MathMatrix))
+        End Function
+        ''' <summary>The box in the shape's own frame: Box, or for a part or assembly with none, the boxes of its shapes.</summary>
+        Public Function LocalBox() As Double()
+            If Not Box.All(Function(v) v = 0) OrElse Children.Count = 0 Then Return Box
+            Dim all = Children.Select(Function(c) BoxThrough(c.LocalBox(), c.Transform)).ToList()
+            Return Enumerable.Range(0, 6).Select(Function(i) If(i < 3, all.Min(Function(x) x(i)), all.Max(Function(x) x(i)))).ToArray()
+        End Function
+        ''' <summary>The axis-aligned box around the eight corners of box b carried by m.</summary>
+        Friend Shared Function BoxThrough(b As Double(), m As MathMatrix) As Double()
+            Dim r = {Double.MaxValue, Double.MaxValue, Double.MaxValue, Double.MinValue, Double.MinValue, Double.MinValue}
+            For k = 0 To 7
+                Dim p = MathMatrix.Apply(m, b(If((k And 1) = 0, 0, 3)), b(If((k And 2) = 0, 1, 4)), b(If((k And 4) = 0, 2, 5)), 1)
+                For i = 0 To 2
+                    r(i) = Math.Min(r(i), p(i)) : r(i + 3) = Math.Max(r(i + 3), p(i))
+                Next
+            Next
+            Return r
+        End Function
+        ''' <summary>The transform from this shape's frame into the frame of ancestor (one of its parents, or itself).</summary>
+        Friend Function TransformTo(ancestor As Element) As MathMatrix
+            Dim m As New MathMatrix(), e = Me
+            While e IsNot ancestor AndAlso e IsNot Nothing
+                m.MultiplyBy(e.Transform) : e = e.ParentElement
+            End While
+            Return m
         End Function
         ''' <summary>The global extents of the shape and of each of its feature shapes, one box each.</summary>
         Friend Function Boxes() As IEnumerable(Of Double())
@@ -450,7 +470,8 @@ Namespace IronCADStandIn
         End Sub
     End Class
 
-    ''' <summary>What the user dropped on: nothing, a face or an edge of a shape.</summary>
+    ''' <summary>What the user dropped on: nothing, a face or an edge of a shape; its points, directions and normals are
+    ''' in the hit part's own frame (Part), as the hook's HitPoint and HitNormal are.</summary>
     Public Class HitElement
         Public Property Shape As Element
         ''' <summary>EyeGeometryTypes value (triSurfacePlane=1, triSurfaceCylinder=2, triCurveCircle=11 ...).</summary>
@@ -489,7 +510,7 @@ Namespace IronCADStandIn
         Public Property RightButtonDown As Boolean
         Public Property HitPoint As Double() = {0, 0, 0}
         Public Property HitNormal As Double() = {0, 0, 1}
-        ''' <summary>The shape the dropped item lands in (the hit shape's parent, or the scene).</summary>
+        ''' <summary>Where a dropped part lands: the hit part's parent (the scene when nothing was hit).</summary>
         Public Property FastenerParent As Element
         Public ReadOnly ShapePath As ItemList
 
@@ -503,7 +524,7 @@ Namespace IronCADStandIn
                 End While
                 HitPoint = {hit.PickPointX, hit.PickPointY, hit.PickPointZ}
                 HitNormal = {hit.NormalX, hit.NormalY, hit.NormalZ}
-                FastenerParent = hit.Shape.ParentElement
+                FastenerParent = hit.Part().ParentElement
             End If
             ShapePath = New ItemList(path)
         End Sub
@@ -558,10 +579,11 @@ Namespace IronCADStandIn
                 Return HitNormal(2)
             End Get
         End Property
-        ''' <summary>Returns the shape the drop lands in and its global matrix as 16 doubles.</summary>
+        ''' <summary>Returns the shape a dropped part lands in and, as 16 doubles, the matrix that carries the hit part's
+        ''' frame (that of the hook's points) into it; the identity when nothing was hit.</summary>
         Public Function GetFastenerParent(ByRef matrix As Object) As Element
             Dim p = If(FastenerParent, App.ActiveScene.Root)
-            matrix = CType(p.GetTransformToGlobal(), MathMatrix).M.Clone()
+            matrix = If(m_hit Is Nothing OrElse m_hit.Shape Is Nothing, New MathMatrix(), m_hit.Part().TransformTo(p)).M.Clone()
             Return p
         End Function
     End Class

@@ -36,7 +36,7 @@ Namespace IronCADStandIn
         ''' <summary>Adds a named assembly (IZElement/IZAssembly) under parent (the scene root when Nothing).</summary>
         Public Function AddAssembly(name As String, Optional parent As Element = Nothing) As Element
             Dim a = AddElement(parent, eZElementType.Z_ELEMENT_ASSEMBLY, name)
-            a.Components(23).Add()                  ' its history holds its child shapes, as the scene's does
+            a.Type = 1 : a.Components(23).Add()     ' a group shape (triGroupShape) whose history holds its child shapes
             Return a
         End Function
         ''' <summary>Adds an element under parent (the scene root when Nothing).</summary>
@@ -97,8 +97,7 @@ Namespace IronCADStandIn
             End Get
         End Property
         Public Function CreateAssembly() As IZAssembly Implements IZSceneDoc.CreateAssembly
-            Dim a = AddAssembly("Assembly")
-            a.Type = 1 : Return a                   ' a group shape (triGroupShape) in the late-bound model
+            Return AddAssembly("Assembly")
         End Function
         Public Function GetTopElement() As IZElement Implements IZSceneDoc.GetTopElement
             Return Root
@@ -111,7 +110,7 @@ Namespace IronCADStandIn
             m_walk += 1 : Return Root.Children(m_walk - 1)
         End Function
         Public Function ImportModel(fileName As String, linked As Boolean) As IZElement Implements IZSceneDoc.ImportModel
-            Dim e = AddElement(Nothing, eZElementType.Z_ELEMENT_PART, IO.Path.GetFileNameWithoutExtension(fileName))
+            Dim e = AddShape(Nothing, 3, IO.Path.GetFileNameWithoutExtension(fileName))
             e.ReadFile(fileName, linked)
             Return e
         End Function
@@ -142,15 +141,17 @@ Namespace IronCADStandIn
             ById.TryGetValue(id, e)
             Return e
         End Function
-        ''' <summary>The unsuppressed parts whose global extents the ray meets ahead of its point (point and direction in
-        ''' the scene's units, those of the transforms), nearest first: for each part the hit where the ray enters (its
-        ''' point when it starts inside) and the hit where it leaves.</summary>
+        ''' <summary>The unsuppressed parts whose global extents the ray (a cylinder of RayRadius around it) meets ahead of
+        ''' its point (point, direction and radius in the scene's units, those of the transforms), nearest first: for each
+        ''' part the hit where the ray enters (its point when it starts inside) and the hit where it leaves, each taken to
+        ''' the nearest point of the part's extents.</summary>
         Public Function RayTest(ctx As ZRayTestContext) As IZArray Implements IZSceneDocUtility.RayTest
             Dim p = {ctx.RayPoint.X, ctx.RayPoint.Y, ctx.RayPoint.Z}
             Dim d = {ctx.RayDirection.X, ctx.RayDirection.Y, ctx.RayDirection.Z}
-            Dim hits As New List(Of KeyValuePair(Of Double, Object))
+            Dim hits As New List(Of KeyValuePair(Of Double, Object)), r = Math.Max(0, ctx.RayRadius)
             For Each e In Root.Parts().Where(Function(x) Not x.Suppressed AndAlso x.Kind = eZElementType.Z_ELEMENT_PART)
-                Dim b = e.Extents(), t0 = Double.NegativeInfinity, t1 = Double.PositiveInfinity
+                Dim x = e.Extents(), t0 = Double.NegativeInfinity, t1 = Double.PositiveInfinity
+                Dim b = {x(0) - r, x(1) - r, x(2) - r, x(3) + r, x(4) + r, x(5) + r}
                 Dim n0(2), n1(2) As Double                   ' the outward normals of the faces the ray enters and leaves by
                 For i = 0 To 2
                     If Math.Abs(d(i)) < 0.000000001 Then
@@ -163,7 +164,8 @@ Namespace IronCADStandIn
                 Next
                 If t0 > t1 OrElse t1 < 0 Then Continue For
                 For Each h In {New KeyValuePair(Of Double, Double())(Math.Max(0, t0), n0), New KeyValuePair(Of Double, Double())(t1, n1)}
-                    hits.Add(New KeyValuePair(Of Double, Object)(h.Key, New RayTestResult(e, {p(0) + h.Key * d(0), p(1) + h.Key * d(1), p(2) + h.Key * d(2)}, h.Value)))
+                    Dim a = Enumerable.Range(0, 3).Select(Function(i) Math.Max(x(i), Math.Min(x(i + 3), p(i) + h.Key * d(i)))).ToArray()
+                    hits.Add(New KeyValuePair(Of Double, Object)(h.Key, New RayTestResult(e, a, h.Value)))
                 Next
             Next
             Return New ZArrayList(hits.OrderBy(Function(h) h.Key).Take(If(ctx.MaxHitNumber > 0, ctx.MaxHitNumber, Integer.MaxValue)).Select(Function(h) h.Value).ToList())

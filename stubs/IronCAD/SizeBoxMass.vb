@@ -5,11 +5,11 @@ Namespace IronCADStandIn
     Partial Public Class Element
         Implements IZSizeBox, IZAssemblyProperty
 
-        ''' <summary>Fits the sizebox component (type 1) to the shape's box: length, width, height (1, 2, 3).</summary>
+        ''' <summary>Fits the sizebox component (type 1) to the shape's box (a part's covers its shapes): length, width, height (1, 2, 3).</summary>
         Public Sub Reset(flag As Boolean) Implements IZSizeBox.Reset
-            Dim sb = Components(1).Item(1)
+            Dim sb = Components(1).Item(1), b = LocalBox()
             For i = 0 To 2
-                sb.Variable(i + 1).Value = Box(i + 3) - Box(i)
+                sb.Variable(i + 1).Value = b(i + 3) - b(i)
             Next
         End Sub
 

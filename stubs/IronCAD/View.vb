@@ -1,5 +1,5 @@
-' CAD host stand-in: the scene's one view pane and its camera. The pane fits the scene's extents, maps pane
-' pixels to model points, and exports a plain picture of the scene (its shape names) as an image file.
+' CAD host stand-in: the scene's one view pane and its camera (in metres). The pane fits the scene's extents, maps
+' pane pixels to model points (metres), and exports a plain picture of the scene (its shape names) as an image file.
 Imports interop.ICApiIronCAD
 
 Namespace IronCADStandIn
@@ -59,7 +59,7 @@ Namespace IronCADStandIn
             End Get
         End Property
 
-        ''' <summary>Fits the view to the scene: looks along the camera, centred on the scene's extents.</summary>
+        ''' <summary>Fits the view to the scene: looks along the camera, centred on the scene's extents (mm, the view in metres).</summary>
         Public Sub FitGeometry()
             Dim p = CType(Camera.Position, Double()), t = CType(Camera.CenterOfInterest, Double()), up = CType(Camera.Up, Double())
             Dim d = Unit({t(0) - p(0), t(1) - p(1), t(2) - p(2)})
@@ -69,7 +69,7 @@ Namespace IronCADStandIn
             Dim mn = {Double.MaxValue, Double.MaxValue, Double.MaxValue}, mx = {Double.MinValue, Double.MinValue, Double.MinValue}
             Dim rmin = Double.MaxValue, rmax = Double.MinValue, umin = Double.MaxValue, umax = Double.MinValue
             For Each e In m_doc.Root.Children
-                Dim b = e.Extents()
+                Dim b = e.Extents().Select(Function(v) v / 1000).ToArray()
                 For Each cx In {b(0), b(3)}
                     For Each cy In {b(1), b(4)}
                         For Each cz In {b(2), b(5)}

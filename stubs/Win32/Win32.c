@@ -3,5 +3,5 @@
  * success. build-and-test.sh builds this file into bin/ as libuser32.so and libshell32.so, where Mono finds
  * them for `Declare ... Lib "user32"` and `DllImport("shell32.dll")`. */
 int SetFocus(int hWnd) { return hWnd; }
-int PostMessageA(int hWnd, int wMsg, int wParam, const char *lParam) { return 1; }
+int PostMessageA(int hWnd, int wMsg, int wParam, int lParam) { return 1; }
 void SHChangeNotify(int wEventId, int uFlags, int dwItem1, int dwItem2) { }
