@@ -168,29 +168,42 @@ Public Class Part030_Tests
         dlg.Close()
     End Sub
 
-    ''' <summary>Outer and inner walls each keep the thickness last used with them: the panel opens again on the inner
-    ''' type with its thickness, and switching back to the outer type shows and draws the outer one's.</summary>
+    ''' <summary>Text typed into a panel's combo a key at a time, as a user types it over what the combo shows.</summary>
+    Private Shared Sub Typed(dlg As dlgSketch, combo As String, text As String)
+        For i = 1 To text.Length
+            C(dlg, combo).Text = text.Substring(0, i)
+        Next
+    End Sub
+
+    ''' <summary>Outer and inner walls, and the polygon types, each keep the sizes last used with them: a type chosen,
+    ''' also while the panel shows another's, shows its own sizes, and the element drawn next gets them; the wall panel
+    ''' opens again on the type last chosen.</summary>
     <Fact>
-    Public Sub InnerAndOuterWallsKeepTheirThickness()
+    Public Sub TypesKeepTheirSizes()
         Dim dlg = Open(m_app.NewScene())
         C(dlg, "btnWall").PerformClick()
         Assert.True(C(dlg, "OptWallExt").Checked)
-        C(dlg, "ComboWallTh").Text = "250"
-        C(dlg, "OptWallInt").Checked = True
-        C(dlg, "ComboWallTh").Text = "100"
-        Click(dlg, 0, 0)
-        Click(dlg, 4000, 0)
-        Click(dlg, 0, 0, MouseButtons.Right)
+        For Each t In {("OptWallExt", "2800", "250"), ("OptWallInt", "2700", "100"), ("OptWallExt", "", ""), ("OptWallInt", "", "")}
+            C(dlg, t.Item1).Checked = True
+            If t.Item2 <> "" Then Typed(dlg, "ComboWallH", t.Item2) : Typed(dlg, "ComboWallTh", t.Item3)
+            Dim y = 1000 * Sk(dlg).WallList.Count
+            Click(dlg, 0, y)
+            Click(dlg, 4000, y)
+            Click(dlg, 0, 0, MouseButtons.Right)
+        Next
+        Assert.Equal({(250.0, 2800.0), (100.0, 2700.0), (250.0, 2800.0), (100.0, 2700.0)}, Sk(dlg).WallList.Cast(Of Wall).Select(Function(w) (w.Thickness, w.Height)))
         C(dlg, "btnWall").PerformClick()
-        Assert.True(C(dlg, "OptWallInt").Checked)
-        Click(dlg, 0, 1000)
-        Click(dlg, 4000, 1000)
-        Click(dlg, 0, 0, MouseButtons.Right)
-        C(dlg, "OptWallExt").Checked = True
-        Assert.Equal("250", C(dlg, "ComboWallTh").Text)
-        Click(dlg, 0, 3000)
-        Click(dlg, 4000, 3000)
-        Assert.Equal({100.0, 100.0, 250.0}, Sk(dlg).WallList.Cast(Of Wall).Select(Function(w) w.Thickness))
+        Assert.Equal((True, "100"), (CBool(C(dlg, "OptWallInt").Checked), CStr(C(dlg, "ComboWallTh").Text)))
+        For Each t In {("OptPoly1", "1000", "100"), ("OptPoly2", "500", "200"), ("OptPoly3", "500", "50"), ("OptPoly2", "", ""), ("OptPoly1", "", "")}
+            C(dlg, "btnPoly").PerformClick()
+            C(dlg, t.Item1).Checked = True
+            If t.Item2 <> "" Then Typed(dlg, "ComboPolyH", t.Item2) : Typed(dlg, "ComboPolyTh", t.Item3)
+            Dim x = 5000 * Sk(dlg).PolyList.Count
+            For Each p In {(x, 0), (x + 4000, 0), (x + 4000, 3000), (x, 0)}
+                Click(dlg, p.Item1, p.Item2)
+            Next
+        Next
+        Assert.Equal({(1000.0, 100.0), (500.0, 200.0), (500.0, 50.0), (500.0, 200.0), (1000.0, 100.0)}, Sk(dlg).PolyList.Cast(Of Polyline).Select(Function(p) (p.ZPosition, p.Height)))
         dlg.Close()
     End Sub
 

@@ -78,7 +78,7 @@ Partial Public Class dlgSketch
 
     ''' <summary>
     ''' A wall type (outer, inner) or polygon type chosen: kept in the settings; the height and thickness last used with it
-    ''' in these units are shown again (a type with none keeps what the panel shows), and so go to the element drawn.
+    ''' in these units are shown again (a type with none keeps what the panel shows); the callers copy what is shown into the element.
     ''' </summary>
     Private Sub ShowType(ByVal strSection As String, ByVal cOpt As RadioButton, ByVal cTypes() As RadioButton, ByVal cH As ComboBox, ByVal cTh As ComboBox)
         For Each o In cTypes
@@ -98,11 +98,15 @@ Partial Public Class dlgSketch
     Private Sub OptWallType_CheckedChanged(sender As Object, e As EventArgs) Handles OptWallExt.CheckedChanged, OptWallInt.CheckedChanged
         If m_cActiveWall Is Nothing OrElse m_bOnInit OrElse Not CType(sender, RadioButton).Checked Then Exit Sub
         ShowType("Wall", CType(sender, RadioButton), {OptWallExt, OptWallInt}, ComboWallH, ComboWallTh)
+        m_cActiveWall.Height = Val(ComboWallH.Text.Replace(",", "."))
+        m_cActiveWall.Thickness = Val(ComboWallTh.Text.Replace(",", "."))
     End Sub
 
     Private Sub OptPolyType_CheckedChanged(sender As Object, e As EventArgs) Handles OptPoly1.CheckedChanged, OptPoly2.CheckedChanged, OptPoly3.CheckedChanged
         If m_cActivePoly Is Nothing OrElse m_bOnInit OrElse Not CType(sender, RadioButton).Checked Then Exit Sub
         ShowType("Poly", CType(sender, RadioButton), {OptPoly1, OptPoly2, OptPoly3}, ComboPolyH, ComboPolyTh)
+        m_cActivePoly.ZPosition = Val(ComboPolyH.Text.Replace(",", "."))
+        m_cActivePoly.Height = Val(ComboPolyTh.Text.Replace(",", "."))
     End Sub
 
     Private Sub HidePanelWall()
