@@ -7,13 +7,13 @@ Public Class Part010_Tests
 
     Private Const Flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
 
-    ''' <summary>A part P with parameters W (the key) and H and a table W|H|PartNumber|Description of two rows.</summary>
+    ''' <summary>A part P (the dropped part, or one in a new scene) with parameters W (the key) and H and a table
+    ''' W|H|PartNumber|Description of two rows.</summary>
     Private Class Scene
-        Public ReadOnly App As New StandInApp()
-        Public ReadOnly Doc As SceneDoc = App.NewScene()
-        Public ReadOnly P As Element
-        Public Sub New(keyW As Double)
-            P = Doc.AddPart("P")
+        Public ReadOnly App As StandInApp, Doc As SceneDoc, P As Element
+        Public Sub New(keyW As Double, Optional dropped As Element = Nothing)
+            P = If(dropped, New StandInApp().NewScene().AddPart("P"))
+            Doc = P.Doc : App = Doc.App
             P.Type = 3 : P.Components(73).Add()
             P.Parameters.Add(New Parameter("W", interop.ICApiIronCAD.eZParamType.Z_PARAMETER_TYPE_LENGTH, keyW) With {.Notes = "Key"})
             P.Parameters.Add(New Parameter("H", interop.ICApiIronCAD.eZParamType.Z_PARAMETER_TYPE_LENGTH, 0))
@@ -41,12 +41,13 @@ Public Class Part010_Tests
 
     <Fact>
     Public Sub DropTakesTheRowItsKeySelects()
-        Dim s As New Scene(20)
-        ' P dropped on the top face of a plate away from the origin, its drill shape reaching down into the plate
-        Dim plate = s.Doc.AddShape(Nothing, 3, "Plate")
-        plate.Box = {0, 0, 0, 100, 60, 20} : plate.Shift(200, 100, 0)
-        s.Doc.AddShape(s.P, 6, "DRILL1").Box = {-4, -4, -20, 4, 4, 0}
-        s.P.Shift(250, 130, 20)
+        ' The start's "Add block" as a plate at (600,100,40) whose origin lies 40 above its top face; P, a washer with a
+        ' 38 deep drill, dropped on that face (the catalogue's drop adds it beside the plate, at the drop point)
+        Dim app As New StandInApp()
+        Dim plate = HostDrops.AddBlock(app.NewScene(), "Plate", 100, 60, 20)
+        plate.Children(0).Box = {-50, -30, -60, 50, 30, -40} : plate.Shift(600, 100, 40)
+        Dim s As New Scene(20, HostDrops.DroppedShape(app, "NorveNix.IPROActivePart", HostDrops.BlockTopFace(plate)))
+        s.Doc.AddShape(s.P, 6, "DRILL1").Box = {-4, -4, -38, 4, 4, 0}
         Dim part As New NorveNix.IPROActivePart()
         ' Behind DropHook's licence check: the fields it sets, then its timer tick.
         SetField(part, "m_objShape", s.P)
@@ -59,7 +60,8 @@ Public Class Part010_Tests
         Assert.Equal("PN20", s.P.Name)
         Assert.True(s.P.Extensions.ContainsKey("IPROActivePart.EDOMoveCopy"))
         Dim hole = plate.Children.Single(Function(c) c.Name = "Hole")                 ' the plate is drilled where the drill is
-        Assert.Equal({246.0, 126.0, 0.0, 254.0, 134.0, 20.0}, hole.Extents().Select(Function(v) Math.Round(v, 6)))
+        Assert.Equal({0.0, 0.0, -40.0}, hole.Transform.M.Skip(12).Take(3).Select(Function(v) Math.Round(v, 6)))
+        Assert.Equal({596.0, 96.0, -38.0, 604.0, 104.0, 0.0}, hole.Extents().Select(Function(v) Math.Round(v, 6)))
     End Sub
 
     <Fact>

@@ -669,8 +669,8 @@ Public Class IPROActivePart
     End Function
 
     ''' <summary>
-    ''' The hit point is converted from page units to system length, then moved by the hit element's
-    ''' local-to-global transform. The translation of the product is the global hit position.
+    ''' The hit point is converted from millimetres to page units, those of the hit element's local-to-global
+    ''' transform it is then moved by. The translation of the product is the global hit position.
     ''' </summary>
     Private Sub GetRayResultGlobalPosition(ByVal objPage As Object, ByVal cZrayResult As interop.ICApiIronCAD.IZRayTestResult, ByRef dx As Double, ByRef dy As Double, ByRef dz As Double)
         Dim cUtilUnit As ICAOCommon.UnitUtils
@@ -683,9 +683,9 @@ Public Class IPROActivePart
         Dim idZ As Double
 
         cUtilUnit = New ICAOCommon.UnitUtils
-        idX = cUtilUnit.ConvertUnits(objPage, cZrayResult.HitPoint.X, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
-        idY = cUtilUnit.ConvertUnits(objPage, cZrayResult.HitPoint.Y, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
-        idZ = cUtilUnit.ConvertUnits(objPage, cZrayResult.HitPoint.Z, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+        idX = cUtilUnit.ConvertUnits(objPage, cZrayResult.HitPoint.X, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+        idY = cUtilUnit.ConvertUnits(objPage, cZrayResult.HitPoint.Y, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+        idZ = cUtilUnit.ConvertUnits(objPage, cZrayResult.HitPoint.Z, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
         cMtx = New ICAOCommon.ICMatrix4d
         cMtx.SetTranslation(idX, idY, idZ, False)
         cSceneElement = cZrayResult.HitElement
@@ -713,9 +713,9 @@ Public Class IPROActivePart
         Dim dRot As Double
 
         cUtilUnit = New ICAOCommon.UnitUtils
-        idX = cUtilUnit.ConvertUnits(objPage, cZrayResult.HitPoint.X, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
-        idY = cUtilUnit.ConvertUnits(objPage, cZrayResult.HitPoint.Y, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
-        idZ = cUtilUnit.ConvertUnits(objPage, cZrayResult.HitPoint.Z, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
+        idX = cUtilUnit.ConvertUnits(objPage, cZrayResult.HitPoint.X, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+        idY = cUtilUnit.ConvertUnits(objPage, cZrayResult.HitPoint.Y, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+        idZ = cUtilUnit.ConvertUnits(objPage, cZrayResult.HitPoint.Z, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
         cICVector = New ICAOCommon.ICVector4d
         cICVector2 = New ICAOCommon.ICVector4d
         cICVector.SetPosition(cZrayResult.NormalDirection.X, cZrayResult.NormalDirection.Y, cZrayResult.NormalDirection.Z)
