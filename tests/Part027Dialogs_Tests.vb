@@ -42,16 +42,17 @@ Public Class Part027Dialogs_Tests
     <Fact>
     Public Sub ShapeAlongWire_OkPlacesEquallySpacedCopiesOnTheWire()
         Dim bolt = Doc.AddPart("Bolt")
-        Dim wire = Doc.AddElement(Nothing, eZElementType.Z_ELEMENT_WIRE, "Wire")
-        wire.Points.AddRange({New Double() {0, 0, 0}, New Double() {100, 0, 0}, New Double() {100, 50, 0}})
+        Dim wirePart = Doc.AddPart("WirePart") : wirePart.Shift(200, -100, 40)
+        Dim wire = Doc.AddElement(wirePart, eZElementType.Z_ELEMENT_WIRE, "Wire") : wire.Shift(50, -20, 20)   ' starts at (250,-120,60)
+        wire.Points.AddRange({New Double() {0, 0, 0}, New Double() {60, 0, 0}, New Double() {60, 200, 0}})
         Dim tool As New LorraRia.GARSAVIKPlaceShapeAlongWire()
         tool.StartShapeAlongWireCmd(App, New ItemList({bolt, wire}))           ' what the drop passes: the application and the selection
         Dim dlg = Application.OpenForms.OfType(Of LorraRia.dlgShapeAlongWire)().Single()
-        Ctl(Of TextBox)(dlg, "txtNumber").Text = "4"
+        Ctl(Of TextBox)(dlg, "txtNumber").Text = "3"
         Ctl(Of Button)(dlg, "btnOk").PerformClick()
         Dim copies = Doc.Root.Children.Where(Function(c) c.Name = "Bolt" AndAlso c IsNot bolt).ToList()
         Dim at = copies.Select(Function(c) String.Join(";", Enumerable.Range(1, 3).Select(Function(i) Math.Round(CDbl(c.Components(4).Item(1).Variable(i).Value), 6)))).ToArray()
-        Assert.Equal({"0;0;0", "50;0;0", "100;0;0", "100;50;0"}, at)
+        Assert.Equal({"250;-120;60", "310;-50;60", "310;80;60"}, at)
         Assert.DoesNotContain(Doc.Root.Children, Function(c) c.Kind = eZElementType.Z_ELEMENT_ASSEMBLY)   ' "keep in an assembly" was off
     End Sub
 

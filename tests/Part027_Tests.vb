@@ -87,14 +87,17 @@ Public Class Part027_Tests
         Assert.Equal(0.3, CDbl(p.Components(1).Item(1).Variable(3).Value), 9)
     End Sub
 
-    <Fact>
-    Public Sub PlaceTriBallOnCOG_PutsTheTriBallAtTheCentreInTheShapesFrame()
-        Dim p = Doc.AddPart("P")
-        p.Box = {0, 0, 0, 2, 4, 6}
-        Dim pos = p.Components(4).Item(1)                                       ' placed away from the origin
-        pos.Variable(1).Value = 100.0 : pos.Variable(2).Value = 50.0 : pos.Variable(3).Value = 20.0
-        Behind("PlaceTriBallOnCOG", HostDrops.BlockTopFace(p))   ' dropped on the part, nothing selected
-        Assert.Equal({1.0, 2.0, 3.0}, Enumerable.Range(1, 3).Select(Function(i) CDbl(p.Components(17).Item(1).Variable(i).Value)).ToArray())
+    <Theory>
+    <InlineData("PlaceTriBallOnCOG", False), InlineData("PlaceTriBallOnCOG", True), InlineData("PlaceSphereOnCOG", False), InlineData("PlaceSphereOnCOG", True)>
+    Public Sub PlaceOnCOG_PutsTheTriBallOrSphereAtATurnedPartsCentreInItsFrame(entry As String, inAssembly As Boolean)
+        Dim p = HostDrops.AddBlock(Doc, "P", 100, 60, 20)                         ' centre (50,30,10) in its frame
+        p.Shift(250, -120, 60) : p.Rotate(2, Math.PI / 2)
+        If inAssembly Then                                                       ' in an assembly moved and turned
+            Dim asm = Doc.AddAssembly("Asm") : asm.AddChild(p) : asm.Shift(-300, 150, 40) : asm.Rotate(1, Math.PI / 2)
+        End If
+        Behind(entry, HostDrops.BlockTopFace(p))                                 ' dropped on the part, nothing selected
+        Dim at = If(entry = "PlaceTriBallOnCOG", p.Components(17).Item(1), p.Children.Single(Function(c) c.Name = "Sphere").Components(4).Item(1))
+        Assert.Equal({50.0, 30.0, 10.0}, Enumerable.Range(1, 3).Select(Function(i) Math.Round(CDbl(at.Variable(i).Value), 6)).ToArray())
     End Sub
 
     <Fact>

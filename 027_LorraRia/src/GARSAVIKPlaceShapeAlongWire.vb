@@ -141,7 +141,7 @@ Public Class GARSAVIKPlaceShapeAlongWire
         cUnits = New IPROUnits(m_cIZWireElement)
         cIZWire = m_cIZWireElement
         cIZSceneElmWire = m_cIZWireElement
-        cIZMathMatrixWP = cIZSceneElmWire.GetTransformToParent()
+        cIZMathMatrixWP = cIZSceneElmWire.GetTransformToGlobal()
         cIZMathMatrixWPCopy = New interop.ICApiIronCAD.ZMathMatrix()
 
         ' Create an arr of dElementsToPlaced with a copy of each link and position it in the corresponding locations:
@@ -208,13 +208,13 @@ Public Class GARSAVIKPlaceShapeAlongWire
             Dim cIZMathUtility As interop.ICApiIronCAD.IZMathUtility = Me.m_cIZBaseApp
 
             Dim dArrCoords(2) As Double
-            dArrCoords(0) = cIZPoint.X
-            dArrCoords(1) = cIZPoint.Y
-            dArrCoords(2) = cIZPoint.Z
+            dArrCoords(0) = cIZPoint.X * 1000
+            dArrCoords(1) = cIZPoint.Y * 1000
+            dArrCoords(2) = cIZPoint.Z * 1000
 
             Dim cPointTV As interop.ICApiIronCAD.IZMathVector = cIZMathUtility.CreateMathVector(dArrCoords)
-            ' The evaluated point is in the wire's local space, so the translation is combined
-            ' with the wire's transform to its parent.
+            ' The evaluated point is in the wire's local space (metres, made mm above), so the
+            ' translation is combined with the wire's transform to the scene's top, where the copies go.
             cIZMathMatrixWPCopy = cIZMathUtility.CreateTranslationMathMatrix(cPointTV)
             cIZMathMatrixWPCopy.MultiplyBy(cIZMathMatrixWP)
 
@@ -224,15 +224,15 @@ Public Class GARSAVIKPlaceShapeAlongWire
             cIZMathMatrixWPCopy.GetTranslation(dX, dY, dZ)
 
             dX = cUnits.ConvertUnits(Nothing, dX, _
-                                     IPROUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, _
+                                     IPROUnits.ICUnit.UNIT_MILLIMETERS, _
                                      IPROUnits.ICUnit.UNIT_PAGEUNITS)
 
             dY = cUnits.ConvertUnits(Nothing, dY, _
-                                     IPROUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, _
+                                     IPROUnits.ICUnit.UNIT_MILLIMETERS, _
                                      IPROUnits.ICUnit.UNIT_PAGEUNITS)
 
             dZ = cUnits.ConvertUnits(Nothing, dZ, _
-                                     IPROUnits.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, _
+                                     IPROUnits.ICUnit.UNIT_MILLIMETERS, _
                                      IPROUnits.ICUnit.UNIT_PAGEUNITS)
 
             ' Move the element
@@ -250,9 +250,9 @@ Public Class GARSAVIKPlaceShapeAlongWire
                 cZPoint = cIZMathUtility.CreateMathPoint(vecX)
                 vecX(0) = 1
                 vecAxis = cIZMathUtility.CreateMathVector(vecX)
-                ' Maps the origin and the +X axis onto the curve point and its first
+                ' Maps the origin and the +X axis onto the curve point (in mm) and its first
                 ' derivative, so the copy's X axis follows the wire direction.
-                cIZMathMatrixWPCopy = cIZMathUtility.CreateMathMatrixTransformPointVectorTo(cZPoint, vecAxis, cIZPoint, cIZPosTang)
+                cIZMathMatrixWPCopy = cIZMathUtility.CreateMathMatrixTransformPointVectorTo(cZPoint, vecAxis, cIZMathUtility.CreateMathPoint(dArrCoords), cIZPosTang)
 
                 cIZMathMatrixWPCopy.MultiplyBy(cIZMathMatrixWP)
                 cIZSceneElmCurPlaced.SetPositionTransform(cIZMathMatrixWPCopy)

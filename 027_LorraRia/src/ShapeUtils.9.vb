@@ -18,17 +18,6 @@ Partial Public Class ShapeUtils
         Dim bValidLic = False
         Dim objTemp = pDragDropHook.application
 
-        Dim objTShape As Object
-        Dim objEyePage As Object
-        Dim objCMAssy As interop.ICApiIronCAD.IZAssembly
-
-        Dim dXLoc As Double, dYLoc As Double, dZLoc As Double
-        Dim objColl As Object
-        Dim objCenterOfGrav As Object
-        Dim oVector As ICAOCommon.ICVector4d
-        Dim objAxis As ICAOCommon.ICVector4d
-        Const dRADIUS As Double = 5
-
         ' Try the IronCAD application first and fall back to the Inovate one. Exceptions are
         ' swallowed, so objAppIC can still be Nothing when it reaches the licence check.
         objAppIC = Nothing
@@ -66,8 +55,21 @@ Partial Public Class ShapeUtils
 
         ' Leaves before the wait cursor is set, so nothing needs restoring here.
         If bValidLic = False Then Exit Sub
+        PlaceSphereOnCOG(pDragDropHook)
+    End Sub
 
+    ''' <summary>The drop's work behind its licence check: a sphere in the selected (or dropped-on) part at its centre of gravity.</summary>
+    Private Sub PlaceSphereOnCOG(ByVal pDragDropHook As Object)
+        Dim objTShape As Object
+        Dim objEyePage As Object
+        Dim objCMAssy As interop.ICApiIronCAD.IZAssembly
 
+        Dim dXLoc As Double, dYLoc As Double, dZLoc As Double
+        Dim objColl As Object
+        Dim objCenterOfGrav As Object
+        Dim oVector As ICAOCommon.ICVector4d
+        Dim objAxis As ICAOCommon.ICVector4d
+        Const dRADIUS As Double = 5
 
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
 
