@@ -228,10 +228,14 @@ Namespace IronCADStandIn
             CopyComponents(Me, CType(part, Element).InsertShape(Me))
         End Sub
 
+        ''' <summary>Moves e into this assembly; it keeps its place in the scene.</summary>
         Public Function AddChild(e As IZElement) As IZElement Implements IZAssembly.AddChild
             Dim c = CType(e, Element)
+            Dim m = CType(c.GetTransformToGlobal(), MathMatrix), p = CType(GetTransformToGlobal(), MathMatrix)
+            p.Invert() : m.MultiplyBy(p)
             If c.ParentElement IsNot Nothing Then c.ParentElement.Children.Remove(c)
             c.ParentElement = Me : Children.Add(c)
+            c.Transform = m
             Return c
         End Function
         Public Function AddChildFromExternalFile(fileName As String, asLinked As Boolean) As IZElement Implements IZAssembly.AddChildFromExternalFile
