@@ -17,10 +17,10 @@ Public Class Part014_Tests
         Next
     End Sub
 
-    ''' <summary>A millimetre scene holding one 2 x 1 x 0.5 m block (the host camera and views are in metres).</summary>
+    ''' <summary>A millimetre scene holding one block part 100 x 60 x 20 at (250, -120, 60) (the host camera and views are in metres).</summary>
     Private Function NewScene() As SceneDoc
         Dim doc = m_app.NewScene()
-        HostDrops.AddBlock(doc, "B", 2, 1, 0.5)
+        HostDrops.AddBlock(doc, "B", 100, 60, 20).Shift(250, -120, 60)
         Return doc
     End Function
 
@@ -120,14 +120,20 @@ Public Class Part014_Tests
         dlg.Close()
     End Sub
 
+    ''' <summary>The top image covers the block; a camera clicked on the block's centre stands over it, and the host
+    ''' camera follows it as it is selected and edited.</summary>
     <Fact>
     Public Sub SelectingAndEditingACameraSetsTheHostCamera()
         Dim doc = NewScene()
         Dim dlg = Open(doc)
-        PlaceCamera(dlg, 100, 100, 200, 100)
+        Dim top = CType(Sk(dlg).DxfModel.Entities(0), WW.Cad.Model.Entities.DxfImage)
+        Assert.Equal({250.0, -127.5, 100.0, 75.0}, {top.InsertionPoint.X, top.InsertionPoint.Y, top.ImageDef.Size.X * top.XAxis.X, top.ImageDef.Size.Y * top.YAxis.Y}.Select(Function(v) Math.Round(v, 6)))
+        Dim p = Sk(dlg).ConvertModelPoint2Video(New WW.Math.Point2D(300, -90))   ' the block's centre
+        PlaceCamera(dlg, p.X, p.Y, p.X + 100, p.Y)
         C(dlg, "ComboCameraList").SelectedIndex = 1
         Dim cam0 = Cam(dlg, 0), hc = doc.CameraMgr.ActiveCamera
         Assert.True(cam0.IsSelected)
+        Assert.Equal(300, cam0.Position.X, 1.0) : Assert.Equal(-90, cam0.Position.Y, 1.0) : Assert.Equal(70, cam0.Height, 1.0)
         Assert.Equal(cam0.Position.X / 1000, CType(hc.Position, Double())(0), 6)
         Assert.Equal(cam0.Position.Y / 1000, CType(hc.Position, Double())(1), 6)
         Assert.Equal(cam0.Height / 1000, CType(hc.Position, Double())(2), 6)

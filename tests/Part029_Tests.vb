@@ -35,17 +35,10 @@ Public Class Part029_Tests
         Return CType(f.Controls.Find(name, True).Single(), T)
     End Function
 
-    ''' <summary>Just behind the drop's licence check: the drop state at (x, y, z) on the scene, the dialog opened as the drop opens it.</summary>
-    Private Function DropAt(x As Double, y As Double, z As Double, Optional parent As Element = Nothing) As dlgCustomSteels
-        Dim p As New Placement()
-        Dim pos As New ICAOCommon.ICVector4d() : pos.SetPosition(x, y, z)
-        For Each kv In {New KeyValuePair(Of String, Object)("m_objShapeParent", If(parent, Doc.Root)), New KeyValuePair(Of String, Object)("m_objPage", Doc.Page),
-                        New KeyValuePair(Of String, Object)("m_cVecPosition", pos), New KeyValuePair(Of String, Object)("m_cVecRotation", New ICAOCommon.ICVector4d())}
-            GetType(Placement).GetField(kv.Key, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(p, kv.Value)
-        Next
-        Dim dlg As New dlgCustomSteels() With {.ICPage = Doc.Page, .OnEdit = False, .Placement = p}
-        dlg.Show()
-        Return dlg
+    ''' <summary>The drop on target just behind its licence check (the Placement's work from there on): the dialog it opens.</summary>
+    Private Function DropOn(target As DragDropHook) As dlgCustomSteels
+        GetType(Placement).GetMethod("PlaceCustomSteel", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(New Placement(), {target})
+        Return Application.OpenForms.OfType(Of dlgCustomSteels)().Last()
     End Function
 
     ''' <summary>As the user does: picks the group, then the model in the drop-down list, types the length, presses OK.</summary>
@@ -79,7 +72,7 @@ Public Class Part029_Tests
     <InlineData("IPE", "IPE100", 55.0, 100.0, "IPE beam")>
     <InlineData("UPN", "UPN80", 45.0, 80.0, "UPN channel")>
     Public Sub DropCreatesTheSectionOfEachFamilyWithItsTableSizesAndBOMData(group As String, model As String, w As Double, h As Double, descr As String)
-        Dim dlg = DropAt(100, 50, 0)
+        Dim dlg = DropOn(HostDrops.EmptySpace(App, 100, 50, 0))
         Pick(dlg, group, model, "750")
         Ctl(Of Button)(dlg, "btnOk").PerformClick()
 
@@ -94,42 +87,69 @@ Public Class Part029_Tests
         Assert.Equal(7850.0, part.MassDensity)
     End Sub
 
-    Private Function Create(model As String, Optional parent As Element = Nothing) As Element
-        Dim dlg = DropAt(0, 0, 0, parent)
-        Pick(dlg, "IPE", model, "1000")
+    Private Function Create(model As String, target As DragDropHook, Optional length As String = "1000") As Element
+        Dim dlg = DropOn(target)
+        Pick(dlg, "IPE", model, length)
         Ctl(Of Button)(dlg, "btnOk").PerformClick()
-        Return If(parent, Doc.Root).Children.Last()
+        Return If(target.FastenerParent, Doc.Root).Children.Last()
     End Function
+
+    ''' <summary>Dropped on the top face of a plate part moved and turned in a moved assembly, the section lands beside the
+    ''' plate (in the assembly) at the face's centre, standing along the face's normal.</summary>
+    <Fact>
+    Public Sub DroppedOnAPartTheSectionLandsBesideItOnTheFace()
+        Dim frame = Doc.AddAssembly("Frame")
+        frame.Shift(-300, 150, 40)
+        Dim plate = HostDrops.AddBlock(Doc, "Plate", 100, 60, 20)
+        frame.AddChild(plate)
+        plate.Shift(250, -120, 60)
+        plate.Rotate(2, Math.PI / 2)                    ' its top face (normal +Z) now looks along the frame's -X
+        Dim part = Create("IPE100", HostDrops.BlockTopFace(plate))
+        Assert.Same(frame, part.ParentElement)
+        Assert.Equal({230.0, -90.0, 110.0}, {1, 2, 3}.Select(Function(v) Math.Round(CDbl(part.Components(4).Item(1).Variable(v).Value), 6)))
+        Dim n(2) As Double
+        part.GetNormal(n(0), n(1), n(2))
+        Assert.Equal({-1.0, 0.0, 0.0}, n.Select(Function(v) Math.Round(v, 6) + 0.0))
+    End Sub
 
     <Fact>
     Public Sub DoubleClickWithoutLicenceOpensNoDialog()
-        Dim part = Create("IPE100")
+        Dim part = Create("IPE100", HostDrops.EmptySpace(App, 0, 0, 0))
         Using New ModalCloser()
             Assert.IsType(Of SelreZo.SelreZo)(HostDrops.DblClick(part))
         End Using
         Assert.Empty(Application.OpenForms.OfType(Of dlgCustomSteels)().Where(Function(f) f.Visible))
     End Sub
 
+    ''' <summary>Edited behind the licence, the length is measured up to the plate above the section (then moved lower) and
+    ''' the same part takes it.</summary>
     <Fact>
-    Public Sub EditBehindTheLicenceChangesTheLengthOfTheSamePart()
-        Dim part = Create("IPE100")
-        Dim comp As New SelreZo.SelreZo(part)
-        Dim dlg As New dlgCustomSteels() With {.ICPage = Doc.Page, .OnEdit = True, .ComponentToEdit = comp, .PartToEdit = part}
+    Public Sub EditBehindTheLicenceMeasuresTheLengthUpToThePlateAndChangesTheSamePart()
+        Dim part = Create("IPE100", HostDrops.EmptySpace(App, 300, -80, 0), "200")
+        Dim plate = HostDrops.AddBlock(Doc, "Plate", 100, 100, 30)
+        plate.Shift(250, -130, 420)
+        Dim dlg As New dlgCustomSteels() With {.ICPage = Doc.Page, .OnEdit = True, .ComponentToEdit = New SelreZo.SelreZo(part), .PartToEdit = part}
         dlg.Show()
-        Assert.Equal("1000", Ctl(Of TextBox)(dlg, "txtLength").Text)
-        Ctl(Of TextBox)(dlg, "txtLength").Text = "1200"
+        Dim length = Ctl(Of TextBox)(dlg, "txtLength")
+        Assert.Equal("200", length.Text)
+        Ctl(Of Button)(dlg, "btnCalcLen").PerformClick()
+        Assert.Equal("420", length.Text)
+        plate.Components(4).Item(1).Variable(3).Value = 275.5
+        Ctl(Of Button)(dlg, "btnCalcLen").PerformClick()
+        Assert.Equal("275.5", length.Text)
         Ctl(Of Button)(dlg, "btnOk").PerformClick()
-        Assert.Equal(1200.0, Size(part.Children.Single())(2))
+        Assert.Equal(275.5, Size(part.Children.Single())(2))
         Assert.Same(part, Steel("IPE100"))
     End Sub
 
     <Fact>
     Public Sub ActiveVariantIsAppliedToTheSceneThenToTheAssembly()
-        Dim frame = CType(Doc.CreateAssembly(), Element)
-        frame.Components(23).Add()
-        Dim a = Create("IPE120", frame)
-        Dim b = Create("IPE120", frame)
-        Dim c = Create("IPE120")
+        Dim frame = Doc.AddAssembly("Frame")
+        Dim plate = HostDrops.AddBlock(Doc, "Plate", 100, 60, 20)
+        frame.AddChild(plate)
+        Dim a = Create("IPE120", HostDrops.BlockTopFace(plate))          ' dropped on the plate: beside it, in the frame
+        Dim b = Create("IPE120", HostDrops.BlockTopFace(plate))
+        Dim c = Create("IPE120", HostDrops.EmptySpace(App, 0, 0, 0))
         Dim comp As New SelreZo.SelreZo(a)
         Dim dlg As New dlgCustomSteels() With {.ICPage = Doc.Page, .OnEdit = True, .ComponentToEdit = comp, .PartToEdit = a}
         dlg.Show()

@@ -84,10 +84,10 @@ Module CalcDistance
         point = oMathUtil.CreateMathPoint(vect)
 
         ' Overwrites the page-unit values passed to CreateMathPoint, because the ray test takes
-        ' its point in inches.
-        point.X = ConvertFromPageUnitToUnit(objPart.page, dxglobal, UnitUtils.ICUnit.UNIT_INCHES)
-        point.Y = ConvertFromPageUnitToUnit(objPart.page, dyglobal, UnitUtils.ICUnit.UNIT_INCHES)
-        point.Z = ConvertFromPageUnitToUnit(objPart.page, dzglobal, UnitUtils.ICUnit.UNIT_INCHES)
+        ' its point in millimetres.
+        point.X = ConvertFromPageUnitToUnit(objPart.page, dxglobal, UnitUtils.ICUnit.UNIT_MILLIMETERS)
+        point.Y = ConvertFromPageUnitToUnit(objPart.page, dyglobal, UnitUtils.ICUnit.UNIT_MILLIMETERS)
+        point.Z = ConvertFromPageUnitToUnit(objPart.page, dzglobal, UnitUtils.ICUnit.UNIT_MILLIMETERS)
 
 
         'Global NORMAL
@@ -137,9 +137,9 @@ Module CalcDistance
 
         oRayTestContext.RayDirection = vector
         oRayTestContext.RayPoint = point
-        ' The ray radius is half the larger of length and width, in inches. For example, length
+        ' The ray radius is half the larger of length and width, in millimetres. For example, length
         ' 200 and width 120 give a radius equal to 100 page units.
-        oRayTestContext.RayRadius = ConvertFromPageUnitToUnit(objPart.page, l, UnitUtils.ICUnit.UNIT_INCHES)
+        oRayTestContext.RayRadius = ConvertFromPageUnitToUnit(objPart.page, l, UnitUtils.ICUnit.UNIT_MILLIMETERS)
 
 
 
@@ -197,20 +197,20 @@ Module CalcDistance
                             Debug.Print("Angle  " & dAngle)
 
                             ' Keeps only hits lying under 45 from the part normal that the
-                            ' colinear check does not report as parallel.
-                            If dAngle < 45 And pointVector.GetColinearStatus(pointDirect) <> ICVector4d.ICColinearStatus.icColinearSameDirection Then
+                            ' colinear check does not report as opposite to it.
+                            If dAngle < 45 And pointVector.GetColinearStatus(pointDirect) <> ICVector4d.ICColinearStatus.icColinearOppositeDirection Then
 
                                 Dim oConvertUnits As New ICAOCommon.UnitUtils
 
                                 Dim x As Double
-                                ' The ray point was stored in inches and is brought to millimetres
-                                ' here, because getGlobalHitPoint returns millimetres and both
+                                ' The ray point was stored in millimetres and is brought to page
+                                ' units here, because getGlobalHitPoint returns page units and both
                                 ' ends of the distance must share one unit.
-                                x = oConvertUnits.ConvertUnits(objPart.application.activePage, point.X, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_MILLIMETERS)
+                                x = oConvertUnits.ConvertUnits(objPart.application.activePage, point.X, UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_PAGEUNITS)
                                 Dim y As Double
-                                y = oConvertUnits.ConvertUnits(objPart.application.activePage, point.Y, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_MILLIMETERS)
+                                y = oConvertUnits.ConvertUnits(objPart.application.activePage, point.Y, UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_PAGEUNITS)
                                 Dim z As Double
-                                z = oConvertUnits.ConvertUnits(objPart.application.activePage, point.Z, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_MILLIMETERS)
+                                z = oConvertUnits.ConvertUnits(objPart.application.activePage, point.Z, UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_PAGEUNITS)
 
                                 dDistance = Math.Sqrt((x - dGLX) ^ 2 + (y - dGLy) ^ 2 + (z - dGLZ) ^ 2)
 
@@ -309,9 +309,9 @@ Module CalcDistance
 
         point = oMathUtil.CreateMathPoint(vect)
 
-        point.X = ConvertFromPageUnitToUnit(objPage, cPosition.X, UnitUtils.ICUnit.UNIT_INCHES)
-        point.Y = ConvertFromPageUnitToUnit(objPage, cPosition.Y, UnitUtils.ICUnit.UNIT_INCHES)
-        point.Z = ConvertFromPageUnitToUnit(objPage, cPosition.Z, UnitUtils.ICUnit.UNIT_INCHES)
+        point.X = ConvertFromPageUnitToUnit(objPage, cPosition.X, UnitUtils.ICUnit.UNIT_MILLIMETERS)
+        point.Y = ConvertFromPageUnitToUnit(objPage, cPosition.Y, UnitUtils.ICUnit.UNIT_MILLIMETERS)
+        point.Z = ConvertFromPageUnitToUnit(objPage, cPosition.Z, UnitUtils.ICUnit.UNIT_MILLIMETERS)
 
 
         'Global NORMAL
@@ -378,11 +378,11 @@ Module CalcDistance
                             Dim oConvertUnits As New ICAOCommon.UnitUtils
 
                             Dim x As Double
-                            x = oConvertUnits.ConvertUnits(objPage, point.X, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_MILLIMETERS)
+                            x = oConvertUnits.ConvertUnits(objPage, point.X, UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_PAGEUNITS)
                             Dim y As Double
-                            y = oConvertUnits.ConvertUnits(objPage, point.Y, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_MILLIMETERS)
+                            y = oConvertUnits.ConvertUnits(objPage, point.Y, UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_PAGEUNITS)
                             Dim z As Double
-                            z = oConvertUnits.ConvertUnits(objPage, point.Z, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_MILLIMETERS)
+                            z = oConvertUnits.ConvertUnits(objPage, point.Z, UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_PAGEUNITS)
 
                             dDistance = Math.Sqrt((x - dGLX) ^ 2 + (y - dGLy) ^ 2 + (z - dGLZ) ^ 2)
 
@@ -476,7 +476,7 @@ Module CalcDistance
     End Sub
 
     ''' <summary>
-    ''' Turns a ray hit into world millimetres. The hit point is placed under the hit shape's
+    ''' Turns a ray hit into world page units. The hit point is placed under the hit shape's
     ''' sizebox rotation, then the sizebox and each parent transform are applied.
     ''' </summary>
     Private Sub getGlobalHitPoint(ByVal objPage As Object, ByVal cZrayResult As interop.ICApiIronCAD.IZRayTestResult, ByRef dGx As Double, ByRef dGy As Double, ByRef dGz As Double)
@@ -501,11 +501,11 @@ Module CalcDistance
 
 
         Dim oConvertUnits As New ICAOCommon.UnitUtils
-        ' Ray-test coordinates are in inches and are converted to millimetres before any transform
-        ' is built.
-        dSpx = oConvertUnits.ConvertUnits(objPage, cZrayResult.HitPoint.X, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_MILLIMETERS)
-        dSpy = oConvertUnits.ConvertUnits(objPage, cZrayResult.HitPoint.Y, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_MILLIMETERS)
-        dSPz = oConvertUnits.ConvertUnits(objPage, cZrayResult.HitPoint.Z, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_MILLIMETERS)
+        ' Ray-test coordinates are in millimetres and are converted to page units before any
+        ' transform is built.
+        dSpx = oConvertUnits.ConvertUnits(objPage, cZrayResult.HitPoint.X, UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_PAGEUNITS)
+        dSpy = oConvertUnits.ConvertUnits(objPage, cZrayResult.HitPoint.Y, UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_PAGEUNITS)
+        dSPz = oConvertUnits.ConvertUnits(objPage, cZrayResult.HitPoint.Z, UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_PAGEUNITS)
 
 
         Dim oMTranslation As New ICAOCommon.ICTransform

@@ -149,7 +149,6 @@ Public Class Placement
         bLicense = False
 
         Dim cIronCADApp As Object
-        Dim vButtonVal As Object
         Dim cDialogOpen As New GetICOpenWindows
         Dim iIronCadProcessID As Integer
 
@@ -201,7 +200,13 @@ Public Class Placement
                 Exit Sub
             End If
         End If
+        PlaceCustomSteel(pDragDropHook)
+    End Sub
 
+    ''' <summary>The drop's work behind its licence check: where the drop landed, then the dialog or the profile from saved defaults.</summary>
+    Private Sub PlaceCustomSteel(ByVal pDragDropHook As Object)
+        Dim cIronCADApp As Object
+        Dim vButtonVal As Object
 
         m_cVecPosition = New ICVector4d
         m_cVecRotation = New ICVector4d
@@ -284,7 +289,7 @@ Public Class Placement
 
     ''' <summary>
     ''' mtx holds 16 values in row order. Row 3 (elements 12 to 14) is the translation and is
-    ''' converted from distance to length units; every other element is copied unchanged. For
+    ''' converted from millimetres to page units; every other element is copied unchanged. For
     ''' example, mtx(13) becomes m(3,1) after conversion.
     ''' </summary>
     Private Function GetMatrix4dFromArray(ByVal mtx() As Double, ByVal objPage As Object) As ICMatrix4d
@@ -307,9 +312,9 @@ Public Class Placement
         m(2, 1) = mtx(9)
         m(2, 2) = mtx(10)
         m(2, 3) = mtx(11)
-        m(3, 0) = cUpUtil.ConvertUnits(Nothing, mtx(12), UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, UnitUtils.ICUnit.UNIT_PAGEUNITS)
-        m(3, 1) = cUpUtil.ConvertUnits(Nothing, mtx(13), UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, UnitUtils.ICUnit.UNIT_PAGEUNITS)
-        m(3, 2) = cUpUtil.ConvertUnits(Nothing, mtx(14), UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, UnitUtils.ICUnit.UNIT_PAGEUNITS)
+        m(3, 0) = cUpUtil.ConvertUnits(Nothing, mtx(12), UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_PAGEUNITS)
+        m(3, 1) = cUpUtil.ConvertUnits(Nothing, mtx(13), UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_PAGEUNITS)
+        m(3, 2) = cUpUtil.ConvertUnits(Nothing, mtx(14), UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_PAGEUNITS)
         m(3, 3) = mtx(15)
 
         mtxIC.SetMatrix(m)
@@ -652,7 +657,7 @@ Public Class Placement
 
     ''' <summary>
     ''' Returns Nothing when the connector has no transform or when any call throws. The translation
-    ''' is converted from distance to length units.
+    ''' is converted from millimetres to page units.
     ''' </summary>
     Private Function GetConnectorPositionByIndex(ByVal cIZMasterConnMgr As interop.ICApiIronCAD.IZConnectorMgr, _
          ByVal iIndex As Int32) As ICVector4d
@@ -670,9 +675,9 @@ Public Class Placement
                     cIZTmpMtx.GetTranslation(x, y, z)
                     Dim cUtils As New UnitUtils
                     cUtils.Page = m_objPage
-                    x = cUtils.ConvertUnits(Nothing, x, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
-                    y = cUtils.ConvertUnits(Nothing, y, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
-                    z = cUtils.ConvertUnits(Nothing, z, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+                    x = cUtils.ConvertUnits(Nothing, x, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+                    y = cUtils.ConvertUnits(Nothing, y, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+                    z = cUtils.ConvertUnits(Nothing, z, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
 
                     vecLoc = New ICVector4d
                     vecLoc.SetPosition(x, y, z)
