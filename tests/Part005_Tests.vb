@@ -192,20 +192,24 @@ Public Class Part005_Tests
         Assert.Equal(26.9, CDbl(pipe.CustomProps.GetValueByName("D")), 6)
     End Sub
 
+    ''' <summary>A 420 long pipe at (30,20,10) in an assembly moved to (-300,150,40) and turned 90 degrees about X, cut 133 up.</summary>
     <Fact>
     Public Sub CutLeavesTwoPipesWhoseLengthsAddUp()
-        Dim pipe = CataloguePipe(26.9, 2.6)
+        Dim asm = Doc.AddAssembly("Frame"), pipe = CataloguePipe(26.9, 2.6)
+        asm.Rotate(1, Math.PI / 2) : asm.Shift(-300, 150, 40)
+        asm.AddChild(pipe) : pipe.Shift(30, 20, 10)
+        pipe.Components(1).Item(1).Variable(3).Value = 420.0
         Drop(pipe)
         Dim hook = HostDrops.CylinderFace(pipe)
-        hook.HitElement.PickPointZ = 200
+        hook.HitElement.PickPointZ = 133
         Dim cut As New IPROLibrary.IPROLibraryCutTube()
         SetField(cut, "m_objICApp", App) : SetField(cut, "m_objPage", Doc.Page) : SetField(cut, "m_cIZBase", App)
         Invoke(cut, "CutTubeAtDrop", hook)
-        Assert.DoesNotContain(pipe, Doc.Root.Children)
-        Dim pieces = Doc.Root.Children.ToList()
+        Assert.DoesNotContain(pipe, asm.Children)
+        Dim pieces = asm.Children.ToList()
         Assert.Equal(2, pieces.Count)
-        Assert.Equal({200.0, 300.0}, pieces.Select(Function(p) Math.Round(Param(p, "L"), 6)))
-        Assert.Equal(200.0, CDbl(pieces(1).Components(4).Item(1).Variable(3).Value), 6)  ' the second starts at the cut
+        Assert.Equal({133.0, 287.0}, pieces.Select(Function(p) Math.Round(Param(p, "L"), 6)))
+        Assert.Equal({30.0, 20.0, 143.0}, {1, 2, 3}.Select(Function(i) Math.Round(CDbl(pieces(1).Components(4).Item(1).Variable(i).Value), 6)))  ' the second starts at the cut
         Assert.All(pieces, Sub(p) Assert.Equal("IPROLibrary", p.Components(34).Item(1).Variable(2, 1).Value))
     End Sub
 

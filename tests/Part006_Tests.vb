@@ -61,17 +61,21 @@ Public Class Part006_Tests
         Return {Math.Round(m.M(12), 6), Math.Round(m.M(13), 6), Math.Round(m.M(14), 6)}
     End Function
 
-    ''' <summary>Pipe dropped in empty space, then Valve dropped onto the pipe's top: OK snaps the valve's Pipe_F onto
-    ''' the pipe's Pipe_M and constrains it there.</summary>
+    ''' <summary>In an assembly moved to (-300,150,40) and turned 90 degrees about X: Pipe dropped on the top of a duct
+    ''' at (30,20,10) (no connectors), then Valve dropped onto the pipe's top: OK snaps the valve's Pipe_F onto the
+    ''' pipe's Pipe_M and constrains it there. Returns pipe, valve, assembly.</summary>
     Private Function PipeWithValve() As Element()
-        Dim dlg = Behind("InsertAtDrop", HostDrops.EmptySpace(App, 0, 0, 0))
+        Dim asm = Doc.AddAssembly("Frame"), duct = HostDrops.AddCylinder(Doc, "Duct", 20, 90)
+        asm.Rotate(1, Math.PI / 2) : asm.Shift(-300, 150, 40)
+        asm.AddChild(duct) : duct.Shift(30, 20, 10)
+        Dim dlg = Behind("InsertAtDrop", HostDrops.BlockTopFace(duct))
         Pick(dlg, "Pipe.ics")
         Press(dlg, "btnOk")
-        Dim pipe = Doc.Root.Children.Single()
+        Dim pipe = asm.Children.Single(Function(c) c.Name = "Pipe")
         dlg = Behind("InsertAtDrop", New DragDropHook(App, New HitElement With {.Shape = pipe, .PointZ = 90, .PickPointZ = 90}, 3))
         Pick(dlg, "Valve.ics")
         Press(dlg, "btnOk")
-        Return {pipe, Doc.Root.Children.Single(Function(c) c.Name = "Valve")}
+        Return {pipe, asm.Children.Single(Function(c) c.Name = "Valve"), asm}
     End Function
 
     <Fact>
@@ -79,7 +83,7 @@ Public Class Part006_Tests
         Dim parts = PipeWithValve()
         Dim pipe = parts(0), valve = parts(1)
         Assert.Equal("Pipe_M", pipe.GetConnectorNameByIndex(1))
-        Assert.Equal({0.0, 0.0, 100.0}, ConnectorAt(pipe, 1))
+        Assert.Equal({-270.0, 50.0, 60.0}, ConnectorAt(pipe, 0))     ' unattached, on the duct's end
         Assert.Equal(ConnectorAt(pipe, 1), ConnectorAt(valve, 0))     ' the valve's Pipe_F
         Assert.Same(pipe, valve.AttachedTo)
         Assert.Equal(2, valve.AttachedConnectorId)
@@ -114,9 +118,8 @@ Public Class Part006_Tests
         Dim dlg = Behind("EditElement", parts(1))
         Pick(dlg, "Pipe.ics")
         Press(dlg, "btnOk")
-        Assert.DoesNotContain(parts(1), Doc.Root.Children)
-        Dim second = Doc.Root.Children.Single(Function(c) c IsNot parts(0))
-        Assert.Equal("Pipe", second.Name)
+        Assert.DoesNotContain(parts(1), parts(2).Children)
+        Dim second = parts(2).Children.Single(Function(c) c.Name = "Pipe" AndAlso c IsNot parts(0))
         Assert.Equal(ConnectorAt(parts(0), 1), ConnectorAt(second, 0))
         Assert.Equal(parts(0).Id, second.Components(34).Item(1).Variable(1, 3).Value)
     End Sub

@@ -21,6 +21,7 @@ Public Class Part012_Tests
             k.Flush()
         End Using
         Cyl = HostDrops.AddCylinder(App.NewScene(), "Shaft", 5, 40)
+        Cyl.Rotate(2, Math.PI / 2) : Cyl.Shift(250, -120, 60)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -65,6 +66,7 @@ Public Class Part012_Tests
         Assert.Equal("BossThread M10", b.Name)
         Assert.Equal({10.0, 1.5, 20.0}, {CDbl(Data(b, 1, 10)), CDbl(Data(b, 1, 12)), CDbl(Data(b, 1, 26))})
         Assert.Equal(20.0, CDbl(b.Components(1).Item(1).Variable(3).Value))
+        Assert.Equal({0.0, 0.0, 40.0}, {1, 2, 3}.Select(Function(i) CDbl(b.Components(4).Item(1).Variable(i).Value)))  ' on the edge, in the shaft
         Assert.Equal("{DE33A837-FD95-11D4-85CB-00E08110F9CF}", b.Components(43).Item(1).Variable(1).Value)
     End Sub
 
@@ -161,7 +163,7 @@ Public Class Part012_Tests
             Assert.Contains("licence has expired", c.Texts.Last())
             Assert.True(dlg.Visible)
         End Using
-        Assert.Empty(Cyl.Children)
+        Assert.Equal({"Cylinder"}, Cyl.Children.Select(Function(c) c.Name))
     End Sub
 
 End Class

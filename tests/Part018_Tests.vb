@@ -11,16 +11,18 @@ Public Class Part018_Tests
     Private ReadOnly App As New StandInApp()
     Private ReadOnly Part, Bore As Element
 
-    ''' <summary>A housing part with a blind bore of diameter 25 (the bore feature carries its sizebox width), away from the origin.</summary>
+    ''' <summary>A housing part at (300,200,0) with a blind bore of diameter 25 (the bore feature carries its sizebox width)
+    ''' from 10 below its origin.</summary>
     Public Sub New()
         Using k = Registry.CurrentUser.CreateSubKey(Key)
             k.SetValue("NormeDir", IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "data")))
             k.Flush()
         End Using
         Dim doc = App.NewScene()
-        Part = doc.AddShape(Nothing, 3, "Housing") : Part.Box = {70, -30, 60, 130, 30, 120}
+        Part = doc.AddShape(Nothing, 3, "Housing") : Part.Box = {-30, -30, -20, 30, 30, 40}
+        Part.Shift(300, 200, 0)
         Bore = doc.AddShape(Part, 6, "Bore") : Bore.Box = {-12.5, -12.5, 10, 12.5, 12.5, 60}
-        Bore.Shift(100, 0, 60)                                  ' its axis on the housing's bottom face, 10 below the bore
+        Bore.Shift(0, 0, -20)                                   ' its axis on the housing's bottom face, 10 below the bore
         Bore.Components(1).Item(1).Variable(2).Value = 25.0
         Bore.Components(14).Item(1).Variable(1).Value = 2       ' the operation the hollow-cylinder search looks for
     End Sub
@@ -95,6 +97,7 @@ Public Class Part018_Tests
         Assert.Equal("Groove DIN 509 E " & 0.6 & "x" & 0.3, g.Name)
         Assert.Equal({1.0, 25.0, 0.6, 0.3, 2.5}, {Slot(g, 2), Slot(g, 10), Slot(g, 11), Slot(g, 12), Slot(g, 13)}.Select(Function(v) CDbl(v)))
         Assert.Equal(Bore.SystemID, CInt(Slot(g, 3)))                       ' the associated bore
+        Assert.Equal({0.0, 0.0, -10.0}, {1, 2, 3}.Select(Function(i) CDbl(g.Components(4).Item(1).Variable(i).Value)))  ' at the bore's bottom, in the housing
         Dim path As Node = g.Components(15).Item(1).Profile.Components(3).Item(1)
         Assert.Contains(path.Points, Function(p) Math.Abs(p(0) - 12.8) < 0.000001 AndAlso p(1) = 0)   ' D/2 + t (inner groove)
         Assert.Contains(String.Format("Fillet({0},{1})", 2, 0.6), path.Segments)

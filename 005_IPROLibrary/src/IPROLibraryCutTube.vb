@@ -613,11 +613,11 @@ Public Class IPROLibraryCutTube
         dblMmtx(2, 2) = mtx(10)
         dblMmtx(2, 3) = mtx(11)
 
-        ' Only the translation row is converted to centimetres; the rotation terms have no unit
-        ' and are copied as they are.
-        dblMmtx(3, 0) = unit.ConvertUnits(Nothing, mtx(12), ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
-        dblMmtx(3, 1) = unit.ConvertUnits(Nothing, mtx(13), ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
-        dblMmtx(3, 2) = unit.ConvertUnits(Nothing, mtx(14), ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+        ' Only the translation row is converted, from millimetres to page units; the rotation
+        ' terms have no unit and are copied as they are.
+        dblMmtx(3, 0) = unit.ConvertUnits(Nothing, mtx(12), ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+        dblMmtx(3, 1) = unit.ConvertUnits(Nothing, mtx(13), ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+        dblMmtx(3, 2) = unit.ConvertUnits(Nothing, mtx(14), ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
         dblMmtx(3, 3) = mtx(15)
 
         ICmtx.SetMatrix(dblMmtx)

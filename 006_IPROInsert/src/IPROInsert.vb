@@ -1042,9 +1042,9 @@ Public Class IPROInsert
     End Sub
 
     ''' <summary>
-    ''' Global connector position in project units: the local connector transform is multiplied by
-    ''' the element-to-global transform, and the translation is converted from millimetres. Returns
-    ''' Nothing on any failure.
+    ''' Connector position in the element's parent (where the insert position lies), in project units:
+    ''' the local connector transform is multiplied by the element-to-parent transform, and the
+    ''' translation is converted from millimetres. Returns Nothing on any failure.
     ''' </summary>
     Private Function GetConnectorPositionByIndex(ByVal cIZElm As IZElement, ByVal iIndex As Integer) As ICAOCommon.ICVector4d
 
@@ -1056,7 +1056,7 @@ Public Class IPROInsert
 
         Try
             Dim pSceneElement As IZSceneElement = cIZElm
-            Dim pElementXform As IZMathMatrix = pSceneElement.GetTransformToGlobal()
+            Dim pElementXform As IZMathMatrix = pSceneElement.GetTransformToParent()
 
             Dim pConnMgr As IZConnectorMgr = cIZElm
             If iIndex <= pConnMgr.GetConnectorsCount() Then
