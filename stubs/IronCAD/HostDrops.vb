@@ -58,8 +58,9 @@ Namespace IronCADStandIn
         ''' <summary>A plain block part (sizes along X, Y, Z) at the origin, as a drop target: a part whose history holds
         ''' one extruded block shape, as the host makes a block dropped in the scene.</summary>
         Public Function AddBlock(scene As SceneDoc, name As String, dx As Double, dy As Double, dz As Double) As Element
-            Dim p = scene.AddShape(Nothing, 3, name)
-            scene.AddShape(p, 5, "Block").Box = {0, 0, 0, dx, dy, dz}
+            Dim p = scene.AddShape(Nothing, 3, name), e = scene.AddShape(p, 5, "Block")
+            e.Box = {0, 0, 0, dx, dy, dz}
+            e.Reset(True) : p.Reset(True)
             Return p
         End Function
 
@@ -70,6 +71,7 @@ Namespace IronCADStandIn
             Dim e = scene.AddShape(p, 6, "Cylinder")
             e.Box = {-radius, -radius, 0, radius, radius, height}
             e.FaceType = eZSurfaceType.Z_SURFACE_CYLINDER
+            e.Reset(True) : p.Reset(True)
             Return p
         End Function
 
@@ -84,7 +86,7 @@ Namespace IronCADStandIn
         ''' <summary>A hit on target (a shape, or a part holding its shape): the hit shape, its box and the matrix that
         ''' carries its frame into the hit part's, where the hook's points are given.</summary>
         Private Function Hit(target As Element, geometryType As Integer, ByRef b As Double(), ByRef m As MathMatrix) As HitElement
-            Dim s = If(target.Box.All(Function(v) v = 0) AndAlso target.Children.Count > 0, target.Children(0), target)
+            Dim s = target.FaceShape()
             Dim h As New HitElement With {.Shape = s, .GeometryType = geometryType}
             b = s.Box : m = s.TransformTo(h.Part())
             Return h

@@ -331,6 +331,10 @@ Namespace IronCADStandIn
             Next
             Return r
         End Function
+        ''' <summary>The shape whose faces a hit or a body stands for: itself, or a part's first shape when it has no box of its own.</summary>
+        Friend Function FaceShape() As Element
+            Return If(Box.All(Function(v) v = 0) AndAlso Children.Count > 0, Children(0), Me)
+        End Function
         ''' <summary>The transform from this shape's frame into the frame of ancestor (one of its parents, or itself).</summary>
         Friend Function TransformTo(ancestor As Element) As MathMatrix
             Dim m As New MathMatrix(), e = Me
@@ -432,12 +436,13 @@ Namespace IronCADStandIn
     End Class
 
 
-    ''' <summary>A shape's body with one face of the shape's FaceType; sphere and cylinder data from its extents, in metres.</summary>
+    ''' <summary>A part's body with one face, that of its FaceShape; sphere and cylinder data from that shape's box, in the
+    ''' part's own frame, in metres.</summary>
     Public Class Body
         Implements IZBody, IZBodyFace
-        Private ReadOnly m_e As Element
+        Private ReadOnly m_e As Element, m_face As Element
         Public Sub New(e As Element)
-            m_e = e
+            m_e = e : m_face = e.FaceShape()
         End Sub
         Public Function GetBoundingBox() As Object Implements IZBody.GetBoundingBox
             Return m_e.Extents()
@@ -452,21 +457,23 @@ Namespace IronCADStandIn
         End Sub
         Public ReadOnly Property Type(id As Integer) As eZSurfaceType Implements IZBodyFace.Type
             Get
-                Return m_e.FaceType
+                Return m_face.FaceType
             End Get
         End Property
         Public Sub GetCylinderData(id As Integer, ByRef isCylinder As Boolean, ByRef center As Object, ByRef axis As Object, ByRef radius As Double) Implements IZBodyFace.GetCylinderData
-            Dim x = m_e.Extents()
-            isCylinder = m_e.FaceType = eZSurfaceType.Z_SURFACE_CYLINDER
-            center = New MathPoint((x(0) + x(3)) / 2000, (x(1) + x(4)) / 2000, x(2) / 1000)
-            axis = New MathVector(0, 0, 1)
-            radius = (x(3) - x(0)) / 2000
+            Dim b = m_face.Box, m = m_face.TransformTo(m_e)
+            isCylinder = m_face.FaceType = eZSurfaceType.Z_SURFACE_CYLINDER
+            Dim c = MathMatrix.Apply(m, (b(0) + b(3)) / 2, (b(1) + b(4)) / 2, b(2), 1), a = MathMatrix.Apply(m, 0, 0, 1, 0)
+            center = New MathPoint(c(0) / 1000, c(1) / 1000, c(2) / 1000)
+            axis = New MathVector(a(0), a(1), a(2))
+            radius = (b(3) - b(0)) / 2000
         End Sub
         Public Sub GetSphereData(id As Integer, ByRef isSphere As Boolean, ByRef center As Object, ByRef radius As Double) Implements IZBodyFace.GetSphereData
-            Dim x = m_e.Extents()
-            isSphere = m_e.FaceType = eZSurfaceType.Z_SURFACE_SPHERE
-            center = New MathPoint((x(0) + x(3)) / 2000, (x(1) + x(4)) / 2000, (x(2) + x(5)) / 2000)
-            radius = (x(3) - x(0)) / 2000
+            Dim b = m_face.Box
+            isSphere = m_face.FaceType = eZSurfaceType.Z_SURFACE_SPHERE
+            Dim c = MathMatrix.Apply(m_face.TransformTo(m_e), (b(0) + b(3)) / 2, (b(1) + b(4)) / 2, (b(2) + b(5)) / 2, 1)
+            center = New MathPoint(c(0) / 1000, c(1) / 1000, c(2) / 1000)
+            radius = (b(3) - b(0)) / 2000
         End Sub
     End Class
 
