@@ -23,10 +23,10 @@ Public Class Part020_Tests
         For Each s In {"IronPROXT-Holes", "IronPROXT-HolesNPT"} ' the dialogs' last values
             If Registry.CurrentUser.OpenSubKey("Software\VB and VBA Program Settings\" & s) IsNot Nothing Then DeleteSetting(s)
         Next
-        Dim scene = App.NewScene()
-        Part = scene.AddShape(Nothing, 3, "Part")
-        Block = scene.AddShape(Part, 5, "Block")
-        Block.Box = {0, 0, 0, 100, 60, 30}
+        Part = HostDrops.AddBlock(App.NewScene(), "Plate", 120, 80, 25) ' the start's "Add block", moved away
+        Part.Shift(300, 200, 50)
+        Block = Part.Children.Single()
+        Part.Reset(True) : Block.Reset(True) ' the sizeboxes the host keeps on every shape
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -36,14 +36,12 @@ Public Class Part020_Tests
         IO.Directory.Delete(m_Prefs, True)
     End Sub
 
-    ''' <summary>What DropHook does behind its licence check (the licence is always refused here): the dropped shape
-    ''' on the block's top face, in the part, handed to a new dialog (dlgHoles also takes the fastener parent's matrix)
-    ''' shown over the host's main window.</summary>
-    Private Function NewHole(dlg As Form) As Element
-        Dim face = HostDrops.BlockTopFace(Block)
-        Dim hole = App.ActiveScene.AddShape(face.FastenerParent, 6, "Hole")
-        Dim pos = hole.Components(4).Item(1) ' placed at the drop point, as the host places a dropped shape
-        pos.Variable(1).Value = face.HitElement.PointX : pos.Variable(2).Value = face.HitElement.PointY : pos.Variable(3).Value = face.HitElement.PointZ
+    ''' <summary>What DropHook does behind its licence check (the licence is always refused here): the shape the drop
+    ''' adds on the face (the block's top face unless given) handed to a new dialog (dlgHoles also takes the fastener
+    ''' parent's matrix) shown over the host's main window.</summary>
+    Private Function NewHole(dlg As Form, Optional face As DragDropHook = Nothing) As Element
+        face = If(face, HostDrops.BlockTopFace(Part))
+        Dim hole = HostDrops.DroppedShape(App, If(TypeOf dlg Is Holes.dlgHoles, "Holes.HoleSimple", "Holes.HoleNPT"), face)
         CallByName(dlg, "IZBaseApp", CallType.Let, App)
         CallByName(dlg, "ShapeHole", CallType.Let, hole)
         If TypeOf dlg Is Holes.dlgHoles Then
@@ -77,6 +75,10 @@ Public Class Part020_Tests
     End Function
     Private Shared Function Str(shape As Element, slot As Integer) As String
         Return CStr(shape.Components(34).Item(1).Variable(2, slot).Value)
+    End Function
+    ''' <summary>The shape's position in its part (page units: mm).</summary>
+    Private Shared Function At(shape As Element) As Double()
+        Return {1, 2, 3}.Select(Function(i) Math.Round(CDbl(shape.Components(4).Item(1).Variable(i).Value), 6)).ToArray()
     End Function
 
     <Fact>
@@ -208,35 +210,46 @@ Public Class Part020_Tests
         Assert.DoesNotContain(hole, Part.Children)
     End Sub
 
-    ''' <summary>A through hole with "drill parts" ticked: the ray along the hole drills the part stacked under the block too.</summary>
+    ''' <summary>Issue 53.1: holes with "drill parts" ticked, picked at (330,220,75) on the plate, drill the base part
+    ''' under it (at (280,190,20), 160x100x30): through 10 drilling 2, then 4 parts, then blind 6 x 40 (15 into the base).
+    ''' Both parts sit in an assembly moved to (-300,150,40) (issue 54): the ray starts where the hole is in the scene.</summary>
     <Fact>
-    Public Sub ThroughHoleDrillsThePartStackedUnderIt()
-        Dim under = App.ActiveScene.AddShape(Nothing, 3, "Under")
-        under.Box = {0, 0, -20, 100, 60, 0}
-        Part.Reset(True) : Block.Reset(True) : under.Reset(True)
-        Dim dlg As New Holes.dlgHoles
-        Dim hole = NewHole(dlg)
-        Pick(dlg, "ComboSTDDim", "10")
-        Ctl(Of CheckBox)(dlg, "ToggleThrough").Checked = True
-        Ctl(Of CheckBox)(dlg, "ToggleDrillParts").Checked = True              ' all parts
-        Ctl(Of Button)(dlg, "btnOk").PerformClick()
-        Assert.Equal(30.0, Num(hole, 11))
-        Dim drilled = under.Children.Single()
-        Assert.Equal({1.0, 10.0, 20.0}, {Num(drilled, 1), Num(drilled, 10), Num(drilled, 11)})   ' through its 20
+    Public Sub HolesDrillThePartStackedUnderIt()
+        Dim asm = App.ActiveScene.AddAssembly("Asm")
+        asm.Shift(-300, 150, 40)
+        Dim base = HostDrops.AddBlock(App.ActiveScene, "Base", 160, 100, 30)
+        base.Shift(280, 190, 20) : base.Reset(True)
+        asm.AddChild(Part) : asm.AddChild(base)
+        Dim face = HostDrops.BlockTopFace(Part)
+        face.HitPoint = {30, 20, 25}
+        For Each parts In {" 2", " 4", ""}
+            Dim dlg As New Holes.dlgHoles
+            NewHole(dlg, face)
+            Pick(dlg, "ComboSTDDim", If(parts = "", "6", "10"))
+            Ctl(Of CheckBox)(dlg, "ToggleThrough").Checked = parts <> ""
+            If parts = "" Then Ctl(Of ComboBox)(dlg, "ComboLength").Text = "40" Else Pick(dlg, "ComboDrillParts", parts)
+            Ctl(Of CheckBox)(dlg, "ToggleDrillParts").Checked = True
+            Ctl(Of Button)(dlg, "btnOk").PerformClick()
+        Next
+        Dim holes = base.Children.Skip(1).ToList()
+        Assert.Equal({30.0, 30.0, 15.0}, holes.Select(Function(h) Num(h, 11)))
+        Assert.All(holes, Sub(h) Assert.Equal({50.0, 30.0, 30.0}, At(h)))
     End Sub
 
-    ''' <summary>The host calls Update after a change: a through hole takes the block's new height as its depth.</summary>
+    ''' <summary>Issue 51: dropped on the top face of the start's block, a through hole is cut in the block at the
+    ''' picked point with the block's height as its depth, and follows that height when the host calls Update.</summary>
     <Fact>
     Public Sub ThroughHoleFollowsTheBlockHeight()
-        Part.Reset(True) : Block.Reset(True) ' the sizeboxes the host keeps on every shape
         Dim dlg As New Holes.dlgHoles
         Dim hole = NewHole(dlg)
         Pick(dlg, "ComboSTDDim", "10")
         Ctl(Of CheckBox)(dlg, "ToggleThrough").Checked = True
         Ctl(Of Button)(dlg, "btnOk").PerformClick()
-        Assert.Equal(30.0, Num(hole, 11))
-        Block.Box = {0, 0, -20, 100, 60, 30} : Block.Reset(True) ' the user drags the bottom face 20 down
+        Assert.Contains(hole, Part.Children)
+        Assert.Equal({60.0, 40.0, 25.0}, At(hole))
+        Assert.Equal(25.0, Num(hole, 11))
+        Block.Box = {0, 0, -20, 120, 80, 25} : Block.Reset(True) ' the user drags the bottom face 20 down
         Call New Holes.HoleSimple().Update(hole)
-        Assert.Equal(50.0, Num(hole, 11))
+        Assert.Equal(45.0, Num(hole, 11))
     End Sub
 End Class

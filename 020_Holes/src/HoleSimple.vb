@@ -594,8 +594,10 @@ Public Class HoleSimple
         Dim mtx As Object = Nothing
         pDragDropHook.GetFastenerParent(mtx)
         Dim cParent As New ICAOCommon.ICMatrix4d
+        Dim cUnits As New ICAOCommon.UnitUtils
         For i As Integer = 0 To 15
-            cParent(i \ 4, i Mod 4) = mtx(i)
+            ' The translation (12 to 14) comes in mm; MultiHoles reads the matrix in page units.
+            cParent(i \ 4, i Mod 4) = If(i < 12 Or i > 14, mtx(i), cUnits.ConvertUnits(objHole.Page, mtx(i), ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS))
         Next
         Dim dlg As New dlgHoles
         dlg.IZBaseApp = zApp

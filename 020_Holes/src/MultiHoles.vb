@@ -54,9 +54,15 @@ Module MultiHoles
         cParentMatrix.GetAxisAndAngle(dax, day, daz, dangle)
         Dim globalPointMatrix As ICAOCommon.ICMatrix4d
         globalPointMatrix = GetPositionMtrx(objHole)
-        ' The hole's position matrix combined with the parent matrix gives the ray start in global
-        ' coordinates. dx, dy, dz are reused as pointStart for the depth distances.
+        ' The hole's position matrix combined with the parent matrix (the hole's part into its
+        ' parent) and the positions of the parents above, up to the scene, gives the ray start in
+        ' global coordinates. dx, dy, dz are reused as pointStart for the depth distances.
         globalPointMatrix.MultiplySelfByMatrix(cParentMatrix)
+        Dim obUp As Object = parentPart.parent.parent
+        Do While obUp.instanceshape.SystemID <> 0
+            globalPointMatrix.MultiplySelfByMatrix(GetPositionMtrx(obUp.instanceshape))
+            obUp = obUp.parent
+        Loop
         globalPointMatrix.GetTranslation(dx, dy, dz)
 
         ' The app object may expose only one of these two properties, so errors are ignored while
@@ -108,9 +114,9 @@ Module MultiHoles
         objTRC.RayPoint = objRayPoint
         objTRC.RayRadius = 0.001
         objTRC.RayTestRequestTypes = 22
-        ' The cap counts hits, not parts, and each crossed part normally yields an entry and an
-        ' exit hit for the pairing below.
-        objTRC.MaxHitNumber = iNumOfPart
+        ' The cap counts hits: each crossed part yields an entry and an exit hit for the pairing
+        ' below, two a part.
+        objTRC.MaxHitNumber = iNumOfPart * 2
 
         Dim arrayOfRayResult As IZArray
         arrayOfRayResult = zUtil.RayTest(objTRC)
@@ -295,9 +301,9 @@ Module MultiHoles
         hole.Diameter = dDiam
         newHole = hole.CreateInPart(objPart)
         unUtilPart = New ICAOCommon.UnitUtils
-        dx = unUtilPart.ConvertUnits(objPart.Page, cIZPoint.X, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
-        dy = unUtilPart.ConvertUnits(objPart.Page, cIZPoint.Y, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
-        dz = unUtilPart.ConvertUnits(objPart.Page, cIZPoint.Z, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
+        dx = unUtilPart.ConvertUnits(objPart.Page, cIZPoint.X, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+        dy = unUtilPart.ConvertUnits(objPart.Page, cIZPoint.Y, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+        dz = unUtilPart.ConvertUnits(objPart.Page, cIZPoint.Z, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
 
         Utils.SetShapePosition(newHole, dx, dy, dz)
         getHoleRotation(objPart.page, cIZPoint, cIZDir, dRX, dRY, dRZ, dAngle)
@@ -349,9 +355,9 @@ Module MultiHoles
         hole.Diameter = dDiam
         objNewHole = hole.CreateInPart(objPart)
         unUtilPart = New ICAOCommon.UnitUtils
-        dx = unUtilPart.ConvertUnits(objPart.Page, cIZPoint.X, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
-        dy = unUtilPart.ConvertUnits(objPart.Page, cIZPoint.Y, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
-        dz = unUtilPart.ConvertUnits(objPart.Page, cIZPoint.Z, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
+        dx = unUtilPart.ConvertUnits(objPart.Page, cIZPoint.X, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+        dy = unUtilPart.ConvertUnits(objPart.Page, cIZPoint.Y, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+        dz = unUtilPart.ConvertUnits(objPart.Page, cIZPoint.Z, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
 
         Utils.SetShapePosition(objNewHole, dx, dy, dz)
         getHoleRotation(objPart.Page, cIZPoint, cIZDir, drx, dry, drz, daxisangle)
@@ -378,9 +384,9 @@ Module MultiHoles
         Dim unUtilPart As ICAOCommon.UnitUtils
         Dim dx As Double, dy As Double, dz As Double
         unUtilPart = New ICAOCommon.UnitUtils
-        dx = unUtilPart.ConvertUnits(objPage, cIZPoint.X, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
-        dy = unUtilPart.ConvertUnits(objPage, cIZPoint.Y, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
-        dz = unUtilPart.ConvertUnits(objPage, cIZPoint.Z, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
+        dx = unUtilPart.ConvertUnits(objPage, cIZPoint.X, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+        dy = unUtilPart.ConvertUnits(objPage, cIZPoint.Y, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+        dz = unUtilPart.ConvertUnits(objPage, cIZPoint.Z, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
         vecPoint1.SetPosition(0, 0, 1)
         vecOrigine.SetPosition(0, 0, 0)
         vecDir.SetPosition(cIZDir.X, cIZDir.Y, cIZDir.Z)
@@ -610,9 +616,9 @@ Module MultiHoles
         objPart = tmpTS.instanceshape
 
         unUtil = New ICAOCommon.UnitUtils
-        dLx = unUtil.ConvertUnits(objPage, cZrayResult.HitPoint.X, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
-        dLy = unUtil.ConvertUnits(objPage, cZrayResult.HitPoint.Y, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
-        dLz = unUtil.ConvertUnits(objPage, cZrayResult.HitPoint.Z, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
+        dLx = unUtil.ConvertUnits(objPage, cZrayResult.HitPoint.X, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+        dLy = unUtil.ConvertUnits(objPage, cZrayResult.HitPoint.Y, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+        dLz = unUtil.ConvertUnits(objPage, cZrayResult.HitPoint.Z, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
 
         cItrf = New ICAOCommon.ICTransform
         cItrf.SetPosition(dLx, dLy, dLz)
