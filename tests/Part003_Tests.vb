@@ -68,11 +68,11 @@ Public Class Part003_Tests
         Dim blk = HostDrops.AddBlock(Doc, "Block", 100, 50, 20)
         Dim dlg = Pick(HostDrops.BlockTopFace(blk))
         Dim cyl = HostDrops.AddCylinder(Doc, "Cyl", 10, 30)
-        cyl.Shift(200, 0, 0)
-        Pick(HostDrops.BlockTopFace(cyl))   ' its top face
+        cyl.Shift(200, -120, 60)
+        Pick(HostDrops.BlockTopFace(cyl))   ' its top face; local: in the cylinder's frame
         Assert.Equal(2, Grid(dlg).Rows.Count)
         Assert.Equal(New Object() {50.0, 25.0, 20.0, 50.0, 25.0, 20.0, "Scene1\Block"}, Row(dlg, 0))
-        Assert.Equal(New Object() {200.0, 0.0, 30.0, 200.0, 0.0, 30.0, "Scene1\Cyl"}, Row(dlg, 1))
+        Assert.Equal(New Object() {200.0, -120.0, 90.0, 0.0, 0.0, 30.0, "Scene1\Cyl"}, Row(dlg, 1))
 
         Dim xls = IO.Path.Combine(IO.Path.GetTempPath(), "p003_" & Guid.NewGuid().ToString("N") & ".xls")
         SaveAs(xls, Sub() Ctl(dlg, "tsExportTOExcel").PerformClick())
@@ -87,25 +87,26 @@ Public Class Part003_Tests
         Dim dxf = IO.Path.ChangeExtension(xls, ".dxf")
         SaveAs(dxf, Sub() Ctl(dlg, "tsExportTODXF").PerformClick())
         Dim pts = WW.Cad.IO.DxfReader.Read(dxf).Entities.OfType(Of WW.Cad.Model.Entities.DxfPoint)().ToList()
-        Assert.Equal({New WW.Math.Point3D(50, 25, 20), New WW.Math.Point3D(200, 0, 30)}, pts.Select(Function(p) p.Position))
+        Assert.Equal({New WW.Math.Point3D(50, 25, 20), New WW.Math.Point3D(200, -120, 90)}, pts.Select(Function(p) p.Position))
         Assert.Equal("INTERSECTION", pts(0).Layer.Name)
     End Sub
 
     <Fact>
-    Public Sub RightButtonListsThePartsCentreOfGravity()
+    Public Sub RightButtonListsTheTurnedPartsCentreOfGravity()
         Dim blk = HostDrops.AddBlock(Doc, "Block", 100, 50, 20)
+        blk.Shift(250, -120, 60)
+        blk.Rotate(2, Math.PI / 2)
         Dim hook = HostDrops.BlockTopFace(blk)
         hook.RightButtonDown = True
         Dim dlg = Pick(hook)
-        Assert.Equal(New Object() {50.0, 25.0, 10.0}, Row(dlg, 0).Take(3).ToArray())
+        Assert.Equal(New Object() {240.0, -95.0, 110.0, 50.0, 25.0, 10.0}, Row(dlg, 0).Take(6).ToArray())
     End Sub
 
     <Fact>
     Public Sub SphereFaceListsItsCentre()
         Dim sph = HostDrops.AddSphere(Doc, "Ball", 25)
-        sph.Shift(0, 0, 40)
-        Dim dlg = Pick(HostDrops.SphereFace(sph))
-        Assert.Equal(New Object() {0.0, 0.0, 40.0, 0.0, 0.0, 40.0}, Row(dlg, 0).Take(6).ToArray())
+        Dim dlg = Pick(HostDrops.SphereFace(sph))   ' picked on its top
+        Assert.Equal(New Object() {0.0, 0.0, 0.0, 0.0, 0.0, 0.0}, Row(dlg, 0).Take(6).ToArray())
     End Sub
 
     <Fact>

@@ -12,7 +12,7 @@ Public Class Part023_Tests
     Private ReadOnly App As New StandInApp()
     Private ReadOnly Shaft As Element
 
-    ''' <summary>A shaft part of diameter 20 whose top edge lies at its origin, placed away from the scene's origin.</summary>
+    ''' <summary>The start's cylinder part, diameter 20, placed away from the scene's origin.</summary>
     Public Sub New()
         Using k = Registry.CurrentUser.CreateSubKey(Key)
             Dim data = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "data"))
@@ -25,10 +25,8 @@ Public Class Part023_Tests
         Catch
         End Try
         App.NewScene()
-        Shaft = App.ActiveScene.AddShape(Nothing, 3, "Shaft")
-        Shaft.Box = {-10, -10, -50, 10, 10, 0}
-        Shaft.FaceType = interop.ICApiIronCAD.eZSurfaceType.Z_SURFACE_CYLINDER
-        Shaft.Shift(200, 100, 30)
+        Shaft = HostDrops.AddCylinder(App.ActiveScene, "Shaft", 10, 50)
+        Shaft.Shift(200, 100, -20)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -41,12 +39,19 @@ Public Class Part023_Tests
         Return CType(f.Controls.Find(name, True).Single(), T)
     End Function
 
-    ''' <summary>The drop from the catalogue; the user then picks the shaft tab (its first type, dynamic).</summary>
-    Private Function DropOnShaft() As dlgORings
+    ''' <summary>The drop from the catalogue on a shaft's top edge (licensed: its dialog opened again as the drop
+    ''' opens it behind a granted licence); the user then picks the shaft tab (its first type, dynamic).</summary>
+    Private Function DropOnShaft(Optional target As Element = Nothing, Optional licensed As Boolean = False) As dlgORings
+        Dim p As Placement
         Using New ModalCloser()
-            HostDrops.Drop(App, "Orings.Placement", "OnDragDropCreateOring", HostDrops.CylinderEdge(Shaft))
+            p = HostDrops.Drop(App, "Orings.Placement", "OnDragDropCreateOring", HostDrops.CylinderEdge(If(target, Shaft)))
         End Using
         Dim f = Application.OpenForms.OfType(Of dlgORings).Single()
+        If licensed Then
+            Ctl(Of Button)(f, "btnCancel").PerformClick()
+            f = New dlgORings With {.OnEdit = False, .LicenseExpired = False, .Placement = p, .IsOnSolidEdge = f.IsOnSolidEdge}
+            f.Show(New IPROMain.Win32HWNDWrapper(New IntPtr(App.hwnd)))
+        End If
         Dim tabs = Ctl(Of Infragistics.Win.UltraWinTabControl.UltraTabControl)(f, "TabTypes")
         tabs.SelectedTab = tabs.Tabs(0)
         Return f
@@ -56,8 +61,8 @@ Public Class Part023_Tests
         Return App.ActiveScene.Root.Children.Where(Function(c) "ORing".Equals(c.Components(34).Item(1).Variable(2, 1).Value)).ToList()
     End Function
 
-    Private Function Seats() As List(Of Element)
-        Return Shaft.Children.Where(Function(c) "HORing".Equals(c.Components(34).Item(1).Variable(2, 1).Value)).ToList()
+    Private Function Seats(Optional part As Element = Nothing) As List(Of Element)
+        Return If(part, Shaft).Children.Where(Function(c) "HORing".Equals(c.Components(34).Item(1).Variable(2, 1).Value)).ToList()
     End Function
 
     ''' <summary>The points of the shape's drawn section (x = radius, y = axial), rounded.</summary>
@@ -90,18 +95,19 @@ Public Class Part023_Tests
     End Sub
 
     <Fact>
-    Public Sub SeatModeCutsTheGrooveToTheTableDimensions()
-        SaveSetting("IronPROXT-ORings", "ORings", "IDHollowMode", "1")   ' ring and seat, as chosen last time
-        Dim other = App.ActiveScene.AddShape(Nothing, 3, "Other")         ' another shaft, at the origin
-        other.Box = {-10, -10, -50, 10, 10, 0}
-        Dim f = DropOnShaft()
+    Public Sub SeatModeCutsTheGrooveInTheCylinderToTheTableDimensions()
+        Dim cyl = HostDrops.AddCylinder(App.ActiveScene, "Cyl", 15, 25)   ' d30, its top edge 25 above its origin
+        cyl.Shift(150, 80, 0)
+        Dim f = DropOnShaft(cyl, licensed:=True)
+        Ctl(Of ComboBox)(f, "ComboHollowMode").SelectedIndex = 1             ' O-ring and seat
         Ctl(Of Button)(f, "btnOk").PerformClick()
 
-        Assert.Empty(other.Children)
-        Dim seat = Seats().Single()
-        Assert.Equal("HORing 20", seat.Name)
-        ' groove from the shaft radius 10 down to the groove diameter 16.4, width 3.2
-        Assert.Equal({10, 3.2, 8.2, 3.2, 8.2, 0, 10, 0, 10, 3.2}, Points(seat))
+        Assert.Empty(Seats())
+        Dim seat = Seats(cyl).Single()
+        Assert.Equal("HORing 30", seat.Name)
+        ' in the cylinder, a quarter of the groove width below its top edge; from the shaft radius 15 down to 12.8, width 4
+        Assert.Equal({0.0, 0, 24}, {1, 2, 3}.Select(Function(i) Math.Round(CDbl(seat.Components(4).Item(1).Variable(i).Value), 6)))
+        Assert.Equal({15, 4, 12.8, 4, 12.8, 0, 15, 0, 15, 4}, Points(seat))
         Assert.Equal(1, CInt(seat.Components(14).Item(1).Variable(1).Value))                       ' subtracted
         Assert.Equal(Rings().Single().Id, CInt(seat.Components(34).Item(1).Variable(1, 2).Value))    ' linked to its ring
     End Sub

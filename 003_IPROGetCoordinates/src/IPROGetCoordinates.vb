@@ -162,6 +162,12 @@ Public Class IPROGetCoordinates
                     dX = objPart.AnalysisData.CenterOfGravityX()
                     dY = objPart.AnalysisData.CenterOfGravityY()
                     dZ = objPart.AnalysisData.CenterOfGravityZ()
+                    ' The centre of gravity is given in the part's parent frame; the inverse of the
+                    ' master matrix brings it into the part's own frame, where the pick point lies.
+                    Dim cMtxToPart As New ICAOCommon.ICMatrix4d, cVecCoG As New ICAOCommon.ICVector4d
+                    cMtxToPart.Copy(cMatrixMaster) : cMtxToPart.Invert()
+                    cVecCoG.SetPosition(dX, dY, dZ)
+                    cMtxToPart.MultiplyByPoint(cVecCoG).GetPosition(dX, dY, dZ)
                 Else
                     dX = pDragDropHook.HitPointX(0)
                     dY = pDragDropHook.HitPointY(0)
@@ -376,11 +382,11 @@ Public Class IPROGetCoordinates
         mtxResults(2, 1) = mtx(9)
         mtxResults(2, 2) = mtx(10)
         mtxResults(2, 3) = mtx(11)
-        ' Only the translation row is converted from millimetres to metres, e.g. 250 becomes 0.25.
-        ' The rotation terms and the last element are copied unchanged.
-        mtxResults(3, 0) = cUnit.ConvertUnits(Nothing, mtx(12), ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
-        mtxResults(3, 1) = cUnit.ConvertUnits(Nothing, mtx(13), ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
-        mtxResults(3, 2) = cUnit.ConvertUnits(Nothing, mtx(14), ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
+        ' Only the translation row is converted from millimetres to page units, e.g. 25.4 becomes
+        ' 1 in inches. The rotation terms and the last element are copied unchanged.
+        mtxResults(3, 0) = cUnit.ConvertUnits(Nothing, mtx(12), ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+        mtxResults(3, 1) = cUnit.ConvertUnits(Nothing, mtx(13), ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
+        mtxResults(3, 2) = cUnit.ConvertUnits(Nothing, mtx(14), ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
         mtxResults(3, 3) = mtx(15)
 
         cICMtr4d.SetMatrix(mtxResults)

@@ -96,11 +96,11 @@ Module HoleUtils
         results(2) = dz
 
         iZMathPoint = izMathUtility.CreateMathPoint(results)
-        ' The origin is converted from page units to meters. The direction is a unit vector and
-        ' needs no conversion.
-        iZMathPoint.X = ConvertFromPageUnitToUnit(objShapeSeeger.page, dx, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
-        iZMathPoint.Y = ConvertFromPageUnitToUnit(objShapeSeeger.page, dy, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
-        iZMathPoint.Z = ConvertFromPageUnitToUnit(objShapeSeeger.page, dz, ICAOCommon.UnitUtils.ICUnit.UNIT_METERS)
+        ' The origin is converted from page units to millimetres. The direction is a unit vector
+        ' and needs no conversion.
+        iZMathPoint.X = ConvertFromPageUnitToUnit(objShapeSeeger.page, dx, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
+        iZMathPoint.Y = ConvertFromPageUnitToUnit(objShapeSeeger.page, dy, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
+        iZMathPoint.Z = ConvertFromPageUnitToUnit(objShapeSeeger.page, dz, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
 
         izMathVector = izMathUtility.CreateMathVector(results)
         izMathVector.X = icGrooveAxis.X

@@ -273,7 +273,7 @@ Module Utils
     End Function
 
     ''' <summary>
-    ''' A host matrix (16 values row by row, translation in metres) as a matrix in page units.
+    ''' A host matrix (16 values row by row, translation in millimetres) as a matrix in page units.
     ''' </summary>
     Public Function GetMatrix4dFromArray(mtx() As Double, objPage As Object) As ICMatrix4d
         Dim dmtx(3, 3) As Double
@@ -281,7 +281,7 @@ Module Utils
             dmtx(i \ 4, i Mod 4) = mtx(i)
         Next
         For i As Integer = 0 To 2
-            dmtx(3, i) = ConvertUnit(objPage, mtx(12 + i), UnitUtils.ICUnit.UNIT_METERS, UnitUtils.ICUnit.UNIT_PAGEUNITS)
+            dmtx(3, i) = ConvertUnit(objPage, mtx(12 + i), UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_PAGEUNITS)
         Next
         Dim mtxRet As New ICMatrix4d
         mtxRet.SetMatrix(dmtx)
