@@ -105,8 +105,9 @@ Public Class Part003_Tests
     <Fact>
     Public Sub SphereFaceListsItsCentre()
         Dim sph = HostDrops.AddSphere(Doc, "Ball", 25)
+        sph.Shift(100, -50, 40)
         Dim dlg = Pick(HostDrops.SphereFace(sph))   ' picked on its top
-        Assert.Equal(New Object() {0.0, 0.0, 0.0, 0.0, 0.0, 0.0}, Row(dlg, 0).Take(6).ToArray())
+        Assert.Equal(New Object() {100.0, -50.0, 40.0, 0.0, 0.0, 0.0}, Row(dlg, 0).Take(6).ToArray())
     End Sub
 
     <Fact>

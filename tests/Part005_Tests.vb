@@ -196,8 +196,8 @@ Public Class Part005_Tests
     <Fact>
     Public Sub CutLeavesTwoPipesWhoseLengthsAddUp()
         Dim asm = Doc.AddAssembly("Frame"), pipe = CataloguePipe(26.9, 2.6)
-        asm.Rotate(1, Math.PI / 2) : asm.Shift(-300, 150, 40)
         asm.AddChild(pipe) : pipe.Shift(30, 20, 10)
+        asm.Rotate(1, Math.PI / 2) : asm.Shift(-300, 150, 40)
         pipe.Components(1).Item(1).Variable(3).Value = 420.0
         Drop(pipe)
         Dim hook = HostDrops.CylinderFace(pipe)

@@ -66,8 +66,8 @@ Public Class Part006_Tests
     ''' pipe's Pipe_M and constrains it there. Returns pipe, valve, assembly.</summary>
     Private Function PipeWithValve() As Element()
         Dim asm = Doc.AddAssembly("Frame"), duct = HostDrops.AddCylinder(Doc, "Duct", 20, 90)
-        asm.Rotate(1, Math.PI / 2) : asm.Shift(-300, 150, 40)
         asm.AddChild(duct) : duct.Shift(30, 20, 10)
+        asm.Rotate(1, Math.PI / 2) : asm.Shift(-300, 150, 40)
         Dim dlg = Behind("InsertAtDrop", HostDrops.BlockTopFace(duct))
         Pick(dlg, "Pipe.ics")
         Press(dlg, "btnOk")

@@ -26,7 +26,6 @@ Public Class Part020_Tests
         Part = HostDrops.AddBlock(App.NewScene(), "Plate", 120, 80, 25) ' the start's "Add block", moved away
         Part.Shift(300, 200, 50)
         Block = Part.Children.Single()
-        Part.Reset(True) : Block.Reset(True) ' the sizeboxes the host keeps on every shape
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -216,10 +215,9 @@ Public Class Part020_Tests
     <Fact>
     Public Sub HolesDrillThePartStackedUnderIt()
         Dim asm = App.ActiveScene.AddAssembly("Asm")
-        asm.Shift(-300, 150, 40)
         Dim base = HostDrops.AddBlock(App.ActiveScene, "Base", 160, 100, 30)
-        base.Shift(280, 190, 20) : base.Reset(True)
-        asm.AddChild(Part) : asm.AddChild(base)
+        base.Shift(280, 190, 20)
+        asm.AddChild(Part) : asm.AddChild(base) : asm.Shift(-300, 150, 40)
         Dim face = HostDrops.BlockTopFace(Part)
         face.HitPoint = {30, 20, 25}
         For Each parts In {" 2", " 4", ""}

@@ -99,9 +99,9 @@ Public Class Part029_Tests
     <Fact>
     Public Sub DroppedOnAPartTheSectionLandsBesideItOnTheFace()
         Dim frame = Doc.AddAssembly("Frame")
-        frame.Shift(-300, 150, 40)
         Dim plate = HostDrops.AddBlock(Doc, "Plate", 100, 60, 20)
         frame.AddChild(plate)
+        frame.Shift(-300, 150, 40)
         plate.Shift(250, -120, 60)
         plate.Rotate(2, Math.PI / 2)                    ' its top face (normal +Z) now looks along the frame's -X
         Dim part = Create("IPE100", HostDrops.BlockTopFace(plate))
