@@ -101,6 +101,16 @@ Public Class Part027_Tests
     End Sub
 
     <Fact>
+    Public Sub PlaceSphereOnCOG_OfASelectedAssembly_PutsTheMarkerInItAtItsCentre()
+        Dim p = HostDrops.AddBlock(Doc, "P", 100, 60, 20)
+        Dim asm = Doc.AddAssembly("Asm") : asm.AddChild(p) : asm.Shift(-300, 150, 40) : asm.Rotate(1, Math.PI / 2)
+        Doc.Page.SelectItem(asm)
+        Behind("PlaceSphereOnCOG", HostDrops.BlockTopFace(p))
+        Dim m = CType(asm.Children.Single(Function(c) c.Name = "CenterOfGravity").GetTransformToGlobal(), MathMatrix).M
+        Assert.Equal({-250.0, 140.0, 70.0}, {Math.Round(m(12), 6), Math.Round(m(13), 6), Math.Round(m(14), 6)})
+    End Sub
+
+    <Fact>
     Public Sub ConfigUsingCustomData_LeavesOnlyTheListedPartsUnsuppressedAndNamesTheConfiguration()
         Dim asm = Doc.AddAssembly("Asm"), p1 = Doc.AddPart("P1", asm), p2 = Doc.AddPart("P2", asm)
         Behind("CreateConfigUsingCustomData", Doc, "Steel only", New Integer() {p1.Id})
