@@ -45,8 +45,8 @@ Public Class Part011_Tests
         Return CType(f.Controls.Find(name, True).Single(), T)
     End Function
 
-    Private Function Drop() As dlgBearings
-        HostDrops.Drop(App, "Cuscinetti.Placement", "OnDragDropCreateBearing", HostDrops.CylinderEdge(Shaft))
+    Private Function Drop(Optional target As DragDropHook = Nothing) As dlgBearings
+        HostDrops.Drop(App, "Cuscinetti.Placement", "OnDragDropCreateBearing", If(target, HostDrops.CylinderEdge(Shaft)))
         Return Application.OpenForms.OfType(Of dlgBearings).Single()
     End Function
 
@@ -85,6 +85,15 @@ Public Class Part011_Tests
         Assert.Equal(code, b.BOMPartNumber)
         Assert.Equal(descr, b.BOMDescription)
         Assert.Equal(50.0, CDbl(b.Components(4).Item(1).Variable(3).Value), 6)   ' on the top edge
+    End Sub
+
+    ''' <summary>Issue 54: on a moved, a turned or an assembled shaft the bearing of its bore sits on the shaft's edge.</summary>
+    <Theory>
+    <InlineData(0, 10, "20")> <InlineData(1, 10, "20")> <InlineData(2, 10, "20")> <InlineData(0, 12.5, "25")> <InlineData(1, 12.5, "25")> <InlineData(2, 12.5, "25")>
+    Public Sub Drop_OnAMovedTurnedOrAssembledShaft_SitsOnItsEdge(where As Integer, r As Double, bore As String)
+        Dim s = ShaftTargets.Shaft(App, where, r)
+        Ctl(Of Button)(Drop(HostDrops.CylinderEdge(s)), "btnOk").PerformClick()
+        Assert.Equal(bore, Slot(ShaftTargets.Placed(s), 2, 7))
     End Sub
 
     <Fact>
@@ -169,3 +178,31 @@ Public Class Part011_Tests
         Assert.All(pts, Sub(p) Assert.True(p(0) >= 10 - 0.000001 AndAlso p(0) <= od / 2 + 0.000001 AndAlso p(1) >= -0.000001 AndAlso p(1) <= width + 0.000001, $"({p(0)}, {p(1)})"))
     End Sub
 End Class
+
+''' <summary>Issue 54's targets and check, shared by 011, 017, 019 and 028's drop tests.</summary>
+Friend Module ShaftTargets
+    ''' <summary>A shaft of radius r, 50 high, at (250,-120,60) (where 0), the same turned 90 degrees about Y (1), or at
+    ''' (30,20,10) in an assembly moved to (-300,150,40) and turned 90 degrees about X (2).</summary>
+    Friend Function Shaft(app As StandInApp, where As Integer, r As Double) As Element
+        Dim s = HostDrops.AddCylinder(app.ActiveScene, "Shaft", r, 50)
+        If where = 2 Then
+            Dim a = app.ActiveScene.AddAssembly("Assembly")
+            a.AddChild(s) : s.Shift(30, 20, 10) : a.Rotate(1, Math.PI / 2) : a.Shift(-300, 150, 40)
+        Else
+            If where = 1 Then s.Rotate(2, Math.PI / 2)
+            s.Shift(250, -120, 60)
+        End If
+        Return s
+    End Function
+
+    ''' <summary>The part dropped on s's top edge: beside s in its parent, at the edge's centre, its Z along the shaft's.</summary>
+    Friend Function Placed(s As Element) As Element
+        Dim p = s.ParentElement.Children.Single(Function(c) c IsNot s AndAlso c.Components(34).Count > 0)
+        Dim m = s.Transform.M, t = p.Transform.M
+        For j = 0 To 2
+            Assert.Equal(50 * m(8 + j) + m(12 + j), t(12 + j), 6)
+            Assert.Equal(m(8 + j), t(8 + j), 6)
+        Next
+        Return p
+    End Function
+End Module

@@ -92,26 +92,46 @@ Public Class Part017_Tests
         Assert.Equal("SPUR-M2-Z20", spur.BOMPartNumber)
         Assert.Equal(4 * 20 + 1, Curves(spur, "Spur Gear"))   ' 4 curves a tooth, closed
     End Sub
-    ''' <summary>A spur dropped on a spur (both fast: no interference turning) takes ratio x teeth and sits at the centre distance.</summary>
-    <Fact>
-    Public Sub Spur_DroppedOnASpur_MeshesAtTheCentreDistance()
-        Dim f = Drop(0, HostDrops.EmptySpace(App, 0, 0, 0))
+    ''' <summary>Issue 55: a spur dropped on a spur (both fast: no interference turning) takes ratio x teeth and sits the
+    ''' centre distance from it toward the pick (given in the gear's own frame), and a third (ratio 0.5) on the second
+    ''' the same: for a first gear on a shaft at (250,-120,60), the same turned 30 degrees about its own axis, and one
+    ''' lying along X.</summary>
+    <Theory>
+    <InlineData(0, 0)> <InlineData(0, 30)> <InlineData(1, 0)>
+    Public Sub Spur_DroppedOnASpur_MeshesTowardThePick(where As Integer, turn As Double)
+        Dim f = Drop(0, HostDrops.CylinderEdge(ShaftTargets.Shaft(App, where, 10)))
         Ctl(Of CheckBox)(f, "ToggleFastSpur").Checked = True
         Ctl(Of Button)(f, "btnOk").PerformClick()
-        Dim first = Gears("Spur").Single()
-        Dim hook = HostDrops.BlockTopFace(first)
-        hook.HitPoint = {100, 0, 0}
-        f = Drop(0, hook)
-        Ctl(Of CheckBox)(f, "ToggleFastSpur").Checked = True
-        Ctl(Of TextBox)(f, "txtSpurI").Text = "2"
-        GetType(dlgGears).GetMethod("txtSpurI_Validating", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {Nothing, New ComponentModel.CancelEventArgs()})
-        Ctl(Of Button)(f, "btnOk").PerformClick()
-        Dim driven = Gears("Spur").Single(Function(g) g IsNot first)
-        Assert.Equal(40, Num(driven, 1))
-        Dim x = CDbl(driven.Components(4).Item(1).Variable(1).Value), y = CDbl(driven.Components(4).Item(1).Variable(2).Value)
-        Assert.Equal(60, Math.Sqrt(x * x + y * y), 6)   ' m (z1 + z2) / 2 = 2 (20 + 40) / 2
+        Dim gear = Gears("Spur").Single(), a = 14.93 * Math.PI / 180
+        gear.Rotate(3, turn * Math.PI / 180)
+        For Each ratio In {"2", "0.5"}
+            Dim hook = HostDrops.BlockTopFace(gear)
+            hook.HitPoint = {100 * Math.Cos(a), 100 * Math.Sin(a), hook.HitPoint(2)}
+            f = Drop(0, hook)
+            Ctl(Of CheckBox)(f, "ToggleFastSpur").Checked = True
+            Ctl(Of TextBox)(f, "txtSpurI").Text = ratio
+            GetType(dlgGears).GetMethod("txtSpurI_Validating", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {Nothing, New ComponentModel.CancelEventArgs()})
+            Ctl(Of Button)(f, "btnOk").PerformClick()
+            Dim driven = Gears("Spur").Last()
+            Dim m = gear.Transform.M, t = driven.Transform.M, d = Num(gear, 1) + Num(driven, 1)   ' m (z1 + z2) / 2, m 2
+            Assert.Equal(Num(gear, 1) * Val(ratio), Num(driven, 1))
+            For k = 0 To 2
+                Assert.Equal(d * Math.Cos(a) * m(k) + d * Math.Sin(a) * m(4 + k) + m(12 + k), t(12 + k), 3)   ' 017's angle is a Single
+            Next
+            gear = driven
+        Next
     End Sub
 
+    ''' <summary>Issue 54: on a moved, a turned or an assembled shaft a spur of either size sits on the shaft's edge.</summary>
+    <Theory>
+    <InlineData(0, "20")> <InlineData(1, "20")> <InlineData(2, "20")> <InlineData(0, "40")> <InlineData(1, "40")> <InlineData(2, "40")>
+    Public Sub Spur_DroppedOnAMovedTurnedOrAssembledShaft_SitsOnItsEdge(where As Integer, z As String)
+        Dim s = ShaftTargets.Shaft(App, where, 10)
+        Dim f = Drop(0, HostDrops.CylinderEdge(s)), c = Ctl(Of ComboBox)(f, "ComboSpurZ")
+        c.SelectedIndex = c.FindStringExact(z)
+        Ctl(Of Button)(f, "btnOk").PerformClick()
+        Assert.Equal(CDbl(z), Num(ShaftTargets.Placed(s), 1))
+    End Sub
 
     <Fact>
     Public Sub Rack_PlacedFromTheTable()

@@ -39,8 +39,8 @@ Public Class Part019_Tests
         Return CType(f.Controls.Find(name, True).Single(), T)
     End Function
 
-    Private Function Drop() As dlgHolderRings
-        HostDrops.Drop(App, "AnelliTenuta.Placement", "OnDragDropCreateHolderRing", HostDrops.CylinderEdge(Shaft))
+    Private Function Drop(Optional target As DragDropHook = Nothing) As dlgHolderRings
+        HostDrops.Drop(App, "AnelliTenuta.Placement", "OnDragDropCreateHolderRing", If(target, HostDrops.CylinderEdge(Shaft)))
         Return Application.OpenForms.OfType(Of dlgHolderRings).Single()
     End Function
 
@@ -77,6 +77,15 @@ Public Class Part019_Tests
         Assert.Equal("35", Slot(ring, 2, V.eyeArrD2))
         Assert.Equal(50.0, CDbl(ring.Components(4).Item(1).Variable(3).Value), 6)   ' on the top edge
         Assert.Equal("{D11F00B4-EAB9-11D4-85B0-00E08110F9CF}", ring.Components(43).Item(1).Variable(1).Value)
+    End Sub
+
+    ''' <summary>Issue 54: on a moved, a turned or an assembled shaft the ring of the next lower size sits on the shaft's edge.</summary>
+    <Theory>
+    <InlineData(0, 11, "20")> <InlineData(1, 11, "20")> <InlineData(2, 11, "20")> <InlineData(0, 20.3, "40")> <InlineData(1, 20.3, "40")> <InlineData(2, 20.3, "40")>
+    Public Sub Drop_OnAMovedTurnedOrAssembledShaft_SitsOnItsEdge(where As Integer, r As Double, d1 As String)
+        Dim s = ShaftTargets.Shaft(App, where, r)
+        Ctl(Of Button)(Drop(HostDrops.CylinderEdge(s)), "btnOk").PerformClick()
+        Assert.Equal(d1, Slot(ShaftTargets.Placed(s), 2, V.eyeArrD1))
     End Sub
 
     <Fact>

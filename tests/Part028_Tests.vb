@@ -45,12 +45,12 @@ Public Class Part028_Tests
         Fld(Of Button)(f, name).PerformClick()
     End Sub
 
-    ''' <summary>The drop just behind its licence check (the stand-in refuses every licence), at (10, 20, 0) in empty space,
+    ''' <summary>The drop just behind its licence check (the stand-in refuses every licence), at (10, 20, 0) in empty space or on target,
     ''' with the spring kind's tab remembered and its fast mode off (so the coils are drawn).</summary>
-    Private Function Drop(kind As Integer) As dlgSprings
+    Private Function Drop(kind As Integer, Optional target As DragDropHook = Nothing) As dlgSprings
         SaveSetting("IronPROXT-Springs", "Springs", "SpringType", CStr(kind))
         Dim p As New Placement()
-        Dim f = Shown(CType(GetType(Placement).GetMethod("Place", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(p, {HostDrops.EmptySpace(App, 10, 20, 0)}), dlgSprings))
+        Dim f = Shown(CType(GetType(Placement).GetMethod("Place", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(p, {If(target, HostDrops.EmptySpace(App, 10, 20, 0))}), dlgSprings))
         Fld(Of CheckBox)(f, {"ToggleFastCompression", "ToggleFastExtension", "ToggleFastTorsion"}(kind)).Checked = False
         Return f
     End Function
@@ -82,6 +82,15 @@ Public Class Part028_Tests
         Assert.Equal("Wire diameter=2 Coil diameter=20 Pitch=5 Material=EN 10270-1 SH", String.Join(" ", s.CustomProps.Items.Select(Function(k) $"{k.Key}={k.Value}")))
         Assert.Equal(2, s.Children.Where(Function(c) c.Name = "SpringEnd").Count())
         Assert.Equal(9 * 8, Sections(s, "SpringBody"))          ' 9 turns of the 5 mm pitch between the ends
+    End Sub
+
+    ''' <summary>Issue 54: on a moved, a turned or an assembled shaft a compression or a torsion spring sits on the shaft's edge.</summary>
+    <Theory>
+    <InlineData(0, 0)> <InlineData(1, 0)> <InlineData(2, 0)> <InlineData(0, 2)> <InlineData(1, 2)> <InlineData(2, 2)>
+    Public Sub Drop_OnAMovedTurnedOrAssembledShaft_SitsOnItsEdge(where As Integer, kind As Integer)
+        Dim s = ShaftTargets.Shaft(App, where, 10)
+        Press(Drop(kind, HostDrops.CylinderEdge(s)), "btnOk")
+        ShaftTargets.Placed(s)
     End Sub
 
     <Fact>

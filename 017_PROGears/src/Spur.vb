@@ -1685,7 +1685,7 @@ Public Class Spur
         ' Compute the right angle considering the ZEROs of math on the X
         ''''''''''''''''''''''''''''''''''''''''
         ' Angle
-        dAngle = Utils.GetAngleBetweenTwoPoints(dPx, dPy, dPickPointX, sPickPointY)
+        dAngle = Utils.GetAngleBetweenTwoPoints(0, 0, dPickPointX, sPickPointY)
 
         ' Interasse
         ''''''''''''''''''''''''''''''''''''''''''''''
@@ -1697,8 +1697,8 @@ Public Class Spur
         objTransformNewGear = New ICAOCommon.ICTransform
         Call objTransformNewGear.InheritTransform(objTransformGear)
 
-        ' The shift is applied in the gear's local frame. With a centre distance of 60 and an
-        ' angle of 90 degrees, the offset is (0, 60).
+        ' The shift is applied in the gear's local frame, where the hook gives the pick point and the
+        ' angle is taken. With a centre distance of 60 and an angle of 90 degrees, the offset is (0, 60).
         Call objTransformNewGear.ShiftLocal(dRelx, dRelY, 0)
         Call objTransformNewGear.GetPosition(dPosX, dPosY, dPosZ)
 
