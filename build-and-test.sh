@@ -14,11 +14,16 @@ xvfb-run -a bash -c '
   rc=0
   for f in ../tests/*_Tests.vb; do
     cls="Tests.$(basename "$f" .vb)"
-    home=$(mktemp -d)
-    HOME=$home MONO_REGISTRY_PATH=$home/machine MONO_IOMAP=all timeout 600 mono "$RUNNER" Tests.dll \
-      -parallel none -noshadow -class "$cls" -xml "TestResults/$cls.xml" || rc=1
-    [ -f "TestResults/$cls.xml" ] || { echo "$cls: no results (the run did not finish)"; rc=1; }
-    rm -rf "$home"
+    # Mono now and then crashes while the runner unloads the tests, before it writes their results: then once more
+    for try in 1 2; do
+      home=$(mktemp -d)
+      HOME=$home MONO_REGISTRY_PATH=$home/machine MONO_IOMAP=all timeout 300 mono "$RUNNER" Tests.dll \
+        -parallel none -noshadow -class "$cls" -xml "TestResults/$cls.xml"; r=$?
+      rm -rf "$home"
+      [ -f "TestResults/$cls.xml" ] && break
+      echo "$cls: no results (the run did not finish)"
+    done
+    [ $r -eq 0 ] && [ -f "TestResults/$cls.xml" ] || rc=1
   done
   exit $rc' || rc=1
 python3 - <<'PY'
