@@ -40,8 +40,8 @@ Public Class Part018_Tests
     End Function
 
     ''' <summary>The drop's work behind its licence check: the hit face, its diameter, the probes, the dialog.</summary>
-    Private Function Drop() As LanteVo.dlgGroove
-        Dim hook = FaceHook()
+    Private Function Drop(Optional hook As DragDropHook = Nothing) As LanteVo.dlgGroove
+        hook = If(hook, FaceHook())
         Dim g As New LanteVo.Grooves()
         For Each kv In New Dictionary(Of String, Object) From {{"m_cIZApp", App}, {"m_objPage", hook.Page},
                 {"m_objTShapeToDrill", hook.HitElement.Part(True)}, {"m_cSelEdge", hook.HitElement}, {"m_D", hook.HitElement.MajorRadius * 2}}
@@ -103,6 +103,17 @@ Public Class Part018_Tests
         Assert.Contains(String.Format("Fillet({0},{1})", 2, 0.6), path.Segments)
         Assert.Equal("{3AB9A016-0B16-43c2-863C-B45E756743D7}", g.Components(43).Item(1).Variable(1).Value)
         Assert.Empty(Part.Children.Where(Function(c) c.Name = "TMP_Cylinder"))
+    End Sub
+
+    <Fact>
+    Public Sub DropOnTheStartsCylinderCutsAGrooveInIt()
+        Dim shaft = HostDrops.AddCylinder(App.ActiveScene, "Cylinder2", 10, 40)   ' the start's "Add cylinder", moved
+        shaft.Shift(250, -120, 60)
+        Dim dlg = Drop(HostDrops.CylinderFace(shaft))
+        ChooseForm(dlg, "E")
+        Ctl(Of Button)(dlg, "btnOk").PerformClick()
+        Dim g = shaft.Children.Single(Function(c) "Groove".Equals(c.Components(34).Item(1).Variable(2, 1).Value))
+        Assert.Equal(20.0, CDbl(Slot(g, 10)))
     End Sub
 
     <Fact>
