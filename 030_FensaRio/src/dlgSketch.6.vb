@@ -42,8 +42,7 @@ Partial Public Class dlgSketch
         PanelWall.Focus()
         m_bOnInit = False
         If m_cActiveWall Is Nothing Then Exit Sub
-        m_cActiveWall.Height = Val(ComboWallH.Text.Replace(",", "."))
-        m_cActiveWall.Thickness = Val(ComboWallTh.Text.Replace(",", "."))
+        TakeWallSizes()
         m_cActiveWall.Reflection = CheckedReflection(OptWallReflession0, OptWallReflession1, OptWallReflession2, OptWallReflession3)
         m_cActiveWall.Texture = m_strWallPaint
     End Sub
@@ -58,10 +57,21 @@ Partial Public Class dlgSketch
         PanelPoly.Focus()
         m_bOnInit = False
         If m_cActivePoly Is Nothing Then Exit Sub
-        m_cActivePoly.ZPosition = Val(ComboPolyH.Text.Replace(",", "."))
-        m_cActivePoly.Height = Val(ComboPolyTh.Text.Replace(",", "."))
+        TakePolySizes()
         m_cActivePoly.Reflection = CheckedReflection(OptPolyReflession0, OptPolyReflession1, OptPolyReflession2, OptPolyReflession3)
         m_cActivePoly.Texture = m_strPolyPaint
+    End Sub
+
+    ''' <summary>The sizes the wall panel shows go to the wall about to be drawn.</summary>
+    Private Sub TakeWallSizes()
+        m_cActiveWall.Height = Val(ComboWallH.Text.Replace(",", "."))
+        m_cActiveWall.Thickness = Val(ComboWallTh.Text.Replace(",", "."))
+    End Sub
+
+    ''' <summary>The level and thickness the polygon panel shows go to the polygon about to be drawn.</summary>
+    Private Sub TakePolySizes()
+        m_cActivePoly.ZPosition = Val(ComboPolyH.Text.Replace(",", "."))
+        m_cActivePoly.Height = Val(ComboPolyTh.Text.Replace(",", "."))
     End Sub
 
     Private Shared Function CheckedReflection(opt0 As RadioButton, opt1 As RadioButton, opt2 As RadioButton, opt3 As RadioButton) As Integer
@@ -98,15 +108,13 @@ Partial Public Class dlgSketch
     Private Sub OptWallType_CheckedChanged(sender As Object, e As EventArgs) Handles OptWallExt.CheckedChanged, OptWallInt.CheckedChanged
         If m_cActiveWall Is Nothing OrElse m_bOnInit OrElse Not CType(sender, RadioButton).Checked Then Exit Sub
         ShowType("Wall", CType(sender, RadioButton), {OptWallExt, OptWallInt}, ComboWallH, ComboWallTh)
-        m_cActiveWall.Height = Val(ComboWallH.Text.Replace(",", "."))
-        m_cActiveWall.Thickness = Val(ComboWallTh.Text.Replace(",", "."))
+        TakeWallSizes()
     End Sub
 
     Private Sub OptPolyType_CheckedChanged(sender As Object, e As EventArgs) Handles OptPoly1.CheckedChanged, OptPoly2.CheckedChanged, OptPoly3.CheckedChanged
         If m_cActivePoly Is Nothing OrElse m_bOnInit OrElse Not CType(sender, RadioButton).Checked Then Exit Sub
         ShowType("Poly", CType(sender, RadioButton), {OptPoly1, OptPoly2, OptPoly3}, ComboPolyH, ComboPolyTh)
-        m_cActivePoly.ZPosition = Val(ComboPolyH.Text.Replace(",", "."))
-        m_cActivePoly.Height = Val(ComboPolyTh.Text.Replace(",", "."))
+        TakePolySizes()
     End Sub
 
     Private Sub HidePanelWall()
