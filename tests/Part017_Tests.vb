@@ -107,6 +107,7 @@ Public Class Part017_Tests
         For Each ratio In {"2", "0.5"}
             Dim hook = HostDrops.BlockTopFace(gear)
             hook.HitPoint = {100 * Math.Cos(a), 100 * Math.Sin(a), hook.HitPoint(2)}
+            hook.HitElement.PickPointX = hook.HitPoint(0) : hook.HitElement.PickPointY = hook.HitPoint(1)
             f = Drop(0, hook)
             Ctl(Of CheckBox)(f, "ToggleFastSpur").Checked = True
             Ctl(Of TextBox)(f, "txtSpurI").Text = ratio

@@ -12,11 +12,19 @@ Imports interop.ICApiIronCAD
 Public Class Placement
     Inherits IPROMain.DropPlacement
     Private m_objPartOverDrop As Object
+    Private m_objHitElement As Object
 
     ''' <summary>The tree shape of the part the gear is dropped on (its instanceshape is the part), or Nothing.</summary>
     Public ReadOnly Property PartOverDrop() As Object
         Get
             Return m_objPartOverDrop
+        End Get
+    End Property
+
+    ''' <summary>What the gear was dropped on (the hook's HitElement, or Nothing): its pick point is in the hit part's own frame.</summary>
+    Public ReadOnly Property HitElement() As Object
+        Get
+            Return m_objHitElement
         End Get
     End Property
 
@@ -59,6 +67,7 @@ Public Class Placement
     Private Function Place(ByVal pDragDropHook As Object) As dlgGears
         Locate(pDragDropHook, 1)
         m_objPartOverDrop = Nothing
+        m_objHitElement = pDragDropHook.HitElement
         If Not pDragDropHook.HitElement Is Nothing Then
             ' The part under the drop, as the tree shape the meshing code reads (instanceshape, CheckInterference).
             m_objPartOverDrop = Utils.XFormShapeToTreeShape(pDragDropHook.Page.shape.ChildShapes, pDragDropHook.HitElement.Part(False))

@@ -277,9 +277,9 @@ Namespace IronCADStandIn
         Public Sub Mirror(axis As Integer)
             Components(4).Item(1).Variable(9).Value = axis
         End Sub
-        ''' <summary>The shape's local Z axis in global coordinates.</summary>
+        ''' <summary>The shape's local Z axis: a part's or an assembly's in global coordinates, any other shape's in its parent's frame.</summary>
         Public Sub GetNormal(ByRef x As Double, ByRef y As Double, ByRef z As Double)
-            Dim m = CType(GetTransformToGlobal(), MathMatrix).M
+            Dim m = If(Type = 3 OrElse Type = 1, CType(GetTransformToGlobal(), MathMatrix), Transform).M
             x = m(8) : y = m(9) : z = m(10)
         End Sub
         ''' <summary>The surface type (eZSurfaceType) of the shape's one face in the stand-in's body.</summary>
@@ -558,19 +558,27 @@ Namespace IronCADStandIn
         End Property
         Public ReadOnly Property HitPointX(Optional level As Integer = 0) As Double
             Get
-                Return HitPoint(0)
+                Return PointAt(level)(0)
             End Get
         End Property
         Public ReadOnly Property HitPointY(Optional level As Integer = 0) As Double
             Get
-                Return HitPoint(1)
+                Return PointAt(level)(1)
             End Get
         End Property
         Public ReadOnly Property HitPointZ(Optional level As Integer = 0) As Double
             Get
-                Return HitPoint(2)
+                Return PointAt(level)(2)
             End Get
         End Property
+        ''' <summary>The hit point at level 0 in the hit part's own frame, at level 1 in the fastener parent's (carried by
+        ''' GetFastenerParent's matrix), where a dropped part lands.</summary>
+        Private Function PointAt(level As Integer) As Double()
+            If level <> 1 Then Return HitPoint
+            Dim mtx As Object = Nothing
+            GetFastenerParent(mtx)
+            Return MathMatrix.Apply(New MathMatrix(mtx), HitPoint(0), HitPoint(1), HitPoint(2), 1)
+        End Function
         Public ReadOnly Property HitNormalX(Optional level As Integer = 0) As Double
             Get
                 Return HitNormal(0)

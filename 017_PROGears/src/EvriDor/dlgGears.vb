@@ -124,7 +124,7 @@ Partial Public Class dlgGears
                     ' orientation.
                     Utils.SetShapeRotation(m_objShapePart, curDirX, curDirY, curDirZ, curAngle)
                     ' Determino ora la posizione
-                    m_cSpur.setGearPositionRespectGear(m_cPlacement.PartOverDrop.instanceshape, Interasse, m_cPlacement.VecPosition.X, m_cPlacement.VecPosition.Y, X0, Y0, Z0)
+                    m_cSpur.setGearPositionRespectGear(m_cPlacement.PartOverDrop.instanceshape, Interasse, m_cPlacement.HitElement.PickPointX, m_cPlacement.HitElement.PickPointY, X0, Y0, Z0)
                     m_cSpur.CreateInPart(m_objShapePart) 'Crea il componente 
                     Utils.SetShapePosition(m_objShapePart, X0, Y0, Z0)
                     ' The page is updated after the final position is set and before the
@@ -162,7 +162,7 @@ Partial Public Class dlgGears
                         Utils.GetShapeRotation(m_cPlacement.PartOverDrop.instanceshape, curDirX_Dr, curDirY_Dr, curDirZ_Dr, curAngle_Dr)
                         Utils.SetShapeRotation(m_objShapePart, curDirX_Dr, curDirY_Dr, curDirZ_Dr, curAngle_Dr)
                         'implemento la nuova geometria di creazione
-                        m_cSpur.setGearPositionRespectRack(m_cPlacement.PartOverDrop.instanceshape, h + m_cSpur.DiamPrimitivo / 2, m_cPlacement.VecPosition.X, m_cPlacement.VecPosition.Y, X00, Y00, Z00)
+                        m_cSpur.setGearPositionRespectRack(m_cPlacement.PartOverDrop.instanceshape, h + m_cSpur.DiamPrimitivo / 2, m_cPlacement.HitElement.PickPointX, m_cPlacement.HitElement.PickPointY, X00, Y00, Z00)
                         m_cSpur.CreateInPart(m_objShapePart)
                         Utils.SetShapePosition(m_objShapePart, X00, Y00, Z00)
                         m_objShapePart.Page.update()
