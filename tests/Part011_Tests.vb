@@ -184,7 +184,15 @@ Friend Module ShaftTargets
     ''' <summary>A shaft of radius r, 50 high, at (250,-120,60) (where 0), the same turned 90 degrees about Y (1), or at
     ''' (30,20,10) in an assembly moved to (-300,150,40) and turned 90 degrees about X (2).</summary>
     Friend Function Shaft(app As StandInApp, where As Integer, r As Double) As Element
-        Dim s = HostDrops.AddCylinder(app.ActiveScene, "Shaft", r, 50)
+        Return Moved(app, HostDrops.AddCylinder(app.ActiveScene, "Shaft", r, 50), where)
+    End Function
+
+    ''' <summary>A block 100x60x20, put where Shaft puts a shaft.</summary>
+    Friend Function Block(app As StandInApp, where As Integer) As Element
+        Return Moved(app, HostDrops.AddBlock(app.ActiveScene, "Block", 100, 60, 20), where)
+    End Function
+
+    Private Function Moved(app As StandInApp, s As Element, where As Integer) As Element
         If where = 2 Then
             Dim a = app.ActiveScene.AddAssembly("Assembly")
             a.AddChild(s) : s.Shift(30, 20, 10) : a.Rotate(1, Math.PI / 2) : a.Shift(-300, 150, 40)
@@ -202,6 +210,16 @@ Friend Module ShaftTargets
         For j = 0 To 2
             Assert.Equal(50 * m(8 + j) + m(12 + j), t(12 + j), 6)
             Assert.Equal(m(8 + j), t(8 + j), 6)
+        Next
+        Return p
+    End Function
+
+    ''' <summary>The part dropped on s: beside s in its parent, at the point (x, y, z) of s's own frame.</summary>
+    Friend Function PlacedAt(s As Element, x As Double, y As Double, z As Double) As Element
+        Dim p = s.ParentElement.Children.Single(Function(c) c IsNot s AndAlso c.Components(34).Count > 0)
+        Dim m = s.Transform.M, t = p.Transform.M
+        For j = 0 To 2
+            Assert.Equal(x * m(j) + y * m(4 + j) + z * m(8 + j) + m(12 + j), t(12 + j), 6)
         Next
         Return p
     End Function
