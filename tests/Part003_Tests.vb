@@ -91,15 +91,20 @@ Public Class Part003_Tests
         Assert.Equal("INTERSECTION", pts(0).Layer.Name)
     End Sub
 
-    <Fact>
-    Public Sub RightButtonListsTheTurnedPartsCentreOfGravity()
-        Dim blk = HostDrops.AddBlock(Doc, "Block", 100, 50, 20)
-        blk.Shift(250, -120, 60)
-        blk.Rotate(2, Math.PI / 2)
-        Dim hook = HostDrops.BlockTopFace(blk)
-        hook.RightButtonDown = True
+    ''' <summary>The top face's centre (left button) or the part's centre of gravity (right) of a turned block or one in
+    ''' a moved, turned assembly: global in the scene, where the arrow goes; local in the block's own frame.</summary>
+    <Theory>
+    <InlineData(1, True, 240.0, -90.0, 110.0, 50.0, 30.0, 10.0)>
+    <InlineData(2, False, -220.0, 120.0, 90.0, 50.0, 30.0, 20.0)>
+    <InlineData(2, True, -220.0, 130.0, 90.0, 50.0, 30.0, 10.0)>
+    Public Sub PickListsThePointInTheSceneAndInThePart(where As Integer, right As Boolean, gx As Double, gy As Double, gz As Double, lx As Double, ly As Double, lz As Double)
+        Dim hook = HostDrops.BlockTopFace(ShaftTargets.Block(App, where))
+        hook.RightButtonDown = right
+        Cmd.DisplayArrow = True
         Dim dlg = Pick(hook)
-        Assert.Equal(New Object() {240.0, -95.0, 110.0, 50.0, 25.0, 10.0}, Row(dlg, 0).Take(6).ToArray())
+        Assert.Equal(New Object() {gx, gy, gz, lx, ly, lz}, Row(dlg, 0).Take(6).ToArray())
+        Dim pos = Doc.Root.Children.Single(Function(c) c.Name = "TMPShapeArrow").Components(4).Item(1)
+        Assert.Equal({gx, gy, gz}, {pos.Variable(1).Value, pos.Variable(2).Value, pos.Variable(3).Value})
     End Sub
 
     <Fact>

@@ -130,14 +130,25 @@ Public Class IPROGetCoordinates
             Dim arrFpPit(15) As Double
             Dim cMatrixMaster As New ICAOCommon.ICMatrix4d
 
+            Dim varRet As Object = Nothing
             Try
-                Dim varRet As Object
                 varRet = pDragDropHook.GetFastenerParent(arrFpPit)
             Catch ex As Exception
 
             End Try
 
             cMatrixMaster = GetMatrix4dFromArray(arrFpPit, pDragDropHook.Page())
+
+            ' The master matrix carries the part only into its parent; the parent's transform to
+            ' global carries the point on into the scene.
+            Dim cMatrixToScene As New ICAOCommon.ICMatrix4d
+            cMatrixToScene.Copy(cMatrixMaster)
+            Try
+                Dim pParent As IZSceneElement = CType(pActiveDoc, IZSceneDocUtility).GetElementById(varRet.tsid())
+                cMatrixToScene.MultiplySelfByMatrix(GetMatrix4dFromArray(CType(pParent.GetTransformToGlobal().Data, Double()), pDragDropHook.Page()))
+            Catch ex As Exception
+
+            End Try
 
             Dim dX, dY, dZ As Double
 
@@ -154,7 +165,7 @@ Public Class IPROGetCoordinates
                     dZ = pDragDropHook.HitPointZ(0)
                 End If
 
-                setPositionInScene(pDragDropHook, dX, dY, dZ, cMatrixMaster)
+                setPositionInScene(pDragDropHook, dX, dY, dZ, cMatrixToScene)
             Else
                 If Not pDragDropHook.HitElement() Is Nothing Then
                     Dim objPart As Object
@@ -173,7 +184,7 @@ Public Class IPROGetCoordinates
                     dY = pDragDropHook.HitPointY(0)
                     dZ = pDragDropHook.HitPointZ(0)
                 End If
-                setPositionInScene(pDragDropHook, dX, dY, dZ, cMatrixMaster)
+                setPositionInScene(pDragDropHook, dX, dY, dZ, cMatrixToScene)
             End If
 
             Dim strElmPath As String = ""
@@ -222,7 +233,7 @@ Public Class IPROGetCoordinates
                                 dX = pMthPt.X * 1000
                                 dY = pMthPt.Y * 1000
                                 dZ = pMthPt.Z * 1000
-                                setPositionInScene(pDragDropHook, dX, dY, dZ, cMatrixMaster)
+                                setPositionInScene(pDragDropHook, dX, dY, dZ, cMatrixToScene)
                             End If
 
                             Exit For
@@ -418,8 +429,8 @@ Public Class IPROGetCoordinates
         ' so a shape built along +Z ends up along the surface normal.
         cMtx.SetRotationFromPtAndVecToPtAndVec(cInit, cVecInit, cVecInitT, cVecFin)
 
-        ' The master matrix takes the point-and-normal transform into global coordinates. The axis
-        ' and angle read below are what the arrow and the row tag use.
+        ' mtxIC (the part's frame to the scene) takes the point-and-normal transform into global
+        ' coordinates. The axis and angle read below are what the arrow and the row tag use.
         cMtx.MultiplySelfByMatrix(mtxIC)
 
         cMtx.GetTranslation(x, y, z)
