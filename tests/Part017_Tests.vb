@@ -94,15 +94,16 @@ Public Class Part017_Tests
     End Sub
     ''' <summary>Issue 55: a spur dropped on a spur (both fast: no interference turning) takes ratio x teeth and sits the
     ''' centre distance from it toward the pick (given in the gear's own frame), and a third (ratio 0.5) on the second
-    ''' the same: for a first gear on a shaft at (250,-120,60), the same turned 30 degrees about its own axis, and one
-    ''' lying along X.</summary>
+    ''' the same: for a first gear at the origin (where -1), on a shaft at (250,-120,60), the same turned 30 degrees about
+    ''' its own axis, one lying along X, and one in a moved and turned assembly.</summary>
     <Theory>
-    <InlineData(0, 0)> <InlineData(0, 30)> <InlineData(1, 0)>
+    <InlineData(-1, 0)> <InlineData(0, 0)> <InlineData(0, 30)> <InlineData(1, 0)> <InlineData(2, 0)>
     Public Sub Spur_DroppedOnASpur_MeshesTowardThePick(where As Integer, turn As Double)
-        Dim f = Drop(0, HostDrops.CylinderEdge(ShaftTargets.Shaft(App, where, 10)))
+        Dim s = If(where < 0, Nothing, ShaftTargets.Shaft(App, where, 10))
+        Dim f = Drop(0, If(s Is Nothing, HostDrops.EmptySpace(App, 0, 0, 0), HostDrops.CylinderEdge(s)))
         Ctl(Of CheckBox)(f, "ToggleFastSpur").Checked = True
         Ctl(Of Button)(f, "btnOk").PerformClick()
-        Dim gear = Gears("Spur").Single(), a = 14.93 * Math.PI / 180
+        Dim gear = If(s Is Nothing, Gears("Spur").Single(), ShaftTargets.Placed(s)), a = 14.93 * Math.PI / 180
         gear.Rotate(3, turn * Math.PI / 180)
         For Each ratio In {"2", "0.5"}
             Dim hook = HostDrops.BlockTopFace(gear)
@@ -113,7 +114,7 @@ Public Class Part017_Tests
             Ctl(Of TextBox)(f, "txtSpurI").Text = ratio
             GetType(dlgGears).GetMethod("txtSpurI_Validating", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {Nothing, New ComponentModel.CancelEventArgs()})
             Ctl(Of Button)(f, "btnOk").PerformClick()
-            Dim driven = Gears("Spur").Last()
+            Dim driven = gear.ParentElement.Children.Last()
             Dim m = gear.Transform.M, t = driven.Transform.M, d = Num(gear, 1) + Num(driven, 1)   ' m (z1 + z2) / 2, m 2
             Assert.Equal(Num(gear, 1) * Val(ratio), Num(driven, 1))
             For k = 0 To 2
@@ -132,6 +133,36 @@ Public Class Part017_Tests
         c.SelectedIndex = c.FindStringExact(z)
         Ctl(Of Button)(f, "btnOk").PerformClick()
         Assert.Equal(CDbl(z), Num(ShaftTargets.Placed(s), 1))
+    End Sub
+
+    ''' <summary>Issue 58: a spur dropped on the top face of a moved, a turned or an assembled block sits at the hit point.</summary>
+    <Theory>
+    <InlineData(0)> <InlineData(1)> <InlineData(2)>
+    Public Sub Spur_DroppedOnABlocksTopFace_SitsAtTheHitPoint(where As Integer)
+        Dim b = ShaftTargets.Block(App, where)
+        Ctl(Of Button)(Drop(0, HostDrops.BlockTopFace(b)), "btnOk").PerformClick()
+        ShaftTargets.PlacedAt(b, 50, 30, 20)
+    End Sub
+
+    ''' <summary>Issue 58: a spur dropped on a rack from the table (at the origin, moved to (250,-120,60), also turned 90
+    ''' degrees about Y, or in an assembly as ShaftTargets puts it) sits at (pick X, Ho + Dp / 2, 0) of the rack's frame.</summary>
+    <Theory>
+    <InlineData(-1)> <InlineData(0)> <InlineData(1)> <InlineData(2)>
+    Public Sub Spur_DroppedOnARack_SitsOnItsPitchLine(where As Integer)
+        Dim rack = Place(1, "ToggleFastRack", "Rack")
+        If where = 2 Then
+            Dim a = App.ActiveScene.AddAssembly("Assembly")
+            a.AddChild(rack) : rack.Shift(30, 20, 10) : a.Rotate(1, Math.PI / 2) : a.Shift(-300, 150, 40)
+        ElseIf where >= 0 Then
+            rack.Rotate(2, where * Math.PI / 2) : rack.Shift(250, -120, 60)
+        End If
+        Dim hook = HostDrops.BlockTopFace(rack)
+        hook.HitPoint = {40, 18, hook.HitPoint(2)}
+        hook.HitElement.PickPointX = hook.HitPoint(0) : hook.HitElement.PickPointY = hook.HitPoint(1)
+        Dim f = Drop(0, hook)
+        Ctl(Of CheckBox)(f, "ToggleFastSpur").Checked = True
+        Ctl(Of Button)(f, "btnOk").PerformClick()
+        ShaftTargets.PlacedAt(rack, 40, 18 + 20, 0)   ' Ho 18 + Dp 40 / 2 (m 2, z 20)
     End Sub
 
     <Fact>
