@@ -192,7 +192,8 @@ Friend Module ShaftTargets
         Return Moved(app, HostDrops.AddBlock(app.ActiveScene, "Block", 100, 60, 20), where)
     End Function
 
-    Private Function Moved(app As StandInApp, s As Element, where As Integer) As Element
+    ''' <summary>Puts s where Shaft puts a shaft.</summary>
+    Friend Function Moved(app As StandInApp, s As Element, where As Integer) As Element
         If where = 2 Then
             Dim a = app.ActiveScene.AddAssembly("Assembly")
             a.AddChild(s) : s.Shift(30, 20, 10) : a.Rotate(1, Math.PI / 2) : a.Shift(-300, 150, 40)

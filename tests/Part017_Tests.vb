@@ -150,12 +150,7 @@ Public Class Part017_Tests
     <InlineData(-1)> <InlineData(0)> <InlineData(1)> <InlineData(2)>
     Public Sub Spur_DroppedOnARack_SitsOnItsPitchLine(where As Integer)
         Dim rack = Place(1, "ToggleFastRack", "Rack")
-        If where = 2 Then
-            Dim a = App.ActiveScene.AddAssembly("Assembly")
-            a.AddChild(rack) : rack.Shift(30, 20, 10) : a.Rotate(1, Math.PI / 2) : a.Shift(-300, 150, 40)
-        ElseIf where >= 0 Then
-            rack.Rotate(2, where * Math.PI / 2) : rack.Shift(250, -120, 60)
-        End If
+        If where >= 0 Then ShaftTargets.Moved(App, rack, where)
         Dim hook = HostDrops.BlockTopFace(rack)
         hook.HitPoint = {40, 18, hook.HitPoint(2)}
         hook.HitElement.PickPointX = hook.HitPoint(0) : hook.HitElement.PickPointY = hook.HitPoint(1)
