@@ -87,13 +87,15 @@ Public Class Part011_Tests
         Assert.Equal(50.0, CDbl(b.Components(4).Item(1).Variable(3).Value), 6)   ' on the top edge
     End Sub
 
-    ''' <summary>Issue 54: on a moved, a turned or an assembled shaft the bearing of its bore sits on the shaft's edge.</summary>
+    ''' <summary>Issue 54: on a moved, a turned or an assembled shaft the bearing of its bore sits on the shaft's edge;
+    ''' issue 58: on such a block's top face (r 0, no bore to find: the default 20) it sits at the hit point.</summary>
     <Theory>
     <InlineData(0, 10, "20")> <InlineData(1, 10, "20")> <InlineData(2, 10, "20")> <InlineData(0, 12.5, "25")> <InlineData(1, 12.5, "25")> <InlineData(2, 12.5, "25")>
+    <InlineData(0, 0, "20")> <InlineData(1, 0, "20")> <InlineData(2, 0, "20")>
     Public Sub Drop_OnAMovedTurnedOrAssembledShaft_SitsOnItsEdge(where As Integer, r As Double, bore As String)
-        Dim s = ShaftTargets.Shaft(App, where, r)
-        Ctl(Of Button)(Drop(HostDrops.CylinderEdge(s)), "btnOk").PerformClick()
-        Assert.Equal(bore, Slot(ShaftTargets.Placed(s), 2, 7))
+        Dim s = If(r = 0, ShaftTargets.Block(App, where), ShaftTargets.Shaft(App, where, r))
+        Ctl(Of Button)(Drop(If(r = 0, HostDrops.BlockTopFace(s), HostDrops.CylinderEdge(s))), "btnOk").PerformClick()
+        Assert.Equal(bore, Slot(If(r = 0, ShaftTargets.PlacedAt(s, 50, 30, 20), ShaftTargets.Placed(s)), 2, 7))
     End Sub
 
     <Fact>

@@ -84,13 +84,15 @@ Public Class Part028_Tests
         Assert.Equal(9 * 8, Sections(s, "SpringBody"))          ' 9 turns of the 5 mm pitch between the ends
     End Sub
 
-    ''' <summary>Issue 54: on a moved, a turned or an assembled shaft a compression or a torsion spring sits on the shaft's edge.</summary>
+    ''' <summary>Issue 54: on a moved, a turned or an assembled shaft a compression or a torsion spring sits on the shaft's edge;
+    ''' issue 58: on such a block's top face it sits at the hit point.</summary>
     <Theory>
-    <InlineData(0, 0)> <InlineData(1, 0)> <InlineData(2, 0)> <InlineData(0, 2)> <InlineData(1, 2)> <InlineData(2, 2)>
-    Public Sub Drop_OnAMovedTurnedOrAssembledShaft_SitsOnItsEdge(where As Integer, kind As Integer)
-        Dim s = ShaftTargets.Shaft(App, where, 10)
-        Press(Drop(kind, HostDrops.CylinderEdge(s)), "btnOk")
-        ShaftTargets.Placed(s)
+    <InlineData(0, 0, False)> <InlineData(1, 0, False)> <InlineData(2, 0, False)> <InlineData(0, 2, False)> <InlineData(1, 2, False)> <InlineData(2, 2, False)>
+    <InlineData(0, 0, True)> <InlineData(1, 0, True)> <InlineData(2, 0, True)>
+    Public Sub Drop_OnAMovedTurnedOrAssembledShaft_SitsOnItsEdge(where As Integer, kind As Integer, onBlock As Boolean)
+        Dim s = If(onBlock, ShaftTargets.Block(App, where), ShaftTargets.Shaft(App, where, 10))
+        Press(Drop(kind, If(onBlock, HostDrops.BlockTopFace(s), HostDrops.CylinderEdge(s))), "btnOk")
+        If onBlock Then ShaftTargets.PlacedAt(s, 50, 30, 20) Else ShaftTargets.Placed(s)
     End Sub
 
     <Fact>
