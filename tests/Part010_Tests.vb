@@ -39,13 +39,18 @@ Public Class Part010_Tests
         o.GetType().GetField(name, Flags).SetValue(o, value)
     End Sub
 
-    <Fact>
-    Public Sub DropTakesTheRowItsKeySelects()
-        ' The start's "Add block" as a plate at (600,100,40) whose origin lies 40 above its top face; P, a washer with a
-        ' 38 deep drill, dropped on that face (the catalogue's drop adds it beside the plate, at the drop point)
+    <Theory>
+    <InlineData(False, 596.0, 96.0, -38.0, 604.0, 104.0, 0.0)>
+    <InlineData(True, -274.0, 180.0, 56.0, -266.0, 218.0, 64.0)>
+    Public Sub DropTakesTheRowItsKeySelects(inAssembly As Boolean, ParamArray extents As Double())
+        ' The start's "Add block" as a plate at (600,100,40) (or ShaftTargets' block in its turned, moved assembly) whose
+        ' origin lies 40 above its top face; P, a washer with a 38 deep drill, dropped on that face (the catalogue's drop
+        ' adds it beside the plate, at the drop point)
         Dim app As New StandInApp()
-        Dim plate = HostDrops.AddBlock(app.NewScene(), "Plate", 100, 60, 20)
-        plate.Children(0).Box = {-50, -30, -60, 50, 30, -40} : plate.Shift(600, 100, 40)
+        app.NewScene()
+        Dim plate = If(inAssembly, ShaftTargets.Block(app, 2), HostDrops.AddBlock(app.ActiveScene, "Plate", 100, 60, 20))
+        plate.Children(0).Box = {-50, -30, -60, 50, 30, -40}
+        If Not inAssembly Then plate.Shift(600, 100, 40)
         Dim s As New Scene(20, HostDrops.DroppedShape(app, "NorveNix.IPROActivePart", HostDrops.BlockTopFace(plate)))
         s.Doc.AddShape(s.P, 6, "DRILL1").Box = {-4, -4, -38, 4, 4, 0}
         Dim part As New NorveNix.IPROActivePart()
@@ -61,7 +66,7 @@ Public Class Part010_Tests
         Assert.True(s.P.Extensions.ContainsKey("IPROActivePart.EDOMoveCopy"))
         Dim hole = plate.Children.Single(Function(c) c.Name = "Hole")                 ' the plate is drilled where the drill is
         Assert.Equal({0.0, 0.0, -40.0}, hole.Transform.M.Skip(12).Take(3).Select(Function(v) Math.Round(v, 6)))
-        Assert.Equal({596.0, 96.0, -38.0, 604.0, 104.0, 0.0}, hole.Extents().Select(Function(v) Math.Round(v, 6)))
+        Assert.Equal(extents, hole.Extents().Select(Function(v) Math.Round(v, 6)))
     End Sub
 
     <Fact>

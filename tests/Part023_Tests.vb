@@ -94,10 +94,13 @@ Public Class Part023_Tests
         Assert.Empty(Seats())
     End Sub
 
-    <Fact>
-    Public Sub SeatModeCutsTheGrooveInTheCylinderToTheTableDimensions()
-        Dim cyl = HostDrops.AddCylinder(App.ActiveScene, "Cyl", 15, 25)   ' d30, its top edge 25 above its origin
-        cyl.Shift(150, 80, 0)
+    ''' <summary>where: 0 moved, 1 also turned about Y, 2 in an assembly turned about X and moved.</summary>
+    <Theory>
+    <InlineData(0)>
+    <InlineData(1)>
+    <InlineData(2)>
+    Public Sub SeatModeCutsTheGrooveInTheCylinderToTheTableDimensions(where As Integer)
+        Dim cyl = ShaftTargets.Shaft(App, where, 15)   ' d30, its top edge 50 above its origin
         Dim f = DropOnShaft(cyl, licensed:=True)
         Ctl(Of ComboBox)(f, "ComboHollowMode").SelectedIndex = 1             ' O-ring and seat
         Ctl(Of Button)(f, "btnOk").PerformClick()
@@ -106,10 +109,10 @@ Public Class Part023_Tests
         Dim seat = Seats(cyl).Single()
         Assert.Equal("HORing 30", seat.Name)
         ' in the cylinder, a quarter of the groove width below its top edge; from the shaft radius 15 down to 12.8, width 4
-        Assert.Equal({0.0, 0, 24}, {1, 2, 3}.Select(Function(i) Math.Round(CDbl(seat.Components(4).Item(1).Variable(i).Value), 6)))
+        Assert.Equal({0.0, 0, 49}, {1, 2, 3}.Select(Function(i) Math.Round(CDbl(seat.Components(4).Item(1).Variable(i).Value), 6)))
         Assert.Equal({15, 4, 12.8, 4, 12.8, 0, 15, 0, 15, 4}, Points(seat))
         Assert.Equal(1, CInt(seat.Components(14).Item(1).Variable(1).Value))                       ' subtracted
-        Assert.Equal(Rings().Single().Id, CInt(seat.Components(34).Item(1).Variable(1, 2).Value))    ' linked to its ring
+        Assert.Equal(ShaftTargets.Placed(cyl).Id, CInt(seat.Components(34).Item(1).Variable(1, 2).Value))    ' linked to its ring
     End Sub
 
     <Fact>
