@@ -92,6 +92,30 @@ Public Class Part006_Tests
         Assert.Equal("{BEE030EB-1C35-4778-831C-62D5E864DAD4}", valve.Components(43).Item(1).Variable(1).Value)
     End Sub
 
+    ''' <summary>Pipe dropped on an edge (hit type 2) or a vertex (1) of the start's block, moved (where 0), also turned
+    ''' (1) or in a moved and turned assembly (2); the block holds a Pipe_M at the hit point and one that sits, in its
+    ''' parent, at the hit point's own-frame values: the nearest in the parent is the master and the pipe sits on it.</summary>
+    <Theory>
+    <InlineData(0, 2, 50, 0, 20)>
+    <InlineData(0, 1, 100, 60, 20)>
+    <InlineData(1, 2, 50, 0, 20)>
+    <InlineData(1, 1, 100, 60, 20)>
+    <InlineData(2, 2, 50, 0, 20)>
+    <InlineData(2, 1, 100, 60, 20)>
+    Public Sub DroppedOnABlockEdgeOrVertexSnapsToTheNearestConnector(where As Integer, hitType As Integer, x As Double, y As Double, z As Double)
+        Dim block = ShaftTargets.Block(App, where), at As New MathMatrix(), back = block.GetTransformToParent()
+        at.M(12) = x : at.M(13) = y : at.M(14) = z
+        Dim decoy = at.Copy() : back.Invert() : decoy.MultiplyBy(back)
+        block.CreateConnector(Nothing, "Pipe_M", decoy)
+        block.CreateConnector(Nothing, "Pipe_M", at)
+        Dim hook = HostDrops.BlockTopFace(block)
+        hook.HitElementType = hitType : hook.HitPoint = {x, y, z}
+        Dim dlg = Behind("InsertAtDrop", hook)
+        Pick(dlg, "Pipe.ics")
+        Press(dlg, "btnOk")
+        Assert.Equal(1, ShaftTargets.PlacedAt(block, x, y, z).Components(34).Item(1).Variable(1, 4).Value)
+    End Sub
+
     <Fact>
     Public Sub ApplyOffersTheConnectorsAndAnotherMasterMovesThePart()
         Dim pipe = Doc.AddPart("Pipe")
