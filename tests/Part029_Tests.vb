@@ -112,6 +112,30 @@ Public Class Part029_Tests
         Assert.Equal({-1.0, 0.0, 0.0}, n.Select(Function(v) Math.Round(v, 6) + 0.0))
     End Sub
 
+    ''' <summary>Dropped on an edge (2) or a vertex (1) of the top of a block moved (where 0), moved and turned (1) or in a
+    ''' moved and turned assembly (2), carrying a variable component as the suite's parts do or plain, the section lands
+    ''' beside the block at that point.</summary>
+    <Theory>
+    <InlineData(0, 2, True)>
+    <InlineData(1, 2, True)>
+    <InlineData(2, 2, True)>
+    <InlineData(0, 1, True)>
+    <InlineData(1, 1, True)>
+    <InlineData(2, 1, True)>
+    <InlineData(2, 1, False)>
+    Public Sub DroppedOnAnEdgeOrVertexTheSectionSitsAtThatPoint(where As Integer, hitType As Integer, tagged As Boolean)
+        Dim block = ShaftTargets.Block(App, where)
+        If tagged Then block.Components(34).Add()
+        Dim p = If(hitType = 2, {35.0, 60.0, 20.0}, {100.0, 60.0, 20.0})
+        Dim hook = HostDrops.BlockTopFace(block)
+        hook.HitElementType = hitType
+        hook.HitElement.GeometryType = If(hitType = 2, 10, 0)
+        hook.HitPoint = p
+        hook.HitElement.PickPointX = p(0) : hook.HitElement.PickPointY = p(1) : hook.HitElement.PickPointZ = p(2)
+        Create("IPE100", hook)
+        ShaftTargets.PlacedAt(block, p(0), p(1), p(2))
+    End Sub
+
     <Fact>
     Public Sub DoubleClickWithoutLicenceOpensNoDialog()
         Dim part = Create("IPE100", HostDrops.EmptySpace(App, 0, 0, 0))
@@ -122,12 +146,16 @@ Public Class Part029_Tests
     End Sub
 
     ''' <summary>Edited behind the licence, the length is measured up to the plate above the section (then moved lower) and
-    ''' the same part takes it.</summary>
-    <Fact>
-    Public Sub EditBehindTheLicenceMeasuresTheLengthUpToThePlateAndChangesTheSamePart()
+    ''' the same part takes it; the same with both in an assembly turned 90 degrees about X and moved.</summary>
+    <Theory>
+    <InlineData(False)>
+    <InlineData(True)>
+    Public Sub EditBehindTheLicenceMeasuresTheLengthUpToThePlateAndChangesTheSamePart(turned As Boolean)
         Dim part = Create("IPE100", HostDrops.EmptySpace(App, 300, -80, 0), "200")
         Dim plate = HostDrops.AddBlock(Doc, "Plate", 100, 100, 30)
         plate.Shift(250, -130, 420)
+        Dim frame = If(turned, Doc.AddAssembly("Frame"), Doc.Root)
+        If turned Then frame.AddChild(part) : frame.AddChild(plate) : frame.Rotate(1, Math.PI / 2) : frame.Shift(-300, 150, 40)
         Dim dlg As New dlgCustomSteels() With {.ICPage = Doc.Page, .OnEdit = True, .ComponentToEdit = New SelreZo.SelreZo(part), .PartToEdit = part}
         dlg.Show()
         Dim length = Ctl(Of TextBox)(dlg, "txtLength")
@@ -139,7 +167,7 @@ Public Class Part029_Tests
         Assert.Equal("275.5", length.Text)
         Ctl(Of Button)(dlg, "btnOk").PerformClick()
         Assert.Equal(275.5, Size(part.Children.Single())(2))
-        Assert.Same(part, Steel("IPE100"))
+        Assert.Same(part, frame.Children.Single(Function(c) c.Name = "IPE100"))
     End Sub
 
     <Fact>
