@@ -210,29 +210,70 @@ Public Class Part020_Tests
     End Sub
 
     ''' <summary>Issue 53.1: holes with "drill parts" ticked, picked at (330,220,75) on the plate, drill the base part
-    ''' under it (at (280,190,20), 160x100x30): through 10 drilling 2, then 4 parts, then blind 6 x 40 (15 into the base).
-    ''' Both parts sit in an assembly moved to (-300,150,40) (issue 54): the ray starts where the hole is in the scene.</summary>
-    <Fact>
-    Public Sub HolesDrillThePartStackedUnderIt()
+    ''' under it (at (280,190,20), 160x100x30) and the foot under that (at (260,180,10), 200x120x10): through d 10
+    ''' drilling 2, then 4 parts, then blind 10 x 40 (15 into the base). Issue 59.3: in inches on the mm page, d 0.25
+    ''' through all parts, then blind 1.5 (0.516 into the base): every depth in the dialog's unit.
+    ''' The parts sit in an assembly moved to (-300,150,40) (issue 54): the ray starts where the hole is in the scene.</summary>
+    <Theory>
+    <InlineData(0, "10", "40", New String() {" 2", " 4"}, New Double() {25, 30, 30, 15, 10})>
+    <InlineData(1, "0.25", "1.5", New String() {"All parts"}, New Double() {0.984, 1.181, 0.516, 0.394})>
+    Public Sub HolesDrillThePartStackedUnderIt(uom As Integer, d As String, blind As String, drill As String(), depths As Double())
         Dim asm = App.ActiveScene.AddAssembly("Asm")
         Dim base = HostDrops.AddBlock(App.ActiveScene, "Base", 160, 100, 30)
         base.Shift(280, 190, 20)
-        asm.AddChild(Part) : asm.AddChild(base) : asm.Shift(-300, 150, 40)
+        Dim foot = HostDrops.AddBlock(App.ActiveScene, "Foot", 200, 120, 10)
+        foot.Shift(260, 180, 10)
+        asm.AddChild(Part) : asm.AddChild(base) : asm.AddChild(foot) : asm.Shift(-300, 150, 40)
         Dim face = HostDrops.BlockTopFace(Part)
         face.HitPoint = {30, 20, 25}
-        For Each parts In {" 2", " 4", ""}
+        For Each parts In drill.Append("")
             Dim dlg As New Holes.dlgHoles
             NewHole(dlg, face)
-            Pick(dlg, "ComboSTDDim", If(parts = "", "6", "10"))
+            Ctl(Of ComboBox)(dlg, "ComboUOM").SelectedIndex = uom
+            Pick(dlg, "ComboSTDDim", d)
             Ctl(Of CheckBox)(dlg, "ToggleThrough").Checked = parts <> ""
-            If parts = "" Then Ctl(Of ComboBox)(dlg, "ComboLength").Text = "40" Else Pick(dlg, "ComboDrillParts", parts)
+            If parts = "" Then Ctl(Of ComboBox)(dlg, "ComboLength").Text = blind Else Pick(dlg, "ComboDrillParts", parts)
             Ctl(Of CheckBox)(dlg, "ToggleDrillParts").Checked = True
             Ctl(Of Button)(dlg, "btnOk").PerformClick()
         Next
-        Dim holes = base.Children.Skip(1).ToList()
-        Assert.Equal({30.0, 30.0, 15.0}, holes.Select(Function(h) Num(h, 11)))
-        Assert.All(holes, Sub(h) Assert.Equal({50.0, 30.0, 30.0}, At(h)))
+        Dim holes = {Part.Children(1)}.Concat(base.Children.Skip(1)).Concat(foot.Children.Skip(1)).ToList()
+        Assert.Equal(depths, holes.Select(Function(h) Math.Round(Num(h, 11), 3)))
+        Assert.All(base.Children.Skip(1), Sub(h) Assert.Equal({50.0, 30.0, 30.0}, At(h)))
     End Sub
+
+    ''' <summary>Issue 59.1: a through hole dropped on the top face of a block 100x60x20 turned 90 degrees about X and
+    ''' moved to (400,100,50), its top face looking down the scene's -Y, or on the same block unturned in an assembly
+    ''' turned so (ShaftTargets.Block 2), drills the part "Back" behind that face (turned as the block: its hole at
+    ''' (80,50,30), 30 deep), not the part "Above" over the block, on the scene's Z line through the hole.</summary>
+    <Theory>
+    <InlineData(False, 80)>
+    <InlineData(True, -140)>
+    Public Sub HolesDrillThePartBehindATurnedFace(inAssembly As Boolean, aboveY As Double)
+        Dim target = If(inAssembly, ShaftTargets.Block(App, 2), HostDrops.AddBlock(App.ActiveScene, "Block", 100, 60, 20))
+        If Not inAssembly Then target.Rotate(1, Math.PI / 2) : target.Shift(400, 100, 50)
+        Dim back = Beside(target, "Back", -30, -20, -30), above = Beside(target, "Above", -30, aboveY, 5)
+        Dim dlg As New Holes.dlgHoles
+        NewHole(dlg, HostDrops.BlockTopFace(target))
+        Pick(dlg, "ComboSTDDim", "10")
+        Ctl(Of CheckBox)(dlg, "ToggleThrough").Checked = True
+        Ctl(Of CheckBox)(dlg, "ToggleDrillParts").Checked = True
+        Ctl(Of Button)(dlg, "btnOk").PerformClick()
+        Dim hole = back.Children.Skip(1).Single()
+        Assert.Equal({80.0, 50.0, 30.0, 30.0}, At(hole).Append(Math.Round(Num(hole, 11), 6)))
+        Assert.Single(above.Children)
+    End Sub
+
+    ''' <summary>A part 160x100x30 beside s in its parent, turned as s, at the point (x, y, z) of s's own frame.</summary>
+    Private Function Beside(s As Element, name As String, x As Double, y As Double, z As Double) As Element
+        Dim b = HostDrops.AddBlock(App.ActiveScene, name, 160, 100, 30)
+        s.ParentElement.AddChild(b)
+        Dim m = s.Transform
+        For j = 0 To 2
+            m.M(12 + j) += x * m.M(j) + y * m.M(4 + j) + z * m.M(8 + j)
+        Next
+        b.Transform = m
+        Return b
+    End Function
 
     ''' <summary>Issue 51: dropped on the top face of the start's block, a through hole is cut in the block at the
     ''' picked point with the block's height as its depth, and follows that height when the host calls Update.</summary>

@@ -56,13 +56,16 @@ Module MultiHoles
         globalPointMatrix = GetPositionMtrx(objHole)
         ' The hole's position matrix combined with the parent matrix (the hole's part into its
         ' parent) and the positions of the parents above, up to the scene, gives the ray start in
-        ' global coordinates. dx, dy, dz are reused as pointStart for the depth distances.
+        ' global coordinates; upMatrix, those parents' positions, turns the ray direction the same
+        ' way. dx, dy, dz are reused as pointStart for the depth distances.
         globalPointMatrix.MultiplySelfByMatrix(cParentMatrix)
+        Dim upMatrix As New ICAOCommon.ICMatrix4d
         Dim obUp As Object = parentPart.parent.parent
         Do While obUp.instanceshape.SystemID <> 0
-            globalPointMatrix.MultiplySelfByMatrix(GetPositionMtrx(obUp.instanceshape))
+            upMatrix.MultiplySelfByMatrix(GetPositionMtrx(obUp.instanceshape))
             obUp = obUp.parent
         Loop
+        globalPointMatrix.MultiplySelfByMatrix(upMatrix)
         globalPointMatrix.GetTranslation(dx, dy, dz)
 
         ' The app object may expose only one of these two properties, so errors are ignored while
@@ -91,8 +94,11 @@ Module MultiHoles
 
         vecLoc.SetPosition(dax, day, daz)
         vecDir.RotateAboutArbitraryAxis(vecLoc, dangle)
+        upMatrix.GetAxisAndAngle(dax, day, daz, dangle)
+        vecLoc.SetPosition(dax, day, daz)
+        vecDir.RotateAboutArbitraryAxis(vecLoc, dangle)
         ' The ray runs opposite to the hole normal after that normal has been rotated by the
-        ' parent matrix's axis and angle.
+        ' parent matrix's axis and angle, then by those of the parents above.
         objRayVector.X = vecDir.X * -1
         objRayVector.Y = vecDir.Y * -1
         objRayVector.Z = vecDir.Z * -1
@@ -212,7 +218,7 @@ Module MultiHoles
                                 pointHit.X = dCx
                                 pointHit.Y = dCy
                                 pointHit.Z = dCz
-                                MD = GetPointDistance(pointStart, pointHit)
+                                MD = Utils.ConvertFromPageUnitToUnit(objHole.page, GetPointDistance(pointStart, pointHit), If(iUOM = 0, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES))
                                 ' Blind case. MD is the distance from the ray start to this part's
                                 ' entry. The part gets a hole only if the requested depth reaches
                                 ' past its entry. For example, with depth 30 and entry 10 / exit
@@ -226,7 +232,7 @@ Module MultiHoles
                                         pointHit.X = dCx
                                         pointHit.Y = dCy
                                         pointHit.Z = dCz
-                                        dNextDistance = GetPointDistance(pointStart, pointHit)
+                                        dNextDistance = Utils.ConvertFromPageUnitToUnit(objHole.page, GetPointDistance(pointStart, pointHit), If(iUOM = 0, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES))
                                         ' The depth ends inside this part, so the hole gets the
                                         ' remaining length and the requested bottom angle. Exiting
                                         ' the loop leaves every later part undrilled.
@@ -337,7 +343,7 @@ Module MultiHoles
         End If
         hole.ThreadPerInch = ithreadperinch
         hole.isThrough = True
-        hole.Depth = getValueOfThrough(objPart, cIZDir.X, cIZDir.Y, cIZDir.Z)
+        hole.Depth = Utils.ConvertFromPageUnitToUnit(objPart.Page, getValueOfThrough(objPart, cIZDir.X, cIZDir.Y, cIZDir.Z), If(iuom = 0, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES))
         hole.ThreadDepth = hole.Depth
         If bIsThread Then
             hole.isThread = True

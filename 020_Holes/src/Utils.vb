@@ -137,50 +137,17 @@ Module Utils
     End Function
 
     Public Sub GetSizeDim(ByVal part As Object, ByRef dblX As Double, ByRef dblY As Double, ByRef dblz As Double)
-        Dim bbTransform As ICMatrix4d
-        Dim tempTransform As New ICTransform
-        Dim axis As ICVector4d
-        Dim ang As Double
-        Dim a As Double, b As Double, c As Double
-        Dim ax As Double, ay As Double, az As Double
-        Dim ang1 As Double
-        Dim ax1 As Double, ay1 As Double, az1 As Double
         Dim _
             bShape As _
             ICAOCommon.ICShape
         bShape = New ICAOCommon.ICShape
-        ax1 = 0
-        ay1 = 0
         bShape.Shape = part
-        ang = bShape.BoundingBox(7)
-        ax = bShape.BoundingBox(8)
-        ay = bShape.BoundingBox(9)
-        a = bShape.BoundingBox(7)
-        b = bShape.BoundingBox(8)
-        c = bShape.BoundingBox(9)
-        axis = New ICAOCommon.ICVector4d
-        bbTransform = bShape.SizeboxToParentTransform
-        Dim positionTransform As ICMatrix4d
-        positionTransform = bShape.PositionTransform
-        positionTransform.GetAxisAndAngle(ax1, ay1, az1, ang1)
-        bbTransform.GetAxisAndAngle(ang, ax, ay, az)
-        bbTransform.GetVectorAxisAndAngle(axis, ang)
-        tempTransform.SetRotation(ax1, ay1, az1, ang1)
-        ' For a rotated size box, the extents are passed through the shape's rotation and the
-        ' resulting position is read back as the sizes. An unrotated box uses extents 7 to 9 as
-        ' they are.
-        If ang <> 0 Then
-            tempTransform.ShiftLocal(c, b, a)
-            tempTransform.GetPosition(ang, ax, ay)
-        Else
-            ang = a
-            ax = b
-            ay = c
-        End If
-        ' Absolute values keep the sizes positive when a rotation flips an axis.
-        dblX = Math.Abs(ang)
-        dblY = Math.Abs(ax)
-        dblz = Math.Abs(ay)
+        ' The sizes along the part's own axes: the directions compared with them (a feature's
+        ' normal, a ray hit's normal) are given in the part's own frame, turned or not.
+        ' Absolute values keep the sizes positive.
+        dblX = Math.Abs(bShape.BoundingBox(7))
+        dblY = Math.Abs(bShape.BoundingBox(8))
+        dblz = Math.Abs(bShape.BoundingBox(9))
     End Sub
 
     Public Function GenerateUniqueID() As Long
