@@ -218,7 +218,7 @@ Module MultiHoles
                                 pointHit.X = dCx
                                 pointHit.Y = dCy
                                 pointHit.Z = dCz
-                                MD = Utils.ConvertFromPageUnitToUnit(objHole.page, GetPointDistance(pointStart, pointHit), If(iUOM = 0, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES))
+                                MD = Utils.ConvertFromPageUnitToUnit(objHole.page, GetPointDistance(pointStart, pointHit), DialogUnit(iUOM))
                                 ' Blind case. MD is the distance from the ray start to this part's
                                 ' entry. The part gets a hole only if the requested depth reaches
                                 ' past its entry. For example, with depth 30 and entry 10 / exit
@@ -232,7 +232,7 @@ Module MultiHoles
                                         pointHit.X = dCx
                                         pointHit.Y = dCy
                                         pointHit.Z = dCz
-                                        dNextDistance = Utils.ConvertFromPageUnitToUnit(objHole.page, GetPointDistance(pointStart, pointHit), If(iUOM = 0, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES))
+                                        dNextDistance = Utils.ConvertFromPageUnitToUnit(objHole.page, GetPointDistance(pointStart, pointHit), DialogUnit(iUOM))
                                         ' The depth ends inside this part, so the hole gets the
                                         ' remaining length and the requested bottom angle. Exiting
                                         ' the loop leaves every later part undrilled.
@@ -343,7 +343,7 @@ Module MultiHoles
         End If
         hole.ThreadPerInch = ithreadperinch
         hole.isThrough = True
-        hole.Depth = Utils.ConvertFromPageUnitToUnit(objPart.Page, getValueOfThrough(objPart, cIZDir.X, cIZDir.Y, cIZDir.Z), If(iuom = 0, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES))
+        hole.Depth = Utils.ConvertFromPageUnitToUnit(objPart.Page, getValueOfThrough(objPart, cIZDir.X, cIZDir.Y, cIZDir.Z), DialogUnit(iuom))
         hole.ThreadDepth = hole.Depth
         If bIsThread Then
             hole.isThread = True
@@ -546,6 +546,11 @@ Module MultiHoles
         dblDeltaY = (cPointOne.Y - cPointTwo.Y)
         dblDeltaZ = (cPointOne.Z - cPointTwo.Z)
         GetPointDistance = System.Math.Sqrt((System.Math.Pow(dblDeltaX, 2) + System.Math.Pow(dblDeltaY, 2) + System.Math.Pow(dblDeltaZ, 2)))
+    End Function
+
+    ''' <summary>The dialog's unit of sizes: millimetres for iUOM 0, inches for any other value.</summary>
+    Private Function DialogUnit(ByVal iUOM As Integer) As ICAOCommon.UnitUtils.ICUnit
+        Return If(iUOM = 0, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES)
     End Function
 
     ''' <summary>

@@ -156,7 +156,7 @@ Namespace IronCADStandIn
             Dim mtx As Object = Nothing
             Dim parent = If(feature, part, target.GetFastenerParent(mtx))
             Dim shape = app.ActiveScene.AddShape(parent, If(feature, 6, 3), progId)
-            Dim p = If(feature, target.HitPoint, MathMatrix.Apply(New MathMatrix(mtx), target.HitPoint(0), target.HitPoint(1), target.HitPoint(2), 1))
+            Dim p = target.PointAt(If(feature, 0, 1))
             shape.Shift(p(0), p(1), p(2))
             Return shape
         End Function

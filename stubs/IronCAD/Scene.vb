@@ -573,7 +573,7 @@ Namespace IronCADStandIn
         End Property
         ''' <summary>The hit point at level 0 in the hit part's own frame, at level 1 in the fastener parent's (carried by
         ''' GetFastenerParent's matrix), where a dropped part lands.</summary>
-        Private Function PointAt(level As Integer) As Double()
+        Friend Function PointAt(level As Integer) As Double()
             If level <> 1 Then Return HitPoint
             Dim mtx As Object = Nothing
             GetFastenerParent(mtx)
