@@ -34,9 +34,9 @@ Imports ICAPI = interop.ICApiIronCAD
 		Dim strAppName As String
 		Dim strReleaseVersion As String
 
-		' The registry product name is built from the API version rounded to a whole number, for
-		' example "18.1" becomes "IRONCAD 18.0". CInt rounds halves to even, so "16.5" gives 16.
-		strReleaseVersion = CStr(CInt(Val(m_cICapp.ApiVersion))) & ".0"
+		' The registry product name is built from the whole part of the API version, for
+		' example "18.1" or "18.6" becomes "IRONCAD 18.0".
+		strReleaseVersion = CStr(Int(Val(m_cICapp.ApiVersion))) & ".0"
 		strAppName = "IRONCAD " & strReleaseVersion
 
 		'disable the addin if deinitself (this is because in Batch mode)
@@ -601,6 +601,8 @@ Imports ICAPI = interop.ICApiIronCAD
 								Catch ex As Exception
 									Me.AddMessageToReport(CStr(Now) & "    <<Error in Elaboration " & strFileNameToElaborate & " >>" & vbCrLf & ex.Message & "<<End Error Description >>")
 								End Try
+								cICDoc.SetModifiedFlag(False)
+								cICDoc.Close2(True)
 
 
 							End If
@@ -947,8 +949,17 @@ Imports ICAPI = interop.ICApiIronCAD
 									Dim strJoinedFile As String
 									dirInfo = New System.IO.DirectoryInfo(oExportSetting.TEMPFolder)
 									fileInfo = dirInfo.GetFiles("*.*")
+									Dim strOutDir As String
+									If oExportSetting.ExportInTheSameFolder = False AndAlso (oExportSetting.FolderName = "") = False Then
+										strOutDir = oExportSetting.FolderName
+									Else
+										strOutDir = System.IO.Path.GetDirectoryName(strFile)
+									End If
+									Dim bJoined As Boolean = False
 									' Joining runs only when the temp folder holds more than one
-									' file. With a single sheet, the folder is just deleted.
+									' file. With a single sheet, or when no joined file is made,
+									' moved sheet files go back to the output folder before the
+									' folder is deleted.
 									If fileInfo.Length > 1 Then
 										Try
 											strJoinedFile = joinSheetFiles(oExportSetting.FileExtension, oExportSetting.TEMPFolder, strBaseFileName, oExportSetting.JoinMode, oExportSetting.JoinRowCol)
@@ -957,13 +968,19 @@ Imports ICAPI = interop.ICApiIronCAD
 												' "<dir>\<base>(<TypeName>).<ext>", for example
 												' "D:\out\Frame(2).DXF". Unlike the per-sheet files,
 												' it overwrites an existing file.
-												System.IO.File.Copy(strJoinedFile & "." & oExportSetting.FileExtension, strSubDir & "\" & strBaseFileName & "(" & oExportSetting.TypeName & ")." & oExportSetting.FileExtension, True)
+												System.IO.File.Copy(strJoinedFile & "." & oExportSetting.FileExtension, strOutDir & "\" & strBaseFileName & "(" & oExportSetting.TypeName & ")." & oExportSetting.FileExtension, True)
+												bJoined = True
 											End If
 										Catch ex As Exception
 											' MessageBox.Show blocks until someone dismisses it,
 											' so an unattended run waits here.
 											MessageBox.Show(ex.Message)
 										End Try
+									End If
+									If bJoined = False AndAlso oExportSetting.ExportOnlyJoinedFile = True Then
+										For Each oSheetFile As System.IO.FileInfo In fileInfo
+											oSheetFile.MoveTo(strOutDir & "\" & oSheetFile.Name)
+										Next
 									End If
 									dirInfo.Delete(True)
 								End If
@@ -980,7 +997,7 @@ Imports ICAPI = interop.ICApiIronCAD
 			''''END READS GENERAL FILES
 			''********************************************************************************************
 		Catch ex As Exception
-
+			Me.AddMessageToReport(CStr(Now) & "    <<Error in ParseExport2DCMDFile>>: " & ex.Message)
 		End Try
 	End Sub
 
@@ -1056,6 +1073,7 @@ Imports ICAPI = interop.ICApiIronCAD
 					Dim blkDxfBlock As New WW.Cad.Model.Tables.DxfBlock(fileInfo(i).Name)
 
 					iDxfModelFinale.Blocks.Add(blkDxfBlock)
+					Dim dictNamedBlocks As New System.Collections.Generic.Dictionary(Of String, WW.Cad.Model.Tables.DxfBlock)(System.StringComparer.OrdinalIgnoreCase)
 					'---- SCORRE TUTTA LA Scena Esterna fino alle insert
 					For Each de As WW.Cad.Model.Entities.DxfEntity In iDXFModel.Entities
 						Debug.Print(de.EntityType)
@@ -1065,15 +1083,20 @@ Imports ICAPI = interop.ICApiIronCAD
 								' Each named block gets the source file name and "$0$0" as a
 								' prefix. This keeps blocks with the same name from different
 								' sheet files apart in the merged model, and the cloned INSERT is
-								' repointed to the renamed block.
-								Dim blkDxfBlockInterno As New WW.Cad.Model.Tables.DxfBlock(fileInfo(i).Name & "$0$0" & idx.Block.Name)
+								' repointed to the renamed block. A block inserted more than once is
+								' copied only once.
+								Dim blkDxfBlockInterno As WW.Cad.Model.Tables.DxfBlock = Nothing
+								If dictNamedBlocks.TryGetValue(idx.Block.Name, blkDxfBlockInterno) = False Then
+									blkDxfBlockInterno = New WW.Cad.Model.Tables.DxfBlock(fileInfo(i).Name & "$0$0" & idx.Block.Name)
 
-								iDxfModelFinale.Blocks.Add(blkDxfBlockInterno)
+									iDxfModelFinale.Blocks.Add(blkDxfBlockInterno)
+									dictNamedBlocks.Add(idx.Block.Name, blkDxfBlockInterno)
 
-								For Each deBlock As WW.Cad.Model.Entities.DxfEntity In idx.Block.Entities
-									Dim deCloneBlock As WW.Cad.Model.Entities.DxfEntity = deBlock.Clone(iCloneContext)
-									blkDxfBlockInterno.Entities.Add(deCloneBlock)
-								Next
+									For Each deBlock As WW.Cad.Model.Entities.DxfEntity In idx.Block.Entities
+										Dim deCloneBlock As WW.Cad.Model.Entities.DxfEntity = deBlock.Clone(iCloneContext)
+										blkDxfBlockInterno.Entities.Add(deCloneBlock)
+									Next
+								End If
 								Dim deCloneExt As WW.Cad.Model.Entities.DxfEntity = de.Clone(iCloneContext)
 								Dim diCloneExt As WW.Cad.Model.Entities.DxfInsert = deCloneExt
 								diCloneExt.Block = blkDxfBlockInterno
@@ -1155,6 +1178,7 @@ Imports ICAPI = interop.ICApiIronCAD
 
 			Catch ex As Exception
 				Dim strMessage As String = "Error elaborating DXF format of :" & strFullFileName & vbCrLf & ex.Message
+				Me.AddMessageToReport(CStr(Now) & "    " & strMessage)
 				strResult = ""
 			End Try
 		ElseIf strFileExtension = "DWG" Then
@@ -1259,6 +1283,7 @@ Imports ICAPI = interop.ICApiIronCAD
 
 			Catch ex As Exception
 				Dim strMessage As String = "Error elaborating DWG format of :" & strFullFileName & vbCrLf & ex.Message
+				Me.AddMessageToReport(CStr(Now) & "    " & strMessage)
 				strResult = ""
 
 			End Try
@@ -1402,6 +1427,8 @@ Imports ICAPI = interop.ICApiIronCAD
 			Do
 				strFile = cStreamReader.ReadLine()
 				If strFile Is Nothing = False Then
+					oIZDoc = Nothing
+					scZSceneDoc = Nothing
 					Try
 						oIZDoc = m_cICapp.OpenFile(strFile, False)
 						scZSceneDoc = CType(oIZDoc, IZSceneDoc)
@@ -1737,7 +1764,7 @@ Imports ICAPI = interop.ICApiIronCAD
 
 			If iAssembly Is Nothing = False Then iAssembly.Export(strDirectoryToSave & "\" & strBaseFileName & strSpecFile, uType)
 			If iPart Is Nothing = False Then iPart.Export(strDirectoryToSave & "\" & strBaseFileName & strSpecFile, uType)
-			strExportedFile = strDirectoryToSave & "\" & strBaseFileName & strSpecFile
+			strExportedFile = strDirectoryToSave & "\" & strBaseFileName & strSpecFile & strExtension
 			bExported = True
 
 		Catch ex As Exception
@@ -1837,7 +1864,7 @@ LabelNormalExit:
 							iel = oSceneIC.ImportModel(str3DFile, False)
 						Catch ex As Exception
 							Me.AddMessageToReport(CStr(Now) & "    Unable to create :" & strDir & "\" & strScenaIC)
-							cDoc3D.Close()
+							If cDoc3D Is Nothing = False Then cDoc3D.Close()
 						End Try
 						Try
 							cDoc3D.SaveAs(strDir & "\" & strScenaIC)
@@ -1944,6 +1971,8 @@ LabelNormalExit:
 							Catch ex As Exception
 								Me.AddMessageToReport(CStr(Now) & "      <<Error: " & ex.Message & " >>" & vbCrLf)
 							End Try
+							cICDoc.SetModifiedFlag(False)
+							cICDoc.Close2(True)
 
 						End If
 					End If
