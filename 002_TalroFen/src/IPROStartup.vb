@@ -98,7 +98,7 @@ Public Class IPROStartup
                 iconPic = IPictureDisp.FromImage(My.Resources.CatalogSet32x32)
                 ' The resource string fills all three text arguments, and the first argument is
                 ' the command's name.
-                cButtonCtlogSet = piAddinSite.CreateCommandHandler("PROCatalogSet", My.Resources.SN_CATALOGSET, My.Resources.SN_CATALOGSET, My.Resources.SN_CATALOGSET, iconPic16, iconPic16)
+                cButtonCtlogSet = piAddinSite.CreateCommandHandler("PROCatalogSet", My.Resources.SN_CATALOGSET, My.Resources.SN_CATALOGSET, My.Resources.SN_CATALOGSET, iconPic16, iconPic)
 
                 '' NEW COMMAND FOR SETEXTERNALMATERIAL
                 iconPic16 = IPictureDisp.FromImage(My.Resources.SetMaterial16x16)
@@ -474,6 +474,7 @@ Public Class IPROStartup
         cButtonImport = Nothing
         cButtonInsert = Nothing
         cButtonSave = Nothing
+        cButtonSaveAs = Nothing
         cButtonExport = Nothing
         cButtonTitleBlock = Nothing
         cButton2D_CALRERA = Nothing
@@ -485,6 +486,7 @@ Public Class IPROStartup
         cButtonIPROExportImg = Nothing
         cButtonIPROAddAttachment = Nothing
         cButtonIPROOpenAttachment = Nothing
+        cButtonIPROSaveExtLinks = Nothing
         cButtonIPROReplaceElms = Nothing
         cButtonTalreNia = Nothing
 
@@ -612,9 +614,9 @@ Public Class IPROStartup
             Dim strVersion As String = ""
 
             Try
-                ' Val reads the leading number and CInt rounds it, halves to even. An ApiVersion
+                ' Val reads the leading number and Int truncates it. An ApiVersion
                 ' of "20.3" gives "20.0", which names the version key under Software\IronCAD.
-                strVersion = CStr(CInt(Val(m_cICapp.ApiVersion))) & ".0"
+                strVersion = CStr(Int(Val(m_cICapp.ApiVersion))) & ".0"
                 ' First the Local Machine
 
                 If strVersion <> "" Then
@@ -1417,11 +1419,16 @@ Public Class IPROStartup
         Dim regKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software")
         Dim strAppFolder As String = Nothing
         If regKey IsNot Nothing Then
+            Dim parentKey As Microsoft.Win32.RegistryKey = regKey
             regKey = regKey.OpenSubKey("Prirevo")
+            parentKey.Close()
             If regKey IsNot Nothing Then
+                parentKey = regKey
                 regKey = regKey.OpenSubKey("IronPROXT")
+                parentKey.Close()
                 If regKey IsNot Nothing Then
                     strAppFolder = regKey.GetValue("ApplDir")
+                    regKey.Close()
                 End If
             End If
         End If
@@ -1473,6 +1480,7 @@ Public Class IPROStartup
         Dim regKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
         If regKey IsNot Nothing Then
             strLanguage = CStr(regKey.GetValue("Language"))
+            regKey.Close()
         End If
 
         ' Only the UI culture changes, so resources follow Language while number and date formats
