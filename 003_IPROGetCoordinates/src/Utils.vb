@@ -30,6 +30,7 @@ Friend Module Utils
                 ' CStr of a missing value gives Nothing, and VB treats Nothing as equal to "", so
                 ' the test below also skips it.
                 strLanguage = CStr(key.GetValue("Language"))
+                key.Close()
             End If
 
             If strLanguage <> "" Then
@@ -56,11 +57,16 @@ Friend Module Utils
         key = My.Computer.Registry. _
         CurrentUser.OpenSubKey("Software")
         If Not (key Is Nothing) Then
+            Dim parentKey As Microsoft.Win32.RegistryKey = key
             key = key.OpenSubKey("Prirevo")
+            parentKey.Close()
             If Not (key Is Nothing) Then
+                parentKey = key
                 key = key.OpenSubKey("IronPROXT")
+                parentKey.Close()
                 If Not (key Is Nothing) Then
                     strFolder = CStr(key.GetValue("ApplDir"))
+                    key.Close()
                 End If
             End If
         End If
@@ -87,6 +93,7 @@ Friend Module Utils
             If Not appRegKey Is Nothing Then
                 strTemplateFolder = CStr(appRegKey.GetValue( _
                 "TemplateDir"))
+                appRegKey.Close()
             End If
         Catch ex As Exception
             ' A missing key returns Nothing rather than "", so callers must handle both.
