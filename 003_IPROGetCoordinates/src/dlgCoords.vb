@@ -46,7 +46,7 @@ Public Class dlgCoords
         If Me.Left > My.Computer.Screen.Bounds.Width Then Me.Left = My.Computer.Screen.Bounds.Width / 2
         If Me.Top > My.Computer.Screen.Bounds.Height Then Me.Top = My.Computer.Screen.Bounds.Height / 2
         If Me.Left < My.Computer.Screen.Bounds.X Then Me.Left = My.Computer.Screen.Bounds.X
-        If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+        If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y
 
         ' The columns are added on Load, which runs once for each form instance.
         initDataGrid()
@@ -360,6 +360,10 @@ Public Class dlgCoords
                     ' is complete only once Close runs.
                     sWriter.Close()
                 Catch err As Exception
+                    MessageBox.Show(err.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Finally
+                    If sReader IsNot Nothing Then sReader.Close()
+                    If sWriter IsNot Nothing Then sWriter.Close()
                 End Try
             End If
         End If
