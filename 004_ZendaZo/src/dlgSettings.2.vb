@@ -65,6 +65,7 @@ Partial Public Class dlgSettings
             IPROSubKey.SetValue("PrefsDir", txtPreferences.Text)
             IPROSubKey.SetValue("ArchDir", txtArch.Text)
             IPROSubKey.SetValue("NumberingDir", txtFileNumbering.Text)
+            IPROSubKey.Close()
 
             ' SaveSetting writes under HKCU\Software\VB and VBA Program Settings, not under the
             ' add-in key. These values are therefore not reset by copying the defaults key. A
@@ -89,6 +90,7 @@ Partial Public Class dlgSettings
             Dim LiveUpdate As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\LiveUpdate", True)
             LiveUpdate.SetValue("EnableLiveUpdate", Math.Abs(CInt(ToggleLiveUpdate.Checked)))
             LiveUpdate.SetValue("LiveUpdateDownloadFolder", txtLiveUpdate.Text)
+            LiveUpdate.Close()
             ' The dialog closes only after every write above has succeeded.
             Me.Close()
         Catch ex As Exception
@@ -119,11 +121,14 @@ Partial Public Class dlgSettings
 
             ' A user without the add-in key gets it created under Software before the copy.
             If RegistryUser Is Nothing Then
-                RegistryUser = My.Computer.Registry.CurrentUser.OpenSubKey("Software", True)
-                RegistryUser = RegistryUser.CreateSubKey("Prirevo\IronPROXT")
+                Dim SoftwareKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software", True)
+                RegistryUser = SoftwareKey.CreateSubKey("Prirevo\IronPROXT")
+                SoftwareKey.Close()
             End If
 
             CopyKey(RegistryDefault, RegistryUser)
+            If RegistryDefault IsNot Nothing Then RegistryDefault.Close()
+            RegistryUser.Close()
             ' These combos are stored outside the key copied above, so their defaults are set here
             ' explicitly. Index 1 needs the first combo to hold at least two items. Nothing is
             ' stored until Apply is pressed.
@@ -316,6 +321,9 @@ Partial Public Class dlgSettings
                 Dim Fname As String = SelectFileSettingToImport()
                 If Fname <> "" Then
                     Dim TempFolder As String = My.Computer.FileSystem.SpecialDirectories.Temp
+                    If My.Computer.FileSystem.DirectoryExists(TempFolder & "\ICRestoreSettings") Then
+                        DeleteFolder(TempFolder & "\ICRestoreSettings")
+                    End If
                     ExtractZipFile(Fname, TempFolder & "\ICRestoreSettings\")
                     If My.Computer.FileSystem.FileExists(TempFolder & "\ICRestoreSettings\" & SelectedNode.Tag.ToString.Replace("\", "") & ".dat") Then
                         ' delete current settings
