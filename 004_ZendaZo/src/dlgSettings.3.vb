@@ -33,6 +33,9 @@ Partial Public Class dlgSettings
             ' "", so this test passes only for version nodes. The node Key is used as the roaming
             ' settings folder path, and the Tag as the version folder name under the backup.
             If oNode.Tag <> "" Then  ' Is selected item a product?               
+                If Not My.Computer.FileSystem.DirectoryExists(ZipPath & "\ICSettings\" & oNode.Tag & "\Roaming") Then
+                    Throw New DirectoryNotFoundException(ZipPath & "\ICSettings\" & oNode.Tag & "\Roaming")
+                End If
                 ' Delete current settings content
                 DeleteFolder(oNode.Key)
                 ' The folder is emptied first so that files missing from the backup do not survive
@@ -182,9 +185,11 @@ Partial Public Class dlgSettings
     '''This method initialize the form with up-to-date data read from registry and settings folders.
     '''</summary>
     Private Sub InitDialog()
+        Dim reg As Microsoft.Win32.RegistryKey = Nothing
+        Dim regLiveUpdate As Microsoft.Win32.RegistryKey = Nothing
         Try
             ' Check if register tree exists. Otherwise copy an empty template
-            Dim reg As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
+            reg = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
             ' If the key is still missing after the copy, reg stays Nothing. The first GetValue
             ' then throws, and the outer handler shows the error with the dialog unfilled.
             If reg Is Nothing Then
@@ -278,7 +283,7 @@ Partial Public Class dlgSettings
             ' *************************************************************************************
             ' Update section
             ' *************************************************************************************
-            Dim regLiveUpdate As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\LiveUpdate", False)
+            regLiveUpdate = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\LiveUpdate", False)
             ' If the LiveUpdate subkey does not exist, regLiveUpdate is Nothing. This line then
             ' throws, and nothing after it is loaded.
             ToggleLiveUpdate.Checked = CBool(regLiveUpdate.GetValue("EnableLiveUpdate"))
@@ -391,6 +396,9 @@ Partial Public Class dlgSettings
         Catch eX As Exception
 
             MessageBox.Show(eX.Message, "ZendaZo", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            If reg IsNot Nothing Then reg.Close()
+            If regLiveUpdate IsNot Nothing Then regLiveUpdate.Close()
         End Try
     End Sub
 
