@@ -280,7 +280,7 @@ Partial Public Class dlgSettings
     ''' </summary>
     Private Sub ExportFile(ByVal strFile As String)
 
-        Dim cDataOutStream As StreamWriter
+        Dim cDataOutStream As StreamWriter = Nothing
         Dim ex As Exception
 
         Try
@@ -322,6 +322,12 @@ Partial Public Class dlgSettings
             cDataOutStream.Close()
 
         Catch ex
+            If cDataOutStream IsNot Nothing Then
+                Try
+                    cDataOutStream.Close()
+                Catch
+                End Try
+            End If
             MessageBox.Show(ex.Message, "ZendaZo", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
@@ -334,7 +340,7 @@ Partial Public Class dlgSettings
     ''' </summary>
     Private Sub ImportFile(ByVal strFile As String)
 
-        Dim cDataOutStream As StreamReader
+        Dim cDataOutStream As StreamReader = Nothing
         Dim strTmp As String
         Dim blnTmp As Boolean
         Dim exS, exT, exR, exQ As Exception
@@ -399,6 +405,7 @@ Partial Public Class dlgSettings
                 cDataOutStream.Close()
 
             Catch exQ
+                If cDataOutStream IsNot Nothing Then cDataOutStream.Close()
                 MessageBox.Show(exQ.ToString, "ZendaZo", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
@@ -424,7 +431,7 @@ Partial Public Class dlgSettings
             cCURegKey = cCURegKey.CreateSubKey("Prirevo\IronPROXT")
         End If
 
-        CopyKey(cLMRegKey, cCURegKey)
+        If cLMRegKey IsNot Nothing Then CopyKey(cLMRegKey, cCURegKey)
 
     End Sub
 
@@ -462,6 +469,8 @@ Partial Public Class dlgSettings
             curDestSubKey = cSKeyDest.CreateSubKey(curSubKeyName)    ' Create the dest subkey (in write mode)
 
             RecurseCopyKey(curSourceSubKey, curDestSubKey)           ' Here's the recursive call
+            curSourceSubKey.Close()
+            curDestSubKey.Close()
         Next
     End Sub
 
@@ -508,13 +517,15 @@ Partial Public Class dlgSettings
         ' "a\b.txt". "C:\P\" already ends with "\", so its offset is also 5.
         intFolder = folderName.Length + (If(folderName.EndsWith("\"), 0, 1))
 
-        CompressFolder(folderName, zipStream, intFolder)
-
-        ' This must be set before Close, so closing the zip stream also closes the FileStream and
-        ' finishes the file on disk.
-        zipStream.IsStreamOwner = True
-        ' Makes the Close also Close the underlying stream
-        zipStream.Close()
+        Try
+            CompressFolder(folderName, zipStream, intFolder)
+        Finally
+            ' This must be set before Close, so closing the zip stream also closes the FileStream and
+            ' finishes the file on disk.
+            zipStream.IsStreamOwner = True
+            ' Makes the Close also Close the underlying stream
+            zipStream.Close()
+        End Try
     End Sub
 
     ''' <summary>
