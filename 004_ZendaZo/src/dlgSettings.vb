@@ -93,7 +93,7 @@ Partial Public Class dlgSettings
 
     lngVal = Me.Top
     If lngVal < My.Computer.Screen.Bounds.Y Then
-      Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+      Me.Top = My.Computer.Screen.Bounds.Y
     End If
 
     ' The later checks override the earlier ones, so if both report true the name ends up as
