@@ -96,6 +96,7 @@ Friend Module DataUtils
         Loop While Not sRow Is Nothing
         sSr.Close()
       Catch ex As Exception
+        If sSr IsNot Nothing Then sSr.Close()
         bRes = False
       End Try
     End If
@@ -193,6 +194,7 @@ Friend Module DataUtils
           Loop While Not sRow Is Nothing
           sSr.Close()
         Catch ex As Exception
+          If sSr IsNot Nothing Then sSr.Close()
           bRes = False
         End Try
       End If
@@ -228,6 +230,7 @@ Friend Module DataUtils
               strValues = sRow.Split(seps, StringSplitOptions.None)
               ' Only the first tab field is used; a blank line adds an empty item.
               cCombo.Items.Add(strValues(0).Trim())
+              bRes = True
             End If
           End If
         Loop While Not sRow Is Nothing
