@@ -1823,7 +1823,7 @@ Public Class IPROLibraryActions
                                 strVals = strValues.Split(astrValuesList, StringSplitOptions.None)
                                 Dim bFound As Boolean = False
                                 For i As Integer = 0 To strVals.Length - 1
-                                    If (Val(strVals(i)) = dOrgParamValue(nrec)) Then
+                                    If (Val(strVals(i).Replace(",", ".")) = Math.Round(dOrgParamValue(nrec), 10)) Then
                                         bFound = True
                                         Exit For
                                     End If
@@ -1854,8 +1854,8 @@ Public Class IPROLibraryActions
                         m_strMainKey = CStr(cGridData.Rows(nIndexSelectedRow).Cells(0).Value)
                         bOk = True
 
-                        ' The loop stops at the first matching row only when the row is applied;
-                        ' without bApplyParams the scan goes on through the remaining rows.
+                        ' The loop stops at the first matching row; the row is applied only with
+                        ' bApplyParams.
                         If (bApplyParams) Then
                             'Creo una griglia di parametri
                             Dim cGridParamData As DataGridView
@@ -1870,8 +1870,8 @@ Public Class IPROLibraryActions
                             SetBOMInformations(True)
                             cGridParamData.Dispose()
                             cGridParamData = Nothing
-                            Exit For
                         End If
+                        Exit For
                     End If
                 Next
 
@@ -2004,7 +2004,8 @@ Public Class IPROLibraryActions
 
                                             'Cerco il valore attuale sul grafico
                                             Dim dParamValue As Double
-                                            dParamValue = GetParamValue(.Rows(i).Cells(1).Value.ToString, objParam.ParameterValue(lParID))
+                                            Dim UnitUtl As New ICAOCommon.UnitUtils
+                                            dParamValue = GetParamValue(.Rows(i).Cells(1).Value.ToString, UnitUtl.ConvertUnits(m_objShape.Page, objParam.ParameterValue(lParID), ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, m_iUnit))
                                             .Rows(i).Cells(1).Value = dParamValue.ToString.Replace(",", ".")
 
                                             Select Case iSubkeyCounter
