@@ -246,8 +246,8 @@ Public Class IPROLibraryCutTube
                 If objParent.instanceshape.SystemID <> 0 Then
                     System.Array.Resize(ast, ast.Length + 1)
                     ast(ast.Length - 1) = objParent.instanceshape.systemname
-                    objParent = objParent.parent
                 End If
+                objParent = objParent.parent
             Catch ex As Exception
                 Exit Do
             End Try
@@ -264,7 +264,7 @@ Public Class IPROLibraryCutTube
         Dim dblDist As Double = Utils.CalcPointDistance(m_cPtStart, cPtSel)
         If dblDist > 0 Then
             'calculate the intersection of the line going through the tube with the tube cylinder ends
-            Dim dblAddOn As Double = Sqrt(dblDist * dblDist - m_dblDiam / 2 * m_dblDiam / 2)
+            Dim dblAddOn As Double = Sqrt(Max(0.0, dblDist * dblDist - m_dblDiam / 2 * m_dblDiam / 2))
 
             Dim cPtIntersection As New ICAOCommon.ICVector4d
             ' Starts from the tube start point and moves along the tube axis to the cut.
@@ -411,7 +411,7 @@ Public Class IPROLibraryCutTube
             adValues(1) = cPtInt.Y - cPtEnd.Y
             adValues(2) = cPtInt.Z - cPtEnd.Z
         End If
-        Dim dD As Double = System.Math.Pow(adValues(0), 2) + System.Math.Pow(adValues(1), 2) + System.Math.Pow(System.Math.Pow(adValues(2), 2), 0.5)
+        Dim dD As Double = System.Math.Pow(System.Math.Pow(adValues(0), 2) + System.Math.Pow(adValues(1), 2) + System.Math.Pow(adValues(2), 2), 0.5)
         ' Below this size the vector is left unscaled, so there is no division by a near-zero
         ' length.
         If dD > 0.00001 Then
@@ -458,7 +458,7 @@ Public Class IPROLibraryCutTube
 
                         'Check if it is on the same position
 
-                        Dim dHitDist As Double = System.Math.Pow(cRes.X - cPtInt.X, 2) + System.Math.Pow(cRes.Y - cPtInt.Y, 2) + System.Math.Pow(System.Math.Pow(cRes.Z - cPtInt.Z, 2), 0.5)
+                        Dim dHitDist As Double = System.Math.Pow(System.Math.Pow(cRes.X - cPtInt.X, 2) + System.Math.Pow(cRes.Y - cPtInt.Y, 2) + System.Math.Pow(cRes.Z - cPtInt.Z, 2), 0.5)
 
                         If dHitDist > 0.00001 Then
                             adValues(0) = (cPtInt.X - cRes.X) * (1 / dD)
