@@ -232,9 +232,9 @@ Public Module SetConnector
             cLandConnOutZ_In_Drop.TransformBy(cPosXform)
 
             Dim dblDot As Double = 0
-            ' A dot product of -1 means the landing connector's X and the drop's X point in
+            ' A dot product of -1 means the landing connector's X and the drop's Z point in
             ' opposite directions.
-            dblDot = cLandConnOutX.Dot(cLandOutZ_In_Drop)
+            dblDot = cLandConnOutX.Dot(cLandConnOutZ_In_Drop)
 
             'This deals with the case of a part placed at zero, 
             '   where the internal X and Z coords of the connector are
