@@ -10,6 +10,7 @@ Public Class dlgModify
     Private m_cLibActions As IPROLibraryActions
     Private m_objTActiveSelection As Object
     Private m_strPreviousKey As String
+    Private m_lstUserGridRows As ArrayList
     Const CLASS_PROACTIVEPART_ID As String = "{FA748AB7-1C1B-4F4A-B29B-7779DD4C786A}"
 #End Region
 
@@ -57,7 +58,7 @@ Public Class dlgModify
             Me.Left = My.Computer.Screen.Bounds.X
         End If
         If Me.Top < My.Computer.Screen.Bounds.Y Then
-            Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+            Me.Top = My.Computer.Screen.Bounds.Y
         End If
 
 
@@ -154,8 +155,8 @@ Public Class dlgModify
     End Sub
 
     ''' <summary>
-    ''' The selection is a 1-based collection. An exception from any part ends the loop and is
-    ''' discarded, so parts after it stay unchanged.
+    ''' The selection is a 1-based collection. An exception from one part is shown to the user and
+    ''' the loop goes on with the next part.
     ''' </summary>
     Private Sub ModifySelectedElements()
         Try
@@ -163,16 +164,25 @@ Public Class dlgModify
             ' The key is read once before the loop because each library element reloads GridData
             ' and ComboKey, which changes SelectedItem.
             Dim strSelKey As String = ComboKey.SelectedItem
+            ' The grid rows as the user left them, for active parts handled after a library element.
+            m_lstUserGridRows = New ArrayList
+            For Each objRow As DataGridViewRow In GridParams.Rows
+                m_lstUserGridRows.Add(New Object() {objRow.Cells(0).Value, objRow.Cells(1).Value})
+            Next
             Dim objTShape As Object
             For i As Integer = 1 To m_objTActiveSelection.Count Step 1
-                Dim item As Object = m_objTActiveSelection.item(i)
-                objTShape = item.instanceshape
-                ' A shape that passes both tests is treated only as a library element.
-                If IsIPROLibraryElement(objTShape) Then
-                    ModifyIPROLibraryElement(item, strSelKey)
-                ElseIf IsIPROActivePart(objTShape) Then
-                    ModifyIPROActivePartElement(item, strSelKey)
-                End If
+                Try
+                    Dim item As Object = m_objTActiveSelection.item(i)
+                    objTShape = item.instanceshape
+                    ' A shape that passes both tests is treated only as a library element.
+                    If IsIPROLibraryElement(objTShape) Then
+                        ModifyIPROLibraryElement(item, strSelKey)
+                    ElseIf IsIPROActivePart(objTShape) Then
+                        ModifyIPROActivePartElement(item, strSelKey)
+                    End If
+                Catch exItem As Exception
+                    MsgBox(exItem.Message, MsgBoxStyle.Exclamation)
+                End Try
             Next
 
         Catch ex As Exception
@@ -214,8 +224,7 @@ Public Class dlgModify
             ' Keys that contain x or X get another lookup when the element's key does not start
             ' with the key the dialog opened on. Pick the item whose part after the first X has
             ' the same numeric value as the chosen key. For example, a chosen key "25" selects
-            ' "10x25" from "10x20", "10x25". An item without an X raises an exception at
-            ' strSplCombo(1), and ModifySelectedElements discards it, ending the loop.
+            ' "10x25" from "10x20", "10x25". An item without an X is skipped.
             If libAction.KeyCode.Contains("x") Or libAction.KeyCode.Contains("X") Then
                 If Not libAction.KeyCode.StartsWith(m_strPreviousKey) Then
                     For zk As Integer = 0 To ComboKey.Items.Count - 1
@@ -224,7 +233,7 @@ Public Class dlgModify
 
                         Dim strSplCombo As String() = strCodeParticular.Split("X"c)
 
-                        If Val(strSplCombo(1)) = Val(strSelKey) Then
+                        If strSplCombo.Length > 1 AndAlso Val(strSplCombo(1)) = Val(strSelKey) Then
                             strKey = ComboKey.Items(zk).ToString
                             Exit For
                         End If
@@ -285,6 +294,12 @@ Public Class dlgModify
 
     Private Sub ModifyIPROActivePartElement(ByVal objTShape As Object, ByVal strSelKey As String)
         Dim oIRShape As Object = objTShape.instanceshape
+
+        ' The grid is set back to the rows the user left, since library elements reload it.
+        GridParams.Rows.Clear()
+        For Each objRow As Object() In m_lstUserGridRows
+            GridParams.Rows.Add(objRow)
+        Next
 
         updateIPROActiveParametersUsingGrid(oIRShape)
 
@@ -476,7 +491,7 @@ Public Class dlgModify
                 Dim intSubKeys As Integer = 1
                 Dim delimeter As Char() = {";"c}
                 For j As Integer = 0 To GridData.Columns.Count - 1
-                    If GridData.Rows(intIndex).Cells(j).Value.ToString.StartsWith("[") Then
+                    If Convert.ToString(GridData.Rows(intIndex).Cells(j).Value).StartsWith("[") Then
                         Dim strSubKey As String = GridData.Rows(intIndex).Cells(j).Value
                         strSubKey = strSubKey.Replace("[", "")
                         strSubKey = strSubKey.Replace("]", "")
