@@ -82,7 +82,7 @@ Public Class dlgSelectComponent
             Me.Left = My.Computer.Screen.Bounds.X
         End If
         If Me.Top < My.Computer.Screen.Bounds.Y Then
-            Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+            Me.Top = My.Computer.Screen.Bounds.Y
         End If
 
         ' Partenza
@@ -795,6 +795,7 @@ Public Class dlgSelectComponent
         Dim sFileImg As String
         Dim sFolder As String
         '
+        If PicPreview.Image IsNot Nothing Then PicPreview.Image.Dispose()
         PicPreview.Image = Nothing
         '
         sFolder = Utils.GetLibraryFolder
@@ -855,7 +856,7 @@ Public Class dlgSelectComponent
                 '-- Get Array
                 delimiterChars = {";"c}
                 For i = 0 To GridData.Columns.Count - 1
-                    If GridData.Rows(strSearchIDX).Cells(i).Value.ToString.StartsWith("[") Then
+                    If Convert.ToString(GridData.Rows(strSearchIDX).Cells(i).Value).StartsWith("[") Then
                         strTMP = GridData.Rows(strSearchIDX).Cells(i).Value
                         strTMP = strTMP.Replace("[", "")
                         strTMP = strTMP.Replace("]", "")
@@ -1369,6 +1370,7 @@ Public Class dlgSelectComponent
     Private Sub btnSettings_Click(sender As Object, e As EventArgs) Handles btnSettings.Click
         Dim dlg As New dlgSettings
         dlg.ShowDialog()
+        dlg.Dispose()
     End Sub
     '
     Private Sub btnSetParamsAndAttachment_Click(sender As Object, e As EventArgs) Handles btnSetParamsAndAttachment.Click
@@ -1447,7 +1449,7 @@ Public Class dlgSelectComponent
                 Catch ex As Exception
                 End Try
                 ' An element of unknown type falls back to the hit element itself.
-                If oElement.Type = interop.ICApiIronCAD.eZElementType.Z_ELEMENT_UNKNOWN Then
+                If oElement Is Nothing OrElse oElement.Type = interop.ICApiIronCAD.eZElementType.Z_ELEMENT_UNKNOWN Then
                     oElement = m_cLibActions.HitIZElement
                 End If
 
