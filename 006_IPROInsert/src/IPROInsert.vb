@@ -242,11 +242,11 @@ Public Class IPROInsert
         End If
 
 
-        Dim arMtrx(15) As Double
+        Dim arMtrx() As Double = {1, 0, 0, 0, 0, 1, 0, 0, 0, 0, 1, 0, 0, 0, 0, 1}
         m_cMtrxParent = New ICAOCommon.ICMatrix4d
         Try
             ' When this call succeeds, it overrides the parent chosen above and fills arMtrx. When
-            ' it throws, the earlier parent stays and arMtrx keeps its default zeros.
+            ' it throws, the earlier parent stays and arMtrx keeps its identity values.
             m_objShapeParent = pDragDropHook.GetFastenerParent(arMtrx)
         Catch objE As Exception
         End Try
@@ -381,6 +381,8 @@ Public Class IPROInsert
             If pDragDropHook.HitElement IsNot Nothing Then
                 Dim objSrcElm As Object = pDragDropHook.HitElement.part(True)
                 If objSrcElm IsNot Nothing Then
+                    m_cVecPosition = New ICAOCommon.ICVector4d
+                    m_cVecPosition.SetPosition(pDragDropHook.HitPointX(1), pDragDropHook.HitPointY(1), pDragDropHook.HitPointZ(1))
                     VerifyAttachments(objSrcElm)
                     ' Uses m_cIZElementOverDrop.Id, so VerifyAttachments must have resolved that
                     ' element first.
@@ -491,11 +493,12 @@ Public Class IPROInsert
             Dim iElementId As Integer = 0
             ' Reads slots 3 to 5 of the shape's variable component. A stored element id of 0 means
             ' the part was not attached to anything.
+            m_cIZElementOverDrop = Nothing
             GetAttachmentInfo(objPart, iElementId, m_iIdxOverDropAttachPoint, m_iIdxSlaveAttachPoint)
             If iElementId > 0 Then
                 Try
                     ' If the stored element can no longer be found, the error is swallowed and
-                    ' m_cIZElementOverDrop keeps whatever it held before.
+                    ' m_cIZElementOverDrop stays Nothing.
                     Dim cIZSceneDoc As IZSceneDoc = m_cIZBase.ActiveDoc
                     Dim cIZSceneDocUtil As IZSceneDocUtility = cIZSceneDoc
                     m_cIZElementOverDrop = cIZSceneDocUtil.GetElementById(iElementId)
@@ -569,6 +572,7 @@ Public Class IPROInsert
 
         If System.IO.File.Exists(strFileName) = True Then
             Dim cIZBaseSetups As IZBaseAppSetups = m_cIZBase
+            Dim bSilentMode As Boolean = cIZBaseSetups.SilentMode
             cIZBaseSetups.SilentMode = True
             Try
                 ' A parent with systemid 0 means the scene root: the model goes into the document.
@@ -635,6 +639,7 @@ Public Class IPROInsert
                 m_objPage.update()
             Catch objE As Exception
             End Try
+            cIZBaseSetups.SilentMode = bSilentMode
         End If
 
         Return retElement
@@ -694,8 +699,14 @@ Public Class IPROInsert
 
                     ' The old transform has to be read before Remove. InsertElement then places
                     ' the new element from those saved values.
-                    m_cIZElement.Remove()
+                    Dim cIZOldElement As IZElement = m_cIZElement
                     retElement = InsertElement(strFileName, bLinked)
+                    If retElement IsNot Nothing Then
+                        cIZOldElement.Remove()
+                        m_objPage.update()
+                    Else
+                        m_cIZElement = cIZOldElement
+                    End If
                 End If
 
             Catch objE As Exception
