@@ -27,6 +27,7 @@ Module Utils
             regKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
             If regKey IsNot Nothing Then
                 strLanguage = regKey.GetValue("Language")
+                regKey.Close()
             End If
             ' A missing value comes back as Nothing, which VB compares equal to "", so nothing
             ' changes.
@@ -61,6 +62,7 @@ Module Utils
                 Dim strNAME_VERSION As String
 
                 strNAME_VERSION = regKey.GetValue("NameVersion")
+                regKey.Close()
                 ' A missing NameVersion makes EndsWith throw, which is caught and yields False.
                 ' The suffix check is case-sensitive.
                 If strNAME_VERSION.EndsWith("PL") Then
@@ -92,6 +94,7 @@ Module Utils
             If regKey IsNot Nothing Then
                 ' A missing value returns Nothing rather than ""; only an exception gives "".
                 strUserLibrary = regKey.GetValue("IPROUserLibraryDir")
+                regKey.Close()
             End If
 
         Catch ex As Exception
@@ -114,6 +117,7 @@ Module Utils
 
         If regKey IsNot Nothing Then
             strPrefsDir = regKey.GetValue("PrefsDir")
+            regKey.Close()
             'gestione %APPDATA%
             If strPrefsDir IsNot Nothing AndAlso strPrefsDir.Contains("%APPDATA%") Then
                 Dim strApplicationDataDir As String
@@ -144,12 +148,17 @@ Module Utils
         regKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software")
         Dim strAppDir As String = Nothing
         If regKey IsNot Nothing Then
-            regKey = regKey.OpenSubKey("Prirevo")
+            Dim regParent As Microsoft.Win32.RegistryKey = regKey
+            regKey = regParent.OpenSubKey("Prirevo")
+            regParent.Close()
             If regKey IsNot Nothing Then
-                regKey = regKey.OpenSubKey("IronPROXT")
+                regParent = regKey
+                regKey = regParent.OpenSubKey("IronPROXT")
+                regParent.Close()
                 If regKey IsNot Nothing Then
                     'Recupero il nome del programma installato come appl dir 
                     strAppDir = regKey.GetValue("ApplDir")
+                    regKey.Close()
                 End If
             End If
         End If
@@ -172,6 +181,7 @@ Module Utils
         regKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
         If regKey IsNot Nothing Then
             strMaterialDir = regKey.GetValue("MaterialDir")
+            regKey.Close()
         End If
         ' No fallback: "" when the key is missing, Nothing when the value is missing.
         Return strMaterialDir
