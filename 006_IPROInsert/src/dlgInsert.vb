@@ -24,6 +24,7 @@ Public Class dlgInsert
 
     Private m_strSelectedFile As String
     Private m_strPrevSelectedFile As String
+    Private m_cSelectedNode As UltraWinTree.UltraTreeNode
     Private m_bOpenToCreateCatalogEntry As Boolean
 
     Sub New()
@@ -483,6 +484,7 @@ Public Class dlgInsert
                     Debug.Print("Selected File:   " & m_strSelectedFile)
                     TreeFolders.ActiveNode = cNode
                     cNode.Selected = True
+                    m_cSelectedNode = cNode
 
                     Me.btnTriBall.Enabled = True
                     Me.btnApply.Enabled = True
@@ -493,7 +495,7 @@ Public Class dlgInsert
                 Else    'Cartella vuota senza libreria IPRO, mantiene la selezione precedente
                     ' The previous node is selected again, so the tree does not show the
                     ' rejected folder as chosen.
-                    cNode = TreeFolders.SelectedNodes(0)
+                    cNode = m_cSelectedNode
                     If cNode IsNot Nothing Then
                         TreeFolders.ActiveNode = cNode
                         cNode.Selected = True
