@@ -15,6 +15,7 @@ Module Utils
                 ' The Language value must be a culture name. An unknown name throws, and the error
                 ' is swallowed, leaving the UI culture unchanged.
                 strActiveLng = CType(lng.GetValue("Language"), String)
+                lng.Close()
             End If
             If strActiveLng <> "" Then
                 ' Only the UI culture of the calling thread changes, so resource lookups use the
@@ -40,6 +41,7 @@ Module Utils
                 ' Returns "" when the key is missing. Returns Nothing when the key exists but the
                 ' value does not.
                 strKeyValue = CType(myKey.GetValue("ApplDir"), String)
+                myKey.Close()
             End If
             Return strKeyValue
         Catch ex As Exception
@@ -58,9 +60,10 @@ Module Utils
         myKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
         If Not (myKey Is Nothing) Then
             strKeyValue = CType(myKey.GetValue("PrefsDir"), String)
+            myKey.Close()
             ' A "%APPDATA%" token is replaced with the current user's roaming application-data
             ' folder.
-            If strKeyValue.Contains("%APPDATA%") Then
+            If strKeyValue IsNot Nothing AndAlso strKeyValue.Contains("%APPDATA%") Then
                 Dim appDataFolder As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
                 strKeyValue = strKeyValue.Replace("%APPDATA%", appDataFolder)
             End If
@@ -86,6 +89,7 @@ Module Utils
             myKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
             If Not (myKey Is Nothing) Then
                 strKeyValue = CType(myKey.GetValue("IPROLibraryDir"), String)
+                myKey.Close()
             End If
             Return strKeyValue
         Catch ex As Exception
@@ -107,6 +111,7 @@ Module Utils
                 ' separator. Example: "D:\Lib\" gives "D:\Lib\Pipes\". A missing value gives just
                 ' "Pipes\".
                 strKeyValue = CType(myKey.GetValue("IPROLibraryDir") & "Pipes\", String)
+                myKey.Close()
             End If
             Return strKeyValue
         Catch ex As Exception
@@ -124,6 +129,7 @@ Module Utils
         myKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
         If Not (myKey Is Nothing) Then
             strKeyValue = CType(myKey.GetValue("MaterialDir"), String)
+            myKey.Close()
         End If
         Return strKeyValue
     End Function
@@ -138,6 +144,7 @@ Module Utils
         myKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\NorveNix\\")
         If Not (myKey Is Nothing) Then
             strKeyValue = CType(myKey.GetValue("AdditionalSearchFolders"), String)
+            myKey.Close()
         End If
         Return strKeyValue
     End Function
@@ -155,6 +162,7 @@ Module Utils
                 myKey = My.Computer.Registry.CurrentUser.CreateSubKey("Software\\Prirevo\\NorveNix\\")
             End If
             myKey.SetValue("AdditionalSearchFolders", strFolders)
+            myKey.Close()
         Catch ex As Exception
         End Try
     End Sub
@@ -244,15 +252,14 @@ Module Utils
             If cApp Is Nothing Then
                 cApp = objShape.Application.ZInovateApp
             End If
-            If cApp Is Nothing Then
-                Return cIZElem
-            End If
-            pIZApp = cApp
-            pIZSceneDoc = pIZApp.ActiveDoc
-            pSceneDocUtility = pIZSceneDoc
-            ' A TSID of zero or less is treated as "no element", and Nothing is returned.
-            If lTSID > 0 Then
-                cIZElem = pSceneDocUtility.GetElementById(lTSID)
+            If Not (cApp Is Nothing) Then
+                pIZApp = cApp
+                pIZSceneDoc = pIZApp.ActiveDoc
+                pSceneDocUtility = pIZSceneDoc
+                ' A TSID of zero or less is treated as "no element", and Nothing is returned.
+                If lTSID > 0 Then
+                    cIZElem = pSceneDocUtility.GetElementById(lTSID)
+                End If
             End If
         End If
 
@@ -591,7 +598,7 @@ Module Utils
         GetParamsInAssembly = lTotParameters
     End Function
 
-    Private Function isShapeLinked(ByVal objShape As Object, objLinks() As Object) As Boolean
+    Private Function isShapeLinked(ByVal objShape As Object, ByRef objLinks() As Object) As Boolean
         Dim i As Long = 0
         Dim pLinksSC As Object = objShape.Links(True)
         Dim lItem As Long
@@ -1232,6 +1239,7 @@ Module Utils
         ' The tree shape is searched from the page root by element Id. Its instance shape is the
         ' one whose parameters are compared.
         Dim pISShape = XformIZElementToTShape(objPage, cIZElement)
+        If pISShape Is Nothing Then Return bResult
         Dim pISInstanceShape As Object = pISShape.instanceshape
         Dim pAttributes As ICADApi.IZAttributeSet = Nothing
 
@@ -1264,6 +1272,8 @@ Module Utils
                             ' GetParameterValue returns 0 when the shape has no parameter with
                             ' this name.
                             Dim curparamvalue As Double = GetParameterValue(pISInstanceShape, paramname)
+                            ' Converts from page units to the part's stored unit used by the cells.
+                            curparamvalue = New IPROUnits(cIZElement).ConvertUnits(Nothing, curparamvalue, IPROUnits.ICUnit.UNIT_PAGEUNITS, GetUOM(cIZElement) + 1)
                             ' The cell is read with Val and is not rounded. Cells in the "@", "[",
                             ' "<" or "_" forms read as 0 here.
                             Dim originalparamvalue As Double = Val(curoptions.Rows(i).GetCellValue(idxclmn))
