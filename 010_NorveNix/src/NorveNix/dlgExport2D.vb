@@ -318,7 +318,7 @@ Public Class dlgExport2D
 
         If Me.Top < My.Computer.Screen.Bounds.Y Then
             cRectScreen = My.Computer.Screen.Bounds
-            Me.Top = cRectScreen.Y + Me.Height
+            Me.Top = cRectScreen.Y
         End If
 
         ' The format list must be filled before settings are read. Settings of the first format
@@ -741,8 +741,8 @@ Public Class dlgExport2D
             ComboFixed.SelectedIndex = Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "JoinMode", CStr(0)))
             UpDownFixed.Value = Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "JoinFixedRowsCols", CStr(1)))
 
-            ToggleExportBasedOnVScale.Checked = GetSetting("IronPROXT-IPROExport2D", "DlgExport" & ListFormat.SelectedIndex, "BasedOnVScale", CStr(0))
-            txtScale.Text = Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & ListFormat.SelectedIndex, "Scale", CStr(1)))
+            ToggleExportBasedOnVScale.Checked = GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "BasedOnVScale", CStr(0))
+            txtScale.Text = Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "Scale", CStr(1)))
 
         Catch ex As Exception
 
@@ -804,16 +804,16 @@ Public Class dlgExport2D
             cExportOpt.ExportOnlyJoinedFile = CBool(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "ExportOnlyJoined", CStr(0)))
             cExportOpt.JoinRowCol = Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "JoinFixedRowsCols", CStr(1)))
 
-            ' All three values default to 1 and a later line overrides an earlier one. AsSheet
+            ' Only Fast defaults to 1, as in getDialogSettings, and a later line overrides an earlier one. AsSheet
             ' wins over Precise, and Precise wins over Fast. StartExportProcess maps the result to
             ' the curve representation.
             If CBool(Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "TCurveType0", CStr(1)))) Then cExportOpt.CurveType = 1
-            If CBool(Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "TCurveType1", CStr(1)))) Then cExportOpt.CurveType = 2
-            If CBool(Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "TCurveType2", CStr(1)))) Then cExportOpt.CurveType = -1
+            If CBool(Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "TCurveType1", CStr(0)))) Then cExportOpt.CurveType = 2
+            If CBool(Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "TCurveType2", CStr(0)))) Then cExportOpt.CurveType = -1
 
 
-            cExportOpt.ScaleBasedOnViewScale = CBool(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & ListFormat.SelectedIndex, "BasedOnVScale", CStr(0)))
-            cExportOpt.Scale = Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & ListFormat.SelectedIndex, "Scale", CStr(1)))
+            cExportOpt.ScaleBasedOnViewScale = CBool(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "BasedOnVScale", CStr(0)))
+            cExportOpt.Scale = Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "Scale", CStr(1)))
 
         Catch ex As Exception
 
@@ -854,11 +854,16 @@ Public Class dlgExport2D
 
         cRegKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software")
         If Not (cRegKey Is Nothing) Then
-            cRegKey = cRegKey.OpenSubKey("Prirevo")
+            Dim cRegParent As Microsoft.Win32.RegistryKey = cRegKey
+            cRegKey = cRegParent.OpenSubKey("Prirevo")
+            cRegParent.Close()
             If Not (cRegKey Is Nothing) Then
-                cRegKey = cRegKey.OpenSubKey("IronPROXT")
+                cRegParent = cRegKey
+                cRegKey = cRegParent.OpenSubKey("IronPROXT")
+                cRegParent.Close()
                 If Not (cRegKey Is Nothing) Then
                     strDirApp = cRegKey.GetValue("ApplDir")
+                    cRegKey.Close()
                 End If
             End If
         End If
@@ -880,6 +885,7 @@ Public Class dlgExport2D
                 ' A missing value returns Nothing, and Contains then throws, so the caller gets
                 ' "". %APPDATA% is replaced with the roaming application data folder.
                 strTemp = cRegKey.GetValue("TemplateDir")
+                cRegKey.Close()
                 If strTemp.Contains("%APPDATA%") Then
                     strValue = System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData)
                     strTemp = strTemp.Replace("%APPDATA%", strValue)
@@ -983,7 +989,7 @@ Public Class dlgExport2D
                 ' PROCESS INTERRUPTED
                 If m_bProcessInterrupted Then
                     ' IMPORTED INTERRUPTED
-                    Exit Sub
+                    Exit For
                 End If
 
                 ' This guard keeps Value within Maximum, because ProgressBar throws when Value is
@@ -1015,7 +1021,7 @@ Public Class dlgExport2D
                     ' VERIFY IF PROCESS INTERRUPTED
                     If m_bProcessInterrupted Then
                         ' IMPORTED INTERRUPTED
-                        Exit Sub
+                        Exit For
                     End If
 
                     ' EXPORTED FILE
@@ -1219,8 +1225,8 @@ Public Class dlgExport2D
                             Dim sourceDir As System.IO.DirectoryInfo = New System.IO.DirectoryInfo(cExportOpt.TEMPFolder)
                             Dim files() As System.IO.FileInfo = sourceDir.GetFiles("*.*")
 
-                            ' With one file or none nothing is joined. The folder is still deleted
-                            ' below, including any file moved into it.
+                            ' With one file or none nothing is joined. A single moved file is moved
+                            ' back first; the folder is then deleted below.
                             If files.Length > 1 Then
                                 ' JOIN SHEET
                                 Try
@@ -1237,6 +1243,8 @@ Public Class dlgExport2D
                                     MessageBox.Show(ex.Message)
                                 End Try
 
+                            ElseIf files.Length = 1 And cExportOpt.ExportOnlyJoinedFile Then
+                                File.Move(files(0).FullName, strDestFile & "\" & files(0).Name)
                             End If
 
                             ' The folder is cleared after each row, so the next row's join sees
@@ -1269,11 +1277,14 @@ Public Class dlgExport2D
         cKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\", True)
         If Not (cKey Is Nothing) Then
             cKey.SetValue("DontStartUpAddIn", iValue)
+            cKey.Close()
         Else
-            cKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software", True)
-            cKey = cKey.CreateSubKey("Prirevo\IronPROXT")
+            Dim cParentKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software", True)
+            cKey = cParentKey.CreateSubKey("Prirevo\IronPROXT")
+            cParentKey.Close()
             'LOAD ADD-IN
             cKey.SetValue("DontStartUpAddIn", iValue)
+            cKey.Close()
         End If
     End Sub
 
@@ -1458,6 +1469,7 @@ Public Class dlgExport2D
 
             Catch ex As Exception
                 Dim sMsg As String = "Error elaborating DXF format of :" & strReadFile & vbCrLf & ex.Message
+                MessageBox.Show(sMsg, "NorveNix", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 ' Any failure while building or writing the joined model leaves the name empty, so
                 ' nothing is copied to the destination.
                 sNameExportedFile = ""
@@ -1573,6 +1585,7 @@ Public Class dlgExport2D
                     sNameExportedFile = strTEMPFolder & "\" & strBaseFileName
                 Catch ex As Exception
                     Dim sMsg As String = "Error elaborating DWG format of :" & strReadFile & vbCrLf & ex.Message
+                    MessageBox.Show(sMsg, "NorveNix", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     sNameExportedFile = ""
                 End Try
 
