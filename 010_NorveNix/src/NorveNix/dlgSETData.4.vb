@@ -57,7 +57,7 @@ Partial Public Class dlgSetData
         Next
         ' If no data column matches the key, bIsParameter stays False and the column is renamed as
         ' a custom property.
-        Dim cdlColumnName As New dlgColumnName
+        Using cdlColumnName As New dlgColumnName
         cdlColumnName.txtColumnName.Text = cColumn.Header.Caption
         If cdlColumnName.ShowDialog = Windows.Forms.DialogResult.OK Then
             ' A name of only spaces passes this test but becomes empty after Trim, which ends the
@@ -126,6 +126,7 @@ Partial Public Class dlgSetData
 
             End If
         End If
+        End Using
     End Sub
 
 
@@ -134,7 +135,7 @@ Partial Public Class dlgSetData
     ''' plain name as header caption.
     ''' </summary>
     Private Sub AddColumnToGrid()
-        Dim cdlColumnName As New dlgColumnName
+        Using cdlColumnName As New dlgColumnName
         Dim DlgRes As DialogResult
         DlgRes = cdlColumnName.ShowDialog
         If DlgRes = Windows.Forms.DialogResult.OK Then
@@ -162,6 +163,7 @@ Partial Public Class dlgSetData
                 Me.ultraGridData.DisplayLayout.Bands(0).Columns("\_CUSTOM_" & sColumnName & "\").Header.Appearance.Image = My.Resources.BOMCustom
             End If
         End If
+        End Using
     End Sub
 
 
@@ -380,6 +382,7 @@ Partial Public Class dlgSetData
                     ' The previous image is disposed before a new one is loaded; Image.FromFile
                     ' keeps the file open until the image is disposed.
                     Me.PicturePreview.Image.Dispose()
+                    Me.PicturePreview.Image = Nothing
                 End If
                 Me.PicturePreview.Image = Image.FromFile(dlgPreviewImageFileName.FileName)
                 Me.tsBtnImgPreview.Enabled = True
@@ -404,6 +407,7 @@ Partial Public Class dlgSetData
             dlgPreviewImage.ShowDialog()
 
             dlgPreviewImage.Dispose()
+            ImageClone.Dispose()
         Else
             ' With no image there is nothing to show, so the button is turned off.
             Me.tsBtnImgPreview.Enabled = False
