@@ -55,8 +55,8 @@ Partial Public Class dlgSetData
         If Me.Left > My.Computer.Screen.Bounds.Width Then Me.Left = My.Computer.Screen.Bounds.Width / 2
         If Me.Top > My.Computer.Screen.Bounds.Height Then Me.Top = My.Computer.Screen.Bounds.Height / 2
         If Me.Left < My.Computer.Screen.Bounds.X Then Me.Left = My.Computer.Screen.Bounds.X
-        ' A window above the screen's top edge is placed one window height below that edge.
-        If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+        ' A window above the screen's top edge is placed at that edge.
+        If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y
 
         TabData.Tabs(0).Text = My.Resources.TAB_DATAPROACTIVE
         TabData.Tabs(1).Text = My.Resources.TAB_EXCELDRIVEDFIELDS
@@ -312,7 +312,7 @@ Partial Public Class dlgSetData
             If e.MultiCellOperationErrorInfo.Operation = MultiCellOperation.Paste Then
                 ' Only an InvalidOperationException triggers the retry; other paste errors fall
                 ' through to the grid's normal error handling.
-                exc = CType(e.MultiCellOperationErrorInfo.Exception, InvalidOperationException)
+                exc = TryCast(e.MultiCellOperationErrorInfo.Exception, InvalidOperationException)
                 If Not exc Is Nothing Then
                     uGrid = CType(sender, UltraGrid)
                     ' Any exception in the retry is swallowed, so rows already added to the data
@@ -341,14 +341,14 @@ Partial Public Class dlgSetData
                                     ' Adds one data-source row for each clipboard line past iEnd.
                                     ' For example, iEnd = 5 and 8 lines add rows for iRow 6 and 7,
                                     ' two rows in all.
-                                    For iRow = iEnd + 1 To sText2.Length - 1
+                                    For iRow = iEnd + 1 To iBegin + sText2.Length - 1
                                         uiUltraDataSource.Rows.Add()
                                     Next
-                                    iEnd = iEnd + sText2.Length - 2
+                                    iEnd = iBegin + sText2.Length - 1
                                 End If
                                 iCntText = iEnd - iBegin
                                 sShadow = ""
-                                For i = 1 To iCntText
+                                For i = 0 To iCntText - 1
                                     sShadow = sShadow & sText2(i) & vbLf
                                 Next
                                 ' The clipboard is replaced for the repeated paste and restored to
