@@ -181,7 +181,7 @@ Partial Public Class dlgSetData
                 Dim col As Integer
                 Dim str As String
                 For col = 0 To cGrid.DisplayLayout.Bands(0).Columns.Count - 1
-                    str = cGrid.DisplayLayout.Bands(0).Columns(col).Header.Caption
+                    str = cGrid.DisplayLayout.Bands(0).Columns(col).Header.Caption.Replace(",", ".")
                     sw.Write(str)
                     If col < cGrid.DisplayLayout.Bands(0).Columns.Count - 1 Then
                         sw.Write(delimiter)
@@ -272,7 +272,7 @@ Partial Public Class dlgSetData
                 For Each row As WorksheetRow In sheet.Rows
                     If sRow = 0 Then
                         For Each cell As WorksheetCell In row.Cells
-                            Dim strName As String = (cell.Value).ToString.Trim
+                            Dim strName As String = If(cell.Value Is Nothing, String.Empty, cell.Value.ToString.Trim)
                             If strName <> String.Empty Then
                                 'Check for reserved names
                                 Select Case strName.ToUpper
@@ -283,7 +283,7 @@ Partial Public Class dlgSetData
                                         ' creates only one column.
                                         If input.Band.Columns.IndexOf("\" & My.Resources.SN_PARTNUMBER & "\") < 0 Then
                                             'Create part number column
-                                            Dim col As Infragistics.Win.UltraWinDataSource.UltraDataColumn = input.Band.Columns.Insert(0, "\" & My.Resources.SN_PARTNUMBER & "\", GetType(String))
+                                            Dim col As Infragistics.Win.UltraWinDataSource.UltraDataColumn = input.Band.Columns.Add("\" & My.Resources.SN_PARTNUMBER & "\", GetType(String))
                                             col.Tag = "PartNumber"
                                             col.ReadOnly = DefaultableBoolean.False
                                             col.AllowDBNull = DefaultableBoolean.True
@@ -368,7 +368,7 @@ Partial Public Class dlgSetData
                         ' data column n, across every column the band has, including appended
                         ' ones.
                         For i = 0 To input.Band.Columns.Count - 1
-                            Dim valor = sheet.Rows(sRow).Cells(sCol).Value
+                            Dim valor = row.Cells(sCol).Value
                             ' Empty sheet cells are skipped, so the cell stays null (AllowDBNull
                             ' is True).
                             If valor IsNot Nothing Then
@@ -416,7 +416,7 @@ Partial Public Class dlgSetData
                 ' cast fails and the outer Catch returns False.
                 ultdataSource.Rows.Clear()
 
-                Dim sr As StreamReader
+                Dim sr As StreamReader = Nothing
                 Try
 
                     sr = New StreamReader(strCSVFile, System.Text.Encoding.Default)
@@ -441,8 +441,11 @@ Partial Public Class dlgSetData
                         End If
                     Loop While Not line Is Nothing
                     sr.Close()
+                    bResult = True
                 Catch ex As Exception
                     bResult = False
+                    If sr IsNot Nothing Then sr.Close()
+                    MessageBox.Show("Error: " & ex.Message & vbCrLf & "Importing CSV file", "NorveNix", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
 
 
@@ -450,7 +453,7 @@ Partial Public Class dlgSetData
 
 
         Catch ex As Exception
-
+            MessageBox.Show("Error: " & ex.Message & vbCrLf & "Importing CSV file", "NorveNix", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
         Return bResult
