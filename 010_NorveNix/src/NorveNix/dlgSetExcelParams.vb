@@ -55,7 +55,7 @@ Public Class dlgSetExcelParams
         End If
 
         If Me.Top < My.Computer.Screen.Bounds.Y Then
-            Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+            Me.Top = My.Computer.Screen.Bounds.Y
         End If
 
         txtSearchFolders.Text = GetExcelSearchFolders()
