@@ -13,7 +13,7 @@ Public Interface IZEDOInteractionCallback
     ''' pvbOverride is marshalled in and out, so the host reads back whatever value the handler
     ''' leaves in it on return.
     ''' </summary>
-    Sub OnPopupMenu(<Runtime.InteropServices.[In](), Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.Interface)> ByVal piElement As IZElement, <Runtime.InteropServices.[In]()> ByVal lHWND As Long, <Runtime.InteropServices.[In]()> ByVal lClientX As Integer, <Runtime.InteropServices.[In]()> ByVal lClientY As Integer, <Runtime.InteropServices.[In]()> ByVal eSelType As eZSubSelectionType, <Runtime.InteropServices.[In](), Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.Interface)> ByVal piMenu As ZMenu, <Runtime.InteropServices.[In](), Runtime.InteropServices.Out()> ByRef pvbOverride As Boolean)
+    Sub OnPopupMenu(<Runtime.InteropServices.[In](), Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.Interface)> ByVal piElement As IZElement, <Runtime.InteropServices.[In]()> ByVal lHWND As Integer, <Runtime.InteropServices.[In]()> ByVal lClientX As Integer, <Runtime.InteropServices.[In]()> ByVal lClientY As Integer, <Runtime.InteropServices.[In]()> ByVal eSelType As eZSubSelectionType, <Runtime.InteropServices.[In](), Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.Interface)> ByVal piMenu As ZMenu, <Runtime.InteropServices.[In](), Runtime.InteropServices.Out()> ByRef pvbOverride As Boolean)
 
     Sub OnMenuCommand(<Runtime.InteropServices.[In](), Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.Interface)> ByVal piElement As IZElement, <Runtime.InteropServices.[In]()> ByVal lCommandID As Integer)
 
