@@ -543,7 +543,7 @@ Module BearingsBall
         Dim tSpinData As tSpinShapeData = AddSpinShape(Parent)
         objOutsideSpinShape = tSpinData.objPath
 
-        Dim dblArcRatio As Double = dblObr / ((dblThickness - (dblFlangeThickness * 3)) / 2)
+        Dim dblArcRatio As Double = dblObr / (2 * dblArcOffset)
 
         objOutsideSpinShape.SetStartPoint(dblBoreDiameter / 2, 0)
         objOutsideSpinShape.AddLineTo(dblInsideRingOuterDiameter / 2, 0)
