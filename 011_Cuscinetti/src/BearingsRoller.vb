@@ -718,7 +718,7 @@ Module BearingsRoller
 		tTopOuterRingRadiusStart.X = dblSID / 2
 		tTopOuterRingRadiusStart.Y = dblHeight
 
-		tTopCenterPoint.X = tTopOuterRingRadiusStart.X + Math.Atan(dblContactAngle) * dblOutsideRingHeight
+		tTopCenterPoint.X = tTopOuterRingRadiusStart.X + Math.Tan(dblContactAngle) * dblOutsideRingHeight
 		tTopCenterPoint.Y = dblHeight - dblOutsideRingHeight
 		' Debug-only check that the raceway end stays inside the outside diameter.
 		System.Diagnostics.Debug.Assert(tTopCenterPoint.X < (dblOutsideDiameter / 2))
@@ -810,7 +810,7 @@ Module BearingsRoller
 
 		' This must stay the same expression used for tTopCenterPoint above and for the roller
 		' width below; otherwise the outer raceway and the roller no longer meet.
-		objPath.AddLineTo((dblSID / 2 + (Math.Atan(dblContactAngle) * dblOutsideRingHeight)), dblHeight - dblOutsideRingHeight)
+		objPath.AddLineTo((dblSID / 2 + (Math.Tan(dblContactAngle) * dblOutsideRingHeight)), dblHeight - dblOutsideRingHeight)
 		objPath.AddLineTo(dblSID / 2, dblHeight)
 
 		'Adding slot fillets...
@@ -822,7 +822,7 @@ Module BearingsRoller
 		'-----------------------------------------------------------
 		' Calculating the distance for the query function
 
-		tTopOuterRingRadiusStart.X = tTopOuterRingRadiusStart.X + (Math.Atan(dblContactAngle) * dblOutsideRingHeight)
+		tTopOuterRingRadiusStart.X = tTopOuterRingRadiusStart.X + (Math.Tan(dblContactAngle) * dblOutsideRingHeight)
 		tTopOuterRingRadiusStart.Y = dblHeight - dblOutsideRingHeight
 
 		' Getting the distance (roller thickness)
