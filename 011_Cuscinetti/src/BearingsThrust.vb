@@ -283,7 +283,7 @@ dblSphericalRollerEllipticalRatio:=dblArcRatio, dblSphericalRollerRotationAngle:
         Utils.UpdateSpinShape(tSSD)
 
         dblMeanDistance = dblBallDiameter - dblLineLength + dblMeanHeight - ((dblHeight / 2) - (dblMiddleRingThickness / 2))
-        dblMeanRingDiff = (((dblBallDiameter / 2) ^ 0.5) - ((dblBallDiameter / 2 - dblMeanDistance) ^ 0.5)) ^ 0.5
+        dblMeanRingDiff = (((dblBallDiameter / 2) ^ 2) - ((dblBallDiameter / 2 - dblMeanDistance) ^ 2)) ^ 0.5
         dblMeanArcRatio = dblMeanDistance / (dblMeanRingDiff * 2)
 
         tSSD = Utils.AddSpinShape(Parent)
@@ -306,7 +306,7 @@ dblSphericalRollerEllipticalRatio:=dblArcRatio, dblSphericalRollerRotationAngle:
         Utils.UpdateSpinShape(tSSD)
 
         tSSD = Utils.AddSpinShape(Parent)
-        tSSD.cPart.Shape.Name = "MiddleRing"
+        tSSD.cPart.Shape.Name = "TopRing"
         objPath = tSSD.objPath
 
         objPath.SetStartPoint((dblBottomRingInsideDiameter / 2), dblHeight - dblMeanHeight)
