@@ -8,6 +8,7 @@ Module Utils
       Dim regKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
       If Not regKey Is Nothing Then
         language = regKey.GetValue("Language")
+        regKey.Close()
       End If
       ' A missing key or value leaves language empty, so the thread culture is untouched.
       If language <> "" Then
@@ -27,8 +28,9 @@ Module Utils
     Dim regKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
     If Not regKey Is Nothing Then
       folderName = (regKey.GetValue("PrefsDir"))
+      regKey.Close()
       ' The placeholder is replaced with the current user's roaming application data folder.
-      If folderName.Contains("%APPDATA%") Then
+      If folderName IsNot Nothing AndAlso folderName.Contains("%APPDATA%") Then
         Dim appData As String = System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
         folderName = folderName.Replace("%APPDATA%", appData)
       End If
@@ -44,11 +46,16 @@ Module Utils
     If Not regKey Is Nothing Then
       ' Each level is opened separately, so a missing key at any level leaves folderName Nothing.
       ' VB treats Nothing as equal to "", so the default is used, and it ends with a backslash.
-      regKey = regKey.OpenSubKey("Prirevo")
+      Dim regParent = regKey
+      regKey = regParent.OpenSubKey("Prirevo")
+      regParent.Close()
       If Not regKey Is Nothing Then
-        regKey = regKey.OpenSubKey("IronPROXT")
+        regParent = regKey
+        regKey = regParent.OpenSubKey("IronPROXT")
+        regParent.Close()
         If Not regKey Is Nothing Then
           folderName = (regKey.GetValue("ApplDir"))
+          regKey.Close()
         End If
       End If
     End If
@@ -63,6 +70,7 @@ Module Utils
     Dim regKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
     If Not regKey Is Nothing Then
       folderName = (regKey.GetValue("NormeDir"))
+      regKey.Close()
     End If
     ' An empty norms path falls back to the application folder.
     If folderName = "" Then
@@ -83,6 +91,7 @@ Module Utils
       ' by plain concatenation, so the subfolder must begin with its own separator, as the default
       ' "\Norme\UNI\" does. A missing value adds nothing and leaves the root folder alone.
       normFolder = (regKey.GetValue("Norme Dir#" & iIDNorma))
+      regKey.Close()
       dataFolder = rootFolder & normFolder
     Else
       'nozzles folder by default
@@ -102,6 +111,7 @@ Module Utils
     If Not regKey Is Nothing Then
       ' Returns the subfolder alone, not joined to any root. A missing value returns Nothing.
       subFolder = (regKey.GetValue("Data#" & iIDFamily))
+      regKey.Close()
       folderName = subFolder
     Else
       subFolder = "Seeger\"
@@ -119,6 +129,7 @@ Module Utils
       Dim key As Microsoft.Win32.RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
       If Not (key Is Nothing) Then
         Dim sVersion As String = key.GetValue("NameVersion")
+        key.Close()
         ' The suffix test is case-sensitive.
         If sVersion.EndsWith("PL") Then
           IsICVellavik = True
@@ -135,6 +146,7 @@ Module Utils
       Dim key As Microsoft.Win32.RegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
       If Not (key Is Nothing) Then
         Dim sVersion As String = key.GetValue("NameVersion")
+        key.Close()
         If sVersion.EndsWith("ICM") Then
           IsICMechanical = True
           Exit Function
@@ -153,6 +165,7 @@ Module Utils
     If Not regKey Is Nothing Then
       ' Only the INI file name is returned, keyed by family ID, as in "File INI#2".
       iniName = (regKey.GetValue("File INI#" & iIDFamily))
+      regKey.Close()
       folderName = iniName
     Else
       iniName = "Seeger.ini"
