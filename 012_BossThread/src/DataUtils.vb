@@ -135,11 +135,12 @@ Module DataUtils
         Dim strFileName As String = GetLibraryDBFolder() & "\BossThread\RunOut.dat"
 
         If My.Computer.FileSystem.FileExists(strFileName) Then
+            Dim sr As StreamReader = Nothing
             Try
                 Dim line As String
                 Dim paramList As String()
                 Dim delimiters As Char() = {Char.Parse(vbTab)}
-                Dim sr As New StreamReader(strFileName, System.Text.Encoding.Default)
+                sr = New StreamReader(strFileName, System.Text.Encoding.Default)
 
                 Dim dMinDiameter As Double
                 Dim dMinLength1 As Double
@@ -179,7 +180,8 @@ Module DataUtils
 
             Catch e As Exception
                 MessageBox.Show(e.ToString(), "CynoLix - File Reading", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                getRunOutData = False
+                If sr IsNot Nothing Then sr.Close()
+                Return False
             End Try
         End If
         Return True
@@ -212,11 +214,12 @@ Module DataUtils
         cCombo.Items.Clear()
         Dim strPath As String = GetLibraryDBFolder() & "\BossThread\" & strFileName
         If My.Computer.FileSystem.FileExists(strPath) Then
+            Dim sr As StreamReader = Nothing
             Try
                 Dim line As String
                 Dim paramList As String()
                 Dim delimiters As Char() = {Char.Parse(vbTab)}
-                Dim sr As New StreamReader(strPath, System.Text.Encoding.Default)
+                sr = New StreamReader(strPath, System.Text.Encoding.Default)
 
                 Do
                     line = sr.ReadLine
@@ -250,7 +253,8 @@ Module DataUtils
 
             Catch e As Exception
                 MessageBox.Show(e.ToString(), "CynoLix - File Reading", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                populatePitchCombo = False
+                If sr IsNot Nothing Then sr.Close()
+                Return False
             End Try
         End If
 
@@ -270,11 +274,12 @@ Module DataUtils
         cCombo.Items.Clear()
         Dim strPath As String = GetLibraryDBFolder() & "\BossThread\" & strFileName
         If My.Computer.FileSystem.FileExists(strPath) Then
+            Dim sr As StreamReader = Nothing
             Try
                 Dim line As String
                 Dim paramList As String()
                 Dim delimiters As Char() = {Char.Parse(vbTab)}
-                Dim sr As New StreamReader(strPath, System.Text.Encoding.Default)
+                sr = New StreamReader(strPath, System.Text.Encoding.Default)
 
                 Do
                     line = sr.ReadLine
@@ -292,7 +297,8 @@ Module DataUtils
 
             Catch e As Exception
                 MessageBox.Show(e.ToString(), "CynoLix - File Reading", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                populatePitchCombo = False
+                If sr IsNot Nothing Then sr.Close()
+                Return False
             End Try
         End If
         Return True
@@ -330,7 +336,7 @@ Module DataUtils
 
             Catch e As Exception
                 MessageBox.Show(e.ToString(), "CynoLix - File Reading", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                populateCombo = False
+                Return False
             End Try
         End If
         Return True
@@ -387,11 +393,12 @@ Module DataUtils
             strPath = GetPrefsFolder() & "\BossThreadSettings_ENG.dat"
         End If
         If My.Computer.FileSystem.FileExists(strPath) Then
+            Dim sr As StreamReader = Nothing
             Try
                 Dim line As String
                 Dim paramList As String()
                 Dim delimiters As Char() = {Char.Parse(vbTab)}
-                Dim sr As New StreamReader(strPath, System.Text.Encoding.Default)
+                sr = New StreamReader(strPath, System.Text.Encoding.Default)
                 Do
                     line = sr.ReadLine
 
@@ -432,6 +439,7 @@ Module DataUtils
 
             Catch ex As Exception
                 MessageBox.Show(ex.ToString(), "CynoLix - File Reading", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                If sr IsNot Nothing Then sr.Close()
             End Try
         End If
 
