@@ -228,6 +228,7 @@ Partial Public Class PShape
 
             m_objIShape.Update()
             m_objIShape.Page.Update()
+            CreateShape = True
 
         End If
 
