@@ -151,12 +151,12 @@ Partial Public Class PShape
                 ResetMoveBehavior(m_objIShape)
                 GetShapePosition(m_objRunOutIShape, dNewX, dNewY, dNewZ)
                 IShapeCenter = New ICVector4d
-                ' The new thread center is the run-out position offset by the run-out length along
-                ' Z, then rotated about the boss axis by the boss angle.
-                IShapeCenter.SetPosition(dNewX, dNewY, dNewZ + m_dLenRunOut)
+                ' The run-out length along Z is rotated about the boss axis by the boss angle, then
+                ' added to the run-out position to give the new thread center.
+                IShapeCenter.SetPosition(0.0, 0.0, m_dLenRunOut)
                 IShapeCenter.RotateAboutArbitraryAxis(tmpvec, dA)
 
-                SetShapePosition(m_objIShape, IShapeCenter.X, IShapeCenter.Y, IShapeCenter.Z)
+                SetShapePosition(m_objIShape, dNewX + IShapeCenter.X, dNewY + IShapeCenter.Y, dNewZ + IShapeCenter.Z)
                 SetShapeRotation(m_objIShape, dX, dY, dZ, dA)
                 SetMoveBehavior(m_objRunOutIShape)
 
