@@ -390,8 +390,8 @@ Imports Microsoft.Win32
             ' A thread mode above 0 adds the suffix SX to the callout.
             If m_iThreadMode > 0 Then strMode = "SX"
 
-            ' This getter writes the rebuilt text back into m_strCallout, so the Callout
-            ' property returns it afterwards.
+            ' Unless the stored callout already holds " x", this getter writes the rebuilt
+            ' text back into m_strCallout, so the Callout property returns it afterwards.
             If m_strCallout = "" Then
                 ' Only the pitch has its comma turned into a dot, so 1,5 prints as 1.5. The
                 ' diameter from CStr keeps the current culture's separator.
@@ -410,7 +410,7 @@ Imports Microsoft.Win32
                         m_strCallout = strLabel & strDiam & " x " & strMode
                     End If
                 Else
-                    m_strCallout = m_strCallout & " " & strMode
+                    Return m_strCallout & " " & strMode
                 End If
             End If
 
