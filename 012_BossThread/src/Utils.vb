@@ -8,6 +8,7 @@ Module Utils
             objRegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
             If Not objRegistryKey Is Nothing Then
                 sLang = objRegistryKey.GetValue("Language")
+                objRegistryKey.Close()
             End If
 
             ' A missing or empty Language value keeps the current UI culture. An unknown culture
@@ -29,6 +30,7 @@ Module Utils
             objRegistryKey = My.Computer.Registry.LocalMachine.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
             If Not objRegistryKey Is Nothing Then
                 strVersionName = objRegistryKey.GetValue("NameVersion")
+                objRegistryKey.Close()
                 ' A missing NameVersion leaves strVersionName as Nothing, so EndsWith throws; the
                 ' catch turns that into False as well.
                 If strVersionName.EndsWith("ICM") Then
@@ -170,6 +172,7 @@ Module Utils
         objRegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
         If Not objRegistryKey Is Nothing Then
             NormeFolder = objRegistryKey.GetValue("NormeDir")
+            objRegistryKey.Close()
         End If
 
         ' In VB, Nothing = "" is True, so a missing NormeDir value also falls back to the
@@ -189,11 +192,16 @@ Module Utils
         objRegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software")
         Dim AppFolder As String = Nothing
         If Not objRegistryKey Is Nothing Then
-            objRegistryKey = objRegistryKey.OpenSubKey("Prirevo")
+            Dim objSoftwareKey As Microsoft.Win32.RegistryKey = objRegistryKey
+            objRegistryKey = objSoftwareKey.OpenSubKey("Prirevo")
+            objSoftwareKey.Close()
             If Not objRegistryKey Is Nothing Then
-                objRegistryKey = objRegistryKey.OpenSubKey("IronPROXT")
+                Dim objPrirevoKey As Microsoft.Win32.RegistryKey = objRegistryKey
+                objRegistryKey = objPrirevoKey.OpenSubKey("IronPROXT")
+                objPrirevoKey.Close()
                 If Not objRegistryKey Is Nothing Then
                     AppFolder = objRegistryKey.GetValue("ApplDir")
+                    objRegistryKey.Close()
                 End If
             End If
         End If
@@ -209,6 +217,7 @@ Module Utils
         objRegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
         If Not objRegistryKey Is Nothing Then
             PrefsFolder = objRegistryKey.GetValue("PrefsDir")
+            objRegistryKey.Close()
             ' Only the %APPDATA% token is expanded; any other environment variable stays literal.
             ' For example, "%APPDATA%\IronPROXT\Prefs" becomes the user's roaming AppData folder
             ' followed by "\IronPROXT\Prefs".
