@@ -255,6 +255,8 @@ Public Class Camera
                 Dim cBrush As New SolidBrush(cCol)
                 g.FillPath(cBrush, gp)
 
+                cBrush.Dispose()
+                myMatrix.Dispose()
                 pen.Dispose()
                 gp.Dispose()
 
@@ -334,6 +336,7 @@ Public Class Camera
         Dim strPositionName As New Font("Verdana", 10, GraphicsUnit.Point)
         ' The name is drawn with the reset transform, so it is never rotated with the symbol.
         g.DrawString(m_strName, strPositionName, Brushes.DarkBlue, cPositionName, StringFormat.GenericTypographic)
+        strPositionName.Dispose()
 
         If m_bIsSelected Then
 
@@ -379,6 +382,8 @@ Public Class Camera
             Dim cCol As Color = Color.FromArgb(128, Color.Violet)
             Dim cBrush As New SolidBrush(cCol)
             g.FillPath(cBrush, gp2)
+            cBrush.Dispose()
+            gp2.Dispose()
 
             pen.Dispose()
             gp.Dispose()
@@ -509,7 +514,7 @@ Public Class Camera
                         cCamera.m_cPT.Y = m_dHeight
                         cCamera.Height = m_cPT.Y
 
-                        cCamera.m_cPTD.X = m_cPTD.Y
+                        cCamera.m_cPTD.X = m_cPTD.X
                         cCamera.m_cPTD.Y = m_dHeight
                     ElseIf m_cSketcher.StandardView = SketcherCtrl.DrawingView.Side Then
                         cCamera.m_cPT.X = m_dHeight
@@ -517,7 +522,7 @@ Public Class Camera
                         cCamera.Height = m_cPT.Y
 
                         cCamera.m_cPTD.X = m_dHeight
-                        cCamera.m_cPTD.Y = m_cPT.X
+                        cCamera.m_cPTD.Y = m_cPTD.X
                     End If
 
 
