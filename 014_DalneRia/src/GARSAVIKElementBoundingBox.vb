@@ -102,6 +102,10 @@ Public Class GARSAVIKElementBoundingBox
                     m_cICTransMtrx.MultiplySelfByMatrix(ICtrx)
                 Next
 
+                m_cPXMin = Nothing : m_cPXMax = Nothing
+                m_cPYMin = Nothing : m_cPYMax = Nothing
+                m_cPZMin = Nothing : m_cPZMax = Nothing
+
                 'Call the recursive calculation
                 calcAssemblyBoundingBox(m_cIZElement)
 
