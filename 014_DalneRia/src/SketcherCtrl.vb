@@ -419,8 +419,10 @@ Public Class SketcherCtrl
                     If m_iActiveCommand = commandType.Cmd_ActivateCamera Then
                         If m_cActiveCamera IsNot Nothing Then
                             If m_cActiveCamera.IsSelected = True Then
-                                ActivateInteractor(m_cActiveCamera)
-                                m_cActiveCamera.ProcessMouseButtonUp(e)
+                                If m_cCameraInteractor IsNot m_cActiveCamera Then
+                                    ActivateInteractor(m_cActiveCamera)
+                                    m_cActiveCamera.ProcessMouseButtonUp(e)
+                                End If
                                 m_bEditingCamera = True
                                 updateCameraList()
                             Else
