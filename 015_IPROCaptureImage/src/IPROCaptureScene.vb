@@ -162,13 +162,6 @@ Public Class IPROCaptureScene
         Cursor.Current = Cursors.WaitCursor
         Try
             Dim height, width As Integer
-            If (m_cPictureBox.Image IsNot Nothing) Then
-                m_cPictureBox.Image.Dispose()
-            End If
-            If (m_cOrgImage IsNot Nothing) Then
-                m_cOrgImage.Dispose()
-            End If
-
             ' Export size is the primary screen's working area, which excludes the taskbar. For
             ' example, a 1920x1080 screen with a 40-pixel taskbar gives 1920x1040.
             height = My.Computer.Screen.WorkingArea.Height
@@ -217,10 +210,7 @@ Public Class IPROCaptureScene
                 cDrawing.TDExportControl.ExportSheet(cDrawing.ActiveSheet, strImageFile, ICApiIronCAD.eZExportDrawingType.Z_TD_EXPORT_JPG)
             End If
 
-            ' The file is loaded twice, so the displayed image and the original are separate
-            ' objects. GDI+ keeps the file open while either image is alive.
-            m_cPictureBox.Image = Image.FromFile(strImageFile)
-            m_cOrgImage = Image.FromFile(strImageFile)
+            ShowExportedImage(strImageFile)
         Catch ex As Exception
             Return False
         End Try
@@ -228,21 +218,37 @@ Public Class IPROCaptureScene
     End Function
 
     ''' <summary>
-    ''' Exports the scene with only the selected elements, and the elements linked to them, visible.
-    ''' If nothing is selected, or the document is not a scene, no file is written. The FromFile
-    ''' call below then throws, and the function returns False.
+    ''' Shows an exported image file: it is copied twice, so the displayed image and the original are
+    ''' separate objects. The copies do not hold the file, so it is deleted once they are made.
     ''' </summary>
-    Public Function GenerateSelectedExportedImage() As Boolean
-        Cursor.Current = Cursors.WaitCursor
-        Try
-            Dim height, width As Integer
+    Private Sub ShowExportedImage(ByVal strImageFile As String)
+        Using imgFile As Image = Image.FromFile(strImageFile)
+            Dim imgShown As Image = New Bitmap(imgFile)
+            Dim imgOrg As Image = New Bitmap(imgFile)
             If (m_cPictureBox.Image IsNot Nothing) Then
                 m_cPictureBox.Image.Dispose()
             End If
             If (m_cOrgImage IsNot Nothing) Then
                 m_cOrgImage.Dispose()
             End If
+            m_cPictureBox.Image = imgShown
+            m_cOrgImage = imgOrg
+        End Using
+        Try
+            My.Computer.FileSystem.DeleteFile(strImageFile)
+        Catch ex As Exception
+        End Try
+    End Sub
 
+    ''' <summary>
+    ''' Exports the scene with only the selected elements, and the elements linked to them, visible.
+    ''' If nothing is selected, or the document is not a scene, no file is written. Showing the
+    ''' missing file then throws, and the function returns False.
+    ''' </summary>
+    Public Function GenerateSelectedExportedImage() As Boolean
+        Cursor.Current = Cursors.WaitCursor
+        Try
+            Dim height, width As Integer
             height = My.Computer.Screen.WorkingArea.Height
             width = My.Computer.Screen.WorkingArea.Width
 
@@ -390,8 +396,7 @@ Public Class IPROCaptureScene
 
             End If
 
-            m_cPictureBox.Image = Image.FromFile(strImageFile)
-            m_cOrgImage = Image.FromFile(strImageFile)
+            ShowExportedImage(strImageFile)
         Catch ex As Exception
             Return False
         End Try
@@ -493,15 +498,6 @@ Public Class IPROCaptureScene
     ''' </summary>
     Public Function CaptureICScreen()
 
-        If (m_cPictureBox.Image IsNot Nothing) Then
-            m_cPictureBox.Image.Dispose()
-        End If
-
-        If (m_cOrgImage IsNot Nothing) Then
-            m_cOrgImage.Dispose()
-        End If
-
-
         Dim strTempFolder As String = My.Computer.FileSystem.SpecialDirectories.Temp
         Dim strFileName As String = System.IO.Path.GetRandomFileName()
         Dim strImageFile As String = strTempFolder & "\" & System.IO.Path.GetFileName(m_cIZBase.ActiveDoc.Name) & strFileName & ".jpg"
@@ -529,12 +525,18 @@ Public Class IPROCaptureScene
             ' the function returns False.
             Dim MyBitmap As New Bitmap(x2 - hWnd, y2 - y1, Drawing.Imaging.PixelFormat.Format32bppArgb)
 
-            Dim g As Graphics = Graphics.FromImage(MyBitmap)
-
-            g.CopyFromScreen(hWnd, y1, 0, 0, New Size(x2 - hWnd, y2 - y1))
+            Using g As Graphics = Graphics.FromImage(MyBitmap)
+                g.CopyFromScreen(hWnd, y1, 0, 0, New Size(x2 - hWnd, y2 - y1))
+            End Using
 
             Cursor.Current = System.Windows.Forms.Cursors.Default
 
+            If (m_cPictureBox.Image IsNot Nothing) Then
+                m_cPictureBox.Image.Dispose()
+            End If
+            If (m_cOrgImage IsNot Nothing) Then
+                m_cOrgImage.Dispose()
+            End If
             m_cPictureBox.Image = MyBitmap
             ' The clone gives the original its own bitmap, separate from the one displayed.
             m_cOrgImage = DirectCast(m_cPictureBox.Image.Clone(), Image)
@@ -865,6 +867,7 @@ Public Class IPROCaptureScene
             g.CompositingQuality = Drawing2D.CompositingQuality.HighQuality
 
             g.DrawImage(source, 0, 0, sourceRectangle, GraphicsUnit.Pixel)
+            source.Dispose()
 
             If (m_cPictureBox.Image IsNot Nothing) Then
                 m_cPictureBox.Image.Dispose()
@@ -985,6 +988,7 @@ Public Class IPROCaptureScene
         objKey = My.Computer.Registry.CurrentUser.OpenSubKey(sKey)
         If objKey IsNot Nothing Then
             sBuffer = CStr(objKey.GetValue("ApplDir"))
+            objKey.Close()
         End If
         Return sBuffer
     End Function
