@@ -146,7 +146,7 @@ Public Class dlgImageMgr
         Me.Visible = True
         ResetItems()
 
-        If Me.Width <= 140 Then Me.Width = 900
+        If Me.Width <= 200 Then Me.Width = 900
         If Me.Height <= 110 Then Me.Height = 500
     End Sub
     '-------------------------------------------------------------------------------------------------
@@ -282,6 +282,8 @@ Public Class dlgImageMgr
                     'Store the X and Y coordinates of the point clicked.
                     cropX = e.X
                     cropY = e.Y
+                    cropWidth = 0
+                    cropHeight = 0
 
                     ' The pen is created once and reused for every drag; it is disposed when the
                     ' form closes.
@@ -339,10 +341,12 @@ Public Class dlgImageMgr
 
                     'Draw the rectangle based on where the mouse was clicked at and
                     'where it currently is located.
-                    PicBox.CreateGraphics.DrawLine(cropPen, cropX, cropY, cropX, e.Y)
-                    PicBox.CreateGraphics.DrawLine(cropPen, cropX, cropY, e.X, cropY)
-                    PicBox.CreateGraphics.DrawLine(cropPen, cropX, e.Y, e.X, e.Y)
-                    PicBox.CreateGraphics.DrawLine(cropPen, e.X, cropY, e.X, e.Y)
+                    Using g As System.Drawing.Graphics = PicBox.CreateGraphics()
+                        g.DrawLine(cropPen, cropX, cropY, cropX, e.Y)
+                        g.DrawLine(cropPen, cropX, cropY, e.X, cropY)
+                        g.DrawLine(cropPen, cropX, e.Y, e.X, e.Y)
+                        g.DrawLine(cropPen, e.X, cropY, e.X, e.Y)
+                    End Using
 
                 End If
             Catch ex As Exception
@@ -420,8 +424,9 @@ Public Class dlgImageMgr
     '-------------------------------------------------------------------------------------------------
     Private Sub setEnableStateOfSelectionBtn()
         Me.btnExportSelected.Enabled = False
-        If m_cIZBaseApp.ActiveDoc.Type <> eZDocType.Z_SCENE Then Exit Sub
-        Dim scene As IZSceneDoc = CType(m_cIZBaseApp.ActiveDoc, IZSceneDoc)
+        If m_cIZBaseApp.ActiveDoc Is Nothing OrElse m_cIZBaseApp.ActiveDoc.Type <> eZDocType.Z_SCENE Then Exit Sub
+        Dim scene As IZSceneDoc = TryCast(m_cIZBaseApp.ActiveDoc, IZSceneDoc)
+        If scene Is Nothing Then Exit Sub
         Dim selMgr As IZSelectionMgr = scene.SelectionMgr
         If selMgr.SelectionsAvailable Then
             Dim o As Object = selMgr.GetSelectedElements()
@@ -447,6 +452,7 @@ Public Class dlgImageMgr
                 ' Expected to hold a culture name. A missing key or empty value leaves the thread
                 ' culture unchanged.
                 activeLanguage = IPROXTRegistryKey.GetValue("Language")
+                IPROXTRegistryKey.Close()
 
             End If
 
