@@ -11,6 +11,7 @@ Module Utils
 
             If Not (myReg Is Nothing) Then
                 sLang = myReg.GetValue("Language")
+                myReg.Close()
             End If
 
             'change the culture information of the current thread
@@ -28,11 +29,16 @@ Module Utils
         Dim AppFolder As String = Nothing
 
         If Not (myReg Is Nothing) Then
+            Dim softwareKey As Microsoft.Win32.RegistryKey = myReg
             myReg = myReg.OpenSubKey("Prirevo")
+            softwareKey.Close()
             If Not (myReg Is Nothing) Then
+                Dim vendorKey As Microsoft.Win32.RegistryKey = myReg
                 myReg = myReg.OpenSubKey("IronPROXT")
+                vendorKey.Close()
                 If Not (myReg Is Nothing) Then
                     AppFolder = myReg.GetValue("ApplDir")
+                    myReg.Close()
                 End If
             End If
         End If
@@ -109,6 +115,7 @@ Module Utils
     On Error Resume Next
     Dim tsid As Object = 0
     Do
+      Err.Clear()
       objParent = objParent.Parent
       ' Resetting tsid before the read means a failed read leaves 0, which ends the walk at the
       ' root.
@@ -142,6 +149,7 @@ Module Utils
     On Error Resume Next
     Dim tsid As Object = 0
     Do
+      Err.Clear()
       objParent = objParent.Parent
       ' Resetting tsid before the read means a failed read leaves 0, which ends the walk at the
       ' root.
@@ -273,6 +281,7 @@ ERROR_IN_SIZEBOXTOPARENTTRANSFORM:
     Dim objParent As Object = objTShape
     On Error Resume Next
     Do
+      Err.Clear()
       objParent = objParent.Parent
       ' The walk continues while the ancestor has a non-zero SystemID, so the scene root's
       ' transform is never applied.
@@ -283,6 +292,8 @@ ERROR_IN_SIZEBOXTOPARENTTRANSFORM:
 
           ' Multiply the shape's transform by the parent's transform.
           shapeMatGlobal.MultiplySelfByMatrix(shapeMat)
+        Else
+          Exit Do
         End If
       End If
     Loop While (objParent.InstanceShape.SystemID <> 0) Or Err.Number <> 0
