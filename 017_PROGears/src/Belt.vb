@@ -15,6 +15,7 @@ Public Class Belt
     Private m_cVecPos As ICAOCommon.ICVector4d
     Private m_cVecRot As ICAOCommon.ICVector4d
     Private m_dRotAngle As Double
+    Private m_bBeltCreated As Boolean
 
 
 #Region " Properties "
@@ -65,6 +66,7 @@ Public Class Belt
                 If objSelection.count > 1 Then
                     Dim i As Integer
                     Dim j As Integer
+                    m_objPulleys = Nothing
                     j = 0
                     For i = 1 To objSelection.count
 
@@ -80,7 +82,7 @@ Public Class Belt
                     If Not m_objPulleys Is Nothing Then
                         If m_objPulleys.Length > 0 Then
                             CreateBeltCmd()
-                            Exit Sub
+                            If m_bBeltCreated Then Exit Sub
                         End If
                     End If
                 End If
@@ -124,6 +126,7 @@ Public Class Belt
     ''' </summary>
     Public Sub CreateBeltCmd()
 
+        m_bBeltCreated = False
         m_cVecPos = New ICAOCommon.ICVector4d
         m_cVecRot = New ICAOCommon.ICVector4d
         Try
@@ -144,6 +147,7 @@ Public Class Belt
             Dim objParent As Object
             objParent = cSceneUtils.GetShapeParent(m_objPulleys(0))
             Me.Create(objParent)
+            m_bBeltCreated = True
 
         Catch ex As Exception
 
