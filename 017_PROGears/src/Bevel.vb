@@ -655,6 +655,15 @@ Public Class Bevel
             cColl.RemoveAt(1)
         Next
 
+        'Riscrivo i custom data dall'array
+        For i As Integer = 0 To UBound(m_tDCustoms)
+            strTitle = m_tDCustoms(i).strTitle
+            strvalue = m_tDCustoms(i).strValue
+            If Not String.IsNullOrEmpty(strTitle) Then
+                cColl.AddCustomProp(strTitle, strvalue, True)
+            End If
+        Next
+
         'Dati di progetto
         SetData(m_objShapePart)
         ' Any failure in the material and density block is ignored, and the method still
@@ -727,15 +736,14 @@ Public Class Bevel
 
                 Dim strvalue As Object
                 Dim strTitle As String
-                ' Properties are read from index 0. A value that comes back as Nothing makes
-                ' ToString throw. The catch then ends the loop, and the entries read so far
-                ' are kept.
+                ' Properties are read from index 0. A value that comes back as Nothing is read
+                ' as an empty string, so the loop goes on to the remaining properties.
                 For i = 0 To cColl.Count - 1
                     strTitle = ""
                     strvalue = Nothing
                     cColl.GetAt(i, strTitle, strvalue)
                     m_tDCustoms(i).strTitle = strTitle
-                    m_tDCustoms(i).strValue = strvalue.ToString
+                    m_tDCustoms(i).strValue = Convert.ToString(strvalue)
                 Next i
             Catch ex As Exception
 
