@@ -801,7 +801,7 @@ Continue1:
                     objParameter = Nothing
                     Call objZCustomPropMgr.GetAt(index, strName, objParameter)
                     m_tDCustoms(index).strTitle = strName
-                    m_tDCustoms(index).strValue = objParameter.ToString()
+                    m_tDCustoms(index).strValue = Convert.ToString(objParameter)
                 Next
             Catch ex As Exception
                 ' do nothing
@@ -1002,7 +1002,7 @@ Err_Sub:
         Else
             ' Fast mode skips the teeth and draws a single circle of half the pitch diameter.
             objPulleyComp.SetStartPoint(0, 0)
-            objPulleyComp.AddEllipse(0, 0, DiamPrimitivo / 2)
+            objPulleyComp.AddEllipse(0, 0, Utils.ConvertToSceneUnit(m_objShapePart.page, DiamPrimitivo, m_iUnit) / 2)
         End If
 
         objPulleyProfile = objPulleyShape.Components(DordaTra.EyeShapeComponentTypes.triSweep).Item(1)
