@@ -776,11 +776,14 @@ Public Class Rack
                     strData = "" : strTitle = "" : strTitle = Nothing
 
                     'BugFix Nullo
-                    objICADPartCustom.GetAt(lCount, strData, strTitle)
-                    m_tDCustoms(lCount) = New tCustomData With {
-                        .strTitle = strData,
-                        .strValue = strTitle.ToString
-                    }
+                    Try
+                        objICADPartCustom.GetAt(lCount, strData, strTitle)
+                        m_tDCustoms(lCount) = New tCustomData With {
+                            .strTitle = strData,
+                            .strValue = CStr(strTitle)
+                        }
+                    Catch ex As Exception
+                    End Try
                 Next
 
             Catch ex As Exception
@@ -880,8 +883,8 @@ Public Class Rack
         m_tDCustoms(2).strValue = m_dblHo
         m_tDCustoms(3).strTitle = My.Resources.CUSTOM_HEIGHT
         m_tDCustoms(3).strValue = m_dblH
-        m_tDCustoms(4).strTitle = My.Resources.CUSTOM_THICKNESS
-        m_tDCustoms(4).strValue = m_dblB
+        m_tDCustoms(0).strTitle = My.Resources.CUSTOM_THICKNESS
+        m_tDCustoms(0).strValue = m_dblB
         m_tDCustoms(4).strTitle = My.Resources.CUSTOM_LENGTH
         m_tDCustoms(4).strValue = m_dblL
         m_tDCustoms(5).strTitle = My.Resources.CUSTOM_MATERIAL
