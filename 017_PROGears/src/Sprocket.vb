@@ -780,11 +780,11 @@ Public Class Sprocket
                 For lLoop = 0 To (cCPMgr.Count - 1) Step 1
                     strCustomPropName = ""
                     vCustomPropValue = Nothing
-                    ' GetAt is indexed from 0 here. A value of Nothing makes ToString throw, which
-                    ' ends the loop; properties already read stay.
+                    ' GetAt is indexed from 0 here. A value of Nothing is read as an empty string,
+                    ' so the loop goes on to the remaining properties.
                     cCPMgr.GetAt(lLoop, strCustomPropName, vCustomPropValue)
                     m_tDCustoms(lLoop).strTitle = strCustomPropName
-                    m_tDCustoms(lLoop).strValue = vCustomPropValue.ToString
+                    m_tDCustoms(lLoop).strValue = Convert.ToString(vCustomPropValue)
                 Next
             Catch ex As Exception
             End Try
@@ -1126,7 +1126,7 @@ Public Class Sprocket
 
         objCircle.AddLineTo(dblDiamp / 2, 0)
         objCircle.AddLineTo(dblDiamp / 2, Utils.ConvertToSceneUnit(m_objShapePart.page, 0.01, ICUnit.UNIT_MILLIMETERS))
-        objCircle.AddLineTo(0, 0.01)
+        objCircle.AddLineTo(0, Utils.ConvertToSceneUnit(m_objShapePart.page, 0.01, ICUnit.UNIT_MILLIMETERS))
         objCircle.AddLineTo(0, 0)
 
         objCircle = objProfile.Components(EyeShapeComponentTypes.triPath).Add
@@ -1429,7 +1429,7 @@ Public Class Sprocket
 
         objCircle.SetStartPoint(dblDiamp / 2 + dblPcava, 0)
 
-        objCircle.AddLineTo(dblDiamp / 2 + dblPcava, dblPcava / 2)
+        objCircle.AddLineTo(dblDiamp / 2 + dblPcava, dblLcava / 2)
         ' The 2 mm is fixed in millimetres whatever m_iUnit is.
         objCircle.AddLineTo(dblDiamp / 2 - Utils.ConvertToSceneUnit(Me.m_objShapePart.page, 2, ICUnit.UNIT_MILLIMETERS), dblLcava / 2)
         objCircle.AddLineTo(dblDiamp / 2 - Utils.ConvertToSceneUnit(Me.m_objShapePart.page, 2, ICUnit.UNIT_MILLIMETERS), -dblLcava / 2)
