@@ -9,6 +9,8 @@ Module Utils
 
     Private Const FILE_THREAD_TEXTURE As String = "3iaoftt.jpg"
 
+    Private lastUniqueID As Long
+
     ''' <summary>
     ''' Sets the UI culture of the calling thread only, from the Language value under the current
     ''' user's key. A missing key or value leaves the culture unchanged, and any exception, such as
@@ -40,7 +42,8 @@ Module Utils
         Dim key As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
 
         If key IsNot Nothing Then
-            strPrefsFolder = key.GetValue("PrefsDir")
+            strPrefsFolder = key.GetValue("PrefsDir", "")
+            key.Close()
             ' Only the literal upper-case token %APPDATA% is expanded, because Contains and
             ' Replace are case-sensitive. Other environment variables stay as written.
             If strPrefsFolder.Contains("%APPDATA%") = True Then
@@ -62,11 +65,16 @@ Module Utils
         Dim strRacine As String = Nothing
 
         If key IsNot Nothing Then
+            Dim keyParent As Microsoft.Win32.RegistryKey = key
             key = key.OpenSubKey("Prirevo")
+            keyParent.Close()
             If key IsNot Nothing Then
+                keyParent = key
                 key = key.OpenSubKey("IronPROXT")
+                keyParent.Close()
                 If key IsNot Nothing Then
                     strRacine = key.GetValue("ApplDir")
+                    key.Close()
                 End If
             End If
         End If
@@ -89,6 +97,7 @@ Module Utils
 
         If key IsNot Nothing Then
             strNormeFolder = key.GetValue("NormeDir")
+            key.Close()
         End If
 
         ' An empty or missing NormeDir falls back to the install folder.
@@ -108,12 +117,15 @@ Module Utils
 
         If key IsNot Nothing Then
             strMaterialFolder = key.GetValue("MaterialDir")
+            key.Close()
         End If
 
         If strMaterialFolder = "" Then
-            ' The subfolder is appended with no separator, so this relies on the base folder
-            ' ending in a backslash. With the defaults it gives C:\IronPROXT\Norme\Materials\.
-            strMaterialFolder = GetNormeFolder() & "Norme\Materials\"
+            ' A backslash is added when the base folder lacks one before the subfolder is
+            ' appended. With the defaults it gives C:\IronPROXT\Norme\Materials\.
+            strMaterialFolder = GetNormeFolder()
+            If Not strMaterialFolder.EndsWith("\") Then strMaterialFolder &= "\"
+            strMaterialFolder &= "Norme\Materials\"
         End If
 
         Return strMaterialFolder
@@ -461,7 +473,13 @@ Module Utils
     ''' nearest whole number.
     ''' </summary>
     Public Function GenerateUniqueID() As Long
-        Return CLng(Now.Ticks / 60)
+        Dim candidate As Long = CLng(Now.Ticks / 60)
+        Dim previous As Long
+        Do
+            previous = Interlocked.Read(lastUniqueID)
+            Dim nextId As Long = Math.Max(candidate, previous + 1)
+            If Interlocked.CompareExchange(lastUniqueID, nextId, previous) = previous Then Return nextId
+        Loop
     End Function
 
     ''' <summary>
