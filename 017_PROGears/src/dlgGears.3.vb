@@ -76,9 +76,8 @@ Partial Public Class dlgGears
         End If
 
         If Me.Top < My.Computer.Screen.Bounds.Y Then
-            ' Top is placed one dialog height below the screen top, not at it. Example: Y 0 and
-            ' Height 500 give Top 500.
-            Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+            ' Top is placed at the screen top. Example: Y 0 gives Top 0.
+            Me.Top = My.Computer.Screen.Bounds.Y
         End If
         ' Stays True through the whole load sequence below and is cleared at the end.
         m_bOnInit = True ' --> From now the program reacts to control events
