@@ -135,9 +135,9 @@ Partial Public Class dlgGears
     Private Sub txtSpurI_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txtSpurI.Validating
         ' Only a gear dropped on a spur enables the ratio; Mono's Close validates the disabled box too.
         If Not Me.txtSpurI.Enabled Then Exit Sub
-        Dim ratio As Double = Val(Me.txtSpurI.Text)
+        Dim ratio As Double = Val(Me.txtSpurI.Text.Replace(",", "."))
 
-        ' The ratio text is not comma-converted, so Val reads "1,5" as 1. Zero, negative or
+        ' The ratio text is comma-converted, so Val reads "1,5" as 1.5. Zero, negative or
         ' non-numeric input keeps focus in the box.
         If ratio <= 0 Then
             e.Cancel = True
@@ -472,14 +472,12 @@ Partial Public Class dlgGears
         Dim fname As String = Utils.GetNormeFolder
         If Not fname.EndsWith("\") Then fname = fname + "\"
         fname = fname + "Norme\Gears\Bevels\" + dataBevel.File
-        ' DINFormat is assigned only after this refill and selection, so any handlers they raise
-        ' still see the previous format.
-        Call DataUtils.populateComboBevelRate(Me.ComboBevelRate, fname)
-        Me.ComboBevelRate.SelectedIndex = 0
-
-        ' DINFormat is stored even while updates are suppressed, because
+        ' DINFormat is assigned before this refill and selection, so any handlers they raise
+        ' see the new format. It is stored even while updates are suppressed, because
         ' ComboBevelZ_SelectedIndexChanged branches on it.
         Me.m_cBevel.DINFormat = dataBevel.DinFormat
+        Call DataUtils.populateComboBevelRate(Me.ComboBevelRate, fname)
+        Me.ComboBevelRate.SelectedIndex = 0
 
         If m_bDontUpdate Then Exit Sub
         Me.m_cBevel.CodeConf = dataBevel.CodeConf
