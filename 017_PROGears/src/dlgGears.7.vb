@@ -38,13 +38,9 @@ Partial Public Class dlgGears
                 Dim cData() As tCustomData
                 cData = m_cSpur.CustomData
                 ' With no stored custom data the grid is not compared, so grid edits alone return
-                ' 0 here. Grid row i is paired with cData(i) by position.
+                ' 0 here.
                 If cData IsNot Nothing Then
-                    For i = 0 To Me.GridCustom.Rows.Count - 1
-                        ' Or evaluates both comparisons for every row. The first differing row is
-                        ' enough to return 2.
-                        If Me.GridCustom.Rows(i).Cells(0).Value <> cData(i).strTitle Or Me.GridCustom.Rows(i).Cells(1).Value <> cData(i).strValue Then Return 2
-                    Next
+                    If GridCustomDiffers(cData) Then Return 2
                 End If
             Case UNIType.UNI_RACK
                 If m_cRack.IDTypeComponent <> Me.ComboRackType.SelectedIndex Then Return 1
@@ -64,9 +60,7 @@ Partial Public Class dlgGears
                 Dim cData() As tCustomData
                 cData = m_cRack.CustomData
                 If cData IsNot Nothing Then
-                    For i = 0 To Me.GridCustom.Rows.Count - 1
-                        If Me.GridCustom.Rows(i).Cells(0).Value <> cData(i).strTitle Or Me.GridCustom.Rows(i).Cells(1).Value <> cData(i).strValue Then Return 2
-                    Next
+                    If GridCustomDiffers(cData) Then Return 2
                 End If
             Case UNIType.UNI_BEVEL
                 If m_cBevel.IDTypeComponent <> Me.ComboBevelType.SelectedIndex Then Return 1
@@ -88,9 +82,7 @@ Partial Public Class dlgGears
                 Dim cData() As tCustomData
                 cData = m_cBevel.CustomData
                 If cData IsNot Nothing Then
-                    For i = 0 To Me.GridCustom.Rows.Count - 1
-                        If Me.GridCustom.Rows(i).Cells(0).Value <> cData(i).strTitle Or Me.GridCustom.Rows(i).Cells(1).Value <> cData(i).strValue Then Return 2
-                    Next
+                    If GridCustomDiffers(cData) Then Return 2
                 End If
             Case UNIType.UNI_SPROCHET
                 ' The tooth count comes from the combo's Text, so a typed value counts as well as
@@ -118,9 +110,7 @@ Partial Public Class dlgGears
                 Dim cData() As tCustomData
                 cData = m_cSprocket.CustomData
                 If cData IsNot Nothing Then
-                    For i = 0 To Me.GridCustom.Rows.Count - 1
-                        If Me.GridCustom.Rows(i).Cells(0).Value <> cData(i).strTitle Or Me.GridCustom.Rows(i).Cells(1).Value <> cData(i).strValue Then Return 2
-                    Next
+                    If GridCustomDiffers(cData) Then Return 2
                 End If
             Case UNIType.UNI_PULLEY
                 If Val(Me.txtPulleyDP.Text.Replace(",", ".")) <> m_cPulley.DiamPrimitivo Then Return 1
@@ -144,13 +134,29 @@ Partial Public Class dlgGears
                 Dim cData() As tCustomData
                 cData = m_cPulley.CustomData
                 If cData IsNot Nothing Then
-                    For i = 0 To Me.GridCustom.Rows.Count - 1
-                        If Me.GridCustom.Rows(i).Cells(0).Value <> cData(i).strTitle Or Me.GridCustom.Rows(i).Cells(1).Value <> cData(i).strValue Then Return 2
-                    Next
+                    If GridCustomDiffers(cData) Then Return 2
                 End If
         End Select
         ' Reached only when no field differs from the stored part.
         Return 0
+    End Function
+    ''' <summary>
+    ''' True when a grid row differs from the custom data entry at the same position. A row or an
+    ''' entry that only one side has counts as empty, so the grid may hold more or fewer rows than
+    ''' the array holds entries.
+    ''' </summary>
+    Private Function GridCustomDiffers(ByVal cData() As tCustomData) As Boolean
+        For i As Integer = 0 To Math.Max(Me.GridCustom.Rows.Count, cData.Length) - 1
+            Dim cEntry As tCustomData = If(i < cData.Length, cData(i), New tCustomData)
+            Dim objTitle As Object = Nothing, objValue As Object = Nothing
+            If i < Me.GridCustom.Rows.Count Then
+                objTitle = Me.GridCustom.Rows(i).Cells(0).Value
+                objValue = Me.GridCustom.Rows(i).Cells(1).Value
+            End If
+            ' Or evaluates both comparisons for every row. The first differing row is enough.
+            If objTitle <> cEntry.strTitle Or objValue <> cEntry.strValue Then Return True
+        Next
+        Return False
     End Function
     '*************************************
     ' updateComponent()
