@@ -204,6 +204,7 @@ Partial Public Class Grooves
             End If
         End If
         'if none of the above condition are TRUE - MUST use m_D
+        m_iDirection = -1
         xCyl.DeleteShape(xTmpShape)
         xCyl = Nothing
 
