@@ -48,6 +48,7 @@ Partial Public Class Grooves
                 ' ends at the On Error GoTo 0 below.
                 On Error Resume Next
                 objTmoChildItemComp = Nothing
+                objVar = Nothing
                 bFound = False
                 objTmoChildItemComp = objChildTmoShape.InstanceShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
                 objVar = objChildTmoShape.InstanceShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
