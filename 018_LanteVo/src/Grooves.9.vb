@@ -74,7 +74,7 @@ Partial Public Class Grooves
             ' convert next points into ellipse end coordinates
             ' swap y with the x diameter in the x position
             ' swap x with the y diameter in the y position
-            dblM = calcEllipticalRatioUsingRadius((dblDiam / 2 + m_c - m_t - dblPib), -m_t1, (dblDiam / 2 - m_t), (m_b - dblMJ) * iDirection, m_r)
+            dblM = calcEllipticalRatioUsingRadius((dblDiam / 2 + m_c - m_t - dblPib), -m_t1 * iDirection, (dblDiam / 2 - m_t), (m_b - dblMJ) * iDirection, m_r)
             ' The bulge ratio is multiplied by iDirection so the arc stays on the groove side when
             ' the axial coordinates are mirrored.
             objClone.AddArcTo(dblDiam / 2 - m_t, (m_b - dblMJ) * iDirection, CDbl(dblM * iDirection))
@@ -181,7 +181,7 @@ Partial Public Class Grooves
             ' swap x with the y diameter in the y position
             ' via previous page ellipse x-diam/y-diam = Cot theta
             ' where theta is the angle in the ellipse to the point x,y (x-diam/2,m_b)
-            dblM = calcEllipticalRatioUsingRadius((dblDiam / 2 + m_c - m_t - dblPib), -m_t1, (dblDiam / 2 - m_t), (m_b - dblMJ) * iDirection, m_r)
+            dblM = calcEllipticalRatioUsingRadius((dblDiam / 2 + m_c - m_t - dblPib), -m_t1 * iDirection, (dblDiam / 2 - m_t), (m_b - dblMJ) * iDirection, m_r)
             objClone.AddArcTo(dblDiam / 2 - m_t, (m_b - dblMJ) * iDirection, CDbl(dblM * iDirection))
             objClone.AddLineTo(dblDiam / 2, m_b * iDirection)
             objClone.AddLineTo(dblDiam / 2, m_b * 3 * iDirection)
