@@ -12,6 +12,7 @@ Module Utils
 
             If Not key Is Nothing Then
                 strLanguage = key.GetValue("Language")
+                key.Close()
             End If
 
             ' A missing value comes back as Nothing, which VB compares equal to "", so it is
@@ -33,6 +34,7 @@ Module Utils
 
         If Not key Is Nothing Then
             strFolder = key.GetValue("ApplDir")
+            key.Close()
         End If
 
         ' With no key or an empty ApplDir, this fixed path is returned with its trailing
@@ -53,6 +55,7 @@ Module Utils
 
         If Not key Is Nothing Then
             strFolder = key.GetValue("NormeDir")
+            key.Close()
         End If
 
         ' Falls back to the application folder, so it inherits that folder's own default.
