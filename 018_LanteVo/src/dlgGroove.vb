@@ -64,7 +64,7 @@ Public Class dlgGroove
         End If
 
         If Me.Top < My.Computer.Screen.Bounds.Y Then
-            Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+            Me.Top = My.Computer.Screen.Bounds.Y
         End If
 
         m_bOnInit = True
