@@ -27,6 +27,7 @@ Module DataUtils
                     End If
                     idx = idx + 1
                 End While
+                regKey.Close()
             Else
                 cCombo.Items.Add("DIN")
             End If
@@ -357,9 +358,9 @@ Module DataUtils
                                         ' code. If iIdx reaches or exceeds the match count, the
                                         ' last match's code is returned.
                                         If iCurrentDuplicate > iIdx Then
-                                            ' Leaving the Try here skips the reader Close call,
-                                            ' and strCode keeps the code just found.
-                                            Exit Try
+                                            ' Leaving the loop here still reaches the reader Close
+                                            ' call, and strCode keeps the code just found.
+                                            Exit Do
                                         End If
                                     End If
                                 End If
@@ -536,6 +537,7 @@ Module DataUtils
                     End If
                 Loop While Not strTmp Is Nothing
                 objReader.Close()
+                populateGridComboWithCustomNames = True
             Catch ex As Exception
                 MessageBox.Show(ex.ToString(), "IPROHolderRings - File Reading", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
