@@ -23,6 +23,7 @@ Module Utils
             regKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
             If Not regKey Is Nothing Then
                 stActiveLanguage = regKey.GetValue("Language")
+                regKey.Close()
             End If
 
             If stActiveLanguage <> "" Then System.Threading.Thread.CurrentThread.CurrentUICulture = New System.Globalization.CultureInfo(stActiveLanguage)
@@ -44,7 +45,8 @@ Module Utils
 
         regkey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
         If Not regkey Is Nothing Then
-            stPrefsFolder = regkey.GetValue("PrefsDir")
+            stPrefsFolder = regkey.GetValue("PrefsDir", "")
+            regkey.Close()
             If stPrefsFolder.Contains("%APPDATA%") Then
                 GetPrefsFolder = System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData)
                 stPrefsFolder = stPrefsFolder.Replace("%APPDATA%", GetPrefsFolder)
@@ -72,6 +74,7 @@ Module Utils
             regkey = My.Computer.Registry.LocalMachine.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
             If Not regkey Is Nothing Then
                 Dim nameversion As String = regkey.GetValue("NameVersion")
+                regkey.Close()
                 'assumes that mechanical version's NameVersion value always ends with "ICM"
                 If (nameversion.EndsWith("ICM")) Then
                     IsICMechanical = True
@@ -88,11 +91,16 @@ Module Utils
         Dim strAppFolder As String = Nothing
 
         If regkey IsNot Nothing Then
-            regkey = regkey.OpenSubKey("Prirevo")
+            Dim prevKey As Microsoft.Win32.RegistryKey = regkey
+            regkey = prevKey.OpenSubKey("Prirevo")
+            prevKey.Close()
             If regkey IsNot Nothing Then
-                regkey = regkey.OpenSubKey("IronPROXT")
+                prevKey = regkey
+                regkey = prevKey.OpenSubKey("IronPROXT")
+                prevKey.Close()
                 If regkey IsNot Nothing Then
                     strAppFolder = regkey.GetValue("ApplDir")
+                    regkey.Close()
                 End If
             End If
         End If
@@ -111,6 +119,7 @@ Module Utils
         regkey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
         If Not regkey Is Nothing Then
             strNormeFolder = regkey.GetValue("NormeDir")
+            regkey.Close()
         End If
         If strNormeFolder = "" Then strNormeFolder = GetAppFolder()
         Return strNormeFolder
@@ -123,6 +132,7 @@ Module Utils
         regkey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
         If Not regkey Is Nothing Then
             strMaterialFolder = regkey.GetValue("MaterialDir")
+            regkey.Close()
         End If
         ' With the defaults this gives "C:\IronPROXT\" & "Norme\Materials\" =
         ' "C:\IronPROXT\Norme\Materials\". It relies on the trailing backslash of the norme
@@ -144,6 +154,7 @@ Module Utils
 
         If regkey IsNot Nothing Then
             strSubFolder = regkey.GetValue("Norme Dir#" & iIDNorma)
+            regkey.Close()
             GetLibraryDataFolder = strNormeDir & strSubFolder
         Else
             strSubFolder = "\Norme\UNI\"
@@ -162,6 +173,7 @@ Module Utils
         ' under an existing key returns Nothing. The result is a relative name.
         If regkey IsNot Nothing Then
             substrLibraryCompFolder = regkey.GetValue("Data#" & iIDFamily)
+            regkey.Close()
             GetLibraryCompFolder = substrLibraryCompFolder
         Else
             substrLibraryCompFolder = "Seeger\"
@@ -180,6 +192,7 @@ Module Utils
         ' the "File INI#" value, which may be Nothing.
         If regkey IsNot Nothing Then
             substrLibraryINIFile = regkey.GetValue("File INI#" & iIDFamily)
+            regkey.Close()
             GetLibraryINIFile = substrLibraryINIFile
         Else
             substrLibraryINIFile = "Seeger.ini"
