@@ -73,12 +73,13 @@ Public Class dlgHolesNPT
         If Me.Left > My.Computer.Screen.Bounds.Width Then Me.Left = My.Computer.Screen.Bounds.Width / 2
         If Me.Top > My.Computer.Screen.Bounds.Height Then Me.Top = (My.Computer.Screen.Bounds.Height / 2)
         If Me.Left < My.Computer.Screen.Bounds.X Then Me.Left = My.Computer.Screen.Bounds.X
-        If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+        If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y
 
         ' If the hole is not found among the active page's child shapes, loading stops before any
         ' list is filled.
         Dim oTreeShape = XFormShapeToTreeShape(m_objShapeHole.application.activePage.shape.ChildShapes, m_objShapeHole)
         If oTreeShape Is Nothing Then
+            m_objPage = m_objShapeHole.page
             Return
         End If
         m_objPartToDrill = oTreeShape.parent.instanceshape
@@ -511,6 +512,7 @@ cleanup_Renamed:
                 End If
             End If
         End If
+        frmName.Dispose()
         frmName = Nothing
     End Sub
 
@@ -559,7 +561,7 @@ cleanup_Renamed:
                 End If
             End If
         Catch ex As Exception
-
+            MessageBox.Show(ex.ToString(), "IPROHoles - DeleteSetting", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -612,7 +614,7 @@ cleanup_Renamed:
             ' CInt(True) is -1, so the callout flag is stored as -1 or 0. The reader treats any
             ' nonzero value as checked.
             sSetting = sSetting & CInt(ToggleCallout.Checked) & vbTab
-            sSetting = sSetting & txtCallout.Text.Replace(",", ".") & vbTab
+            sSetting = sSetting & txtCallout.Text & vbTab
             sSetting = sSetting & ComboTaperAngle.Text
 
             streamWriter.WriteLine(sSetting)
@@ -637,8 +639,9 @@ cleanup_Renamed:
         Dim sFileToSave As String = sPrefsFolder & "NPTHoleSettings.dat"
 
         If My.Computer.FileSystem.FileExists(sFileToSave) Then
+            Dim streamRead As System.IO.StreamReader = Nothing
             Try
-                Dim streamRead As System.IO.StreamReader = New System.IO.StreamReader(sFileToSave, System.Text.Encoding.Default)
+                streamRead = New System.IO.StreamReader(sFileToSave, System.Text.Encoding.Default)
 
                 Dim sSetting As String
                 Dim sSplit As String()
@@ -651,18 +654,18 @@ cleanup_Renamed:
                             sSplit = sSetting.Split(sep)
                             If Val(sSplit(0)) = iID Then
                                 'a volte l'if del thread non lo aggiunge
-                                comboNPTDim.Text = sSplit(1)
+                                comboNPTDim.Text = sSplit(2)
 
-                                ComboLength.Text = sSplit(2)
+                                ComboLength.Text = sSplit(3)
                                 If ComboPitch.Items.Count > 0 Then
-                                    If Val(sSplit(3)) >= 0 Then
-                                        ComboPitch.SelectedIndex = CInt(Val(sSplit(3)))
+                                    If Val(sSplit(4)) >= 0 Then
+                                        ComboPitch.SelectedIndex = CInt(Val(sSplit(4)))
                                     End If
                                 End If
-                                txtPitch.Text = sSplit(4)
-                                ToggleCallout.Checked = (Val(sSplit(5)) <> 0)
-                                txtCallout.Text = sSplit(6)
-                                ComboTaperAngle.Text = sSplit(7)
+                                txtPitch.Text = sSplit(5)
+                                ToggleCallout.Checked = (Val(sSplit(6)) <> 0)
+                                txtCallout.Text = sSplit(7)
+                                ComboTaperAngle.Text = sSplit(8)
 
 
                                 Exit Do
@@ -675,7 +678,7 @@ cleanup_Renamed:
 
             Catch exep As Exception
                 MessageBox.Show(exep.ToString(), "IPROHoles - File Reading", MessageBoxButtons.OK, MessageBoxIcon.Error)
-
+                If Not streamRead Is Nothing Then streamRead.Close()
             End Try
 
         End If
@@ -752,8 +755,9 @@ cleanup_Renamed:
         Dim sFileToSave As String = sPrefsFolder & "NPTHoleSettings.dat"
 
         If My.Computer.FileSystem.FileExists(sFileToSave) Then
+            Dim streamRead As System.IO.StreamReader = Nothing
             Try
-                Dim streamRead As System.IO.StreamReader = New System.IO.StreamReader(sFileToSave, System.Text.Encoding.Default)
+                streamRead = New System.IO.StreamReader(sFileToSave, System.Text.Encoding.Default)
 
                 Dim sSetting As String
                 Dim sSplit As String()
@@ -773,7 +777,7 @@ cleanup_Renamed:
 
             Catch exep As Exception
                 MessageBox.Show(exep.ToString(), "IPROHoles - File Reading", MessageBoxButtons.OK, MessageBoxIcon.Error)
-
+                If Not streamRead Is Nothing Then streamRead.Close()
             End Try
 
         End If
