@@ -390,7 +390,11 @@ Public Class HoleCBore
         ' This class never has a countersink, so both countersink values are always zero.
         dCountersinkDiameter = 0
         dCountersinkAngle = 0
-        dBottomAngle = m_dblAngPunta
+        If bWantAnglesInDegrees Then
+            dBottomAngle = m_dblAngPunta
+        Else
+            dBottomAngle = m_dblAngPunta * Math.PI / 180
+        End If
         Return True
     End Function
 
@@ -520,14 +524,14 @@ Public Class HoleCBore
             'ICALLOUT_VALUE_FLAG_GENERAL          = 16
             'ICALLOUT_VALUE_FLAG_TAPER            = 32
 
-            If m_dblTaperAngle <> 0 Then
-                lTemp = m_lDwgTransferFlags Or 8
-            End If
             ' Example: transfer flags 3 become 7, while transfer flags 1 stay 1.
             If (m_lDwgTransferFlags And 2) <> 0 Then
                 lTemp = m_lDwgTransferFlags Or 4
             Else
                 lTemp = m_lDwgTransferFlags
+            End If
+            If m_dblTaperAngle <> 0 Then
+                lTemp = lTemp Or 8
             End If
 
             Return (lTemp)
@@ -628,23 +632,27 @@ Public Class HoleCBore
 
             Dim bPostUpdate As Boolean = False
 
-            m_objIShapeHole = Shape
-            If (GetHoleData(Shape)) Then        'HoleData
-                If (Me.m_bIsThread = True) Then    'se e' un filetto
-                    bPostUpdate = True
+            Try
+                m_objIShapeHole = Shape
+                If (GetHoleData(Shape)) Then        'HoleData
+                    If (Me.m_bIsThread = True) Then    'se e' un filetto
+                        bPostUpdate = True
+                    End If
                 End If
-            End If
-
-            'decrementa il contatore
-            DecrementUpdateLocks()
+            Finally
+                'decrementa il contatore
+                DecrementUpdateLocks()
+            End Try
 
             If (bPostUpdate) Then
 
                 ' The thread is rebuilt once, 100 ms later, on a timer thread after MouseUp
                 ' handling has finished. AutoReset False stops it from repeating.
                 Dim aTimer As New System.Timers.Timer(100)
-                ' Hook up the Elapsed event for the timer.
-                AddHandler aTimer.Elapsed, AddressOf OnTimedEvent
+                ' Hook up the Elapsed event for the timer. Each timer rebuilds the shape of its
+                ' own call, not whatever shape the field holds when it fires.
+                Dim objShape As Object = Shape
+                AddHandler aTimer.Elapsed, Sub(source As Object, e As ElapsedEventArgs) OnTimedEvent(objShape)
 
                 aTimer.Enabled = True
                 aTimer.AutoReset = False
@@ -658,16 +666,11 @@ Public Class HoleCBore
 
     End Sub
 
-    Private Sub OnTimedEvent(ByVal source As Object, ByVal e As ElapsedEventArgs)
-
-        ' Only the shape stored last is rebuilt, and the reference is cleared afterwards. A second
-        ' elapsed event therefore finds Nothing and returns.
-        If (m_objIShapeHole Is Nothing) Then Return
+    Private Sub OnTimedEvent(ByVal objShape As Object)
 
         Dim objHoleCBore As HoleCBore
         objHoleCBore = New HoleCBore()
-        objHoleCBore.UpdateThread(m_objIShapeHole)
-        m_objIShapeHole = Nothing
+        objHoleCBore.UpdateThread(objShape)
     End Sub
 
 
