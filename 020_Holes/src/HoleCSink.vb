@@ -49,7 +49,8 @@ Public Class HoleCSink
     ''' </summary>
     Private m_lDwgTransferFlags As Long
     Private m_lngCompID As Long 'ID univoco del componente vite
-    Private m_objIShapeHole As Object 'Holds the hole shape. Used for timer()
+    Private m_objIShapeHole As Object 'Holds the hole shape.
+    Private ReadOnly m_TimerShapes As New System.Collections.Generic.Dictionary(Of Object, Object) 'shape of each pending timer
     Private m_MaxHitNumberInRayTest As Integer
     ''' <summary>
     ''' Must equal the Guid attribute above, because SetShapeBehavior writes it onto every shape
@@ -411,6 +412,10 @@ Public Class HoleCSink
         dCounterboreDiameter = 0
         dCountersinkAngle = m_dblAInc
         dBottomAngle = m_dblAngPunta
+        If Not bWantAnglesInDegrees Then
+            dCountersinkAngle = m_dblAInc * PI / 180
+            dBottomAngle = m_dblAngPunta * PI / 180
+        End If
         IC2DProjectedThreads_GetHoleInformation = True
     End Function
 
@@ -447,7 +452,7 @@ Public Class HoleCSink
             ' Example: D 10, P 1.5 gives radD 4.25. DInc 20 gives radInc 10. At AInc 90 the
             ' tangent of 45° is 1, so offSert is 5.75, and the thread length becomes LF -
             ' 5.75.
-            offSert = radInc - radD / Tan(PI / 180 * m_dblAInc / 2)
+            offSert = (radInc - radD) / Tan(PI / 180 * m_dblAInc / 2)
             ' Rounded to 3 decimals before the unit conversion.
             offSert = Round(offSert, 3)
 
@@ -537,7 +542,7 @@ Public Class HoleCSink
                 End Try
             Catch ex As Exception
             End Try
-            ' Kept as the current hole shape, the same field PostUpdate hands to the timer.
+            ' Kept as the current hole shape, the same field PostUpdate sets.
             m_objIShapeHole = Shape
             Return True
         Else
@@ -549,15 +554,16 @@ Public Class HoleCSink
     Public ReadOnly Property IC2DProjectedThreads_ProjectionFlags() As Integer Implements ICAOCommon.IC2DProjectedThreads.ProjectionFlags
         'Values passed to ICAO to tune projections
         Get
+            Dim flags As Long = m_lDwgTransferFlags
             If (m_dblTaperAngle <> 0) Then
-                IC2DProjectedThreads_ProjectionFlags = CInt(m_lDwgTransferFlags Or 8)
+                flags = m_lDwgTransferFlags Or 8
             End If
             ' When bit 2 is set the result also carries bit 4. Otherwise the flags are passed
             ' through unchanged.
-            If (m_lDwgTransferFlags And 2) <> 0 Then
-                IC2DProjectedThreads_ProjectionFlags = CInt(m_lDwgTransferFlags Or 4) 'Project Thread Dia As Aux View = 4
+            If (flags And 2) <> 0 Then
+                IC2DProjectedThreads_ProjectionFlags = CInt(flags Or 4) 'Project Thread Dia As Aux View = 4
             Else
-                IC2DProjectedThreads_ProjectionFlags = CInt(m_lDwgTransferFlags)
+                IC2DProjectedThreads_ProjectionFlags = CInt(flags)
             End If
         End Get
     End Property
@@ -658,24 +664,30 @@ Public Class HoleCSink
                 Exit Sub
             End If
             ' Update locks bracket the read of the hole record. The decrement runs before the
-            ' timer is created.
+            ' timer is created, also when the read fails.
             Utils.IncrementUpdateLocks()
             Dim IsCountersinkCandidate As Boolean
             IsCountersinkCandidate = False
-            ' Only the shape from the latest call is kept. A second PostUpdate within 100 ms
-            ' replaces it, and both timers then act on that one shape.
-            m_objIShapeHole = shape
-            If GetHoleData(shape) = True Then
-                If m_bIsThread = True Then
-                    IsCountersinkCandidate = True
+            Try
+                m_objIShapeHole = shape
+                If GetHoleData(shape) = True Then
+                    If m_bIsThread = True Then
+                        IsCountersinkCandidate = True
+                    End If
                 End If
-            End If
-            Utils.DecrementUpdateLocks()
+            Finally
+                Utils.DecrementUpdateLocks()
+            End Try
             If IsCountersinkCandidate = True Then
+                ' Each timer is paired with the shape of its own call, so a second PostUpdate
+                ' within 100 ms does not replace the first one's shape.
                 ' One-shot 100 ms timer. The thread image is set after PostUpdate has
                 ' returned, not inside it. Elapsed runs on a thread-pool thread, because no
                 ' SynchronizingObject is set.
                 Dim CS_Timer As New System.Timers.Timer(100)
+                SyncLock m_TimerShapes
+                    m_TimerShapes(CS_Timer) = shape
+                End SyncLock
                 AddHandler CS_Timer.Elapsed, AddressOf OnTimedEvent
                 CS_Timer.Enabled = True
                 CS_Timer.AutoReset = False
@@ -686,12 +698,15 @@ Public Class HoleCSink
     End Sub
 
     Private Sub OnTimedEvent(ByVal source As Object, ByVal e As System.Timers.ElapsedEventArgs)
-        If Not m_objIShapeHole Is Nothing Then
+        Dim timedShape As Object = Nothing
+        SyncLock m_TimerShapes
+            If m_TimerShapes.TryGetValue(source, timedShape) Then m_TimerShapes.Remove(source)
+        End SyncLock
+        If Not timedShape Is Nothing Then
             ' A fresh instance does the work, so this object's fields are not overwritten by
-            ' the reread. Clearing the field makes any later timer firing do nothing.
+            ' the reread. Removing the entry makes any later timer firing do nothing.
             Dim hole As New HoleCSink
-            hole.UpdateThread(m_objIShapeHole)
-            m_objIShapeHole = Nothing
+            hole.UpdateThread(timedShape)
         End If
     End Sub
 
@@ -710,7 +725,7 @@ Public Class HoleCSink
 
                     ' Same offset as in GetPositionInformation, but not rounded. Example: radD
                     ' 4.25, DInc 20, AInc 90 gives 5.75.
-                    offSert = (m_dblDInc / 2) - (radD / Tan(PI / 180 * m_dblAInc / 2))
+                    offSert = ((m_dblDInc / 2) - radD) / Tan(PI / 180 * m_dblAInc / 2)
 
                     If m_dblTaperAngle <> 0 Then
                         ' The radius grows along the depth for inclined holes. Example: L 20
