@@ -345,13 +345,13 @@ Public Class HoleNPT
     Public ReadOnly Property IC2DProjectedThreads_ProjectionFlags() As Integer Implements ICAOCommon.IC2DProjectedThreads.ProjectionFlags
         Get
             Dim Flags As Integer
-            If m_dblTaperAngle <> 0 Then
-                Flags = m_lDwgTransferFlags Or 8
-            End If
             If (m_lDwgTransferFlags And 2) <> 0 Then
                 Flags = m_lDwgTransferFlags Or 4
             Else
                 Flags = m_lDwgTransferFlags
+            End If
+            If m_dblTaperAngle <> 0 Then
+                Flags = Flags Or 8
             End If
             Return Flags
         End Get
@@ -501,6 +501,7 @@ Public Class HoleNPT
     End Sub
 
     Public Sub PostUpdate(ByVal shape As Object)
+        Dim bLocked As Boolean = False
         Try
 
 
@@ -514,6 +515,7 @@ Public Class HoleNPT
             If Utils.CanUpdate(shape) = False Then Exit Sub
 
             Utils.IncrementUpdateLocks()
+            bLocked = True
             bHasDimensionChange = False
 
 
@@ -573,10 +575,10 @@ Public Class HoleNPT
                     End If
                 End If
 
-                Utils.DecrementUpdateLocks()
-
             End If
         Catch ex As Exception
+        Finally
+            If bLocked Then Utils.DecrementUpdateLocks()
         End Try
     End Sub
 
