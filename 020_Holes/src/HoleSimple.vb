@@ -350,6 +350,7 @@ Public Class HoleSimple
         dCountersinkDiameter = 0
         dCountersinkAngle = 0
         dBottomAngle = m_dblAngPunta
+        If Not bWantAnglesInDegrees Then dBottomAngle = m_dblAngPunta * Math.PI / 180
 
         Return True 'always
 
@@ -484,9 +485,9 @@ Public Class HoleSimple
             If (m_lDwgTransferFlags And 2) <> 0 Then
                 ' When bit 2 is set, bit 4 is added as well: stored flags 3 become 7, while 1
                 ' stays 1.
-                iFlags = CInt(m_lDwgTransferFlags Or 4) 'Make sure to do this
+                iFlags = iFlags Or CInt(m_lDwgTransferFlags Or 4) 'Make sure to do this
             Else
-                iFlags = CInt(m_lDwgTransferFlags)
+                iFlags = iFlags Or CInt(m_lDwgTransferFlags)
             End If
             Return iFlags
         End Get
@@ -620,19 +621,22 @@ Public Class HoleSimple
             Dim timerCheckUpdate As System.Timers.Timer
             IncrementUpdateLocks()
             Dim bUpdate As Boolean = False
-            ' The field holds only the last shape set. If two calls land within 100 ms, the first
-            ' timer handles the later shape and the second finds nothing to do.
-            m_objIShapeHole = shape
-            If GetHoleData(shape) Then
-                If m_bIsThread Then
-                    bUpdate = True
+            Try
+                m_objIShapeHole = shape
+                If GetHoleData(shape) Then
+                    If m_bIsThread Then
+                        bUpdate = True
+                    End If
                 End If
-            End If
-            DecrementUpdateLocks()
+            Finally
+                DecrementUpdateLocks()
+            End Try
             If bUpdate Then
 
+                ' Each timer rebuilds the shape of its own call, so two calls within 100 ms
+                ' both get their thread image.
                 timerCheckUpdate = New System.Timers.Timer(100)
-                AddHandler timerCheckUpdate.Elapsed, New System.Timers.ElapsedEventHandler(AddressOf OnTimedEvent)
+                AddHandler timerCheckUpdate.Elapsed, Sub(source As Object, e As System.Timers.ElapsedEventArgs) OnTimedEvent(shape)
                 timerCheckUpdate.Enabled = True
                 timerCheckUpdate.AutoReset = False
             End If
@@ -643,12 +647,9 @@ Public Class HoleSimple
     ''' Runs on a timer thread. A fresh instance is used so the thread image comes from the data
     ''' stored in the shape, not from this instance's fields.
     ''' </summary>
-    Private Sub OnTimedEvent(ByVal source As Object, ByVal e As System.Timers.ElapsedEventArgs)
-        If Not (m_objIShapeHole Is Nothing) Then
-            Dim CompHole As New HoleSimple
-            CompHole.UpdateThread(m_objIShapeHole)
-            m_objIShapeHole = Nothing
-        End If
+    Private Sub OnTimedEvent(ByVal shape As Object)
+        Dim CompHole As New HoleSimple
+        CompHole.UpdateThread(shape)
     End Sub
 
     ''' <summary>
