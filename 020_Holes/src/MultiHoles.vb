@@ -255,6 +255,7 @@ Module MultiHoles
             colThrough.Clear()
         End If
 
+        Return True
     End Function
 
     ''' <summary>
