@@ -21,7 +21,7 @@ Partial Public Class dlgHoles
         If Me.Left > My.Computer.Screen.Bounds.Width Then Me.Left = My.Computer.Screen.Bounds.Width / 2
         If Me.Top > My.Computer.Screen.Bounds.Height Then Me.Top = My.Computer.Screen.Bounds.Height / 2
         If Me.Left < My.Computer.Screen.Bounds.X Then Me.Left = My.Computer.Screen.Bounds.X
-        If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+        If Me.Top < My.Computer.Screen.Bounds.Y Then Me.Top = My.Computer.Screen.Bounds.Y
 
         Try
             ' Any failure in this block is swallowed and loading carries on with whatever the
@@ -382,7 +382,10 @@ Partial Public Class dlgHoles
                 populateTreeViewHoles()
                 If TreeViewHoles.Nodes.Count > 0 Then
                     TreeViewHoles.Nodes(TreeViewHoles.Nodes.Count - 1).Selected = True
-                    TreeViewHoles_AfterSelect(TreeViewHoles, Nothing)
+                    If Not m_bOnInit Then
+                        SelectHoleUsingNode()
+                        m_bOnEdit = True
+                    End If
                 End If
             End If
         End If
