@@ -128,10 +128,10 @@ Partial Public Class dlgHoles
 
         ' Calc the cb dimension based on cs dimension (d1)
         dCAngle = Val(ComboCounterAngle.Text.Replace(",", "."))
-        ' Degrees become radians through 2*PI/360, and only dStDim is divided by the tangent
-        ' before the subtraction. Example: diameter 10 (dReal 5), hole 6 (dStDim 3), angle 90:
-        ' Tan(45°) = 1, so depth = 5 - 3 = 2.
-        dDepth = System.Math.Round(dReal - dStDim / System.Math.Tan((2 * System.Math.PI / 360) * dCAngle / 2), 3)
+        ' Degrees become radians through 2*PI/360, and the radius difference is divided by the
+        ' tangent. Example: diameter 10 (dReal 5), hole 6 (dStDim 3), angle 90:
+        ' Tan(45°) = 1, so depth = (5 - 3) / 1 = 2.
+        dDepth = System.Math.Round((dReal - dStDim) / System.Math.Tan((2 * System.Math.PI / 360) * dCAngle / 2), 3)
         ' A counter diameter smaller than the hole gives a negative result, and Abs turns it into
         ' a positive depth.
         dDepth = System.Math.Abs(dDepth)
@@ -706,7 +706,7 @@ Partial Public Class dlgHoles
                     ' Get the cb diameter
                     dDiamG = Val(ComboCounterDiameter.Text.Replace(",", ".")) / 2
                     ' Same head depth formula as CalcCounterDepth.
-                    dDiamG = dDiamG - dStDiamTol / System.Math.Tan((2 * System.Math.PI / 360) * Val(ComboCounterAngle.Text.Replace(",", ".")) / 2)
+                    dDiamG = (dDiamG - dStDiamTol) / System.Math.Tan((2 * System.Math.PI / 360) * Val(ComboCounterAngle.Text.Replace(",", ".")) / 2)
                     ' The new length is twice the head depth.
                     If dDiamG > dDepth Then ComboLength.Text = CStr(dDiamG * 2)
                     If ComboCounterDepth.Enabled = True Then
@@ -732,7 +732,7 @@ Partial Public Class dlgHoles
                         End If
                         ' Get the cb diamater
                         dDiamG = Val(ComboCounterDiameter.Text.Replace(",", ".")) / 2
-                        dDiamG = dDiamG - dStDiamTol / System.Math.Tan((2 * System.Math.PI / 360) * Val(ComboCounterAngle.Text) / 2)
+                        dDiamG = (dDiamG - dStDiamTol) / System.Math.Tan((2 * System.Math.PI / 360) * Val(ComboCounterAngle.Text) / 2)
 
                         ' Get the cb size and set new value in oll lenght
                         If dDiamG > dDepth Then ComboLength.Text = CStr(dDiamG * 2)
@@ -792,9 +792,8 @@ Partial Public Class dlgHoles
                 If OptHoleCSink.Checked Then        ' Hole depth must exceed the countersink depth
                     dStDiam = Val(ComboSTDDim.Text.Replace(",", ".")) / 2
                     dDiamG = Val(ComboCounterDiameter.Text.Replace(",", ".")) / 2
-                    ' The /2 applies to the text inside Val, so the current culture converts that
-                    ' text before Val sees it.
-                    dDiamG = dDiamG - dStDiam / System.Math.Tan((2 * System.Math.PI / 360) * Val(ComboCounterAngle.Text.Replace(",", ".") / 2))
+                    ' Val reads the angle text first, and the /2 applies to the number it returns.
+                    dDiamG = (dDiamG - dStDiam) / System.Math.Tan((2 * System.Math.PI / 360) * Val(ComboCounterAngle.Text.Replace(",", ".")) / 2)
                     If dDiamG >= Val(ComboLength.Text.Replace(",", ".")) Then
                         ComboLength.Text = CStr(dDiamG * 2)
                     End If
@@ -802,7 +801,7 @@ Partial Public Class dlgHoles
                     If OptHoleCDrill.Checked Then   ' Update 
                         dStDiam = Val(ComboSTDDim.Text.Replace(",", ".")) / 2
                         dDiamG = Val(ComboCounterDiameter.Text.Replace(",", ".")) / 2
-                        dDiamG = dDiamG - dStDiam / System.Math.Tan((2 * System.Math.PI / 360) * Val(ComboCounterAngle.Text.Replace(",", ".") / 2))
+                        dDiamG = (dDiamG - dStDiam) / System.Math.Tan((2 * System.Math.PI / 360) * Val(ComboCounterAngle.Text.Replace(",", ".")) / 2)
                         ' For a counterdrill the counter depth is added to the head depth.
                         dDiamG = dDiamG + Val(ComboCounterDepth.Text.Replace(",", "."))
                         If Val(ComboCounterDepth.Text.Replace(",", ".")) >= Val(ComboLength.Text.Replace(",", ".")) Then
