@@ -132,11 +132,14 @@ Partial Public Class dlgHoles
 
     End Sub
 
+    Private m_bApplyFailed As Boolean
+
     Private Sub btnApply_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnApply.Click
 
-        Try
+        m_bApplyFailed = False
+        Dim holeObj = m_objShapeHole
 
-            Dim holeObj = m_objShapeHole
+        Try
 
             ' Without the tree panel, or with no node selected, only the current hole is changed.
             If PanelTreeView.Visible AndAlso Not IsNothing(Me.TreeViewHoles.SelectedNodes) Then
@@ -176,6 +179,9 @@ Partial Public Class dlgHoles
 
 
         Catch ex As Exception
+            m_objShapeHole = holeObj
+            m_bApplyFailed = True
+            MessageBox.Show(ex.Message, "IPROHoles", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Try
 
 
@@ -226,7 +232,7 @@ Partial Public Class dlgHoles
                     ' pitch 1.5 give start 4.25.
                     If TabType.SelectedIndex = 0 Then
                         If ToggleToll.Checked Then
-                            start = diam - DataUtils.getTollValue(diam, ComboToll.SelectedIndex, ComboUOM.SelectedIndex) / 2
+                            start = (diam - DataUtils.getTollValue(diam, ComboToll.SelectedIndex, ComboUOM.SelectedIndex)) / 2
                         Else
                             start = diam / 2
                         End If
@@ -236,15 +242,15 @@ Partial Public Class dlgHoles
 
                     Dim dblProf As Double
                     ' The cone depth is added to the length. For example, counter diameter 10,
-                    ' start 2.5 and angle 90 give 5 - 2.5 / tan(45°) = 2.5, so a length of 20
+                    ' start 2.5 and angle 90 give (5 - 2.5) / tan(45°) = 2.5, so a length of 20
                     ' becomes 22.5.
-                    dblProf = Val(ComboCounterDiameter.Text.Replace(",", ".")) / 2 - start / Tan(PI / 180 * Val(ComboCounterAngle.Text.Replace(",", ".")) / 2)
+                    dblProf = (Val(ComboCounterDiameter.Text.Replace(",", ".")) / 2 - start) / Tan(PI / 180 * Val(ComboCounterAngle.Text.Replace(",", ".")) / 2)
                     Len = Val(ComboLength.Text.Replace(",", ".")) + dblProf
                 ElseIf OptHoleCDrill.Checked Then
 
                     If TabType.SelectedIndex = 0 Then
                         If ToggleToll.Checked Then
-                            start = diam - DataUtils.getTollValue(diam, ComboToll.SelectedIndex, ComboUOM.SelectedIndex) / 2
+                            start = (diam - DataUtils.getTollValue(diam, ComboToll.SelectedIndex, ComboUOM.SelectedIndex)) / 2
                         Else
                             start = diam / 2
                         End If
@@ -253,7 +259,7 @@ Partial Public Class dlgHoles
                     End If
 
                     Dim dblProf As Double
-                    dblProf = Val(ComboCounterDiameter.Text.Replace(",", ".")) / 2 - start / Tan(PI / 180 * Val(ComboCounterAngle.Text.Replace(",", ".")) / 2)
+                    dblProf = (Val(ComboCounterDiameter.Text.Replace(",", ".")) / 2 - start) / Tan(PI / 180 * Val(ComboCounterAngle.Text.Replace(",", ".")) / 2)
                     ' Counterdrilled holes add the counter depth on top of the cone depth.
                     Len = Val(ComboLength.Text.Replace(",", ".")) + dblProf + Val(ComboCounterDepth.Text.Replace(",", "."))
                 End If
@@ -291,10 +297,10 @@ Partial Public Class dlgHoles
 
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
 
-        ' The form closes even when applying fails, because btnApply_Click catches its own
-        ' exceptions.
+        ' The form closes only when applying succeeds; btnApply_Click catches its own
+        ' exceptions and reports them.
         btnApply_Click(btnApply, New System.EventArgs)
-        Me.Close()
+        If Not m_bApplyFailed Then Me.Close()
 
     End Sub
 
