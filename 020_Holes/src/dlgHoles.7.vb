@@ -296,8 +296,8 @@ Partial Public Class dlgHoles
         End If
 
         SaveSetting("IronPROXT-Holes", "Holes", "Through", ToggleThrough.Checked)
-        If ComboBottomAngle.SelectedItem.ToString <> "" Then
-            SaveSetting("IronPROXT-Holes", "Holes", "AngleEnd", ComboBottomAngle.SelectedItem)
+        If ComboBottomAngle.Text <> "" Then
+            SaveSetting("IronPROXT-Holes", "Holes", "AngleEnd", ComboBottomAngle.Text)
         End If
         SaveSetting("IronPROXT-Holes", "Holes", "FlatAngle", ToggleBottomFlat.Checked)
 
@@ -435,7 +435,7 @@ ErrorHandler:
         txtPitch.Text = GetSetting("IronPROXT-Holes", "Holes", "Pitch", txtPitch.Text).Replace(",", ".")
 
         ToggleCallout.Checked = GetSetting("IronPROXT-Holes", "Holes", "Callout", 0)
-        txtCallout.Text = GetSetting("IronPROXT-Holes", "Holes", "CalloutString", "").Replace(",", ".")
+        txtCallout.Text = GetSetting("IronPROXT-Holes", "Holes", "CalloutString", "")
 
         ToggleCalloutH.Checked = GetSetting("IronPROXT-Holes", "Holes", "LenInCallout", 0)
         ToggleCalloutTD.Checked = GetSetting("IronPROXT-Holes", "Holes", "LenBDInCallout", 0)
