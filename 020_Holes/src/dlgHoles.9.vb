@@ -105,6 +105,7 @@ Partial Public Class dlgHoles
             End If
         End If
 
+        dlgSaveSett.Dispose()
         dlgSaveSett = Nothing
 
     End Sub
