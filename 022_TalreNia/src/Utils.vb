@@ -18,6 +18,7 @@ Module Utils
             Dim xLang As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
             If xLang IsNot Nothing Then
                 activeLang = xLang.GetValue("Language")
+                xLang.Close()
             End If
 
             If (activeLang <> "") Then
@@ -36,11 +37,12 @@ Module Utils
         Dim strAppFolder As String = Nothing
 
         If (aRegKey IsNot Nothing) Then
-            aRegKey = aRegKey.OpenSubKey("Prirevo")
+            aRegKey = OpenSubKeyAndCloseParent(aRegKey, "Prirevo")
             If (aRegKey IsNot Nothing) Then
-                aRegKey = aRegKey.OpenSubKey("IronPROXT")
+                aRegKey = OpenSubKeyAndCloseParent(aRegKey, "IronPROXT")
                 If (aRegKey IsNot Nothing) Then
                     strAppFolder = aRegKey.GetValue("ApplDir")
+                    aRegKey.Close()
                 End If
             End If
         End If
@@ -61,6 +63,7 @@ Module Utils
         Dim aRegKey As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
         If (aRegKey IsNot Nothing) Then
             strNumbingFolder = aRegKey.GetValue("NumberingDir")
+            aRegKey.Close()
             If (strNumbingFolder <> "") Then
                 If (strNumbingFolder.Contains("%APPDATA%")) Then
                     Dim appdata As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData)
@@ -84,6 +87,7 @@ Module Utils
         Dim aRegKey As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
         If (aRegKey IsNot Nothing) Then
             strPrefsFolder = aRegKey.GetValue("PrefsDir")
+            aRegKey.Close()
             If (strPrefsFolder <> "") Then
                 If (strPrefsFolder.Contains("%APPDATA%")) Then
                     Dim appdata As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData)
@@ -106,11 +110,12 @@ Module Utils
 
         Dim aRegKey As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software")
         If (aRegKey IsNot Nothing) Then
-            aRegKey = aRegKey.OpenSubKey("IronCAD")
+            aRegKey = OpenSubKeyAndCloseParent(aRegKey, "IronCAD")
             If (aRegKey IsNot Nothing) Then
-                aRegKey = aRegKey.OpenSubKey("IronCAD")
+                aRegKey = OpenSubKeyAndCloseParent(aRegKey, "IronCAD")
                 If (aRegKey IsNot Nothing) Then
                     strIronCadVer = aRegKey.GetValue("ProductVersion")
+                    aRegKey.Close()
                 End If
             End If
         End If
@@ -125,16 +130,17 @@ Module Utils
         If (strIronCadVer <> "") Then
             Dim aRegKey As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software")
             If (aRegKey IsNot Nothing) Then
-                aRegKey = aRegKey.OpenSubKey("IronCAD")
+                aRegKey = OpenSubKeyAndCloseParent(aRegKey, "IronCAD")
                 If (aRegKey IsNot Nothing) Then
 
                     ' The version key name is the program name, a space, and the version string
                     ' from GetIronCADVersion.
-                    Dim versionKey As RegistryKey = aRegKey.OpenSubKey("IronCAD " + strIronCadVer)
+                    Dim versionKey As RegistryKey = OpenSubKeyAndCloseParent(aRegKey, "IronCAD " + strIronCadVer)
                     If (versionKey IsNot Nothing) Then
-                        aRegKey = versionKey.OpenSubKey("Directories")
+                        aRegKey = OpenSubKeyAndCloseParent(versionKey, "Directories")
                         If (aRegKey IsNot Nothing) Then
                             strWorkImages = aRegKey.GetValue("Working")
+                            aRegKey.Close()
                         End If
                     End If
                 End If
@@ -167,14 +173,15 @@ Module Utils
         If (strIronCadVer <> "") Then
             Dim aRegKey As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software")
             If (aRegKey IsNot Nothing) Then
-                aRegKey = aRegKey.OpenSubKey("IronCAD")
+                aRegKey = OpenSubKeyAndCloseParent(aRegKey, "IronCAD")
                 If (aRegKey IsNot Nothing) Then
-                    Dim versionKey As RegistryKey = aRegKey.OpenSubKey("IronCAD " + strIronCadVer)
+                    Dim versionKey As RegistryKey = OpenSubKeyAndCloseParent(aRegKey, "IronCAD " + strIronCadVer)
                     If (versionKey IsNot Nothing) Then
                         aRegKey = versionKey.OpenSubKey("General")
                         If (aRegKey IsNot Nothing) Then
                             ' A missing count value converts to 0, so no entries are read.
                             iNumbofRecentlyOpenedChangeFiles = CInt(aRegKey.GetValue("NumberofRecentlyChangeFiles"))
+                            aRegKey.Close()
 
                             aRegKey = versionKey.OpenSubKey("Recent File List")
                             If (aRegKey IsNot Nothing) Then
@@ -194,15 +201,24 @@ Module Utils
                                     End If
                                 Next
                                 GetRecentlyOpenedFiles = iFiles
-                                versionKey.Close()
+                                aRegKey.Close()
                             End If
                         End If
+                        versionKey.Close()
                     End If
                 End If
             End If
         End If
 
         Return iFiles
+    End Function
+
+    Private Function OpenSubKeyAndCloseParent(ByVal parentKey As RegistryKey, ByVal name As String) As RegistryKey
+        Try
+            Return parentKey.OpenSubKey(name)
+        Finally
+            parentKey.Close()
+        End Try
     End Function
 
 End Module
