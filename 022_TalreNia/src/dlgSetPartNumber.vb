@@ -223,6 +223,7 @@ Public Class dlgSetPartNumber
 
         Dim dlg As New dlgReserveNumbers()
         Dim dlgResult As DialogResult = dlg.ShowDialog()
+        dlg.Dispose()
         ' Reserving numbers can move the next free serial, so the preview is re-read.
         If dlgResult = DialogResult.OK Then
             Dim projectComboBoxValue As ComboNumbering = DirectCast(ComboProject.SelectedItem, ComboNumbering)
@@ -246,6 +247,7 @@ Public Class dlgSetPartNumber
 
         Dim dlg As New dlgSetNumber()
         Dim dlgResult As DialogResult = dlg.ShowDialog()
+        dlg.Dispose()
         ' The number just set becomes the new preview.
         If dlgResult = DialogResult.OK Then
             Dim projectComboBoxValue As ComboNumbering = DirectCast(ComboProject.SelectedItem, ComboNumbering)
