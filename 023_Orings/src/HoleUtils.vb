@@ -178,6 +178,7 @@ Module HoleUtils
         End If
 
         objShapeSeeger.suppressed = False
+        objShapeSeeger.page.update()
 
         ' Nothing here means that no hit interfered with the seal.
         Return cIZElemDrill
