@@ -165,7 +165,7 @@ Public Class Placement
             ' Transform position of fastener to page units
             m_cVecPosition.X = pDragDropHook.HitElement.PointX
             m_cVecPosition.Y = pDragDropHook.HitElement.PointY
-            m_cVecPosition.Z = pDragDropHook.HitElement.PickPointZ
+            m_cVecPosition.Z = pDragDropHook.HitElement.PointZ
 
             ' Other geometry types show the bad-selection dialog and return without opening the
             ' O-ring dialog.
@@ -181,6 +181,7 @@ Public Class Placement
             Else
                 Dim frmBadSelection As New dlgBadSelection
                 frmBadSelection.ShowDialog()
+                frmBadSelection.Dispose()
                 Exit Sub
             End If
 
@@ -213,7 +214,7 @@ Public Class Placement
         ' The dialog reads the placement results through this object's read-only properties.
         frmORings.Placement = Me
 
-        ' m_bIsOnSolidEdge is assigned only at the end of setPositionOnEdge. On any other path it
+        ' m_bIsOnSolidEdge is assigned only in setPositionOnEdge. On any other path it
         ' keeps its value from an earlier drop on this instance, or False on the first drop.
         frmORings.IsOnSolidEdge = m_bIsOnSolidEdge
         ' Show with an owner window is modeless, so this method returns while the dialog stays
@@ -331,10 +332,12 @@ Public Class Placement
             dJ = obj.NormalY
             dK = obj.NormalZ
         Else
-            ' A solid face that is neither cylinder nor cone leaves here before position,
-            ' rotation, diameter and solid-edge state are set. The caller still opens the dialog
-            ' with the hit-element position, a zero rotation vector, and whatever angle and
-            ' diameter the fields already held.
+            ' A solid face that is neither cylinder nor cone leaves here before position and
+            ' rotation are set. The caller still opens the dialog with the hit-element position,
+            ' a zero rotation vector, a zero angle and diameter, and no solid-edge state.
+            m_dRotAngle = 0
+            m_dEdgeDiameter = 0
+            m_bIsOnSolidEdge = False
             Exit Sub
         End If
 
