@@ -34,7 +34,9 @@ Public Class ProgressWindow
   End Sub
 
   Private Sub updateProgBar()
-    ProgressBar.Value = ProgressBar.Value + 1
+    If ProgressBar.Value < ProgressBar.Maximum Then
+      ProgressBar.Value = ProgressBar.Value + 1
+    End If
   End Sub
 
 End Class
