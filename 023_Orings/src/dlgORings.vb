@@ -128,8 +128,7 @@ Public Class dlgORings
                 Me.Left = My.Computer.Screen.Bounds.X
             End If
             If (Me.Top < My.Computer.Screen.Bounds.Y) Then
-                ' Above the top edge, the dialog is placed one dialog height below it.
-                Me.Top = (My.Computer.Screen.Bounds.Y + Me.Height)
+                Me.Top = My.Computer.Screen.Bounds.Y
             End If
 
 
@@ -1509,6 +1508,9 @@ ErrHandler:
             Dim i As Integer
             For i = 0 To objCustomData.Length - 1
                 If (objCustomData(i).strTitle <> "") And (objCustomData(i).strValue <> "") Then
+                    While (i >= GridCustom.RowCount - 1)
+                        GridCustom.Rows.Add(5)
+                    End While
                     GridCustom.Rows(i).Cells(0).Value = objCustomData(i).strTitle
                     GridCustom.Rows(i).Cells(1).Value = objCustomData(i).strValue
                 End If
