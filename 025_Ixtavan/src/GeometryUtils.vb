@@ -823,7 +823,7 @@ Module GeometryUtils
 
         shLine.AddLineTo(dblYa, dblXa)
 
-        shLine.AddArcTo(dblX53, -dblY53, 0.11)
+        shLine.AddArcTo(dblX53, -dblY53, 0.13)
 
         shLine.AddLineTo(dblX75, -dblY75)
 
