@@ -60,9 +60,9 @@ Public Class GARSAVIKPlaceShapeAlongWire
 
             Next i
 
-            ' m_cIZWireElement is a field and is not cleared here, so this check only fails
-            ' when no wire has ever been selected.
-            If m_cIZWireElement Is Nothing Then
+            ' m_cIZWireElement and m_cIZElmToPlace are fields and are not cleared here, so this
+            ' check only fails when no wire or no element to place has ever been selected.
+            If m_cIZWireElement Is Nothing OrElse m_cIZElmToPlace Is Nothing Then
                 MessageBox.Show(My.Resources.SN_NOVALIDSELECTION_ALONGWIRE, "LorraRia", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Exit Function
             End If
