@@ -333,12 +333,13 @@ Public Module ParamUtils
 
                     ' Verify shape has not been linked before
                     If isShapeLinked(shape, cObjectLinks) = False Then
-                        ' A child of type 1 is walked as an assembly and is then also passed to
-                        ' GetParamsInPart.
+                        ' A child of type 1 is walked as an assembly, and any other child is
+                        ' passed to GetParamsInPart.
                         If shape.Type = CType(1, EyeShapeTypes) Then
                             iNumParams = iNumParams + GetParamsInAssembly(shape, cArrayParam, bTraverseTreeShape)
+                        Else
+                            iNumParams = iNumParams + GetParamsInPart(shape, cArrayParam, bTraverseTreeShape)
                         End If
-                        iNumParams = iNumParams + GetParamsInPart(shape, cArrayParam, bTraverseTreeShape)
                     End If
                 Next i
             End If
