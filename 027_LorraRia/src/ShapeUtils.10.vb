@@ -226,6 +226,7 @@ Partial Public Class ShapeUtils
                                 Loop While indice < 10
                             End If
                         Catch eSomeExc As Exception
+                            MsgBox(eSomeExc.Message)
                         End Try
 
                         restoreDisplayStatus(cIZSceneDoc, iSuppressedList)
@@ -284,6 +285,7 @@ Partial Public Class ShapeUtils
                         End If
 
                     Catch eSomeExc As Exception
+                        MsgBox(eSomeExc.Message)
                     End Try
 
                     restoreDisplayStatus(cIZSceneDoc, iSuppressedList)
@@ -414,6 +416,7 @@ Partial Public Class ShapeUtils
                                 cIZCfg = cIZCfgMgr.CreateConfiguration(strName, True, False, False)
                             End If
                         Catch eSomeExc As Exception
+                            MsgBox(eSomeExc.Message)
                         End Try
 
                         restoreDisplayStatus(cIZSceneDoc, iSuppressedList)
@@ -459,6 +462,7 @@ Partial Public Class ShapeUtils
                         End If
 
                     Catch eSomeExc As Exception
+                        MsgBox(eSomeExc.Message)
                     End Try
 
                     restoreDisplayStatus(cIZSceneDoc, iSuppressedList)
