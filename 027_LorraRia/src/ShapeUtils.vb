@@ -104,7 +104,7 @@ Partial Public Class ShapeUtils
             oIZArray.Count(lCount)
             ' With nothing selected, numbering does nothing.
             If lCount > 0 Then
-               Dim aoElements(lCount) As ICApiIronCAD.IZElement
+               Dim aoElements(lCount - 1) As ICApiIronCAD.IZElement
                For i As Integer = 0 To lCount - 1
                   oIZArray.Get(i, oIZElem)
                   aoElements(i) = oIZElem
@@ -114,6 +114,7 @@ Partial Public Class ShapeUtils
                Call TalreNia.TalreNia.ApplyNumberingToElements(aoElements)
             End If
          Catch ex As Exception
+            MessageBox.Show(ex.Message, "LorraRia", MessageBoxButtons.OK, MessageBoxIcon.Error)
          End Try
 
 
@@ -217,10 +218,12 @@ Partial Public Class ShapeUtils
                   MessageBox.Show(sMsg, "LorraRia")
                End If
             Catch ex As Exception
+               MessageBox.Show(ex.Message, "LorraRia", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
 
 
          End If
+         dlg.Dispose()
          dlg = Nothing
       End If
 
