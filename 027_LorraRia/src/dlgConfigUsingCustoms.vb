@@ -67,6 +67,7 @@ Public Class dlgConfigUsingCustoms
         If GridSearch.Rows.Count > 1 Then
             GridSearch.Rows.Remove(GridSearch.CurrentRow)
             GridSearch.Rows(0).Cells(0).Value = ""
+            GridSearch.Rows(0).Cells(0).Tag = "0"
             GridSearch.Rows(0).Cells(0).ReadOnly = True
         End If
     End Sub
@@ -145,6 +146,7 @@ Public Class dlgConfigUsingCustoms
                 End If
             End If
         End If
+        cFormDlg.Dispose()
     End Sub
 
     Private Sub tsDeleteSearch_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles tsDeleteSearch.Click
@@ -216,6 +218,7 @@ Public Class dlgConfigUsingCustoms
             cFormDlg = New dlgCustoms
             cFormDlg.Customs = "Titles"
             cFormDlg.ShowDialog()
+            cFormDlg.Dispose()
             cFormDlg = Nothing
 
             populateGridComboWithCustomNames(ComboCustomTitles)
@@ -506,7 +509,7 @@ Public Class dlgConfigUsingCustoms
 
     Private Function populateSearchCombo(ByVal cCombo As System.Windows.Forms.ToolStripComboBox) As Boolean
         Dim strP As String
-        Dim strS As StreamReader
+        Dim strS As StreamReader = Nothing
         Dim strR As String
         Dim cSeparator() As Char
         Dim arrS() As String
@@ -534,6 +537,9 @@ Public Class dlgConfigUsingCustoms
                 strS.Close()
 
             Catch ex As Exception
+                If Not strS Is Nothing Then
+                    strS.Close()
+                End If
                 MessageBox.Show(ex.ToString, "LorraRia - File Reading", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End If
