@@ -47,7 +47,7 @@ Public Class dlgCustoms
             Me.Left = My.Computer.Screen.Bounds.X
         End If
         If Me.Top < My.Computer.Screen.Bounds.Y Then
-            Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+            Me.Top = My.Computer.Screen.Bounds.Y
         End If
 
         'reset grid
@@ -96,7 +96,7 @@ Public Class dlgCustoms
             result = MsgBox(My.Resources.SN_WOULDYOUSAVECHANGES, MsgBoxStyle.YesNoCancel + MsgBoxStyle.Question, Nothing)
 
             If result = MsgBoxResult.Yes Then
-                saveGrid(m_strCustoms)
+                If m_strCustoms <> "" Then saveGrid(m_strCustoms)
 
             ElseIf result = MsgBoxResult.Cancel Then
                 e.Cancel = True
@@ -357,6 +357,7 @@ Public Class dlgCustoms
             objStream.Close()
 
         Catch ex As Exception
+            MessageBox.Show(ex.ToString(), "File Writing", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
