@@ -87,13 +87,12 @@ Public Class dlgParametricalPosition
         If Not txtParPosX.Text.Trim() = "" Then
             If Not VerifyShapeExpressionPosition(m_objShape, txtParPosX.Text) Then
                 ErrorProvider.SetError(txtParPosX, "Expression not Valid !")
-                ' All seven formula fields share these two buttons, so the field validated most
-                ' recently decides whether they are enabled.
+                ' All seven formula fields share these two buttons, so they are enabled again only
+                ' when no formula field is marked as invalid.
                 btnApply.Enabled = False
                 btnOk.Enabled = False
             Else
-                btnApply.Enabled = True
-                btnOk.Enabled = True
+                Call EnableButtonsIfAllValid()
             End If
         End If
     End Sub
@@ -106,8 +105,7 @@ Public Class dlgParametricalPosition
                 btnApply.Enabled = False
                 btnOk.Enabled = False
             Else
-                btnApply.Enabled = True
-                btnOk.Enabled = True
+                Call EnableButtonsIfAllValid()
             End If
         End If
     End Sub
@@ -120,8 +118,7 @@ Public Class dlgParametricalPosition
                 btnApply.Enabled = False
                 btnOk.Enabled = False
             Else
-                btnApply.Enabled = True
-                btnOk.Enabled = True
+                Call EnableButtonsIfAllValid()
             End If
         End If
     End Sub
@@ -134,8 +131,7 @@ Public Class dlgParametricalPosition
                 btnApply.Enabled = False
                 btnOk.Enabled = False
             Else
-                btnApply.Enabled = True
-                btnOk.Enabled = True
+                Call EnableButtonsIfAllValid()
             End If
         End If
     End Sub
@@ -148,8 +144,7 @@ Public Class dlgParametricalPosition
                 btnApply.Enabled = False
                 btnOk.Enabled = False
             Else
-                btnApply.Enabled = True
-                btnOk.Enabled = True
+                Call EnableButtonsIfAllValid()
             End If
         End If
     End Sub
@@ -162,8 +157,7 @@ Public Class dlgParametricalPosition
                 btnApply.Enabled = False
                 btnOk.Enabled = False
             Else
-                btnApply.Enabled = True
-                btnOk.Enabled = True
+                Call EnableButtonsIfAllValid()
             End If
         End If
     End Sub
@@ -176,8 +170,7 @@ Public Class dlgParametricalPosition
                 btnApply.Enabled = False
                 btnOk.Enabled = False
             Else
-                btnApply.Enabled = True
-                btnOk.Enabled = True
+                Call EnableButtonsIfAllValid()
             End If
         End If
     End Sub
@@ -323,6 +316,18 @@ Public Class dlgParametricalPosition
         m_objShape.update()
         m_objShape.page.update()
 
+    End Sub
+
+    Private Sub EnableButtonsIfAllValid()
+        Dim bValid As Boolean = ErrorProvider.GetError(txtParPosX) = "" AndAlso _
+            ErrorProvider.GetError(txtParPosY) = "" AndAlso _
+            ErrorProvider.GetError(txtParPosZ) = "" AndAlso _
+            ErrorProvider.GetError(txtParRotX) = "" AndAlso _
+            ErrorProvider.GetError(txtParRotY) = "" AndAlso _
+            ErrorProvider.GetError(txtParRotZ) = "" AndAlso _
+            ErrorProvider.GetError(txtParRotAngle) = ""
+        btnApply.Enabled = bValid
+        btnOk.Enabled = bValid
     End Sub
 
     Private Sub DisplayPosition()
