@@ -41,7 +41,7 @@ Public Class dlgParams
         End If
 
         If Me.Top < My.Computer.Screen.Bounds.Y Then
-            Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+            Me.Top = My.Computer.Screen.Bounds.Y
         End If
         InitGrid()
 
