@@ -33,6 +33,9 @@ Public Class dlgShapeAlongWire
 
         m_dRotOnX = 0
         m_dRotOnZ = 0
+
+        btnRotateX.Enabled = ToggleTangent.Checked
+        btnRotateZ.Enabled = ToggleTangent.Checked
     End Sub
 
     Private Sub dlgShapeAlongWire_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
