@@ -48,9 +48,8 @@ Public Class dlgVariables
             Me.Left = My.Computer.Screen.Bounds.X
         End If
         If Me.Top < My.Computer.Screen.Bounds.Y Then
-            ' Top above the screen moves to Y plus the dialog height. For example, Y 0 and height
-            ' 287 gives Top 287.
-            Me.Top = My.Computer.Screen.Bounds.Y + Me.Height
+            ' Top above the screen moves to Y. For example, Y 0 and Top -50 gives Top 0.
+            Me.Top = My.Computer.Screen.Bounds.Y
         End If
 
         ' The rows must exist before PopulateGrid writes into them.
