@@ -27,7 +27,7 @@ Module DataUtils
                         ' marks the line as skipped.
                         If line.StartsWith("#") = False And line.StartsWith("<") = False Then  'sta commentata
 
-                            line.Replace(vbTab, "")
+                            line = line.Replace(vbTab, "")
                             arVal1 = line.Split(delimiter1, StringSplitOptions.None)
 
                             Dim strVal As String = ""
@@ -78,7 +78,7 @@ Module DataUtils
                         line = line.Trim
                         If line.StartsWith("#") = False And line.StartsWith("<") = False Then  'sta commentata
 
-                            line.Replace(vbTab, "")
+                            line = line.Replace(vbTab, "")
                             arVal1 = line.Split(delimiter1, StringSplitOptions.None)
 
                             ' A row with fewer than two fields throws on arVal1(1) and is skipped
@@ -136,7 +136,7 @@ Module DataUtils
                         line = line.Trim
                         If line.StartsWith("#") = False Then  'sta commentata
 
-                            line.Replace(vbTab, "")
+                            line = line.Replace(vbTab, "")
                             arVal1 = line.Split(delimiter1, StringSplitOptions.None)
 
                             Try
@@ -191,7 +191,7 @@ Module DataUtils
                         line = line.Trim
                         If line.StartsWith("#") = False Then  'sta commentata
 
-                            line.Replace(vbTab, "")
+                            line = line.Replace(vbTab, "")
                             arVal1 = line.Split(delimiter1, StringSplitOptions.None)
 
                             Try
@@ -244,7 +244,7 @@ Module DataUtils
                         line = line.Trim
                         If line.StartsWith("#") = False Then  'sta commentata
 
-                            line.Replace(vbTab, "")
+                            line = line.Replace(vbTab, "")
                             arVal1 = line.Split(delimiter1, StringSplitOptions.None)
 
                             Try
@@ -295,7 +295,7 @@ Module DataUtils
                         line = line.Trim
                         If line.StartsWith("#") = False Then  'sta commentata
 
-                            line.Replace(vbTab, "")
+                            line = line.Replace(vbTab, "")
                             arVal1 = line.Split(delimiter1, StringSplitOptions.None)
 
                             Try
@@ -388,6 +388,7 @@ Module DataUtils
                         If line.StartsWith("#") = False Then
                             arVal1 = line.Split(delimiter1, StringSplitOptions.None)
                             cCombo.Items.Add(arVal1(0).Trim)
+                            bOk = True
                         End If
                     End If
                 Loop Until line Is Nothing
