@@ -804,8 +804,8 @@ Public Class SpringCompression
         cPartPropMgr.AddCustomProp(My.Resources.CUSTOM_PITCH, m_s, True)
         cPartPropMgr.AddCustomProp(My.Resources.CUSTOM_MATERIAL, m_strMaterial, True)
 
-        ' Slots 0, 1, 2 and 4 always receive the four standard properties. Slot 3 is left as it
-        ' is.
+        ' Slots 0, 1, 2 and 3 always receive the four standard properties, in the order they are
+        ' read back.
         m_tDCustoms(0).strTitle = My.Resources.CUSTOM_WIREDIAM
         m_tDCustoms(0).strValue = m_Dw
 
@@ -815,8 +815,8 @@ Public Class SpringCompression
         m_tDCustoms(2).strTitle = My.Resources.CUSTOM_PITCH
         m_tDCustoms(2).strValue = m_s
 
-        m_tDCustoms(4).strTitle = My.Resources.CUSTOM_MATERIAL
-        m_tDCustoms(4).strValue = m_strMaterial
+        m_tDCustoms(3).strTitle = My.Resources.CUSTOM_MATERIAL
+        m_tDCustoms(3).strValue = m_strMaterial
 
         If m_tDCustoms Is Nothing = False Then
             If m_tDCustoms.Length > 0 Then
@@ -904,9 +904,9 @@ Public Class SpringCompression
                     objValue = Nothing
                     cPartPropMgr.GetAt(i, strTitle, objValue)
                     m_tDCustoms(i).strTitle = strTitle
-                    ' A property with no value throws here and ends the copy early. The inner Try
+                    ' A property with no value is read as an empty string. The inner Try
                     ' keeps the BOM fields already read.
-                    m_tDCustoms(i).strValue = objValue.ToString
+                    m_tDCustoms(i).strValue = Convert.ToString(objValue)
 
                 Next i
 
