@@ -45,7 +45,7 @@ Module Utils
         Dim PrefsDir As String = ""
         PrefsKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
         If (Not PrefsKey Is Nothing) Then
-            PrefsDir = PrefsKey.GetValue("PrefsDir")
+            PrefsDir = PrefsKey.GetValue("PrefsDir", "")
 
             ' The token is matched case-sensitively, so %appdata% in lower case is not expanded.
             ' It becomes the current user's roaming application data folder.
@@ -69,11 +69,16 @@ Module Utils
         Dim DirKey As RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software")
         Dim AppDir As String = Nothing
         If (Not DirKey Is Nothing) Then
-            DirKey = DirKey.OpenSubKey("Prirevo")
+            Dim NextKey As RegistryKey = DirKey.OpenSubKey("Prirevo")
+            DirKey.Close()
+            DirKey = NextKey
             If (Not DirKey Is Nothing) Then
-                DirKey = DirKey.OpenSubKey("IronPROXT")
+                NextKey = DirKey.OpenSubKey("IronPROXT")
+                DirKey.Close()
+                DirKey = NextKey
                 If (Not DirKey Is Nothing) Then
                     AppDir = DirKey.GetValue("ApplDir")
+                    DirKey.Close()
                 End If
             End If
         End If
@@ -90,7 +95,7 @@ Module Utils
         Dim MaterialDir As String = ""
         PrefsKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
         ' A stored MaterialDir is returned as written, and no trailing backslash is added to it.
-        If (Not PrefsKey Is Nothing) Then MaterialDir = PrefsKey.GetValue("MaterialDir")
+        If (Not PrefsKey Is Nothing) Then MaterialDir = PrefsKey.GetValue("MaterialDir") : PrefsKey.Close()
         ' The fallback chain is MaterialDir, then NormeDir, then ApplDir, then C:\IronPROXT\. With
         ' NormeDir unset and ApplDir set to D:\App, the result is D:\App\Norme\Materials\.
         If (MaterialDir = "") Then
@@ -104,7 +109,7 @@ Module Utils
         Dim PrefsKey As RegistryKey
         Dim NormeDir As String = ""
         PrefsKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
-        If (Not PrefsKey Is Nothing) Then NormeDir = PrefsKey.GetValue("NormeDir")
+        If (Not PrefsKey Is Nothing) Then NormeDir = PrefsKey.GetValue("NormeDir") : PrefsKey.Close()
         ' Whether the result ends in a backslash depends on the registry value or the fallback.
         If (NormeDir = "") Then NormeDir = GetAppFolder()
         Return NormeDir
@@ -545,6 +550,8 @@ Done:
 #End Region
 
 #Region "IDs"
+    Private _lastUniqueID As Long
+    Private ReadOnly _uniqueIDLock As New Object
     ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
     ' Name:      GenerateUniqueID()
     ' Purpose:   Generate Unique ID
@@ -554,8 +561,14 @@ Done:
     Public Function GenerateUniqueID() As Long
         ' DateTime.Ticks counts 100-nanosecond steps of local time, so one unit of the ID is 60
         ' ticks, or 6 microseconds: 600 ticks give 10. CLng rounds the quotient to the nearest
-        ' whole number. The value follows the local clock.
-        GenerateUniqueID = CLng(System.DateTime.Now.Ticks / 60)
+        ' whole number. The value follows the local clock, but within one run it always rises
+        ' by at least 1 over the previous ID.
+        SyncLock _uniqueIDLock
+            Dim id As Long = CLng(System.DateTime.Now.Ticks / 60)
+            If id <= _lastUniqueID Then id = _lastUniqueID + 1
+            _lastUniqueID = id
+            GenerateUniqueID = id
+        End SyncLock
 
         'Visual Basic .NET's DateTime structure holds a date in local time format internally. 
         'If you want to store the date as a universal, or GMT, time, use 
