@@ -377,7 +377,8 @@ Partial Public Class dlgSprings
 
         ' CInt rounds to the nearest whole number, with ties going to even. L0 = 50 and s = 8 give
         ' 6.25, which makes 6 coils. A pitch that reads as zero makes the quotient infinite or
-        ' NaN, and CInt then throws OverflowException.
+        ' NaN, and the routine then returns False without changing the boxes.
+        If Double.IsNaN(dL0 / dS) OrElse Math.Abs(dL0 / dS) >= Integer.MaxValue Then Return False
         nSpire = CInt(dL0 / dS)
 
         ' Solid length is wire diameter times coil count. dW = 2 with 6 coils gives a minimum Ln
@@ -425,6 +426,10 @@ Partial Public Class dlgSprings
             dS = Val(ComboSCompression.Text.Replace(",", "."))
             dLn = Val(ComboLnCompression.Text.Replace(",", "."))
 
+            If Double.IsNaN(dL0 / dS) OrElse Math.Abs(dL0 / dS) >= Integer.MaxValue Then
+                ErrorProvider.SetError(ComboSCompression, My.Resources.MSG_ValueIsTooLower)
+                Return False
+            End If
             nSpire = CInt(dL0 / dS)
 
             dLn = dW * nSpire
