@@ -189,7 +189,7 @@ Module CalcDistance
 
                         ' Drops a hit at the part's own position, whose direction vector comes out
                         ' as zero.
-                        If (pointVector.X + pointVector.Y + pointVector.Z) <> 0 Then
+                        If pointVector.X <> 0 Or pointVector.Y <> 0 Or pointVector.Z <> 0 Then
 
                             Dim dAngle As Double
                             dAngle = pointVector.AngleBetween(pointDirect)
