@@ -55,6 +55,10 @@ Module DataUtils
 		' A failure while clearing is ignored and the fill still goes ahead.
 		If cUltraLV.Items.Count > 0 Then
 			Try
+				For Each oItem As UltraListViewItem In cUltraLV.Items
+					Dim oImg As Drawing.Image = TryCast(oItem.Appearance.Image, Drawing.Image)
+					If oImg IsNot Nothing Then oImg.Dispose()
+				Next
 				cUltraLV.Items.Clear()
 			Catch ex As Exception
 			End Try
@@ -73,16 +77,18 @@ Module DataUtils
 					Dim arrsubDir() As FileInfo = infoDir.GetFiles("*.ics")
 
 					For I As Integer = 0 To arrsubDir.Length - 1
-						Dim strTitle As String = arrsubDir(I).Name.Replace(".ics", "")
+						Dim strTitle As String = Path.GetFileNameWithoutExtension(arrsubDir(I).Name)
 						' The preview image must share the part file's name, with .jpg in place of
 						' .ics, in the same folder.
-						Dim strPreview As String = arrsubDir(I).FullName.Replace(".ics", ".jpg")
+						Dim strPreview As String = Path.ChangeExtension(arrsubDir(I).FullName, ".jpg")
 
 						Dim ultraLVI As New Infragistics.Win.UltraWinListView.UltraListViewItem
 						ultraLVI.Value = strTitle
 
 						If IO.File.Exists(strPreview) Then
-							ultraLVI.Appearance.Image = Drawing.Image.FromFile(strPreview)
+							Using imgFile As Drawing.Image = Drawing.Image.FromFile(strPreview)
+								ultraLVI.Appearance.Image = New Drawing.Bitmap(imgFile)
+							End Using
 						Else
 							If bVellavik Then
 								ultraLVI.Appearance.Image = My.Resources.PreviewNotFoundPL
@@ -123,7 +129,7 @@ Module DataUtils
 				If infoDir IsNot Nothing Then
 					Dim arrsubDir() As FileInfo = infoDir.GetFiles("*.ics")
 					For I As Integer = 0 To arrsubDir.Length - 1
-						cCombo.Items.Add(arrsubDir(I).Name.Replace(".ics", ""))
+						cCombo.Items.Add(Path.GetFileNameWithoutExtension(arrsubDir(I).Name))
 					Next
 					populateComboElements = True
 					Exit Function
@@ -267,6 +273,7 @@ Module DataUtils
 				Loop Until strLine Is Nothing
 				' close file
 				sr.Close()
+				populateGridComboWithCustomNames = True
 			Catch ex As Exception
 				MessageBox.Show(ex.ToString, "SelreZo - File Reading", MessageBoxButtons.OK, MessageBoxIcon.Error)
 			End Try
@@ -354,7 +361,7 @@ Module DataUtils
 		If My.Computer.FileSystem.FileExists(strPathMatFile) Then
 			' regardless  file open and get info.
 			Try
-				Dim sr As New System.IO.StreamReader(strPathMatFile, System.Text.Encoding.Default)
+				Using sr As New System.IO.StreamReader(strPathMatFile, System.Text.Encoding.Default)
 				Dim SplitChar As Char() = {"|"c}
 				Dim strLine As String
 				Dim strValues As String()
@@ -367,7 +374,7 @@ Module DataUtils
 						If Not strLine.StartsWith("#") Then
 							'Line is not a comment so do something with it.
 							strValues = strLine.Split(SplitChar)
-							If strValues.Length > 1 Then
+							If strValues.Length > 2 Then
 								If strValues(0).Trim = strMaterial Then
 									GetMaterialFiniture = strValues(2).Trim
 									' found it...
@@ -379,6 +386,7 @@ Module DataUtils
 				Loop Until strLine Is Nothing
 				' close file
 				sr.Close()
+				End Using
 			Catch ex As Exception
 			End Try
 		End If
@@ -395,7 +403,7 @@ Module DataUtils
 		If My.Computer.FileSystem.FileExists(strFile) Then
 			' regardless  file open and get info.
 			Try
-				Dim sr As New System.IO.StreamReader(strFile, System.Text.Encoding.Default)
+				Using sr As New System.IO.StreamReader(strFile, System.Text.Encoding.Default)
 				Dim SplitChar As Char() = {";"c}
 				Dim strLine As String
 				Dim strValues As String()
@@ -422,7 +430,7 @@ Module DataUtils
 								If strValues(0).Trim.ToUpper = strFolderName.ToUpper Then
 									bFound = True
 									' belongs to same Root folder (GROUP).
-									If strValues(1).Trim.ToUpper = strCompName.ToUpper Or strValues(1).Trim.ToUpper = "<DEFAULT>" Then
+									If (strValues(1).Trim.ToUpper = strCompName.ToUpper Or strValues(1).Trim.ToUpper = "<DEFAULT>") AndAlso strValues.Length >= 4 Then
 										strDescr = strValues(3).Trim
 										strPN = strValues(2).Trim
 										GetPartNumberAndDescription = True
@@ -439,6 +447,7 @@ Module DataUtils
 				Loop Until strLine Is Nothing
 				' close file
 				sr.Close()
+				End Using
 			Catch ex As Exception
 				MessageBox.Show(ex.ToString, "SelreZo - File Reading", MessageBoxButtons.OK, MessageBoxIcon.Error)
 			End Try
@@ -505,6 +514,7 @@ Module DataUtils
 					' The custom file name is relative to the Profiles folder.
 					If My.Computer.FileSystem.FileExists(GetLibraryFolder() + "Profiles\" + strFileCustom) Then
 						sr = New System.IO.StreamReader(GetLibraryFolder() + "Profiles\" + strFileCustom, System.Text.Encoding.Default)
+						Using sr
 						SplitChar = {"="c}
 						Do
 							strLine = sr.ReadLine
@@ -539,6 +549,7 @@ Module DataUtils
 						Loop Until strLine Is Nothing
 						' close file
 						sr.Close()
+						End Using
 
 					End If
 				End If
