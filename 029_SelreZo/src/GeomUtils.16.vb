@@ -63,10 +63,10 @@ Partial Friend Module GeomUtils
             .AddLineTo(0, -dblH / 2)
             .AddLineTo(0, dblH / 2)
             '
-            .AddFilletAt(1, dblR1)
+            .AddFilletAt(3, dblR1)
             .AddFilletAt(5, dblR)
             .AddFilletAt(7, dblR)
-            .AddFilletAt(11, dblR1)
+            .AddFilletAt(9, dblR1)
             '
         End With
         With gPart.Components(CType(1, EyeShapeComponentTypes)).Item(1)
