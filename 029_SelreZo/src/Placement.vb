@@ -232,11 +232,11 @@ Public Class Placement
 
         Try
             m_objShapeParent = pDragDropHook.GetFastenerParent(mtx)
+            m_cMtrxParent = GetMatrix4dFromArray(mtx, pDragDropHook.Page)
 
         Catch ex As Exception
 
         End Try
-        m_cMtrxParent = GetMatrix4dFromArray(mtx, pDragDropHook.Page)
 
         ' This hit type is handled as a face hit. The X/Y/Z set here are provisional, because
         ' setPositionOnFace overwrites the position with the transformed face point.
@@ -802,9 +802,8 @@ Public Class Placement
                 SetShapePosition(newShape, m_cVecPosition.X, m_cVecPosition.Y, m_cVecPosition.Z)
                 SetShapeRotation(newShape, m_cVecRotation.X, m_cVecRotation.Y, m_cVecRotation.Z, m_dRotAngle)
             End If
+            newShape.page.update()
         End If
-
-        newShape.page.update()
 
     End Sub
 
