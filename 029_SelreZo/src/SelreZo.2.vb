@@ -58,6 +58,7 @@ Partial Public Class SelreZo
             Else
                 cIZSceneDocTemp = cIZApp.OpenFile2(filenameProfile, True, False, bReadOnly)
             End If
+            cIZBaseApp.SilentMode = False
 
             ' From here on cIZSceneDocParam refers to the opened profile file, not the active
             ' document.
@@ -198,6 +199,9 @@ Partial Public Class SelreZo
                 Next k
 
                 UpdatePart(m_objShapePart)
+            Else
+                cIZElementAssembly.RemoveEx(False)
+                cIZSceneDocTemp.Close2(True)
             End If
         End If
         ' Also runs when the profile file is missing or has no first child; only the
