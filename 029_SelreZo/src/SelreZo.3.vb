@@ -114,6 +114,10 @@ Partial Public Class SelreZo
                     strCT = "B"
                     GoTo lbSwitch
                 End If
+                If m_iEndTaperOrientation = 3 Then
+                    strCT = "C"
+                    GoTo lbSwitch
+                End If
             End If
         End If
 
@@ -222,9 +226,8 @@ lbSwitch:
                     objValue = Nothing
                     iCIZCustomPropMgr.GetAt(i, strTitle, objValue)
                     .m_tDCustoms(i).strTitle = strTitle
-                    ' A property with no value throws here and ends the loop; earlier entries are
-                    ' kept.
-                    .m_tDCustoms(i).strValue = objValue.ToString
+                    ' A property with no value is stored as an empty string.
+                    .m_tDCustoms(i).strValue = Convert.ToString(objValue)
                 Next
             Catch ex As Exception
 
