@@ -347,7 +347,6 @@ Partial Public Class SelreZo
                     v4d.SetPosition(-1, 0, 0)
                     dAngle = 90
                     ICm.SetRotationAboutArbitraryAxis(v4d, dAngle, False)
-                    ICm.SetRotationAboutArbitraryAxis(v4d, dAngle, False)
 
                     Dim newX As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dNewX, ICUnit.UNIT_MILLIMETERS)
                     Dim newY As Double = Utils.ConvertFromPageUnitToUnit(m_objShapePart.page, dNewY + (sbHeight / 2), ICUnit.UNIT_MILLIMETERS)
