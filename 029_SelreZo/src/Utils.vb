@@ -55,6 +55,7 @@ Module Utils
             If (regKeyAppRoot IsNot Nothing) Then
 
                 langIPRO = regKeyAppRoot.GetValue("Language")
+                regKeyAppRoot.Close()
 
             End If
 
@@ -87,6 +88,7 @@ Module Utils
             regKeyAppRoot = My.Computer.Registry.LocalMachine.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
             If (regKeyAppRoot IsNot Nothing) Then
                 strNameVersion = regKeyAppRoot.GetValue("NameVersion")
+                regKeyAppRoot.Close()
                 If strNameVersion.EndsWith("PL") Then
                     IsICVellavik = True
                 End If
@@ -116,6 +118,7 @@ Module Utils
             regKeyAppRoot = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
             If (regKeyAppRoot IsNot Nothing) Then
                 strLib = regKeyAppRoot.GetValue("IPROLibraryDir")
+                regKeyAppRoot.Close()
             End If
         Catch ex As Exception
             Return ""
@@ -138,6 +141,7 @@ Module Utils
         regKeyAppRoot = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
         If (regKeyAppRoot IsNot Nothing) Then
             strDir = regKeyAppRoot.GetValue("PrefsDir")
+            regKeyAppRoot.Close()
             ' Only the literal, case-sensitive token %APPDATA% is expanded. Other environment
             ' variables are left as written.
             If strDir IsNot Nothing AndAlso strDir.Contains("%APPDATA%") Then
@@ -165,19 +169,25 @@ Module Utils
     Public Function GetAppFolder() As String
 
         Dim regKeyMachineApp As Microsoft.Win32.RegistryKey
+        Dim regKeyParent As Microsoft.Win32.RegistryKey
         Dim strDirApp As String = Nothing
 
         ' Each key level may be missing. strDirApp then stays Nothing, and the comparison below
         ' treats it as empty, so the fallback applies. That fallback does end with a backslash.
         regKeyMachineApp = My.Computer.Registry.CurrentUser.OpenSubKey("Software")
         If (regKeyMachineApp IsNot Nothing) Then
+            regKeyParent = regKeyMachineApp
             regKeyMachineApp = regKeyMachineApp.OpenSubKey("Prirevo")
+            regKeyParent.Close()
 
             If (regKeyMachineApp IsNot Nothing) Then
+                regKeyParent = regKeyMachineApp
                 regKeyMachineApp = regKeyMachineApp.OpenSubKey("IronPROXT")
+                regKeyParent.Close()
 
                 If (regKeyMachineApp IsNot Nothing) Then
                     strDirApp = regKeyMachineApp.GetValue("ApplDir")
+                    regKeyMachineApp.Close()
                 End If
             End If
         End If
@@ -206,6 +216,7 @@ Module Utils
         regMachineApp = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
         If (regMachineApp IsNot Nothing) Then
             strMaterialPath = regMachineApp.GetValue("MaterialDir")
+            regMachineApp.Close()
         End If
 
         GetMaterialFolder = strMaterialPath
@@ -1036,7 +1047,7 @@ Module Utils
         Dim Reg As Microsoft.Win32.RegistryKey
         Reg = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\Profil\\Names")
 
-        If (Reg IsNot Nothing) Then strValue = Reg.GetValue("StartCutAngle")
+        If (Reg IsNot Nothing) Then strValue = Reg.GetValue("StartCutAngle") : Reg.Close()
         If strValue = "" Then strValue = "Start Cut Angle"
 
         Return strValue
@@ -1058,6 +1069,7 @@ Module Utils
         Reg = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\Profil\\Names")
         If (Reg IsNot Nothing) Then
             strValue = Reg.GetValue("EndCutAngle")
+            Reg.Close()
         End If
         If strValue = "" Then
             strValue = "End Cut Angle"
@@ -1081,6 +1093,7 @@ Module Utils
         Reg = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\Profil\\Names")
         If (Reg IsNot Nothing) Then
             strValue = Reg.GetValue("StartOrientationCutAngle")
+            Reg.Close()
         End If
         If strValue = "" Then
             strValue = "Start Orientation Cut Angle"
@@ -1103,6 +1116,7 @@ Module Utils
         Reg = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\Profil\\Names")
         If Not Reg Is Nothing Then
             strValue = Reg.GetValue("EndOrientationCutAngle")
+            Reg.Close()
         End If
         ' As above, a missing or empty value gives the English default.
         If strValue = "" Then strValue = "End Orientation Cut Angle"
