@@ -99,11 +99,11 @@ Partial Public Class dlgCustomSteels
                 Dim strSearchValue As String
                 strSearchValue = "IPROSteels_N (B" & intSub & ")"
                 Dim intIndex As Integer
-                intIndex = Utils.GetConnectorIndexByName(m_cPlacement.IZElementOverDrop, strSearchValue)
+                intIndex = Utils.GetConnectorIndexByName(m_cIZElement, strSearchValue)
                 If intIndex < 0 Then
                     intSub = 1
                     strSearchValue = "IPROSteels_N (B" & intSub & ")"
-                    intIndex = Utils.GetConnectorIndexByName(m_cPlacement.IZElementOverDrop, strSearchValue)
+                    intIndex = Utils.GetConnectorIndexByName(m_cIZElement, strSearchValue)
                 End If
                 m_cPlacement.LandingAttachPointIndex = intIndex
                 ' allineo il drop sul connettore sovrapposto
@@ -514,7 +514,7 @@ ErrorHandler:
                         Exit For
                     End If
                 Next intCnt
-            Else
+            ElseIf UltraListViewSteels.Items.Count > 0 Then
                 'se stringElementName è nullo setto un valore di default (primo item della listview, associato al primo file)
                 lu = UltraListViewSteels.Items(0)
 
@@ -530,9 +530,9 @@ ErrorHandler:
 
             ' ottengo l'indice del materiale inserito nei settings
             strMaterialName = GetSetting("IronPROXT-CustomSteels", "Steels", "MaterialName", "")
-            ' FindString matches the first material whose name starts with the stored text,
-            ' ignoring case, while the group above needs an exact match.
-            index = ComboMaterial.FindString(strMaterialName)
+            ' FindStringExact matches the material whose name equals the stored text,
+            ' ignoring case, as for the group above.
+            index = ComboMaterial.FindStringExact(strMaterialName)
             If index >= 0 Then
                 ComboMaterial.SelectedIndex = index
             ElseIf ComboMaterial.Items.Count > 0 Then
