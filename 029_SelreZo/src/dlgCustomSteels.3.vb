@@ -192,6 +192,9 @@ Partial Public Class dlgCustomSteels
                 ' Each grid row is compared by title and value with the array entry at the same
                 ' index. Any difference asks for mode 2.
                 For i As Integer = 0 To GridCustom.Rows.Count - 1
+                    If i >= customDataArray.Length Then
+                        Return 2
+                    End If
                     If GridCustom.Rows.Item(i).Cells(0).Value <> customDataArray(i).strTitle Or GridCustom.Rows.Item(i).Cells(1).Value <> customDataArray(i).strValue Then
                         Return 2
 
@@ -239,6 +242,7 @@ Partial Public Class dlgCustomSteels
 
 
         If Not m_cCompToEdit Is Nothing Then
+            Dim initalTaperChanged As Boolean = IsInitalTaperChanged()
             m_cCompToEdit.CreateConnectors = Me.ToggleCreateJTAttach.Checked
 
             Dim numOfDecimal As Integer
@@ -353,7 +357,7 @@ Partial Public Class dlgCustomSteels
                     m_cCompToEdit.CreateAttachPoints()
                 End If
 
-                If IsInitalTaperChanged() Then
+                If initalTaperChanged Then
                     If Not m_cPlacement Is Nothing Then
                         If Not m_cPlacement.TShapeOverDrop Is Nothing Then
                             If setConnectorPosition(m_cPlacement.TShapeOverDrop.instanceshape, m_objShapePart, m_cPlacement) Then
