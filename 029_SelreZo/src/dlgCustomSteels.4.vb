@@ -355,6 +355,7 @@ Partial Public Class dlgCustomSteels
     Private Sub btnSettings_Click(sender As Object, e As EventArgs) Handles btnSettings.Click
         Dim dlgSettigns As New dlgSettings
         dlgSettigns.ShowDialog()
+        dlgSettigns.Dispose()
 
     End Sub
 
