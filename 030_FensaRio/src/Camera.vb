@@ -294,6 +294,8 @@ Public Class Camera
 
                 cPen.Dispose()
                 cPath.Dispose()
+                cBrush.Dispose()
+                cMat.Dispose()
             Catch ex As Exception
 
             End Try
@@ -356,6 +358,8 @@ Public Class Camera
             Dim cColor As Color = System.Drawing.Color.FromArgb(128, System.Drawing.Color.Violet)
             Dim cBrush2 As New System.Drawing.SolidBrush(cColor)
             g.FillPath(cBrush2, cPathView)
+            cBrush2.Dispose()
+            cPathView.Dispose()
 
             cPen.Dispose()
             cPath.Dispose()
@@ -414,6 +418,7 @@ Public Class Camera
         Dim cDlg As New dlgCamera()
         cDlg.ActiveCamera = Me
         cDlg.ShowDialog()
+        cDlg.Dispose()
 
         m_cSketcher.DisableInteractor()
         m_cSketcher.Invalidate()
@@ -437,13 +442,13 @@ Public Class Camera
 
                 ' Ho terminato di disegnare l'oggetto
                 m_bIsOnEdit = False
-                m_bIsSelected = False
+                IsSelected = False
                 m_cSketcher.DisableInteractor()
                 m_cSketcher.Invalidate()
                 Return True
             Else
                 m_bIsOnEdit = False
-                m_bIsSelected = False
+                IsSelected = False
                 m_bPositionSelected = False
                 m_cSketcher.Invalidate()
             End If
@@ -606,7 +611,7 @@ Public Class Camera
 
                 ' Ho terminato di disegnare l'oggetto
                 m_bIsOnEdit = False
-                m_bIsSelected = False
+                IsSelected = False
                 m_bPositionSelected = False
                 m_cSketcher.DisableInteractor()
                 m_cSketcher.Invalidate()
@@ -774,7 +779,7 @@ Public Class Camera
             Return True
 
         Catch ex As Exception
-            Debugger.Break()
+            If Debugger.IsAttached Then Debugger.Break()
             Return False
         End Try
     End Function
@@ -993,6 +998,7 @@ Public Class Grid
             cMatrix.Dispose()
             Exit Sub
         End If
+        cMatrix.Dispose()
 
         Dim iBL As PointF = g.ClipBounds.Location
         Dim iTR As PointF
