@@ -58,8 +58,8 @@ Module DataUtils
                     End If
                 End If
             Loop While cLine IsNot Nothing
-            cCombo.SelectedIndex = 0
             cReader.Close()
+            cCombo.SelectedIndex = 0
         Catch ex As Exception
         End Try
     End Sub
@@ -106,7 +106,7 @@ Module DataUtils
                                 ' the decimal separator, whatever the culture. So "12.5" gives
                                 ' 12.5, "12,5" gives 12, and text with no number gives 0.
                                 dRes = Val(v(i).Trim())
-                                Return dRes
+                                Exit For
                             Next
                             Exit Do
                         End If
