@@ -128,7 +128,8 @@ Partial Public Class ICAppSketcher
                 objPart.Update()
             End If
         Catch ex As Exception
-            Debugger.Break()
+            If Debugger.IsAttached Then Debugger.Break()
+            Throw
         End Try
     End Sub
 #End Region
