@@ -145,7 +145,7 @@ Partial Public Class ICAppSketcher
 
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
 
         ' This sits outside the Try so the layout is emptied even when a step above throws.
