@@ -42,16 +42,21 @@ Partial Public Class ICAppSketcher
             fHeight = objUtils.ConvertUnits(m_objICPage, cPoly.Height, m_iUnits, iCurrentUnits)
             Dim cCurveList As New List(Of ICurve)
             If cPoly.Elements.Count > 0 Then
-                ' Element 0 is always built as a straight line, whatever its EllipticalRatio; only
-                ' its start point is read here and again when closing.
+                ' Element 0 is built as a straight line here when its EllipticalRatio is zero;
+                ' otherwise the loop builds it as an arc. Its start point is read again when closing.
                 fX1 = objUtils.ConvertUnits(m_objICPage, cPoly.Elements(0).pstart.x, m_iUnits, iCurrentUnits)
                 fY1 = objUtils.ConvertUnits(m_objICPage, cPoly.Elements(0).pstart.y, m_iUnits, iCurrentUnits)
                 fX2 = objUtils.ConvertUnits(m_objICPage, cPoly.Elements(0).pend.x, m_iUnits, iCurrentUnits)
                 fY2 = objUtils.ConvertUnits(m_objICPage, cPoly.Elements(0).pend.y, m_iUnits, iCurrentUnits)
 
-                Dim l11 As New Line(fX1, fY1, fZ, fX2, fY2, fZ)
-                cCurveList.Add(l11)
-                For i As Integer = 1 To cPoly.Elements.Count - 1
+                If cPoly.Elements(0).EllipticalRatio = 0 Then
+                    Dim l11 As New Line(fX1, fY1, fZ, fX2, fY2, fZ)
+                    cCurveList.Add(l11)
+                Else
+                    fX2 = fX1
+                    fY2 = fY1
+                End If
+                For i As Integer = If(cPoly.Elements(0).EllipticalRatio = 0, 1, 0) To cPoly.Elements.Count - 1
                     fX1 = fX2
                     fY1 = fY2
                     ' Each later element starts at the previous end, so its own pstart is never
@@ -85,7 +90,7 @@ Partial Public Class ICAppSketcher
                 ' added, so the curve is closed.
                 fX1 = objUtils.ConvertUnits(m_objICPage, cPoly.Elements(0).pstart.x, m_iUnits, iCurrentUnits)
                 fY1 = objUtils.ConvertUnits(m_objICPage, cPoly.Elements(0).pstart.y, m_iUnits, iCurrentUnits)
-                Dim l1 As New Line(fX1, fY1, fZ, fX2, fY2, fZ)
+                Dim l1 As New Line(fX2, fY2, fZ, fX1, fY1, fZ)
                 cCurveList.Add(l1)
             End If
 
@@ -160,7 +165,7 @@ Partial Public Class ICAppSketcher
             m_cInstanceShape.update()
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
         'Una volta fatto tutto, svuoto la pagina 
         m_cDlgDevDeptCreator.ViewportLayout.Entities.Clear()
