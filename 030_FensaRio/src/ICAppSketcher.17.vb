@@ -67,6 +67,7 @@ Partial Public Class ICAppSketcher
             ' The shape is updated once its handler tags and texture are set.
             cShape.Update()
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
         End Try
 
         m_cDlgDevDeptCreator.ViewportLayout.Entities.Clear()
@@ -111,6 +112,7 @@ Partial Public Class ICAppSketcher
             ApplyTextureToPart(cIZEl, cRoof.Texture, cRoof.Reflection)
             cShape.Update()
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
         End Try
 
         m_cDlgDevDeptCreator.ViewportLayout.Entities.Clear()
