@@ -201,11 +201,12 @@ Partial Public Class ICAppSketcher
 
         Catch oException As Exception
 
-            Debugger.Break()
+            If Debugger.IsAttached Then Debugger.Break()
+            objShape = Nothing
 
         End Try
 
-        ' Returns Nothing if the failure happens before the sweep shape is added.
+        ' Returns Nothing if any step fails.
         Return objShape
 
     End Function
