@@ -146,11 +146,11 @@ Partial Public Class ICAppSketcher
 			' The page containing the part should be updated 
 			objIPart.page.update()
 		Catch ex As Exception
-			Debugger.Break()
+			If Debugger.IsAttached Then Debugger.Break()
+			Throw
 		End Try
 
-		' When an exception is thrown, this is Nothing if it happened before the part was added,
-		' or a partly built part if it happened later.
+		' When an exception is thrown, it is passed on to the caller and this line is not reached.
 		Return objIPart
 	End Function
 
