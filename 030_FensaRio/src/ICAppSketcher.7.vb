@@ -105,7 +105,8 @@ Partial Public Class ICAppSketcher
                 objPart.Update()
             End If
         Catch ex As Exception
-            System.Diagnostics.Debugger.Break()
+            If System.Diagnostics.Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
+            Throw
         End Try
     End Sub
 
