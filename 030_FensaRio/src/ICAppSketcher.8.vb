@@ -81,9 +81,9 @@ Partial Public Class ICAppSketcher
       objPart.update()
 
     Catch ex As Exception
-      ' On any failure the debugger breaks and whatever was created so far is returned, or Nothing
-      ' if the group shape was never added.
-      System.Diagnostics.Debugger.Break()
+      ' On any failure an attached debugger breaks and the exception is passed on to the caller.
+      If System.Diagnostics.Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
+      Throw
     End Try
 
     Return objPart
