@@ -9,7 +9,10 @@ Module Utils
         Try
             Dim regKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
             Dim strLanguage As String = ""
-            If regKey IsNot Nothing Then strLanguage = CStr(regKey.GetValue("Language"))
+            If regKey IsNot Nothing Then
+                strLanguage = CStr(regKey.GetValue("Language"))
+                regKey.Close()
+            End If
             If strLanguage <> "" Then System.Threading.Thread.CurrentThread.CurrentUICulture = New System.Globalization.CultureInfo(strLanguage)
         Catch ex As Exception
         End Try
@@ -19,7 +22,10 @@ Module Utils
     Public Function GetAppFolder() As String
         Dim strAppDir As String = Nothing
         Dim regKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey("Software\\Prirevo\\IronPROXT\\")
-        If regKey IsNot Nothing Then strAppDir = CStr(regKey.GetValue("ApplDir"))
+        If regKey IsNot Nothing Then
+            strAppDir = CStr(regKey.GetValue("ApplDir"))
+            regKey.Close()
+        End If
         If strAppDir = "" Then strAppDir = "C:\IronPROXT\"
         Return strAppDir
     End Function
