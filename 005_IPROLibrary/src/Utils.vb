@@ -23,7 +23,9 @@ Module Utils
     Private Function GetRegValue(ByVal strName As String) As String
         Dim myKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(REG_KEY)
         If myKey Is Nothing Then Return ""
-        Return CStr(myKey.GetValue(strName, ""))
+        Dim strValue As String = CStr(myKey.GetValue(strName, ""))
+        myKey.Close()
+        Return strValue
     End Function
 
     Public Function GetAppFolder() As String
