@@ -62,6 +62,15 @@ Public Class Part001_Tests
     End Sub
 
     <Fact>
+    Public Sub Export2DOfOneSheetKeepsItWhenOnlyTheJoinedFileIsWanted()
+        Dim dir = NewDir(), report As String = Nothing
+        Dim icd = Drawing(dir, "Frame.icd", "Sheet=S1;420;297")
+        Dim dxf = {"2", "True", "1", "0", "96", "True", "False", "False", "True", "True", "DXF", "", "False", "1", "2", "True", "0", "False", "", "", "False", "False", ""}
+        RunBatch(report, {"EXPORT2D", "1"}.Concat(dxf).Concat({icd}).ToArray())
+        Assert.True(IO.File.Exists(IO.Path.Combine(dir, "Frame(2).DXF")))
+    End Sub
+
+    <Fact>
     Public Sub Export3DNeverOverwritesAndGivesIgesItsOwnExtension()
         Dim dir = NewDir(), report As String = Nothing
         Dim scene = IO.Path.Combine(dir, "Pump.ics")
