@@ -176,11 +176,14 @@ Public Class Part004_Tests
             IO.File.Delete(roaming & "/Settings/a.cfg")
             IO.File.WriteAllText(roaming & "/new.cfg", "n")
             IO.File.Delete(local & "/Cache/l.cfg")
+            Dim stale = IO.Path.Combine(IO.Path.GetTempPath(), "ICRestoreSettings", "Roaming")   ' left behind by an import that failed
+            IO.Directory.CreateDirectory(stale) : IO.File.WriteAllText(IO.Path.Combine(stale, "stale.cfg"), "s")
             Press(dlg, "btnImportIC")
         End Using
         dlg.Close()
         Assert.Equal("a", IO.File.ReadAllText(roaming & "/Settings/a.cfg"))
         Assert.False(IO.File.Exists(roaming & "/new.cfg"))
+        Assert.False(IO.File.Exists(roaming & "/stale.cfg"))
         Assert.Equal("l", IO.File.ReadAllText(local & "/Cache/l.cfg"))
     End Sub
 
