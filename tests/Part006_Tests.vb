@@ -90,6 +90,7 @@ Public Class Part006_Tests
         Assert.Equal(IO.Path.Combine(Pipes, "Valve.ics"), valve.Components(34).Item(1).Variable(2, 2).Value)
         Assert.Equal(New Object() {pipe.Id, 1, 0}, {3, 4, 5}.Select(Function(i) valve.Components(34).Item(1).Variable(1, i).Value).ToArray())
         Assert.Equal("{BEE030EB-1C35-4778-831C-62D5E864DAD4}", valve.Components(43).Item(1).Variable(1).Value)
+        Assert.False(App.SilentMode)                                  ' the host asks again after the inserts
     End Sub
 
     ''' <summary>Pipe dropped on an edge (hit type 2) or a vertex (1) of the start's block, moved (where 0), also turned
