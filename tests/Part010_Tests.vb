@@ -210,8 +210,11 @@ Public Class Part010_Tests
         again.Close()
     End Sub
 
-    <Fact>
-    Public Sub Export2DWritesOneFileARowInTheTickedFormat()
+    ''' <summary>Also with the one sheet joined and only the joined file kept ("1").</summary>
+    <Theory>
+    <InlineData("0")>
+    <InlineData("1")>
+    Public Sub Export2DWritesOneFileARowInTheTickedFormat(joinOnly As String)
         Dim s As New Scene(20)
         Dim dir = IO.Path.Combine(IO.Path.GetTempPath(), "p010_" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(dir)
@@ -219,6 +222,8 @@ Public Class Part010_Tests
         IO.File.WriteAllText(icd, "Sheet=A;420;297")
         SaveSetting("IronPROXT-IPROExport2D", "DlgExport", "Type5", "True")          ' DXF R2000 ticked
         SaveSetting("IronPROXT-IPROExport2D", "DlgExport5", "OutputDir", dir)
+        SaveSetting("IronPROXT-IPROExport2D", "DlgExport5", "ToggleJoin", joinOnly)
+        SaveSetting("IronPROXT-IPROExport2D", "DlgExport5", "ExportOnlyJoined", joinOnly)
         Dim data As New NorveNix.dlgSetData With {.Shape = s.P}
         data.Show()
         Dim dlg As New NorveNix.dlgExport2D With {.ParamGrid = CType(Ctl(data, "ultraGridData"), Infragistics.Win.UltraWinGrid.UltraGrid), .ParametricShape = s.P, .ParametricIZElement = s.P}
