@@ -10,10 +10,11 @@ Module Utils
     ''' </summary>
     Public Sub setActiveLanguage()
         Try
-            Dim xLang As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Prirevo\IronPROXT")
-            If xLang IsNot Nothing AndAlso CStr(xLang.GetValue("Language", "")) <> "" Then
-                System.Threading.Thread.CurrentThread.CurrentUICulture = New System.Globalization.CultureInfo(CStr(xLang.GetValue("Language")))
-            End If
+            Using xLang As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Prirevo\IronPROXT")
+                If xLang IsNot Nothing AndAlso CStr(xLang.GetValue("Language", "")) <> "" Then
+                    System.Threading.Thread.CurrentThread.CurrentUICulture = New System.Globalization.CultureInfo(CStr(xLang.GetValue("Language")))
+                End If
+            End Using
         Catch ex As Exception
         End Try
     End Sub
@@ -22,9 +23,10 @@ Module Utils
     ''' The ApplDir value, or "" when it is not set.
     ''' </summary>
     Public Function GetAppFolder() As String
-        Dim aRegKey As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Prirevo\IronPROXT")
-        If aRegKey Is Nothing Then Return ""
-        Return CStr(aRegKey.GetValue("ApplDir", ""))
+        Using aRegKey As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Prirevo\IronPROXT")
+            If aRegKey Is Nothing Then Return ""
+            Return CStr(aRegKey.GetValue("ApplDir", ""))
+        End Using
     End Function
 
 End Module
