@@ -158,6 +158,19 @@ Public Class Part014_Tests
         dlg.Close()
     End Sub
 
+    ''' <summary>In the Front view the clicked X is the model X, in the Side view the model Y, for the look-at as for the position.</summary>
+    <Theory>
+    <InlineData("tsFront", False)>
+    <InlineData("tsRight", True)>
+    Public Sub ACameraPlacedInAFrontOrSideViewLooksAtTheSecondClick(view As String, side As Boolean)
+        Dim dlg = Open(NewScene())
+        C(dlg, view).PerformClick()
+        PlaceCamera(dlg, 100, 100, 200, 100)
+        Dim x = Sk(dlg).ConvertVideoPoint2Model(New Point(200, 100)).X, cam0 = Cam(dlg, 0)
+        Assert.Equal(x, If(side, cam0.LookAt.Y, cam0.LookAt.X), 6)
+        dlg.Close()
+    End Sub
+
     <Fact>
     Public Sub DeleteKeyRemovesTheSelectedCamera()
         Dim doc = NewScene()
