@@ -81,7 +81,7 @@ Public Class Part015_Tests
         Dim dlg = Open(app)
         Click(dlg, "btnExport")
         Assert.Equal(Screen.PrimaryScreen.WorkingArea.Size, Ctl(Of PictureBox)(dlg, "PicBox").Image.Size)
-        Assert.Single(app.FilesWritten)
+        Assert.False(IO.File.Exists(app.FilesWritten.Single()))     ' the temporary export is removed once shown
         Ctl(Of CheckBox)(dlg, "ToggleOptions").Checked = True
         Drag(dlg, "HScrollBarR", 50)
         Assert.Equal("50", Ctl(Of TextBox)(dlg, "txtR").Text)
@@ -100,6 +100,31 @@ Public Class Part015_Tests
         End Using
         dlg.Close()
         Assert.True(dlg.IsDisposed)
+    End Sub
+
+    <Fact>
+    Public Sub AClickWithoutDragAfterASelectionLeavesNothingToCrop()
+        Dim app As New StandInApp()
+        app.NewScene()
+        Dim dlg = Open(app)
+        Click(dlg, "btnExport")
+        Click(dlg, "btnMakeSelection")
+        DragOnPicture(dlg, 300, 260, 200, 200)
+        Assert.True(Ctl(Of Button)(dlg, "btnCrop").Enabled)
+        For Each ev In {"OnMouseDown", "OnMouseUp"}
+            GetType(Control).GetMethod(ev, Flags).Invoke(Ctl(Of PictureBox)(dlg, "PicBox"), {New MouseEventArgs(MouseButtons.Left, 1, 50, 50, 0)})
+        Next
+        Assert.False(Ctl(Of Button)(dlg, "btnCrop").Enabled)
+        dlg.Close()
+    End Sub
+
+    <Fact>
+    Public Sub OpensWithNoDocumentActive()
+        Dim app As New StandInApp()
+        Dim dlg = Open(app)
+        Assert.True(dlg.Visible)
+        Assert.False(Ctl(Of Button)(dlg, "btnExportSelected").Enabled)
+        dlg.Close()
     End Sub
 
     <Fact>
