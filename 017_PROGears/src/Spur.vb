@@ -1378,9 +1378,9 @@ Public Class Spur
                     zeProps.GetAt(iCust, strCustProp, valCustProp)
 
                     m_tDCustoms(iCust).strTitle = strCustProp
-                    ' If a value comes back as Nothing, ToString raises. The inner Catch then
-                    ' stops the loop, and the later slots stay empty.
-                    m_tDCustoms(iCust).strValue = valCustProp.ToString
+                    ' A value that comes back as Nothing is read as an empty string, so the loop
+                    ' goes on to the remaining properties.
+                    m_tDCustoms(iCust).strValue = Convert.ToString(valCustProp)
                 Next
             Catch ex As Exception
             End Try
