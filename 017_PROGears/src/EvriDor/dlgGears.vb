@@ -136,13 +136,13 @@ Partial Public Class dlgGears
                     If m_cSpur.FastMode = False And m_cSpur.GetFastMode(m_cPlacement.PartOverDrop.instanceshape) = False Then
                         Dim Obj As Object = Utils.XFormShapeToTreeShape(m_objShapePart.application.activePage.shape.ChildShapes, m_objShapePart) 'Recupera il puntatore TSCK e automaticamente assegna l'oggetto del componente corrente da verificare
                         ' Searches at most three tooth pitches, so for 20 teeth the limit is 360 /
-                        ' 20 * 3 = 54 degrees, checked every 0.1. Each pass turns the part by the
-                        ' current dRot in radians. The loop stops at the first position without
+                        ' 20 * 3 = 54 degrees, checked every 0.1. Each pass turns the part by one
+                        ' 0.1 degree step. The loop stops at the first position without
                         ' interference; if none is found, the part stays where the last turn left
                         ' it.
                         For dRot As Double = 0 To 360 / m_cSpur.NumeroDenti * 3 Step 0.1
                             If m_objShapePart.Page.CheckInterference(Obj, m_cPlacement.PartOverDrop) Then
-                                m_objShapePart.Rotate(DordaTra.EyePositionAndAnchorComponentVariables.triZ, dRot * (Math.PI / 180))
+                                m_objShapePart.Rotate(DordaTra.EyePositionAndAnchorComponentVariables.triZ, 0.1 * (Math.PI / 180))
                             Else
                                 Exit For
                             End If
@@ -173,7 +173,7 @@ Partial Public Class dlgGears
                             Dim Obj As Object = Utils.XFormShapeToTreeShape(m_objShapePart.application.activePage.shape.ChildShapes, m_objShapePart) 'Recupera il puntatore TSCK e automaticamente assegna l'oggetto del componente corrente da verificare
                             For dRot As Double = 0 To 360 / m_cSpur.NumeroDenti * 3 Step 0.1
                                 If m_objShapePart.Page.CheckInterference(Obj, m_cPlacement.PartOverDrop) Then
-                                    m_objShapePart.Rotate(DordaTra.EyePositionAndAnchorComponentVariables.triZ, dRot * (Math.PI / 180))
+                                    m_objShapePart.Rotate(DordaTra.EyePositionAndAnchorComponentVariables.triZ, 0.1 * (Math.PI / 180))
                                 Else
                                     Exit For
                                 End If
