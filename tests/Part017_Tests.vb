@@ -184,12 +184,28 @@ Public Class Part017_Tests
         Assert.All(loft.Children, Sub(sec) Assert.Equal(4 * 20 + 1, sec.Components(3).Items.Cast(Of Node).Sum(Function(n) n.NumberOfCurves)))
     End Sub
 
+    ''' <summary>A crown holding custom properties of the user's (one of them without a value), edited by double-click:
+    ''' Apply after a new part number keeps them.</summary>
+    <Fact>
+    Public Sub BevelPair_EditedByDoubleClick_KeepsTheCustomProperties()
+        Ctl(Of Button)(Drop(2, HostDrops.EmptySpace(App, 0, 0, 0)), "btnOk").PerformClick()
+        Dim crown = Gears("Bevel").Single(Function(g) Num(g, 25) <> 0)
+        crown.CustomProps.AddCustomProp("Empty", Nothing, True)
+        crown.CustomProps.AddCustomProp("Note", "v", True)
+        Dim f = Shown(New dlgGears With {.OnEdit = True, .PartToEdit = crown})
+        Ctl(Of TextBox)(f, "txtPN").Text = "BEVEL-X"
+        Ctl(Of Button)(f, "btnOk").PerformClick()
+        Assert.Equal({"Empty", "Note"}, crown.CustomProps.Items.Select(Function(p) p.Key))
+    End Sub
+
     <Fact>
     Public Sub Sprocket_PlacedFromTheTable()
         Dim s = Place(3, "ToggleFastSprocket", "Sprocket")
         Assert.Equal({15.0, 66.5, 61.08, 1, 12.7}, {Num(s, 1), Num(s, 11), Num(s, 10), Num(s, 7), Num(s, 15)})   ' z, De, Dp, plates, pitch
         Assert.Equal("PIN-08B-Z15", s.BOMPartNumber)
         Assert.Equal(3 * 15 + 1, Curves(s, "Sprocket"))
+        Assert.Contains(s.Children.Where(Function(c) c.Name = "Hole"), Function(h) CType(h.Components(15).Item(1), Node).Profile.Components(3).Items.Cast(Of Node).Any(
+            Function(n) n.Segments.Take(2).SequenceEqual({"Start(7.8,0)", "Line(7.8,2)"})))   ' keyway D1/2 + depth 1.8 out, width 4 / 2 up
     End Sub
 
     <Fact>
