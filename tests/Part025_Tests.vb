@@ -49,7 +49,10 @@ Public Class Part025_Tests
     Public Sub VAndKRings()
         AssertRing(Build("GeometryUtils", "CreaShaftV", 30.0, 20.0, 1.2, 4.0, 2.0, 1), 2)
         AssertRing(Build("GeometryUtils", "CreaHoleV", 30.0, 20.0, 1.2, 4.0, 2.0, 1), 2)
-        AssertRing(Build("GeometryUtils", "CreaShaftK", 30.0, 20.0, 1.2, 4.0, 3.0, 2.0, 1), 2)
+        Dim k = Build("GeometryUtils", "CreaShaftK", 30.0, 20.0, 1.2, 4.0, 3.0, 2.0, 1)
+        AssertRing(k, 2)
+        Dim bulges = Paths(k)(0).Segments.Where(Function(sg) sg.StartsWith("Arc")).Skip(1).Select(Function(sg) sg.Split(","c).Last()).ToList()
+        Assert.Equal(Enumerable.Reverse(bulges), bulges)                                ' the outline mirrors left to right
         AssertRing(Build("GeometryUtils", "CreaHoleK", 30.0, 20.0, 1.2, 4.0, 2.0, 1), 2)
     End Sub
 
