@@ -651,9 +651,10 @@ Module DataUtils
 
         If My.Computer.FileSystem.FileExists(strPathFile) = True Then
 
+            Dim objReader As System.IO.StreamReader = Nothing
             Try
 
-                Dim objReader As New System.IO.StreamReader(strPathFile, System.Text.Encoding.Default)
+                objReader = New System.IO.StreamReader(strPathFile, System.Text.Encoding.Default)
 
                 Dim strLine As String
                 Dim aChar As Char() = {CChar(vbTab)}
@@ -675,6 +676,7 @@ Module DataUtils
 
             Catch Ex As Exception
                 MessageBox.Show(Ex.ToString, "AlvaVia - File Reading", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                If Not objReader Is Nothing Then objReader.Close()
             End Try
 
         End If
@@ -809,9 +811,10 @@ Module DataUtils
 
         If My.Computer.FileSystem.FileExists(strPathFile) = True Then
 
+            Dim objReader As System.IO.StreamReader = Nothing
             Try
 
-                Dim objReader As New System.IO.StreamReader(strPathFile, System.Text.Encoding.Default)
+                objReader = New System.IO.StreamReader(strPathFile, System.Text.Encoding.Default)
 
                 Dim strLine As String
                 Dim aChar As Char() = {CChar(vbTab)}
@@ -874,6 +877,7 @@ Module DataUtils
 
             Catch Ex As Exception
                 MessageBox.Show(Ex.ToString, "AlvaVia - File Reading", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                If Not objReader Is Nothing Then objReader.Close()
             End Try
 
         End If
