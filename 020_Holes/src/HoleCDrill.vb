@@ -384,6 +384,10 @@ Public Class HoleCDrill
         End If
         dCountersinkAngle = m_dblAInc
         dBottomAngle = m_dblAngPunta
+        If Not bWantAnglesInDegrees Then
+            dCountersinkAngle = m_dblAInc * Math.PI / 180
+            dBottomAngle = m_dblAngPunta * Math.PI / 180
+        End If
         Return True
     End Function
 
@@ -397,9 +401,9 @@ Public Class HoleCDrill
         If m_dblD > 0 And m_dblP < m_dblD Then
             Dim MajorRadius, Offset As Double
             MajorRadius = (m_dblD - m_dblP) / 2
-            ' Offset = DInc / 2 - MajorRadius / tan(AInc / 2), rounded to 3 places. With D = 10, P
-            ' = 1.5, DInc = 20 and AInc = 90: 10 - 4.25 / 1 = 5.75.
-            Offset = Math.Round((m_dblDInc / 2 - (MajorRadius / Math.Tan(Math.PI / 180 * m_dblAInc / 2))), 3)
+            ' Offset = (DInc / 2 - MajorRadius) / tan(AInc / 2), rounded to 3 places. With D = 10, P
+            ' = 1.5, DInc = 20 and AInc = 90: (10 - 4.25) / 1 = 5.75.
+            Offset = Math.Round((m_dblDInc / 2 - MajorRadius) / Math.Tan(Math.PI / 180 * m_dblAInc / 2), 3)
             Dim myUnits As New UnitUtils
             If m_bIsImperial = False Then
                 ' Length and OffsetDistance add up to the thread depth. With Offset 5.75, LInc 2
@@ -486,12 +490,13 @@ Public Class HoleCDrill
 
     Public ReadOnly Property IC2DProjectedThreads_ProjectionFlags() As Integer Implements ICAOCommon.IC2DProjectedThreads.ProjectionFlags
         Get
-            If m_dblTaperAngle <> 0 Then IC2DProjectedThreads_ProjectionFlags = (m_lDwgTransferFlags Or 8)
+            Dim lFlags As Long = m_lDwgTransferFlags
+            If m_dblTaperAngle <> 0 Then lFlags = (m_lDwgTransferFlags Or 8)
             ' When bit 2 of the transfer flags is set, bit 4 is added. Otherwise the flags pass
             ' through unchanged.
             If m_lDwgTransferFlags And 2 Then
-                IC2DProjectedThreads_ProjectionFlags = (m_lDwgTransferFlags Or 4)
-            Else : IC2DProjectedThreads_ProjectionFlags = m_lDwgTransferFlags
+                IC2DProjectedThreads_ProjectionFlags = (lFlags Or 4)
+            Else : IC2DProjectedThreads_ProjectionFlags = lFlags
             End If
         End Get
     End Property
@@ -575,26 +580,30 @@ Public Class HoleCDrill
 
 
             ' The update lock is raised only around reading hole data, and released before the
-            ' timer starts.
+            ' timer starts, also when the read fails.
             If Utils.CanUpdate(shape) = False Then
                 Exit Sub
             End If
 
             Utils.IncrementUpdateLocks()
             Dim bRequiresTimer As Boolean = False
-            m_objIShapeHole = shape
-            If GetHoleData(shape) Then
-                If m_bIsThread Then
-                    bRequiresTimer = True
+            Try
+                m_objIShapeHole = shape
+                If GetHoleData(shape) Then
+                    If m_bIsThread Then
+                        bRequiresTimer = True
+                    End If
                 End If
-            End If
-            Utils.DecrementUpdateLocks()
+            Finally
+                Utils.DecrementUpdateLocks()
+            End Try
 
             ' Only threaded holes schedule the thread image. It is set by a one-shot timer 100 ms
             ' later, not inside PostUpdate.
             If bRequiresTimer Then
                 Dim timer As New System.Timers.Timer(100)
-                AddHandler timer.Elapsed, AddressOf OnTimedEvent
+                ' Each timer rebuilds the shape of its own call.
+                AddHandler timer.Elapsed, Sub(source As Object, e As System.Timers.ElapsedEventArgs) OnTimedEvent(shape)
                 timer.Enabled = True
                 timer.AutoReset = False
             End If
@@ -607,13 +616,9 @@ Public Class HoleCDrill
     ''' System.Timers raises Elapsed on a thread-pool thread. A fresh HoleCDrill reloads its data
     ''' from the stored shape.
     ''' </summary>
-    Private Sub OnTimedEvent(ByVal source As Object, ByVal e As System.Timers.ElapsedEventArgs)
-        If m_objIShapeHole IsNot Nothing Then
-            Dim ThrdHole As New HoleCDrill
-            ThrdHole.UpdateThread(m_objIShapeHole)
-            ' Clearing the shape makes any later tick on this instance do nothing.
-            m_objIShapeHole = Nothing
-        End If
+    Private Sub OnTimedEvent(ByVal shape As Object)
+        Dim ThrdHole As New HoleCDrill
+        ThrdHole.UpdateThread(shape)
     End Sub
 
     Public Sub UpdateThread(ByVal Shape As Object)
@@ -628,7 +633,7 @@ Public Class HoleCDrill
                 Offset += m_dblLInc
                 If m_bIsThread Then
                     If m_dblTaperAngle <> 0 Then
-                        Tp = m_dblDInc / 2 - (MajorRadius / Math.Tan(Math.PI / 180 * m_dblAInc / 2))
+                        Tp = (m_dblDInc / 2 - MajorRadius) / Math.Tan(Math.PI / 180 * m_dblAInc / 2)
                         ' The radius grows by depth times tan of the taper angle. With L = 20 and
                         ' 2 degrees: 20 * 0.0349 ≈ 0.70.
                         Taper = m_dblL * Math.Tan(Math.PI / 180 * m_dblTaperAngle)
