@@ -768,7 +768,7 @@ Module DataUtils
             strToWrite &= cDlg.ComboPitch.SelectedIndex & vbTab
             strToWrite &= cDlg.txtPitch.Text.Replace(",", ".") & vbTab
             strToWrite &= CInt(cDlg.ToggleCallout.Checked) & vbTab
-            strToWrite &= cDlg.txtCallout.Text.Replace(",", ".") & vbTab
+            strToWrite &= cDlg.txtCallout.Text & vbTab
             strToWrite &= CInt(cDlg.ToggleCalloutH.Checked) & vbTab
             strToWrite &= CInt(cDlg.ToggleCalloutTD.Checked) & vbTab
             strToWrite &= CInt(cDlg.toggleCalloutP.Checked) & vbTab
