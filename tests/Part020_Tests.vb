@@ -93,14 +93,16 @@ Public Class Part020_Tests
         Assert.Contains(hole, Part.Children)
     End Sub
 
-    ''' <summary>Picks the kind, has the dialog load the standard counter sizes, picks d 10 x 20, presses Apply.</summary>
-    Private Function HoleOfKind(kind As String) As Element
+    ''' <summary>Picks the kind, has the dialog load the standard counter sizes, picks d 10 x 20 (and the counter
+    ''' angle if given), presses Apply.</summary>
+    Private Function HoleOfKind(kind As String, Optional angle As String = Nothing) As Element
         Dim dlg As New Holes.dlgHoles
         Dim hole = NewHole(dlg)
         Ctl(Of RadioButton)(dlg, kind).Checked = True
         Ctl(Of CheckBox)(dlg, "ToggleLoadStandardAuto").Checked = kind <> "OptHoleSimple"
         Pick(dlg, "ComboSTDDim", "10")
         Pick(dlg, "ComboLength", "20")
+        If angle IsNot Nothing Then Pick(dlg, "ComboCounterAngle", angle)
         Ctl(Of Button)(dlg, "btnApply").PerformClick()
         Return hole
     End Function
@@ -113,11 +115,15 @@ Public Class Part020_Tests
         Assert.Equal({2.0, 10.0, 20.0, 18.0, 10.6}, {Num(hole, 1), Num(hole, 10), Num(hole, 11), Num(hole, 16), Num(hole, 17)})
     End Sub
 
-    <Fact>
-    Public Sub CountersinkHoleTakesTheTableDiameterAndAngle()
-        Dim hole = HoleOfKind("OptHoleCSink")
-        ' counter diameter 18 of CDiameters.dat, first angle of CounterAngle.dat
-        Assert.Equal({3.0, 10.0, 20.0, 18.0, 90.0}, {Num(hole, 1), Num(hole, 10), Num(hole, 11), Num(hole, 16), Num(hole, 18)})
+    ''' <summary>Counter diameter 18 of CDiameters.dat, first angle of CounterAngle.dat or 120: the dialog shows the
+    ''' cone's depth (18 / 2 - 10 / 2) / tan(angle / 2).</summary>
+    <Theory>
+    <InlineData(Nothing, 90.0, "4")>
+    <InlineData("120", 120.0, "2.309")>
+    Public Sub CountersinkHoleTakesTheTableDiameterAndAngle(angle As String, a As Double, depth As String)
+        Dim hole = HoleOfKind("OptHoleCSink", angle)
+        Assert.Equal({3.0, 10.0, 20.0, 18.0, a}, {Num(hole, 1), Num(hole, 10), Num(hole, 11), Num(hole, 16), Num(hole, 18)})
+        Assert.Equal(depth, Ctl(Of ComboBox)(Application.OpenForms.OfType(Of Holes.dlgHoles)().Last(), "ComboCounterDepth").Text)
     End Sub
 
     <Fact>
@@ -179,6 +185,18 @@ Public Class Part020_Tests
         Ctl(Of Button)(edit, "btnOk").PerformClick()
         Assert.Equal({0.54, 0.0556}, {Num(hole, 10), Num(hole, 12)})
         Assert.Equal("1/4", Str(hole, 14))
+    End Sub
+
+    ''' <summary>A preset of NPTHoleSettings.dat (ID, name, size, length, pitch index, pitch, callout flag, callout, taper
+    ''' angle) applied in the NPT dialog restores its size and length.</summary>
+    <Fact>
+    Public Sub NptPresetIsApplied()
+        IO.File.WriteAllText(IO.Path.Combine(m_Prefs, "NPTHoleSettings.dat"), String.Join(vbTab, {" 1", "Quarter", "1/4", "0.75", "0", "0.0556", "0", "", "1.7899"}) & vbCrLf)
+        Dim dlg As New Holes.dlgHolesNPT
+        NewHole(dlg)
+        Pick(dlg, "ComboSettings", "Quarter")
+        Ctl(Of Button)(dlg, "btnApplySetting").PerformClick()
+        Assert.Equal({"1/4", "0.75"}, {Ctl(Of ComboBox)(dlg, "comboNPTDim").Text, Ctl(Of ComboBox)(dlg, "ComboLength").Text})
     End Sub
 
     <Fact>
