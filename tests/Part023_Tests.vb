@@ -115,17 +115,23 @@ Public Class Part023_Tests
         Assert.Equal(ShaftTargets.Placed(cyl).Id, CInt(seat.Components(34).Item(1).Variable(1, 2).Value))    ' linked to its ring
     End Sub
 
+    ''' <summary>The ring's part also carries more custom properties than the dialog's grid has rows (25): all are shown.</summary>
     <Fact>
     Public Sub DoubleClickEditsTheRingToAnotherSize()
         Dim f = DropOnShaft()
         Ctl(Of Button)(f, "btnOk").PerformClick()
         Dim ring = Rings().Single()
+        For i = 2 To 30
+            ring.CustomProps.AddCustomProp("Note " & i, "v" & i, False)
+        Next
 
         Using New ModalCloser()
             Assert.IsType(Of Oring)(HostDrops.DblClick(ring))
         End Using
         Dim dlg = Application.OpenForms.OfType(Of dlgORings).Single()
         Assert.Equal("16x2.4", Ctl(Of ComboBox)(dlg, "ComboCode").Text)
+        Dim grid = Ctl(Of DataGridView)(dlg, "GridCustom")
+        Assert.Contains("v30", Enumerable.Range(0, grid.RowCount).Select(Function(i) CStr(grid.Rows(i).Cells(1).Value)))
         Dim code = Ctl(Of ComboBox)(dlg, "ComboCode")
         code.SelectedIndex = code.FindStringExact("26x3")
         Ctl(Of Button)(dlg, "btnOk").PerformClick()
