@@ -206,6 +206,7 @@ Partial Public Class ShapeUtils
 
                 End If
             Catch ex As Exception
+                MessageBox.Show(ex.Message, "LorraRia")
             End Try
 
             ' Unsuppresses only the elements SetShapesSuppression suppressed, so the active
@@ -388,7 +389,7 @@ Partial Public Class ShapeUtils
                 cIZconf = cIZconfMgr.CreateConfiguration(strConfName, True, False, True)
             End If
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message, "LorraRia")
         End Try
 
         ' Restore initial hidden stage
