@@ -817,8 +817,8 @@ End Try
     m_tDCustoms(0).strValue = m_Dw
     m_tDCustoms(1).strTitle = My.Resources.CUSTOM_COILDIAM
     m_tDCustoms(1).strValue = m_D
-    m_tDCustoms(4).strTitle = My.Resources.CUSTOM_MATERIAL
-    m_tDCustoms(4).strValue = m_strMaterial
+    m_tDCustoms(2).strTitle = My.Resources.CUSTOM_MATERIAL
+    m_tDCustoms(2).strValue = m_strMaterial
 
     Dim aCustom As tCustomData()
     aCustom = m_tDCustoms
@@ -915,9 +915,8 @@ End Try
           value = Nothing
           objCustomProps.GetAt(iter, strTitle, value)
           m_tDCustoms(iter).strTitle = strTitle
-          ' A Nothing value throws here, and the catch below stops the copy. Entries read so far
-          ' are kept and the rest stay empty.
-          m_tDCustoms(iter).strValue = value.ToString()
+          ' A Nothing value is read as an empty string.
+          m_tDCustoms(iter).strValue = Convert.ToString(value)
         Next
       Catch e As Exception
         ' Nothing to do here
