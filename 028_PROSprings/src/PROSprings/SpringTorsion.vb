@@ -629,7 +629,8 @@ Namespace PROSprings
         objPart.BOMPartNumber = m_strPartNumber
         objPart.IncludedInBOM = m_bAddToBOM
 
-        ' 26 slots (0 to 25). Slots 0, 1 and 4 hold wire diameter, coil diameter and material.
+        ' 26 slots (0 to 25). Slots 0, 1 and 2 hold wire diameter, coil diameter and material, in
+        ' the order they are read back.
         If m_tDCustoms Is Nothing Then ReDim m_tDCustoms(25)
 
         ' All existing custom properties are cleared before writing, so a rebuild does not
@@ -649,8 +650,8 @@ Namespace PROSprings
         m_tDCustoms(1).strTitle = My.Resources.CUSTOM_COILDIAM
         m_tDCustoms(1).strValue = CStr(m_Di)
 
-        m_tDCustoms(4).strTitle = My.Resources.CUSTOM_MATERIAL
-        m_tDCustoms(4).strValue = m_strMaterial
+        m_tDCustoms(2).strTitle = My.Resources.CUSTOM_MATERIAL
+        m_tDCustoms(2).strValue = m_strMaterial
 
         If Not m_tDCustoms Is Nothing Then
             If m_tDCustoms.Length > 0 Then
@@ -729,7 +730,7 @@ Namespace PROSprings
                     ' so far are kept.
                     objCustoms.GetAt(i, strTitle, value)
                     m_tDCustoms(i).strTitle = strTitle
-                    m_tDCustoms(i).strValue = value.ToString
+                    m_tDCustoms(i).strValue = Convert.ToString(value)
                 Next i
             Catch ex As Exception
             End Try
