@@ -65,11 +65,16 @@ Friend Module Utils
         regkey = My.Computer.Registry.CurrentUser.OpenSubKey("Software")
         Dim AppFolder As String = Nothing
         If Not regkey Is Nothing Then
-            regkey = regkey.OpenSubKey("Prirevo")
+            Dim nextKey As Microsoft.Win32.RegistryKey = regkey.OpenSubKey("Prirevo")
+            regkey.Close()
+            regkey = nextKey
             If Not regkey Is Nothing Then
-                regkey = regkey.OpenSubKey("IronPROXT")
+                nextKey = regkey.OpenSubKey("IronPROXT")
+                regkey.Close()
+                regkey = nextKey
                 If Not regkey Is Nothing Then
                     AppFolder = CStr(regkey.GetValue("ApplDir"))
+                    regkey.Close()
                 End If
             End If
         End If
