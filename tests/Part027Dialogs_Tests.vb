@@ -57,6 +57,16 @@ Public Class Part027Dialogs_Tests
     End Sub
 
     <Fact>
+    Public Sub ShapeAlongWire_WithOnlyAWireSelected_OpensNoDialog()
+        Dim wire = Doc.AddElement(Doc.AddPart("WirePart"), eZElementType.Z_ELEMENT_WIRE, "Wire")
+        wire.Points.AddRange({New Double() {0, 0, 0}, New Double() {60, 0, 0}})
+        Using New ModalCloser()
+            Call New LorraRia.GARSAVIKPlaceShapeAlongWire().StartShapeAlongWireCmd(App, New ItemList({wire}))
+        End Using
+        Assert.Empty(Application.OpenForms.OfType(Of LorraRia.dlgShapeAlongWire)())
+    End Sub
+
+    <Fact>
     Public Sub Variables_OkWritesTheGridIntoTheShapesVariableComponent()
         Dim block = Doc.AddShape(Doc.Root, 5, "Block")
         Dim vars = block.Components(34).Add()
