@@ -129,6 +129,19 @@ Public Class Part028_Tests
         Assert.Equal(69, Sections(s, "SpringBody"))             ' was 72 at the 5 mm pitch
     End Sub
 
+    <Theory>
+    <InlineData(0, "ComboDWCompression"), InlineData(1, "ComboDWExtension")>
+    Public Sub Edit_KeepsTheUsersCustomProperties(kind As Integer, wireCombo As String)
+        Press(Drop(kind), "btnOk")
+        Dim s = Springs().Single()
+        s.CustomProps.AddCustomProp("Supplier", "Works", True) : s.CustomProps.AddCustomProp("Stock", "12", True)
+        Dim f = Shown(New dlgSprings With {.OnEdit = True, .PartToEdit = s})
+        Dim dw = Fld(Of ComboBox)(f, wireCombo)
+        dw.SelectedIndex = dw.FindStringExact("1.5")
+        Press(f, "btnOk")
+        Assert.Equal({"Works", "12"}, {CStr(s.CustomProps.GetValueByName("Supplier")), CStr(s.CustomProps.GetValueByName("Stock"))})
+    End Sub
+
     <Fact>
     Public Sub ClosingWithoutApply_DeletesThePreview()
         Dim f = Drop(1)
