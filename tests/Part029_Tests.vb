@@ -85,6 +85,21 @@ Public Class Part029_Tests
         Assert.Equal(group, part.Components(34).Item(1).Variable(2, 11).Value)
         Assert.Equal("{C0CD8BB4-66E9-4B4E-ACEF-80F70EBCE132}", part.Components(43).Item(1).Variable(1).Value)
         Assert.Equal(7850.0, part.MassDensity)
+        Assert.False(App.SilentMode)                                    ' the host's own dialogs show again
+    End Sub
+
+    ''' <summary>A cut at one end only, turned to 270 degrees, names its cut type by letter and angle.</summary>
+    <Theory>
+    <InlineData("ToggleStartSection", "ComboOrientStart", "txtAngleStart")>
+    <InlineData("ToggleEndSection", "ComboOrientEnd", "txtAngleEnd")>
+    Public Sub DropWithACutAtOneEndNamesItsCutType(toggle As String, orient As String, angle As String)
+        Dim dlg = DropOn(HostDrops.EmptySpace(App, 0, 0, 0))
+        Pick(dlg, "IPE", "IPE100", "500")
+        Ctl(Of CheckBox)(dlg, toggle).Checked = True
+        Ctl(Of ComboBox)(dlg, orient).SelectedIndex = 3
+        Ctl(Of TextBox)(dlg, angle).Text = "30"
+        Ctl(Of Button)(dlg, "btnOk").PerformClick()
+        Assert.Equal("C, a=30", Steel("IPE100").CustomProps.GetValueByName("Cut type"))
     End Sub
 
     Private Function Create(model As String, target As DragDropHook, Optional length As String = "1000") As Element
@@ -168,6 +183,18 @@ Public Class Part029_Tests
         Ctl(Of Button)(dlg, "btnOk").PerformClick()
         Assert.Equal(275.5, Size(part.Children.Single())(2))
         Assert.Same(part, frame.Children.Single(Function(c) c.Name = "IPE100"))
+    End Sub
+
+    ''' <summary>A plate above the section but off to its side (within the ray's reach) is measured up to its nearest
+    ''' corner, whichever way that corner lies.</summary>
+    <Fact>
+    Public Sub EditMeasuresTheLengthUpToAPlateAboveAndAside()
+        Dim part = Create("IPE100", HostDrops.EmptySpace(App, 0, 0, 0), "200")
+        HostDrops.AddBlock(Doc, "Plate", 100, 100, 30).Shift(-130, -130, 60)
+        Dim dlg As New dlgCustomSteels() With {.ICPage = Doc.Page, .OnEdit = True, .ComponentToEdit = New SelreZo.SelreZo(part), .PartToEdit = part}
+        dlg.Show()
+        Ctl(Of Button)(dlg, "btnCalcLen").PerformClick()
+        Assert.Equal("73.485", Ctl(Of TextBox)(dlg, "txtLength").Text)      ' to (-30, -30, 60)
     End Sub
 
     <Fact>
