@@ -1097,7 +1097,7 @@ Imports WW.Math.Geometry
             Return True
 
         Catch ex As Exception
-            Debugger.Break()
+            If Debugger.IsAttached Then Debugger.Break()
             Return False
 
         End Try
