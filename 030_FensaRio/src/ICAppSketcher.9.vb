@@ -55,8 +55,12 @@ Partial Public Class ICAppSketcher
             ' Add the end point of the first element
             dblCurrentX = cUnitUtils.ConvertUnits(m_objICPage, cPoly.Elements(0).pend.x, m_iUnits, lUnits)
             dblCurrentY = cUnitUtils.ConvertUnits(m_objICPage, cPoly.Elements(0).pend.y, m_iUnits, lUnits)
-            ' Element 0 is always drawn as a straight line, whatever its EllipticalRatio.
-            objArchComponent.AddLineTo(dblCurrentX, dblCurrentY)
+            ' Element 0 is drawn like the later ones: a straight line for a ratio of zero, else an arc.
+            If cPoly.Elements(0).EllipticalRatio = 0 Then
+                objArchComponent.AddLineTo(dblCurrentX, dblCurrentY)
+            Else
+                objArchComponent.AddArcTo(dblCurrentX, dblCurrentY, cPoly.Elements(0).EllipticalRatio)
+            End If
 
             ' Add the end points of the remaining elements
             For i As Integer = 1 To cPoly.Elements.Count - 1
