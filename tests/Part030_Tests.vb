@@ -294,6 +294,11 @@ Public Class Part030_Tests
         Dim obj = IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.Temp, "GARDENIAWall.obj")
         IO.File.Delete(obj)
         C(dlg, "tsBtnCrea3D").PerformClick()
+        Assert.Equal(((w.P1.X - w.P0.X) * 2700 - 900 * 2100) * 200 / 1000000.0, ObjVolume(obj) / 1000000.0, 3)
+    End Sub
+
+    ''' <summary>The volume of the solid an OBJ file holds, by the divergence theorem.</summary>
+    Private Shared Function ObjVolume(obj As String) As Double
         Dim v As New List(Of Double())
         Dim vol = 0.0
         For Each l In IO.File.ReadAllLines(obj).Select(Function(s) s.Split(" "c))
@@ -306,6 +311,24 @@ Public Class Part030_Tests
                 Next
             End If
         Next
-        Assert.Equal(((w.P1.X - w.P0.X) * 2700 - 900 * 2100) * 200 / 1000000.0, vol / 1000000.0, 3)
+        Return vol
+    End Function
+
+    ''' <summary>A polygon 4 x 3 m, 150 high, whose first side is stored as an arc (ratio 0.5: a half circle of radius 2 m
+    ''' into the outline), built in the viewer: the solid has the arc, not its chord.</summary>
+    <Fact>
+    Public Sub ViewerBuildsThePolygonsFirstArc()
+        m_app.Title = "IRONCAD COMPOSE"
+        Dim dlg = Open(m_app.NewScene())
+        C(dlg, "btnPoly").PerformClick()
+        C(dlg, "ComboPolyTh").Text = "150"
+        For Each p In {(0, 0), (4000, 0), (4000, 3000), (0, 3000), (0, 0)}
+            Click(dlg, p.Item1, p.Item2)
+        Next
+        CType(Sk(dlg).PolyList(0), Polyline).Elements(0).EllipticalRatio = 0.5
+        Dim obj = IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.Temp, "GARDENIAPoly.obj")
+        IO.File.Delete(obj)
+        C(dlg, "tsBtnCrea3D").PerformClick()
+        Assert.Equal((4000 * 3000 - Math.PI * 2000 ^ 2 / 2) * 150 / 1000000000.0, ObjVolume(obj) / 1000000000.0, 1)
     End Sub
 End Class
