@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Entry point of the numbering add-in: 002's numbering button and 027 call it with the selected
-''' elements (the arrays they pass end with an empty slot, which the dialog skips).
+''' elements (002's array ends with an empty slot, which the dialog skips).
 ''' </summary>
 Public Class TalreNia
 
