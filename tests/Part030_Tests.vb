@@ -106,7 +106,10 @@ Public Class Part030_Tests
                               Assert.Equal("200", w.Components(34).item(1).Variable(1, 12).Value)
                               Assert.Equal("2700", w.Components(34).item(1).Variable(1, 13).Value)
                           End Sub)
-        Assert.Single(Tagged(doc, "WINDOOR"))
+        ' The door: its catalogue image is the finish's texture, and it is pinned in its wall (move control 1: no move).
+        Dim door = Assert.Single(Tagged(doc, "WINDOOR"))
+        Assert.EndsWith(".jpg", CStr(door.Components(7).item(1).TextureFile))
+        Assert.Equal(1, CInt(door.Components(25).item(1).Variable(1).Value))
         Dim poly = Assert.Single(Tagged(doc, "POLYGONAL"))
         Assert.Equal("150", poly.Components(34).item(1).Variable(1, 13).Value)
         ' The light: made by the scene's light manager, its shape placed at the light's point, its configuration

@@ -209,9 +209,10 @@ Namespace IronCADStandIn
             interfere = hits.Count > 0
             arr = If(interfere, New ZArrayList(hits), Nothing)
         End Sub
+        Public ReadOnly Finish As New SurfaceFinish()
         Private ReadOnly Property TypedSurfaceFinish As IZSurfaceFinish Implements IZPart.SurfaceFinish
             Get
-                Return Nothing
+                Return Finish
             End Get
         End Property
         ' ---- IZPartFeatureMgr / IZFeature: a part's features are its child shapes ----
@@ -501,6 +502,42 @@ Namespace IronCADStandIn
         Public ReadOnly Property AttributeSet As IZAttributeSet Implements IZAttribute.AttributeSet
         Public Sub New(name As String, value As Object, subSet As AttributeSet)
             AttributeName = name : AttributeValue = value : AttributeSet = subSet
+        End Sub
+    End Class
+
+    ''' <summary>A part's surface finish: its colour, reflection (Intensity, Blur) and texture, kept as written.</summary>
+    Public Class SurfaceFinish
+        Implements ZSurfaceFinish
+        Public Property Color As Integer Implements IZSurfaceFinish.Color
+        Public ReadOnly Property Reflection As Object = New FinishReflection() Implements IZSurfaceFinish.Reflection
+        Public Texture As FinishTexture
+        Public Function CreateTexture(file As String) As IZTexture Implements IZSurfaceFinish.CreateTexture
+            Texture = New FinishTexture With {.File = file}
+            Return Texture
+        End Function
+        Public Sub RemoveTexture() Implements IZSurfaceFinish.RemoveTexture
+            Texture = Nothing
+        End Sub
+    End Class
+
+    Public Class FinishReflection
+        Public Property Intensity As Double
+        Public Property Blur As Double
+    End Class
+
+    ''' <summary>A texture's image file and its projection (Type, Flipped, SetScaling).</summary>
+    Public Class FinishTexture
+        Implements IZTexture
+        Public File As String
+        Public ReadOnly Property Projection As Object = New TextureProjection() Implements IZTexture.Projection
+    End Class
+
+    Public Class TextureProjection
+        Public Property Type As Integer
+        Public Property Flipped As Boolean
+        Public Scaling As Double()
+        Public Sub SetScaling(x As Double, y As Double)
+            Scaling = {x, y}
         End Sub
     End Class
 

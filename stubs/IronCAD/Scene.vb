@@ -90,6 +90,14 @@ Namespace IronCADStandIn
         ''' <summary>Shape finish component (type 7): its colour, kept as written.</summary>
         Public Property SurfaceColor As Object
         Public Property Transparency As Object
+        ''' <summary>Its texture: the image file, and the projection settings by channel (ProjectionType(1) ...), kept
+        ''' as written.</summary>
+        Public Property TextureFile As String
+        Public ReadOnly Property ProjectionType As New Dictionary(Of Integer, Object)
+        Public ReadOnly Property PreserveAspectRatio As New Dictionary(Of Integer, Object)
+        Public ReadOnly Property ProjectionHeight As New Dictionary(Of Integer, Object)
+        Public ReadOnly Property ProjectionWidth As New Dictionary(Of Integer, Object)
+        Public ReadOnly Property Flip As New Dictionary(Of Integer, Object)
         Public ReadOnly Property SurfaceFinish As Node
             Get
                 Return Me
