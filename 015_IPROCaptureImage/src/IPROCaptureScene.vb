@@ -142,6 +142,11 @@ Public Class IPROCaptureScene
     ''' objects.
     ''' </summary>
     Public Sub TerminateClass()
+        DisposeImages()
+    End Sub
+
+    ''' <summary>Disposes the displayed image and the original; the references stay set.</summary>
+    Private Sub DisposeImages()
         If (m_cPictureBox.Image IsNot Nothing) Then
             m_cPictureBox.Image.Dispose()
         End If
@@ -149,7 +154,6 @@ Public Class IPROCaptureScene
         If (m_cOrgImage IsNot Nothing) Then
             m_cOrgImage.Dispose()
         End If
-
     End Sub
 
 
@@ -225,12 +229,7 @@ Public Class IPROCaptureScene
         Using imgFile As Image = Image.FromFile(strImageFile)
             Dim imgShown As Image = New Bitmap(imgFile)
             Dim imgOrg As Image = New Bitmap(imgFile)
-            If (m_cPictureBox.Image IsNot Nothing) Then
-                m_cPictureBox.Image.Dispose()
-            End If
-            If (m_cOrgImage IsNot Nothing) Then
-                m_cOrgImage.Dispose()
-            End If
+            DisposeImages()
             m_cPictureBox.Image = imgShown
             m_cOrgImage = imgOrg
         End Using
@@ -531,12 +530,7 @@ Public Class IPROCaptureScene
 
             Cursor.Current = System.Windows.Forms.Cursors.Default
 
-            If (m_cPictureBox.Image IsNot Nothing) Then
-                m_cPictureBox.Image.Dispose()
-            End If
-            If (m_cOrgImage IsNot Nothing) Then
-                m_cOrgImage.Dispose()
-            End If
+            DisposeImages()
             m_cPictureBox.Image = MyBitmap
             ' The clone gives the original its own bitmap, separate from the one displayed.
             m_cOrgImage = DirectCast(m_cPictureBox.Image.Clone(), Image)
