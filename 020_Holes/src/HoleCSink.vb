@@ -50,7 +50,6 @@ Public Class HoleCSink
     Private m_lDwgTransferFlags As Long
     Private m_lngCompID As Long 'ID univoco del componente vite
     Private m_objIShapeHole As Object 'Holds the hole shape.
-    Private ReadOnly m_TimerShapes As New System.Collections.Generic.Dictionary(Of Object, Object) 'shape of each pending timer
     Private m_MaxHitNumberInRayTest As Integer
     ''' <summary>
     ''' Must equal the Guid attribute above, because SetShapeBehavior writes it onto every shape
@@ -679,16 +678,13 @@ Public Class HoleCSink
                 Utils.DecrementUpdateLocks()
             End Try
             If IsCountersinkCandidate = True Then
-                ' Each timer is paired with the shape of its own call, so a second PostUpdate
-                ' within 100 ms does not replace the first one's shape.
                 ' One-shot 100 ms timer. The thread image is set after PostUpdate has
                 ' returned, not inside it. Elapsed runs on a thread-pool thread, because no
                 ' SynchronizingObject is set.
                 Dim CS_Timer As New System.Timers.Timer(100)
-                SyncLock m_TimerShapes
-                    m_TimerShapes(CS_Timer) = shape
-                End SyncLock
-                AddHandler CS_Timer.Elapsed, AddressOf OnTimedEvent
+                ' Each timer rebuilds the shape of its own call, so a second PostUpdate within
+                ' 100 ms does not replace the first one's shape.
+                AddHandler CS_Timer.Elapsed, Sub(source As Object, e As System.Timers.ElapsedEventArgs) OnTimedEvent(shape)
                 CS_Timer.Enabled = True
                 CS_Timer.AutoReset = False
             End If
@@ -697,17 +693,11 @@ Public Class HoleCSink
         End Try
     End Sub
 
-    Private Sub OnTimedEvent(ByVal source As Object, ByVal e As System.Timers.ElapsedEventArgs)
-        Dim timedShape As Object = Nothing
-        SyncLock m_TimerShapes
-            If m_TimerShapes.TryGetValue(source, timedShape) Then m_TimerShapes.Remove(source)
-        End SyncLock
-        If Not timedShape Is Nothing Then
-            ' A fresh instance does the work, so this object's fields are not overwritten by
-            ' the reread. Removing the entry makes any later timer firing do nothing.
-            Dim hole As New HoleCSink
-            hole.UpdateThread(timedShape)
-        End If
+    Private Sub OnTimedEvent(ByVal shape As Object)
+        ' A fresh instance does the work, so this object's fields are not overwritten by the
+        ' reread.
+        Dim hole As New HoleCSink
+        hole.UpdateThread(shape)
     End Sub
 
     Public Sub UpdateThread(ByVal Shape As Object)
