@@ -10,6 +10,7 @@ Module Utils
     Private Const FILE_THREAD_TEXTURE As String = "3iaoftt.jpg"
 
     Private lastUniqueID As Long
+    Private ReadOnly uniqueIDLock As New Object
 
     ''' <summary>
     ''' Sets the UI culture of the calling thread only, from the Language value under the current
@@ -470,16 +471,13 @@ Module Utils
     ''' <summary>
     ''' Derived from the local clock. Ticks count 100-nanosecond steps, so dividing by 60 gives one
     ''' step per 6 microseconds. The division is floating-point, and CLng rounds the result to the
-    ''' nearest whole number.
+    ''' nearest whole number. Within one run it always rises by at least 1 over the previous ID.
     ''' </summary>
     Public Function GenerateUniqueID() As Long
-        Dim candidate As Long = CLng(Now.Ticks / 60)
-        Dim previous As Long
-        Do
-            previous = Interlocked.Read(lastUniqueID)
-            Dim nextId As Long = Math.Max(candidate, previous + 1)
-            If Interlocked.CompareExchange(lastUniqueID, nextId, previous) = previous Then Return nextId
-        Loop
+        SyncLock uniqueIDLock
+            lastUniqueID = Math.Max(CLng(Now.Ticks / 60), lastUniqueID + 1)
+            Return lastUniqueID
+        End SyncLock
     End Function
 
     ''' <summary>
