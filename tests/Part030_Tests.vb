@@ -294,14 +294,15 @@ Public Class Part030_Tests
         Click(dlg, 1500, 0)
         Sk(dlg).Refresh()
         Dim w = CType(Sk(dlg).WallList(0), Wall)
-        Dim obj = IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.Temp, "GARDENIAWall.obj")
-        IO.File.Delete(obj)
-        C(dlg, "tsBtnCrea3D").PerformClick()
-        Assert.Equal(((w.P1.X - w.P0.X) * 2700 - 900 * 2100) * 200 / 1000000.0, ObjVolume(obj) / 1000000.0, 3)
+        Assert.Equal(((w.P1.X - w.P0.X) * 2700 - 900 * 2100) * 200 / 1000000.0, Built3DVolume(dlg, "GARDENIAWall.obj") / 1000000.0, 3)
     End Sub
 
-    ''' <summary>The volume of the solid an OBJ file holds, by the divergence theorem.</summary>
-    Private Shared Function ObjVolume(obj As String) As Double
+    ''' <summary>Creates the 3D room in the viewer and gives the volume of the solid its OBJ writer leaves in the named
+    ''' file, by the divergence theorem.</summary>
+    Private Shared Function Built3DVolume(dlg As Form, file As String) As Double
+        Dim obj = IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.Temp, file)
+        IO.File.Delete(obj)
+        C(dlg, "tsBtnCrea3D").PerformClick()
         Dim v As New List(Of Double())
         Dim vol = 0.0
         For Each l In IO.File.ReadAllLines(obj).Select(Function(s) s.Split(" "c))
@@ -329,9 +330,6 @@ Public Class Part030_Tests
             Click(dlg, p.Item1, p.Item2)
         Next
         CType(Sk(dlg).PolyList(0), Polyline).Elements(0).EllipticalRatio = 0.5
-        Dim obj = IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.Temp, "GARDENIAPoly.obj")
-        IO.File.Delete(obj)
-        C(dlg, "tsBtnCrea3D").PerformClick()
-        Assert.Equal((4000 * 3000 - Math.PI * 2000 ^ 2 / 2) * 150 / 1000000000.0, ObjVolume(obj) / 1000000000.0, 1)
+        Assert.Equal((4000 * 3000 - Math.PI * 2000 ^ 2 / 2) * 150 / 1000000000.0, Built3DVolume(dlg, "GARDENIAPoly.obj") / 1000000000.0, 1)
     End Sub
 End Class
