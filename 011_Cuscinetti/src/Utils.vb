@@ -480,10 +480,16 @@ Module Utils
     Return strName
   End Function
 
+  Private lastUniqueID As Long
+  Private ReadOnly uniqueIDLock As New Object
+
   Public Function GenerateUniqueID() As Long
     ' DateTime ticks are 100 ns, so the value steps every 6 µs. Calls closer together than the
-    ' clock's resolution return the same value.
-    GenerateUniqueID = Math.Round(DateTime.Now.Ticks / 60)
+    ' clock's resolution get the previous value plus 1.
+    SyncLock uniqueIDLock
+      lastUniqueID = Math.Max(CLng(DateTime.Now.Ticks / 60), lastUniqueID + 1)
+      Return lastUniqueID
+    End SyncLock
   End Function
 
   Public Function GetGlobalMtrxOfShape(ByVal objShape As Object) As ICAOCommon.ICMatrix4d

@@ -506,11 +506,17 @@ Module Utils
         objSceneUtil = Nothing
     End Function
 
+    Private lastUniqueID As Long
+    Private ReadOnly uniqueIDLock As New Object
+
     Public Function GenerateUniqueID() As Long
         ' Ticks count 100-nanosecond intervals, and dividing by 60 makes the ID change only every
-        ' few microseconds, so calls made close together can return the same value. Example: 600
-        ' ticks give 10.
-        GenerateUniqueID = Math.Round(Date.Now.Ticks / 60)
+        ' few microseconds, so calls made close together get the previous value plus 1. Example:
+        ' 600 ticks give 10.
+        SyncLock uniqueIDLock
+            lastUniqueID = Math.Max(CLng(DateTime.Now.Ticks / 60), lastUniqueID + 1)
+            Return lastUniqueID
+        End SyncLock
     End Function
 
     ''' <summary>

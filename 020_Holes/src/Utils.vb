@@ -150,14 +150,17 @@ Module Utils
         dblz = Math.Abs(bShape.BoundingBox(9))
     End Sub
 
+    Private lastUniqueID As Long
+    Private ReadOnly uniqueIDLock As New Object
+
     Public Function GenerateUniqueID() As Long
         Randomize()
-        ' DateTime ticks divided by 60, so calls within the same 6 µs (60 ticks of 100 ns) return
-        ' the same ID.
-        Dim _
-            lucID As _
-            Long = CLng(DateTime.Now.Ticks / 60)
-        Return lucID
+        ' DateTime ticks divided by 60, so calls within the same 6 µs (60 ticks of 100 ns) get the
+        ' previous ID plus 1.
+        SyncLock uniqueIDLock
+            lastUniqueID = Math.Max(CLng(DateTime.Now.Ticks / 60), lastUniqueID + 1)
+            Return lastUniqueID
+        End SyncLock
     End Function
 
     Public Function getHoleVersion(ByVal objHole As Object) As Integer

@@ -243,8 +243,14 @@ Module Utils
         End Try
     End Sub
 
+    Private lastUniqueID As Long
+    Private ReadOnly uniqueIDLock As New Object
+
     Public Function GenerateUniqueID() As Long
-        Return Math.Round(Date.Now.Ticks / 60)
+        SyncLock uniqueIDLock
+            lastUniqueID = Math.Max(CLng(DateTime.Now.Ticks / 60), lastUniqueID + 1)
+            Return lastUniqueID
+        End SyncLock
     End Function
 
     ''' <summary>

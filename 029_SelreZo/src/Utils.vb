@@ -660,14 +660,19 @@ Module Utils
 
     End Function
 
+    Private lastUniqueID As Long
+    Private ReadOnly uniqueIDLock As New Object
+
     Public Function GenerateUniqueID() As Long
 
         ' Ticks count 100-nanosecond units, so dividing by 60 makes the ID step once every 6
-        ' microseconds. Two calls within that span return the same ID. The division is floating
-        ' point, and CLng rounds the result to the nearest whole number. For example, 6,000,000
-        ' ticks give 100,000.
-        GenerateUniqueID = CLng(DateTime.Now.Ticks / 60)
-
+        ' microseconds. Two calls within that span get the previous ID plus 1. The division is
+        ' floating point, and CLng rounds the result to the nearest whole number. For example,
+        ' 6,000,000 ticks give 100,000.
+        SyncLock uniqueIDLock
+            lastUniqueID = Math.Max(CLng(DateTime.Now.Ticks / 60), lastUniqueID + 1)
+            Return lastUniqueID
+        End SyncLock
     End Function
 
     Public Function GetUniqueIDOfComponent(ByVal objShape As Object) As Long
