@@ -336,6 +336,7 @@ Partial Public Class ICAppSketcher
                 End If
             End If
         Catch ex As Exception
+            MessageBox.Show(ex.ToString)
         End Try
     End Sub
 
@@ -385,6 +386,12 @@ Partial Public Class ICAppSketcher
                 For i = 0 To strFileBuff.Length - 2 'otherwise it creates ann extra unwanted row
                     TxtVariant.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10 + i).Value = strFileBuff(i)
                 Next
+
+                'clear the old rows left past the new end
+                Do While TxtVariant.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10 + i).Value <> ""
+                    TxtVariant.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10 + i).Value = ""
+                    i += 1
+                Loop
 
                 Erase strFileBuff
 
@@ -524,6 +531,11 @@ Partial Public Class ICAppSketcher
         Catch ex As Exception
             ' After an error is reported, the page is still fitted and updated below.
             MessageBox.Show(ex.ToString)
+            If m_cDlgDevDeptCreator IsNot Nothing Then
+                m_cDlgDevDeptCreator.Close()
+                m_cDlgDevDeptCreator.Dispose()
+                m_cDlgDevDeptCreator = Nothing
+            End If
         End Try
 
         'update page & pane
