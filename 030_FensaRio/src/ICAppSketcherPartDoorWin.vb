@@ -49,8 +49,8 @@ Partial Public Class ICAppSketcher
 
             ' The end point lies Width along Angle (degrees) from Position. At Angle 0 it is along
             ' +X, at Angle 90 along +Y.
-            Dim xEnd As Double = cUnit.ConvertUnits(m_objICPage, cWinDoor.Position.X + dWith * Math.Cos(cWinDoor.Angle * Math.PI / 180.0), m_iUnits, iPageUnit)
-            Dim yEnd As Double = cUnit.ConvertUnits(m_objICPage, cWinDoor.Position.Y + dWith * Math.Sin(cWinDoor.Angle * Math.PI / 180.0), m_iUnits, iPageUnit)
+            Dim xEnd As Double = xSTart + dWith * Math.Cos(cWinDoor.Angle * Math.PI / 180.0)
+            Dim yEnd As Double = ySTart + dWith * Math.Sin(cWinDoor.Angle * Math.PI / 180.0)
 
             ' Base, right side, top, left side. Each edge ends where the next begins, so the curve
             ' is a closed rectangle standing upright.
@@ -155,8 +155,8 @@ Partial Public Class ICAppSketcher
                     Dim dProjH As Double = cUnit.ConvertUnits(m_objICPage, cWinDoor.Height, m_iUnits, iPageUnit)
                     ' The larger of the two axis projections. At Angle 0 or 90 it equals the
                     ' width. At Angle 45 it is about 0.707 × width.
-                    Dim ProjX As Double = (dProjW) * Math.Cos(cWinDoor.Angle * Math.PI / 180.0)
-                    Dim ProjY As Double = (dProjW) * Math.Sin(cWinDoor.Angle * Math.PI / 180.0)
+                    Dim ProjX As Double = Math.Abs((dProjW) * Math.Cos(cWinDoor.Angle * Math.PI / 180.0))
+                    Dim ProjY As Double = Math.Abs((dProjW) * Math.Sin(cWinDoor.Angle * Math.PI / 180.0))
                     With ObjSurfaceFinish
                         .PreserveAspectRatio(1) = False
                         .ProjectionHeight(1) = dProjH
@@ -239,8 +239,8 @@ Partial Public Class ICAppSketcher
                     Dim xSTart As Double = cUnit.ConvertUnits(m_objICPage, cDoorWin.Position.X, m_iUnits, iPageUnit)
                     Dim ySTart As Double = cUnit.ConvertUnits(m_objICPage, cDoorWin.Position.Y, m_iUnits, iPageUnit)
 
-                    Dim xEnd As Double = cUnit.ConvertUnits(m_objICPage, cDoorWin.Position.X + dWith * Math.Cos(cDoorWin.Angle * Math.PI / 180.0), m_iUnits, iPageUnit)
-                    Dim yEnd As Double = cUnit.ConvertUnits(m_objICPage, cDoorWin.Position.Y + dWith * Math.Sin(cDoorWin.Angle * Math.PI / 180.0), m_iUnits, iPageUnit)
+                    Dim xEnd As Double = xSTart + dWith * Math.Cos(cDoorWin.Angle * Math.PI / 180.0)
+                    Dim yEnd As Double = ySTart + dWith * Math.Sin(cDoorWin.Angle * Math.PI / 180.0)
 
                     Dim pVect As New devDept.Geometry.Vector3D(New devDept.Geometry.Point3D(xSTart, ySTart, dZpos), New devDept.Geometry.Point3D(xEnd, yEnd, dZpos))
                     Dim pVect1 As New devDept.Geometry.Vector3D(New devDept.Geometry.Point3D(xSTart, ySTart, dZpos), New devDept.Geometry.Point3D(xEnd, yEnd, dZpos + dHeight))
