@@ -219,6 +219,7 @@ Public Class Ligth
             If Me.m_bIsOnEdit = True Then
                 Rect = New Rectangle(pt.X - 4, pt.Y - 4, 8, 8)
                 g.FillRectangle(Brushes.Yellow, Rect)
+                pen.Dispose()
                 pen = New Pen(Brushes.Red, -1)
                 g.DrawEllipse(pen, pt.X - 5, pt.Y - 5, 10, 10)
             End If
@@ -234,6 +235,7 @@ Public Class Ligth
         Dim cdlgLigth As New dlgLigth
         cdlgLigth.ActiveLigth = Me
         cdlgLigth.ShowDialog()
+        cdlgLigth.Dispose()
         '-- Set to free Selection tool -- 
         m_cSketcher.DisableInteractor()
         m_cSketcher.Invalidate()
@@ -261,8 +263,8 @@ Public Class Ligth
             If (m_bIsOnEdit = True) Then
                 m_cSketcher.Invalidate()
                 m_bIsOnEdit = False
-                ' Direct field write, so m_cColor is not reset here.
-                m_bIsSelected = False
+                ' Set through the property, so m_cColor is reset here as well.
+                IsSelected = False
                 m_cSketcher.DisableInteractor()
                 Return True
             Else
@@ -332,7 +334,7 @@ Public Class Ligth
                 Return True
             Else
                 m_bIsOnEdit = False
-                m_bIsSelected = False
+                IsSelected = False
                 m_cSketcher.DisableInteractor()
                 m_cSketcher.Invalidate()
             End If
@@ -488,7 +490,7 @@ Public Class Ligth
             sLine = cStreamReader.ReadLine
             Return True
         Catch ex As Exception
-            Stop
+            If System.Diagnostics.Debugger.IsAttached Then Stop
             Return False
         End Try
 
