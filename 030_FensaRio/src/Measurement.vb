@@ -91,10 +91,12 @@ Public Class Measurement
         pM0 = m_cSketcher.ConvertModelPoint2Video(m_cP1)
         pMT = m_cSketcher.ConvertModelPoint2Video(m_cP0)
 
-        g.DrawEllipse(New Pen(Brushes.Red, -1), pMT.X - 5, pMT.Y - 5, 10, 10)
-        g.DrawEllipse(New Pen(Brushes.Red, -1), pM0.X - 5, pM0.Y - 5, 10, 10)
+        Using cRedPen As New Pen(Brushes.Red, -1), cGreenPen As New Pen(Brushes.Green, 3)
+            g.DrawEllipse(cRedPen, pMT.X - 5, pMT.Y - 5, 10, 10)
+            g.DrawEllipse(cRedPen, pM0.X - 5, pM0.Y - 5, 10, 10)
 
-        g.DrawLine(New Pen(Brushes.Green, 3), pMT, pM0)
+            g.DrawLine(cGreenPen, pMT, pM0)
+        End Using
 
         dTextAngle = Math.Round(Utils.GetAngleBetweenTwoPoints(m_cP0, m_cP1))
         pT0 = pM0
@@ -114,6 +116,7 @@ Public Class Measurement
         dDist = Math.Round(Utils.GetPointDistance(m_cP0, m_cP1), 2)
         g.DrawString("D = " & System.Math.Round(Math.Abs(dDist), 2), FontConsolas, Brushes.DarkGreen, pT0, StringFormat.GenericTypographic)
         g.DrawString("A = " & System.Math.Round(Math.Abs(dTextAngle), 2), FontConsolas, Brushes.DarkRed, pTT)
+        FontConsolas.Dispose()
     End Sub
 
     Public Function ProcessMouseButtonDown(e As System.Windows.Forms.MouseEventArgs) As Boolean
@@ -174,7 +177,7 @@ Public Class Measurement
                 Case Is = WW.Cad.Model.DrawingUnits.Inches
                     cDlgMeasure.lblUM.Text = "in."
                 Case Is = WW.Cad.Model.DrawingUnits.Yards
-                    cDlgMeasure.lblUM.Text = "yn."
+                    cDlgMeasure.lblUM.Text = "yd."
                 Case Else
                     cDlgMeasure.lblUM.Text = "Unknow"
             End Select
@@ -186,6 +189,7 @@ Public Class Measurement
             cDlgMeasure.txtAngle.Text = dAngle
 
             cDlgMeasure.ShowDialog()
+            cDlgMeasure.Dispose()
             cDlgMeasure = Nothing
 
         End If
@@ -304,7 +308,9 @@ Public Class Measurement
         ' or NaN when dRealMeasure is also 0.
         dScaleFact = (dRealMeasure / dIntor) * dFactorNewUM
 
-        m_cSketcher.ScaleReferenceImage(dScaleFact)
+        If dScaleFact > 0 AndAlso Not Double.IsInfinity(dScaleFact) Then
+            m_cSketcher.ScaleReferenceImage(dScaleFact)
+        End If
 
         m_cSketcher.DisableInteractor()
     End Sub
