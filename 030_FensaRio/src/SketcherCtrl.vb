@@ -1285,6 +1285,7 @@ Partial Public Class SketcherCtrl
                 SetActiveCommand(commandType.Cmd_MeasureToScaleRefImage)
 
                 m_strImageReferenceFile = strFile
+                OpenImageReferenceFile = True
             Catch ex As Exception
 
             End Try
@@ -1329,6 +1330,7 @@ Partial Public Class SketcherCtrl
                 ScaleReferenceImage(m_dImageReferenceScale)
 
                 m_strImageReferenceFile = strFile
+                SetImageReferenceFile = True
 
             Catch ex As Exception
 
@@ -1488,9 +1490,9 @@ Partial Public Class SketcherCtrl
 
                 '-- Compute the pan & zoom matrix
                 Dim mView As WW.Math.Matrix4D = Transformation4D.Translation(m_cVecTranslation) * _
-                        Transformation4D.Translation(dHeight, dWidth, 0) * _
+                        Transformation4D.Translation(dWidth, dHeight, 0) * _
                         Transformation4D.Scaling(m_dZoomFactor) * _
-                        Transformation4D.Translation(-dHeight, -dWidth, 0)
+                        Transformation4D.Translation(-dWidth, -dHeight, 0)
 
                 Dim cCorner1 As Point3D = m_cModelBounds.Corner1
                 Dim cCorner2 As Point3D = m_cModelBounds.Corner2
@@ -1932,7 +1934,7 @@ Partial Public Class SketcherCtrl
 
             OpenSkecthFile = True
         Catch ex As Exception
-            Stop
+            If System.Diagnostics.Debugger.IsAttached Then Stop
 
             OpenSkecthFile = False
         Finally
