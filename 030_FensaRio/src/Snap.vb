@@ -108,9 +108,10 @@ Public Class Snap
     '******************************************************************************                
     Public Sub New(ByVal cSketcher As SketcherCtrl)
         m_cSketcher = cSketcher
-        ' System.Timers.Timer raises Elapsed on a thread-pool thread, so SnapTimedEvent runs
-        ' outside the UI thread.
+        ' Elapsed is marshalled to the sketcher control's thread, so SnapTimedEvent runs
+        ' on the UI thread.
         m_cSnapTimer = New Timers.Timer
+        m_cSnapTimer.SynchronizingObject = m_cSketcher
         AddHandler m_cSnapTimer.Elapsed, New System.Timers.ElapsedEventHandler(AddressOf SnapTimedEvent)
         m_cSnapTimer.Interval = m_iSensibility
         m_cSnapTimer.Enabled = False
@@ -231,7 +232,7 @@ Public Class Snap
         If m_foundSnapAtProjectedIntersection Then
             ' The red dot covers the green one when the snap sits on a guide-line
             ' intersection.
-            g.FillEllipse(New System.Drawing.Pen(Brushes.Red).Brush, cVideoSnapPosition.X - 4, cVideoSnapPosition.Y - 4, 8, 8)
+            g.FillEllipse(Brushes.Red, cVideoSnapPosition.X - 4, cVideoSnapPosition.Y - 4, 8, 8)
         End If
 
         If m_bEnableProjectedSnap Then
@@ -311,6 +312,7 @@ Public Class Snap
         ' Both flags are cleared on every move. A snap only survives while the current cursor
         ' position keeps finding it.
         m_bProjectedSnapFound = False
+        m_foundSnapAtProjectedIntersection = False
 
         If Not m_cProjectedLines Is Nothing Then
             m_cProjectedLines.Clear()
@@ -793,7 +795,7 @@ Public Class Snap
                         If cLWPolyLine.Closed Then
                             ' The closing edge joins vertex 0 to the last vertex.
                             Dim cSegment As New Segment2D(cLWPolyLine.Vertices(0).Position, cLWPolyLine.Vertices(cLWPolyLine.Vertices.Count - 1).Position)
-                            m_cGeometries.Add(cSegment)
+                            If (Not m_cGeometries.Contains(cSegment)) Then m_cGeometries.Add(cSegment)
                         End If
 
                     Case "POLYLINE"
@@ -817,7 +819,7 @@ Public Class Snap
                             ' Aggiungo l'ultimo segmento se è chiuso il poligono
                             If cPolyLine.Closed Then
                                 Dim cSegment As New Segment2D(cPolyLine.Vertices.Item(0).Position, cPolyLine.Vertices.Item(cPolyLine.Vertices.Count - 1).Position)
-                                m_cGeometries.Add(cSegment)
+                                If (Not m_cGeometries.Contains(cSegment)) Then m_cGeometries.Add(cSegment)
                             End If
                         Else
 
@@ -837,7 +839,7 @@ Public Class Snap
                             ' Aggiungo l'ultimo segmento se è chiuso il poligono
                             If cPolyLine.Closed Then
                                 Dim cSegment As New Segment2D(cPolyLine.Vertices.Item(0).Position, cPolyLine.Vertices.Item(cPolyLine.Vertices.Count - 1).Position)
-                                m_cGeometries.Add(cSegment)
+                                If (Not m_cGeometries.Contains(cSegment)) Then m_cGeometries.Add(cSegment)
                             End If
                         End If
 
@@ -853,7 +855,11 @@ Public Class Snap
                         Dim cP2 As Point3D = New Point3D(cArc.Center.X + cArc.Radius * Math.Cos(cArc.EndAngle), cArc.Center.Y + cArc.Radius * Math.Sin(cArc.EndAngle), 0)
 
                         ' Recupero il punto intermedio
-                        Dim cP3 As Point3D = New Point3D(cArc.Center.X + cArc.Radius * Math.Cos(cArc.StartAngle + ((cArc.StartAngle + cArc.EndAngle) / 2)), cArc.Center.Y + cArc.Radius * Math.Sin(cArc.StartAngle + ((cArc.StartAngle + cArc.EndAngle) / 2)), 0)
+                        ' The arc runs counter-clockwise from StartAngle to EndAngle, so an end
+                        ' angle not above the start lies one turn further on.
+                        Dim dEndAngle As Double = cArc.EndAngle
+                        If dEndAngle <= cArc.StartAngle Then dEndAngle += 2 * Math.PI
+                        Dim cP3 As Point3D = New Point3D(cArc.Center.X + cArc.Radius * Math.Cos((cArc.StartAngle + dEndAngle) / 2), cArc.Center.Y + cArc.Radius * Math.Sin((cArc.StartAngle + dEndAngle) / 2), 0)
 
                         ' Creo il segmento di spessore dell'arco
                         Dim cSegment As Segment2D = New Segment2D(Utils.ConvPoint3D2Point2D(cArc.Center), Utils.ConvPoint3D2Point2D(cP1))
@@ -864,6 +870,7 @@ Public Class Snap
                         If (Not m_cGeometries.Contains(cSegment)) Then
                             m_cGeometries.Add(cSegment)
                             m_cGeometries.Add(cSegment1)
+                            m_cGeometries.Add(cSegment2)
                             HighlightPoint(Utils.ConvPoint3D2Point2D(cArc.Center))
                             HighlightPoint(Utils.ConvPoint3D2Point2D(cP1))
                             HighlightPoint(Utils.ConvPoint3D2Point2D(cP2))
@@ -921,7 +928,8 @@ Public Class Snap
                 End If
 
             Catch ex As Exception
-                Debugger.Break()
+                Trace.WriteLine(ex.ToString())
+                If Debugger.IsAttached Then Debugger.Break()
             End Try
 
         End If
