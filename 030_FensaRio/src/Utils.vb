@@ -671,6 +671,9 @@ ERR_XformShapeToIZElement:
                     Dim dblMinX As Double
                     Dim dblMinY As Double
                     Dim dblMinZ As Double
+                    Dim dblTrX As Double
+                    Dim dblTrY As Double
+                    Dim dblTrZ As Double
                     Dim lowX As Double
                     Dim lowY As Double
                     Dim lowZ As Double
@@ -712,29 +715,28 @@ ERR_XformShapeToIZElement:
                     matrTransGlob.Value(3, 1) = xMatrix(13)
                     matrTransGlob.Value(3, 2) = xMatrix(14)
                     matrTransGlob.Value(3, 3) = xMatrix(15)
-                    ' GetTranslation fills dblMinX/Y/Z with the element's global translation.
-                    ' These same variables are added to every rotated corner below and later also
-                    ' take the running minimum.
-                    matrTransGlob.GetTranslation(dblMinX, dblMinY, dblMinZ)
+                    ' GetTranslation fills dblTrX/Y/Z with the element's global translation, which
+                    ' is added to every rotated corner below; dblMinX/Y/Z take the running minimum.
+                    matrTransGlob.GetTranslation(dblTrX, dblTrY, dblTrZ)
                     matrTransGlob.GetVectorAxisAndAngle(axisRot, anglRot)
 
                     ' vBBoxPart 0-2 are read as the local minimum corner and 3-5 as the maximum.
                     ' Other corners mix the two; for example, (0, 4, 2) is min X, max Y, min Z.
                     vctMinBB.X = vBBoxPart(0) : vctMinBB.Y = vBBoxPart(1) : vctMinBB.Z = vBBoxPart(2)
                     vctMinBB.RotateAboutArbitraryAxis(axisRot, anglRot)
-                    vBBox(0) = vctMinBB.X + dblMinX : vBBox(1) = vctMinBB.Y + dblMinY : vBBox(2) = vctMinBB.Z + dblMinZ
+                    vBBox(0) = vctMinBB.X + dblTrX : vBBox(1) = vctMinBB.Y + dblTrY : vBBox(2) = vctMinBB.Z + dblTrZ
 
                     vctMinBB.X = vBBoxPart(3) : vctMinBB.Y = vBBoxPart(4) : vctMinBB.Z = vBBoxPart(5)
                     vctMinBB.RotateAboutArbitraryAxis(axisRot, anglRot)
-                    vBBox(3) = vctMinBB.X + dblMinX : vBBox(4) = vctMinBB.Y + dblMinY : vBBox(5) = vctMinBB.Z + dblMinZ
+                    vBBox(3) = vctMinBB.X + dblTrX : vBBox(4) = vctMinBB.Y + dblTrY : vBBox(5) = vctMinBB.Z + dblTrZ
 
                     vctMinBB.X = vBBoxPart(0) : vctMinBB.Y = vBBoxPart(4) : vctMinBB.Z = vBBoxPart(2)
                     vctMinBB.RotateAboutArbitraryAxis(axisRot, anglRot)
-                    lowX = vctMinBB.X + dblMinX : lowY = vctMinBB.Y + dblMinY : lowZ = vctMinBB.Z + dblMinZ
+                    lowX = vctMinBB.X + dblTrX : lowY = vctMinBB.Y + dblTrY : lowZ = vctMinBB.Z + dblTrZ
 
                     vctMinBB.X = vBBoxPart(3) : vctMinBB.Y = vBBoxPart(1) : vctMinBB.Z = vBBoxPart(5)
                     vctMinBB.RotateAboutArbitraryAxis(axisRot, anglRot)
-                    highX = vctMinBB.X + dblMinX : highY = vctMinBB.Y + dblMinY : highZ = vctMinBB.Z + dblMinZ
+                    highX = vctMinBB.X + dblTrX : highY = vctMinBB.Y + dblTrY : highZ = vctMinBB.Z + dblTrZ
 
                     'Valori Min e Max BBox Globale
                     dblMinX = getMinValue(vBBox(0), vBBox(3), lowX, highX)
@@ -759,11 +761,11 @@ ERR_XformShapeToIZElement:
                     'GIRO DELL'ASSE VERTICALE
                     vctMinBB.X = vBBoxPart(0) : vctMinBB.Y = vBBoxPart(1) : vctMinBB.Z = vBBoxPart(5)
                     vctMinBB.RotateAboutArbitraryAxis(axisRot, anglRot)
-                    lowX = vctMinBB.X + dblMinX : lowY = vctMinBB.Y + dblMinY : lowZ = vctMinBB.Z + dblMinZ
+                    lowX = vctMinBB.X + dblTrX : lowY = vctMinBB.Y + dblTrY : lowZ = vctMinBB.Z + dblTrZ
 
                     vctMinBB.X = vBBoxPart(3) : vctMinBB.Y = vBBoxPart(4) : vctMinBB.Z = vBBoxPart(2)
                     vctMinBB.RotateAboutArbitraryAxis(axisRot, anglRot)
-                    highX = vctMinBB.X + dblMinX : highY = vctMinBB.Y + dblMinY : highZ = vctMinBB.Z + dblMinZ
+                    highX = vctMinBB.X + dblTrX : highY = vctMinBB.Y + dblTrY : highZ = vctMinBB.Z + dblTrZ
 
                     dblMinX = getMinValue(vBBox(0), vBBox(3), lowX, highX)
                     dblMinY = getMinValue(vBBox(1), vBBox(4), lowY, highY)
@@ -782,11 +784,11 @@ ERR_XformShapeToIZElement:
                     'GIRO VERTICALE
                     vctMinBB.X = vBBoxPart(0) : vctMinBB.Y = vBBoxPart(1) : vctMinBB.Z = vBBoxPart(5)
                     vctMinBB.RotateAboutArbitraryAxis(axisRot, anglRot)
-                    lowX = vctMinBB.X + dblMinX : lowY = vctMinBB.Y + dblMinY : lowZ = vctMinBB.Z + dblMinZ
+                    lowX = vctMinBB.X + dblTrX : lowY = vctMinBB.Y + dblTrY : lowZ = vctMinBB.Z + dblTrZ
 
                     vctMinBB.X = vBBoxPart(3) : vctMinBB.Y = vBBoxPart(1) : vctMinBB.Z = vBBoxPart(2)
                     vctMinBB.RotateAboutArbitraryAxis(axisRot, anglRot)
-                    highX = vctMinBB.X + dblMinX : highY = vctMinBB.Y + dblMinY : highZ = vctMinBB.Z + dblMinZ
+                    highX = vctMinBB.X + dblTrX : highY = vctMinBB.Y + dblTrY : highZ = vctMinBB.Z + dblTrZ
 
                     dblMinX = getMinValue(vBBox(0), vBBox(3), lowX, highX)
                     dblMinY = getMinValue(vBBox(1), vBBox(4), lowY, highY)
@@ -805,11 +807,11 @@ ERR_XformShapeToIZElement:
                     'GIRO DELL'ASSE VERTICALE
                     vctMinBB.X = vBBoxPart(0) : vctMinBB.Y = vBBoxPart(4) : vctMinBB.Z = vBBoxPart(5)
                     vctMinBB.RotateAboutArbitraryAxis(axisRot, anglRot)
-                    lowX = vctMinBB.X + dblMinX : lowY = vctMinBB.Y + dblMinY : lowZ = vctMinBB.Z + dblMinZ
+                    lowX = vctMinBB.X + dblTrX : lowY = vctMinBB.Y + dblTrY : lowZ = vctMinBB.Z + dblTrZ
 
                     vctMinBB.X = vBBoxPart(3) : vctMinBB.Y = vBBoxPart(1) : vctMinBB.Z = vBBoxPart(2)
                     vctMinBB.RotateAboutArbitraryAxis(axisRot, anglRot)
-                    highX = vctMinBB.X + dblMinX : highY = vctMinBB.Y + dblMinY : highZ = vctMinBB.Z + dblMinZ
+                    highX = vctMinBB.X + dblTrX : highY = vctMinBB.Y + dblTrY : highZ = vctMinBB.Z + dblTrZ
 
                     dblMinX = getMinValue(vBBox(0), vBBox(3), lowX, highX)
                     dblMinY = getMinValue(vBBox(1), vBBox(4), lowY, highY)
@@ -828,11 +830,11 @@ ERR_XformShapeToIZElement:
                     '-----------
                     vctMinBB.X = vBBoxPart(0) : vctMinBB.Y = vBBoxPart(1) : vctMinBB.Z = vBBoxPart(2)
                     vctMinBB.RotateAboutArbitraryAxis(axisRot, anglRot)
-                    lowX = vctMinBB.X + dblMinX : lowY = vctMinBB.Y + dblMinY : lowZ = vctMinBB.Z + dblMinZ
+                    lowX = vctMinBB.X + dblTrX : lowY = vctMinBB.Y + dblTrY : lowZ = vctMinBB.Z + dblTrZ
 
                     vctMinBB.X = vBBoxPart(3) : vctMinBB.Y = vBBoxPart(4) : vctMinBB.Z = vBBoxPart(5)
                     vctMinBB.RotateAboutArbitraryAxis(axisRot, anglRot)
-                    highX = vctMinBB.X + dblMinX : highY = vctMinBB.Y + dblMinY : highZ = vctMinBB.Z + dblMinZ
+                    highX = vctMinBB.X + dblTrX : highY = vctMinBB.Y + dblTrY : highZ = vctMinBB.Z + dblTrZ
 
                     dblMinX = getMinValue(vBBox(0), vBBox(3), lowX, highX)
                     dblMinY = getMinValue(vBBox(1), vBBox(4), lowY, highY)
@@ -890,6 +892,9 @@ ERR_XformShapeToIZElement:
         Dim dblMinX As Double
         Dim dblMinY As Double
         Dim dblMinZ As Double
+        Dim dblTrX As Double
+        Dim dblTrY As Double
+        Dim dblTrZ As Double
         Dim dblMaxX As Double
         Dim dblMaxY As Double
         Dim dblMaxZ As Double
@@ -928,14 +933,14 @@ ERR_XformShapeToIZElement:
         aMatrix.Value(3, 1) = xMatrix(13)
         aMatrix.Value(3, 2) = xMatrix(14)
         aMatrix.Value(3, 3) = xMatrix(15)
-        aMatrix.GetTranslation(dblMinX, dblMinY, dblMinZ)
+        aMatrix.GetTranslation(dblTrX, dblTrY, dblTrZ)
         aMatrix.GetVectorAxisAndAngle(axisRot, anglRot)
         vctMinBB.X = vBSBoxPart(0) : vctMinBB.Y = vBSBoxPart(1) : vctMinBB.Z = vBSBoxPart(2)
         vctMinBB.RotateAboutArbitraryAxis(axisRot, anglRot)
-        lowX = vctMinBB.X + dblMinX : lowY = vctMinBB.Y + dblMinY : lowZ = vctMinBB.Z + dblMinZ
+        lowX = vctMinBB.X + dblTrX : lowY = vctMinBB.Y + dblTrY : lowZ = vctMinBB.Z + dblTrZ
         vctMinBB.X = vBSBoxPart(3) : vctMinBB.Y = vBSBoxPart(4) : vctMinBB.Z = vBSBoxPart(5)
         vctMinBB.RotateAboutArbitraryAxis(axisRot, anglRot)
-        highX = vctMinBB.X + dblMinX : highY = vctMinBB.Y + dblMinY : highZ = vctMinBB.Z + dblMinZ
+        highX = vctMinBB.X + dblTrX : highY = vctMinBB.Y + dblTrY : highZ = vctMinBB.Z + dblTrZ
 
         'Valori Min e Max BBox Globale
         dblMinX = getMinValue(vBSBoxAss(0), vBSBoxAss(3), lowX, highX)
@@ -956,10 +961,10 @@ ERR_XformShapeToIZElement:
         'GIRO DELL'ASSE VERTICALE
         vctMinBB.X = vBSBoxPart(0) : vctMinBB.Y = vBSBoxPart(1) : vctMinBB.Z = vBSBoxPart(5)
         vctMinBB.RotateAboutArbitraryAxis(axisRot, anglRot)
-        lowX = vctMinBB.X + dblMinX : lowY = vctMinBB.Y + dblMinY : lowZ = vctMinBB.Z + dblMinZ
+        lowX = vctMinBB.X + dblTrX : lowY = vctMinBB.Y + dblTrY : lowZ = vctMinBB.Z + dblTrZ
         vctMinBB.X = vBSBoxPart(3) : vctMinBB.Y = vBSBoxPart(4) : vctMinBB.Z = vBSBoxPart(2)
         vctMinBB.RotateAboutArbitraryAxis(axisRot, anglRot)
-        highX = vctMinBB.X + dblMinX : highY = vctMinBB.Y + dblMinY : highZ = vctMinBB.Z + dblMinZ
+        highX = vctMinBB.X + dblTrX : highY = vctMinBB.Y + dblTrY : highZ = vctMinBB.Z + dblTrZ
 
 
         'Valori Min e Max BBox Globale
@@ -980,10 +985,10 @@ ERR_XformShapeToIZElement:
         'GIRO VERTICALE
         vctMinBB.X = vBSBoxPart(0) : vctMinBB.Y = vBSBoxPart(1) : vctMinBB.Z = vBSBoxPart(5)
         vctMinBB.RotateAboutArbitraryAxis(axisRot, anglRot)
-        lowX = vctMinBB.X + dblMinX : lowY = vctMinBB.Y + dblMinY : lowZ = vctMinBB.Z + dblMinZ
+        lowX = vctMinBB.X + dblTrX : lowY = vctMinBB.Y + dblTrY : lowZ = vctMinBB.Z + dblTrZ
         vctMinBB.X = vBSBoxPart(3) : vctMinBB.Y = vBSBoxPart(1) : vctMinBB.Z = vBSBoxPart(2)
         vctMinBB.RotateAboutArbitraryAxis(axisRot, anglRot)
-        highX = vctMinBB.X + dblMinX : highY = vctMinBB.Y + dblMinY : highZ = vctMinBB.Z + dblMinZ
+        highX = vctMinBB.X + dblTrX : highY = vctMinBB.Y + dblTrY : highZ = vctMinBB.Z + dblTrZ
 
         'Valori Min e Max BBox Globale
         dblMinX = getMinValue(vBSBoxAss(0), vBSBoxAss(3), lowX, highX)
@@ -1003,10 +1008,10 @@ ERR_XformShapeToIZElement:
         'GIRO DELL'ASSE VERTICALE
         vctMinBB.X = vBSBoxPart(0) : vctMinBB.Y = vBSBoxPart(4) : vctMinBB.Z = vBSBoxPart(5)
         vctMinBB.RotateAboutArbitraryAxis(axisRot, anglRot)
-        lowX = vctMinBB.X + dblMinX : lowY = vctMinBB.Y + dblMinY : lowZ = vctMinBB.Z + dblMinZ
+        lowX = vctMinBB.X + dblTrX : lowY = vctMinBB.Y + dblTrY : lowZ = vctMinBB.Z + dblTrZ
         vctMinBB.X = vBSBoxPart(3) : vctMinBB.Y = vBSBoxPart(1) : vctMinBB.Z = vBSBoxPart(2)
         vctMinBB.RotateAboutArbitraryAxis(axisRot, anglRot)
-        highX = vctMinBB.X + dblMinX : highY = vctMinBB.Y + dblMinY : highZ = vctMinBB.Z + dblMinZ
+        highX = vctMinBB.X + dblTrX : highY = vctMinBB.Y + dblTrY : highZ = vctMinBB.Z + dblTrZ
 
 
         'Valori Min e Max BBox Globale
@@ -1028,10 +1033,10 @@ ERR_XformShapeToIZElement:
         'VERTICALE X GIRO
         vctMinBB.X = vBSBoxPart(0) : vctMinBB.Y = vBSBoxPart(1) : vctMinBB.Z = vBSBoxPart(2)
         vctMinBB.RotateAboutArbitraryAxis(axisRot, anglRot)
-        lowX = vctMinBB.X + dblMinX : lowY = vctMinBB.Y + dblMinY : lowZ = vctMinBB.Z + dblMinZ
+        lowX = vctMinBB.X + dblTrX : lowY = vctMinBB.Y + dblTrY : lowZ = vctMinBB.Z + dblTrZ
         vctMinBB.X = vBSBoxPart(3) : vctMinBB.Y = vBSBoxPart(4) : vctMinBB.Z = vBSBoxPart(5)
         vctMinBB.RotateAboutArbitraryAxis(axisRot, anglRot)
-        highX = vctMinBB.X + dblMinX : highY = vctMinBB.Y + dblMinY : highZ = vctMinBB.Z + dblMinZ
+        highX = vctMinBB.X + dblTrX : highY = vctMinBB.Y + dblTrY : highZ = vctMinBB.Z + dblTrZ
 
 
         'Valori Min e Max BBox Globale
@@ -1053,10 +1058,10 @@ ERR_XformShapeToIZElement:
         'VERTICALE X GIRO
         vctMinBB.X = vBSBoxPart(0) : vctMinBB.Y = vBSBoxPart(1) : vctMinBB.Z = vBSBoxPart(5)
         vctMinBB.RotateAboutArbitraryAxis(axisRot, anglRot)
-        lowX = vctMinBB.X + dblMinX : lowY = vctMinBB.Y + dblMinY : lowZ = vctMinBB.Z + dblMinZ
+        lowX = vctMinBB.X + dblTrX : lowY = vctMinBB.Y + dblTrY : lowZ = vctMinBB.Z + dblTrZ
         vctMinBB.X = vBSBoxPart(3) : vctMinBB.Y = vBSBoxPart(1) : vctMinBB.Z = vBSBoxPart(2)
         vctMinBB.RotateAboutArbitraryAxis(axisRot, anglRot)
-        highX = vctMinBB.X + dblMinX : highY = vctMinBB.Y + dblMinY : highZ = vctMinBB.Z + dblMinZ
+        highX = vctMinBB.X + dblTrX : highY = vctMinBB.Y + dblTrY : highZ = vctMinBB.Z + dblTrZ
 
         'Valori Min e Max BBox Globale
         dblMinX = getMinValue(vBSBoxAss(0), vBSBoxAss(3), lowX, highX)
@@ -1077,10 +1082,10 @@ ERR_XformShapeToIZElement:
         'VERTICALE X GIRO
         vctMinBB.X = vBSBoxPart(0) : vctMinBB.Y = vBSBoxPart(4) : vctMinBB.Z = vBSBoxPart(5)
         vctMinBB.RotateAboutArbitraryAxis(axisRot, anglRot)
-        lowX = vctMinBB.X + dblMinX : lowY = vctMinBB.Y + dblMinY : lowZ = vctMinBB.Z + dblMinZ
+        lowX = vctMinBB.X + dblTrX : lowY = vctMinBB.Y + dblTrY : lowZ = vctMinBB.Z + dblTrZ
         vctMinBB.X = vBSBoxPart(3) : vctMinBB.Y = vBSBoxPart(1) : vctMinBB.Z = vBSBoxPart(2)
         vctMinBB.RotateAboutArbitraryAxis(axisRot, anglRot)
-        highX = vctMinBB.X + dblMinX : highY = vctMinBB.Y + dblMinY : highZ = vctMinBB.Z + dblMinZ
+        highX = vctMinBB.X + dblTrX : highY = vctMinBB.Y + dblTrY : highZ = vctMinBB.Z + dblTrZ
 
         'Valori Min e Max BBox Globale
         dblMinX = getMinValue(vBSBoxAss(0), vBSBoxAss(3), lowX, highX)
@@ -1104,10 +1109,10 @@ ERR_XformShapeToIZElement:
 
         vctMinBB.X = vBSBoxPart(0) : vctMinBB.Y = vBSBoxPart(1) : vctMinBB.Z = vBSBoxPart(2)
         vctMinBB.RotateAboutArbitraryAxis(axisRot, anglRot)
-        lowX = vctMinBB.X + dblMinX : lowY = vctMinBB.Y + dblMinY : lowZ = vctMinBB.Z + dblMinZ
+        lowX = vctMinBB.X + dblTrX : lowY = vctMinBB.Y + dblTrY : lowZ = vctMinBB.Z + dblTrZ
         vctMinBB.X = vBSBoxPart(3) : vctMinBB.Y = vBSBoxPart(4) : vctMinBB.Z = vBSBoxPart(5)
         vctMinBB.RotateAboutArbitraryAxis(axisRot, anglRot)
-        highX = vctMinBB.X + dblMinX : highY = vctMinBB.Y + dblMinY : highZ = vctMinBB.Z + dblMinZ
+        highX = vctMinBB.X + dblTrX : highY = vctMinBB.Y + dblTrY : highZ = vctMinBB.Z + dblTrZ
 
         'Valori Min e Max BBox Globale
         dblMinX = getMinValue(vBSBoxAss(0), vBSBoxAss(3), lowX, highX)
@@ -1129,10 +1134,10 @@ ERR_XformShapeToIZElement:
         'GIRO DELL'ASSE VERTICALE
         vctMinBB.X = vBSBoxPart(0) : vctMinBB.Y = vBSBoxPart(1) : vctMinBB.Z = vBSBoxPart(5)
         vctMinBB.RotateAboutArbitraryAxis(axisRot, anglRot)
-        lowX = vctMinBB.X + dblMinX : lowY = vctMinBB.Y + dblMinY : lowZ = vctMinBB.Z + dblMinZ
+        lowX = vctMinBB.X + dblTrX : lowY = vctMinBB.Y + dblTrY : lowZ = vctMinBB.Z + dblTrZ
         vctMinBB.X = vBSBoxPart(3) : vctMinBB.Y = vBSBoxPart(4) : vctMinBB.Z = vBSBoxPart(2)
         vctMinBB.RotateAboutArbitraryAxis(axisRot, anglRot)
-        highX = vctMinBB.X + dblMinX : highY = vctMinBB.Y + dblMinY : highZ = vctMinBB.Z + dblMinZ
+        highX = vctMinBB.X + dblTrX : highY = vctMinBB.Y + dblTrY : highZ = vctMinBB.Z + dblTrZ
 
 
         'Valori Min e Max BBox Globale
@@ -1153,10 +1158,10 @@ ERR_XformShapeToIZElement:
         'GIRO VERTICALE
         vctMinBB.X = vBSBoxPart(0) : vctMinBB.Y = vBSBoxPart(4) : vctMinBB.Z = vBSBoxPart(2)
         vctMinBB.RotateAboutArbitraryAxis(axisRot, anglRot)
-        lowX = vctMinBB.X + dblMinX : lowY = vctMinBB.Y + dblMinY : lowZ = vctMinBB.Z + dblMinZ
+        lowX = vctMinBB.X + dblTrX : lowY = vctMinBB.Y + dblTrY : lowZ = vctMinBB.Z + dblTrZ
         vctMinBB.X = vBSBoxPart(3) : vctMinBB.Y = vBSBoxPart(1) : vctMinBB.Z = vBSBoxPart(5)
         vctMinBB.RotateAboutArbitraryAxis(axisRot, anglRot)
-        highX = vctMinBB.X + dblMinX : highY = vctMinBB.Y + dblMinY : highZ = vctMinBB.Z + dblMinZ
+        highX = vctMinBB.X + dblTrX : highY = vctMinBB.Y + dblTrY : highZ = vctMinBB.Z + dblTrZ
 
         'Valori Min e Max BBox Globale
         dblMinX = getMinValue(vBSBoxAss(0), vBSBoxAss(3), lowX, highX)
@@ -1176,10 +1181,10 @@ ERR_XformShapeToIZElement:
         'GIRO DELL'ASSE VERTICALE
         vctMinBB.X = vBSBoxPart(0) : vctMinBB.Y = vBSBoxPart(4) : vctMinBB.Z = vBSBoxPart(5)
         vctMinBB.RotateAboutArbitraryAxis(axisRot, anglRot)
-        lowX = vctMinBB.X + dblMinX : lowY = vctMinBB.Y + dblMinY : lowZ = vctMinBB.Z + dblMinZ
+        lowX = vctMinBB.X + dblTrX : lowY = vctMinBB.Y + dblTrY : lowZ = vctMinBB.Z + dblTrZ
         vctMinBB.X = vBSBoxPart(3) : vctMinBB.Y = vBSBoxPart(1) : vctMinBB.Z = vBSBoxPart(2)
         vctMinBB.RotateAboutArbitraryAxis(axisRot, anglRot)
-        highX = vctMinBB.X + dblMinX : highY = vctMinBB.Y + dblMinY : highZ = vctMinBB.Z + dblMinZ
+        highX = vctMinBB.X + dblTrX : highY = vctMinBB.Y + dblTrY : highZ = vctMinBB.Z + dblTrZ
 
 
         'Valori Min e Max BBox Globale
@@ -1204,10 +1209,10 @@ ERR_XformShapeToIZElement:
         'VERTICALE Y  GIRO
         vctMinBB.X = vBSBoxPart(0) : vctMinBB.Y = vBSBoxPart(4) : vctMinBB.Z = vBSBoxPart(5)
         vctMinBB.RotateAboutArbitraryAxis(axisRot, anglRot)
-        lowX = vctMinBB.X + dblMinX : lowY = vctMinBB.Y + dblMinY : lowZ = vctMinBB.Z + dblMinZ
+        lowX = vctMinBB.X + dblTrX : lowY = vctMinBB.Y + dblTrY : lowZ = vctMinBB.Z + dblTrZ
         vctMinBB.X = vBSBoxPart(3) : vctMinBB.Y = vBSBoxPart(1) : vctMinBB.Z = vBSBoxPart(2)
         vctMinBB.RotateAboutArbitraryAxis(axisRot, anglRot)
-        highX = vctMinBB.X + dblMinX : highY = vctMinBB.Y + dblMinY : highZ = vctMinBB.Z + dblMinZ
+        highX = vctMinBB.X + dblTrX : highY = vctMinBB.Y + dblTrY : highZ = vctMinBB.Z + dblTrZ
 
         'Valori Min e Max BBox Globale
         dblMinX = getMinValue(vBSBoxAss(0), vBSBoxAss(3), lowX, highX)
@@ -1524,6 +1529,10 @@ ERR_XformShapeToIZElement:
 
         Catch ex As Exception
 
+        Finally
+            If (strFileLight Is Nothing = False) Then
+                strFileLight.Close()
+            End If
         End Try
     End Sub
 
