@@ -66,7 +66,7 @@ Public Class Wall
     ''' <summary>
     ''' -1 means no end point is grabbed, 0 means P0 and 1 means P1.
     ''' </summary>
-    Private m_iPointSelected As Integer
+    Private m_iPointSelected As Integer = -1
     Private m_strPrompt As String
     ' = Proprietà = 
     Public Property SketcherControl() As SketcherCtrl
@@ -290,14 +290,18 @@ Public Class Wall
                     End If
                     cRect = New Rectangle(cPt.X - 4, cPt.Y - 4, 8, 8)
                     g.FillRectangle(Brushes.Yellow, cRect)
+                    cPen.Dispose()
                     cPen = New Pen(Brushes.Red, -1)
                     g.DrawEllipse(cPen, m_cPointInElaboration.X - 5, m_cPointInElaboration.Y - 5, 10, 10)
-                    g.DrawLine(New Pen(Brushes.Green, 3), cPt0, cPt1)
+                    Dim cGreenPen As New Pen(Brushes.Green, 3)
+                    g.DrawLine(cGreenPen, cPt0, cPt1)
+                    cGreenPen.Dispose()
                 End If
             End If
         Catch ex As Exception
         End Try
         cPen.Dispose()
+        cPath.Dispose()
     End Sub
     Public Sub ActivateInteractor(ByVal cSketch As SketcherCtrl)
         'inizzializzo cutter a valore scelto da utente
@@ -313,6 +317,7 @@ Public Class Wall
             If m_cSketcher.WallList.Count > 0 Then
                 Dim cWallToConnect As Wall
                 cWallToConnect = m_cSketcher.WallList.Item(m_cSketcher.WallList.Count - 1)
+                cWallToConnect.m_strNextKey = ""
                 Dim dRadAngle As Double = Math.Round(Utils.GetAngleBetweenTwoPoints(cWallToConnect.P0, cWallToConnect.P1))
                 Dim cP2 As Point2D = cWallToConnect.P2
                 cP2.X = cWallToConnect.P1.X + cWallToConnect.Thickness * Math.Cos((dRadAngle - 90) * Math.PI / 180) * cWallToConnect.Direction
@@ -441,12 +446,12 @@ Public Class Wall
             ' The texture name is the part before the first ";", so a name containing ";" would be
             ' split.
             Points = strLine.Split(";")
-            Me.m_strTexture = Points(0)
+            Me.m_strTexture = If(Points(0).EndsWith(" "), Points(0).Substring(0, Points(0).Length - 1), Points(0))
             Me.m_iReflection = Val(Points(1))
             strLine = cStreamReader.ReadLine()
             Return True
         Catch ex As Exception
-            Debugger.Break()
+            If Debugger.IsAttached Then Debugger.Break()
             Return False
         End Try
     End Function
@@ -520,6 +525,7 @@ Public Class Wall
                     'A     
                     g.DrawString("A = " & Math.Round(Math.Abs(dRadAngle), m_iDecRound), f, Brushes.DarkRed, cTextPt2)
                 End If
+                f.Dispose()
                 If m_bOnSelectPoint Then
                     Dim cPt0 As Point = m_cSketcher.ConvertModelPoint2Video(m_cP0)
                     Dim cPt1 As Point = m_cSketcher.ConvertModelPoint2Video(m_cP1)
@@ -542,6 +548,7 @@ Public Class Wall
         Dim cDlg As New dlgWall
         cDlg.ActiveWall = Me
         cDlg.ShowDialog()
+        cDlg.Dispose()
         'disattivo interactor
         m_cSketcher.DisableInteractor()
         'ridisegno
@@ -1324,6 +1331,7 @@ Public Class Wall
                 m_iWallCnt = 0
             End If
         End If
+        cDlgUserInput.Dispose()
     End Sub
     ''' <summary>
     ''' True when cPt is within 1 unit of any of the four corners.
@@ -1462,7 +1470,12 @@ Public Class Wall
                 sg1 = New Line2D(cWallToConnect.m_cP3, New Vector2D(cWallToConnect.m_cP3.X - cWallToConnect.m_cP2.X, cWallToConnect.m_cP3.Y - cWallToConnect.m_cP2.Y))
                 sg2 = New Line2D(cActiveWall.m_cP3, New Vector2D(cActiveWall.m_cP3.X - cActiveWall.m_cP2.X, cActiveWall.m_cP3.Y - cActiveWall.m_cP2.Y))
                 'aggiorno punti
-                Dim cP1 As Point2D = Line2D.GetIntersection(sg1, sg2)
+                Dim cP1 As Point2D
+                Try
+                    cP1 = Line2D.GetIntersection(sg1, sg2)
+                Catch ex As Exception
+                    Return
+                End Try
                 cWallToConnect.m_cP3 = cP1
                 cActiveWall.m_cP2 = cP1
             Else
