@@ -49,7 +49,7 @@ Public Class WinZoom
 
     Public ReadOnly Property Origin As Point
         Get
-            Return m_cP0
+            Return m_cSketcher.ConvertModelPoint2Video(m_cP0)
         End Get
     End Property
 
