@@ -34,7 +34,9 @@ Partial Public Class dlgSettings
                             lvItem.Selected() = True
                             lvItem.Focused() = True
                             Me.LVFloorTexture.Refresh()
+                            Dim oldFloorImage As System.Drawing.Image = PicFloorPreview.Image
                             PicFloorPreview.Image = New System.Drawing.Bitmap(strPaint)
+                            If oldFloorImage IsNot Nothing Then oldFloorImage.Dispose()
 
                             Exit For
                         End If
@@ -137,7 +139,9 @@ Partial Public Class dlgSettings
         Dim bm As System.Drawing.Bitmap
         For nfile As Integer = 0 To Files.Length - 1
             Dim file As System.IO.FileInfo = Files(nfile)
-            bm = New System.Drawing.Bitmap(file.FullName)
+            Using src As New System.Drawing.Bitmap(file.FullName)
+                bm = New System.Drawing.Bitmap(src)
+            End Using
             ImageListWallTextures.Images.Add(file.FullName, bm)
             lvItem = New ListViewItem((nfile + 1).ToString, nfile)
             lvItem.ImageKey = file.FullName
@@ -216,12 +220,14 @@ Partial Public Class dlgSettings
     End Sub
     Private Sub LVTextureWall_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles LVFloorTexture.SelectedIndexChanged
         If LVFloorTexture.SelectedItems.Count > 0 Then
+            Dim oldImage As System.Drawing.Image = PicFloorPreview.Image
             PicFloorPreview.Image = New System.Drawing.Bitmap(LVFloorTexture.SelectedItems(0).ImageKey)
+            If oldImage IsNot Nothing Then oldImage.Dispose()
         End If
     End Sub
 
     Private Sub ColorPanelsRoof_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) _
-    Handles PC1.MouseEnter, PR2.MouseEnter, PR3.MouseEnter, PR4.MouseEnter, PR5.MouseEnter, PR6.MouseEnter, _
+    Handles PR1.MouseEnter, PR2.MouseEnter, PR3.MouseEnter, PR4.MouseEnter, PR5.MouseEnter, PR6.MouseEnter, _
     PR7.MouseEnter, PR8.MouseEnter, PR9.MouseEnter, PR10.MouseEnter, PR11.MouseEnter, PR12.MouseEnter, _
     PR13.MouseEnter, PR14.MouseEnter, PR15.MouseEnter, PR16.MouseEnter, PR17.MouseEnter, PR18.MouseEnter, _
     PR19.MouseEnter, PR20.MouseEnter, PR21.MouseEnter, PR22.MouseEnter, PR23.MouseEnter, PR24.MouseEnter, PR25.MouseEnter
@@ -282,7 +288,9 @@ PR19.Click, PR20.Click, PR21.Click, PR22.Click, PR23.Click, PR24.Click, PR25.Cli
     End Sub
     Private Sub LVTextureRoof_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles LVRoofTexture.SelectedIndexChanged
         If LVRoofTexture.SelectedItems.Count > 0 Then
+            Dim oldImage As System.Drawing.Image = PicRoofPreview.Image
             PicRoofPreview.Image = New System.Drawing.Bitmap(LVRoofTexture.SelectedItems(0).ImageKey)
+            If oldImage IsNot Nothing Then oldImage.Dispose()
         End If
     End Sub
 
