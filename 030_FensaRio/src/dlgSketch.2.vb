@@ -361,9 +361,11 @@ Partial Public Class dlgSketch
         If (Me.SketcherCtrl.ImageReferenceFile <> "") Then
             filename = System.IO.Path.GetFileName(Me.SketcherCtrl.ImageReferenceFile)
             If Not My.Computer.FileSystem.FileExists(Me.SketcherCtrl.ImageReferenceFile) Then
-                Dim path As String = System.IO.Path.GetDirectoryName(Me.SketcherCtrl.ImageReferenceFile)
-                If My.Computer.FileSystem.FileExists(path + "\" + filename) Then
-                    Me.SketcherCtrl.ImageReferenceFile = path + "\" + filename
+                ' An untitled sketch has no folder to look in.
+                Dim path As String = ""
+                If Me.SketcherCtrl.FileName <> "" Then path = System.IO.Path.GetDirectoryName(Me.SketcherCtrl.FileName)
+                If path <> "" AndAlso My.Computer.FileSystem.FileExists(System.IO.Path.Combine(path, filename)) Then
+                    Me.SketcherCtrl.ImageReferenceFile = System.IO.Path.Combine(path, filename)
                 Else
                     Me.SketcherCtrl.ImageReferenceFile = ""
                 End If
