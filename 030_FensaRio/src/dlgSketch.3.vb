@@ -94,6 +94,7 @@ Partial Public Class dlgSketch
         Finally
             t.Close()
         End Try
+        System.IO.File.Delete(TempFileName)
 
         ' The saved file's lines go to CreateRoom together with the live lists, the floor and roof
         ' info and the current unit.
@@ -405,7 +406,9 @@ Partial Public Class dlgSketch
                     ' The ImageKey is also the path of the preview bitmap, so it must name an
                     ' existing image file. If no item matches, the preview is not updated, but
                     ' Name still takes the saved key.
+                    Dim oldImage As System.Drawing.Image = PicPreviewWinDoor.Image
                     PicPreviewWinDoor.Image = New System.Drawing.Bitmap(item_Height)
+                    If oldImage IsNot Nothing Then oldImage.Dispose()
                     Exit For
                 End If
             Next
@@ -462,7 +465,9 @@ Partial Public Class dlgSketch
                     item_.EnsureVisible()
                     item_.Selected = True
                     item_.Focused = True
+                    Dim oldImage As System.Drawing.Image = PicPreviewWinDoor.Image
                     PicPreviewWinDoor.Image = New System.Drawing.Bitmap(item_Height)
+                    If oldImage IsNot Nothing Then oldImage.Dispose()
                     Exit For
                 End If
             Next
@@ -520,7 +525,9 @@ Partial Public Class dlgSketch
                     item_.EnsureVisible()
                     item_.Selected = True
                     item_.Focused = True
+                    Dim oldImage As System.Drawing.Image = PicPreviewWinDoor.Image
                     PicPreviewWinDoor.Image = New System.Drawing.Bitmap(item_Height)
+                    If oldImage IsNot Nothing Then oldImage.Dispose()
                     Exit For
                 End If
             Next
