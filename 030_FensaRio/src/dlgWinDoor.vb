@@ -36,14 +36,16 @@ Public Class dlgWinDoor
         populateComboDimension(ComboWinDoorW, "Windoor_W", m_cActiveWinDoor.SketcherControl.Units)
         populateComboDimension(ComboWinDoorDist, "Windoor_Z", m_cActiveWinDoor.SketcherControl.Units)
 
-        ' An empty Name means an opening with no image, so no preview is loaded.
-        If m_cActiveWinDoor.Name <> "" Then
+        ' An empty Name means an opening with no image, and a picture no longer on disk has none to
+        ' show, so no preview is loaded.
+        If m_cActiveWinDoor.Name <> "" AndAlso File.Exists(m_cActiveWinDoor.Name) Then
             PicPreviewWinDoor.Image = New System.Drawing.Bitmap(m_cActiveWinDoor.Name)
         End If
 
         ' The catalogs must be filled before the option is checked, because the option handler
         ' selects item 0. The loop below then moves the single selection (MultiSelect is off) to
-        ' the item whose path matches Name. If no path matches, item 0 stays selected.
+        ' the item whose path matches Name. If no path matches, item 0 stays selected; for type 1 the
+        ' option is already checked (designer), its handler does not run here and nothing is selected.
         If m_cActiveWinDoor.Type = 1 Then
             OptWinDoor1.Checked = True
             For idx = 0 To LVWinDoor1.Items.Count - 1
@@ -133,19 +135,19 @@ Public Class dlgWinDoor
             ' Types 1 and 2 always sit at ZPosition 0; only type 3 and OptWinDoor5 read the
             ' distance box.
             m_cActiveWinDoor.ZPosition = 0
-            m_cActiveWinDoor.Name = LVWinDoor1.SelectedItems(0).ImageKey
+            If LVWinDoor1.SelectedItems.Count > 0 Then m_cActiveWinDoor.Name = LVWinDoor1.SelectedItems(0).ImageKey
         ElseIf OptWinDoor2.Checked Then
             m_cActiveWinDoor.Type = 2
             m_cActiveWinDoor.Height = Val(ComboWinDoorH.Text.Replace(",", "."))
             m_cActiveWinDoor.Width = Val(ComboWinDoorW.Text.Replace(",", "."))
             m_cActiveWinDoor.ZPosition = 0
-            m_cActiveWinDoor.Name = LVWinDoor2.SelectedItems(0).ImageKey
+            If LVWinDoor2.SelectedItems.Count > 0 Then m_cActiveWinDoor.Name = LVWinDoor2.SelectedItems(0).ImageKey
         ElseIf OptWinDoor3.Checked Then
             m_cActiveWinDoor.Type = 3
             m_cActiveWinDoor.Height = Val(ComboWinDoorH.Text.Replace(",", "."))
             m_cActiveWinDoor.Width = Val(ComboWinDoorW.Text.Replace(",", "."))
             m_cActiveWinDoor.ZPosition = Val(ComboWinDoorDist.Text.Replace(",", "."))
-            m_cActiveWinDoor.Name = LVWinDoor3.SelectedItems(0).ImageKey
+            If LVWinDoor3.SelectedItems.Count > 0 Then m_cActiveWinDoor.Name = LVWinDoor3.SelectedItems(0).ImageKey
         ElseIf OptWinDoor4.Checked Then     'campata
             m_cActiveWinDoor.Name = ""
             m_cActiveWinDoor.Type = 0
@@ -263,20 +265,26 @@ Public Class dlgWinDoor
 
     Private Sub LVWinDoor1_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles LVWinDoor1.SelectedIndexChanged
         If LVWinDoor1.SelectedItems.Count > 0 Then
-            PicPreviewWinDoor.Image = New System.Drawing.Bitmap(LVWinDoor1.SelectedItems(0).ImageKey)
+            ShowPreview(LVWinDoor1.SelectedItems(0).ImageKey)
         End If
     End Sub
 
     Private Sub LVWinDoor2_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles LVWinDoor2.SelectedIndexChanged
         If LVWinDoor2.SelectedItems.Count > 0 Then
-            PicPreviewWinDoor.Image = New System.Drawing.Bitmap(LVWinDoor2.SelectedItems(0).ImageKey)
+            ShowPreview(LVWinDoor2.SelectedItems(0).ImageKey)
         End If
     End Sub
 
     Private Sub LVWinDoor3_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles LVWinDoor3.SelectedIndexChanged
         If LVWinDoor3.SelectedItems.Count > 0 Then
-            PicPreviewWinDoor.Image = New System.Drawing.Bitmap(LVWinDoor3.SelectedItems(0).ImageKey)
+            ShowPreview(LVWinDoor3.SelectedItems(0).ImageKey)
         End If
+    End Sub
+
+    Private Sub ShowPreview(ByVal strPath As String)
+        Dim imgOld As System.Drawing.Image = PicPreviewWinDoor.Image
+        PicPreviewWinDoor.Image = New System.Drawing.Bitmap(strPath)
+        If imgOld IsNot Nothing Then imgOld.Dispose()
     End Sub
 
     Private Sub populateLVWinDoor1()
