@@ -434,13 +434,17 @@ Imports WW.Math.Geometry
             g.DrawLine(uPen, uPP1i, uPP3i)
             g.DrawLine(uPen, uPP2i, uPP3i)
             g.DrawLine(uPen, uPP0i, uPP2i)
+            uPen.Dispose()
+            BrushPath.Dispose()
 
         Else
             If CBool(m_iType >= 2) Then
                 pP1i = New Point2D(m_cPT.X + (m_dWidth) * Math.Cos((m_dAngle) * Math.PI / 180), m_cPT.Y + (m_dWidth) * Math.Sin((m_dAngle) * Math.PI / 180))
                 uPP0i = m_cSketcher.ConvertModelPoint2Video(m_cPT)
                 uPP1i = m_cSketcher.ConvertModelPoint2Video(pP1i)
-                g.DrawLine(New Pen(Brushes.Black, -1), uPP0i, uPP1i)
+                Using uPenB As New Pen(Brushes.Black, -1)
+                    g.DrawLine(uPenB, uPP0i, uPP1i)
+                End Using
 
                 If CBool(m_iType > 2) Then
                     pP2i = New Point2D(m_cPT.X + (m_dWallThickness) * Math.Cos((m_dAngle + m_dAW) * Math.PI / 180), m_cPT.Y + (m_dWallThickness) * Math.Sin((m_dAngle + m_dAW) * Math.PI / 180))
@@ -448,7 +452,9 @@ Imports WW.Math.Geometry
 
                     uPP2i = m_cSketcher.ConvertModelPoint2Video(pP2i)
                     uPP3i = m_cSketcher.ConvertModelPoint2Video(pP3i)
-                    g.DrawLine(New Pen(Brushes.Black, -1), uPP2i, uPP3i)
+                    Using uPenB As New Pen(Brushes.Black, -1)
+                        g.DrawLine(uPenB, uPP2i, uPP3i)
+                    End Using
                 End If
             End If
 
@@ -525,7 +531,7 @@ Imports WW.Math.Geometry
             PathS0.AddLine(uPP1S, uPP2i)
             PathS0.CloseFigure()
             g.DrawPath(uPen, PathS0)
-            g.FillPath(New SolidBrush(Color.White), PathS0)
+            g.FillPath(Brushes.White, PathS0)
 
             ' Close Graphics Path
             PathS0.Dispose()
@@ -535,7 +541,7 @@ Imports WW.Math.Geometry
             PathS1.AddLine(uPP3S, uPP3i)
             PathS1.CloseFigure()
             g.DrawPath(uPen, PathS1)
-            g.FillPath(New SolidBrush(Color.White), PathS1)
+            g.FillPath(Brushes.White, PathS1)
             ' Close Graphics Path
             PathS1.Dispose()
 
@@ -571,7 +577,7 @@ Imports WW.Math.Geometry
                     PathS2.AddLine(uPP3L, uPP2L)
                     PathS2.CloseFigure()
                     g.DrawPath(uPen, PathS2)
-                    g.FillPath(New SolidBrush(Color.White), PathS2)
+                    g.FillPath(Brushes.White, PathS2)
                     ' Close Graphics Path
                     PathS2.Dispose()
                 Next
@@ -748,6 +754,7 @@ Imports WW.Math.Geometry
             If CBool(m_bIsOnEdit) Then
                 Dim _P0 As Rectangle = New Rectangle(uP0.X - 4, uP0.Y - 4, 8, 8)
                 g.FillRectangle(Brushes.Yellow, _P0)
+                uPen.Dispose()
                 uPen = New Pen(Brushes.Red, -1)
                 g.DrawEllipse(uPen, uP0.X - 5, uP0.Y - 5, 10, 10)
 
@@ -773,6 +780,7 @@ Imports WW.Math.Geometry
                 Dim ufontz As New Font("Verdana", 10, GraphicsUnit.Point)
                 Dim dDist As Double = Math.Round(GetPointDistance(m_cSelectedPoint, m_cPT), 2)
                 g.DrawString("D = " & Math.Round(Math.Abs(dDist), 2), ufontz, Brushes.DarkGreen, PPx)
+                ufontz.Dispose()
             End If
 
             uPen.Dispose()
@@ -1088,6 +1096,7 @@ Imports WW.Math.Geometry
             strRow = strRow.Replace("Texture =", "")
             Dim sStrRowPar() As String = strRow.Split(";")
             m_strTexture = sStrRowPar(0)
+            If m_strTexture.EndsWith(" ") Then m_strTexture = m_strTexture.Substring(0, m_strTexture.Length - 1)
             m_iTransparency = Val(sStrRowPar(1))
 
             ' Consumes the '#' terminator so the next element starts on its own first line; the
@@ -1135,6 +1144,7 @@ Imports WW.Math.Geometry
         Dim frmWinDoor As New dlgWinDoor
         frmWinDoor.ActiveWinDoor = Me
         frmWinDoor.ShowDialog()
+        frmWinDoor.Dispose()
 
         Cursor.Current = Cursors.Default
 
@@ -1150,6 +1160,7 @@ Imports WW.Math.Geometry
             If Not (m_cFoundWalls Is Nothing) Then m_cFoundWalls.Clear()
             m_cFoundWalls = Nothing
             m_cSelectedWall = Nothing
+            m_cSelectedPoly = Nothing
             m_bIsOnEdit = False
             m_bIsActivePlacement = False
             m_bIsSelected = False
@@ -1420,7 +1431,7 @@ Imports WW.Math.Geometry
                                                 m_dAW = 180 - m_dAW
                                             End If
                                             If (m_dAW < -180) Then
-                                                m_dAW = m_dAW + 180
+                                                m_dAW = m_dAW + 360
                                             End If
                                             Debug.Print(db & "   " & m_dAW & "    " & (db - m_dAngle))
                                         End If
@@ -1526,7 +1537,7 @@ Imports WW.Math.Geometry
                     If CBool(m_iOpenRot = 2) Then
                         m_iOpenRot = 0
                     Else
-                        m_iOpenRot = m_iOpenRot + 2
+                        m_iOpenRot = (m_iOpenRot + 2) Mod 4
                     End If
                 End If
                 m_cSketcher.Invalidate()
@@ -1617,6 +1628,7 @@ Imports WW.Math.Geometry
             End If
 
         End If
+        frmValue.Dispose()
 
     End Sub
 
