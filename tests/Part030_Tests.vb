@@ -332,4 +332,136 @@ Public Class Part030_Tests
         CType(Sk(dlg).PolyList(0), Polyline).Elements(0).EllipticalRatio = 0.5
         Assert.Equal((4000 * 3000 - Math.PI * 2000 ^ 2 / 2) * 150 / 1000000000.0, Built3DVolume(dlg, "GARDENIAPoly.obj") / 1000000000.0, 1)
     End Sub
+
+    ''' <summary>Runs act; the first visible form of type T it opens is answered by reply, as the user does.</summary>
+    Private Shared Function Answer(Of T As Form)(reply As Action(Of T), act As Action) As Boolean
+        Dim shown As T = Nothing
+        Using tm As New Timer With {.Interval = 50}
+            AddHandler tm.Tick, Sub()
+                                    shown = Application.OpenForms.OfType(Of T)().FirstOrDefault(Function(f) f.Visible)
+                                    If shown Is Nothing Then Exit Sub
+                                    tm.Stop()
+                                    reply(shown)
+                                End Sub
+            tm.Start()
+            act()
+        End Using
+        Return shown IsNot Nothing
+    End Function
+    Private Shared Sub AssertAt(x As Double, y As Double, p As WW.Math.Point2D)
+        Assert.Equal((Math.Round(x, 3), Math.Round(y, 3)), (Math.Round(p.X, 3), Math.Round(p.Y, 3)))
+    End Sub
+
+    ''' <summary>A wall's texture is kept as chosen when the built room is opened again in the sketcher.</summary>
+    <Fact>
+    Public Sub WallTextureIsKeptWhenTheRoomReopens()
+        Dim doc = m_app.NewScene()
+        Dim dlg = Open(doc)
+        C(dlg, "btnWall").PerformClick()
+        CType(C(dlg, "ComboWallPaint"), ComboBox).SelectedIndex = 1
+        Dim tex = CType(C(dlg, "LVWallTexture"), ListView).Items(0)
+        tex.Selected = True
+        Click(dlg, 1000, 500)
+        Click(dlg, 5000, 500)
+        Click(dlg, 5000, 500, MouseButtons.Right)
+        Assert.Equal(tex.ImageKey, CType(Sk(dlg).WallList(0), Wall).Texture)
+        Using m As New ModalCloser()
+            C(dlg, "tsBtnCrea3D").PerformClick()
+            Assert.Empty(m.Texts)
+        End Using
+        Dim room = doc.Root.Children.Single(Function(e) e.Name = "Room")
+        Dim arch As New ICAppSketcher()
+        SetField(arch, "m_objICAppl", room.application)
+        SetField(arch, "m_objICPage", room.page)
+        SetField(arch, "m_objArchAssembly", room)
+        arch.StartSketcher()
+        Dim again = Application.OpenForms.OfType(Of dlgSketch)().Single()
+        Dim walls = Sk(again).WallList.Cast(Of Wall).ToList()
+        again.Close()
+        Assert.Equal(tex.ImageKey, Assert.Single(walls).Texture)
+    End Sub
+
+    ''' <summary>A polygon away from the origin, 3 m high, its left side slanting from (1000, 3500) down to (2000, 500);
+    ''' and the door panel's first door.</summary>
+    Private Sub PolygonAndDoor(dlg As dlgSketch)
+        C(dlg, "btnPoly").PerformClick()
+        For Each p In {(2000, 500), (5000, 500), (5000, 3500), (1000, 3500), (2000, 500)}
+            Click(dlg, p.Item1, p.Item2)
+        Next
+        Assert.Single(Sk(dlg).PolyList)
+        C(dlg, "btnDoor").PerformClick()
+        C(dlg, "ComboWinDoorW").Text = "900"
+        C(dlg, "ComboWinDoorH").Text = "2100"
+        CType(C(dlg, "LVWinDoor1"), ListView).Items(0).Selected = True
+    End Sub
+
+    ''' <summary>A door being placed on a polygon and cancelled with the right button: the next click, away from
+    ''' everything, places no door.</summary>
+    <Fact>
+    Public Sub CancelledDoorOnAPolygonIsNotPlaced()
+        Dim dlg = Open(m_app.NewScene())
+        PolygonAndDoor(dlg)
+        Click(dlg, 1166.667, 3000)
+        Click(dlg, 1166.667, 3000, MouseButtons.Right)
+        Click(dlg, 9000, 9000)
+        Dim placed = Sk(dlg).WinDoorsList.Count
+        dlg.Close()
+        Assert.Equal(0, placed)
+    End Sub
+
+    ''' <summary>A door placed down the polygon's slanting left side (from y 3000 towards y 2000, heading about 288
+    ''' degrees) opens into the polygon: its side is +90 from its heading, as the perpendicular from it meets the polygon's
+    ''' right side at about 18 degrees.</summary>
+    <Fact>
+    Public Sub DoorDownAPolygonSideOpensInward()
+        Dim dlg = Open(m_app.NewScene())
+        PolygonAndDoor(dlg)
+        Click(dlg, 1166.667, 3000)
+        Click(dlg, 1500, 2000)
+        Dim doors = Sk(dlg).WinDoorsList.Cast(Of WinDoor).ToList()
+        dlg.Close()
+        Dim d = Assert.Single(doors)
+        Assert.InRange(d.Angle, 287.0, 290.0)
+        Assert.Equal(90.0, d.Direction)
+    End Sub
+
+    ''' <summary>Two walls drawn on one line (1000 to 5000 to 9000, 500 up), the first one's end dragged back along that
+    ''' line to 3000: the end moves, the next wall's start goes with it, and the drag goes on without an error.</summary>
+    <Fact>
+    Public Sub DraggingAWallEndInLineWithTheNextWall()
+        Dim dlg = Open(m_app.NewScene())
+        C(dlg, "btnWall").PerformClick()
+        C(dlg, "ComboWallTh").Text = "200"
+        For Each p In {(1000, 500), (5000, 500), (9000, 500)}
+            Click(dlg, p.Item1, p.Item2)
+        Next
+        Click(dlg, 9000, 500, MouseButtons.Right)
+        C(dlg, "btnSelect").PerformClick()
+        Click(dlg, 3000, 500)
+        Dim a = CType(Sk(dlg).WallList(0), Wall), b = CType(Sk(dlg).WallList(1), Wall)
+        Assert.True(a.IsSelected)
+        Mouse(Sk(dlg), "Down", Sk(dlg).ConvertModelPoint2Video(New WW.Math.Point2D(5000, 500)))
+        Mouse(Sk(dlg), "Move", Sk(dlg).ConvertModelPoint2Video(New WW.Math.Point2D(3000, 500)))
+        dlg.Close()
+        Assert.InRange(a.P1.X, 2950.0, 3050.0)
+        AssertAt(a.P1.X, a.P0.Y, a.P1)
+        AssertAt(a.P1.X, b.P1.Y, a.P1)
+        AssertAt(a.P1.X, a.P1.Y, b.P0)
+    End Sub
+
+    ''' <summary>Units set by a measure: two points, metres chosen in the dialog and its button pressed; the sketch is
+    ''' then in metres.</summary>
+    <Fact>
+    Public Sub MeasureSetsTheUnitsChosen()
+        Dim dlg = Open(m_app.NewScene())
+        C(dlg, "tsBtnSetUnit1").PerformClick()
+        Click(dlg, 1000, 500)
+        Assert.True(Answer(Of dlgMeasureToCADUnit)(Sub(f)
+                                                       CType(C(f, "OptUnitOfMeasure"), ComboBox).SelectedIndex = 2
+                                                       CType(C(f, "btnOk"), Button).PerformClick()
+                                                   End Sub, Sub() Click(dlg, 5000, 500)))
+        Dim units = Sk(dlg).Units
+        dlg.Close()
+        Assert.Equal(WW.Cad.Model.DrawingUnits.Meters, units)
+    End Sub
 End Class
