@@ -1510,7 +1510,12 @@ Public Class Wall
                     sg2 = New Line2D(cActiveWall.m_cP3, New Vector2D(cActiveWall.m_cP3.X - cActiveWall.m_cP2.X, cActiveWall.m_cP3.Y - cActiveWall.m_cP2.Y))
                 End If
                 'aggiorno punti
-                Dim cP1 As Point2D = Line2D.GetIntersection(sg1, sg2)
+                Dim cP1 As Point2D
+                Try
+                    cP1 = Line2D.GetIntersection(sg1, sg2)
+                Catch ex As Exception
+                    Return
+                End Try
                 cWallToConnect.m_cP0 = cP1
                 cActiveWall.m_cP2 = cP1
             End If
@@ -1558,7 +1563,12 @@ Public Class Wall
                     sg2 = New Line2D(cActiveWall.m_cP3, New Vector2D(cActiveWall.m_cP3.X - cActiveWall.m_cP2.X, cActiveWall.m_cP3.Y - cActiveWall.m_cP2.Y))
                 End If
                 'aggiorno punti
-                Dim cP1 As Point2D = Line2D.GetIntersection(sg1, sg2)
+                Dim cP1 As Point2D
+                Try
+                    cP1 = Line2D.GetIntersection(sg1, sg2)
+                Catch ex As Exception
+                    Return
+                End Try
                 cWallToConnect.m_cP1 = cP1
                 cActiveWall.m_cP3 = cP1
             End If
