@@ -464,4 +464,133 @@ Public Class Part030_Tests
         dlg.Close()
         Assert.Equal(WW.Cad.Model.DrawingUnits.Meters, units)
     End Sub
+    ''' <summary>Answers Mono's file dialogs with the names given, one each (its file-name box and accept button), and
+    ''' closes any other modal form, or a file dialog once the names are used up; Asked counts the file dialogs.</summary>
+    Private NotInheritable Class FileAnswers
+        Implements IDisposable
+        Private ReadOnly m_Timer As New Timer With {.Interval = 50}
+        Private ReadOnly m_Names As Queue(Of String)
+        Public Asked As Integer
+        Public Sub New(ParamArray names As String())
+            m_Names = New Queue(Of String)(names)
+            AddHandler m_Timer.Tick, Sub()
+                                         For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal).ToList()
+                                             Dim box = All(f).OfType(Of ComboBox)().FirstOrDefault(Function(b) b.GetType() Is GetType(ComboBox) AndAlso b.DropDownStyle = ComboBoxStyle.DropDown)
+                                             If box IsNot Nothing Then Asked += 1
+                                             If box Is Nothing OrElse m_Names.Count = 0 Then f.Close() Else box.Text = m_Names.Dequeue() : CType(f.AcceptButton, Button).PerformClick()
+                                         Next
+                                     End Sub
+            m_Timer.Start()
+        End Sub
+        Private Shared Function All(c As Control) As IEnumerable(Of Control)
+            Return c.Controls.Cast(Of Control)().SelectMany(Function(k) {k}.Concat(All(k)))
+        End Function
+        Public Sub Dispose() Implements IDisposable.Dispose
+            m_Timer.Dispose()
+        End Sub
+    End Class
+
+    Private Shared Function NewFolder() As String
+        Dim d = IO.Path.Combine(IO.Path.GetTempPath(), "p030_" & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(d)
+        Return d
+    End Function
+
+    ''' <summary>The background colour chosen in the settings dialog (kept as "A;R;G;B;Name") is the sketch's background
+    ''' when the sketcher opens next.</summary>
+    <Fact>
+    Public Sub BackgroundColourIsKeptForTheNextSketch()
+        Dim dlg = Open(m_app.NewScene())
+        Assert.True(Answer(Of dlgSettings)(Sub(f)
+                                               C(f, "ColorPickerBackground").Color = Drawing.Color.FromArgb(255, 200, 30, 60)
+                                               CType(C(f, "btnOk"), Button).PerformClick()
+                                           End Sub, Sub() C(dlg, "tsBtnSettings").PerformClick()))
+        dlg.Close()
+        Dim again = Open(m_app.NewScene())
+        Assert.Equal(Drawing.Color.FromArgb(255, 200, 30, 60).ToArgb(), Sk(again).BackColor.ToArgb())
+        again.Close()
+    End Sub
+
+    ''' <summary>A sketch saved with a reference image, the image then moved next to the sketch file: the sketch opened
+    ''' again shows the image from there when asked, without asking for the file.</summary>
+    <Fact>
+    Public Sub ImageMovedNextToTheSketchIsShownAgain()
+        Dim d1 = NewFolder(), d2 = NewFolder()
+        Dim img = IO.Path.Combine(d1, "plan.png"), xsk = IO.Path.Combine(d2, "room.xsk")
+        Using b As New Drawing.Bitmap(40, 30)
+            b.Save(img, Drawing.Imaging.ImageFormat.Png)
+        End Using
+        Dim dlg = Open(m_app.NewScene())
+        Using New FileAnswers(img, xsk)
+            C(dlg, "tsBtnOpenImageRefFile").PerformClick()
+            C(dlg, "tsBtnSaveFile").PerformClick()
+        End Using
+        Assert.True(IO.File.Exists(xsk))
+        dlg.Close()
+        IO.File.Move(img, IO.Path.Combine(d2, "plan.png"))
+        Dim again = Open(m_app.NewScene())
+        Using a As New FileAnswers(xsk)
+            C(again, "tsBtnFileOpen").PerformClick()
+            Assert.Equal(xsk, Sk(again).FileName)
+            C(again, "tsBtnShowImageRefFile").PerformClick()
+            Assert.Equal(1, a.Asked)
+        End Using
+        Assert.Equal(IO.Path.Combine(d2, "plan.png"), Sk(again).ImageReferenceFile)
+        Assert.NotEmpty(Sk(again).DxfModel.Images)
+        again.Close()
+    End Sub
+
+    ''' <summary>An untitled sketch whose reference image is gone: showing it asks for the image file.</summary>
+    <Fact>
+    Public Sub ImageGoneFromAnUntitledSketchIsAskedFor()
+        Dim img = IO.Path.Combine(NewFolder(), "plan.png")
+        Using b As New Drawing.Bitmap(40, 30)
+            b.Save(img, Drawing.Imaging.ImageFormat.Png)
+        End Using
+        Dim dlg = Open(m_app.NewScene())
+        Using a As New FileAnswers(img)
+            C(dlg, "tsBtnOpenImageRefFile").PerformClick()
+            IO.File.Delete(img)
+            C(dlg, "tsBtnShowImageRefFile").PerformClick()
+            Assert.Equal(2, a.Asked)
+        End Using
+        Assert.Equal("", Sk(dlg).ImageReferenceFile)
+        dlg.Close()
+    End Sub
+
+    ''' <summary>A CAD drawing with an arc from 300 to 60 degrees (centre 2000,1500, radius 1000) under the sketch: once the
+    ''' cursor has rested on the arc, a wall started a few pixels off the arc's middle starts on it, at 3000,1500.</summary>
+    <Fact>
+    Public Sub WallSnapsToTheMiddleOfACadArc()
+        Dim dxf = IO.Path.Combine(NewFolder(), "plan.dxf")
+        Dim m As New WW.Cad.Model.DxfModel()
+        m.Header.InsUnits = WW.Cad.Model.DrawingUnits.Millimeters
+        m.Entities.Add(New WW.Cad.Model.Entities.DxfArc(New WW.Math.Point3D(2000, 1500, 0), 1000, 300 * Math.PI / 180, 60 * Math.PI / 180))
+        WW.Cad.IO.DxfWriter.Write(dxf, m)
+        Dim dlg = Open(m_app.NewScene())
+        Using New FileAnswers(dxf)
+            C(dlg, "tsBtnOpenCADFile").PerformClick()
+        End Using
+        C(dlg, "btnWall").PerformClick()
+        Dim mid = Sk(dlg).ConvertModelPoint2Video(New WW.Math.Point2D(3000, 1500))
+        ' The pointer itself rests there: the sketcher follows the real pointer while it waits.
+        Dim was = Cursor.Position
+        Cursor.Position = Sk(dlg).PointToScreen(mid)
+        Mouse(Sk(dlg), "Move", mid, MouseButtons.None)
+        Dim until = Now.AddSeconds(1)
+        While Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
+        Dim near As New Drawing.Point(mid.X + 3, mid.Y + 3)
+        Mouse(Sk(dlg), "Move", near, MouseButtons.None)
+        Mouse(Sk(dlg), "Down", near)
+        Mouse(Sk(dlg), "Up", near)
+        Click(dlg, 3000, 4000)
+        Click(dlg, 3000, 4000, MouseButtons.Right)
+        Cursor.Position = was
+        Dim w = CType(Assert.Single(Sk(dlg).WallList), Wall)
+        Assert.Equal((3000.0, 1500.0), (Math.Round(w.P0.X, 6), Math.Round(w.P0.Y, 6)))
+        dlg.Close()
+    End Sub
 End Class
