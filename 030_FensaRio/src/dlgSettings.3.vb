@@ -92,7 +92,9 @@ Partial Public Class dlgSettings
                             lvItem.Selected() = True
                             lvItem.Focused() = True
                             Me.LVRoofTexture.Refresh()
+                            Dim oldRoofImage As System.Drawing.Image = PicRoofPreview.Image
                             PicRoofPreview.Image = New System.Drawing.Bitmap(strPaint)
+                            If oldRoofImage IsNot Nothing Then oldRoofImage.Dispose()
 
                             Exit For
                         End If
