@@ -224,7 +224,9 @@ Public Class dlgWall
                             LVItem.Selected = True
                             LVItem.Focused = True
                             LVWallTexture.Refresh()
+                            Dim oldImage As System.Drawing.Image = Me.PicWallPreview.Image
                             Me.PicWallPreview.Image = New System.Drawing.Bitmap(strPaint)
+                            If oldImage IsNot Nothing Then oldImage.Dispose()
                             Exit For
                         End If
                     Next
