@@ -182,7 +182,7 @@ Public Class dlgWinDoor
             ' The count check matters because the designer's Checked = True on OptWinDoor1 can
             ' raise this handler while the catalogs are still empty.
             If LVWinDoor1.Items.Count > 0 Then
-                PicPreviewWinDoor.Image = New System.Drawing.Bitmap(LVWinDoor1.Items(0).ImageKey)
+                ShowPreview(LVWinDoor1.Items(0).ImageKey)
                 LVWinDoor1.Items(0).Selected = True
             End If
         End If
@@ -205,7 +205,7 @@ Public Class dlgWinDoor
             Me.Width = LVWinDoor1.Location.X + LVWinDoor1.Size.Width + 8
 
             If LVWinDoor2.Items.Count > 0 Then
-                PicPreviewWinDoor.Image = New System.Drawing.Bitmap(LVWinDoor2.Items(0).ImageKey)
+                ShowPreview(LVWinDoor2.Items(0).ImageKey)
                 LVWinDoor2.Items(0).Selected = True
             End If
         End If
@@ -227,7 +227,7 @@ Public Class dlgWinDoor
             Me.Width = LVWinDoor1.Location.X + LVWinDoor1.Size.Width + 8
 
             If LVWinDoor3.Items.Count > 0 Then
-                PicPreviewWinDoor.Image = New System.Drawing.Bitmap(LVWinDoor3.Items(0).ImageKey)
+                ShowPreview(LVWinDoor3.Items(0).ImageKey)
                 LVWinDoor3.Items(0).Selected = True
             End If
         End If
@@ -309,7 +309,9 @@ Public Class dlgWinDoor
 
         For idx = 0 To fileEntries.Length - 1
             xz = fileEntries(idx)
-            bmp = New System.Drawing.Bitmap(xz.FullName)
+            Using src As New System.Drawing.Bitmap(xz.FullName)
+                bmp = New System.Drawing.Bitmap(src)
+            End Using
             ImageListWinDoor1.Images.Add(xz.FullName, bmp)
             lvi = New ListViewItem((idx + 1).ToString, idx)
             ' The full file path is the image key, the preview source, and the value stored in the
@@ -340,7 +342,9 @@ Public Class dlgWinDoor
 
         For idx = 0 To fileEntries.Length - 1
             xz = fileEntries(idx)
-            bmp = New System.Drawing.Bitmap(xz.FullName)
+            Using src As New System.Drawing.Bitmap(xz.FullName)
+                bmp = New System.Drawing.Bitmap(src)
+            End Using
             ImageListWinDoor2.Images.Add(xz.FullName, bmp)
             lvi = New ListViewItem((idx + 1).ToString, idx)
             lvi.ImageKey = xz.FullName
@@ -367,7 +371,9 @@ Public Class dlgWinDoor
 
         For idx = 0 To fileEntries.Length - 1
             xz = fileEntries(idx)
-            bmp = New System.Drawing.Bitmap(xz.FullName)
+            Using src As New System.Drawing.Bitmap(xz.FullName)
+                bmp = New System.Drawing.Bitmap(src)
+            End Using
             ImageListWinDoor3.Images.Add(xz.FullName, bmp)
             lvi = New ListViewItem((idx + 1).ToString, idx)
             lvi.ImageKey = xz.FullName
