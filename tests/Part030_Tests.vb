@@ -464,6 +464,7 @@ Public Class Part030_Tests
         dlg.Close()
         Assert.Equal(WW.Cad.Model.DrawingUnits.Meters, units)
     End Sub
+
     ''' <summary>Answers Mono's file dialogs with the names given, one each (its file-name box and accept button), and
     ''' closes any other modal form, or a file dialog once the names are used up; Asked counts the file dialogs.</summary>
     Private NotInheritable Class FileAnswers
@@ -592,5 +593,90 @@ Public Class Part030_Tests
         Dim w = CType(Assert.Single(Sk(dlg).WallList), Wall)
         Assert.Equal((3000.0, 1500.0), (Math.Round(w.P0.X, 6), Math.Round(w.P0.Y, 6)))
         dlg.Close()
+    End Sub
+
+    ''' <summary>A wall from (1000,500) to (5000,500) with a door of the first catalogue type (its first picture) at 2000-2500.</summary>
+    Private Shared Function WallWithDoor(dlg As dlgSketch) As WinDoor
+        C(dlg, "btnWall").PerformClick()
+        C(dlg, "ComboWallH").Text = "2700"
+        C(dlg, "ComboWallTh").Text = "200"
+        Click(dlg, 1000, 500)
+        Click(dlg, 5000, 500)
+        Click(dlg, 0, 0, MouseButtons.Right)
+        C(dlg, "btnDoor").PerformClick()
+        C(dlg, "ComboWinDoorW").Text = "900"
+        C(dlg, "ComboWinDoorH").Text = "2100"
+        CType(C(dlg, "LVWinDoor1"), ListView).Items(0).Selected = True
+        Click(dlg, 2000, 500)
+        Click(dlg, 2500, 500)
+        Return CType(Assert.Single(Sk(dlg).WinDoorsList), WinDoor)
+    End Function
+
+    ''' <summary>The element's dialog opened as the user opens it (select, double-click on the element), driven by act while
+    ''' it shows; gives back the error its buttons raised, and whether the dialog closed itself.</summary>
+    Private Shared Function EditAt(Of T As Form)(dlg As dlgSketch, at As WW.Math.Point2D, act As Action(Of T)) As (err As Exception, closed As Boolean)
+        Dim err As Exception = Nothing
+        Dim closed As Boolean
+        C(dlg, "btnSelect").PerformClick()
+        Assert.True(Answer(Of T)(Sub(f)
+                                     Try
+                                         act(f)
+                                     Catch ex As Exception
+                                         err = ex
+                                     End Try
+                                     closed = Not f.Visible
+                                     If Not closed Then f.Close()
+                                 End Sub,
+                                 Sub()
+                                     Try
+                                         Mouse(Sk(dlg), "DoubleClick", Sk(dlg).ConvertModelPoint2Video(at))
+                                     Catch ex As TargetInvocationException
+                                         err = ex.InnerException
+                                     End Try
+                                 End Sub))
+        Return (err, closed)
+    End Function
+
+    ''' <summary>The door's dialog with no picture selected in its list (the user clicked the list's blank area): OK applies
+    ''' the new width, keeps the door's picture and closes.</summary>
+    <Fact>
+    Public Sub DoorDialogOkWithNoPictureSelected()
+        Dim dlg = Open(m_app.NewScene())
+        Dim door = WallWithDoor(dlg)
+        Dim pic = door.Name
+        Assert.NotEqual("", pic)
+        Dim r = EditAt(Of dlgWinDoor)(dlg, door.Position, Sub(f)
+                                                             CType(C(f, "LVWinDoor1"), ListView).SelectedItems.Clear()
+                                                             C(f, "ComboWinDoorW").Text = "1200"
+                                                             C(f, "btnOk").PerformClick()
+                                                         End Sub)
+        dlg.Close()
+        Assert.Null(r.err)
+        Assert.True(r.closed)
+        Assert.Equal((1200.0, pic), (door.Width, door.Name))
+    End Sub
+
+    ''' <summary>The door's dialog opens when the picture the door was given has since been taken out of the catalogue
+    ''' folder; OK applies the new height and keeps the door's picture.</summary>
+    <Fact>
+    Public Sub DoorDialogOpensWhenItsPictureIsGone()
+        Dim dlg = Open(m_app.NewScene())
+        Dim door = WallWithDoor(dlg)
+        Dim pic = door.Name
+        Dim away = IO.Path.Combine(IO.Path.GetTempPath(), "g030door" & Guid.NewGuid().ToString("N") & ".jpg")
+        IO.File.Move(pic, away)
+        Dim r As (err As Exception, closed As Boolean)
+        Try
+            r = EditAt(Of dlgWinDoor)(dlg, door.Position, Sub(f)
+                                                             C(f, "ComboWinDoorH").Text = "2000"
+                                                             C(f, "btnOk").PerformClick()
+                                                         End Sub)
+        Finally
+            IO.File.Move(away, pic)
+            dlg.Close()
+        End Try
+        Assert.Null(r.err)
+        Assert.True(r.closed)
+        Assert.Equal((2000.0, pic), (door.Height, door.Name))
     End Sub
 End Class
