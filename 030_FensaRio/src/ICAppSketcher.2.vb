@@ -93,6 +93,12 @@ Partial Public Class ICAppSketcher
                     objvar.Variable(EyeVariableComponentVariables.triNumber, 10 + i).Value = strFileBuff(i)
                 Next
 
+                'clear the old rows left past the new end
+                Do While objvar.Variable(EyeVariableComponentVariables.triNumber, 10 + i).Value <> ""
+                    objvar.Variable(EyeVariableComponentVariables.triNumber, 10 + i).Value = ""
+                    i += 1
+                Loop
+
                 strFileBuff = Nothing
 
                 If objvar.Variable(EyeVariableComponentVariables.triNumber, 3).Value = 1 Then
