@@ -107,12 +107,12 @@ Partial Public Class ICAppSketcher
 
             'Add the Variable Component
             objHIVariableComp = objHIShape.Components(CType(34, EyeShapeComponentTypes)).Add()
-            objHIVariableComp.Variable(CType(2, EyeVariableComponentVariables), 0).Value = "GARDENIAArch"
-            objHIVariableComp.Variable(CType(2, EyeVariableComponentVariables), 1).Value = "WINDOOR"
-            objHIVariableComp.Variable(CType(2, EyeVariableComponentVariables), 10).Value = "WINDOOR"
+            objHIVariableComp.Variable(EyeVariableComponentVariables.triNumber, 0).Value = "GARDENIAArch"
+            objHIVariableComp.Variable(EyeVariableComponentVariables.triNumber, 1).Value = "WINDOOR"
+            objHIVariableComp.Variable(EyeVariableComponentVariables.triNumber, 10).Value = "WINDOOR"
             ' These slots tag the shape for later lookup, and slot 11 holds this opening's own
             ' key.
-            objHIVariableComp.Variable(CType(2, EyeVariableComponentVariables), 11).Value = cWinDoor.Key
+            objHIVariableComp.Variable(EyeVariableComponentVariables.triNumber, 11).Value = cWinDoor.Key
 
             ' The behaviour component is added only when none exists, so calling this again
             ' does not stack duplicates.

@@ -32,22 +32,22 @@ Partial Public Class ICAppSketcher
                 objWall = objPart.Components(EyeShapeComponentTypes.triVariable).Item(1)
 
                 'Is different?
-                If Not (Val(objWall.Variable(2, 12).Value) = cWall.Thickness) Then bChanged = True '#1
-                If Not (Val(objWall.Variable(2, 14).Value) = cWall.Direction.ToString) Then bChanged = True '#2
+                If Not (Val(objWall.Variable(EyeVariableComponentVariables.triNumber, 12).Value) = cWall.Thickness) Then bChanged = True '#1
+                If Not (Val(objWall.Variable(EyeVariableComponentVariables.triNumber, 14).Value) = cWall.Direction.ToString) Then bChanged = True '#2
                 ' Stored points are kept as "x ; y" text, so Split(";") gives "12.5 " and " 3",
                 ' and Val skips the spaces and reads 12.5 and 3.
-                strAux = objWall.Variable(2, 15).Value.ToString.Split(";")
+                strAux = objWall.Variable(EyeVariableComponentVariables.triNumber, 15).Value.ToString.Split(";")
                 If Not (Val(strAux(0)) = cWall.P0.X) Or Not (Val(strAux(1)) = cWall.P0.Y) Then bChanged = True '#3
-                strAux = objWall.Variable(2, 16).Value.ToString.Split(";")
+                strAux = objWall.Variable(EyeVariableComponentVariables.triNumber, 16).Value.ToString.Split(";")
                 If Not (Val(strAux(0)) = cWall.P1.X) Or Not (Val(strAux(1)) = cWall.P1.Y) Then bChanged = True '#4
-                strAux = objWall.Variable(2, 17).Value.ToString.Split(";")
+                strAux = objWall.Variable(EyeVariableComponentVariables.triNumber, 17).Value.ToString.Split(";")
                 If Not (Val(strAux(0)) = cWall.P2.X) Or Not (Val(strAux(1)) = cWall.P2.Y) Then bChanged = True '#5
-                strAux = objWall.Variable(2, 18).Value.ToString.Split(";")
+                strAux = objWall.Variable(EyeVariableComponentVariables.triNumber, 18).Value.ToString.Split(";")
                 If Not (Val(strAux(0)) = cWall.P3.X) Or Not (Val(strAux(1)) = cWall.P3.Y) Then bChanged = True '#6
                 ' Neighbour keys are written on every call, so relinking walls alone never
                 ' triggers a rebuild.
-                objWall.Variable(2, 19).Value = cWall.KeyNext
-                objWall.Variable(2, 20).Value = cWall.KeyPrevious
+                objWall.Variable(EyeVariableComponentVariables.triNumber, 19).Value = cWall.KeyNext
+                objWall.Variable(EyeVariableComponentVariables.triNumber, 20).Value = cWall.KeyPrevious
                 bEdit = False
                 ' Thickness, direction or corner changes alter the outline, so the old solid is
                 ' deleted before CreateWallIShape adds a new one; otherwise two solids would carry
@@ -66,7 +66,7 @@ Partial Public Class ICAppSketcher
                 Else
                     ' A height-only change resizes the existing extrusion instead of rebuilding
                     ' it.
-                    If Not (Val(objWall.Variable(2, 13).Value) = cWall.Height) Then
+                    If Not (Val(objWall.Variable(EyeVariableComponentVariables.triNumber, 13).Value) = cWall.Height) Then
                         'Move only solid
                         objWallSolid = GetWallIShape(objPart, cWall.Key)    'Get solid
                         If Not objWallSolid Is Nothing Then
@@ -85,20 +85,20 @@ Partial Public Class ICAppSketcher
                 ' Stored values are refreshed only after a rebuild or resize, so the next
                 ' comparison runs against what the solid now shows.
                 If bEdit Then
-                    objWall.Variable(2, 10).Value = "WALL" 'Clase
-                    objWall.Variable(2, 11).Value = cWall.Key
+                    objWall.Variable(EyeVariableComponentVariables.triNumber, 10).Value = "WALL" 'Clase
+                    objWall.Variable(EyeVariableComponentVariables.triNumber, 11).Value = cWall.Key
                     ' Commas become periods because Val only reads a period as the decimal
                     ' separator; on a comma culture 12,5 is stored as "12.5", since Val("12,5")
                     ' would read back as 12 and flag a false change.
-                    objWall.Variable(2, 12).Value = cWall.Thickness.ToString.Replace(",", ".")
-                    objWall.Variable(2, 13).Value = cWall.Height.ToString.Replace(",", ".")
-                    objWall.Variable(2, 14).Value = cWall.Direction.ToString
-                    objWall.Variable(2, 15).Value = cWall.P0.X.ToString.Replace(",", ".") & " ; " & cWall.P0.Y.ToString.Replace(",", ".")
-                    objWall.Variable(2, 16).Value = cWall.P1.X.ToString.Replace(",", ".") & " ; " & cWall.P1.Y.ToString.Replace(",", ".")
-                    objWall.Variable(2, 17).Value = cWall.P2.X.ToString.Replace(",", ".") & " ; " & cWall.P2.Y.ToString.Replace(",", ".")
-                    objWall.Variable(2, 18).Value = cWall.P3.X.ToString.Replace(",", ".") & " ; " & cWall.P3.Y.ToString.Replace(",", ".")
-                    objWall.Variable(2, 19).Value = cWall.KeyNext
-                    objWall.Variable(2, 20).Value = cWall.KeyPrevious
+                    objWall.Variable(EyeVariableComponentVariables.triNumber, 12).Value = cWall.Thickness.ToString.Replace(",", ".")
+                    objWall.Variable(EyeVariableComponentVariables.triNumber, 13).Value = cWall.Height.ToString.Replace(",", ".")
+                    objWall.Variable(EyeVariableComponentVariables.triNumber, 14).Value = cWall.Direction.ToString
+                    objWall.Variable(EyeVariableComponentVariables.triNumber, 15).Value = cWall.P0.X.ToString.Replace(",", ".") & " ; " & cWall.P0.Y.ToString.Replace(",", ".")
+                    objWall.Variable(EyeVariableComponentVariables.triNumber, 16).Value = cWall.P1.X.ToString.Replace(",", ".") & " ; " & cWall.P1.Y.ToString.Replace(",", ".")
+                    objWall.Variable(EyeVariableComponentVariables.triNumber, 17).Value = cWall.P2.X.ToString.Replace(",", ".") & " ; " & cWall.P2.Y.ToString.Replace(",", ".")
+                    objWall.Variable(EyeVariableComponentVariables.triNumber, 18).Value = cWall.P3.X.ToString.Replace(",", ".") & " ; " & cWall.P3.Y.ToString.Replace(",", ".")
+                    objWall.Variable(EyeVariableComponentVariables.triNumber, 19).Value = cWall.KeyNext
+                    objWall.Variable(EyeVariableComponentVariables.triNumber, 20).Value = cWall.KeyPrevious
                 End If
                 ' Texture is reapplied on every call, whether or not the geometry changed.
                 ApplyTextureToPart(objPart, cWall.Texture, cWall.Reflection)
