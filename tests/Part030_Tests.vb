@@ -129,6 +129,17 @@ Public Class Part030_Tests
         Return room.Children.Where(Function(e) e.Components(34).Count > 0 AndAlso e.Components(34).item(1).Variable(1, 10).Value = tag).ToList()
     End Function
 
+    ''' <summary>DblClick behind its licence check: the room assembly kept as the sketch, its text re-opened in the sketcher.</summary>
+    Private Shared Function Reopen(doc As SceneDoc) As dlgSketch
+        Dim room = doc.Root.Children.Single(Function(e) e.Name = "Room")
+        Dim arch As New ICAppSketcher()
+        SetField(arch, "m_objICAppl", room.application)
+        SetField(arch, "m_objICPage", room.page)
+        SetField(arch, "m_objArchAssembly", room)
+        arch.StartSketcher()
+        Return Application.OpenForms.OfType(Of dlgSketch)().Single()
+    End Function
+
     <Fact>
     Public Sub RoomReopensWithItsWalls()
         Dim doc = m_app.NewScene()
@@ -136,14 +147,7 @@ Public Class Part030_Tests
         DrawRoom(dlg)
         Dim drawn = Sk(dlg).WallList.Cast(Of Wall).Select(AddressOf WallText).ToList()
         C(dlg, "tsBtnCrea3D").PerformClick()
-        ' DblClick behind its licence check: the room assembly kept as the sketch, its text re-opened in the sketcher.
-        Dim room = doc.Root.Children.Single(Function(e) e.Name = "Room")
-        Dim arch As New ICAppSketcher()
-        SetField(arch, "m_objICAppl", room.application)
-        SetField(arch, "m_objICPage", room.page)
-        SetField(arch, "m_objArchAssembly", room)
-        arch.StartSketcher()
-        Dim again = Application.OpenForms.OfType(Of dlgSketch)().Single()
+        Dim again = Reopen(doc)
         Assert.Equal(drawn, Sk(again).WallList.Cast(Of Wall).Select(AddressOf WallText).ToList())
         Assert.Single(Sk(again).WinDoorsList)
         Assert.Single(Sk(again).PolyList)
@@ -369,13 +373,7 @@ Public Class Part030_Tests
             C(dlg, "tsBtnCrea3D").PerformClick()
             Assert.Empty(m.Texts)
         End Using
-        Dim room = doc.Root.Children.Single(Function(e) e.Name = "Room")
-        Dim arch As New ICAppSketcher()
-        SetField(arch, "m_objICAppl", room.application)
-        SetField(arch, "m_objICPage", room.page)
-        SetField(arch, "m_objArchAssembly", room)
-        arch.StartSketcher()
-        Dim again = Application.OpenForms.OfType(Of dlgSketch)().Single()
+        Dim again = Reopen(doc)
         Dim walls = Sk(again).WallList.Cast(Of Wall).ToList()
         again.Close()
         Assert.Equal(tex.ImageKey, Assert.Single(walls).Texture)
@@ -678,5 +676,72 @@ Public Class Part030_Tests
         Assert.Null(r.err)
         Assert.True(r.closed)
         Assert.Equal((2000.0, pic), (door.Height, door.Name))
+    End Sub
+
+    ''' <summary>A room of four walls and a light built, re-opened, two walls deleted (each selected with a click, Delete key)
+    ''' and the room built again into the same assembly, in the host and in its viewer variant: opened once more, the
+    ''' sketch has the two walls left and its one light, not the old text's lines past the shorter new text's end.</summary>
+    <Theory>
+    <InlineData("CAD host stand-in")>
+    <InlineData("IRONCAD COMPOSE")>
+    Public Sub RoomRebuiltWithFewerWallsReopensAsBuilt(title As String)
+        m_app.Title = title
+        Dim doc = m_app.NewScene()
+        Dim dlg = Open(doc)
+        C(dlg, "btnWall").PerformClick()
+        For Each p In {(0, 0), (4000, 0), (4000, 3000), (0, 3000), (0, 0)}
+            Click(dlg, p.Item1, p.Item2)
+        Next
+        Click(dlg, 0, 0, MouseButtons.Right)
+        C(dlg, "btnLigth").PerformClick()
+        Click(dlg, 2000, 1500)
+        C(dlg, "tsBtnCrea3D").PerformClick()
+        Dim again = Reopen(doc)
+        For Each p In {(2000, 0), (4000, 1500)}
+            Click(again, p.Item1, p.Item2)
+            Sk(again).GetType().GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Sk(again), {New KeyEventArgs(Keys.Delete)})
+        Next
+        Dim left = Sk(again).WallList.Cast(Of Wall).Select(AddressOf WallText).ToList()
+        Assert.Equal(2, left.Count)
+        Using m As New ModalCloser()
+            C(again, "tsBtnCrea3D").PerformClick()
+            Assert.Empty(m.Texts)
+        End Using
+        Dim third = Reopen(doc)
+        Dim walls = Sk(third).WallList.Cast(Of Wall).Select(AddressOf WallText).ToList()
+        Dim lights = Sk(third).LightsList.Count
+        third.Close()
+        Assert.Equal(left, walls)
+        Assert.Equal(1, lights)
+    End Sub
+
+    ''' <summary>The corners (min X, Y, Z, then max) of the vertices the viewport's OBJ writer left in the named file.</summary>
+    Private Shared Function ObjBox(file As String) As Double()
+        Dim r = {Double.MaxValue, Double.MaxValue, Double.MaxValue, Double.MinValue, Double.MinValue, Double.MinValue}
+        For Each l In IO.File.ReadAllLines(IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.Temp, file)).Select(Function(s) s.Split(" "c))
+            If l(0) <> "v" Then Continue For
+            For i = 0 To 2
+                Dim d = Double.Parse(l(i + 1), Globalization.CultureInfo.InvariantCulture)
+                r(i) = Math.Min(r(i), d) : r(i + 3) = Math.Max(r(i + 3), d)
+            Next
+        Next
+        Return r
+    End Function
+
+    ''' <summary>A page in centimetres, the sketch in millimetres: the viewer builds a wall 1 m from the origin with its
+    ''' door 900 x 2100 cut out, and the door part 90 cm wide from its point on the wall, all in page units.</summary>
+    <Fact>
+    Public Sub ViewerBuildsTheDoorInPageUnits()
+        m_app.Title = "IRONCAD COMPOSE"
+        Dim doc = m_app.NewScene()
+        doc.Page.LengthUnits = 1
+        Dim dlg = Open(doc)
+        Dim d = WallWithDoor(dlg)
+        Sk(dlg).Refresh()
+        Dim w = CType(Sk(dlg).WallList(0), Wall)
+        Assert.Equal(((w.P1.X - w.P0.X) / 10 * 270 - 90 * 210) * 20 / 1000000.0, Built3DVolume(dlg, "GARDENIAWall.obj") / 1000000.0, 3)
+        Dim b = ObjBox("GARDENIADoor.obj")
+        Assert.Equal(d.Position.X / 10, b(0), 6)
+        Assert.Equal(d.Position.X / 10 + 90, b(3), 6)
     End Sub
 End Class
