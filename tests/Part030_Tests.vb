@@ -284,18 +284,7 @@ Public Class Part030_Tests
     Public Sub ViewerCutsTheDoorOutOfTheWall()
         m_app.Title = "IRONCAD COMPOSE"
         Dim dlg = Open(m_app.NewScene())
-        C(dlg, "btnWall").PerformClick()
-        C(dlg, "ComboWallH").Text = "2700"
-        C(dlg, "ComboWallTh").Text = "200"
-        Click(dlg, 0, 0)
-        Click(dlg, 4000, 0)
-        Click(dlg, 0, 0, MouseButtons.Right)
-        C(dlg, "btnDoor").PerformClick()
-        C(dlg, "ComboWinDoorW").Text = "900"
-        C(dlg, "ComboWinDoorH").Text = "2100"
-        CType(C(dlg, "LVWinDoor1"), ListView).Items(0).Selected = True
-        Click(dlg, 1000, 0)
-        Click(dlg, 1500, 0)
+        WallWithDoor(dlg)
         Sk(dlg).Refresh()
         Dim w = CType(Sk(dlg).WallList(0), Wall)
         Assert.Equal(((w.P1.X - w.P0.X) * 2700 - 900 * 2100) * 200 / 1000000.0, Built3DVolume(dlg, "GARDENIAWall.obj") / 1000000.0, 3)
