@@ -453,7 +453,7 @@ Namespace IronCADStandIn
             m_e = e : m_face = e.FaceShape()
         End Sub
         Public Function GetBoundingBox() As Object Implements IZBody.GetBoundingBox
-            Return m_e.Extents()
+            Return m_e.LocalBox()
         End Function
         Public Function GetEdges() As IZArray Implements IZBody.GetEdges
             Return New ZArrayList(m_e.WireEdges())
