@@ -197,7 +197,7 @@ Module Utils
 
             dblDefault = ADegree
         Catch ex As Exception
-            System.Diagnostics.Debugger.Break()
+            If System.Diagnostics.Debugger.IsAttached Then System.Diagnostics.Debugger.Break()
         End Try
 
         Return dblDefault
