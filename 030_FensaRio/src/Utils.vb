@@ -8,6 +8,24 @@ Option Explicit On
 Module Utils
 
     ''' <summary>
+    ''' Shows the picture file in the box, then disposes the image the box showed before.
+    ''' </summary>
+    Public Sub ShowPicture(ByVal cPicBox As PictureBox, ByVal strFile As String)
+        Dim imgOld As System.Drawing.Image = cPicBox.Image
+        cPicBox.Image = New System.Drawing.Bitmap(strFile)
+        If imgOld IsNot Nothing Then imgOld.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' A copy of the picture file's bitmap; the file itself is closed again, so it is not kept locked.
+    ''' </summary>
+    Public Function LoadBitmapCopy(ByVal strFile As String) As System.Drawing.Bitmap
+        Using src As New System.Drawing.Bitmap(strFile)
+            Return New System.Drawing.Bitmap(src)
+        End Using
+    End Function
+
+    ''' <summary>
     ''' Reads ApplDir from the IronPROXT key and falls back to OikemaEng only when the IronPROXT key
     ''' itself is missing. A key without an ApplDir value gives Nothing rather than the other key's
     ''' value. Returns "" when neither key exists.

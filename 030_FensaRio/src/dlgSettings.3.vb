@@ -34,9 +34,7 @@ Partial Public Class dlgSettings
                             lvItem.Selected() = True
                             lvItem.Focused() = True
                             Me.LVFloorTexture.Refresh()
-                            Dim oldFloorImage As System.Drawing.Image = PicFloorPreview.Image
-                            PicFloorPreview.Image = New System.Drawing.Bitmap(strPaint)
-                            If oldFloorImage IsNot Nothing Then oldFloorImage.Dispose()
+                            Utils.ShowPicture(PicFloorPreview, strPaint)
 
                             Exit For
                         End If
@@ -92,9 +90,7 @@ Partial Public Class dlgSettings
                             lvItem.Selected() = True
                             lvItem.Focused() = True
                             Me.LVRoofTexture.Refresh()
-                            Dim oldRoofImage As System.Drawing.Image = PicRoofPreview.Image
-                            PicRoofPreview.Image = New System.Drawing.Bitmap(strPaint)
-                            If oldRoofImage IsNot Nothing Then oldRoofImage.Dispose()
+                            Utils.ShowPicture(PicRoofPreview, strPaint)
 
                             Exit For
                         End If
@@ -141,9 +137,7 @@ Partial Public Class dlgSettings
         Dim bm As System.Drawing.Bitmap
         For nfile As Integer = 0 To Files.Length - 1
             Dim file As System.IO.FileInfo = Files(nfile)
-            Using src As New System.Drawing.Bitmap(file.FullName)
-                bm = New System.Drawing.Bitmap(src)
-            End Using
+            bm = Utils.LoadBitmapCopy(file.FullName)
             ImageListWallTextures.Images.Add(file.FullName, bm)
             lvItem = New ListViewItem((nfile + 1).ToString, nfile)
             lvItem.ImageKey = file.FullName
@@ -222,9 +216,7 @@ Partial Public Class dlgSettings
     End Sub
     Private Sub LVTextureWall_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles LVFloorTexture.SelectedIndexChanged
         If LVFloorTexture.SelectedItems.Count > 0 Then
-            Dim oldImage As System.Drawing.Image = PicFloorPreview.Image
-            PicFloorPreview.Image = New System.Drawing.Bitmap(LVFloorTexture.SelectedItems(0).ImageKey)
-            If oldImage IsNot Nothing Then oldImage.Dispose()
+            Utils.ShowPicture(PicFloorPreview, LVFloorTexture.SelectedItems(0).ImageKey)
         End If
     End Sub
 
@@ -290,9 +282,7 @@ PR19.Click, PR20.Click, PR21.Click, PR22.Click, PR23.Click, PR24.Click, PR25.Cli
     End Sub
     Private Sub LVTextureRoof_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles LVRoofTexture.SelectedIndexChanged
         If LVRoofTexture.SelectedItems.Count > 0 Then
-            Dim oldImage As System.Drawing.Image = PicRoofPreview.Image
-            PicRoofPreview.Image = New System.Drawing.Bitmap(LVRoofTexture.SelectedItems(0).ImageKey)
-            If oldImage IsNot Nothing Then oldImage.Dispose()
+            Utils.ShowPicture(PicRoofPreview, LVRoofTexture.SelectedItems(0).ImageKey)
         End If
     End Sub
 

@@ -406,9 +406,7 @@ Partial Public Class dlgSketch
                     ' The ImageKey is also the path of the preview bitmap, so it must name an
                     ' existing image file. If no item matches, the preview is not updated, but
                     ' Name still takes the saved key.
-                    Dim oldImage As System.Drawing.Image = PicPreviewWinDoor.Image
-                    PicPreviewWinDoor.Image = New System.Drawing.Bitmap(item_Height)
-                    If oldImage IsNot Nothing Then oldImage.Dispose()
+                    Utils.ShowPicture(PicPreviewWinDoor, item_Height)
                     Exit For
                 End If
             Next
@@ -465,9 +463,7 @@ Partial Public Class dlgSketch
                     item_.EnsureVisible()
                     item_.Selected = True
                     item_.Focused = True
-                    Dim oldImage As System.Drawing.Image = PicPreviewWinDoor.Image
-                    PicPreviewWinDoor.Image = New System.Drawing.Bitmap(item_Height)
-                    If oldImage IsNot Nothing Then oldImage.Dispose()
+                    Utils.ShowPicture(PicPreviewWinDoor, item_Height)
                     Exit For
                 End If
             Next
@@ -525,9 +521,7 @@ Partial Public Class dlgSketch
                     item_.EnsureVisible()
                     item_.Selected = True
                     item_.Focused = True
-                    Dim oldImage As System.Drawing.Image = PicPreviewWinDoor.Image
-                    PicPreviewWinDoor.Image = New System.Drawing.Bitmap(item_Height)
-                    If oldImage IsNot Nothing Then oldImage.Dispose()
+                    Utils.ShowPicture(PicPreviewWinDoor, item_Height)
                     Exit For
                 End If
             Next

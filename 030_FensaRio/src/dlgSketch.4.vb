@@ -144,8 +144,7 @@ Partial Public Class dlgSketch
             ' ImageKey holds the image's full file path, set when the list is filled, so Name
             ' becomes a path the preview can load.
             m_cActiveWinDoor.Name = Me.LVWinDoor1.SelectedItems(0).ImageKey
-            If PicPreviewWinDoor.Image IsNot Nothing Then PicPreviewWinDoor.Image.Dispose()
-            PicPreviewWinDoor.Image = New Bitmap(m_cActiveWinDoor.Name)
+            Utils.ShowPicture(PicPreviewWinDoor, m_cActiveWinDoor.Name)
             SaveSetting("Sketcher", "WinDoor", "Type1_Name", Me.LVWinDoor1.SelectedItems(0).ImageKey)
         End If
     End Sub
@@ -155,8 +154,7 @@ Partial Public Class dlgSketch
 
         If Me.LVWinDoor2.SelectedItems.Count > 0 Then
             m_cActiveWinDoor.Name = Me.LVWinDoor2.SelectedItems(0).ImageKey
-            If PicPreviewWinDoor.Image IsNot Nothing Then PicPreviewWinDoor.Image.Dispose()
-            PicPreviewWinDoor.Image = New Bitmap(m_cActiveWinDoor.Name)
+            Utils.ShowPicture(PicPreviewWinDoor, m_cActiveWinDoor.Name)
             SaveSetting("Sketcher", "WinDoor", "Type2_Name", Me.LVWinDoor2.SelectedItems(0).ImageKey)
         End If
     End Sub
@@ -166,8 +164,7 @@ Partial Public Class dlgSketch
 
         If Me.LVWinDoor3.SelectedItems.Count > 0 Then
             m_cActiveWinDoor.Name = Me.LVWinDoor3.SelectedItems(0).ImageKey
-            If PicPreviewWinDoor.Image IsNot Nothing Then PicPreviewWinDoor.Image.Dispose()
-            PicPreviewWinDoor.Image = New Bitmap(m_cActiveWinDoor.Name)
+            Utils.ShowPicture(PicPreviewWinDoor, m_cActiveWinDoor.Name)
             SaveSetting("Sketcher", "WinDoor", "Type3_Name", Me.LVWinDoor3.SelectedItems(0).ImageKey)
         End If
     End Sub
@@ -244,10 +241,7 @@ Partial Public Class dlgSketch
         Dim i As Integer
         For i = 0 To aryFi.Length - 1
             fi = aryFi(i)
-            Dim bitmap As Bitmap
-            Using src As New Bitmap(fi.FullName)
-                bitmap = New Bitmap(src)
-            End Using
+            Dim bitmap As Bitmap = Utils.LoadBitmapCopy(fi.FullName)
             ' The image is keyed by its full path, the same value given to item.ImageKey below.
             ImageListWinDoor1.Images.Add(fi.FullName, bitmap)
             ' Item text is the 1-based position, e.g. the third file shows "3".
@@ -269,10 +263,7 @@ Partial Public Class dlgSketch
         Dim i As Integer
         For i = 0 To aryFi.Length - 1
             fi = aryFi(i)
-            Dim bitmap As Bitmap
-            Using src As New Bitmap(fi.FullName)
-                bitmap = New Bitmap(src)
-            End Using
+            Dim bitmap As Bitmap = Utils.LoadBitmapCopy(fi.FullName)
             ImageListWinDoor2.Images.Add(fi.FullName, bitmap)
             Dim item As ListViewItem = New ListViewItem((i + 1).ToString(), i)
             item.ImageKey = fi.FullName
@@ -292,10 +283,7 @@ Partial Public Class dlgSketch
         Dim i As Integer
         For i = 0 To aryFi.Length - 1
             fi = aryFi(i)
-            Dim bitmap As Bitmap
-            Using src As New Bitmap(fi.FullName)
-                bitmap = New Bitmap(src)
-            End Using
+            Dim bitmap As Bitmap = Utils.LoadBitmapCopy(fi.FullName)
             ImageListWinDoor3.Images.Add(fi.FullName, bitmap)
             Dim item As ListViewItem = New ListViewItem((i + 1).ToString(), i)
             item.ImageKey = fi.FullName

@@ -176,9 +176,7 @@ Partial Public Class dlgSketch
         If Not directory.Exists Then Exit Sub
         Dim arrFile() As System.IO.FileInfo = directory.GetFiles("*.jpg")
         For i As Integer = 0 To arrFile.Length - 1
-            Using src As New Bitmap(arrFile(i).FullName)
-                ImageListWallTextures.Images.Add(arrFile(i).FullName, New Bitmap(src))
-            End Using
+            ImageListWallTextures.Images.Add(arrFile(i).FullName, Utils.LoadBitmapCopy(arrFile(i).FullName))
             cLV.Items.Add(New ListViewItem((i + 1).ToString) With {.ImageKey = arrFile(i).FullName})
         Next
     End Sub

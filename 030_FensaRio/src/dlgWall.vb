@@ -224,9 +224,7 @@ Public Class dlgWall
                             LVItem.Selected = True
                             LVItem.Focused = True
                             LVWallTexture.Refresh()
-                            Dim oldImage As System.Drawing.Image = Me.PicWallPreview.Image
-                            Me.PicWallPreview.Image = New System.Drawing.Bitmap(strPaint)
-                            If oldImage IsNot Nothing Then oldImage.Dispose()
+                            Utils.ShowPicture(Me.PicWallPreview, strPaint)
                             Exit For
                         End If
                     Next
@@ -308,9 +306,7 @@ Public Class dlgWall
         If LVWallTexture.SelectedItems.Count > 0 Then
             ' ImageKey holds the full file path, which serves as both the image-list key and the
             ' bitmap source.
-            Dim oldImage As System.Drawing.Image = Me.PicWallPreview.Image
-            Me.PicWallPreview.Image = New System.Drawing.Bitmap(LVWallTexture.SelectedItems(0).ImageKey)
-            If oldImage IsNot Nothing Then oldImage.Dispose()
+            Utils.ShowPicture(Me.PicWallPreview, LVWallTexture.SelectedItems(0).ImageKey)
         End If
     End Sub
 
@@ -323,10 +319,7 @@ Public Class dlgWall
         Dim arrFile() As System.IO.FileInfo = directory.GetFiles("*.jpg")
         For i = 0 To arrFile.Length - 1
             Dim file As System.IO.FileInfo = arrFile(i)
-            Dim bDrawing As System.Drawing.Bitmap
-            Using src As New System.Drawing.Bitmap(file.FullName)
-                bDrawing = New System.Drawing.Bitmap(src)
-            End Using
+            Dim bDrawing As System.Drawing.Bitmap = Utils.LoadBitmapCopy(file.FullName)
             ImageListWallTextures.Images.Add(file.FullName, bDrawing)
 
             Dim item As ListViewItem

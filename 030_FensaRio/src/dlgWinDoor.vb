@@ -182,7 +182,7 @@ Public Class dlgWinDoor
             ' The count check matters because the designer's Checked = True on OptWinDoor1 can
             ' raise this handler while the catalogs are still empty.
             If LVWinDoor1.Items.Count > 0 Then
-                ShowPreview(LVWinDoor1.Items(0).ImageKey)
+                Utils.ShowPicture(PicPreviewWinDoor, LVWinDoor1.Items(0).ImageKey)
                 LVWinDoor1.Items(0).Selected = True
             End If
         End If
@@ -205,7 +205,7 @@ Public Class dlgWinDoor
             Me.Width = LVWinDoor1.Location.X + LVWinDoor1.Size.Width + 8
 
             If LVWinDoor2.Items.Count > 0 Then
-                ShowPreview(LVWinDoor2.Items(0).ImageKey)
+                Utils.ShowPicture(PicPreviewWinDoor, LVWinDoor2.Items(0).ImageKey)
                 LVWinDoor2.Items(0).Selected = True
             End If
         End If
@@ -227,7 +227,7 @@ Public Class dlgWinDoor
             Me.Width = LVWinDoor1.Location.X + LVWinDoor1.Size.Width + 8
 
             If LVWinDoor3.Items.Count > 0 Then
-                ShowPreview(LVWinDoor3.Items(0).ImageKey)
+                Utils.ShowPicture(PicPreviewWinDoor, LVWinDoor3.Items(0).ImageKey)
                 LVWinDoor3.Items(0).Selected = True
             End If
         End If
@@ -265,26 +265,20 @@ Public Class dlgWinDoor
 
     Private Sub LVWinDoor1_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles LVWinDoor1.SelectedIndexChanged
         If LVWinDoor1.SelectedItems.Count > 0 Then
-            ShowPreview(LVWinDoor1.SelectedItems(0).ImageKey)
+            Utils.ShowPicture(PicPreviewWinDoor, LVWinDoor1.SelectedItems(0).ImageKey)
         End If
     End Sub
 
     Private Sub LVWinDoor2_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles LVWinDoor2.SelectedIndexChanged
         If LVWinDoor2.SelectedItems.Count > 0 Then
-            ShowPreview(LVWinDoor2.SelectedItems(0).ImageKey)
+            Utils.ShowPicture(PicPreviewWinDoor, LVWinDoor2.SelectedItems(0).ImageKey)
         End If
     End Sub
 
     Private Sub LVWinDoor3_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles LVWinDoor3.SelectedIndexChanged
         If LVWinDoor3.SelectedItems.Count > 0 Then
-            ShowPreview(LVWinDoor3.SelectedItems(0).ImageKey)
+            Utils.ShowPicture(PicPreviewWinDoor, LVWinDoor3.SelectedItems(0).ImageKey)
         End If
-    End Sub
-
-    Private Sub ShowPreview(ByVal strPath As String)
-        Dim imgOld As System.Drawing.Image = PicPreviewWinDoor.Image
-        PicPreviewWinDoor.Image = New System.Drawing.Bitmap(strPath)
-        If imgOld IsNot Nothing Then imgOld.Dispose()
     End Sub
 
     Private Sub populateLVWinDoor1()
@@ -309,9 +303,7 @@ Public Class dlgWinDoor
 
         For idx = 0 To fileEntries.Length - 1
             xz = fileEntries(idx)
-            Using src As New System.Drawing.Bitmap(xz.FullName)
-                bmp = New System.Drawing.Bitmap(src)
-            End Using
+            bmp = Utils.LoadBitmapCopy(xz.FullName)
             ImageListWinDoor1.Images.Add(xz.FullName, bmp)
             lvi = New ListViewItem((idx + 1).ToString, idx)
             ' The full file path is the image key, the preview source, and the value stored in the
@@ -342,9 +334,7 @@ Public Class dlgWinDoor
 
         For idx = 0 To fileEntries.Length - 1
             xz = fileEntries(idx)
-            Using src As New System.Drawing.Bitmap(xz.FullName)
-                bmp = New System.Drawing.Bitmap(src)
-            End Using
+            bmp = Utils.LoadBitmapCopy(xz.FullName)
             ImageListWinDoor2.Images.Add(xz.FullName, bmp)
             lvi = New ListViewItem((idx + 1).ToString, idx)
             lvi.ImageKey = xz.FullName
@@ -371,9 +361,7 @@ Public Class dlgWinDoor
 
         For idx = 0 To fileEntries.Length - 1
             xz = fileEntries(idx)
-            Using src As New System.Drawing.Bitmap(xz.FullName)
-                bmp = New System.Drawing.Bitmap(src)
-            End Using
+            bmp = Utils.LoadBitmapCopy(xz.FullName)
             ImageListWinDoor3.Images.Add(xz.FullName, bmp)
             lvi = New ListViewItem((idx + 1).ToString, idx)
             lvi.ImageKey = xz.FullName
