@@ -220,19 +220,10 @@ Public Class Part030_Tests
     Public Sub SettingsOkKeepsUnitsRoofAndFloor()
         Dim doc = m_app.NewScene()
         Dim dlg = Open(doc)
-        Dim shown As Form = Nothing
-        Using t As New Timer With {.Interval = 50}
-            AddHandler t.Tick, Sub()
-                                   shown = Application.OpenForms.OfType(Of dlgSettings)().FirstOrDefault(Function(f) f.Visible)
-                                   If shown Is Nothing Then Exit Sub
-                                   t.Stop()
-                                   CType(C(shown, "OptUnitOfMeasure"), ComboBox).SelectedIndex = 1
-                                   CType(C(shown, "btnOk"), Button).PerformClick()
-                               End Sub
-            t.Start()
-            C(dlg, "tsBtnSettings").PerformClick()
-        End Using
-        Assert.NotNull(shown)
+        Assert.True(Answer(Of dlgSettings)(Sub(f)
+                                               CType(C(f, "OptUnitOfMeasure"), ComboBox).SelectedIndex = 1
+                                               CType(C(f, "btnOk"), Button).PerformClick()
+                                           End Sub, Sub() C(dlg, "tsBtnSettings").PerformClick()))
         Assert.Equal(WW.Cad.Model.DrawingUnits.Centimeters, Sk(dlg).Units)
         DrawRoom(dlg)
         C(dlg, "tsBtnCrea3D").PerformClick()
