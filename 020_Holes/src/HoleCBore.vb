@@ -46,7 +46,6 @@ Public Class HoleCBore
     Private m_strCallout As String		'Stringa con la quotatura
     Private m_lDwgTransferFlags As Long 'Gestione dell' association
     Private m_lngCompID As Long			' Identificativo univoco del componente
-    Private m_objIShapeHole As Object
     Private m_MaxHitNumberInRayTest As Integer
 
     Private Const CLASS_ID As String = "{88D03356-D7EE-11D4-85A2-00E08110F9CF}"
@@ -486,8 +485,7 @@ Public Class HoleCBore
     End Property
 
     ''' <summary>
-    ''' This returns False, the default, when the shape holds no counterbore data. m_objIShapeHole
-    ''' is then left unchanged.
+    ''' This returns False, the default, when the shape holds no counterbore data.
     ''' </summary>
     Public Function IC2DProjectedThreads_Initialize(ByRef Shape As Object) As Boolean Implements ICAOCommon.IC2DProjectedThreads.Initialize
         If GetHoleData(Shape) Then
@@ -509,7 +507,6 @@ Public Class HoleCBore
             Catch ex As Exception
 
             End Try
-            m_objIShapeHole = Shape
             Return True
         Else
         End If
@@ -633,7 +630,6 @@ Public Class HoleCBore
             Dim bPostUpdate As Boolean = False
 
             Try
-                m_objIShapeHole = Shape
                 If (GetHoleData(Shape)) Then        'HoleData
                     If (Me.m_bIsThread = True) Then    'se e' un filetto
                         bPostUpdate = True

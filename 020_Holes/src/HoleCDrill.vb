@@ -34,7 +34,6 @@ Public Class HoleCDrill
     Dim m_strCallout As String
     Dim m_lDwgTransferFlags As Long
     Dim m_lngCompID As Long
-    Dim m_objIShapeHole As Object
     Dim m_MaxHitNumberInRayTest As Integer
     'Class Specific Information
     Const CLASS_ID As String = "{88D0335A-D7EE-11D4-85A2-00E08110F9CF}"
@@ -483,7 +482,6 @@ Public Class HoleCDrill
                 End Try
             Catch ex As Exception
             End Try
-            m_objIShapeHole = Shape
             IC2DProjectedThreads_Initialize = True
         End If
     End Function
@@ -588,7 +586,6 @@ Public Class HoleCDrill
             Utils.IncrementUpdateLocks()
             Dim bRequiresTimer As Boolean = False
             Try
-                m_objIShapeHole = shape
                 If GetHoleData(shape) Then
                     If m_bIsThread Then
                         bRequiresTimer = True

@@ -49,7 +49,6 @@ Public Class HoleCSink
     ''' </summary>
     Private m_lDwgTransferFlags As Long
     Private m_lngCompID As Long 'ID univoco del componente vite
-    Private m_objIShapeHole As Object 'Holds the hole shape.
     Private m_MaxHitNumberInRayTest As Integer
     ''' <summary>
     ''' Must equal the Guid attribute above, because SetShapeBehavior writes it onto every shape
@@ -541,8 +540,6 @@ Public Class HoleCSink
                 End Try
             Catch ex As Exception
             End Try
-            ' Kept as the current hole shape, the same field PostUpdate sets.
-            m_objIShapeHole = Shape
             Return True
         Else
             Return False
@@ -668,7 +665,6 @@ Public Class HoleCSink
             Dim IsCountersinkCandidate As Boolean
             IsCountersinkCandidate = False
             Try
-                m_objIShapeHole = shape
                 If GetHoleData(shape) = True Then
                     If m_bIsThread = True Then
                         IsCountersinkCandidate = True

@@ -34,7 +34,6 @@ Public Class HoleSimple
     Private m_strCallout As String
     Private m_lDwgTransferFlags As Long
     Private m_lngCompID As Long
-    Private m_objIShapeHole As Object
     Private m_MaxHitNumberInRayTest As Integer
     ''' <summary>
     ''' Must match the Guid attribute on the class, character for character.
@@ -460,7 +459,6 @@ Public Class HoleSimple
                 End Try
             Catch ex As Exception
             End Try
-            m_objIShapeHole = Shape
             Return True
 
         Else
@@ -622,7 +620,6 @@ Public Class HoleSimple
             IncrementUpdateLocks()
             Dim bUpdate As Boolean = False
             Try
-                m_objIShapeHole = shape
                 If GetHoleData(shape) Then
                     If m_bIsThread Then
                         bUpdate = True
