@@ -33,10 +33,10 @@ Partial Public Class PShape
         ' The shape rotation setter takes axis and angle, not a matrix.
         nmtxSinglePartTrsfMatrix.GetAxisAndAngle(dblX, dblY, dblZ, dblAngle)
 
-        Dim m_ObjCompOfSldObjsCol As Object = m_objPartSelected.Components(CType(23, EyeShapeComponentTypes))
+        Dim m_ObjCompOfSldObjsCol As Object = m_objPartSelected.Components(EyeShapeComponentTypes.triHistory)
 
         Dim shapestocomp As Object = m_ObjCompOfSldObjsCol.Item(1)
-        Dim shapescoll As Object = shapestocomp.Shapes(CType(6, EyeShapeTypes))
+        Dim shapescoll As Object = shapestocomp.Shapes(EyeShapeTypes.triTurnShape)
         Dim ishapeObj As Object = shapescoll.Add
         ishapeObj.name = "BossThread"
         m_objIShape = ishapeObj
@@ -52,8 +52,8 @@ Partial Public Class PShape
 
         Dim profileobj, linesobj As Object
 
-        profileobj = ishapeObj.Components(CType(15, EyeShapeComponentTypes)).Item(1).profile
-        linesobj = profileobj.Components(CType(3, EyeShapeComponentTypes)).Add
+        profileobj = ishapeObj.Components(EyeShapeComponentTypes.triProfile).Item(1).profile
+        linesobj = profileobj.Components(EyeShapeComponentTypes.triPath).Add
         linesobj.SetStartPoint(0, 0)
 
         ' Points run as (radius, height) outward from the axis and close back on it, so only half
@@ -87,9 +87,9 @@ Partial Public Class PShape
         '  set surface finish
 
         ' extrusion
-        Dim extrusioncompobj As Object = ishapeObj.Components(CType(14, EyeShapeComponentTypes)).Item(1)
-        Dim facevarobj As Object = extrusioncompobj.Variable(CType(62, EyeSolidComponentVariables))
-        facevarobj.Value = CType(0, EyeActivatedEditHandles)
+        Dim extrusioncompobj As Object = ishapeObj.Components(EyeShapeComponentTypes.triSweep).Item(1)
+        Dim facevarobj As Object = extrusioncompobj.Variable(EyeSolidComponentVariables.triActivatedEditHandles)
+        facevarobj.Value = EyeActivatedEditHandles.triNoEditHandles
 
         dblSFCenX = Utils.PageUnitsToCent(m_objPartSelected.page, m_dblD / 2)
         dblLineDia = dblSFCenX

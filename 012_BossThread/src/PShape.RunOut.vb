@@ -38,7 +38,7 @@ Partial Public Class PShape
         m_objRunOutIShape.ResetSizeBox()
 
         objSolid = m_objRunOutIShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
-        objSolid.Variable(EyeSolidComponentVariables.triActivatedEditHandles).Value = CType(0, EyeActivatedEditHandles)
+        objSolid.Variable(EyeSolidComponentVariables.triActivatedEditHandles).Value = EyeActivatedEditHandles.triNoEditHandles
 
         Return True
 

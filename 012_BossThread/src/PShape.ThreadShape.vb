@@ -142,7 +142,7 @@ Partial Public Class PShape
 
         objShapeSolid = m_objIShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
         ' The finish is cleared before SetSurfaceFinishThread applies the thread finish.
-        objShapeSolid.Variable(EyeSolidComponentVariables.triActivatedEditHandles).Value() = CType(0, EyeActivatedEditHandles)
+        objShapeSolid.Variable(EyeSolidComponentVariables.triActivatedEditHandles).Value() = EyeActivatedEditHandles.triNoEditHandles
 
         SetSurfaceFinishThread(m_objIShape, dx, dy, dz, dd, dp)
 

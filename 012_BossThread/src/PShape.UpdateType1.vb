@@ -121,7 +121,7 @@ Partial Public Class PShape : Implements ICAOCommon.IC2DProjectedThreads
         Dim lngType As Long
 
         lngType = objUnitUtils.GetPageLengthUnits(m_objPage)
-        convertToCentimeters = objUnitUtils.ConvertUnits(m_objPage, dblValue, lngType, 2) 'icCentimeters
+        convertToCentimeters = objUnitUtils.ConvertUnits(m_objPage, dblValue, lngType, ICAOCommon.UnitUtils.ICUnit.UNIT_CENTIMETERS)
     End Function
 
     Private Sub setTaperReshape(ByVal objShape As Object, dAngle As Double)

@@ -242,7 +242,7 @@ Module Utils
         objShape.name = Guid.NewGuid.ToString()
         Dim ShapePathName As String = GetShapePathName(objShape)
         ' SelectItem takes the path name built from the chain of parent names.
-        objShape.Page.SelectItem(ShapePathName, CType(0, DordaTra.EyeSelectActionType)) 'this select the shape in the scene
+        objShape.Page.SelectItem(ShapePathName, DordaTra.EyeSelectActionType.triSelectOnly) 'this select the shape in the scene
         objShape.name = ShapeName
         'update to redraw with the original name
         objShape.page.update()
