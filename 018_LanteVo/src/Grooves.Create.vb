@@ -58,7 +58,7 @@ Partial Public Class Grooves
             ' A type outside 1 to 5 creates no groove shape and leaves m_lIDAssCylinder as it was.
             Select Case m_iGrooveType
 
-                Case 1
+                Case GrooveTypeEnum.E_F
                     m_objGrooveShape = objShapes.Shapes(EyeShapeTypes.triTurnShape).Add
                     Utils.SetShapeRotation(m_objGrooveShape, 0, 0, 0, 0)
                     Utils.SetShapePosition(m_objGrooveShape, m_cSelEdge.PointX, m_cSelEdge.PointY, m_cSelEdge.PointZ)
@@ -72,7 +72,7 @@ Partial Public Class Grooves
                     End If
                     SetShapeBehavior(m_objGrooveShape)
                     SetGrooveData(m_objGrooveShape)
-                Case 2
+                Case GrooveTypeEnum.G_F
                     m_objGrooveShape = objShapes.Shapes(EyeShapeTypes.triTurnShape).Add
                     Utils.SetShapeRotation(m_objGrooveShape, 0, 0, 0, 0)
                     Utils.SetShapePosition(m_objGrooveShape, m_cSelEdge.PointX, m_cSelEdge.PointY, m_cSelEdge.PointZ)
@@ -92,7 +92,7 @@ Partial Public Class Grooves
                     CreateFormaF(m_objGrooveShape, m_D, m_iDirection)
                     SetShapeBehavior(m_objGrooveShape)
                     SetGrooveData(m_objGrooveShape)
-                Case 3
+                Case GrooveTypeEnum.F_G
                     m_objGrooveShape = objShapes.Shapes(EyeShapeTypes.triTurnShape).Add
                     Utils.SetShapeRotation(m_objGrooveShape, 0, 0, 0, 0)
                     Utils.SetShapePosition(m_objGrooveShape, m_cSelEdge.PointX, m_cSelEdge.PointY, m_cSelEdge.PointZ)
@@ -109,7 +109,7 @@ Partial Public Class Grooves
                     SetShapeBehavior(m_objGrooveShape)
                     SetGrooveData(m_objGrooveShape)
 
-                Case 4
+                Case GrooveTypeEnum.H
                     m_objGrooveShape = objShapes.Shapes(EyeShapeTypes.triTurnShape).Add
                     Utils.SetShapeRotation(m_objGrooveShape, 0, 0, 0, 0)
                     Utils.SetShapePosition(m_objGrooveShape, m_cSelEdge.PointX, m_cSelEdge.PointY, m_cSelEdge.PointZ)
@@ -126,7 +126,7 @@ Partial Public Class Grooves
                     CreateFormaH(m_objGrooveShape, m_D, m_iDirection)
                     SetShapeBehavior(m_objGrooveShape)
                     SetGrooveData(m_objGrooveShape)
-                Case 5
+                Case GrooveTypeEnum.A_B
                     m_objGrooveShape = objShapes.Shapes(EyeShapeTypes.triTurnShape).Add
                     Utils.SetShapeRotation(m_objGrooveShape, 0, 0, 0, 0)
                     Utils.SetShapePosition(m_objGrooveShape, m_cSelEdge.PointX, m_cSelEdge.PointY, m_cSelEdge.PointZ)
@@ -182,14 +182,14 @@ Partial Public Class Grooves
             ' A type outside 1 to 5 changes nothing here and triggers no update.
             Select Case m_iGrooveType
 
-                Case 1
+                Case GrooveTypeEnum.E_F
 
                     Utils.SetShapeAnchorPosition(m_objGrooveShape, 0, 0, 0)
                     CreateFormaE(m_objGrooveShape, m_D, m_iDirection)
                     SetGrooveData(m_objGrooveShape)
                     m_objTShapeToDrill.InstanceShape.Update()
 
-                Case 2
+                Case GrooveTypeEnum.G_F
 
                     ' Unlike creation, types 2 to 4 rebuild only their own profile here, without
                     ' FormaE first.
@@ -197,19 +197,19 @@ Partial Public Class Grooves
                     CreateFormaF(m_objGrooveShape, m_D, m_iDirection)
                     SetGrooveData(m_objGrooveShape)
                     m_objTShapeToDrill.InstanceShape.Update()
-                Case 3
+                Case GrooveTypeEnum.F_G
 
                     Utils.SetShapeAnchorPosition(m_objGrooveShape, 0, 0, 0)
                     CreateFormaG(m_objGrooveShape, m_D, m_iDirection)
                     SetGrooveData(m_objGrooveShape)
                     m_objTShapeToDrill.InstanceShape.Update()
-                Case 4
+                Case GrooveTypeEnum.H
 
                     Utils.SetShapeAnchorPosition(m_objGrooveShape, 0, 0, 0)
                     CreateFormaH(m_objGrooveShape, m_D, m_iDirection)
                     SetGrooveData(m_objGrooveShape)
                     m_objTShapeToDrill.InstanceShape.Update()
-                Case 5
+                Case GrooveTypeEnum.A_B
 
                     Utils.SetShapeAnchorPosition(m_objGrooveShape, 0, 0, 0)
                     CreateFormaAB(m_objGrooveShape, m_D, m_iDirection)

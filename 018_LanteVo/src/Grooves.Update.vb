@@ -75,7 +75,7 @@ Partial Public Class Grooves
 
                         Select Case m_iGrooveType
 
-                            Case 1
+                            Case GrooveTypeEnum.E_F
                                 objNormativeData = getNormaInfo(m_lStandardID)
                                 If Not (objNormativeData Is Nothing) Then
                                     If GetParametersOfFormE((objNormativeData.FileData), m_D, m_r, m_t, m_b) = True Then
@@ -86,7 +86,7 @@ Partial Public Class Grooves
                                 End If
 
 
-                            Case 2
+                            Case GrooveTypeEnum.G_F
                                 objNormativeData = getNormaInfo(m_lStandardID)
                                 If Not (objNormativeData Is Nothing) Then
                                     If GetParametersOfFormF((objNormativeData.FileData), m_D, m_r, m_t, m_b, m_c, m_t1) = True Then
@@ -96,7 +96,7 @@ Partial Public Class Grooves
                                         SetGrooveData(m_objGrooveShape)
                                     End If
                                 End If
-                            Case 3
+                            Case GrooveTypeEnum.F_G
                                 objNormativeData = getNormaInfo(m_lStandardID)
                                 If Not (objNormativeData Is Nothing) Then
                                     If GetParametersOfFormF((objNormativeData.FileData), m_D, m_r, m_t, m_b, m_c, m_t1) = True Then
@@ -106,7 +106,7 @@ Partial Public Class Grooves
                                         SetGrooveData(m_objGrooveShape)
                                     End If
                                 End If
-                            Case 4 'forma H
+                            Case GrooveTypeEnum.H 'forma H
                                 objNormativeData = getNormaInfo(m_lStandardID)
                                 If Not (objNormativeData Is Nothing) Then
                                     If GetParametersOfFormF((objNormativeData.FileData), m_D, m_r, m_t, m_b, m_c, m_t1) = True Then
@@ -115,7 +115,7 @@ Partial Public Class Grooves
                                         SetGrooveData(m_objGrooveShape)
                                     End If
                                 End If
-                            Case 5
+                            Case GrooveTypeEnum.A_B
                                 objNormativeData = getNormaInfo(m_lStandardID)
                                 If Not (objNormativeData Is Nothing) Then
                                     If GetParametersOfFormAB((objNormativeData.FileData), m_bInner, m_D, m_r, m_t, m_b, m_c) = True Then
