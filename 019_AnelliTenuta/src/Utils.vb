@@ -614,8 +614,8 @@ Module Utils
             Dim uniqueIDComp As Object
             uniqueIDComp = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
 
-            If uniqueIDComp.Variable(EyeVariableComponentVariables.triName, 1).Value = "ANTenuta" Then
-                GetUniqueIDOfComponent = uniqueIDComp.Variable(EyeVariableComponentVariables.triNumber, 2).Value
+            If uniqueIDComp.Variable(EyeVariableComponentVariables.triName, IPROConstParts.DataVariables.eyeValTypePart).Value = "ANTenuta" Then
+                GetUniqueIDOfComponent = uniqueIDComp.Variable(EyeVariableComponentVariables.triNumber, IPROConstParts.DataVariables.eyeEnumIDComp).Value
             Else
 
             End If
@@ -759,7 +759,7 @@ Module Utils
                 Dim uniqueIDComp As Object
                 uniqueIDComp = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
 
-                If uniqueIDComp.Variable(EyeVariableComponentVariables.triName, 1).Value = "ANTenuta" Then
+                If uniqueIDComp.Variable(EyeVariableComponentVariables.triName, IPROConstParts.DataVariables.eyeValTypePart).Value = "ANTenuta" Then
                     isAnIronPROHolderRing = True
                 Else
 
