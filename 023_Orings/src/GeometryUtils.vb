@@ -47,7 +47,7 @@ Module GeometryUtils
         ssc.AddEllipse(0, 0, dblDiamToro / 2)
 
         scr = sss.Components(IRC.EyeShapeComponentTypes.triSweep).Item(1)
-        scr.Variable(IRC.EyeSolidComponentVariables.triActivatedEditHandles).value = CType(0, IRC.EyeActivatedEditHandles)
+        scr.Variable(IRC.EyeSolidComponentVariables.triActivatedEditHandles).value = IRC.EyeActivatedEditHandles.triNoEditHandles
 
         Call sss.Update()
 
@@ -89,7 +89,7 @@ Module GeometryUtils
         ssc.AddEllipse(0, 0, dblDiamToro / 2)
 
         scr = sss.Components(IRC.EyeShapeComponentTypes.triSweep).Item(1)
-        scr.Variable(IRC.EyeSolidComponentVariables.triActivatedEditHandles).value = CType(0, IRC.EyeActivatedEditHandles)
+        scr.Variable(IRC.EyeSolidComponentVariables.triActivatedEditHandles).value = IRC.EyeActivatedEditHandles.triNoEditHandles
 
         Call sss.Update()
 
@@ -144,8 +144,8 @@ Module GeometryUtils
 
         Dim objHoleFeature As Object
         objHoleFeature = objHole.Components(IRC.EyeShapeComponentTypes.triSweep).Item(1)
-        objHoleFeature.Variable(IRC.EyeSolidComponentVariables.triActivatedEditHandles).value = CType(0, IRC.EyeActivatedEditHandles)
-        objHoleFeature.Variable(CType(1, IRC.EyeSolidComponentVariables)).Value = CType(1, IRC.EyeShapeOperationTypes)
+        objHoleFeature.Variable(IRC.EyeSolidComponentVariables.triActivatedEditHandles).value = IRC.EyeActivatedEditHandles.triNoEditHandles
+        objHoleFeature.Variable(IRC.EyeSolidComponentVariables.triOperationType).Value = IRC.EyeShapeOperationTypes.triSubtract
         Call objHole.Update()
 
         Call objHole.ResetSizeBox()
@@ -194,8 +194,8 @@ Module GeometryUtils
 
         Dim objHoleFeature As Object
         objHoleFeature = objHole.Components(IRC.EyeShapeComponentTypes.triSweep).Item(1)
-        objHoleFeature.Variable(IRC.EyeSolidComponentVariables.triActivatedEditHandles).value = CType(0, IRC.EyeActivatedEditHandles)
-        objHoleFeature.Variable(CType(1, IRC.EyeSolidComponentVariables)).Value = CType(1, IRC.EyeShapeOperationTypes)
+        objHoleFeature.Variable(IRC.EyeSolidComponentVariables.triActivatedEditHandles).value = IRC.EyeActivatedEditHandles.triNoEditHandles
+        objHoleFeature.Variable(IRC.EyeSolidComponentVariables.triOperationType).Value = IRC.EyeShapeOperationTypes.triSubtract
         Call objHole.Update()
 
         Call objHole.ResetSizeBox()

@@ -405,7 +405,7 @@ Imports ICAOCommon
         Dim objTmp As Object
         objTmp = cIronCADAPI.GetShapeHistory(objParent)
         ' The new shape is added to the history of objParent. CreateInPart then builds it.
-        m_objShapePart = objTmp.Shapes(CType(3, DordaTra.EyeShapeTypes)).Add
+        m_objShapePart = objTmp.Shapes(DordaTra.EyeShapeTypes.triCompoundShape).Add
         CreateInPart(m_objShapePart)
         cIronCADAPI = Nothing
         Return m_objShapePart
@@ -781,7 +781,7 @@ Imports ICAOCommon
                 Dim objTmp1 As Object
 
                 objTmp1 = objHostInstance.InstanceShape.Components(EyeShapeComponentTypes.triHistory).Item(1)
-                objShape = objTmp1.Shapes(CType(6, DordaTra.EyeShapeTypes)).Add
+                objShape = objTmp1.Shapes(DordaTra.EyeShapeTypes.triTurnShape).Add
 
                 cIOrigin = Nothing 'la nostra origine per creare il cilindro
                 cICenterMatrix = GetAnchorMtrx(objHostInstance.instanceshape) 'this is the root point of the host
