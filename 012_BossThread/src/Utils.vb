@@ -142,11 +142,9 @@ Module Utils
     End Function
     Public Function InchesToPageUnits(ByVal objPage As Object, ByVal dblValue As Double) As Double
         Dim objUU As New ICAOCommon.UnitUtils
-        Dim dblOut As Double
 
         ' For example, with a page set to millimetres, 1 inch gives 25.4.
-        dblOut = objUU.ConvertUnits(objPage, dblValue, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
-        InchesToPageUnits = dblOut
+        InchesToPageUnits = objUU.ConvertUnits(objPage, dblValue, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
         objUU = Nothing
     End Function
     Public Function GetLibraryDBFolder() As String
