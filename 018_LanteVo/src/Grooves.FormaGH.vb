@@ -77,7 +77,7 @@ Partial Public Class Grooves
             dblM = calcEllipticalRatioUsingRadius((dblDiam / 2 + m_c - m_t - dblPib), -m_t1 * iDirection, (dblDiam / 2 - m_t), (m_b - dblMJ) * iDirection, m_r)
             ' The bulge ratio is multiplied by iDirection so the arc stays on the groove side when
             ' the axial coordinates are mirrored.
-            objClone.AddArcTo(dblDiam / 2 - m_t, (m_b - dblMJ) * iDirection, CDbl(dblM * iDirection))
+            objClone.AddArcTo(dblDiam / 2 - m_t, (m_b - dblMJ) * iDirection, dblM * iDirection)
             objClone.AddLineTo(dblDiam / 2, m_b * iDirection)
             ' The cut region continues along the surface to 3 * m_b beyond the groove.
             objClone.AddLineTo(dblDiam / 2, m_b * 3 * iDirection)
@@ -95,7 +95,7 @@ Partial Public Class Grooves
             ' swap y with the x diameter in the x position
             ' swap x with the y diameter in the y position
             dblM = calcEllipticalRatioUsingRadius(dblDiam / 2 - (m_c - m_t) + dblPib, m_t1 * iDirection, (dblDiam / 2 + m_t), (m_b - dblMJ) * iDirection, m_r)
-            objClone.AddArcTo(dblDiam / 2 + m_t, (m_b - dblMJ) * iDirection, CDbl(dblM * iDirection))
+            objClone.AddArcTo(dblDiam / 2 + m_t, (m_b - dblMJ) * iDirection, dblM * iDirection)
             objClone.AddLineTo(dblDiam / 2, m_b * iDirection)
             objClone.AddLineTo(dblDiam / 2, m_b * 3 * iDirection)
             objClone.AddLineTo(0, m_b * 3 * iDirection)
@@ -182,7 +182,7 @@ Partial Public Class Grooves
             ' via previous page ellipse x-diam/y-diam = Cot theta
             ' where theta is the angle in the ellipse to the point x,y (x-diam/2,m_b)
             dblM = calcEllipticalRatioUsingRadius((dblDiam / 2 + m_c - m_t - dblPib), -m_t1 * iDirection, (dblDiam / 2 - m_t), (m_b - dblMJ) * iDirection, m_r)
-            objClone.AddArcTo(dblDiam / 2 - m_t, (m_b - dblMJ) * iDirection, CDbl(dblM * iDirection))
+            objClone.AddArcTo(dblDiam / 2 - m_t, (m_b - dblMJ) * iDirection, dblM * iDirection)
             objClone.AddLineTo(dblDiam / 2, m_b * iDirection)
             objClone.AddLineTo(dblDiam / 2, m_b * 3 * iDirection)
             objClone.AddLineTo(dblDiam / 2 + dblLr, m_b * 3 * iDirection)
@@ -199,7 +199,7 @@ Partial Public Class Grooves
             ' via previous page ellipse x-diam/y-diam = Cot theta
             ' where theta is the angle in the ellipse to the point x,y (x-diam/2,m_b)
             dblM = calcEllipticalRatioUsingRadius((dblDiam / 2 - (m_c - m_t) + dblPib), m_t1 * iDirection, (dblDiam / 2 + m_t), (m_b - dblMJ) * iDirection, m_r)
-            objClone.AddArcTo(dblDiam / 2 + m_t, (m_b - dblMJ) * iDirection, CDbl(dblM * iDirection))
+            objClone.AddArcTo(dblDiam / 2 + m_t, (m_b - dblMJ) * iDirection, dblM * iDirection)
             objClone.AddLineTo(dblDiam / 2, m_b * iDirection)
             objClone.AddLineTo(dblDiam / 2, m_b * 3 * iDirection)
             objClone.AddLineTo(0, m_b * 3 * iDirection)

@@ -266,11 +266,9 @@ Partial Public Class Grooves
     End Property
 
     Public Function IC2DProjectedThreads_Initialize(ByRef Shape As Object) As Boolean Implements ICAOCommon.IC2DProjectedThreads.Initialize
-        Dim bval As Boolean = True
-
         ' This always reports success, whatever GetGrooveData finds on the shape.
         GetGrooveData(Shape)
-        Return bval
+        Return True
     End Function
 
     Public ReadOnly Property IC2DProjectedThreads_ProjectionFlags As Integer Implements ICAOCommon.IC2DProjectedThreads.ProjectionFlags
