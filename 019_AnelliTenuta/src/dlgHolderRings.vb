@@ -545,7 +545,7 @@ Public Class dlgHolderRings
         ' goes nowhere.
         cCell = ComboCustomValues.Tag
         If Not cCell Is Nothing Then
-            cCell.Value = CStr(ComboCustomValues.Text)
+            cCell.Value = ComboCustomValues.Text
         End If
 
     End Sub
@@ -558,7 +558,7 @@ Public Class dlgHolderRings
 
         cCell = ComboCustomTitles.Tag
         If Not cCell Is Nothing Then
-            cCell.Value = CStr(ComboCustomTitles.Text)
+            cCell.Value = ComboCustomTitles.Text
         End If
 
     End Sub
@@ -883,7 +883,7 @@ ErrorHandler:
 
         ' PartNumber Data
         SaveSetting("IronPROXT-HRings", "HRings", "PNMode", ComboPNMode.SelectedIndex)
-        SaveSetting("IronPROXT-HRings", "HRings", "PNPrefix", CStr(txtBOMPrefix.Text))
+        SaveSetting("IronPROXT-HRings", "HRings", "PNPrefix", txtBOMPrefix.Text)
 
         ' BOM Custom
         SaveSetting("IronPROXT-HRings", "HRings", "PartNameUsingDescr", CInt(TogglePartNameUsingDescr.Checked))
