@@ -113,7 +113,7 @@ Public Class dlgORings
             DataUtils.populateGridComboWithCustomNames(ComboCustomTitles)
 
             ' Any stored value other than zero means checked, and the default is checked.
-            ToggleTriBall.Checked = (Val(GetSetting("IronPROXT-ORings", "Dialog", "TriBall", CStr(1))) <> 0)
+            ToggleTriBall.Checked = (Val(GetSetting("IronPROXT-ORings", "Dialog", "TriBall", "1")) <> 0)
             Me.Top = Val(GetSetting("IronPROXT-ORings", "Dialog", "Top", CStr(Me.Top)))
             Me.Left = Val(GetSetting("IronPROXT-ORings", "Dialog", "Left", CStr(Me.Left)))
             ' A saved position beyond the screen is pulled back. For example, with a width of
@@ -243,7 +243,7 @@ Public Class dlgORings
 
                     ' When editing, only this option comes from the saved settings. Everything
                     ' else is read from the component by updateDialog.
-                    TogglePartNameUsingDescr.Checked = CBool(GetSetting("IronPROXT-ORings", "ORings", "PartNameUsingDescr", CStr(0)))
+                    TogglePartNameUsingDescr.Checked = CBool(GetSetting("IronPROXT-ORings", "ORings", "PartNameUsingDescr", "0"))
 
                     updateDialog()
 
@@ -1078,7 +1078,7 @@ ErrHandler:
         ' index or text that is not numeric throws, and every setting after it keeps its default.
         Try
 
-            ComboNorma.SelectedIndex = Val(GetSetting("IronPROXT-ORings", "ORings", "Norme", CStr(0)))
+            ComboNorma.SelectedIndex = Val(GetSetting("IronPROXT-ORings", "ORings", "Norme", "0"))
             m_iIDComponent = CInt(GetSetting("IronPROXT-ORings", "ORings", "ComponentAct", "1"))
 
             ' In this mode only shaft types 1, 2 and 6 are restored, and anything else falls back
@@ -1121,17 +1121,17 @@ ErrHandler:
             ' indices come after it.
             populateComboNormative()
 
-            ComboNormative.SelectedIndex = Val(GetSetting("IronPROXT-ORings", "ORings", "IDNormative", CStr(0)))
-            ComboDiamShaft.SelectedIndex = Val(GetSetting("IronPROXT-ORings", "ORings", "IDShaftDiam", CStr(0)))
-            ComboDiamTorus.SelectedIndex = Val(GetSetting("IronPROXT-ORings", "ORings", "IDTorusDiam", CStr(0)))
-            ComboMaterial.SelectedIndex = Val(GetSetting("IronPROXT-ORings", "ORings", "IDMaterial", CStr(0)))
-            ComboHollowMode.SelectedIndex = Val(GetSetting("IronPROXT-ORings", "ORings", "IDHollowMode", CStr(0)))
-            TogglePNPrefix.Checked = Val(GetSetting("IronPROXT-ORings", "ORings", "AddPrefix", CStr(0))) <> 0
-            ToggleBOM.Checked = Val(GetSetting("IronPROXT-ORings", "ORings", "AddToBOM", CStr(1))) <> 0
-            ComboPNMode.SelectedIndex = Val(GetSetting("IronPROXT-ORings", "ORings", "PNMode", CStr(0)))
+            ComboNormative.SelectedIndex = Val(GetSetting("IronPROXT-ORings", "ORings", "IDNormative", "0"))
+            ComboDiamShaft.SelectedIndex = Val(GetSetting("IronPROXT-ORings", "ORings", "IDShaftDiam", "0"))
+            ComboDiamTorus.SelectedIndex = Val(GetSetting("IronPROXT-ORings", "ORings", "IDTorusDiam", "0"))
+            ComboMaterial.SelectedIndex = Val(GetSetting("IronPROXT-ORings", "ORings", "IDMaterial", "0"))
+            ComboHollowMode.SelectedIndex = Val(GetSetting("IronPROXT-ORings", "ORings", "IDHollowMode", "0"))
+            TogglePNPrefix.Checked = Val(GetSetting("IronPROXT-ORings", "ORings", "AddPrefix", "0")) <> 0
+            ToggleBOM.Checked = Val(GetSetting("IronPROXT-ORings", "ORings", "AddToBOM", "1")) <> 0
+            ComboPNMode.SelectedIndex = Val(GetSetting("IronPROXT-ORings", "ORings", "PNMode", "0"))
             txtBOMPrefix.Text = GetSetting("IronPROXT-ORings", "ORings", "PNPrefix", "")
             ' The stored string converts implicitly: "-1" or "1" gives True, and "0" gives False.
-            TogglePartNameUsingDescr.Checked = GetSetting("IronPROXT-ORings", "ORings", "PartNameUsingDescr", CStr(0))
+            TogglePartNameUsingDescr.Checked = GetSetting("IronPROXT-ORings", "ORings", "PartNameUsingDescr", "0")
 
 
         Catch ex As Exception
