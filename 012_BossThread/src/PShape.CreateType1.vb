@@ -33,9 +33,9 @@ Partial Public Class PShape
         ' The shape rotation setter takes axis and angle, not a matrix.
         nmtxSinglePartTrsfMatrix.GetAxisAndAngle(dblX, dblY, dblZ, dblAngle)
 
-        Dim m_ObjCompOfSldObjsCol As Object = m_objPartSelected.Components(EyeShapeComponentTypes.triHistory)
+        Dim objCompOfSldObjsCol As Object = m_objPartSelected.Components(EyeShapeComponentTypes.triHistory)
 
-        Dim shapestocomp As Object = m_ObjCompOfSldObjsCol.Item(1)
+        Dim shapestocomp As Object = objCompOfSldObjsCol.Item(1)
         Dim shapescoll As Object = shapestocomp.Shapes(EyeShapeTypes.triTurnShape)
         Dim ishapeObj As Object = shapescoll.Add
         ishapeObj.name = "BossThread"

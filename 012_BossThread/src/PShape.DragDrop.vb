@@ -16,7 +16,7 @@ Partial Public Class PShape
         'dual installation.
         Dim app As Object = pDragDropHook.application
         Dim ICDialogManagerLib As IPROGetICOpenDialogs.GetICOpenWindows
-        Dim iCSketch As ICAOCommon.UnitUtils
+        Dim oUnit As ICAOCommon.UnitUtils
         Dim icParentPtr As Integer
         m_cIZBaseApp = Nothing
         Try
@@ -77,10 +77,10 @@ Partial Public Class PShape
         End If
 
         IPROLic = Nothing
-        iCSketch = New ICAOCommon.UnitUtils
+        oUnit = New ICAOCommon.UnitUtils
         Dim icPage As Object, pageUnit As ICAOCommon.UnitUtils.ICUnit
         icPage = pDragDropHook.page
-        pageUnit = iCSketch.GetPageLengthUnits(icPage)
+        pageUnit = oUnit.GetPageLengthUnits(icPage)
         ' Imperial inches, feet or rational feet set the flag; any other unit leaves it as it was.
         If pageUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES Or pageUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_FEET Or pageUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_FEET Then
             m_bIsEnglisUnit = True

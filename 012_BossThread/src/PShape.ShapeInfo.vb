@@ -91,7 +91,7 @@ Partial Public Class PShape
 
     Private Sub SetSurfaceFinishThread(ByVal objIShape As Object, ByVal dblXPoint As Double, ByVal dblYPoint As Double, ByVal dblZPoint As Double, ByVal dDiam As Double, ByVal dPitch As Double)
         Dim dNormalX As Double, dNormalY As Double, dNormalZ As Double
-        Dim objPoints As Object
+        Dim objFaceFinish As Object
         Dim objSurface As Object
 
         Dim strAppFolder As String
@@ -105,9 +105,9 @@ Partial Public Class PShape
 
         ' Reuses the first texture component and adds one only when none exists.
         If objIShape.Components(EyeShapeComponentTypes.triFaceFinish).Count = 0 Then
-            objPoints = objIShape.Components(EyeShapeComponentTypes.triFaceFinish).Add
+            objFaceFinish = objIShape.Components(EyeShapeComponentTypes.triFaceFinish).Add
         Else
-            objPoints = objIShape.Components(EyeShapeComponentTypes.triFaceFinish).Item(1)
+            objFaceFinish = objIShape.Components(EyeShapeComponentTypes.triFaceFinish).Item(1)
         End If
         ' The shape normal becomes the texture's up direction in 129.
         objIShape.GetNormal(dNormalX, dNormalY, dNormalZ)
@@ -116,7 +116,7 @@ Partial Public Class PShape
         ' If no face is found at the point, texture setup is skipped; errors in the property sets
         ' below are also ignored until 132.
         On Error Resume Next
-        objSurface = objPoints.SurfaceFinish(dblXPoint, dblYPoint, dblZPoint, -1, -1, 0)
+        objSurface = objFaceFinish.SurfaceFinish(dblXPoint, dblYPoint, dblZPoint, -1, -1, 0)
         If Err.Number = 0 Then
             objSurface.TextureFile = strFilename
             objSurface.ProjectionType(1) = EyeTextureProjectionTypes.triSlideProjection

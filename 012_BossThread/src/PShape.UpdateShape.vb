@@ -178,9 +178,9 @@ Partial Public Class PShape
                 GetShapePosition(m_objRunOutIShape, dPosx, dPosy, dPosz)
                 SetShapePosition(m_objIShape, dPosx, dPosy, dPosz)
 
-                Dim sCutout As New SceneUtils
-                sCutout.DeleteShape(m_objRunOutIShape)
-                sCutout = Nothing
+                Dim cSceneUtils As New SceneUtils
+                cSceneUtils.DeleteShape(m_objRunOutIShape)
+                cSceneUtils = Nothing
                 ' Clearing the reference makes the next call take the no-run-out branches.
                 m_objRunOutIShape = Nothing
 

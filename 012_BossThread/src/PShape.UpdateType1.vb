@@ -13,7 +13,7 @@ Partial Public Class PShape : Implements ICAOCommon.IC2DProjectedThreads
     ''' finish, then rebuilds the shape.
     ''' </summary>
     Public Sub UpdateBossThreadType1()
-        Dim intCunt As Integer, objSketch As Object, objPosLeftMiddle As Object
+        Dim intCunt As Integer, objSketch As Object, objProfile As Object
         Dim objShape As Object
         Dim objShapeComponents As Object
         Dim dblzCoord As Double
@@ -21,9 +21,9 @@ Partial Public Class PShape : Implements ICAOCommon.IC2DProjectedThreads
         objSketch = Nothing
         objShapeComponents = m_objIShape.Components(DordaTra.EyeShapeComponentTypes.triProfile)
         objShape = objShapeComponents.Item(1)
-        objPosLeftMiddle = objShape.Profile
-        For intCunt = 1 To objPosLeftMiddle.Components(DordaTra.EyeShapeComponentTypes.triPath).Count
-            objSketch = objPosLeftMiddle.Components(DordaTra.EyeShapeComponentTypes.triPath).Item(intCunt)
+        objProfile = objShape.Profile
+        For intCunt = 1 To objProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Count
+            objSketch = objProfile.Components(DordaTra.EyeShapeComponentTypes.triPath).Item(intCunt)
             ' And binds tighter than Or, so the loop stops at the first curve that has none of the
             ' three construction values, or that has more than six curves. If no curve matches,
             ' the last one is used.
