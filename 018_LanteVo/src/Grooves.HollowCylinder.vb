@@ -18,11 +18,11 @@ Partial Public Class Grooves
 
         Dim clsUtils As New SceneUtils
         Dim objTShapeToDrillComp As Object
-        Dim objTmoShapeCurveFrom As Object
-        Dim objTmoShape As Object
-        Dim objChildTmoShape As Object
+        Dim objTmpShape As Object
+        Dim objTmpTShape As Object
+        Dim objChildTShape As Object
         Dim lIDToDrill As Int64
-        Dim objTmoChildItemComp As Object
+        Dim objChildSolidComp As Object
         Dim objVar As Object
         Dim bFound As Boolean
         Dim i As Integer
@@ -31,58 +31,58 @@ Partial Public Class Grooves
 
         objTShapeToDrillComp = m_objTShapeToDrill.InstanceShape
         objTShapeToDrillComp = objTShapeToDrillComp.Components(EyeShapeComponentTypes.triHistory).Item(1)
-        objTmoShapeCurveFrom = objTShapeToDrillComp.Shapes(EyeShapeTypes.triTurnShape).Add
-        SetShapeRotation(objTmoShapeCurveFrom, 0, 0, 0, 0)
-        SetShapePosition(objTmoShapeCurveFrom, m_cSelEdge.PointX, m_cSelEdge.PointY, m_cSelEdge.PointZ)
-        SetShapeAnchorPosition(objTmoShapeCurveFrom, 0, 0, 0)
+        objTmpShape = objTShapeToDrillComp.Shapes(EyeShapeTypes.triTurnShape).Add
+        SetShapeRotation(objTmpShape, 0, 0, 0, 0)
+        SetShapePosition(objTmpShape, m_cSelEdge.PointX, m_cSelEdge.PointY, m_cSelEdge.PointZ)
+        SetShapeAnchorPosition(objTmpShape, 0, 0, 0)
         ' Builds the temporary cylinder from m_D minus 10 in the given direction. It only serves
         ' the interference test and is deleted before returning.
-        CreateTmpShape((objTmoShapeCurveFrom), (m_D - 10), iDirection)
-        objTmoShape = XFormShapeToTreeShape(objTmoShapeCurveFrom.Page.Shape.ChildShapes, objTmoShapeCurveFrom)
-        If Not (objTmoShape Is Nothing) Then
+        CreateTmpShape((objTmpShape), (m_D - 10), iDirection)
+        objTmpTShape = XFormShapeToTreeShape(objTmpShape.Page.Shape.ChildShapes, objTmpShape)
+        If Not (objTmpTShape Is Nothing) Then
             For i = 1 To m_objTShapeToDrill.ChildShapes.Count
-                objChildTmoShape = m_objTShapeToDrill.ChildShapes.Item(i)
-                Debug.Print(objChildTmoShape.InstanceShape.Name)
+                objChildTShape = m_objTShapeToDrill.ChildShapes.Item(i)
+                Debug.Print(objChildTShape.InstanceShape.Name)
                 ' Children without a solid or variable component raise errors here. These are
                 ' ignored, so the component stays Nothing and the child is skipped. Error trapping
                 ' ends at the On Error GoTo 0 below.
                 On Error Resume Next
-                objTmoChildItemComp = Nothing
+                objChildSolidComp = Nothing
                 objVar = Nothing
                 bFound = False
-                objTmoChildItemComp = objChildTmoShape.InstanceShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
-                objVar = objChildTmoShape.InstanceShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
+                objChildSolidComp = objChildTShape.InstanceShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
+                objVar = objChildTShape.InstanceShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
                 If Not (objVar Is Nothing) Then
                     ' Children tagged "Groove" in value slot 1 are skipped, so grooves already
                     ' made are never returned.
                     If objVar.Variable(EyeVariableComponentVariables.triName, 1).Value = "Groove" Then bFound = True
                 End If
                 On Error GoTo 0
-                If Not (objTmoChildItemComp Is Nothing) And Not (bFound) Then
+                If Not (objChildSolidComp Is Nothing) And Not (bFound) Then
                     ' Only Intersect children are tested. Each is switched to Union for the
                     ' interference check and always set back to Intersect afterwards, whether it
                     ' matches or not.
-                    If objTmoChildItemComp.Variable(EyeSolidComponentVariables.triOperationType).value = EyeShapeOperationTypes.triIntersect Then
-                        objTmoChildItemComp.Variable(EyeSolidComponentVariables.triOperationType).value = EyeShapeOperationTypes.triUnite
-                        bRet = objTmoShapeCurveFrom.Page.CheckInterference(objChildTmoShape, objTmoShape)
+                    If objChildSolidComp.Variable(EyeSolidComponentVariables.triOperationType).value = EyeShapeOperationTypes.triIntersect Then
+                        objChildSolidComp.Variable(EyeSolidComponentVariables.triOperationType).value = EyeShapeOperationTypes.triUnite
+                        bRet = objTmpShape.Page.CheckInterference(objChildTShape, objTmpTShape)
                         If bRet Then
-                            objTmoChildItemComp.Variable(EyeSolidComponentVariables.triOperationType).value = EyeShapeOperationTypes.triIntersect
-                            GetShapePosition(objChildTmoShape.InstanceShape, x, y, z)
+                            objChildSolidComp.Variable(EyeSolidComponentVariables.triOperationType).value = EyeShapeOperationTypes.triIntersect
+                            GetShapePosition(objChildTShape.InstanceShape, x, y, z)
                             ' Only X and Y are compared, within 1e-9, so a child at any Z height
                             ' can match.
                             If Abs(x - m_cSelEdge.PointX) < 0.000000001 And Abs(y - m_cSelEdge.PointY) < 0.000000001 Then
-                                lIDToDrill = objChildTmoShape.InstanceShape.SystemID
+                                lIDToDrill = objChildTShape.InstanceShape.SystemID
                                 Exit For
                             End If
                         End If
-                        objTmoChildItemComp.Variable(EyeSolidComponentVariables.triOperationType).value = EyeShapeOperationTypes.triIntersect
+                        objChildSolidComp.Variable(EyeSolidComponentVariables.triOperationType).value = EyeShapeOperationTypes.triIntersect
                     End If
                 End If
             Next
         End If
         ' The temporary cylinder is removed only after the loop, because the interference checks
         ' use it.
-        clsUtils.DeleteShape(objTmoShapeCurveFrom)
+        clsUtils.DeleteShape(objTmpShape)
         clsUtils = Nothing
         Return lIDToDrill
     End Function
@@ -92,43 +92,43 @@ Partial Public Class Grooves
     'HIDE TRIGGERED BY THE BEHAVIOR
     '--------------------------------------------------------------------------------------------
     Private Sub SetShapeBehavior(ByVal objShape As Object)
-        Dim objScrollComp As Object
-        Dim objTmoBehComp As Object
+        Dim objAddOnComp As Object
+        Dim objBehComp As Object
 
         ' Reuses the first behavior component if one exists, so repeated calls don't stack
         ' components.
         If objShape.Components(EyeShapeComponentTypes.triUIBehavior).Count = 0 Then
-            objTmoBehComp = objShape.Components(EyeShapeComponentTypes.triUIBehavior).Add
+            objBehComp = objShape.Components(EyeShapeComponentTypes.triUIBehavior).Add
         Else
-            objTmoBehComp = objShape.Components(EyeShapeComponentTypes.triUIBehavior).Item(1)
+            objBehComp = objShape.Components(EyeShapeComponentTypes.triUIBehavior).Item(1)
         End If
-        objTmoBehComp.Variable(EyeBehaviorComponentVariables.triDoubleClickEvent).Value = EyeEventActions.triExecuteAddOn
-        objTmoBehComp.Variable(EyeBehaviorComponentVariables.triUpdateEvent).Value = EyeEventActions.triExecuteAddOn
+        objBehComp.Variable(EyeBehaviorComponentVariables.triDoubleClickEvent).Value = EyeEventActions.triExecuteAddOn
+        objBehComp.Variable(EyeBehaviorComponentVariables.triUpdateEvent).Value = EyeEventActions.triExecuteAddOn
         If objShape.Components(EyeShapeComponentTypes.triAddOn).Count = 0 Then
-            objScrollComp = objShape.Components(EyeShapeComponentTypes.triAddOn).Add
+            objAddOnComp = objShape.Components(EyeShapeComponentTypes.triAddOn).Add
         Else
-            objScrollComp = objShape.Components(EyeShapeComponentTypes.triAddOn).Item(1)
+            objAddOnComp = objShape.Components(EyeShapeComponentTypes.triAddOn).Item(1)
         End If
-        objScrollComp.Variable(EyeAddOnComponentVariables.triClassID).Value = CLASS_ID
+        objAddOnComp.Variable(EyeAddOnComponentVariables.triClassID).Value = CLASS_ID
     End Sub
     '--------------------------------------------------------------------------------------------
 
     'SET IPRO SM DATA
     Private Sub SetSMData(ByVal objShape As Object)
-        Dim objTmoAddOnComp As Object
+        Dim objVariableComp As Object
 
         If objShape.Components(EyeShapeComponentTypes.triVariable).Count = 0 Then
-            objTmoAddOnComp = objShape.Components(EyeShapeComponentTypes.triVariable).Add
+            objVariableComp = objShape.Components(EyeShapeComponentTypes.triVariable).Add
         Else
-            objTmoAddOnComp = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
+            objVariableComp = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
         End If
         'WRITE SM VARIABLE
-        objTmoAddOnComp.Variable(EyeVariableComponentVariables.triName, 0).Value = "IronPRO"
+        objVariableComp.Variable(EyeVariableComponentVariables.triName, 0).Value = "IronPRO"
         ' This tag differs from "Groove", so these shapes are not skipped by the groove check when
         ' searching.
-        objTmoAddOnComp.Variable(EyeVariableComponentVariables.triName, 1).Value = "SM Cylinder"
+        objVariableComp.Variable(EyeVariableComponentVariables.triName, 1).Value = "SM Cylinder"
         ' Stores the associated cylinder ID in ID1 slot 3.
-        objTmoAddOnComp.Variable(EyeVariableComponentVariables.triNumber, 3).Value = m_lIDAssCylinder
+        objVariableComp.Variable(EyeVariableComponentVariables.triNumber, 3).Value = m_lIDAssCylinder
 
     End Sub
 

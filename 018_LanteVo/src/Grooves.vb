@@ -385,15 +385,15 @@ Partial Public Class Grooves
                     ' These run after the rotation is stored and before the dialog opens.
                     verifyIntersectEdge()
                     getDirection()
-                    Dim DBLBLOCK As New dlgGroove
+                    Dim GrooveDlg As New dlgGroove
                     objApp = pDragDropHook.application
                     Dim nHwnd As Integer = objApp.hwnd
                     Dim ihWindow As New Win32HWNDWrapper(nHwnd)
 
                     ' The dialog is given this instance before Show, because it is shown
                     ' non-modally with the host window as owner.
-                    DBLBLOCK.Groove = Me
-                    DBLBLOCK.Show(ihWindow)
+                    GrooveDlg.Groove = Me
+                    GrooveDlg.Show(ihWindow)
 
                 End If
 
@@ -436,20 +436,20 @@ Partial Public Class Grooves
         m_bOnEdit = True
         m_objGrooveShape = objShape
         m_objPage = objShape.Page
-        Dim k As Object
+        Dim objTShape As Object
         ' This finds the groove's node in the page's shape tree. Its parent is the part the
         ' groove belongs to. If no node is found, no dialog opens.
-        k = XFormShapeToTreeShape(m_objGrooveShape.Page.Shape.ChildShapes, m_objGrooveShape)
-        If Not (k Is Nothing) Then
+        objTShape = XFormShapeToTreeShape(m_objGrooveShape.Page.Shape.ChildShapes, m_objGrooveShape)
+        If Not (objTShape Is Nothing) Then
 
-            m_objTShapeToDrill = k.Parent
+            m_objTShapeToDrill = objTShape.Parent
             GetGrooveData(m_objGrooveShape)
-            Dim DBLBLOCK As New dlgGroove
+            Dim GrooveDlg As New dlgGroove
             Dim nHwnd As Integer = objApp.hwnd
             Dim ihWindow As New Win32HWNDWrapper(nHwnd)
 
-            DBLBLOCK.Groove = Me
-            DBLBLOCK.Show(ihWindow)
+            GrooveDlg.Groove = Me
+            GrooveDlg.Show(ihWindow)
         End If
 
 
