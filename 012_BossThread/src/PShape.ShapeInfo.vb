@@ -109,12 +109,12 @@ Partial Public Class PShape
         Else
             objFaceFinish = objIShape.Components(EyeShapeComponentTypes.triFaceFinish).Item(1)
         End If
-        ' The shape normal becomes the texture's up direction in 129.
+        ' The shape normal becomes the texture's up direction in SetUpDirection below.
         objIShape.GetNormal(dNormalX, dNormalY, dNormalZ)
         objIShape.Update()
 
         ' If no face is found at the point, texture setup is skipped; errors in the property sets
-        ' below are also ignored until 132.
+        ' below are also ignored until On Error GoTo 0.
         On Error Resume Next
         objSurface = objFaceFinish.SurfaceFinish(dblXPoint, dblYPoint, dblZPoint, -1, -1, 0)
         If Err.Number = 0 Then
