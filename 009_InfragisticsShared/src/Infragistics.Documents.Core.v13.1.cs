@@ -34,10 +34,10 @@ namespace Infragistics.Shared
 
 class AssemblyRef
 {
-    internal const string AssemblyPrefix = "Fensarix";
+    internal const string AssemblyPrefix = "Infragistics";
     public const string BaseResourceName = "Infragistics.Documents.Core.strings";
     /// <summary>
-    /// Evaluates to "Fensarix.Documents.Core.v13.1", so changing MajorMinor renames the assembly.
+    /// Evaluates to "Infragistics.Documents.Core.v13.1", so changing MajorMinor renames the assembly.
     /// </summary>
     internal const string AssemblyName = AssemblyPrefix + ".Documents.Core" + ".v" + Infragistics.Shared.AssemblyVersion.MajorMinor;
     internal const string AssemblyProduct = AssemblyPrefix + ".Documents.Core";
