@@ -16,7 +16,7 @@ namespace DordaTra
     [System.Runtime.InteropServices.ComImportAttribute()]
     [System.Runtime.InteropServices.GuidAttribute("14207922-9F7B-11CF-B2F0-0020AFD83F7D")]
     [System.Runtime.InteropServices.InterfaceTypeAttribute(ComInterfaceType.InterfaceIsIDispatch)]
-    [System.Runtime.InteropServices.TypeLibTypeAttribute(((short)(4096)))]
+    [System.Runtime.InteropServices.TypeLibTypeAttribute(TypeLibTypeFlags.FDispatchable)]
     public interface Vertices
     {
         /// <summary>
@@ -73,7 +73,7 @@ namespace DordaTra
     [System.Runtime.InteropServices.ComImportAttribute()]
     [System.Runtime.InteropServices.GuidAttribute("3DE05020-922D-11CF-AC2E-00A024581E5C")]
     [System.Runtime.InteropServices.InterfaceTypeAttribute(ComInterfaceType.InterfaceIsIDispatch)]
-    [System.Runtime.InteropServices.TypeLibTypeAttribute(((short)(4096)))]
+    [System.Runtime.InteropServices.TypeLibTypeAttribute(TypeLibTypeFlags.FDispatchable)]
     public interface ViewComponent
     {
         /// <summary>Application which created the Drawing.</summary>
@@ -291,7 +291,7 @@ namespace DordaTra
     [System.Runtime.InteropServices.ComImportAttribute()]
     [System.Runtime.InteropServices.GuidAttribute("3DE05010-922D-11CF-AC2E-00A024581E5C")]
     [System.Runtime.InteropServices.InterfaceTypeAttribute(ComInterfaceType.InterfaceIsIDispatch)]
-    [System.Runtime.InteropServices.TypeLibTypeAttribute(((short)(4096)))]
+    [System.Runtime.InteropServices.TypeLibTypeAttribute(TypeLibTypeFlags.FDispatchable)]
     public interface ViewsDefault
     {
         [System.Runtime.InteropServices.DispIdAttribute(1)]
@@ -463,7 +463,7 @@ namespace DordaTra
     [System.Runtime.InteropServices.ComImportAttribute()]
     [System.Runtime.InteropServices.GuidAttribute("3DE0501B-922D-11CF-AC2E-00A024581E5C")]
     [System.Runtime.InteropServices.InterfaceTypeAttribute(ComInterfaceType.InterfaceIsIDispatch)]
-    [System.Runtime.InteropServices.TypeLibTypeAttribute(((short)(4096)))]
+    [System.Runtime.InteropServices.TypeLibTypeAttribute(TypeLibTypeFlags.FDispatchable)]
     public interface WeldSymbolsDefault
     {
         [System.Runtime.InteropServices.DispIdAttribute(1)]

@@ -37,8 +37,8 @@ namespace DordaTra
 	}
 
 	[Guid("00028F61-0000-0000-C010-000000100046")]
-	[InterfaceType((short)2)]
-	[TypeLibType((short)4096)]
+	[InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
+	[TypeLibType(TypeLibTypeFlags.FDispatchable)]
 	[ComImport]
 	public interface ExportSetup
 	{

@@ -11,7 +11,7 @@ namespace DordaTra
     /// order here does not matter, but each DispId must match the server's. TypeLibType 0x1000 is
     /// the dispatchable flag.
     /// </summary>
-    [ComImport, InterfaceType(ComInterfaceType.InterfaceIsIDispatch), TypeLibType((short) 0x1000), Guid("3DE2D004-922D-11CF-AC2E-00A024581E5C")]
+    [ComImport, InterfaceType(ComInterfaceType.InterfaceIsIDispatch), TypeLibType(TypeLibTypeFlags.FDispatchable), Guid("3DE2D004-922D-11CF-AC2E-00A024581E5C")]
     public interface LabelCurveStyle
     {
         /// <summary>
@@ -138,7 +138,7 @@ namespace DordaTra
     /// Same dispatch-only binding as LabelCurveStyle. The shared member names use their own DispIds
     /// here; for example, Color is 0xcb on this interface.
     /// </summary>
-    [ComImport, Guid("3DE2D03E-922D-11CF-AC2E-00A024581E5C"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch), TypeLibType((short) 0x1000)]
+    [ComImport, Guid("3DE2D03E-922D-11CF-AC2E-00A024581E5C"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch), TypeLibType(TypeLibTypeFlags.FDispatchable)]
     public interface Layer
     {
         [DispId(1)]
@@ -198,7 +198,7 @@ namespace DordaTra
     /// DefaultMember("Item") together with DispId 0 on Item (DISPID_VALUE) gives late-bound clients
     /// default-member indexing on the collection.
     /// </summary>
-    [ComImport, TypeLibType((short) 0x1000), Guid("3DE00002-922D-11CF-AC2E-00A024581E5C"), DefaultMember("Item"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
+    [ComImport, TypeLibType(TypeLibTypeFlags.FDispatchable), Guid("3DE00002-922D-11CF-AC2E-00A024581E5C"), DefaultMember("Item"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     public interface Layers : IEnumerable
     {
         /// <summary>

@@ -9,7 +9,7 @@ namespace DordaTra
     /// member, not by its position in this file. Reordering members is harmless, but changing a
     /// DispId silently targets a different member.
     /// </summary>
-    [ComImport, InterfaceType((short) 2), Guid("3DE04027-922D-11CF-AC2E-00A024581E5C"), TypeLibType((short) 0x1000)]
+    [ComImport, InterfaceType(ComInterfaceType.InterfaceIsIDispatch), Guid("3DE04027-922D-11CF-AC2E-00A024581E5C"), TypeLibType(TypeLibTypeFlags.FDispatchable)]
     public interface PageTextComponent
     {
         [DispId(0x10001)]
@@ -42,7 +42,7 @@ namespace DordaTra
     /// This interface also dispatches by DispId. Application, Parent and Panes are typed object, so
     /// callers must cast the results to the matching interface themselves.
     /// </summary>
-    [ComImport, InterfaceType((short) 2), Guid("00028FA3-0000-0000-C000-000000000046"), TypeLibType((short) 0x1000)]
+    [ComImport, InterfaceType(ComInterfaceType.InterfaceIsIDispatch), Guid("00028FA3-0000-0000-C000-000000000046"), TypeLibType(TypeLibTypeFlags.FDispatchable)]
     public interface PageWindow
     {
         [DispId(1)]
@@ -53,7 +53,7 @@ namespace DordaTra
         object Panes { [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(3)] get; }
     }
 
-    [ComImport, Guid("E9CEBC30-5A25-11CE-8CE1-00608C61D171"), InterfaceType((short) 2), TypeLibType((short) 0x1000)]
+    [ComImport, Guid("E9CEBC30-5A25-11CE-8CE1-00608C61D171"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch), TypeLibType(TypeLibTypeFlags.FDispatchable)]
     public interface PageWindows
     {
         [DispId(1)]
@@ -71,7 +71,7 @@ namespace DordaTra
         object Item([In] int Index);
     }
 
-    [ComImport, InterfaceType((short) 2), Guid("00028F1F-0000-0000-C000-000000000046"), TypeLibType((short) 0x1000)]
+    [ComImport, InterfaceType(ComInterfaceType.InterfaceIsIDispatch), Guid("00028F1F-0000-0000-C000-000000000046"), TypeLibType(TypeLibTypeFlags.FDispatchable)]
     public interface Pages
     {
         [DispId(1)]
@@ -96,7 +96,7 @@ namespace DordaTra
         void Remove([In, MarshalAs(UnmanagedType.Struct)] object Page, [In, MarshalAs(UnmanagedType.Struct)] object save, [In, MarshalAs(UnmanagedType.Struct)] object filename);
     }
 
-    [ComImport, Guid("00028FAA-0000-0000-C000-000000000046"), TypeLibType((short) 0x1000), InterfaceType((short) 2)]
+    [ComImport, Guid("00028FAA-0000-0000-C000-000000000046"), TypeLibType(TypeLibTypeFlags.FDispatchable), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     public interface Pane
     {
         [DispId(1)]
@@ -186,7 +186,7 @@ namespace DordaTra
         void ExportAnimation([In, MarshalAs(UnmanagedType.BStr)] string filename, [In] EyeExportedAnimationFormats format, [In] int X, [In] int Y, [In] int AnimationFlags, [In] int RenderingStyle);
     }
 
-    [ComImport, Guid("D859F970-5D46-11CE-8CE1-00608C61D171"), InterfaceType((short) 2), TypeLibType((short) 0x1000)]
+    [ComImport, Guid("D859F970-5D46-11CE-8CE1-00608C61D171"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch), TypeLibType(TypeLibTypeFlags.FDispatchable)]
     public interface Panes
     {
         [DispId(1)]
@@ -210,7 +210,7 @@ namespace DordaTra
     /// The parameter API is keyed by integer ParameterID, not by name. GetParameterAt maps a
     /// position below NumberOfParameters to such an ID.
     /// </summary>
-    [ComImport, InterfaceType((short) 2), Guid("3DE0501C-922D-11CF-AC2E-00A024581E5C"), TypeLibType((short) 0x1000)]
+    [ComImport, InterfaceType(ComInterfaceType.InterfaceIsIDispatch), Guid("3DE0501C-922D-11CF-AC2E-00A024581E5C"), TypeLibType(TypeLibTypeFlags.FDispatchable)]
     public interface ParametersComponent
     {
         [DispId(0x10002)]

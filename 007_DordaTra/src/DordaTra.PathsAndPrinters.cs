@@ -9,8 +9,8 @@ namespace DordaTra
     /// server's type library.
     /// </summary>
     [Guid("00028F61-0000-0000-C000-000050000046")]
-    [TypeLibType((short) 0x1000)]
-    [InterfaceType((short) 2)]
+    [TypeLibType(TypeLibTypeFlags.FDispatchable)]
+    [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     [ComImport]
     public interface PathComponent
     {
@@ -99,7 +99,7 @@ namespace DordaTra
     /// Dispatch-only view of the container of paths; it exposes only the fill flag beyond the
     /// common Shape, Type and Application members.
     /// </summary>
-    [InterfaceType((short) 2), TypeLibType((short) 0x1000), Guid("8DE8F1E0-186D-11D0-8879-00A02476FC4B")]
+    [InterfaceType(ComInterfaceType.InterfaceIsIDispatch), TypeLibType(TypeLibTypeFlags.FDispatchable), Guid("8DE8F1E0-186D-11D0-8879-00A02476FC4B")]
     [ComImport]
     public interface PathMasterComponent
     {
@@ -117,7 +117,7 @@ namespace DordaTra
     /// Read-only, dispatch-only mesh view; Facets and Vertices come back as untyped objects and
     /// must be cast or unpacked by the caller.
     /// </summary>
-    [TypeLibType((short) 0x1000), Guid("6F8632A4-9774-11CF-B2F0-0020AFD83F7D"), InterfaceType((short) 2)]
+    [TypeLibType(TypeLibTypeFlags.FDispatchable), Guid("6F8632A4-9774-11CF-B2F0-0020AFD83F7D"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     [ComImport]
     public interface PolygonalMesh
     {
@@ -137,7 +137,7 @@ namespace DordaTra
     /// Dispatch-only description of a single printer; only orientation and paper size can be
     /// written, and every other member is read-only.
     /// </summary>
-    [Guid("3DE05024-922D-11CF-AC2E-00A024581E5C"), InterfaceType((short) 2), TypeLibType((short) 0x1000)]
+    [Guid("3DE05024-922D-11CF-AC2E-00A024581E5C"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch), TypeLibType(TypeLibTypeFlags.FDispatchable)]
     [ComImport]
     public interface Printer
     {
@@ -163,7 +163,7 @@ namespace DordaTra
     /// Dispatch-only print driver; select a printer and settings through its properties, then call
     /// PrintDocument.
     /// </summary>
-    [Guid("3DE05022-922D-11CF-AC2E-00A024581E5C"), InterfaceType((short) 2), TypeLibType((short) 0x1000)]
+    [Guid("3DE05022-922D-11CF-AC2E-00A024581E5C"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch), TypeLibType(TypeLibTypeFlags.FDispatchable)]
     [ComImport]
     public interface PrinterControl
     {
@@ -208,7 +208,7 @@ namespace DordaTra
     /// Dispatch-only view of a profile; unlike PathComponent, Application uses DispId 0x10001
     /// rather than 1.
     /// </summary>
-    [Guid("00028F61-0000-0000-C000-100000000046"), InterfaceType((short) 2), TypeLibType((short) 0x1000)]
+    [Guid("00028F61-0000-0000-C000-100000000046"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch), TypeLibType(TypeLibTypeFlags.FDispatchable)]
     [ComImport]
     public interface ProfileComponent
     {
@@ -234,7 +234,7 @@ namespace DordaTra
     /// Dispatch-only access to the application's quality-assurance state; the state kind and the
     /// output kind are both chosen by enum.
     /// </summary>
-    [ComImport, TypeLibType((short) 0x1000), Guid("3DE05039-922D-11CF-AC2E-00A024581E5C"), InterfaceType((short) 2)]
+    [ComImport, TypeLibType(TypeLibTypeFlags.FDispatchable), Guid("3DE05039-922D-11CF-AC2E-00A024581E5C"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     public interface QAStateMgr
     {
         /// <summary>

@@ -9,7 +9,7 @@ namespace DordaTra
     /// DispId shown, so each DispId must keep matching the server's type library or calls reach the
     /// wrong member.
     /// </summary>
-    [Guid("00028F44-0000-0000-C000-000000000046"), TypeLibType((short) 0x1000), InterfaceType((short) 2), ComImport]
+    [Guid("00028F44-0000-0000-C000-000000000046"), TypeLibType(TypeLibTypeFlags.FDispatchable), InterfaceType(ComInterfaceType.InterfaceIsIDispatch), ComImport]
     public interface SMBendComponent
     {
         /// <summary>
@@ -104,7 +104,7 @@ namespace DordaTra
     /// Cone component; the radius and centre-line accessors are keyed by an axial location code
     /// and, for radii, a radius type code, both plain ints passed through unchanged.
     /// </summary>
-    [Guid("00028F6E-0000-0000-C000-000000000046"), TypeLibType((short) 0x1000), InterfaceType((short) 2), ComImport]
+    [Guid("00028F6E-0000-0000-C000-000000000046"), TypeLibType(TypeLibTypeFlags.FDispatchable), InterfaceType(ComInterfaceType.InterfaceIsIDispatch), ComImport]
     public interface SMConicComponent
     {
         [DispId(0x10004), IndexerName("Variable")]
@@ -147,7 +147,7 @@ namespace DordaTra
         double SetCenterLinePt(int eAxialLoc, double ptX, double ptZ);
     }
 
-    [Guid("00028F6D-0000-0000-C000-000000000046"), InterfaceType((short) 2), TypeLibType((short) 0x1000), ComImport]
+    [Guid("00028F6D-0000-0000-C000-000000000046"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch), TypeLibType(TypeLibTypeFlags.FDispatchable), ComImport]
     public interface SMCurvedStockComponent
     {
         /// <summary>
@@ -183,7 +183,7 @@ namespace DordaTra
     /// Shape-level interface: DispIds 1 to 0x1c cover the common shape operations, 0x22 the
     /// component indexer and 0x3e8 the sheet-metal Initialize.
     /// </summary>
-    [Guid("00028F6C-0000-0000-C000-000000000046"), ComImport, TypeLibType((short) 0x1000), InterfaceType((short) 2)]
+    [Guid("00028F6C-0000-0000-C000-000000000046"), ComImport, TypeLibType(TypeLibTypeFlags.FDispatchable), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     public interface SMCurvedStockShape
     {
         [MethodImpl(MethodImplOptions.PreserveSig | MethodImplOptions.InternalCall), DispId(7)]

@@ -8,7 +8,7 @@ namespace DordaTra
     /// its DispId, so the DispId values, not the member order or names, must match the server's
     /// type library.
     /// </summary>
-    [ComImport, Guid("00028F05-0000-0000-C000-000000000046"), TypeLibType((short) 0x1000), InterfaceType((short) 2)]
+    [ComImport, Guid("00028F05-0000-0000-C000-000000000046"), TypeLibType(TypeLibTypeFlags.FDispatchable), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     public interface SMExtrudeComponent
     {
         /// <summary>
@@ -47,7 +47,7 @@ namespace DordaTra
     /// Dispatch-only shape interface; as with the components, the DispIds are the binding contract
     /// and must not be renumbered.
     /// </summary>
-    [ComImport, Guid("00028F23-0000-0000-C000-000000000046"), TypeLibType((short) 0x1000), InterfaceType((short) 2)]
+    [ComImport, Guid("00028F23-0000-0000-C000-000000000046"), TypeLibType(TypeLibTypeFlags.FDispatchable), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     public interface SMExtrudeShape
     {
         [DispId(1)] object Application { [DispId(1), MethodImpl(MethodImplOptions.InternalCall)] get; }
@@ -138,7 +138,7 @@ namespace DordaTra
     /// Same layout as SMExtrudeComponent for DispIds 1 to 6 and 0x10002 to 0x10004, plus Direction
     /// and a writable SheetThickness.
     /// </summary>
-    [ComImport, TypeLibType((short) 0x1000), InterfaceType((short) 2), Guid("00028F3C-0000-0000-C000-000000000046")]
+    [ComImport, TypeLibType(TypeLibTypeFlags.FDispatchable), InterfaceType(ComInterfaceType.InterfaceIsIDispatch), Guid("00028F3C-0000-0000-C000-000000000046")]
     public interface SMFormComponent
     {
         [DispId(0x10002)] object Shape { [DispId(0x10002), MethodImpl(MethodImplOptions.InternalCall)] get; }
@@ -161,7 +161,7 @@ namespace DordaTra
     /// Here DispIds 1 to 5 mean different members than on the extrude and form components, so code
     /// shared across component kinds may rely only on Shape, Type and Variable.
     /// </summary>
-    [ComImport, Guid("00028F43-0000-0000-C000-000000000046"), TypeLibType((short) 0x1000), InterfaceType((short) 2)]
+    [ComImport, Guid("00028F43-0000-0000-C000-000000000046"), TypeLibType(TypeLibTypeFlags.FDispatchable), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     public interface SMPartComponent
     {
         [DispId(0x10002)] object Shape { [DispId(0x10002), MethodImpl(MethodImplOptions.InternalCall)] get; }
@@ -189,7 +189,7 @@ namespace DordaTra
     /// This GUID does not follow the 00028Fxx pattern of the sheet-metal interfaces above; it is
     /// still dispatch-only and bound by DispId.
     /// </summary>
-    [TypeLibType((short) 0x1000), InterfaceType((short) 2), ComImport, Guid("7732E7B0-1866-11D0-8879-00A02476FC4A")]
+    [TypeLibType(TypeLibTypeFlags.FDispatchable), InterfaceType(ComInterfaceType.InterfaceIsIDispatch), ComImport, Guid("7732E7B0-1866-11D0-8879-00A02476FC4A")]
     public interface Segment
     {
         [DispId(1)] object Application { [DispId(1), MethodImpl(MethodImplOptions.InternalCall)] get; }

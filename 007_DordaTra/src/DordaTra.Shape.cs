@@ -11,7 +11,7 @@ namespace DordaTra
     /// DispId must match what the application registers, while member order here does not matter.
     /// DefaultMember("Item") pairs with Item's DispId 0.
     /// </summary>
-    [ComImport, Guid("00028FD2-0000-0000-C000-100000000046"), DefaultMember("Item"), TypeLibType((short) 0x1000), InterfaceType((short) 2)]
+    [ComImport, Guid("00028FD2-0000-0000-C000-100000000046"), DefaultMember("Item"), TypeLibType(TypeLibTypeFlags.FDispatchable), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     public interface SelectedItems : IEnumerable
     {
         [DispId(1)]
@@ -70,7 +70,7 @@ namespace DordaTra
         /// returned IEnumVARIANT as an IEnumerator, which is what lets foreach run over the
         /// selection. The 0x40 flag marks the member as restricted, keeping it out of browsers.
         /// </summary>
-        [TypeLibFunc((short) 0x40), MethodImpl(MethodImplOptions.InternalCall | MethodImplOptions.PreserveSig), DispId(-4)]
+        [TypeLibFunc(TypeLibFuncFlags.FHidden), MethodImpl(MethodImplOptions.InternalCall | MethodImplOptions.PreserveSig), DispId(-4)]
         [return: MarshalAs(UnmanagedType.CustomMarshaler, MarshalType="System.Runtime.InteropServices.CustomMarshalers.EnumeratorToEnumVariantMarshaler, CustomMarshalers, Version=2.0.0.0, Culture=neutral, PublicKeyToken=b03f5f7f11d50a3a")]
         IEnumerator GetEnumerator();
     }
@@ -79,7 +79,7 @@ namespace DordaTra
     /// Server wraps check-in and check-out of drawings; the document arguments must be COM objects
     /// because they cross as IDispatch.
     /// </summary>
-    [Guid("3DE05026-922D-11CF-AC2E-00A024581E5C"), TypeLibType((short) 0x1000), InterfaceType((short) 2), ComImport]
+    [Guid("3DE05026-922D-11CF-AC2E-00A024581E5C"), TypeLibType(TypeLibTypeFlags.FDispatchable), InterfaceType(ComInterfaceType.InterfaceIsIDispatch), ComImport]
     public interface Server
     {
         [MethodImpl(MethodImplOptions.InternalCall | MethodImplOptions.PreserveSig), DispId(1)]
@@ -123,7 +123,7 @@ namespace DordaTra
     /// Unlike the members further down, the property accessors here lack PreserveSig, so a failing
     /// HRESULT from them surfaces as a .NET exception.
     /// </summary>
-    [Guid("3DE04004-922D-11CF-AC2E-00A024581E5C"), TypeLibType((short) 0x1000), ComImport, InterfaceType((short) 2)]
+    [Guid("3DE04004-922D-11CF-AC2E-00A024581E5C"), TypeLibType(TypeLibTypeFlags.FDispatchable), ComImport, InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     public interface Shape
     {
         [DispId(1)]

@@ -76,10 +76,10 @@ namespace DordaTra
 		int ID
 		{
 			[MethodImpl(MethodImplOptions.InternalCall | MethodImplOptions.PreserveSig)]
-			[TypeLibFunc((short)(1))] [DispId(0x00000007)]
+			[TypeLibFunc(TypeLibFuncFlags.FRestricted)] [DispId(0x00000007)]
 			get;
 			[MethodImpl(MethodImplOptions.InternalCall | MethodImplOptions.PreserveSig)]
-			[TypeLibFunc((short)(1))] [DispId(0x00000007)]
+			[TypeLibFunc(TypeLibFuncFlags.FRestricted)] [DispId(0x00000007)]
 			[param: In]
 			set;
 		}
@@ -92,11 +92,11 @@ namespace DordaTra
 		object Owner
 		{
 			[MethodImpl(MethodImplOptions.InternalCall | MethodImplOptions.PreserveSig)]
-			[TypeLibFunc((short)(1))] [DispId(0x0000000A)]
+			[TypeLibFunc(TypeLibFuncFlags.FRestricted)] [DispId(0x0000000A)]
 			[return: MarshalAs(UnmanagedType.IUnknown)]
 			get;
 			[MethodImpl(MethodImplOptions.InternalCall | MethodImplOptions.PreserveSig)]
-			[TypeLibFunc((short)(1))] [DispId(0x0000000A)]
+			[TypeLibFunc(TypeLibFuncFlags.FRestricted)] [DispId(0x0000000A)]
 			[param: In, MarshalAs(UnmanagedType.IUnknown)]
 			set;
 		}

@@ -49,7 +49,7 @@ namespace DordaTra
 		object _Parent
 		{
 			[MethodImpl(MethodImplOptions.InternalCall | MethodImplOptions.PreserveSig)]
-			[TypeLibFunc((short)(1))] [DispId(0x00000004)]
+			[TypeLibFunc(TypeLibFuncFlags.FRestricted)] [DispId(0x00000004)]
 			[param: In, MarshalAs(UnmanagedType.IUnknown)]
 			set;
 		}

@@ -6,14 +6,14 @@ namespace DordaTra {
     
     
     /// <summary>
-    /// Declared with ComImport and InterfaceTypeAttribute value 1 (dual), so the method order below
+    /// Declared with ComImport and InterfaceType InterfaceIsIUnknown (value 1), so the method order below
     /// must match the COM vtable exactly; reordering or inserting members breaks every call.
     /// </summary>
-    [TypeLibType(((short)(16)))]
+    [TypeLibType(TypeLibTypeFlags.FHidden)]
     [DefaultMember("Item")]
     [Guid("3DE00015-922D-11CF-AC2E-00A024581E5C")]
     [ComImport()]
-    [InterfaceType(((short)(1)))]
+    [InterfaceType(ComInterfaceType.InterfaceIsIUnknown)]
     public interface _ITAreaStyles {
 
         [DispId(1)]
@@ -37,7 +37,7 @@ namespace DordaTra {
         [DispId(4)]
         object _Parent {
             [MethodImpl(MethodImplOptions.InternalCall)]
-            [TypeLibFunc(((short)(1)))]
+            [TypeLibFunc(TypeLibFuncFlags.FRestricted)]
             [param: In()]
             [param: MarshalAs(UnmanagedType.IUnknown)]
             set;
@@ -74,7 +74,7 @@ namespace DordaTra {
         /// </summary>
         [MethodImpl(MethodImplOptions.InternalCall)]
         [return: MarshalAs(UnmanagedType.CustomMarshaler, MarshalType="System.Runtime.InteropServices.CustomMarshalers.EnumeratorToEnumVariantMarshaler, CustomMarshalers, Version=2.0.0.0, Culture=neutral, PublicKeyToken=b03f5f7f11d50a3a")]
-        [TypeLibFunc(((short)(64)))]
+        [TypeLibFunc(TypeLibFuncFlags.FHidden)]
         System.Collections.IEnumerator GetEnumerator();
         
         [MethodImpl(MethodImplOptions.InternalCall)]

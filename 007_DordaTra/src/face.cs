@@ -9,8 +9,8 @@ namespace DordaTra
     /// </summary>
     [Guid("7A0A66A0-99EB-11CF-B2F0-0020AFD83F7D")]
     [ComImport()]
-    [TypeLibType((short)4096)]
-    [InterfaceType((short)2)]
+    [TypeLibType(TypeLibTypeFlags.FDispatchable)]
+    [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     public interface face
     {
         [DispId(1)]

@@ -10,8 +10,8 @@ namespace DordaTra
     /// </summary>
     [Guid("6F8632A0-9774-11CF-B2F0-0020AFD83F7D")]
     [ComImport()]
-    [TypeLibType((short)4096)]
-    [InterfaceType((short)2)]
+    [TypeLibType(TypeLibTypeFlags.FDispatchable)]
+    [InterfaceType(ComInterfaceType.InterfaceIsIDispatch)]
     public interface faces
     {
         [DispId(1)]
