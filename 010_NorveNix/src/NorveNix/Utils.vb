@@ -311,7 +311,7 @@ Module Utils
                     ' Only children of type 1 or 3 are searched into, the same codes
                     ' GetParamsInShape treats as assembly and part. The search is depth-first, and
                     ' the first shape with a matching TSID wins.
-                    If pChildShapes.Item(i).InstanceShape.Type = 1 Or pChildShapes.Item(i).InstanceShape.Type = 3 Then
+                    If pChildShapes.Item(i).InstanceShape.Type = DordaTra.EyeShapeTypes.triGroupShape Or pChildShapes.Item(i).InstanceShape.Type = DordaTra.EyeShapeTypes.triCompoundShape Then
                         pShapeSelected = findTShapeInScene(pChildShapes.Item(i).ChildShapes, lID)
                         If Not pShapeSelected Is Nothing Then
                             Exit For
@@ -440,9 +440,9 @@ Module Utils
         ' Type 3 is read as a part and type 1 as an assembly. Every other type is read as an
         ' internal shape.
         Select Case pShape.Type
-            Case 3
+            Case DordaTra.EyeShapeTypes.triCompoundShape
                 GetParamsInShape = GetParamsInPart(pShape, cArrayParam, bTraverseShapes)
-            Case 1
+            Case DordaTra.EyeShapeTypes.triGroupShape
                 GetParamsInShape = GetParamsInAssembly(pShape, cArrayParam, bTraverseShapes)
             Case Else
                 GetParamsInShape = GetParamsInIntlShape(pShape, cArrayParam, bTraverseShapes)
@@ -536,8 +536,8 @@ Module Utils
             End If
             If objIntlShape.Components(DordaTra.EyeShapeComponentTypes.triProfileGroup).Count > 0 Then
                 pShapeIntl = objIntlShape.Components(DordaTra.EyeShapeComponentTypes.triProfileGroup).Item(1)
-                For idxIntCount = 1 To pShapeIntl.Shapes(9).Count
-                    pShapeProfile = pShapeIntl.Shapes(9).Item(idxIntCount)
+                For idxIntCount = 1 To pShapeIntl.Shapes(DordaTra.EyeShapeTypes.triProfileShape).Count
+                    pShapeProfile = pShapeIntl.Shapes(DordaTra.EyeShapeTypes.triProfileShape).Item(idxIntCount)
                     If pShapeProfile.Components(DordaTra.EyeShapeComponentTypes.triParameters).Count > 0 Then
                         pShapeSCCompList = pShapeProfile.Components(DordaTra.EyeShapeComponentTypes.triParameters)
                         pParamSC = pShapeSCCompList.Item(1)
@@ -586,7 +586,7 @@ Module Utils
                     If isShapeLinked(pShapePart, aPartOfAssembly) = False Then
                         ' A child of type 1 is read both as an assembly and as a part. Any other
                         ' child is read only as a part.
-                        If pShapePart.Type = 1 Then
+                        If pShapePart.Type = DordaTra.EyeShapeTypes.triGroupShape Then
                             lTotParameters = lTotParameters + GetParamsInAssembly(pShapePart, cArrayParam, bTraverseTreeShape)
                         End If
                         lTotParameters = lTotParameters + GetParamsInPart(pShapePart, cArrayParam, bTraverseTreeShape)

@@ -1356,7 +1356,7 @@ Public Class dlgExport2D
 
                     ' A new clone context is made for each source file, with the joined model as
                     ' the clone target.
-                    Dim cCloneCtx As CloneContext = New CloneContext(dxfJoinModel, CType(1, ReferenceResolutionType))
+                    Dim cCloneCtx As CloneContext = New CloneContext(dxfJoinModel, ReferenceResolutionType.CloneMissing)
                     ' The block is named after the temp file. That name already holds the BOM
                     ' number, sheet label and counter, so blocks from different sheets get
                     ' distinct names.
@@ -1499,7 +1499,7 @@ Public Class dlgExport2D
                             dFileMaxHeight = cBoundsCalc.Bounds.Delta.Y
                         End If
 
-                        Dim cCloneCtx As CloneContext = New CloneContext(dwgModel, CType(1, ReferenceResolutionType))
+                        Dim cCloneCtx As CloneContext = New CloneContext(dwgModel, ReferenceResolutionType.CloneMissing)
                         Dim bloccoBase = New DxfBlock(files(iCntFileOpen).Name)
 
                         dwgModel.Blocks.Add(bloccoBase)

@@ -171,8 +171,8 @@ Public Class dlgSelectData
         ' dialog does not keep re-selecting it. Errors are ignored.
         Try
             Dim objPage As Object = m_objShape.page
-            If objPage.SelectedItems(CType(1, EyeSelectedItemsTypes)).Count > 0 Then
-                Dim cActItem As Object = objPage.SelectedItems(CType(1, EyeSelectedItemsTypes)).Item(1)
+            If objPage.SelectedItems(EyeSelectedItemsTypes.triShape).Count > 0 Then
+                Dim cActItem As Object = objPage.SelectedItems(EyeSelectedItemsTypes.triShape).Item(1)
                 If cActItem Is m_objShape Then Exit Sub
 
             End If
@@ -230,8 +230,8 @@ Public Class dlgSelectData
         ' Same reselect check as dlgSelectData_Activated, but with no error handling.
         If Not m_objShape Is Nothing Then
             Dim objPage As Object = m_objShape.page
-            If objPage.SelectedItems(CType(1, EyeSelectedItemsTypes)).Count > 0 Then
-                Dim cActItem As Object = objPage.SelectedItems(CType(1, EyeSelectedItemsTypes)).Item(1)
+            If objPage.SelectedItems(EyeSelectedItemsTypes.triShape).Count > 0 Then
+                Dim cActItem As Object = objPage.SelectedItems(EyeSelectedItemsTypes.triShape).Item(1)
                 If cActItem Is m_objShape Then Exit Sub
 
             End If
@@ -621,7 +621,7 @@ Public Class dlgSelectData
             .DisplayLayout.Override.AllowDelete = Infragistics.Win.DefaultableBoolean.False
             .DisplayLayout.Override.AllowMultiCellOperations = Infragistics.Win.UltraWinGrid.AllowMultiCellOperation.None
             .DisplayLayout.Override.RowSelectorNumberStyle = Infragistics.Win.UltraWinGrid.RowSelectorNumberStyle.RowIndex
-            .DisplayLayout.Override.InvalidValueBehavior = CType(2, Infragistics.Win.UltraWinGrid.InvalidValueBehavior)
+            .DisplayLayout.Override.InvalidValueBehavior = Infragistics.Win.UltraWinGrid.InvalidValueBehavior.RevertValue
             .DisplayLayout.SelectionOverlayColor = System.Drawing.Color.Blue
             .DisplayLayout.SelectionOverlayBorderColor = System.Drawing.Color.Black
             .DisplayLayout.SelectionOverlayBorderThickness = 1
