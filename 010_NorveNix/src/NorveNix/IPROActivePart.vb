@@ -220,7 +220,7 @@ Public Class IPROActivePart
         End If
         ' GetSetting reads the VB per-user settings store. A missing DropBehavior value falls back
         ' to 0.
-        dValue = Val(GetSetting("IronPROXT-PROActiveParts", "Dialog", "DropBehavior", CStr(0)))
+        dValue = Val(GetSetting("IronPROXT-PROActiveParts", "Dialog", "DropBehavior", "0"))
         ' And binds tighter than Or, so the dialog opens when DropBehavior is 0, or when it is 1
         ' and the drop landed on no other part. Any other value never opens it here.
         bUpdateByKey = (dValue = 0 Or dValue = 1 And m_objHitShape Is Nothing)
@@ -334,7 +334,7 @@ Public Class IPROActivePart
         If iRowFound >= 0 Then
             ' PartNameUsingDescr decides which column also renames the element. At 0 the part
             ' number becomes the name; otherwise the description does.
-            bPartNamUsingDescr = GetSetting("IronPROXT-PROActiveParts", "DialogSelect", "PartNameUsingDescr", CStr(0))
+            bPartNamUsingDescr = GetSetting("IronPROXT-PROActiveParts", "DialogSelect", "PartNameUsingDescr", "0")
             For iCol1 = 0 To cDS.Band.Columns.Count - 1
                 strTagCol = cDS.Band.Columns(iCol1).Tag
                 strKeyCol = cDS.Band.Columns(iCol1).Key.Replace("\", "")
@@ -1226,7 +1226,7 @@ Public Class IPROActivePart
         cAttribute = Nothing
         ' The same setting as in UpdateShapeUsingKey decides whether part number or description
         ' becomes the element name.
-        bUseDescrAsPartName = GetSetting("IronPROXT-PROActiveParts", "DialogSelect", "PartNameUsingDescr", CStr(0))
+        bUseDescrAsPartName = GetSetting("IronPROXT-PROActiveParts", "DialogSelect", "PartNameUsingDescr", "0")
         Try
             cAttributeSet = cIZElement.AttributeMgr.GetAttributeSet("IPROActivePart_DrivedFields")
         Catch ex As Exception
@@ -1646,7 +1646,7 @@ Public Class IPROActivePart
             iUnit = GetUOM(cIZElement) + 1
             cIPROUnits = New IPROUnits(cIZElement)
             cDS = cGrid.DataSource
-            bPartNamUsingDescr = GetSetting("IronPROXT-PROActiveParts", "DialogSelect", "PartNameUsingDescr", CStr(0))
+            bPartNamUsingDescr = GetSetting("IronPROXT-PROActiveParts", "DialogSelect", "PartNameUsingDescr", "0")
             For iCol = 0 To cDS.Band.Columns.Count - 1
                 strTagCol = cDS.Band.Columns(iCol).Tag
                 strNameKey = cDS.Band.Columns(iCol).Key.Replace("\", "")

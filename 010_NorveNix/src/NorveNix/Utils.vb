@@ -755,7 +755,7 @@ Module Utils
                     ' Positions are "|"-separated, with a trailing "|", and follow column order.
                     ' Val turns a non-numeric entry into 0. Any failure leaves the remaining
                     ' positions unchanged.
-                    For z As Integer = CInt(0) To startPosition.Length - 2
+                    For z As Integer = 0 To startPosition.Length - 2
                         cGrid.DisplayLayout.Bands(0).Columns(CInt(z)).Header.VisiblePosition = CInt(Val(startPosition(z)))
                     Next
                 Catch ex As Exception
@@ -764,7 +764,7 @@ Module Utils
                 cSeparator = {"|"c}
                 pAttribute = pAttributes.ByName("IRows")
                 Dim myRowSet As ICADApi.IZAttributeSet = pAttribute.AttributeSet
-                For i As Integer = CInt(0) To myRowSet.Count - 1
+                For i As Integer = 0 To myRowSet.Count - 1
                     ' Rows are looked up by name, "Row0" to "Row" & (Count - 1).
                     ' GetPROActiveDataSource reads the same set by index, 1 to Count.
                     pAttribute = myRowSet.ByName("Row" & i)
@@ -1206,7 +1206,7 @@ Module Utils
                 pAttribute = pAttributes.ByName("IRows")
                 Dim myRowSet As ICADApi.IZAttributeSet = pAttribute.AttributeSet
                 ' Row attributes are read by 1-based index, in the order the set returns them.
-                For i As Integer = CInt(1) To myRowSet.Count
+                For i As Integer = 1 To myRowSet.Count
                     pAttribute = myRowSet(i)
                     Dim sRowValues As String = pAttribute.AttributeValue
                     Dim newRow As UltraDataRow = cUdatasource.Rows.Add()

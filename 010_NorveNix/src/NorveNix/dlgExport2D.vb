@@ -700,13 +700,13 @@ Public Class dlgExport2D
 
         Try
             ' GET SETTING OF EXPORT TYPE
-            ListFormat.SetItemChecked(0, CBool(GetSetting("IronPROXT-IPROExport2D", "DlgExport", "Type0", CStr(0))))
-            ListFormat.SetItemChecked(1, CBool(GetSetting("IronPROXT-IPROExport2D", "DlgExport", "Type1", CStr(0))))
-            ListFormat.SetItemChecked(2, CBool(GetSetting("IronPROXT-IPROExport2D", "DlgExport", "Type2", CStr(0))))
-            ListFormat.SetItemChecked(3, CBool(GetSetting("IronPROXT-IPROExport2D", "DlgExport", "Type3", CStr(0))))
-            ListFormat.SetItemChecked(4, CBool(GetSetting("IronPROXT-IPROExport2D", "DlgExport", "Type4", CStr(0))))
-            ListFormat.SetItemChecked(5, CBool(GetSetting("IronPROXT-IPROExport2D", "DlgExport", "Type5", CStr(0))))
-            ListFormat.SetItemChecked(6, CBool(GetSetting("IronPROXT-IPROExport2D", "DlgExport", "Type6", CStr(0))))
+            ListFormat.SetItemChecked(0, CBool(GetSetting("IronPROXT-IPROExport2D", "DlgExport", "Type0", "0")))
+            ListFormat.SetItemChecked(1, CBool(GetSetting("IronPROXT-IPROExport2D", "DlgExport", "Type1", "0")))
+            ListFormat.SetItemChecked(2, CBool(GetSetting("IronPROXT-IPROExport2D", "DlgExport", "Type2", "0")))
+            ListFormat.SetItemChecked(3, CBool(GetSetting("IronPROXT-IPROExport2D", "DlgExport", "Type3", "0")))
+            ListFormat.SetItemChecked(4, CBool(GetSetting("IronPROXT-IPROExport2D", "DlgExport", "Type4", "0")))
+            ListFormat.SetItemChecked(5, CBool(GetSetting("IronPROXT-IPROExport2D", "DlgExport", "Type5", "0")))
+            ListFormat.SetItemChecked(6, CBool(GetSetting("IronPROXT-IPROExport2D", "DlgExport", "Type6", "0")))
 
         Catch ex As Exception
 
@@ -721,28 +721,28 @@ Public Class dlgExport2D
             m_bDontUpdate = True
 
             txtDir.Text = GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "OutputDir", "C:\Temp")
-            ToggleKeepInNativeFolder.Checked = CBool(Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "UseOutputDir", CStr(0))))
+            ToggleKeepInNativeFolder.Checked = CBool(Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "UseOutputDir", "0")))
 
-            ToggleExportColor.Checked = CBool(Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "ExportColor", CStr(0))))
-            ToggleIgnoreScale.Checked = CBool(Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "IgnoreScale", CStr(0))))
-            ToggleUseICPrefix.Checked = CBool(Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "UseICPrefix", CStr(0))))
-            txtDPI.Text = Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "DPI", CStr(80)))
+            ToggleExportColor.Checked = CBool(Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "ExportColor", "0")))
+            ToggleIgnoreScale.Checked = CBool(Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "IgnoreScale", "0")))
+            ToggleUseICPrefix.Checked = CBool(Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "UseICPrefix", "0")))
+            txtDPI.Text = Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "DPI", "80"))
 
-            OptCurveFast.Checked = CBool(Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "TCurveType0", CStr(1))))
-            OptCurvePrecise.Checked = CBool(Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "TCurveType1", CStr(0))))
-            OptCurveAsSheet.Checked = CBool(Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "TCurveType2", CStr(0))))
+            OptCurveFast.Checked = CBool(Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "TCurveType0", "1")))
+            OptCurvePrecise.Checked = CBool(Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "TCurveType1", "0")))
+            OptCurveAsSheet.Checked = CBool(Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "TCurveType2", "0")))
 
-            OptAllSheets.Checked = GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "OptSheet0", CStr(1))
-            OptSheetNumbers.Checked = GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "OptSheet1", CStr(0))
+            OptAllSheets.Checked = GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "OptSheet0", "1")
+            OptSheetNumbers.Checked = GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "OptSheet1", "0")
             txtSheets.Text = GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "Sheets", "")
 
-            ToggleJoinSheets.Checked = GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "ToggleJoin", CStr(0))
-            ToggleExportOnlyJoined.Checked = GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "ExportOnlyJoined", CStr(0))
-            ComboFixed.SelectedIndex = Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "JoinMode", CStr(0)))
-            UpDownFixed.Value = Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "JoinFixedRowsCols", CStr(1)))
+            ToggleJoinSheets.Checked = GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "ToggleJoin", "0")
+            ToggleExportOnlyJoined.Checked = GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "ExportOnlyJoined", "0")
+            ComboFixed.SelectedIndex = Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "JoinMode", "0"))
+            UpDownFixed.Value = Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "JoinFixedRowsCols", "1"))
 
-            ToggleExportBasedOnVScale.Checked = GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "BasedOnVScale", CStr(0))
-            txtScale.Text = Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "Scale", CStr(1)))
+            ToggleExportBasedOnVScale.Checked = GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "BasedOnVScale", "0")
+            txtScale.Text = Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "Scale", "1"))
 
         Catch ex As Exception
 
@@ -789,31 +789,31 @@ Public Class dlgExport2D
             ' The defaults match getDialogSettings, so a format never opened in the dialog exports
             ' with the same values the dialog would show.
             cExportOpt.FolderName = GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "OutputDir", "C:\Temp")
-            cExportOpt.ExportInTheSameFolder = CBool(Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "UseOutputDir", CStr(0))))
-            cExportOpt.ExportColors = CBool(Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "ExportColor", CStr(0))))
-            cExportOpt.ExportInLayers = CBool(Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "ExportLayer", CStr(0))))
-            cExportOpt.IgnoreScale = CBool(Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "IgnoreScale", CStr(0))))
-            cExportOpt.UseICPrefix = CBool(Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "UseICPrefix", CStr(0))))
-            cExportOpt.DPI = Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "DPI", CStr(80)))
+            cExportOpt.ExportInTheSameFolder = CBool(Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "UseOutputDir", "0")))
+            cExportOpt.ExportColors = CBool(Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "ExportColor", "0")))
+            cExportOpt.ExportInLayers = CBool(Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "ExportLayer", "0")))
+            cExportOpt.IgnoreScale = CBool(Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "IgnoreScale", "0")))
+            cExportOpt.UseICPrefix = CBool(Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "UseICPrefix", "0")))
+            cExportOpt.DPI = Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "DPI", "80"))
 
-            cExportOpt.ExportAllSheets = CBool(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "OptSheet0", CStr(1)))
+            cExportOpt.ExportAllSheets = CBool(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "OptSheet0", "1"))
             cExportOpt.SheetsToExport = GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "Sheets", "")
 
-            cExportOpt.JoinSheets = CBool(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "ToggleJoin", CStr(0)))
-            cExportOpt.JoinMode = Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "JoinMode", CStr(0)))
-            cExportOpt.ExportOnlyJoinedFile = CBool(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "ExportOnlyJoined", CStr(0)))
-            cExportOpt.JoinRowCol = Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "JoinFixedRowsCols", CStr(1)))
+            cExportOpt.JoinSheets = CBool(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "ToggleJoin", "0"))
+            cExportOpt.JoinMode = Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "JoinMode", "0"))
+            cExportOpt.ExportOnlyJoinedFile = CBool(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "ExportOnlyJoined", "0"))
+            cExportOpt.JoinRowCol = Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "JoinFixedRowsCols", "1"))
 
             ' Only Fast defaults to 1, as in getDialogSettings, and a later line overrides an earlier one. AsSheet
             ' wins over Precise, and Precise wins over Fast. StartExportProcess maps the result to
             ' the curve representation.
-            If CBool(Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "TCurveType0", CStr(1)))) Then cExportOpt.CurveType = 1
-            If CBool(Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "TCurveType1", CStr(0)))) Then cExportOpt.CurveType = 2
-            If CBool(Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "TCurveType2", CStr(0)))) Then cExportOpt.CurveType = -1
+            If CBool(Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "TCurveType0", "1"))) Then cExportOpt.CurveType = 1
+            If CBool(Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "TCurveType1", "0"))) Then cExportOpt.CurveType = 2
+            If CBool(Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "TCurveType2", "0"))) Then cExportOpt.CurveType = -1
 
 
-            cExportOpt.ScaleBasedOnViewScale = CBool(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "BasedOnVScale", CStr(0)))
-            cExportOpt.Scale = Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "Scale", CStr(1)))
+            cExportOpt.ScaleBasedOnViewScale = CBool(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "BasedOnVScale", "0"))
+            cExportOpt.Scale = Val(GetSetting("IronPROXT-IPROExport2D", "DlgExport" & iindex, "Scale", "1"))
 
         Catch ex As Exception
 

@@ -308,7 +308,7 @@ Partial Public Class dlgSetData
                         ' back into a point. Example: 7.85 g/cm3 becomes 7850 kg/m3.
                         cIZPartProp.MassDensity = Val(e.NewSelections(0).DataKey.ToString.Replace(",", ".")) * 1000  'value is respectively in gr/cm3 or kg/dm3 - rev 8.02 expect value in kg/m3
 
-                        cIZPartProp.GetMassProperties(cIZPartProp.MassDensity, False, CDbl(0.001), dblTempVol, dblTempArea, vArea, vVol)
+                        cIZPartProp.GetMassProperties(cIZPartProp.MassDensity, False, 0.001, dblTempVol, dblTempArea, vArea, vVol)
 
                     Catch ex As Exception
                     End Try
