@@ -10,17 +10,17 @@ Public Module ParamUtils
 
         ' This adds a type-73 component to the shape if it has none, so evaluating has a lasting
         ' side effect. If no component is obtained, the result is 0.
-        If objShape.Components(CType(73, EyeShapeComponentTypes)).Count = 0 Then
-            objParamSC = objShape.Components(CType(73, EyeShapeComponentTypes)).Add()
+        If objShape.Components(EyeShapeComponentTypes.triParameters).Count = 0 Then
+            objParamSC = objShape.Components(EyeShapeComponentTypes.triParameters).Add()
         Else
-            objParamSC = objShape.Components(CType(73, EyeShapeComponentTypes)).Item(1)
+            objParamSC = objShape.Components(EyeShapeComponentTypes.triParameters).Item(1)
         End If
 
         If Not (objParamSC Is Nothing) Then
             ' The value is read through a scratch parameter of the same type SetLengthParamInShape
             ' uses, so no existing parameter is touched. If setting the expression throws, the
             ' scratch parameter is never deleted.
-            lParamId = objParamSC.CreateNewParameter(CType(1, EyeParameterTypes), "_TEMP", 0)
+            lParamId = objParamSC.CreateNewParameter(EyeParameterTypes.triParameterTypeLength, "_TEMP", 0)
             objParamSC.ParameterExpression(lParamId) = strExpr
             dVal = objParamSC.ParameterValue(lParamId)
             objParamSC.DeleteParameter(lParamId)
@@ -34,8 +34,8 @@ Public Module ParamUtils
         ' This returns -1 when the name is not found or there is no type-73 component, and then
         ' dValue and dExpression are left unchanged. Only the first type-73 component is searched.
         GetParamInShape = -1
-        If objShape.Components(CType(73, EyeShapeComponentTypes)).Count > 0 Then
-            objComponent = objShape.Components(CType(73, EyeShapeComponentTypes)).Item(1)
+        If objShape.Components(EyeShapeComponentTypes.triParameters).Count > 0 Then
+            objComponent = objShape.Components(EyeShapeComponentTypes.triParameters).Item(1)
             For idx = 1 To objComponent.NumberOfParameters
                 lParam = objComponent.GetParameterAt(idx)
                 ' Names are matched here case-insensitively. DoesParameterExist and the Set
@@ -55,8 +55,8 @@ Public Module ParamUtils
         Dim idx As Integer, lParam As Long
 
         DoesParameterExist = False
-        If objShape.Components(CType(73, EyeShapeComponentTypes)).Count > 0 Then
-            objComponent = objShape.Components(CType(73, EyeShapeComponentTypes)).Item(1)
+        If objShape.Components(EyeShapeComponentTypes.triParameters).Count > 0 Then
+            objComponent = objShape.Components(EyeShapeComponentTypes.triParameters).Item(1)
             For idx = 1 To objComponent.NumberOfParameters
                 lParam = objComponent.GetParameterAt(idx)
                 If objComponent.ParameterName(lParam) = strParName Then
@@ -73,10 +73,10 @@ Public Module ParamUtils
         SetAngularParamInShape = -1
         ' A missing type-73 component is created, so this changes the shape even before a
         ' parameter is set.
-        If objShape.Components(CType(73, EyeShapeComponentTypes)).Count = 0 Then
-            objComponent = objShape.Components(CType(73, EyeShapeComponentTypes)).Add()
+        If objShape.Components(EyeShapeComponentTypes.triParameters).Count = 0 Then
+            objComponent = objShape.Components(EyeShapeComponentTypes.triParameters).Add()
         Else
-            objComponent = objShape.Components(CType(73, EyeShapeComponentTypes)).Item(1)
+            objComponent = objShape.Components(EyeShapeComponentTypes.triParameters).Item(1)
         End If
         If Not (objComponent Is Nothing) Then
             For idx = 1 To objComponent.NumberOfParameters
@@ -96,7 +96,7 @@ Public Module ParamUtils
 
             ' The new parameter starts at dValue, and a non-empty expression then replaces it. The
             ' result is -1 only when no component could be obtained.
-            lParam = objComponent.CreateNewParameter(CType(2, EyeParameterTypes), strParName, dValue)
+            lParam = objComponent.CreateNewParameter(EyeParameterTypes.triParameterTypeAngle, strParName, dValue)
             If Not dExpression = "" Then
                 objComponent.ParameterExpression(lParam) = dExpression
             End If
@@ -109,10 +109,10 @@ Public Module ParamUtils
         Dim objComponent As Object
         Dim idx As Integer, lParam As Long
         SetLengthParamInShape = -1
-        If objShape.Components(CType(73, EyeShapeComponentTypes)).Count = 0 Then
-            objComponent = objShape.Components(CType(73, EyeShapeComponentTypes)).Add()
+        If objShape.Components(EyeShapeComponentTypes.triParameters).Count = 0 Then
+            objComponent = objShape.Components(EyeShapeComponentTypes.triParameters).Add()
         Else
-            objComponent = objShape.Components(CType(73, EyeShapeComponentTypes)).Item(1)
+            objComponent = objShape.Components(EyeShapeComponentTypes.triParameters).Item(1)
         End If
         If Not (objComponent Is Nothing) Then
             For idx = 1 To objComponent.NumberOfParameters
@@ -128,7 +128,7 @@ Public Module ParamUtils
                 End If
             Next idx
 
-            lParam = objComponent.CreateNewParameter(CType(1, EyeParameterTypes), strParName, dValue)
+            lParam = objComponent.CreateNewParameter(EyeParameterTypes.triParameterTypeLength, strParName, dValue)
             If Not dExpression = "" Then
                 objComponent.ParameterExpression(lParam) = dExpression
             End If
@@ -141,10 +141,10 @@ Public Module ParamUtils
         Dim objComponent As Object
         Dim idx As Integer, lParam As Long
         SetScalarParamInShape = -1
-        If objShape.Components(CType(73, EyeShapeComponentTypes)).Count = 0 Then
-            objComponent = objShape.Components(CType(73, EyeShapeComponentTypes)).Add()
+        If objShape.Components(EyeShapeComponentTypes.triParameters).Count = 0 Then
+            objComponent = objShape.Components(EyeShapeComponentTypes.triParameters).Add()
         Else
-            objComponent = objShape.Components(CType(73, EyeShapeComponentTypes)).Item(1)
+            objComponent = objShape.Components(EyeShapeComponentTypes.triParameters).Item(1)
         End If
         If Not (objComponent Is Nothing) Then
             For idx = 1 To objComponent.NumberOfParameters
@@ -162,7 +162,7 @@ Public Module ParamUtils
                 End If
             Next idx
 
-            lParam = objComponent.CreateNewParameter(CType(3, EyeParameterTypes), strParName, dValue)
+            lParam = objComponent.CreateNewParameter(EyeParameterTypes.triParameterTypeScalar, strParName, dValue)
             If Not dExpression = "" Then
                 objComponent.ParameterExpression(lParam) = dExpression
             End If
@@ -189,9 +189,9 @@ Public Module ParamUtils
         Dim iNum As Integer = 0
         If Not (pShape Is Nothing) Then
             ' GoTo different routines depending of the Shape Type
-            If pShape.Type = CType(3, EyeShapeTypes) Then
+            If pShape.Type = EyeShapeTypes.triCompoundShape Then
                 GetParamsInShape = GetParamsInPart(pShape, cArrayParam, bTraverseShapes)
-            ElseIf pShape.Type = CType(1, EyeShapeTypes) Then
+            ElseIf pShape.Type = EyeShapeTypes.triGroupShape Then
                 GetParamsInShape = GetParamsInAssembly(pShape, cArrayParam, bTraverseShapes)
             Else
                 GetParamsInShape = GetParamsInIntlShape(pShape, cArrayParam, bTraverseShapes)
@@ -209,8 +209,8 @@ Public Module ParamUtils
         Dim cShapes As Object
 
         ' Get parameters in part solid objects
-        If pShape.Components(CType(73, EyeShapeComponentTypes)).Count > 0 Then
-            Dim pSC As Object = pShape.Components(CType(73, EyeShapeComponentTypes)).Item(1)
+        If pShape.Components(EyeShapeComponentTypes.triParameters).Count > 0 Then
+            Dim pSC As Object = pShape.Components(EyeShapeComponentTypes.triParameters).Item(1)
             ' Part and assembly components are collected only when they hold parameters, and the
             ' count starts from them.
             If pSC.NumberOfParameters > 0 Then
@@ -221,10 +221,10 @@ Public Module ParamUtils
         End If
         ' Get shape from each tree shape component and GetParamsInIntlShape
         If bTraverseTreeShape Then
-            If pShape.Components(CType(23, EyeShapeComponentTypes)).Count > 0 Then
+            If pShape.Components(EyeShapeComponentTypes.triHistory).Count > 0 Then
                 ' Only the first type-23 component's shapes are visited, each one as an internal
                 ' shape.
-                cShapes = pShape.Components(CType(23, EyeShapeComponentTypes)).Item(1).Shapes
+                cShapes = pShape.Components(EyeShapeComponentTypes.triHistory).Item(1).Shapes
                 For i = 1 To cShapes.Count
                     Dim pShape2 As Object = cShapes.Item(i)
                     iNumParams = iNumParams + GetParamsInIntlShape(pShape2, cArrayParam, bTraverseTreeShape)
@@ -244,8 +244,8 @@ Public Module ParamUtils
         Dim cObject As Object
         Dim pOBJ As Object
         ' Get paramters in base SC (not subtractor extruded or revolved as holes)
-        If objIntlShape.Components(CType(73, EyeShapeComponentTypes)).Count > 0 Then
-            pSC = objIntlShape.Components(CType(73, EyeShapeComponentTypes)).Item(1)
+        If objIntlShape.Components(EyeShapeComponentTypes.triParameters).Count > 0 Then
+            pSC = objIntlShape.Components(EyeShapeComponentTypes.triParameters).Item(1)
             GetParamsInIntlShape = GetParamsInIntlShape + pSC.NumberOfParameters
             cArrayParam.Add(pSC)
             printParamsName(pSC)
@@ -253,14 +253,14 @@ Public Module ParamUtils
         ' Get Hole parameters
         If bTraverseTreeShape Then
             ' first get into extruded holes
-            If objIntlShape.Components(CType(15, EyeShapeComponentTypes)).Count > 0 Then
+            If objIntlShape.Components(EyeShapeComponentTypes.triProfile).Count > 0 Then
                 ' Each hole's profile is searched for its own type-73 component. Profiles without
                 ' one add nothing.
-                For i = 1 To objIntlShape.Components(CType(15, EyeShapeComponentTypes)).Count
-                    pSC = objIntlShape.Components(CType(15, EyeShapeComponentTypes)).Item(i)
+                For i = 1 To objIntlShape.Components(EyeShapeComponentTypes.triProfile).Count
+                    pSC = objIntlShape.Components(EyeShapeComponentTypes.triProfile).Item(i)
                     pOBJ = pSC.Profile
-                    If pOBJ.Components(CType(73, EyeShapeComponentTypes)).Count > 0 Then
-                        pSC = pOBJ.Components(CType(73, EyeShapeComponentTypes)).Item(1)
+                    If pOBJ.Components(EyeShapeComponentTypes.triParameters).Count > 0 Then
+                        pSC = pOBJ.Components(EyeShapeComponentTypes.triParameters).Item(1)
                         GetParamsInIntlShape = GetParamsInIntlShape + pSC.NumberOfParameters
                         cArrayParam.Add(pSC)
                         printParamsName(pSC)
@@ -269,12 +269,12 @@ Public Module ParamUtils
             End If
 
             ' next get into revolved holes
-            If objIntlShape.Components(CType(24, EyeShapeComponentTypes)).Count > 0 Then
-                For i = 1 To objIntlShape.Components(CType(24, EyeShapeComponentTypes)).Count
-                    pSC = objIntlShape.Components(CType(24, EyeShapeComponentTypes)).Item(i)
+            If objIntlShape.Components(EyeShapeComponentTypes.triPathSweep).Count > 0 Then
+                For i = 1 To objIntlShape.Components(EyeShapeComponentTypes.triPathSweep).Count
+                    pSC = objIntlShape.Components(EyeShapeComponentTypes.triPathSweep).Item(i)
                     pOBJ = pSC.Profile
-                    If pOBJ.Components(CType(73, EyeShapeComponentTypes)).Count > 0 Then
-                        pSC = pOBJ.Components(CType(73, EyeShapeComponentTypes)).Item(1)
+                    If pOBJ.Components(EyeShapeComponentTypes.triParameters).Count > 0 Then
+                        pSC = pOBJ.Components(EyeShapeComponentTypes.triParameters).Item(1)
                         GetParamsInIntlShape = GetParamsInIntlShape + pSC.NumberOfParameters
                         cArrayParam.Add(pSC)
                         printParamsName(pSC)
@@ -283,13 +283,13 @@ Public Module ParamUtils
             End If
 
             ' then get into the inner shapes
-            If objIntlShape.Components(CType(29, EyeShapeComponentTypes)).Count > 0 Then
-                cObject = objIntlShape.Components(CType(29, EyeShapeComponentTypes)).Item(1)
+            If objIntlShape.Components(EyeShapeComponentTypes.triProfileGroup).Count > 0 Then
+                cObject = objIntlShape.Components(EyeShapeComponentTypes.triProfileGroup).Item(1)
                 ' Only shapes of type 9 under the first type-29 component are visited.
-                For i = 1 To cObject.Shapes(CType(9, EyeShapeTypes)).Count
-                    pOBJ = cObject.Shapes(CType(9, EyeShapeTypes)).Item(i)
-                    If pOBJ.Components(CType(73, EyeShapeComponentTypes)).Count > 0 Then
-                        pSC = pOBJ.Components(CType(73, EyeShapeComponentTypes)).Item(1)
+                For i = 1 To cObject.Shapes(EyeShapeTypes.triProfileShape).Count
+                    pOBJ = cObject.Shapes(EyeShapeTypes.triProfileShape).Item(i)
+                    If pOBJ.Components(EyeShapeComponentTypes.triParameters).Count > 0 Then
+                        pSC = pOBJ.Components(EyeShapeComponentTypes.triParameters).Item(1)
                         GetParamsInIntlShape = GetParamsInIntlShape + pSC.NumberOfParameters
                         cArrayParam.Add(pSC)
                         printParamsName(pSC)
@@ -316,8 +316,8 @@ Public Module ParamUtils
 
         Dim pSC As Object
         ' Get paramters in base SC
-        If pShape.Components(CType(73, EyeShapeComponentTypes)).Count > 0 Then
-            pSC = pShape.Components(CType(73, EyeShapeComponentTypes)).Item(1)
+        If pShape.Components(EyeShapeComponentTypes.triParameters).Count > 0 Then
+            pSC = pShape.Components(EyeShapeComponentTypes.triParameters).Item(1)
             If pSC.NumberOfParameters > 0 Then
                 iNumParams = pSC.NumberOfParameters
                 cArrayParam.Add(pSC)
@@ -326,8 +326,8 @@ Public Module ParamUtils
         End If
         ' Get shape from each tree shape component and get its parameters
         If bTraverseTreeShape Then
-            If pShape.Components(CType(2, EyeShapeComponentTypes)).Count > 0 Then
-                cShapes = pShape.Components(CType(2, EyeShapeComponentTypes)).Item(1).Shapes
+            If pShape.Components(EyeShapeComponentTypes.triGroup).Count > 0 Then
+                cShapes = pShape.Components(EyeShapeComponentTypes.triGroup).Item(1).Shapes
                 For i = 1 To cShapes.Count
                     shape = cShapes.Item(i)
 
@@ -335,7 +335,7 @@ Public Module ParamUtils
                     If isShapeLinked(shape, cObjectLinks) = False Then
                         ' A child of type 1 is walked as an assembly, and any other child is
                         ' passed to GetParamsInPart.
-                        If shape.Type = CType(1, EyeShapeTypes) Then
+                        If shape.Type = EyeShapeTypes.triGroupShape Then
                             iNumParams = iNumParams + GetParamsInAssembly(shape, cArrayParam, bTraverseTreeShape)
                         Else
                             iNumParams = iNumParams + GetParamsInPart(shape, cArrayParam, bTraverseTreeShape)

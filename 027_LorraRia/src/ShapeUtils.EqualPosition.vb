@@ -12,30 +12,30 @@ Partial Public Class ShapeUtils
 
         ' Only the first component (Item(1), one-based) of type 4 is used; other components of
         ' that type are left unchanged.
-        objSrcAnchor = objSrcShape.Components(CType(4, EyeShapeComponentTypes)).Item(1)
-        objDestAnchor = objDestShape.Components(CType(4, EyeShapeComponentTypes)).Item(1)
+        objSrcAnchor = objSrcShape.Components(EyeShapeComponentTypes.triPosition).Item(1)
+        objDestAnchor = objDestShape.Components(EyeShapeComponentTypes.triPosition).Item(1)
 
         ' Values are written one by one with no rollback, so an error partway leaves the target
         ' partly updated.
-        objDestAnchor.Variable(CType(4, EyePositionAndAnchorComponentVariables)).Value = objSrcAnchor.Variable(CType(4, EyePositionAndAnchorComponentVariables)).Value
-        objDestAnchor.Variable(CType(5, EyePositionAndAnchorComponentVariables)).Value = objSrcAnchor.Variable(CType(5, EyePositionAndAnchorComponentVariables)).Value
-        objDestAnchor.Variable(CType(6, EyePositionAndAnchorComponentVariables)).Value = objSrcAnchor.Variable(CType(6, EyePositionAndAnchorComponentVariables)).Value
-        objDestAnchor.Variable(CType(7, EyePositionAndAnchorComponentVariables)).Value = objSrcAnchor.Variable(CType(7, EyePositionAndAnchorComponentVariables)).Value
-        objDestAnchor.Variable(CType(1, EyePositionAndAnchorComponentVariables)).Value = objSrcAnchor.Variable(CType(1, EyePositionAndAnchorComponentVariables)).Value
-        objDestAnchor.Variable(CType(2, EyePositionAndAnchorComponentVariables)).Value = objSrcAnchor.Variable(CType(2, EyePositionAndAnchorComponentVariables)).Value
-        objDestAnchor.Variable(CType(3, EyePositionAndAnchorComponentVariables)).Value = objSrcAnchor.Variable(CType(3, EyePositionAndAnchorComponentVariables)).Value
+        objDestAnchor.Variable(EyePositionAndAnchorComponentVariables.triRotX).Value = objSrcAnchor.Variable(EyePositionAndAnchorComponentVariables.triRotX).Value
+        objDestAnchor.Variable(EyePositionAndAnchorComponentVariables.triRotY).Value = objSrcAnchor.Variable(EyePositionAndAnchorComponentVariables.triRotY).Value
+        objDestAnchor.Variable(EyePositionAndAnchorComponentVariables.triRotZ).Value = objSrcAnchor.Variable(EyePositionAndAnchorComponentVariables.triRotZ).Value
+        objDestAnchor.Variable(EyePositionAndAnchorComponentVariables.triRotAngle).Value = objSrcAnchor.Variable(EyePositionAndAnchorComponentVariables.triRotAngle).Value
+        objDestAnchor.Variable(EyePositionAndAnchorComponentVariables.triX).Value = objSrcAnchor.Variable(EyePositionAndAnchorComponentVariables.triX).Value
+        objDestAnchor.Variable(EyePositionAndAnchorComponentVariables.triY).Value = objSrcAnchor.Variable(EyePositionAndAnchorComponentVariables.triY).Value
+        objDestAnchor.Variable(EyePositionAndAnchorComponentVariables.triZ).Value = objSrcAnchor.Variable(EyePositionAndAnchorComponentVariables.triZ).Value
         ' Variable 9 is copied only here; the target's type 5 component keeps its own variable 9.
-        objDestAnchor.Variable(CType(9, EyePositionAndAnchorComponentVariables)).Value = objSrcAnchor.Variable(CType(9, EyePositionAndAnchorComponentVariables)).Value
+        objDestAnchor.Variable(EyePositionAndAnchorComponentVariables.triMirror).Value = objSrcAnchor.Variable(EyePositionAndAnchorComponentVariables.triMirror).Value
 
-        objSrcAnchor = objSrcShape.Components(CType(5, EyeShapeComponentTypes)).Item(1)
-        objDestAnchor = objDestShape.Components(CType(5, EyeShapeComponentTypes)).Item(1)
+        objSrcAnchor = objSrcShape.Components(EyeShapeComponentTypes.triAnchor).Item(1)
+        objDestAnchor = objDestShape.Components(EyeShapeComponentTypes.triAnchor).Item(1)
 
-        objDestAnchor.Variable(CType(4, EyePositionAndAnchorComponentVariables)).Value = objSrcAnchor.Variable(CType(4, EyePositionAndAnchorComponentVariables)).Value
-        objDestAnchor.Variable(CType(5, EyePositionAndAnchorComponentVariables)).Value = objSrcAnchor.Variable(CType(5, EyePositionAndAnchorComponentVariables)).Value
-        objDestAnchor.Variable(CType(6, EyePositionAndAnchorComponentVariables)).Value = objSrcAnchor.Variable(CType(6, EyePositionAndAnchorComponentVariables)).Value
-        objDestAnchor.Variable(CType(7, EyePositionAndAnchorComponentVariables)).Value = objSrcAnchor.Variable(CType(7, EyePositionAndAnchorComponentVariables)).Value
-        objDestAnchor.Variable(CType(1, EyePositionAndAnchorComponentVariables)).Value = objSrcAnchor.Variable(CType(1, EyePositionAndAnchorComponentVariables)).Value
-        objDestAnchor.Variable(CType(2, EyePositionAndAnchorComponentVariables)).Value = objSrcAnchor.Variable(CType(2, EyePositionAndAnchorComponentVariables)).Value
-        objDestAnchor.Variable(CType(3, EyePositionAndAnchorComponentVariables)).Value = objSrcAnchor.Variable(CType(3, EyePositionAndAnchorComponentVariables)).Value
+        objDestAnchor.Variable(EyePositionAndAnchorComponentVariables.triRotX).Value = objSrcAnchor.Variable(EyePositionAndAnchorComponentVariables.triRotX).Value
+        objDestAnchor.Variable(EyePositionAndAnchorComponentVariables.triRotY).Value = objSrcAnchor.Variable(EyePositionAndAnchorComponentVariables.triRotY).Value
+        objDestAnchor.Variable(EyePositionAndAnchorComponentVariables.triRotZ).Value = objSrcAnchor.Variable(EyePositionAndAnchorComponentVariables.triRotZ).Value
+        objDestAnchor.Variable(EyePositionAndAnchorComponentVariables.triRotAngle).Value = objSrcAnchor.Variable(EyePositionAndAnchorComponentVariables.triRotAngle).Value
+        objDestAnchor.Variable(EyePositionAndAnchorComponentVariables.triX).Value = objSrcAnchor.Variable(EyePositionAndAnchorComponentVariables.triX).Value
+        objDestAnchor.Variable(EyePositionAndAnchorComponentVariables.triY).Value = objSrcAnchor.Variable(EyePositionAndAnchorComponentVariables.triY).Value
+        objDestAnchor.Variable(EyePositionAndAnchorComponentVariables.triZ).Value = objSrcAnchor.Variable(EyePositionAndAnchorComponentVariables.triZ).Value
     End Sub
 End Class

@@ -573,12 +573,12 @@ Partial Public Class ShapeUtils
             Dim bItemSelected As Boolean
             ' More than one selected item of the requested kind is needed; otherwise the
             ' invalid-selection warning is shown.
-            If pDragDropHook.Page.SelectedItems(CType(32, EyeSelectedItemsTypes)).Count > 1 Then
+            If pDragDropHook.Page.SelectedItems(EyeSelectedItemsTypes.triTreeShape).Count > 1 Then
                 bItemSelected = pDragDropHook.RightButtonDown
                 Dim nOutapplication As Object = pDragDropHook.application
 
                 Dim pShapeAlongWire As GARSAVIKPlaceShapeAlongWire = New GARSAVIKPlaceShapeAlongWire
-                If pShapeAlongWire.StartShapeAlongWireCmd(nOutapplication, pDragDropHook.Page.SelectedItems(CType(32, EyeSelectedItemsTypes))) Then
+                If pShapeAlongWire.StartShapeAlongWireCmd(nOutapplication, pDragDropHook.Page.SelectedItems(EyeSelectedItemsTypes.triTreeShape)) Then
 
                 End If
             Else
