@@ -94,9 +94,9 @@ Module GeometryUtils
         '##################################################
         Contorno = shShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
 
-        ' Every builder in this module sets this same solid variable, taken by its integer
-        ' value, to the same handle value.
-        svar = Contorno.Variable(CType(62, EyeSolidComponentVariables))
+        ' Every builder in this module sets this same solid variable to the same handle
+        ' value.
+        svar = Contorno.Variable(EyeSolidComponentVariables.triActivatedEditHandles)
         svar.value = EyeActivatedEditHandles.triNoEditHandles
 
         '##################################################
@@ -190,7 +190,7 @@ Module GeometryUtils
 
         Contorno = shShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
 
-        svar = Contorno.Variable(CType(62, EyeSolidComponentVariables))
+        svar = Contorno.Variable(EyeSolidComponentVariables.triActivatedEditHandles)
         svar.value = EyeActivatedEditHandles.triNoEditHandles
 
         '##################################################
@@ -273,7 +273,7 @@ Module GeometryUtils
 
         Contorno = shShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
 
-        svar = Contorno.Variable(CType(62, EyeSolidComponentVariables))
+        svar = Contorno.Variable(EyeSolidComponentVariables.triActivatedEditHandles)
         svar.value = EyeActivatedEditHandles.triNoEditHandles
 
         '##################################################
@@ -394,7 +394,7 @@ Module GeometryUtils
         shLine.AddEllipse((dblDHole / 2 + dblXa), -dblDInt / 2 + dblDHole, dblDHole / 2)
 
         pommello = shShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
-        svar = pommello.Variable(CType(62, EyeSolidComponentVariables))
+        svar = pommello.Variable(EyeSolidComponentVariables.triActivatedEditHandles)
         svar.value = EyeActivatedEditHandles.triNoEditHandles
 
         shShape.Update()
@@ -475,7 +475,7 @@ Module GeometryUtils
 
 
         pommello = shShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
-        svar = pommello.Variable(CType(62, EyeSolidComponentVariables))
+        svar = pommello.Variable(EyeSolidComponentVariables.triActivatedEditHandles)
         svar.value = EyeActivatedEditHandles.triNoEditHandles
 
         '##################################################
@@ -587,7 +587,7 @@ Module GeometryUtils
         shLine.AddEllipse((dblDHole + dblX), -dblDInt / 2, dblDHole / 2)
 
         pommello = shShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
-        svar = pommello.Variable(CType(62, EyeSolidComponentVariables))
+        svar = pommello.Variable(EyeSolidComponentVariables.triActivatedEditHandles)
         svar.value = EyeActivatedEditHandles.triNoEditHandles
 
         shShape.Update()
@@ -693,7 +693,7 @@ Module GeometryUtils
         shLine.AddEllipse((dblDHole + dblX), -dblDInt / 2, dblDHole / 2)
 
         pommello = shShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
-        svar = pommello.Variable(CType(62, EyeSolidComponentVariables))
+        svar = pommello.Variable(EyeSolidComponentVariables.triActivatedEditHandles)
         svar.value = EyeActivatedEditHandles.triNoEditHandles
 
         shShape.Update()
@@ -850,7 +850,7 @@ Module GeometryUtils
         '##################################################
 
         pommello = shShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
-        svar = pommello.Variable(CType(62, EyeSolidComponentVariables))
+        svar = pommello.Variable(EyeSolidComponentVariables.triActivatedEditHandles)
         svar.value = EyeActivatedEditHandles.triNoEditHandles
 
         '##################################################
@@ -1020,7 +1020,7 @@ Module GeometryUtils
         shLine.AddEllipse((dblXa + dblDHole), -dblDInt / 2 + dblDHole, dblDHole / 2)
 
         pommello = shShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
-        svar = pommello.Variable(CType(62, EyeSolidComponentVariables))
+        svar = pommello.Variable(EyeSolidComponentVariables.triActivatedEditHandles)
         svar.value = EyeActivatedEditHandles.triNoEditHandles
 
         '##################################################
@@ -1086,7 +1086,7 @@ Module GeometryUtils
         shpSetLine.AddLineTo(dblDiam / 2, dblLarg)
 
         svar = objHole.Components(EyeShapeComponentTypes.triSweep).Item(1)
-        svar.Variable(CType(62, EyeSolidComponentVariables)).value = EyeActivatedEditHandles.triNoEditHandles
+        svar.Variable(EyeSolidComponentVariables.triActivatedEditHandles).value = EyeActivatedEditHandles.triNoEditHandles
 
         ' The cut operation makes the section remove material instead of adding a solid.
         svar.Variable(EyeSolidComponentVariables.triOperationType).Value = EyeShapeOperationTypes.triSubtract
@@ -1164,7 +1164,7 @@ Module GeometryUtils
         shpSetLine.AddLineTo(dblDiam / 2, 0)
 
         svar = objHole.Components(EyeShapeComponentTypes.triSweep).Item(1)
-        svar.Variable(CType(62, EyeSolidComponentVariables)).value = EyeActivatedEditHandles.triNoEditHandles
+        svar.Variable(EyeSolidComponentVariables.triActivatedEditHandles).value = EyeActivatedEditHandles.triNoEditHandles
 
         svar.Variable(EyeSolidComponentVariables.triOperationType).Value = EyeShapeOperationTypes.triSubtract
 
@@ -1225,7 +1225,7 @@ Module GeometryUtils
         shpSetLine.AddLineTo(dblDiam / 2, dblLarg)
 
         svar = objHole.Components(EyeShapeComponentTypes.triSweep).Item(1)
-        svar.Variable(CType(62, EyeSolidComponentVariables)).value = EyeActivatedEditHandles.triNoEditHandles
+        svar.Variable(EyeSolidComponentVariables.triActivatedEditHandles).value = EyeActivatedEditHandles.triNoEditHandles
 
         svar.Variable(EyeSolidComponentVariables.triOperationType).Value = EyeShapeOperationTypes.triSubtract
 
@@ -1298,7 +1298,7 @@ Module GeometryUtils
         shpSetLine.AddLineTo(dblDiam / 2, 0)
 
         svar = objHole.Components(EyeShapeComponentTypes.triSweep).Item(1)
-        svar.Variable(CType(62, EyeSolidComponentVariables)).value = EyeActivatedEditHandles.triNoEditHandles
+        svar.Variable(EyeSolidComponentVariables.triActivatedEditHandles).value = EyeActivatedEditHandles.triNoEditHandles
 
         svar.Variable(EyeSolidComponentVariables.triOperationType).Value = EyeShapeOperationTypes.triSubtract
 

@@ -50,8 +50,8 @@ Module GeometryUtilsEng
 
 
         ' Takes the first component of type 23, so the parent must already have one.
-        objSceneComponent = objParent.Components(CType(23, EyeShapeComponentTypes)).Item(1)
-        objBody = objSceneComponent.Shapes(CType(5, EyeShapeTypes)).Add
+        objSceneComponent = objParent.Components(EyeShapeComponentTypes.triHistory).Item(1)
+        objBody = objSceneComponent.Shapes(EyeShapeTypes.triExtrudeShape).Add
         objBody.Name = "Body"
 
         InitializeSizebox(objBody, dblOutsideDiameter / 2, dblOutsideDiameter / 2, dblThickness)
@@ -60,17 +60,17 @@ Module GeometryUtilsEng
 
         ' Reuses the shape's existing component of this type if there is one, so a second is never
         ' added.
-        If objBody.Components(CType(14, EyeShapeComponentTypes)).Count = 0 Then
-            objRadiusPart = objBody.Components(CType(14, EyeShapeComponentTypes)).Add
+        If objBody.Components(EyeShapeComponentTypes.triSweep).Count = 0 Then
+            objRadiusPart = objBody.Components(EyeShapeComponentTypes.triSweep).Add
         Else
-            objRadiusPart = objBody.Components(CType(14, EyeShapeComponentTypes)).Item(1)
+            objRadiusPart = objBody.Components(EyeShapeComponentTypes.triSweep).Item(1)
         End If
-        objRadiusPart.Variable(CType(55, EyeSolidComponentVariables)).Value = dblThickness
+        objRadiusPart.Variable(EyeSolidComponentVariables.triExtrudeDistUp).Value = dblThickness
 
-        If objBody.Components(CType(15, EyeShapeComponentTypes)).Count = 0 Then
-            objProfilePlane = objBody.Components(CType(15, EyeShapeComponentTypes)).Add
+        If objBody.Components(EyeShapeComponentTypes.triProfile).Count = 0 Then
+            objProfilePlane = objBody.Components(EyeShapeComponentTypes.triProfile).Add
         Else
-            objProfilePlane = objBody.Components(CType(15, EyeShapeComponentTypes)).Item(1)
+            objProfilePlane = objBody.Components(EyeShapeComponentTypes.triProfile).Item(1)
         End If
 
         objProfile = objProfilePlane.Profile
@@ -105,7 +105,7 @@ Module GeometryUtilsEng
 
         '--- Line Part ---
 
-        objLinePart = objProfile.Components(CType(3, EyeShapeComponentTypes)).Add()
+        objLinePart = objProfile.Components(EyeShapeComponentTypes.triPath).Add()
         ' The final arc returns to this start point, which closes the outline. Each right-hand
         ' point negates the x of a left-hand one.
         objLinePart.SetStartPoint(dblC1y, dblC1x)
@@ -120,11 +120,11 @@ Module GeometryUtilsEng
         objLinePart.AddArcTo(dblC1y, dblC1x, dblC1r)
 
         ' ---Hole Profile ---
-        objLinePart = objProfile.Components(CType(3, EyeShapeComponentTypes)).Add()
+        objLinePart = objProfile.Components(EyeShapeComponentTypes.triPath).Add()
         objLinePart.SetStartPoint(dblC2x, dblC2y)
         objLinePart.AddEllipse(dblC2x, dblC2y, dblHoleRadius)
 
-        objLinePart = objProfile.Components(CType(3, EyeShapeComponentTypes)).Add()
+        objLinePart = objProfile.Components(EyeShapeComponentTypes.triPath).Add()
         objLinePart.SetStartPoint(-dblC2x, dblC2y)
         objLinePart.AddEllipse(-dblC2x, dblC2y, dblHoleRadius)
 
@@ -175,25 +175,25 @@ Module GeometryUtilsEng
         End If
 
 
-        objSceneComponent = objParent.Components(CType(23, EyeShapeComponentTypes)).Item(1)
-        objBody = objSceneComponent.Shapes(CType(5, EyeShapeTypes)).Add
+        objSceneComponent = objParent.Components(EyeShapeComponentTypes.triHistory).Item(1)
+        objBody = objSceneComponent.Shapes(EyeShapeTypes.triExtrudeShape).Add
         objBody.Name = "Body"
 
         InitializeSizebox(objBody, dblOutsideDiameter / 2, dblOutsideDiameter / 2, dblThickness)
         SetShapePosition(objBody, 0, 0, dblOffsetZ)
         SetShapeAnchorPosition(objBody, 0, 0, 0)
 
-        If objBody.Components(CType(14, EyeShapeComponentTypes)).Count = 0 Then
-            objRadiusPart = objBody.Components(CType(14, EyeShapeComponentTypes)).Add
+        If objBody.Components(EyeShapeComponentTypes.triSweep).Count = 0 Then
+            objRadiusPart = objBody.Components(EyeShapeComponentTypes.triSweep).Add
         Else
-            objRadiusPart = objBody.Components(CType(14, EyeShapeComponentTypes)).Item(1)
+            objRadiusPart = objBody.Components(EyeShapeComponentTypes.triSweep).Item(1)
         End If
-        objRadiusPart.Variable(CType(55, EyeSolidComponentVariables)).Value = dblThickness
+        objRadiusPart.Variable(EyeSolidComponentVariables.triExtrudeDistUp).Value = dblThickness
 
-        If objBody.Components(CType(15, EyeShapeComponentTypes)).Count = 0 Then
-            objProfilePlane = objBody.Components(CType(15, EyeShapeComponentTypes)).Add
+        If objBody.Components(EyeShapeComponentTypes.triProfile).Count = 0 Then
+            objProfilePlane = objBody.Components(EyeShapeComponentTypes.triProfile).Add
         Else
-            objProfilePlane = objBody.Components(CType(15, EyeShapeComponentTypes)).Item(1)
+            objProfilePlane = objBody.Components(EyeShapeComponentTypes.triProfile).Item(1)
         End If
 
         objProfile = objProfilePlane.Profile
@@ -234,7 +234,7 @@ Module GeometryUtilsEng
         dblC3x = -(dblInsideDiameter / 2 - dblHoleRadius) * Math.Sin((dbC1s / 2) + (dbC1e / 2.5))
         dblC3y = -(dblInsideDiameter / 2 - dblHoleRadius) * Math.Cos((dbC1s / 2) + (dbC1e / 2.5))
 
-        objLinePart = objProfile.Components(CType(3, EyeShapeComponentTypes)).Add()
+        objLinePart = objProfile.Components(EyeShapeComponentTypes.triPath).Add()
         objLinePart.SetStartPoint(dblC1adx, dblC1ady)
         objLinePart.AddLineTo(dblC1ax, dblC1ay)
         objLinePart.AddArcTo(-dblC1ax, dblC1ay, -dblC1x)
@@ -251,10 +251,10 @@ Module GeometryUtilsEng
         objLinePart.AddFilletAt(9, dblC1r)
 
         ' ---Hole Profile ---
-        objLinePart = objProfile.Components(CType(3, EyeShapeComponentTypes)).Add()
+        objLinePart = objProfile.Components(EyeShapeComponentTypes.triPath).Add()
         objLinePart.SetStartPoint(dblC3x, dblC3y)
         objLinePart.AddEllipse(dblC3x, dblC3y, dblHoleRadius)
-        objLinePart = objProfile.Components(CType(3, EyeShapeComponentTypes)).Add()
+        objLinePart = objProfile.Components(EyeShapeComponentTypes.triPath).Add()
         objLinePart.SetStartPoint(-dblC3x, dblC3y)
         objLinePart.AddEllipse(-dblC3x, dblC3y, dblHoleRadius)
 
@@ -304,25 +304,25 @@ Module GeometryUtilsEng
         End If
 
 
-        objSceneComponent = objParent.Components(CType(23, EyeShapeComponentTypes)).Item(1)
-        objBody = objSceneComponent.Shapes(CType(5, EyeShapeTypes)).Add
+        objSceneComponent = objParent.Components(EyeShapeComponentTypes.triHistory).Item(1)
+        objBody = objSceneComponent.Shapes(EyeShapeTypes.triExtrudeShape).Add
         objBody.Name = "Body"
 
         InitializeSizebox(objBody, dblOutsideDiameter / 2, dblOutsideDiameter / 2, dblThickness)
         SetShapePosition(objBody, 0, 0, dblOffsetZ)
         SetShapeAnchorPosition(objBody, 0, 0, 0)
 
-        If objBody.Components(CType(14, EyeShapeComponentTypes)).Count = 0 Then
-            objRadiusPart = objBody.Components(CType(14, EyeShapeComponentTypes)).Add
+        If objBody.Components(EyeShapeComponentTypes.triSweep).Count = 0 Then
+            objRadiusPart = objBody.Components(EyeShapeComponentTypes.triSweep).Add
         Else
-            objRadiusPart = objBody.Components(CType(14, EyeShapeComponentTypes)).Item(1)
+            objRadiusPart = objBody.Components(EyeShapeComponentTypes.triSweep).Item(1)
         End If
-        objRadiusPart.Variable(CType(55, EyeSolidComponentVariables)).Value = dblThickness
+        objRadiusPart.Variable(EyeSolidComponentVariables.triExtrudeDistUp).Value = dblThickness
 
-        If objBody.Components(CType(15, EyeShapeComponentTypes)).Count = 0 Then
-            objProfilePlane = objBody.Components(CType(15, EyeShapeComponentTypes)).Add
+        If objBody.Components(EyeShapeComponentTypes.triProfile).Count = 0 Then
+            objProfilePlane = objBody.Components(EyeShapeComponentTypes.triProfile).Add
         Else
-            objProfilePlane = objBody.Components(CType(15, EyeShapeComponentTypes)).Item(1)
+            objProfilePlane = objBody.Components(EyeShapeComponentTypes.triProfile).Item(1)
         End If
 
         objProfile = objProfilePlane.Profile
@@ -351,7 +351,7 @@ Module GeometryUtilsEng
         dblC2y = ((dblOutsideDiameter / 2) + Math.Abs(dblSy)) / (2 * dblSx)
 
 
-        objLinePart = objProfile.Components(CType(3, EyeShapeComponentTypes)).Add()
+        objLinePart = objProfile.Components(EyeShapeComponentTypes.triPath).Add()
         objLinePart.SetStartPoint(dblC1y, dblC1x)
         objLinePart.AddLineTo(dblC1y, dblC1x - dblHoleOffset)
         objLinePart.AddArcTo(dblC1y, dblDatumCircleY + dblHoleOffset, -0.5)
