@@ -438,7 +438,6 @@ Public Class GARSAVIKPlaceShapeAlongWire
         Dim dDistBetweenEvaluations As Double
         Dim dWireLen As Double
         Dim cIZWire As interop.ICApiIronCAD.IZWire
-        Dim cWirePlaneMatrix As interop.ICApiIronCAD.IZMathMatrix
         Dim cIZMathUtility As interop.ICApiIronCAD.IZMathUtility
         Dim cIZPoint1, cIZPoint2, cIZPoint3 As interop.ICApiIronCAD.IZMathPoint
         Dim vecX As interop.ICApiIronCAD.IZMathVector
@@ -499,9 +498,7 @@ Public Class GARSAVIKPlaceShapeAlongWire
         cIZDirNormal = cIZMathUtility.CreateMathVector(dArrCoords)
 
         ' Get a IZMathMatrix that transforms the up vector to the normal
-        cWirePlaneMatrix = cIZMathUtility.CreateMathMatrixTransformPointVectorTo(cZPoint, vecX, cZPoint, cIZDirNormal)
-
-        Return cWirePlaneMatrix
+        Return cIZMathUtility.CreateMathMatrixTransformPointVectorTo(cZPoint, vecX, cZPoint, cIZDirNormal)
 
     End Function
 

@@ -482,10 +482,9 @@ Friend Module Utils
     ''' </summary>
     Public Function XformIZElementToTShapeUsingLookup(ByVal objPage As Object, ByVal cIZElem As IZElement) As Object
         Dim lID As Long = cIZElem.Id
-        Dim objRootShape As Object, objTShape As Object
+        Dim objRootShape As Object
         objRootShape = objPage.shape.ChildShapes.item(1)
-        objTShape = objRootShape.LookupTreeShape(lID)
-        Return objTShape
+        Return objRootShape.LookupTreeShape(lID)
     End Function
 
     ''' <summary>
@@ -515,8 +514,7 @@ Friend Module Utils
 
     Public Function XformIZElementToTShape(ByVal objPage As Object, ByVal cIZElem As IZElement) As Object
         Dim lID As Long = cIZElem.Id
-        Dim objTShape As Object = findTShapeInScene(objPage.shape.ChildShapes, lID)
-        Return objTShape
+        Return findTShapeInScene(objPage.shape.ChildShapes, lID)
     End Function
 
     ''' <summary>

@@ -385,7 +385,7 @@ Public Class dlgMgrSuppressed
         Dim rootnode As Infragistics.Win.UltraWinTree.UltraTreeNode
         ' Root key "0" is what every handler tests with Key = 0 to mean "act on all listed
         ' elements".
-        rootnode = TreeSuppressed.Nodes.Add(CStr(0), My.Resources.Resources.SN_SUPPRESSED_ELMS)
+        rootnode = TreeSuppressed.Nodes.Add("0", My.Resources.Resources.SN_SUPPRESSED_ELMS)
         rootnode.Expanded = True
         rootnode.LeftImages.Add(ImageListTree.Images(0))
 
