@@ -4,7 +4,6 @@ using Microsoft.Win32;
 using System;
 using System.Globalization;
 using System.IO;
-using System.Runtime.CompilerServices;
 using System.Runtime.InteropServices;
 using System.Text;
 using System.Threading;
@@ -89,8 +88,7 @@ namespace IPROSetICExtensions
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				Exception ex2 = ex;
-				MessageBox.Show("Error in SetAssociation for : " + strApplication + "\r\n" + ex2.Message, "IPROSetICExtension", MessageBoxButtons.OK, MessageBoxIcon.Hand);
+				MessageBox.Show("Error in SetAssociation for : " + strApplication + "\r\n" + ex.Message, "IPROSetICExtension", MessageBoxButtons.OK, MessageBoxIcon.Hand);
 				ProjectData.ClearProjectError();
 			}
 			return result;
@@ -115,7 +113,7 @@ namespace IPROSetICExtensions
 				if (keyProgram == null)
 				{
 					keyProgram = Registry.ClassesRoot.CreateSubKey(Conversions.ToString(strClassName));
-					keyProgram.SetValue("", RuntimeHelpers.GetObjectValue(strClassName));
+					keyProgram.SetValue("", strClassName);
 					keyShellOpen = Registry.ClassesRoot.CreateSubKey(Conversions.ToString(Operators.ConcatenateObject(strClassName, "\\Shell\\Open\\Command")), RegistryKeyPermissionCheck.ReadWriteSubTree);
 					// The open command is the program path followed by a quoted "%1", for example
 					// C:\App\x.exe "%1".
@@ -147,7 +145,6 @@ namespace IPROSetICExtensions
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				Exception ex2 = ex;
 				result = false;
 				ProjectData.ClearProjectError();
 			}
@@ -196,8 +193,7 @@ namespace IPROSetICExtensions
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				Exception ex2 = ex;
-				MessageBox.Show("Error in SetRegisterExtension for : " + strExt + "\r\n" + ex2.Message, "IPROSetICExtension", MessageBoxButtons.OK, MessageBoxIcon.Hand);
+				MessageBox.Show("Error in SetRegisterExtension for : " + strExt + "\r\n" + ex.Message, "IPROSetICExtension", MessageBoxButtons.OK, MessageBoxIcon.Hand);
 				ProjectData.ClearProjectError();
 			}
 			return result;
@@ -250,8 +246,7 @@ namespace IPROSetICExtensions
 				catch (Exception ex)
 				{
 					ProjectData.SetProjectError(ex);
-					Exception ex2 = ex;
-					MessageBox.Show(ex2.ToString(), "IPROSetICExtension", MessageBoxButtons.OK, MessageBoxIcon.Hand);
+					MessageBox.Show(ex.ToString(), "IPROSetICExtension", MessageBoxButtons.OK, MessageBoxIcon.Hand);
 					ProjectData.ClearProjectError();
 				}
 			}
@@ -302,7 +297,6 @@ namespace IPROSetICExtensions
 			catch (Exception ex)
 			{
 				ProjectData.SetProjectError(ex);
-				Exception ex2 = ex;
 				ProjectData.ClearProjectError();
 			}
 		}
