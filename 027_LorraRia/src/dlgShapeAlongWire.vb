@@ -130,7 +130,7 @@ Public Class dlgShapeAlongWire
         btnRotateZ.Enabled = ToggleTangent.Checked
     End Sub
 
-    Private Sub btnRotate_Click(sender As Object, e As EventArgs) Handles btnRotateX.Click
+    Private Sub btnRotateX_Click(sender As Object, e As EventArgs) Handles btnRotateX.Click
         m_bDataChanged = True
         ' Turns step by 90 and wrap at 360, so the angle is only 0, 90, 180 or 270.
         m_dRotOnX = m_dRotOnX + 90

@@ -76,7 +76,7 @@ Public Class dlgVariables
     ''' <summary>
     ''' Runs on every close, whether through OK or Cancel.
     ''' </summary>
-    Private Sub dlgCustoms_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub dlgVariables_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         SaveSetting("IronPROXT-IPROSetVariables", "Dialog", "Top", CType(Me.Top, String))
         SaveSetting("IronPROXT-IPROSetVariables", "Dialog", "Left", CType(Me.Left, String))
         SaveSetting("IronPROXT-IPROSetVariables", "Dialog", "Width", CType(Me.Width, String))
