@@ -283,12 +283,12 @@ namespace IPROSetICExtensions
 		public static void setActiveLanguage()
 		{
 			string strLanguage = "";
-			RegistryKey strLang;
+			RegistryKey subkey;
 			try
 			{
-				strLang = My.MyProject.Computer.Registry.CurrentUser.OpenSubKey("Software\\\\Prirevo\\\\IronPROXT\\\\");
-				if (!(strLang == null))
-					strLanguage = Conversions.ToString(strLang.GetValue("Language"));
+				subkey = My.MyProject.Computer.Registry.CurrentUser.OpenSubKey("Software\\\\Prirevo\\\\IronPROXT\\\\");
+				if (!(subkey == null))
+					strLanguage = Conversions.ToString(subkey.GetValue("Language"));
 				// An empty Language value keeps the current UI culture. An unknown culture name
 				// throws, and the catch ignores it.
 				if (!(Operators.CompareString(strLanguage, "", false) == 0))
