@@ -24,7 +24,7 @@ Module GeometryUtils
         Dim svar As Object
 
         ' The new solid is composed by a simple box
-        Dim shSizebox As Object
+        Dim shHistory As Object
 
 
         '##################################################
@@ -39,10 +39,10 @@ Module GeometryUtils
         End If
 
 
-        ' parent must already own a size-box component, and the new box shape is added under
+        ' parent must already own a history component, and the new box shape is added under
         ' its first one.
-        shSizebox = parent.Components(EyeShapeComponentTypes.triHistory).Item(1)
-        shShape = shSizebox.Shapes(EyeShapeTypes.triExtrudeShape).Add()
+        shHistory = parent.Components(EyeShapeComponentTypes.triHistory).Item(1)
+        shShape = shHistory.Shapes(EyeShapeTypes.triExtrudeShape).Add()
         Call Ixtavan.Utils.InitializeSizebox(shShape, dblDExt / 2, dblDExt / 2, dblTh)
 
         ' dblZ is 0 for iDirection = 1 and -dblTh for any other value. The ring keeps its
@@ -122,7 +122,7 @@ Module GeometryUtils
         Dim svar As Object
 
         ' The new solid is composed by a simple box
-        Dim shSizebox As Object
+        Dim shHistory As Object
 
 
         '##################################################
@@ -137,8 +137,8 @@ Module GeometryUtils
         End If
 
 
-        shSizebox = parent.Components(EyeShapeComponentTypes.triHistory).Item(1)
-        shShape = shSizebox.Shapes(EyeShapeTypes.triExtrudeShape).Add()
+        shHistory = parent.Components(EyeShapeComponentTypes.triHistory).Item(1)
+        shShape = shHistory.Shapes(EyeShapeTypes.triExtrudeShape).Add()
         Call Ixtavan.Utils.InitializeSizebox(shShape, dblDExt / 2, dblDExt / 2, dblTh)
 
         Call SetShapePosition(shShape, 0, 0, dblZ)
@@ -217,7 +217,7 @@ Module GeometryUtils
         Dim oLinee As Object
 
         ' The new solid is composed by a simple box
-        Dim shSizebox As Object
+        Dim shHistory As Object
 
 
         '##################################################
@@ -232,8 +232,8 @@ Module GeometryUtils
         End If
 
 
-        shSizebox = parent.Components(EyeShapeComponentTypes.triHistory).Item(1)
-        shShape = shSizebox.Shapes(EyeShapeTypes.triExtrudeShape).Add()
+        shHistory = parent.Components(EyeShapeComponentTypes.triHistory).Item(1)
+        shShape = shHistory.Shapes(EyeShapeTypes.triExtrudeShape).Add()
         Call Ixtavan.Utils.InitializeSizebox(shShape, dblDExt / 2, dblDExt / 2, dblTh)
 
         Call SetShapePosition(shShape, 0.0#, 0.0#, dblZ)
@@ -731,7 +731,7 @@ Module GeometryUtils
         Dim svar As Object
 
         ' The new solid is composed by a simple box
-        Dim shSizebox As Object
+        Dim shHistory As Object
 
 
         '##################################################
@@ -746,8 +746,8 @@ Module GeometryUtils
         End If
 
 
-        shSizebox = parent.Components(EyeShapeComponentTypes.triHistory).Item(1)
-        shShape = shSizebox.Shapes(EyeShapeTypes.triExtrudeShape).Add()
+        shHistory = parent.Components(EyeShapeComponentTypes.triHistory).Item(1)
+        shShape = shHistory.Shapes(EyeShapeTypes.triExtrudeShape).Add()
         Call Ixtavan.Utils.InitializeSizebox(shShape, dblDExt / 2, dblDExt / 2, dblTh)
 
         Call SetShapePosition(shShape, 0.0#, 0.0#, dblZ)
