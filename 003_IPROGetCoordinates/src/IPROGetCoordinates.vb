@@ -316,13 +316,13 @@ Public Class IPROGetCoordinates
             Dim objLines, objComponent, objAux
 
 
-            m_objShapeArrow = m_objShpHistory.Shapes(CType(3, EyeShapeTypes)).Add()
+            m_objShapeArrow = m_objShpHistory.Shapes(EyeShapeTypes.triCompoundShape).Add()
             m_objShapeArrow.Name = "TMPShapeArrow"
 
             CreateIShapeArrow(m_objShapeArrow, dLU, dL)
 
             'Apply color
-            objLines = m_objShapeArrow.Components(CType(7, EyeShapeComponentTypes))
+            objLines = m_objShapeArrow.Components(EyeShapeComponentTypes.triShapeFinish)
             objComponent = objLines.Item(1)
             objAux = objComponent.SurfaceFinish
             objAux.SurfaceColor = RGB(255, 0, 255)
@@ -341,16 +341,16 @@ Public Class IPROGetCoordinates
 
         Dim objEdgeLine, objSlotProfile, objComponent
 
-        objEdge = objPart.Components(CType(23, EyeShapeComponentTypes)).Item(1)
-        objEdgeLine = objEdge.Shapes(CType(6, EyeShapeTypes)).Add()
+        objEdge = objPart.Components(EyeShapeComponentTypes.triHistory).Item(1)
+        objEdgeLine = objEdge.Shapes(EyeShapeTypes.triTurnShape).Add()
         objEdgeLine.Name = "TMPShape-Arrow"
         Utils.SetShapePosition(objEdgeLine, 0, 0, 0)
         Utils.SetShapeAnchorPosition(objEdgeLine, 0, 0, 0)
-        objComponent = objEdgeLine.Components(CType(15, EyeShapeComponentTypes)).Item(1)
+        objComponent = objEdgeLine.Components(EyeShapeComponentTypes.triProfile).Item(1)
         objSlotProfile = objComponent.Profile
         Utils.SetShapePosition(objSlotProfile, 0, 0, 0)
 
-        objLine = objSlotProfile.Components(CType(3, EyeShapeComponentTypes)).Add()
+        objLine = objSlotProfile.Components(EyeShapeComponentTypes.triPath).Add()
         objLine.SetStartPoint(0, 0)
 
         ' This traces a closed outline starting at the tip at the origin. For example, with H=25
@@ -364,8 +364,8 @@ Public Class IPROGetCoordinates
 
         'Modifying synchronized dim
         Dim objFilletComponents
-        objFilletComponents = objEdgeLine.Components(CType(14, EyeShapeComponentTypes)).Item(1)
-        objFilletComponents.Variable(CType(62, DordaTra.EyeSolidComponentVariables)).Value = CType(0, DordaTra.EyeActivatedEditHandles)
+        objFilletComponents = objEdgeLine.Components(EyeShapeComponentTypes.triSweep).Item(1)
+        objFilletComponents.Variable(DordaTra.EyeSolidComponentVariables.triActivatedEditHandles).Value = DordaTra.EyeActivatedEditHandles.triNoEditHandles
         objEdgeLine.Update()
         objEdgeLine.ResetSizeBox()
 
