@@ -1069,7 +1069,7 @@ Imports ICAPI = interop.ICApiIronCAD
 
 					' One clone context is made per source file, targeting the merged model, so
 					' references cloned from that file resolve into iDxfModelFinale.
-					Dim iCloneContext As New WW.Cad.Model.CloneContext(iDxfModelFinale, CType(1, WW.Cad.Model.ReferenceResolutionType))
+					Dim iCloneContext As New WW.Cad.Model.CloneContext(iDxfModelFinale, WW.Cad.Model.ReferenceResolutionType.CloneMissing)
 					Dim blkDxfBlock As New WW.Cad.Model.Tables.DxfBlock(fileInfo(i).Name)
 
 					iDxfModelFinale.Blocks.Add(blkDxfBlock)
@@ -1198,7 +1198,7 @@ Imports ICAPI = interop.ICApiIronCAD
 						dDistanceDisplace = cBoundCalc.Bounds.Delta.Y
 					End If
 
-					Dim iCloneContext As New WW.Cad.Model.CloneContext(iDxfModelFinale, CType(1, WW.Cad.Model.ReferenceResolutionType))
+					Dim iCloneContext As New WW.Cad.Model.CloneContext(iDxfModelFinale, WW.Cad.Model.ReferenceResolutionType.CloneMissing)
 					Dim blkDxfBlock As New WW.Cad.Model.Tables.DxfBlock(fileInfo(i).Name)
 					iDxfModelFinale.Blocks.Add(blkDxfBlock)
 
