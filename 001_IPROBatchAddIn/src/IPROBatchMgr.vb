@@ -1440,7 +1440,7 @@ Imports ICAPI = interop.ICApiIronCAD
 
 						Me.AddMessageToReport(CStr(Now) & "     Elaboration of :" & strFile)
 						Dim oTopElement As IZElement
-						oTopElement = CType(scZSceneDoc, ICAPI.IZSceneDoc).GetTopElement
+						oTopElement = scZSceneDoc.GetTopElement
 						Dim bExportElement As Boolean = ExportElement(oTopElement, strFile, stExport)
 						oIZDoc.Close()
 					Else
