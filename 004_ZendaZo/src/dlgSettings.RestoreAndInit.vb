@@ -304,22 +304,22 @@ Partial Public Class dlgSettings
 
                 ' Root keys "0" to "4" also pick the image with the same index. Key "4" is the one
                 ' the restore and default handlers test for CAXA.
-                oRootNode = TreeProducts.Nodes.Add(CStr(0), "IronCAD")
+                oRootNode = TreeProducts.Nodes.Add("0", "IronCAD")
                 oRootNode.Expanded = True
                 oRootNode.LeftImages.Add(ImageList.Images(0))
                 If My.Computer.FileSystem.DirectoryExists(ICFolder & "\IronCAD\") Then populateNode(oRootNode, ICFolder & "\IronCAD\")
 
-                oRootNode = TreeProducts.Nodes.Add(CStr(1), "Inovate")
+                oRootNode = TreeProducts.Nodes.Add("1", "Inovate")
                 oRootNode.Expanded = True
                 oRootNode.LeftImages.Add(ImageList.Images(1))
                 If My.Computer.FileSystem.DirectoryExists(ICFolder & "\Inovate\") Then populateNode(oRootNode, ICFolder & "\Inovate\")
 
-                oRootNode = TreeProducts.Nodes.Add(CStr(2), "IronCAD DRAFT")
+                oRootNode = TreeProducts.Nodes.Add("2", "IronCAD DRAFT")
                 oRootNode.Expanded = True
                 oRootNode.LeftImages.Add(ImageList.Images(2))
                 If My.Computer.FileSystem.DirectoryExists(ICFolder & "\IronCAD DRAFT\") Then populateNode(oRootNode, ICFolder & "\IronCAD DRAFT\")
 
-                oRootNode = TreeProducts.Nodes.Add(CStr(3), "IronCAD COMPOSE")
+                oRootNode = TreeProducts.Nodes.Add("3", "IronCAD COMPOSE")
                 oRootNode.Expanded = True
                 oRootNode.LeftImages.Add(ImageList.Images(3))
                 If My.Computer.FileSystem.DirectoryExists(ICFolder & "\IronCAD COMPOSE\") Then populateNode(oRootNode, ICFolder & "\IronCAD COMPOSE\")
@@ -331,7 +331,7 @@ Partial Public Class dlgSettings
             ICFolder = Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData)
             If My.Computer.FileSystem.DirectoryExists(ICFolder) Then
                 Dim oCaxaNode As Infragistics.Win.UltraWinTree.UltraTreeNode
-                oCaxaNode = TreeProducts.Nodes.Add(CStr(4), "CAXADraft")
+                oCaxaNode = TreeProducts.Nodes.Add("4", "CAXADraft")
                 oCaxaNode.Expanded = True
                 oCaxaNode.LeftImages.Add(ImageList.Images(4))
                 If My.Computer.FileSystem.DirectoryExists(ICFolder & "\CAXA\") Then populateCAXANode(oCaxaNode, ICFolder & "\CAXA\")
