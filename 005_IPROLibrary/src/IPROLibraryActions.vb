@@ -2183,7 +2183,7 @@ Public Class IPROLibraryActions
 
         ' Default file data
         strFileData = GetDataFile(m_objShape)
-        m_iIDType = Val(GetSetting("IronPROXT-IPROLibrary", strFileData, "IdxType", CStr(0)))
+        m_iIDType = Val(GetSetting("IronPROXT-IPROLibrary", strFileData, "IdxType", "0"))
         m_strDataFile = DataUtils.GetDataFileName(m_strNormaDir & "\" & strFileData, m_iIDType)
 
         ' When the registry ID type gives no data file, type 0 is tried once.
@@ -2196,19 +2196,19 @@ Public Class IPROLibraryActions
         End If
 
         ' get PartNumber generation
-        m_bAddToBOM = (Val(GetSetting("IronPROXT-IPROLibrary", "Dialog", "AddToBOM", CStr(1))) <> 0)
-        m_iAutoPartNumber = Val(GetSetting("IronPROXT-IPROLibrary", "Dialog", "PNMode", CStr(0)))
+        m_bAddToBOM = (Val(GetSetting("IronPROXT-IPROLibrary", "Dialog", "AddToBOM", "1")) <> 0)
+        m_iAutoPartNumber = Val(GetSetting("IronPROXT-IPROLibrary", "Dialog", "PNMode", "0"))
         ' GetSetting returns text, and the conversion to Boolean accepts "True", "False" or
         ' numbers, so the default "0" gives False.
-        m_bSetPartNameUsingDescr = GetSetting("IronPROXT-IPROLibrary", "Dialog", "PartNameUsingDescr", CStr(0))
+        m_bSetPartNameUsingDescr = GetSetting("IronPROXT-IPROLibrary", "Dialog", "PartNameUsingDescr", "0")
 
         ' get LibraryComponentAutored State
-        m_bAutoredState = CBool(GetSetting("IronPROXT-IPROLibrary", "AuthoredState", "State", CStr(1)))
+        m_bAutoredState = CBool(GetSetting("IronPROXT-IPROLibrary", "AuthoredState", "State", "1"))
 
         Dim nPrimaryKey As Integer
 
         ' get last Primary Key
-        nPrimaryKey = Val(GetSetting("IronPROXT-IPROLibrary", strFileData, "IdxPrimaryKey", CStr(0)))
+        nPrimaryKey = Val(GetSetting("IronPROXT-IPROLibrary", strFileData, "IdxPrimaryKey", "0"))
 
         ' Get default propriety descrizioni
         DataUtils.GetCompINIFields(m_strNormaDir & "\" & strFileData, m_iIDType, m_strDescrType, m_strPNSchema, m_strDescrSchema, m_strFileMaterial)
@@ -2223,7 +2223,7 @@ Public Class IPROLibraryActions
         ' get Default Material Folder
         strDefaultMaterialFolder = GetMaterialFolder()
 
-        nPrimaryKeyMaterial = Val(GetSetting("IronPROXT-IPROLibrary", strFileData, "IdxMaterial", CStr(0)))
+        nPrimaryKeyMaterial = Val(GetSetting("IronPROXT-IPROLibrary", strFileData, "IdxMaterial", "0"))
 
         ' get default properties of materials file 'mm'
         DataUtils.GetMaterialInfo(strDefaultMaterialFolder & m_strFileMaterial, nPrimaryKeyMaterial, m_strMatCode, m_dblDensity, strMaterialEquivalent)
