@@ -1120,21 +1120,21 @@ Imports ICAPI = interop.ICApiIronCAD
 									' from the MTEXT in the original dimension block. If there are
 									' several MTEXT entities, the last one wins.
 									If deCloneBlock.EntityType = "DIMENSION" Then
-										Dim dimdimTK As WW.Cad.Model.Entities.DxfDimension = deCloneBlock
-										Dim blkDimensionNewBlockName As New WW.Cad.Model.Tables.DxfBlock("*" & fileInfo(i).Name & "$0$0" & dimdimTK.Block.Name)
+										Dim dimClone As WW.Cad.Model.Entities.DxfDimension = deCloneBlock
+										Dim blkDimensionNewBlockName As New WW.Cad.Model.Tables.DxfBlock("*" & fileInfo(i).Name & "$0$0" & dimClone.Block.Name)
 										blkDimensionNewBlockName.IsAnonymous = True
 										iDxfModelFinale.Blocks.Add(blkDimensionNewBlockName)
-										dimdimTK.Block = blkDimensionNewBlockName
+										dimClone.Block = blkDimensionNewBlockName
 
-										Dim dimdim As WW.Cad.Model.Entities.DxfDimension = deBlock
-										For Each mText As WW.Cad.Model.Entities.DxfEntity In dimdim.Block.Entities
+										Dim dimOriginal As WW.Cad.Model.Entities.DxfDimension = deBlock
+										For Each mText As WW.Cad.Model.Entities.DxfEntity In dimOriginal.Block.Entities
 											If mText.EntityType = "MTEXT" Then
-												Dim ddd As WW.Cad.Model.Entities.DxfMText = mText
-												dimdimTK.DimensionStyleOverrides.TextHeight = ddd.Height
+												Dim dimMText As WW.Cad.Model.Entities.DxfMText = mText
+												dimClone.DimensionStyleOverrides.TextHeight = dimMText.Height
 											End If
 										Next
 
-										dimdimTK.GenerateBlock()
+										dimClone.GenerateBlock()
 									End If
 
 
@@ -1233,21 +1233,21 @@ Imports ICAPI = interop.ICApiIronCAD
 
 
 									If deCloneBlock.EntityType = "DIMENSION" Then
-										Dim dimdimTK As WW.Cad.Model.Entities.DxfDimension = deCloneBlock
-										Dim blkDimensionNewBlockName As New WW.Cad.Model.Tables.DxfBlock("*" & fileInfo(i).Name & "$0$0" & dimdimTK.Block.Name)
+										Dim dimClone As WW.Cad.Model.Entities.DxfDimension = deCloneBlock
+										Dim blkDimensionNewBlockName As New WW.Cad.Model.Tables.DxfBlock("*" & fileInfo(i).Name & "$0$0" & dimClone.Block.Name)
 										blkDimensionNewBlockName.IsAnonymous = True
 										iDxfModelFinale.Blocks.Add(blkDimensionNewBlockName)
-										dimdimTK.Block = blkDimensionNewBlockName
+										dimClone.Block = blkDimensionNewBlockName
 
-										Dim dimdim As WW.Cad.Model.Entities.DxfDimension = deBlock
-										For Each mText As WW.Cad.Model.Entities.DxfEntity In dimdim.Block.Entities
+										Dim dimOriginal As WW.Cad.Model.Entities.DxfDimension = deBlock
+										For Each mText As WW.Cad.Model.Entities.DxfEntity In dimOriginal.Block.Entities
 											If mText.EntityType = "MTEXT" Then
-												Dim ddd As WW.Cad.Model.Entities.DxfMText = mText
-												dimdimTK.DimensionStyleOverrides.TextHeight = ddd.Height
+												Dim dimMText As WW.Cad.Model.Entities.DxfMText = mText
+												dimClone.DimensionStyleOverrides.TextHeight = dimMText.Height
 											End If
 										Next
 
-										dimdimTK.GenerateBlock()
+										dimClone.GenerateBlock()
 									End If
 
 								Next
