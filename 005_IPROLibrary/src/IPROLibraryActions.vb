@@ -831,10 +831,10 @@ Public Class IPROLibraryActions
                 oAsm = m_cIZElement
                 oAsm.IncludedInBOM = True
             Else
-                Dim ped As IZPart
+                Dim oPart As IZPart
 
-                ped = m_cIZElement
-                ped.IncludedInBOM = True
+                oPart = m_cIZElement
+                oPart.IncludedInBOM = True
             End If
 
             m_cParamArray = New ArrayList()
