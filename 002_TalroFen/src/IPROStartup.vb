@@ -942,7 +942,7 @@ Public Class IPROStartup
     End Sub
 
 
-    Private Sub ccButtonPROActiveMgr_OnClick() Handles cButtonPROActiveMgr.OnClick
+    Private Sub cButtonPROActiveMgr_OnClick() Handles cButtonPROActiveMgr.OnClick
         Dim iProActiveMgr As IPROActiveManager.IPROActiveManager
 
         iProActiveMgr = New IPROActiveManager.IPROActiveManager()
@@ -954,7 +954,7 @@ Public Class IPROStartup
         End Try
 
     End Sub
-    Private Sub cButtonTolTable_OnUpdate() Handles cButtonPROActiveMgr.OnUpdate
+    Private Sub cButtonPROActiveMgr_OnUpdate() Handles cButtonPROActiveMgr.OnUpdate
         cButtonPROActiveMgr.Enabled = True
     End Sub
 
