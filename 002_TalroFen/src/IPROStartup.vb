@@ -810,7 +810,7 @@ Public Class IPROStartup
         End If
 
         If ZSelMgr IsNot Nothing Then
-            ZElems = CType(ZSelMgr.GetSelectedElementsZArray(), interop.ICApiIronCAD.IZArray)
+            ZElems = ZSelMgr.GetSelectedElementsZArray()
 
             ' Count and Get return through ByRef arguments. An empty selection leaves ZCount at 0,
             ' and nothing happens.
@@ -850,7 +850,7 @@ Public Class IPROStartup
         End If
 
         If ZSelMgr IsNot Nothing Then
-            ZElems = CType(ZSelMgr.GetSelectedElementsZArray(), interop.ICApiIronCAD.IZArray)
+            ZElems = ZSelMgr.GetSelectedElementsZArray()
 
             ZElems.Count(ZCount)
 
@@ -986,7 +986,7 @@ Public Class IPROStartup
         End If
 
         If ZSelMgr IsNot Nothing Then
-            ZElems = CType(ZSelMgr.GetSelectedElementsZArray(), interop.ICApiIronCAD.IZArray)
+            ZElems = ZSelMgr.GetSelectedElementsZArray()
 
             ZElems.Count(ZCount)
 
@@ -1139,7 +1139,7 @@ Public Class IPROStartup
         End If
 
         If ZSelMgr IsNot Nothing Then
-            ZElems = CType(ZSelMgr.GetSelectedElementsZArray(), interop.ICApiIronCAD.IZArray)
+            ZElems = ZSelMgr.GetSelectedElementsZArray()
 
             ZElems.Count(ZCount)
 
@@ -1174,7 +1174,7 @@ Public Class IPROStartup
         End If
 
         If ZSelMgr IsNot Nothing Then
-            ZElems = CType(ZSelMgr.GetSelectedElementsZArray(), interop.ICApiIronCAD.IZArray)
+            ZElems = ZSelMgr.GetSelectedElementsZArray()
 
             ZElems.Count(ZCount)
 
@@ -1207,7 +1207,7 @@ Public Class IPROStartup
         End If
 
         If ZSelMgr IsNot Nothing Then
-            ZElems = CType(ZSelMgr.GetSelectedElementsZArray(), interop.ICApiIronCAD.IZArray)
+            ZElems = ZSelMgr.GetSelectedElementsZArray()
 
             ZElems.Count(ZCount)
 
@@ -1242,7 +1242,7 @@ Public Class IPROStartup
         End If
 
         If ZSelMgr IsNot Nothing Then
-            ZElems = CType(ZSelMgr.GetSelectedElementsZArray(), interop.ICApiIronCAD.IZArray)
+            ZElems = ZSelMgr.GetSelectedElementsZArray()
 
             ZElems.Count(ZCount)
 
@@ -1277,7 +1277,7 @@ Public Class IPROStartup
         End If
 
         If ZSelMgr IsNot Nothing Then
-            ZElems = CType(ZSelMgr.GetSelectedElementsZArray(), interop.ICApiIronCAD.IZArray)
+            ZElems = ZSelMgr.GetSelectedElementsZArray()
 
             ZElems.Count(ZCount)
 
@@ -1322,7 +1322,7 @@ Public Class IPROStartup
             End If
 
             If ElemSelMgr IsNot Nothing Then
-                ElemElems = CType(ElemSelMgr.GetSelectedElementsZArray(), interop.ICApiIronCAD.IZArray)
+                ElemElems = ElemSelMgr.GetSelectedElementsZArray()
 
                 ElemElems.Count(ElemCount)
 
@@ -1397,7 +1397,7 @@ Public Class IPROStartup
         End If
 
         If ZSelMgr IsNot Nothing Then
-            ZElems = CType(ZSelMgr.GetSelectedElementsZArray(), interop.ICApiIronCAD.IZArray)
+            ZElems = ZSelMgr.GetSelectedElementsZArray()
 
             ZElems.Count(ZCount)
 
