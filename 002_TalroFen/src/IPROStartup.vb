@@ -1572,7 +1572,7 @@ Public Class IPROStartup
                     ' digit, so "12a" gives 12. A result below 180600 forces the copy and
                     ' overwrites the five folder values.
                     strPVL = strPVL.Replace(".", "")
-                    If CDbl(Val(strPVL)) < 180600 Then
+                    If Val(strPVL) < 180600 Then
                         bSetNameVersion = True
                         bResetUndo = True
                     End If
