@@ -1858,11 +1858,11 @@ Public Class IPROStartup
                     ' must lie inside strDataFile, because its folder is cut at strDataFile.Length
                     ' to rebuild the relative folder. A blank or too short line throws inside the
                     ' inner Try and is skipped.
-                    Dim ToDeleteFile As String = strDataFile & "\ToOverwrite.dat"
-                    If System.IO.File.Exists(ToDeleteFile) Then
+                    Dim ToOverwriteFile As String = strDataFile & "\ToOverwrite.dat"
+                    If System.IO.File.Exists(ToOverwriteFile) Then
                         Try
                             ' Open the file to read from.
-                            Dim sr As IO.StreamReader = New IO.StreamReader(ToDeleteFile, System.Text.Encoding.Default)
+                            Dim sr As IO.StreamReader = New IO.StreamReader(ToOverwriteFile, System.Text.Encoding.Default)
 
                             ' StreamReader was opened with Encoding.Default, the system ANSI code
                             ' page, so the list file must be saved in that encoding for non-ASCII
@@ -1895,7 +1895,7 @@ Public Class IPROStartup
                             ' Renaming to .bak makes the list apply only once. File.Move fails
                             ' when a ToOverwrite.bak already exists; the Catch then leaves the
                             ' .dat in place, and it is applied again at the next start.
-                            System.IO.File.Move(ToDeleteFile, strDataFile & "\ToOverwrite.bak")
+                            System.IO.File.Move(ToOverwriteFile, strDataFile & "\ToOverwrite.bak")
 
 
                         Catch ex As Exception
