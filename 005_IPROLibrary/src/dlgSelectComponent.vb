@@ -1459,7 +1459,6 @@ Public Class dlgSelectComponent
             End If
             '
             ' Conn to the pick point..
-            oElement = oElement
             oSceneUtilsElem = CType(oElement, interop.ICApiIronCAD.IZSceneElement)
             mtxElemToParent = oSceneUtilsElem.GetTransformToParent()
             '
