@@ -1374,11 +1374,11 @@ Public Class dlgSelectComponent
     End Sub
     '
     Private Sub btnSetParamsAndAttachment_Click(sender As Object, e As EventArgs) Handles btnSetParamsAndAttachment.Click
-        Dim oSceneUtils As interop.ICApiIronCAD.IZConnectorMgr
-        Dim oShpUtils As interop.ICApiIronCAD.IZConnectorMgr
+        Dim oDropConnMgr As interop.ICApiIronCAD.IZConnectorMgr
+        Dim oTargetConnMgr As interop.ICApiIronCAD.IZConnectorMgr
         Dim ConnName As String
         Dim oElement As interop.ICApiIronCAD.IZElement
-        Dim oSceneUtilsElem As interop.ICApiIronCAD.IZSceneElement
+        Dim oSceneElem As interop.ICApiIronCAD.IZSceneElement
         Dim mtxElemToParent As interop.ICApiIronCAD.ZMathMatrix
         Dim mtxConn As interop.ICApiIronCAD.ZMathMatrix
         Dim dX As Double, dY As Double, dZ As Double
@@ -1395,9 +1395,9 @@ Public Class dlgSelectComponent
             oSh = m_cLibActions.HitShape
             If ToggleUseAssembly.Checked Then
                 Try
-                    Dim shp As SceneUtils
-                    shp = New SceneUtils
-                    oSh = shp.GetShapeParent(m_cLibActions.HitShape)
+                    Dim oSceneUtils As SceneUtils
+                    oSceneUtils = New SceneUtils
+                    oSh = oSceneUtils.GetShapeParent(m_cLibActions.HitShape)
                 Catch ex As Exception
                 End Try
                 '
@@ -1435,12 +1435,12 @@ Public Class dlgSelectComponent
             Params.Clear()
             '
             ' code base
-            oSceneUtils = CType(m_cLibActions.Element, interop.ICApiIronCAD.IZConnectorMgr)
+            oDropConnMgr = CType(m_cLibActions.Element, interop.ICApiIronCAD.IZConnectorMgr)
 
-            ConnName = oSceneUtils.GetConnectorNameByIndex(0)
+            ConnName = oDropConnMgr.GetConnectorNameByIndex(0)
 
-            oSceneUtilsElem = CType(m_cLibActions.Element, interop.ICApiIronCAD.IZSceneElement)
-            mtxConn = oSceneUtilsElem.GetPositionTransform()
+            oSceneElem = CType(m_cLibActions.Element, interop.ICApiIronCAD.IZSceneElement)
+            mtxConn = oSceneElem.GetPositionTransform()
             mtxConn.GetTranslation(dX, dY, dZ)
             oElement = m_cLibActions.HitIZElement '
             If ToggleUseAssembly.Checked Then
@@ -1459,8 +1459,8 @@ Public Class dlgSelectComponent
             End If
             '
             ' Conn to the pick point..
-            oSceneUtilsElem = CType(oElement, interop.ICApiIronCAD.IZSceneElement)
-            mtxElemToParent = oSceneUtilsElem.GetTransformToParent()
+            oSceneElem = CType(oElement, interop.ICApiIronCAD.IZSceneElement)
+            mtxElemToParent = oSceneElem.GetTransformToParent()
             '
             mtxConn.GetTranslation(dX, dY, dZ)
             mtxElemToParent.Invert()
@@ -1469,9 +1469,9 @@ Public Class dlgSelectComponent
 
             mtxConn.GetTranslation(dX, dY, dZ)
 
-            oShpUtils = CType(oElement, interop.ICApiIronCAD.IZConnectorMgr)
+            oTargetConnMgr = CType(oElement, interop.ICApiIronCAD.IZConnectorMgr)
 
-            oShpUtils.CreateConnector(interop.ICApiIronCAD.eZConnectorType.Z_CONNECTOR_AXES, ConnName, mtxConn)
+            oTargetConnMgr.CreateConnector(interop.ICApiIronCAD.eZConnectorType.Z_CONNECTOR_AXES, ConnName, mtxConn)
             btnSetParamsAndAttachment.Visible = False
             ToggleUseAssembly.Visible = False
         End If
