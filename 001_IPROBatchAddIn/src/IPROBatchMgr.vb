@@ -1078,21 +1078,21 @@ Imports ICAPI = interop.ICApiIronCAD
 					For Each de As WW.Cad.Model.Entities.DxfEntity In iDXFModel.Entities
 						Debug.Print(de.EntityType)
 						If de.EntityType = "INSERT" Then
-							Dim idx As WW.Cad.Model.Entities.DxfInsert = de
-							If idx.Block.Name.StartsWith("*") = False Then
+							Dim diInsert As WW.Cad.Model.Entities.DxfInsert = de
+							If diInsert.Block.Name.StartsWith("*") = False Then
 								' Each named block gets the source file name and "$0$0" as a
 								' prefix. This keeps blocks with the same name from different
 								' sheet files apart in the merged model, and the cloned INSERT is
 								' repointed to the renamed block. A block inserted more than once is
 								' copied only once.
 								Dim blkDxfBlockInterno As WW.Cad.Model.Tables.DxfBlock = Nothing
-								If dictNamedBlocks.TryGetValue(idx.Block.Name, blkDxfBlockInterno) = False Then
-									blkDxfBlockInterno = New WW.Cad.Model.Tables.DxfBlock(fileInfo(i).Name & "$0$0" & idx.Block.Name)
+								If dictNamedBlocks.TryGetValue(diInsert.Block.Name, blkDxfBlockInterno) = False Then
+									blkDxfBlockInterno = New WW.Cad.Model.Tables.DxfBlock(fileInfo(i).Name & "$0$0" & diInsert.Block.Name)
 
 									iDxfModelFinale.Blocks.Add(blkDxfBlockInterno)
-									dictNamedBlocks.Add(idx.Block.Name, blkDxfBlockInterno)
+									dictNamedBlocks.Add(diInsert.Block.Name, blkDxfBlockInterno)
 
-									For Each deBlock As WW.Cad.Model.Entities.DxfEntity In idx.Block.Entities
+									For Each deBlock As WW.Cad.Model.Entities.DxfEntity In diInsert.Block.Entities
 										Dim deCloneBlock As WW.Cad.Model.Entities.DxfEntity = deBlock.Clone(iCloneContext)
 										blkDxfBlockInterno.Entities.Add(deCloneBlock)
 									Next
@@ -1105,12 +1105,12 @@ Imports ICAPI = interop.ICApiIronCAD
 								' A block name starting with "*" is an anonymous block in DXF. The
 								' copy keeps the leading "*" and IsAnonymous, so it stays
 								' anonymous after the file-name prefix is added.
-								Dim blkDxfBlockInternoAnon As New WW.Cad.Model.Tables.DxfBlock("*" & fileInfo(i).Name & "$0$0" & idx.Block.Name)
+								Dim blkDxfBlockInternoAnon As New WW.Cad.Model.Tables.DxfBlock("*" & fileInfo(i).Name & "$0$0" & diInsert.Block.Name)
 								blkDxfBlockInternoAnon.IsAnonymous = True
 
 								iDxfModelFinale.Blocks.Add(blkDxfBlockInternoAnon)
 
-								For Each deBlock As WW.Cad.Model.Entities.DxfEntity In idx.Block.Entities
+								For Each deBlock As WW.Cad.Model.Entities.DxfEntity In diInsert.Block.Entities
 									Dim deCloneBlock As WW.Cad.Model.Entities.DxfEntity = deBlock.Clone(iCloneContext)
 									blkDxfBlockInternoAnon.Entities.Add(deCloneBlock)
 
@@ -1207,13 +1207,13 @@ Imports ICAPI = interop.ICApiIronCAD
 					For Each de As WW.Cad.Model.Entities.DxfEntity In iDwgModel.Entities
 						Debug.Print(de.EntityType)
 						If de.EntityType = "INSERT" Then
-							Dim idx As WW.Cad.Model.Entities.DxfInsert = de
-							If idx.Block.Name.StartsWith("*") = False Then
-								Dim blkDxfBlockInterno As New WW.Cad.Model.Tables.DxfBlock(fileInfo(i).Name & "$0$0" & idx.Block.Name)
+							Dim diInsert As WW.Cad.Model.Entities.DxfInsert = de
+							If diInsert.Block.Name.StartsWith("*") = False Then
+								Dim blkDxfBlockInterno As New WW.Cad.Model.Tables.DxfBlock(fileInfo(i).Name & "$0$0" & diInsert.Block.Name)
 
 								iDxfModelFinale.Blocks.Add(blkDxfBlockInterno)
 
-								For Each deBlock As WW.Cad.Model.Entities.DxfEntity In idx.Block.Entities
+								For Each deBlock As WW.Cad.Model.Entities.DxfEntity In diInsert.Block.Entities
 									Dim deCloneBlock As WW.Cad.Model.Entities.DxfEntity = deBlock.Clone(iCloneContext)
 									blkDxfBlockInterno.Entities.Add(deCloneBlock)
 								Next
@@ -1222,12 +1222,12 @@ Imports ICAPI = interop.ICApiIronCAD
 								diCloneExt.Block = blkDxfBlockInterno
 								blkDxfBlock.Entities.Add(deCloneExt)
 							Else
-								Dim blkDxfBlockInternoAnon As New WW.Cad.Model.Tables.DxfBlock("*" & fileInfo(i).Name & "$0$0" & idx.Block.Name)
+								Dim blkDxfBlockInternoAnon As New WW.Cad.Model.Tables.DxfBlock("*" & fileInfo(i).Name & "$0$0" & diInsert.Block.Name)
 								blkDxfBlockInternoAnon.IsAnonymous = True
 
 								iDxfModelFinale.Blocks.Add(blkDxfBlockInternoAnon)
 
-								For Each deBlock As WW.Cad.Model.Entities.DxfEntity In idx.Block.Entities
+								For Each deBlock As WW.Cad.Model.Entities.DxfEntity In diInsert.Block.Entities
 									Dim deCloneBlock As WW.Cad.Model.Entities.DxfEntity = deBlock.Clone(iCloneContext)
 									blkDxfBlockInternoAnon.Entities.Add(deCloneBlock)
 
