@@ -87,8 +87,8 @@ Public Class Part011_Tests
         Assert.Equal(50.0, CDbl(b.Components(4).Item(1).Variable(3).Value), 6)   ' on the top edge
     End Sub
 
-    ''' <summary>Issue 54: on a moved, a turned or an assembled shaft the bearing of its bore sits on the shaft's edge;
-    ''' issue 58: on such a block's top face (r 0, no bore to find: the default 20) it sits at the hit point.</summary>
+    ''' <summary>On a moved, a turned or an assembled shaft the bearing of its bore sits on the shaft's edge;
+    ''' on such a block's top face (r 0, no bore to find: the default 20) it sits at the hit point.</summary>
     <Theory>
     <InlineData(0, 10, "20")> <InlineData(1, 10, "20")> <InlineData(2, 10, "20")> <InlineData(0, 12.5, "25")> <InlineData(1, 12.5, "25")> <InlineData(2, 12.5, "25")>
     <InlineData(0, 0, "20")> <InlineData(1, 0, "20")> <InlineData(2, 0, "20")>
@@ -181,7 +181,7 @@ Public Class Part011_Tests
     End Sub
 End Class
 
-''' <summary>Issue 54's targets and check, shared by 011, 017, 019 and 028's drop tests.</summary>
+''' <summary>The moved, turned and assembled targets and their check, shared by 011, 017, 019 and 028's drop tests.</summary>
 Friend Module ShaftTargets
     ''' <summary>A shaft of radius r, 50 high, at (250,-120,60) (where 0), the same turned 90 degrees about Y (1), or at
     ''' (30,20,10) in an assembly moved to (-300,150,40) and turned 90 degrees about X (2).</summary>

@@ -92,7 +92,7 @@ Public Class Part017_Tests
         Assert.Equal("SPUR-M2-Z20", spur.BOMPartNumber)
         Assert.Equal(4 * 20 + 1, Curves(spur, "Spur Gear"))   ' 4 curves a tooth, closed
     End Sub
-    ''' <summary>Issue 55: a spur dropped on a spur (both fast: no interference turning) takes ratio x teeth and sits the
+    ''' <summary>A spur dropped on a spur (both fast: no interference turning) takes ratio x teeth and sits the
     ''' centre distance from it toward the pick (given in the gear's own frame), and a third (ratio 0.5) on the second
     ''' the same: for a first gear at the origin (where -1), on a shaft at (250,-120,60), the same turned 30 degrees about
     ''' its own axis, one lying along X, and one in a moved and turned assembly.</summary>
@@ -124,7 +124,7 @@ Public Class Part017_Tests
         Next
     End Sub
 
-    ''' <summary>Issue 54: on a moved, a turned or an assembled shaft a spur of either size sits on the shaft's edge.</summary>
+    ''' <summary>On a moved, a turned or an assembled shaft a spur of either size sits on the shaft's edge.</summary>
     <Theory>
     <InlineData(0, "20")> <InlineData(1, "20")> <InlineData(2, "20")> <InlineData(0, "40")> <InlineData(1, "40")> <InlineData(2, "40")>
     Public Sub Spur_DroppedOnAMovedTurnedOrAssembledShaft_SitsOnItsEdge(where As Integer, z As String)
@@ -135,7 +135,7 @@ Public Class Part017_Tests
         Assert.Equal(CDbl(z), Num(ShaftTargets.Placed(s), 1))
     End Sub
 
-    ''' <summary>Issue 58: a spur dropped on the top face of a moved, a turned or an assembled block sits at the hit point.</summary>
+    ''' <summary>A spur dropped on the top face of a moved, a turned or an assembled block sits at the hit point.</summary>
     <Theory>
     <InlineData(0)> <InlineData(1)> <InlineData(2)>
     Public Sub Spur_DroppedOnABlocksTopFace_SitsAtTheHitPoint(where As Integer)
@@ -144,7 +144,7 @@ Public Class Part017_Tests
         ShaftTargets.PlacedAt(b, 50, 30, 20)
     End Sub
 
-    ''' <summary>Issue 58: a spur dropped on a rack from the table (at the origin, moved to (250,-120,60), also turned 90
+    ''' <summary>A spur dropped on a rack from the table (at the origin, moved to (250,-120,60), also turned 90
     ''' degrees about Y, or in an assembly as ShaftTargets puts it) sits at (pick X, Ho + Dp / 2, 0) of the rack's frame.</summary>
     <Theory>
     <InlineData(-1)> <InlineData(0)> <InlineData(1)> <InlineData(2)>

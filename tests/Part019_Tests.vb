@@ -79,7 +79,7 @@ Public Class Part019_Tests
         Assert.Equal("{D11F00B4-EAB9-11D4-85B0-00E08110F9CF}", ring.Components(43).Item(1).Variable(1).Value)
     End Sub
 
-    ''' <summary>Issue 54: on a moved, a turned or an assembled shaft the ring of the next lower size sits on the shaft's edge.</summary>
+    ''' <summary>On a moved, a turned or an assembled shaft the ring of the next lower size sits on the shaft's edge.</summary>
     <Theory>
     <InlineData(0, 11, "20")> <InlineData(1, 11, "20")> <InlineData(2, 11, "20")> <InlineData(0, 20.3, "40")> <InlineData(1, 20.3, "40")> <InlineData(2, 20.3, "40")>
     Public Sub Drop_OnAMovedTurnedOrAssembledShaft_SitsOnItsEdge(where As Integer, r As Double, d1 As String)

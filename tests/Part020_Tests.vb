@@ -227,11 +227,11 @@ Public Class Part020_Tests
         Assert.DoesNotContain(hole, Part.Children)
     End Sub
 
-    ''' <summary>Issue 53.1: holes with "drill parts" ticked, picked at (330,220,75) on the plate, drill the base part
+    ''' <summary>Holes with "drill parts" ticked, picked at (330,220,75) on the plate, drill the base part
     ''' under it (at (280,190,20), 160x100x30) and the foot under that (at (260,180,10), 200x120x10): through d 10
-    ''' drilling 2, then 4 parts, then blind 10 x 40 (15 into the base). Issue 59.3: in inches on the mm page, d 0.25
+    ''' drilling 2, then 4 parts, then blind 10 x 40 (15 into the base). In inches on the mm page, d 0.25
     ''' through all parts, then blind 1.5 (0.516 into the base): every depth in the dialog's unit.
-    ''' The parts sit in an assembly moved to (-300,150,40) (issue 54): the ray starts where the hole is in the scene.</summary>
+    ''' The parts sit in an assembly moved to (-300,150,40): the ray starts where the hole is in the scene.</summary>
     <Theory>
     <InlineData(0, "10", "40", New String() {" 2", " 4"}, New Double() {25, 30, 30, 15, 10})>
     <InlineData(1, "0.25", "1.5", New String() {"All parts"}, New Double() {0.984, 1.181, 0.516, 0.394})>
@@ -259,7 +259,7 @@ Public Class Part020_Tests
         Assert.All(base.Children.Skip(1), Sub(h) Assert.Equal({50.0, 30.0, 30.0}, At(h)))
     End Sub
 
-    ''' <summary>Issue 59.1: a through hole dropped on the top face of a block 100x60x20 turned 90 degrees about X and
+    ''' <summary>A through hole dropped on the top face of a block 100x60x20 turned 90 degrees about X and
     ''' moved to (400,100,50), its top face looking down the scene's -Y, or on the same block unturned in an assembly
     ''' turned so (ShaftTargets.Block 2), drills the part "Back" behind that face (turned as the block: its hole at
     ''' (80,50,30), 30 deep), not the part "Above" over the block, on the scene's Z line through the hole.</summary>
@@ -293,7 +293,7 @@ Public Class Part020_Tests
         Return b
     End Function
 
-    ''' <summary>Issue 51: dropped on the top face of the start's block, a through hole is cut in the block at the
+    ''' <summary>Dropped on the top face of the start's block, a through hole is cut in the block at the
     ''' picked point with the block's height as its depth, and follows that height when the host calls Update.</summary>
     <Fact>
     Public Sub ThroughHoleFollowsTheBlockHeight()

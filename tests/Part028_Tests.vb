@@ -84,8 +84,8 @@ Public Class Part028_Tests
         Assert.Equal(9 * 8, Sections(s, "SpringBody"))          ' 9 turns of the 5 mm pitch between the ends
     End Sub
 
-    ''' <summary>Issue 54: on a moved, a turned or an assembled shaft a compression or a torsion spring sits on the shaft's edge;
-    ''' issue 58: on such a block's top face it sits at the hit point.</summary>
+    ''' <summary>On a moved, a turned or an assembled shaft a compression or a torsion spring sits on the shaft's edge;
+    ''' on such a block's top face it sits at the hit point.</summary>
     <Theory>
     <InlineData(0, 0, False)> <InlineData(1, 0, False)> <InlineData(2, 0, False)> <InlineData(0, 2, False)> <InlineData(1, 2, False)> <InlineData(2, 2, False)>
     <InlineData(0, 0, True)> <InlineData(1, 0, True)> <InlineData(2, 0, True)>
