@@ -72,11 +72,11 @@ Partial Public Class ICAppSketcher
     ''' </summary>
     Private Sub RemoveRoom()
 
-        Dim ShapeComponents As Object = Me.m_objArchAssembly.Components(CType(2, DordaTra.EyeShapeComponentTypes))
+        Dim ShapeComponents As Object = Me.m_objArchAssembly.Components(DordaTra.EyeShapeComponentTypes.triGroup)
         Debug.Print(ShapeComponents.Item(1).Shapes.Count)
 
 
-        Dim ShapeComponents1 As Object = Me.m_objArchAssembly.Components(CType(2, DordaTra.EyeShapeComponentTypes))
+        Dim ShapeComponents1 As Object = Me.m_objArchAssembly.Components(DordaTra.EyeShapeComponentTypes.triGroup)
         Dim iC As Integer = ShapeComponents1.Item(1).shapes.count
 
 
@@ -85,7 +85,7 @@ Partial Public Class ICAppSketcher
         While (iC >= 1)
 
             Dim oTempShape As Object
-            oTempShape = Me.m_objArchAssembly.Components(CType(2, DordaTra.EyeShapeComponentTypes)).Item(1).shapes.item(iC)
+            oTempShape = Me.m_objArchAssembly.Components(DordaTra.EyeShapeComponentTypes.triGroup).Item(1).shapes.item(iC)
             Dim bFound As Boolean = False
 
             ' Shapes without a named part or assembly carry no tags and are kept.
@@ -138,16 +138,16 @@ Partial Public Class ICAppSketcher
             Exit Sub
         End If
 
-        Dim ShapeComponents As Object = Me.m_objArchAssembly.Components(CType(2, DordaTra.EyeShapeComponentTypes))
+        Dim ShapeComponents As Object = Me.m_objArchAssembly.Components(DordaTra.EyeShapeComponentTypes.triGroup)
 
         Debug.Print(ShapeComponents.Item(1).Shapes.Count)
 
-        Dim ShapeComponents1 As Object = Me.m_objArchAssembly.Components(CType(2, DordaTra.EyeShapeComponentTypes))
+        Dim ShapeComponents1 As Object = Me.m_objArchAssembly.Components(DordaTra.EyeShapeComponentTypes.triGroup)
         Dim iC As Integer = ShapeComponents1.Item(1).shapes.count
 
         ' Counts down so deletions leave the lower indices still to visit unchanged.
         While (iC >= 1)
-            Dim oTempShape As Object = Me.m_objArchAssembly.Components(CType(2, DordaTra.EyeShapeComponentTypes)).Item(1).shapes.item(iC)
+            Dim oTempShape As Object = Me.m_objArchAssembly.Components(DordaTra.EyeShapeComponentTypes.triGroup).Item(1).shapes.item(iC)
             Dim oWall As Object = Nothing
             Dim WallKey As String = ""
             If oTempShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
@@ -199,14 +199,14 @@ Partial Public Class ICAppSketcher
 
         Dim oTempShape As Object
 
-        Dim ShapeComponents As Object = Me.m_objArchAssembly.Components(CType(2, DordaTra.EyeShapeComponentTypes))
+        Dim ShapeComponents As Object = Me.m_objArchAssembly.Components(DordaTra.EyeShapeComponentTypes.triGroup)
 
         Dim iC As Integer = ShapeComponents.Item(1).shapes.count
 
         ' The backward walk keeps indices valid across deletions.
         While (iC >= 1)
 
-            oTempShape = Me.m_objArchAssembly.Components(CType(2, DordaTra.EyeShapeComponentTypes)).Item(1).shapes.item(iC)
+            oTempShape = Me.m_objArchAssembly.Components(DordaTra.EyeShapeComponentTypes.triGroup).Item(1).shapes.item(iC)
 
             Dim oWall As Object = Nothing
 

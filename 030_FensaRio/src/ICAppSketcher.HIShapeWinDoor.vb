@@ -57,8 +57,8 @@ Partial Public Class ICAppSketcher
             dDepth = objUnits.ConvertUnits(m_objICPage, cWinDoor.WallThickness, m_iUnits, iPageUnits)
 
             'objHIShape
-            objHIShapeComp = objHIContainer.Components(CType(23, EyeShapeComponentTypes)).Item(1)
-            objHIShape = objHIShapeComp.Shapes(CType(5, EyeShapeTypes)).Add()
+            objHIShapeComp = objHIContainer.Components(EyeShapeComponentTypes.triHistory).Item(1)
+            objHIShape = objHIShapeComp.Shapes(EyeShapeTypes.triExtrudeShape).Add()
             Utils.InitializeSizebox(objHIShape) 'Otherwise I wont set the correct size
             dPositionX = objUnits.ConvertUnits(m_objICPage, cWinDoor.Position.X, m_iUnits, iPageUnits)
             dPositionY = objUnits.ConvertUnits(m_objICPage, cWinDoor.Position.Y, m_iUnits, iPageUnits)
@@ -68,18 +68,18 @@ Partial Public Class ICAppSketcher
             ' The angle is in degrees and is converted to radians, so 90 gives about 1.5708.
             ' The two rotations run in sequence, and swapping them would generally give a
             ' different orientation.
-            objHIShape.Rotate(CType(3, EyePositionAndAnchorComponentVariables), cWinDoor.Angle * (Math.PI / 180))
-            objHIShape.Rotate(CType(1, EyePositionAndAnchorComponentVariables), 90 * (Math.PI / 180))
+            objHIShape.Rotate(EyePositionAndAnchorComponentVariables.triZ, cWinDoor.Angle * (Math.PI / 180))
+            objHIShape.Rotate(EyePositionAndAnchorComponentVariables.triX, 90 * (Math.PI / 180))
 
             ' The anchor is offset by twice the wall thickness, so a 0.3 wall gives 0.6.
             Utils.SetShapeAnchorPosition(objHIShape, 0.0, 0.0, dDepth * 2)
 
             'profile della solid
-            objHISolidComp = objHIShape.Components(CType(15, EyeShapeComponentTypes)).Item(1)
+            objHISolidComp = objHIShape.Components(EyeShapeComponentTypes.triProfile).Item(1)
             objHISolidProfileCompCont = objHISolidComp.Profile
             Utils.SetShapePosition(objHISolidProfileCompCont, 0, 0, 0)
 
-            objHISolidProfileComp = objHISolidProfileCompCont.Components(CType(3, EyeShapeComponentTypes)).Add()
+            objHISolidProfileComp = objHISolidProfileCompCont.Components(EyeShapeComponentTypes.triPath).Add()
             objHISolidProfileComp.SetStartPoint(0, 0)
 
             l_dWidth = objUnits.ConvertUnits(m_objICPage, cWinDoor.Width, m_iUnits, iPageUnits)
@@ -92,12 +92,12 @@ Partial Public Class ICAppSketcher
             objHISolidProfileComp.AddLineTo(0, 0)
 
             'ZMIN ZMAX
-            With objHIShape.Components(CType(14, EyeShapeComponentTypes)).Item(1)
-                .Variable(CType(62, EyeSolidComponentVariables)).Value = CType(0, EyeActivatedEditHandles)
-                .Variable(CType(1, EyeSolidComponentVariables)).Value = CType(1, EyeShapeOperationTypes)
+            With objHIShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
+                .Variable(EyeSolidComponentVariables.triActivatedEditHandles).Value = EyeActivatedEditHandles.triNoEditHandles
+                .Variable(EyeSolidComponentVariables.triOperationType).Value = EyeShapeOperationTypes.triSubtract
                 ' Both values use twice the wall thickness, so a 0.25 wall gives 0.5 on each.
-                .Variable(CType(55, EyeSolidComponentVariables)).Value = dDepth * 2
-                .Variable(CType(56, EyeSolidComponentVariables)).Value = dDepth * 2
+                .Variable(EyeSolidComponentVariables.triExtrudeDistUp).Value = dDepth * 2
+                .Variable(EyeSolidComponentVariables.triExtrudeDistDown).Value = dDepth * 2
             End With
 
             objHIShape.Update()
@@ -106,7 +106,7 @@ Partial Public Class ICAppSketcher
             objHIShape.Update()
 
             'Add the Variable Component
-            objHIVariableComp = objHIShape.Components(CType(34, EyeShapeComponentTypes)).Add()
+            objHIVariableComp = objHIShape.Components(EyeShapeComponentTypes.triVariable).Add()
             objHIVariableComp.Variable(EyeVariableComponentVariables.triNumber, 0).Value = "GARDENIAArch"
             objHIVariableComp.Variable(EyeVariableComponentVariables.triNumber, 1).Value = "WINDOOR"
             objHIVariableComp.Variable(EyeVariableComponentVariables.triNumber, 10).Value = "WINDOOR"
@@ -116,9 +116,9 @@ Partial Public Class ICAppSketcher
 
             ' The behaviour component is added only when none exists, so calling this again
             ' does not stack duplicates.
-            If objHIShape.Components(CType(25, EyeShapeComponentTypes)).count = 0 Then
-                With objHIShape.Components(CType(25, EyeShapeComponentTypes)).Add
-                    .Variable(CType(1, EyeBehaviorComponentVariables)).Value = CType(1, EyeMoveBehaviorTypes)
+            If objHIShape.Components(EyeShapeComponentTypes.triUIBehavior).count = 0 Then
+                With objHIShape.Components(EyeShapeComponentTypes.triUIBehavior).Add
+                    .Variable(EyeBehaviorComponentVariables.triMoveControl).Value = EyeMoveBehaviorTypes.triNoMove
                 End With
             End If
 

@@ -23,8 +23,8 @@ Partial Public Class ICAppSketcher
         Dim cUnitUtils As ICAOCommon.UnitUtils
 
         'Create the Sizebox shape for the arch part
-        objParentComponent = objParent.Components(CType(23, DordaTra.EyeShapeComponentTypes)).Item(1)
-        objShape = objParentComponent.Shapes(CType(5, DordaTra.EyeShapeTypes)).Add
+        objParentComponent = objParent.Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1)
+        objShape = objParentComponent.Shapes(DordaTra.EyeShapeTypes.triExtrudeShape).Add
 
         'Initialize the shape to look good.
         Call Utils.InitializeSizebox(objShape)
@@ -36,7 +36,7 @@ Partial Public Class ICAppSketcher
 
         'Add the sketch profile to the newly created shape.  It's no longer "Visible", but instead is used to
         'control the size of a solid component
-        objShapeComponent = objShape.Components(CType(15, DordaTra.EyeShapeComponentTypes)).Item(1)
+        objShapeComponent = objShape.Components(DordaTra.EyeShapeComponentTypes.triProfile).Item(1)
         objSolidComponents = objShapeComponent.Profile
         Call Utils.SetShapePosition(objSolidComponents, 0, 0, 0)
 
@@ -47,7 +47,7 @@ Partial Public Class ICAppSketcher
         ' still returned.
         If cPoly.Elements.Count > 0 Then
             ' Create the first point.
-            objArchComponent = objSolidComponents.Components(CType(3, DordaTra.EyeShapeComponentTypes)).Add
+            objArchComponent = objSolidComponents.Components(DordaTra.EyeShapeComponentTypes.triPath).Add
             dblCurrentX = cUnitUtils.ConvertUnits(m_objICPage, cPoly.Elements(0).pstart.x, m_iUnits, lUnits)
             dblCurrentY = cUnitUtils.ConvertUnits(m_objICPage, cPoly.Elements(0).pstart.y, m_iUnits, lUnits)
             objArchComponent.SetStartPoint(dblCurrentX, dblCurrentY)
@@ -88,23 +88,23 @@ Partial Public Class ICAppSketcher
 
 
         'Set the height of the sketch 
-        objSolidComponent = objShape.Components(CType(14, DordaTra.EyeShapeComponentTypes)).Item(1)
-        objSolidComponent.Variable(CType(62, DordaTra.EyeSolidComponentVariables)).Value = CType(0, DordaTra.EyeActivatedEditHandles)
+        objSolidComponent = objShape.Components(DordaTra.EyeShapeComponentTypes.triSweep).Item(1)
+        objSolidComponent.Variable(DordaTra.EyeSolidComponentVariables.triActivatedEditHandles).Value = DordaTra.EyeActivatedEditHandles.triNoEditHandles
         ' The height goes through the same conversion as the points, so it must be in m_iUnits
         ' too.
         Dim height As Double = cUnitUtils.ConvertUnits(m_objICPage, cPoly.Height, m_iUnits, lUnits)
-        objSolidComponent.Variable(CType(55, DordaTra.EyeSolidComponentVariables)).Value = height
+        objSolidComponent.Variable(DordaTra.EyeSolidComponentVariables.triExtrudeDistUp).Value = height
         ' Update runs before ResetSizeBox so the box is reset against the new profile and height.
         objShape.Update()
         objShape.ResetSizeBox()
 
         'Lock the position and rotation of the shape.  We've just about completed the steps required
         'to make sure that the shape doesn't move while it should always be sketch driven.
-        objAnchorComponent = objShape.Components(CType(4, DordaTra.EyeShapeComponentTypes)).Item(1)
-        objAnchorComponent.Variable(CType(4, DordaTra.EyePositionAndAnchorComponentVariables)).Lock = True
-        objAnchorComponent.Variable(CType(5, DordaTra.EyePositionAndAnchorComponentVariables)).Lock = True
-        objAnchorComponent.Variable(CType(6, DordaTra.EyePositionAndAnchorComponentVariables)).Lock = True
-        objAnchorComponent.Variable(CType(7, DordaTra.EyePositionAndAnchorComponentVariables)).Lock = True
+        objAnchorComponent = objShape.Components(DordaTra.EyeShapeComponentTypes.triPosition).Item(1)
+        objAnchorComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotX).Lock = True
+        objAnchorComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotY).Lock = True
+        objAnchorComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotZ).Lock = True
+        objAnchorComponent.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triRotAngle).Lock = True
 
         'Return the newly created object
         Return objShape

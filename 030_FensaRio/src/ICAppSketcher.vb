@@ -380,7 +380,7 @@ Partial Public Class ICAppSketcher
 
                 'set the not checked flag in the file buffer
                 Dim TxtVariant As Object = m_objArchAssembly.Components(DordaTra.EyeShapeComponentTypes.triVariable).item(1)
-                TxtVariant.Variable(CType(1, DordaTra.EyeVariableComponentVariables), 3).Value = 1
+                TxtVariant.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 3).Value = 1
 
                 'store the buff into the text component ov the assembly
                 For i = 0 To strFileBuff.Length - 2 'otherwise it creates ann extra unwanted row
@@ -468,17 +468,17 @@ Partial Public Class ICAppSketcher
 
                         'get the unit system used in the model
                         lUnits = cUtils.GetPageLengthUnits(m_objICPage)
-                        Debug.Print(m_objICPage.shape.Components(CType(18, DordaTra.EyeShapeComponentTypes)).item(1).shapes.count)
-                        Dim nShapes As Integer = m_objICPage.shape.Components(CType(18, DordaTra.EyeShapeComponentTypes)).item(1).shapes.count
+                        Debug.Print(m_objICPage.shape.Components(DordaTra.EyeShapeComponentTypes.triStudio).item(1).shapes.count)
+                        Dim nShapes As Integer = m_objICPage.shape.Components(DordaTra.EyeShapeComponentTypes.triStudio).item(1).shapes.count
                         ' Shapes are scanned from the highest index down; the first one with a
                         ' component of type 8 takes this light's placement, and Exit For stops
                         ' after that one shape.
                         For nCtr As Integer = nShapes To 1 Step -1
-                            Dim WShape As Object = m_objICPage.shape.Components(CType(18, DordaTra.EyeShapeComponentTypes)).item(1).shapes.item(nCtr)
+                            Dim WShape As Object = m_objICPage.shape.Components(DordaTra.EyeShapeComponentTypes.triStudio).item(1).shapes.item(nCtr)
                             ' An error on one shape is ignored and the scan moves on to the next
                             ' lower index.
                             Try
-                                If WShape.Components(CType(8, DordaTra.EyeShapeComponentTypes)).count > 0 Then
+                                If WShape.Components(DordaTra.EyeShapeComponentTypes.triLight).count > 0 Then
                                     Debug.Print(WShape.Name) 'so iLigth number can be traced
                                     Dim lHeight As Double
                                     Dim X As Double
