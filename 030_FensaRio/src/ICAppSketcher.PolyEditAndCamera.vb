@@ -101,16 +101,16 @@ Partial Public Class ICAppSketcher
                     objVariable.Variable(EyeVariableComponentVariables.triNumber, 11).Value = cPoly.Key
                     ' Val parses only "." as the decimal separator, so commas from the current
                     ' culture are replaced before storing.
-                    objVariable.Variable(EyeVariableComponentVariables.triNumber, 12).Value = CStr(cPoly.ZPosition.ToString.Replace(",", "."))
-                    objVariable.Variable(EyeVariableComponentVariables.triNumber, 13).Value = CStr(cPoly.Height.ToString.Replace(",", "."))
-                    objVariable.Variable(EyeVariableComponentVariables.triNumber, 14).Value = CStr(cPoly.Elements.Count.ToString())
+                    objVariable.Variable(EyeVariableComponentVariables.triNumber, 12).Value = cPoly.ZPosition.ToString.Replace(",", ".")
+                    objVariable.Variable(EyeVariableComponentVariables.triNumber, 13).Value = cPoly.Height.ToString.Replace(",", ".")
+                    objVariable.Variable(EyeVariableComponentVariables.triNumber, 14).Value = cPoly.Elements.Count.ToString()
                     iPos = 15
                     For i = 0 To cPoly.Elements.Count - 1
                         Dim cElement As PolyElement
                         cElement = cPoly.Elements.Item(i)
-                        objVariable.Variable(EyeVariableComponentVariables.triNumber, iPos + 0).Value = CStr(cElement.PStart.X.ToString.Replace(",", ".")) & " ; " & CStr(cElement.PStart.Y.ToString.Replace(",", "."))
-                        objVariable.Variable(EyeVariableComponentVariables.triNumber, iPos + 1).Value = CStr(cElement.PEnd.X.ToString.Replace(",", ".")) & " ; " & CStr(cElement.PEnd.Y.ToString.Replace(",", "."))
-                        objVariable.Variable(EyeVariableComponentVariables.triNumber, iPos + 2).Value = CStr(cElement.EllipticalRatio.ToString.Replace(",", "."))
+                        objVariable.Variable(EyeVariableComponentVariables.triNumber, iPos + 0).Value = cElement.PStart.X.ToString.Replace(",", ".") & " ; " & cElement.PStart.Y.ToString.Replace(",", ".")
+                        objVariable.Variable(EyeVariableComponentVariables.triNumber, iPos + 1).Value = cElement.PEnd.X.ToString.Replace(",", ".") & " ; " & cElement.PEnd.Y.ToString.Replace(",", ".")
+                        objVariable.Variable(EyeVariableComponentVariables.triNumber, iPos + 2).Value = cElement.EllipticalRatio.ToString.Replace(",", ".")
                         iPos += 3
                     Next
                 End If

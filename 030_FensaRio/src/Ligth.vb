@@ -460,7 +460,7 @@ Public Class Ligth
 
             sLine = cStreamReader.ReadLine
 
-            m_dHeight = CDbl(Val(sLine.Replace("Height =", "")))
+            m_dHeight = Val(sLine.Replace("Height =", ""))
 
             sLine = cStreamReader.ReadLine
             m_iDirection = CInt(Val(sLine.Replace("Direction =", "")))
@@ -479,8 +479,8 @@ Public Class Ligth
             ' Splits "X ; Y", and Val ignores the spaces around each part. A line without ";"
             ' fails on Splitted(1).
             Splitted = sLine.Split(";"c)
-            m_cPT.X = CDbl(Val(Splitted(0)))
-            m_cPT.Y = CDbl(Val(Splitted(1)))
+            m_cPT.X = Val(Splitted(0))
+            m_cPT.Y = Val(Splitted(1))
 
             sLine = cStreamReader.ReadLine
             m_strKey = sLine.Replace("Key =", "")

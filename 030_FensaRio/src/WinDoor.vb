@@ -418,7 +418,7 @@ Imports WW.Math.Geometry
         ' Type 0 gets only the dashed outline of the opening. Other types get frame lines, jambs
         ' and swings. Types 2 and above add a solid line on the first wall face, types above 2
         ' also one on the second face, and exactly 3 adds a centre line in the frame.
-        If CBool(m_iType = 0) Then
+        If m_iType = 0 Then
             pP1i = New Point2D(m_cPT.X + (m_dWidth) * Math.Cos((m_dAngle) * Math.PI / 180), m_cPT.Y + (m_dWidth) * Math.Sin((m_dAngle) * Math.PI / 180))
             pP2i = New Point2D(m_cPT.X + (m_dWallThickness) * Math.Cos((m_dAngle + m_dAW) * Math.PI / 180), m_cPT.Y + (m_dWallThickness) * Math.Sin((m_dAngle + m_dAW) * Math.PI / 180))
             pP3i = New Point2D(pP1i.X + (m_dWallThickness) * Math.Cos((m_dAngle + m_dAW) * Math.PI / 180), pP1i.Y + (m_dWallThickness) * Math.Sin((m_dAngle + m_dAW) * Math.PI / 180))
@@ -438,7 +438,7 @@ Imports WW.Math.Geometry
             BrushPath.Dispose()
 
         Else
-            If CBool(m_iType >= 2) Then
+            If m_iType >= 2 Then
                 pP1i = New Point2D(m_cPT.X + (m_dWidth) * Math.Cos((m_dAngle) * Math.PI / 180), m_cPT.Y + (m_dWidth) * Math.Sin((m_dAngle) * Math.PI / 180))
                 uPP0i = m_cSketcher.ConvertModelPoint2Video(m_cPT)
                 uPP1i = m_cSketcher.ConvertModelPoint2Video(pP1i)
@@ -446,7 +446,7 @@ Imports WW.Math.Geometry
                     g.DrawLine(uPenB, uPP0i, uPP1i)
                 End Using
 
-                If CBool(m_iType > 2) Then
+                If m_iType > 2 Then
                     pP2i = New Point2D(m_cPT.X + (m_dWallThickness) * Math.Cos((m_dAngle + m_dAW) * Math.PI / 180), m_cPT.Y + (m_dWallThickness) * Math.Sin((m_dAngle + m_dAW) * Math.PI / 180))
                     pP3i = New Point2D(pP1i.X + (m_dWallThickness) * Math.Cos((m_dAngle + m_dAW) * Math.PI / 180), pP1i.Y + (m_dWallThickness) * Math.Sin((m_dAngle + m_dAW) * Math.PI / 180))
 
@@ -463,10 +463,10 @@ Imports WW.Math.Geometry
             ' falls back to 1. The count stays in the field because ProcessKeyPress reads it. A
             ' Nothing name throws here, so every type except 0 needs Name set.
             m_iNumOfWin = 1
-            If CBool(m_strDoorName.Contains("[")) Then
+            If m_strDoorName.Contains("[") Then
                 Dim stpPos As Integer = m_strDoorName.IndexOf("[")
                 m_iNumOfWin = Val(m_strDoorName.Substring(stpPos + 1))
-                If CBool(m_iNumOfWin = 0) Then
+                If m_iNumOfWin = 0 Then
                     m_iNumOfWin = 1
                 End If
             End If
@@ -493,7 +493,7 @@ Imports WW.Math.Geometry
             g.DrawLine(uPen, uPP0i, uPP1i) 'solo stipite
             g.DrawLine(uPen, uPP2i, uPP3i) 'solo stipite
 
-            If CBool(m_iType = 3) Then
+            If m_iType = 3 Then
                 Dim pPx0 As Point2D
                 Dim pPx1 As Point2D
                 Dim uPP0ix As Point
@@ -545,7 +545,7 @@ Imports WW.Math.Geometry
             ' Close Graphics Path
             PathS1.Dispose()
 
-            If CBool(m_iNumOfWin > 1) Then
+            If m_iNumOfWin > 1 Then
                 Dim pPDx1 As Point2D
                 Dim pP1L As Point2D
                 Dim pP0spL As Point2D
@@ -590,7 +590,7 @@ Imports WW.Math.Geometry
             ' + 8) / 2 = 67.
             Dim dAAP1 As Double
             dAAP1 = m_dWidth + m_dSpalletta * 3
-            If CBool(m_iNumOfWin > 1) Then
+            If m_iNumOfWin > 1 Then
                 dAAP1 = dAAP1 + (m_dSpalletta * 4)
             End If
             Dim pPAP1 As Point2D
@@ -640,7 +640,7 @@ Imports WW.Math.Geometry
             ' These quadrant offsets pair with the hinge cases above and mirror with the sign of
             ' m_dAW, so change them together. Each sweep is a fixed 90 degrees, so the arc assumes
             ' a leaf perpendicular to the wall.
-            If CBool(m_dAW > 0) Then
+            If m_dAW > 0 Then
                 Select Case m_iOpenRot
                     Case 0
                         g.DrawArc(uPen, _rect, -m_dAngle - 90, 90)
@@ -667,7 +667,7 @@ Imports WW.Math.Geometry
             ' The second leaf is hinged at the other end of the same face as the first. Sides 0
             ' and 1 therefore draw the same pair, as do 2 and 3. At most two leaves get a swing
             ' whatever the count; any leaves between them show only as mullions.
-            If CBool(m_iNumOfWin > 1) Then
+            If m_iNumOfWin > 1 Then
                 Select Case m_iOpenRot
                     Case 0
                         pPAP1 = New Point2D(pP2sp.X + ((dAAP1 / m_iNumOfWin) * Math.Cos((m_dAngle + m_dAW) * Math.PI / 180)), pP2sp.Y + ((dAAP1 / m_iNumOfWin) * Math.Sin((m_dAngle + m_dAW) * Math.PI / 180)))
@@ -703,7 +703,7 @@ Imports WW.Math.Geometry
 
                 ' Start angles for the second leaf; they must stay paired with the hinge cases
                 ' just above.
-                If CBool(m_dAW > 0) Then
+                If m_dAW > 0 Then
                     Select Case m_iOpenRot
                         Case 0
                             g.DrawArc(uPen, _rect, -m_dAngle - 180, 90)
@@ -737,7 +737,7 @@ Imports WW.Math.Geometry
 
         ' Overlay shown while selected or placing: a line from the reference point to the
         ' position, plus the distance between them.
-        If (CBool(m_bIsSelected Or m_bIsActivePlacement)) Then
+        If (m_bIsSelected Or m_bIsActivePlacement) Then
 
             Dim pPi As Point = m_cSketcher.ConvertModelPoint2Video(m_cSelectedPoint)
             uP0 = m_cSketcher.ConvertModelPoint2Video(m_cPT)
@@ -747,11 +747,11 @@ Imports WW.Math.Geometry
             g.FillEllipse(uPen.Brush, pPi.X - 4, pPi.Y - 4, 8, 8)
             g.DrawLine(uPen, pPi, uP0)
 
-            If (CBool(m_bIsSelected)) Then
+            If (m_bIsSelected) Then
                 Dim _PI As Rectangle = New Rectangle(uP0.X - 4, uP0.Y - 4, 8, 8)
                 g.FillRectangle(Brushes.Blue, _PI)
             End If
-            If CBool(m_bIsOnEdit) Then
+            If m_bIsOnEdit Then
                 Dim _P0 As Rectangle = New Rectangle(uP0.X - 4, uP0.Y - 4, 8, 8)
                 g.FillRectangle(Brushes.Yellow, _P0)
                 uPen.Dispose()
@@ -768,7 +768,7 @@ Imports WW.Math.Geometry
                 Dim PPx As Point = uP0
                 ' The label goes right of the point when the screen angle from reference to
                 ' position is above 270 or at most 90; otherwise it is shifted 80 px left.
-                If CBool((dAngle > 270) Or (dAngle <= 90)) Then
+                If (dAngle > 270) Or (dAngle <= 90) Then
                     PPx.X = PPx.X + 0
                     PPx.Y = PPx.Y - 20
                 Else
@@ -888,7 +888,7 @@ Imports WW.Math.Geometry
                 ' Inflate rectangle to desired size
                 _rect.Inflate(_RadZ, _RadZ)
 
-                If CBool(m_dAW > 0) Then
+                If m_dAW > 0 Then
                     Select Case m_iOpenRot
                         Case 0
                             uPath.AddArc(_rect, -m_dAngle - 90, 90)
@@ -951,7 +951,7 @@ Imports WW.Math.Geometry
                 Dim _rect1 As New RectangleF(_PuntoC, New Size(0, 0))
                 _rect1.Inflate(_RadZx, _RadZx)
 
-                If CBool(m_dAW > 0) Then
+                If m_dAW > 0 Then
                     Select Case m_iOpenRot
                         Case 0
                             uPath.AddArc(_rect0, -m_dAngle - 90, 90)
@@ -1126,8 +1126,8 @@ Imports WW.Math.Geometry
     ''' handled.
     ''' </summary>
     Public Function ProcessMouseButtonDown(ByVal e As System.Windows.Forms.MouseEventArgs) As Boolean
-        If CBool(m_bIsOnEdit) Then
-            If CBool(IsSelected) Then
+        If m_bIsOnEdit Then
+            If IsSelected Then
                 ProcessMouseButtonDownOnSelection(e)
             End If
         End If
@@ -1156,7 +1156,7 @@ Imports WW.Math.Geometry
 
     Public Function ProcessMouseButtonUp(ByVal e As System.Windows.Forms.MouseEventArgs) As Boolean
         ' A right click cancels placement, selection and editing.
-        If CBool(e.Button = Windows.Forms.MouseButtons.Right) Then
+        If e.Button = Windows.Forms.MouseButtons.Right Then
             If Not (m_cFoundWalls Is Nothing) Then m_cFoundWalls.Clear()
             m_cFoundWalls = Nothing
             m_cSelectedWall = Nothing
@@ -1167,19 +1167,19 @@ Imports WW.Math.Geometry
             m_cSketcher.Invalidate()
             Return True
         Else
-            If CBool(m_bIsOnEdit) Then
+            If m_bIsOnEdit Then
                 IsSelected = True
                 ProcessMouseButtonDownOnSelection(e)
                 Return True
             Else
                 If Not (m_bIsSelected) Then
-                    If CBool(e.Button = Windows.Forms.MouseButtons.Left) Then
+                    If e.Button = Windows.Forms.MouseButtons.Left Then
                         ' First left click: look for a host near the click, walls before
                         ' polylines.
-                        If CBool(m_cFoundWalls Is Nothing) And (m_cSelectedPoly Is Nothing) Then
+                        If (m_cFoundWalls Is Nothing) And (m_cSelectedPoly Is Nothing) Then
                             m_cFoundWalls = m_cSketcher.GetClosedWalls(e.Location)
                             If Not (m_cFoundWalls Is Nothing) Then
-                                If CBool(m_cFoundWalls.Count > 0) Then
+                                If m_cFoundWalls.Count > 0 Then
                                     m_bIsActivePlacement = True
                                     m_cSelectedPoint = m_cFoundWalls.Item(0).getClosedPoint(e.Location)
                                     m_strKeyWall = m_cFoundWalls.Item(0).key
@@ -1187,7 +1187,7 @@ Imports WW.Math.Geometry
                                     ' Side index 1 means the reference point is the wall's p1;
                                     ' every other point counts as 0. m_cFoundWalls holds Object
                                     ' items, so these member calls are late-bound.
-                                    If CBool(m_cSelectedPoint = m_cFoundWalls.Item(0).p1) Then
+                                    If m_cSelectedPoint = m_cFoundWalls.Item(0).p1 Then
                                         m_iSelectedWallPoint = 1
                                     End If
                                 Else
@@ -1198,7 +1198,7 @@ Imports WW.Math.Geometry
                                     m_strKeyWall = ""
                                 End If
                             End If
-                            If CBool(m_cFoundWalls Is Nothing) Then
+                            If m_cFoundWalls Is Nothing Then
                                 m_cSelectedPoly = m_cSketcher.GetClosedPolygonal(e.Location)
                                 If Not (m_cSelectedPoly Is Nothing) Then
                                     m_bIsActivePlacement = True
@@ -1211,7 +1211,7 @@ Imports WW.Math.Geometry
                                     Dim pElement As PolyElement
                                     pElement = m_cSelectedPoly.Elements.Item(m_iIdxPolyElement)
 
-                                    If CBool(m_cSelectedPoint = pElement.PEnd) Then
+                                    If m_cSelectedPoint = pElement.PEnd Then
                                         m_iSelectedWallPoint = 1
                                     End If
                                 End If
@@ -1223,7 +1223,7 @@ Imports WW.Math.Geometry
                             ' further click adds another copy.
                             If Not (m_cSelectedWall Is Nothing) Then
                                 m_iSelectedWallPoint = 0
-                                If CBool(m_cSelectedPoint = m_cSelectedWall.P1) Then
+                                If m_cSelectedPoint = m_cSelectedWall.P1 Then
                                     m_iSelectedWallPoint = 1
                                 End If
                                 Dim newWinDoor As New WinDoor(Me)
@@ -1264,7 +1264,7 @@ Imports WW.Math.Geometry
     ''' </summary>
     Public Function ProcessMouseMove(ByVal e As System.Windows.Forms.MouseEventArgs) As Boolean
 
-        If CBool(m_bIsSelected) Then
+        If m_bIsSelected Then
             Return True
         End If
 
@@ -1275,7 +1275,7 @@ Imports WW.Math.Geometry
         bSnap = m_cSketcher.Snap.ElaboratePoint(e.Location, pPT)
 
         If Not (m_bIsOnEdit) Then
-            If CBool(m_bIsActivePlacement) Then
+            If m_bIsActivePlacement Then
                 If Not (m_cFoundWalls Is Nothing) Then
                     Dim iD As Double
                     ' Sentinel: a host farther than 999999 model units from the cursor is never
@@ -1294,10 +1294,10 @@ Imports WW.Math.Geometry
                         dDist = GetPointDistance(pPT, cClosestPoint)
 
                         'memorizza il più vicino calcolato che verrà disegnato
-                        If CBool(dDist < iD) Then
+                        If dDist < iD Then
                             ' A projection landing on the reference point is skipped; it would
                             ' give no direction from the reference to the position.
-                            If CBool(cClosestPoint <> m_cSelectedPoint) Then
+                            If cClosestPoint <> m_cSelectedPoint Then
                                 m_cSelectedWall = cW
                                 m_cPT = cClosestPoint
                                 iD = dDist
@@ -1307,7 +1307,7 @@ Imports WW.Math.Geometry
                                 ' measuring from the other end. The side sign flips so the opening
                                 ' stays on the same face.
                                 m_dAW = 90 * (cW.Direction)
-                                If CBool(m_cSelectedWall.P0 = m_cSelectedPoint) Then
+                                If m_cSelectedWall.P0 = m_cSelectedPoint Then
                                     m_dAW = -90 * (cW.Direction)
                                 End If
 
@@ -1324,7 +1324,7 @@ Imports WW.Math.Geometry
                         Dim cW0 As PolyElement
                         Dim cClosestPoint As Point2D
 
-                        If CBool(m_iIdxPolyElement >= 0) Then
+                        If m_iIdxPolyElement >= 0 Then
 
                             cW0 = m_cSelectedPoly.Elements.Item(m_iIdxPolyElement)
                             Dim cDepart_Point As New Segment2D(cW0.PStart, cW0.PEnd)
@@ -1334,8 +1334,8 @@ Imports WW.Math.Geometry
                             dDist = GetPointDistance(pPT, cClosestPoint)
 
                             'memorizza il più vicino calcolato che verrà disegnato
-                            If CBool(dDist < iD) Then
-                                If CBool(cClosestPoint <> m_cSelectedPoint) Then
+                            If dDist < iD Then
+                                If cClosestPoint <> m_cSelectedPoint Then
                                     m_cPT = cClosestPoint
                                     iD = dDist
                                     m_dAngle = GetAngleBetweenTwoPoints(m_cSelectedPoint, m_cPT)
@@ -1348,10 +1348,10 @@ Imports WW.Math.Geometry
                             ' Also tries the segment joining this element to its neighbour on the
                             ' reference side. Indices wrap, so the polyline is treated as closed.
                             ' iD is shared, so the nearer candidate wins.
-                            If CBool(m_iSelectedWallPoint = 0) Then
+                            If m_iSelectedWallPoint = 0 Then
                                 Dim cW1 As PolyElement
                                 cW1 = Nothing
-                                If CBool(m_iIdxPolyElement > 0) Then
+                                If m_iIdxPolyElement > 0 Then
                                     cW1 = m_cSelectedPoly.Elements.Item(m_iIdxPolyElement - 1)
                                 Else
                                     cW1 = m_cSelectedPoly.Elements.Item(m_cSelectedPoly.Elements.Count - 1)
@@ -1362,8 +1362,8 @@ Imports WW.Math.Geometry
                                 dDist = GetPointDistance(pPT, cClosestPoint)
 
                                 'memorizza il più vicino calcolato che verrà disegnato
-                                If CBool(dDist < iD) Then
-                                    If CBool(cClosestPoint <> m_cSelectedPoint) Then
+                                If dDist < iD Then
+                                    If cClosestPoint <> m_cSelectedPoint Then
                                         m_cPT = cClosestPoint
                                         iD = dDist
                                         m_dAngle = GetAngleBetweenTwoPoints(m_cSelectedPoint, m_cPT)
@@ -1372,7 +1372,7 @@ Imports WW.Math.Geometry
                             Else
                                 Dim cW1 As PolyElement
                                 cW1 = Nothing
-                                If CBool(m_iIdxPolyElement < (m_cSelectedPoly.Elements.Count - 1)) Then
+                                If m_iIdxPolyElement < (m_cSelectedPoly.Elements.Count - 1) Then
                                     cW1 = m_cSelectedPoly.Elements.Item(m_iIdxPolyElement + 1)
                                     cDepart_Point = New Segment2D(cW0.PEnd, cW1.PEnd)
                                 Else
@@ -1385,8 +1385,8 @@ Imports WW.Math.Geometry
                                 dDist = GetPointDistance(pPT, cClosestPoint)
 
                                 'memorizza il più vicino calcolato che verrà disegnato
-                                If CBool(dDist < iD) Then
-                                    If CBool(cClosestPoint <> m_cSelectedPoint) Then
+                                If dDist < iD Then
+                                    If cClosestPoint <> m_cSelectedPoint Then
                                         m_cPT = cClosestPoint
                                         iD = dDist
                                         m_dAngle = GetAngleBetweenTwoPoints(m_cSelectedPoint, m_cPT)
@@ -1406,14 +1406,14 @@ Imports WW.Math.Geometry
                                 ' Skips the current element and its index neighbours. There is no
                                 ' wrap here: for element 0 the last element is still tested, and
                                 ' for the last element element 0 is.
-                                If CBool(k <> m_iIdxPolyElement) And
-                                    CBool((k <> m_iIdxPolyElement + 1)) And
-                                    CBool((k <> m_iIdxPolyElement - 1)) Then
+                                If (k <> m_iIdxPolyElement) And
+                                    (k <> m_iIdxPolyElement + 1) And
+                                    (k <> m_iIdxPolyElement - 1) Then
                                     cW0 = m_cSelectedPoly.Elements.Item(k)
 
                                     Try
                                         Dim dSE As New Segment2D(cW0.PStart, cW0.PEnd)
-                                        If CBool(Line2D.Intersects(dLine, dSE)) Then
+                                        If Line2D.Intersects(dLine, dSE) Then
 
                                             Dim ptintersection0 As Point2D = Line2D.GetIntersection(dLine, dSE)
 
@@ -1458,10 +1458,10 @@ Imports WW.Math.Geometry
     ''' </summary>
     Public Function ProcessMouseButtonDownOnSelection(ByVal e As System.Windows.Forms.MouseEventArgs) As Boolean
 
-        If CBool(m_bIsSelected) Then
+        If m_bIsSelected Then
             Dim pPS As Point = m_cSketcher.ConvertModelPoint2Video(m_cPT)
             Dim distanceEucl As Integer = GetPointDistance(pPS, e.Location)
-            If CBool(distanceEucl < 30) Then
+            If distanceEucl < 30 Then
                 m_bIsOnEdit = True
                 m_cSketcher.Invalidate()
                 Return True
@@ -1486,7 +1486,7 @@ Imports WW.Math.Geometry
     ''' </summary>
     Public Function ProcessMouseMoveOnSelection(ByVal e As System.Windows.Forms.MouseEventArgs) As Boolean
         Dim bSignal As Boolean = False
-        If CBool(m_bIsSelected) Then
+        If m_bIsSelected Then
             Dim pPT As Point2D
             pPT = m_cSketcher.ConvertVideoPoint2Model(e.Location)
             Dim bSnap As Boolean
@@ -1528,13 +1528,13 @@ Imports WW.Math.Geometry
 
             Case "r"
                 If m_iNumOfWin = 1 Then
-                    If CBool(m_iOpenRot = 3) Then
+                    If m_iOpenRot = 3 Then
                         m_iOpenRot = 0
                     Else
                         m_iOpenRot = m_iOpenRot + 1
                     End If
                 Else
-                    If CBool(m_iOpenRot = 2) Then
+                    If m_iOpenRot = 2 Then
                         m_iOpenRot = 0
                     Else
                         m_iOpenRot = (m_iOpenRot + 2) Mod 4
@@ -1572,7 +1572,7 @@ Imports WW.Math.Geometry
         ' right of the point for angles above 270 or up to 90, otherwise to its left.
         Dim uPP00 As Point = m_cSketcher.ConvertModelPoint2Video(m_cPT) + m_cSketcher.Location
 
-        If (CBool(m_dAngle > 270) Or (m_dAngle <= 90)) Then
+        If ((m_dAngle > 270) Or (m_dAngle <= 90)) Then
             uPP00.X = uPP00.X + 15
         Else
             uPP00.X = uPP00.X - (frmValue.Width + 5)
@@ -1587,7 +1587,7 @@ Imports WW.Math.Geometry
         frmValue.ShowDialog()
         m_bWaitForInput = False
 
-        If CBool(frmValue.IsAccepted) Then
+        If frmValue.IsAccepted Then
 
             Select Case iType
                 Case 3 '(Distance)
