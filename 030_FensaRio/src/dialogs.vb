@@ -46,7 +46,7 @@ Public Class dlgCADUnit
         lblCADUnit.Text = lSCADUnit
         ' The stored value is an index into the combo's item list, so it must stay within 0 to 5,
         ' and reordering the items changes which unit a saved value means.
-        OptUnitOfMeasure.SelectedIndex = Val(GetSetting("Sketcher", "Settings", "UnitOfMeasure", CStr(0)))
+        OptUnitOfMeasure.SelectedIndex = Val(GetSetting("Sketcher", "Settings", "UnitOfMeasure", "0"))
     End Sub
 
     Private Sub dlgCADUnit_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
@@ -89,7 +89,7 @@ Public Class dlgCamera
 
         DataUtils.populateComboDimension(ComboCameraHeight, "Camera_Z", m_cActiveCamera.SketcherControl.Units)
 
-        ComboCameraAngle.Text = CStr(Val(GetSetting("Sketcher", "Camera", "FocusAngle", CStr(45))))
+        ComboCameraAngle.Text = CStr(Val(GetSetting("Sketcher", "Camera", "FocusAngle", "45")))
         ComboCameraAngle.Text = CStr(m_cActiveCamera.Angle)
 
         ComboCameraHeight.Text = CStr(m_cActiveCamera.Height)

@@ -38,7 +38,7 @@ Public Class dlgCADLevels
         ' Setting Checked raises CheckedChanged, which recolours the elements at once with the
         ' picker's current colour. Loading the stored colour below then raises ColorChanged and
         ' recolours them again.
-        ToggleColorElms.Checked = GetSetting("Sketcher", "Settings", "ConvertElementsColor", CStr(0))
+        ToggleColorElms.Checked = GetSetting("Sketcher", "Settings", "ConvertElementsColor", "0")
 
         ' Stored as "A;R;G;B;Name", e.g. "255;0;0;255;Blue". The first four fields are required,
         ' and Val turns non-numeric text into 0.

@@ -20,7 +20,7 @@ Partial Public Class dlgSketch
 
         ' Units is re-read from the stored UnitOfMeasure setting, not from the dialog object.
         ' Codes map as 0 mm, 1 cm, 2 m, 3 in, 4 ft, 5 yd. Any other value leaves Units unchanged.
-        Select Case CInt(Val(GetSetting("Sketcher", "Settings", "UnitOfMeasure", CStr(0))))
+        Select Case CInt(Val(GetSetting("Sketcher", "Settings", "UnitOfMeasure", "0")))
             Case 2
                 SketcherCtrl.Units = WW.Cad.Model.DrawingUnits.Meters
             Case 1
@@ -141,7 +141,7 @@ Partial Public Class dlgSketch
 
         ' Same unit mapping as the unit button. The settings dialog may have changed
         ' UnitOfMeasure.
-        Select Case CInt(Val(GetSetting("Sketcher", "Settings", "UnitOfMeasure", CStr(0))))
+        Select Case CInt(Val(GetSetting("Sketcher", "Settings", "UnitOfMeasure", "0")))
             Case 2
                 SketcherCtrl.Units = WW.Cad.Model.DrawingUnits.Meters
             Case 1
@@ -157,7 +157,7 @@ Partial Public Class dlgSketch
         End Select
 
         'toggle snap enabled
-        SketcherCtrl.SnapEnabled = CBool(GetSetting("Sketcher", "Settings", "EnableSnap", CStr(1)))
+        SketcherCtrl.SnapEnabled = CBool(GetSetting("Sketcher", "Settings", "EnableSnap", "1"))
 
         'GetActiveRoof
         GetActiveRoofInfo()
@@ -338,11 +338,11 @@ Partial Public Class dlgSketch
         DataUtils.populateComboDimension(ComboWinDoorDist, "Windoor_Z", SketcherCtrl.Units)
 
         ' The stored "1" or "0" is converted to Boolean, so "1" checks the option.
-        OptWinDoor1.Checked = GetSetting("Sketcher", "WinDoor", "Type1", CStr(1))
-        OptWinDoor2.Checked = GetSetting("Sketcher", "WinDoor", "Type2", CStr(0))
-        OptWinDoor3.Checked = GetSetting("Sketcher", "WinDoor", "Type3", CStr(0))
-        OptWinDoor4.Checked = GetSetting("Sketcher", "WinDoor", "Type4", CStr(0))
-        OptWinDoor5.Checked = GetSetting("Sketcher", "WinDoor", "Type5", CStr(0))
+        OptWinDoor1.Checked = GetSetting("Sketcher", "WinDoor", "Type1", "1")
+        OptWinDoor2.Checked = GetSetting("Sketcher", "WinDoor", "Type2", "0")
+        OptWinDoor3.Checked = GetSetting("Sketcher", "WinDoor", "Type3", "0")
+        OptWinDoor4.Checked = GetSetting("Sketcher", "WinDoor", "Type4", "0")
+        OptWinDoor5.Checked = GetSetting("Sketcher", "WinDoor", "Type5", "0")
 
         ' CheckedChanged does not fire when Checked keeps its value, so the handler for the
         ' checked option is called directly. This loads its sizes and list selection. The handlers
@@ -382,11 +382,11 @@ Partial Public Class dlgSketch
             End If
 
             ' restore last size
-            If Val(GetSetting("Sketcher", "WinDoor", "Type1_Height_" & CStr(SketcherCtrl.Units), CStr(0))) <> 0 Then
-                ComboWinDoorH.Text = Val(GetSetting("Sketcher", "WinDoor", "Type1_Height_" & CStr(SketcherCtrl.Units), CStr(0)))
+            If Val(GetSetting("Sketcher", "WinDoor", "Type1_Height_" & CStr(SketcherCtrl.Units), "0")) <> 0 Then
+                ComboWinDoorH.Text = Val(GetSetting("Sketcher", "WinDoor", "Type1_Height_" & CStr(SketcherCtrl.Units), "0"))
             End If
-            If Val(GetSetting("Sketcher", "WinDoor", "Type1_Width_" & CStr(SketcherCtrl.Units), CStr(0))) <> 0 Then
-                ComboWinDoorW.Text = Val(GetSetting("Sketcher", "WinDoor", "Type1_Width_" & CStr(SketcherCtrl.Units), CStr(0)))
+            If Val(GetSetting("Sketcher", "WinDoor", "Type1_Width_" & CStr(SketcherCtrl.Units), "0")) <> 0 Then
+                ComboWinDoorW.Text = Val(GetSetting("Sketcher", "WinDoor", "Type1_Width_" & CStr(SketcherCtrl.Units), "0"))
             End If
 
             ' checked last element selected
@@ -443,11 +443,11 @@ Partial Public Class dlgSketch
             End If
 
             ' restore last size
-            If Val(GetSetting("Sketcher", "WinDoor", "Type2_Height_" & CStr(SketcherCtrl.Units), CStr(0))) <> 0 Then
-                ComboWinDoorH.Text = Val(GetSetting("Sketcher", "WinDoor", "Type2_Height_" & CStr(SketcherCtrl.Units), CStr(0)))
+            If Val(GetSetting("Sketcher", "WinDoor", "Type2_Height_" & CStr(SketcherCtrl.Units), "0")) <> 0 Then
+                ComboWinDoorH.Text = Val(GetSetting("Sketcher", "WinDoor", "Type2_Height_" & CStr(SketcherCtrl.Units), "0"))
             End If
-            If Val(GetSetting("Sketcher", "WinDoor", "Type2_Width_" & CStr(SketcherCtrl.Units), CStr(0))) <> 0 Then
-                ComboWinDoorW.Text = Val(GetSetting("Sketcher", "WinDoor", "Type2_Width_" & CStr(SketcherCtrl.Units), CStr(0)))
+            If Val(GetSetting("Sketcher", "WinDoor", "Type2_Width_" & CStr(SketcherCtrl.Units), "0")) <> 0 Then
+                ComboWinDoorW.Text = Val(GetSetting("Sketcher", "WinDoor", "Type2_Width_" & CStr(SketcherCtrl.Units), "0"))
             End If
 
             ' checked last element selected
@@ -497,15 +497,15 @@ Partial Public Class dlgSketch
             End If
 
             ' restore last size
-            If Val(GetSetting("Sketcher", "WinDoor", "Type3_Height_" & CStr(SketcherCtrl.Units), CStr(0))) <> 0 Then
-                ComboWinDoorH.Text = Val(GetSetting("Sketcher", "WinDoor", "Type3_Height_" & CStr(SketcherCtrl.Units), CStr(0)))
+            If Val(GetSetting("Sketcher", "WinDoor", "Type3_Height_" & CStr(SketcherCtrl.Units), "0")) <> 0 Then
+                ComboWinDoorH.Text = Val(GetSetting("Sketcher", "WinDoor", "Type3_Height_" & CStr(SketcherCtrl.Units), "0"))
             End If
-            If Val(GetSetting("Sketcher", "WinDoor", "Type3_Width_" & CStr(SketcherCtrl.Units), CStr(0))) <> 0 Then
-                ComboWinDoorW.Text = Val(GetSetting("Sketcher", "WinDoor", "Type3_Width_" & CStr(SketcherCtrl.Units), CStr(0)))
+            If Val(GetSetting("Sketcher", "WinDoor", "Type3_Width_" & CStr(SketcherCtrl.Units), "0")) <> 0 Then
+                ComboWinDoorW.Text = Val(GetSetting("Sketcher", "WinDoor", "Type3_Width_" & CStr(SketcherCtrl.Units), "0"))
             End If
             ' Only type 3 shows and restores the distance field, which becomes ZPosition.
-            If Val(GetSetting("Sketcher", "WinDoor", "Type3_Dist_" & CStr(SketcherCtrl.Units), CStr(0))) <> 0 Then
-                ComboWinDoorDist.Text = Val(GetSetting("Sketcher", "WinDoor", "Type3_Dist_" & CStr(SketcherCtrl.Units), CStr(0)))
+            If Val(GetSetting("Sketcher", "WinDoor", "Type3_Dist_" & CStr(SketcherCtrl.Units), "0")) <> 0 Then
+                ComboWinDoorDist.Text = Val(GetSetting("Sketcher", "WinDoor", "Type3_Dist_" & CStr(SketcherCtrl.Units), "0"))
             End If
 
             ' checked last element selected
@@ -553,11 +553,11 @@ Partial Public Class dlgSketch
             PanelWinDoor.Width = PicPreviewWinDoor.Location.X
 
             ' restore last size
-            If Val(GetSetting("Sketcher", "WinDoor", "Type4_Height_" & CStr(SketcherCtrl.Units), CStr(0))) <> 0 Then
-                ComboWinDoorH.Text = Val(GetSetting("Sketcher", "WinDoor", "Type4_Height_" & CStr(SketcherCtrl.Units), CStr(0)))
+            If Val(GetSetting("Sketcher", "WinDoor", "Type4_Height_" & CStr(SketcherCtrl.Units), "0")) <> 0 Then
+                ComboWinDoorH.Text = Val(GetSetting("Sketcher", "WinDoor", "Type4_Height_" & CStr(SketcherCtrl.Units), "0"))
             End If
-            If Val(GetSetting("Sketcher", "WinDoor", "Type4_Width_" & CStr(SketcherCtrl.Units), CStr(0))) <> 0 Then
-                ComboWinDoorW.Text = Val(GetSetting("Sketcher", "WinDoor", "Type4_Width_" & CStr(SketcherCtrl.Units), CStr(0)))
+            If Val(GetSetting("Sketcher", "WinDoor", "Type4_Width_" & CStr(SketcherCtrl.Units), "0")) <> 0 Then
+                ComboWinDoorW.Text = Val(GetSetting("Sketcher", "WinDoor", "Type4_Width_" & CStr(SketcherCtrl.Units), "0"))
             End If
 
             ' Type 4 uses no list item and sets the model type to 0, not 4.
