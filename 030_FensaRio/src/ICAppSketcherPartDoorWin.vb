@@ -145,12 +145,12 @@ Partial Public Class ICAppSketcher
             If cWinDoor.Name <> "" Then
                 ApplyTextureToDoor(cIZElement, cWinDoor)
 
-                Dim cBarCodeToPlane As Object = Nothing
+                Dim objShapeFinish As Object = Nothing
 
                 ' The image component collection is 1-based, so item(1) is the first image.
                 If objShape.Components(DordaTra.EyeShapeComponentTypes.triShapeFinish).count > 0 Then
-                    cBarCodeToPlane = objShape.Components(DordaTra.EyeShapeComponentTypes.triShapeFinish).item(1)
-                    Dim ObjSurfaceFinish As Object = cBarCodeToPlane.SurfaceFinish
+                    objShapeFinish = objShape.Components(DordaTra.EyeShapeComponentTypes.triShapeFinish).item(1)
+                    Dim ObjSurfaceFinish As Object = objShapeFinish.SurfaceFinish
                     Dim dProjW As Double = cUnit.ConvertUnits(m_objICPage, cWinDoor.Width, m_iUnits, iPageUnit)
                     Dim dProjH As Double = cUnit.ConvertUnits(m_objICPage, cWinDoor.Height, m_iUnits, iPageUnit)
                     ' The larger of the two axis projections. At Angle 0 or 90 it equals the

@@ -298,10 +298,10 @@ Public Class Measurement
                 iTo = ICAOCommon.UnitUtils.ICUnit.UNIT_YARDS
         End Select
 
-        Dim xtrUt As New ICAOCommon.UnitUtils
+        Dim cUnitUtils As New ICAOCommon.UnitUtils
 
-        dIntor = xtrUt.ConvertUnits(Nothing, dDist, iFrom, iTo)
-        dFactorNewUM = xtrUt.ConvertUnits(Nothing, 1, iFrom, iTo)
+        dIntor = cUnitUtils.ConvertUnits(Nothing, dDist, iFrom, iTo)
+        dFactorNewUM = cUnitUtils.ConvertUnits(Nothing, 1, iFrom, iTo)
 
         ' Worked through: with dIntor 0.05, dFactorNewUM 0.001 and dRealMeasure 2, the factor is
         ' (2 / 0.05) * 0.001 = 0.04. If dIntor is 0, the Double division gives an infinite factor,

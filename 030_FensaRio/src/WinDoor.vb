@@ -1399,8 +1399,8 @@ Imports WW.Math.Geometry
                             _cPT = m_cPT
                             ' Unit vector at m_dAngle + 90, negated, giving a line through the
                             ' position across the element.
-                            Dim uJnk As New Vector2D(m_cPT.X - (m_cPT.X + Math.Cos((m_dAngle + 90) * Math.PI / 180)), m_cPT.Y - (m_cPT.Y + Math.Sin((m_dAngle + 90) * Math.PI / 180)))
-                            Dim dLine As New Line2D(_cPT, uJnk)
+                            Dim uAcross As New Vector2D(m_cPT.X - (m_cPT.X + Math.Cos((m_dAngle + 90) * Math.PI / 180)), m_cPT.Y - (m_cPT.Y + Math.Sin((m_dAngle + 90) * Math.PI / 180)))
+                            Dim dLine As New Line2D(_cPT, uAcross)
 
                             For k = 0 To m_cSelectedPoly.Elements.Count - 1
                                 ' Skips the current element and its index neighbours. There is no
