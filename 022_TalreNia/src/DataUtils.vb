@@ -264,25 +264,25 @@ Module DataUtils
         cGrid.EndEdit()
 
         Try
-            Dim objReader As StreamWriter = File.CreateText(strFilename)
-            objReader.Flush()
-            objReader.Close()
+            Dim objWriter As StreamWriter = File.CreateText(strFilename)
+            objWriter.Flush()
+            objWriter.Close()
             ' The append flag is False, so the file is overwritten, in the same encoding the
             ' readers use.
-            objReader = New StreamWriter(strFilename, False, System.Text.Encoding.Default)
+            objWriter = New StreamWriter(strFilename, False, System.Text.Encoding.Default)
             Dim iLine As Integer
             For iLine = 0 To cGrid.Rows.Count - 1
                 ' A cell that was never filled holds Nothing, which equals "" here, so empty rows
                 ' and the grid's trailing row are skipped.
                 If (cGrid.Rows.Item(iLine).Cells(0).Value <> "") Then
-                    objReader.Write(cGrid.Rows.Item(iLine).Cells(0).Value.ToString)
-                    objReader.Write(Chr(9))
-                    objReader.Write(cGrid.Rows.Item(iLine).Cells(1).Value.ToString)
-                    objReader.WriteLine()
+                    objWriter.Write(cGrid.Rows.Item(iLine).Cells(0).Value.ToString)
+                    objWriter.Write(Chr(9))
+                    objWriter.Write(cGrid.Rows.Item(iLine).Cells(1).Value.ToString)
+                    objWriter.WriteLine()
                 End If
             Next iLine
-            objReader.Flush()
-            objReader.Close()
+            objWriter.Flush()
+            objWriter.Close()
         Catch ex As Exception
             MessageBox.Show(ex.ToString, "TalreNia - File Writing", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
@@ -303,10 +303,10 @@ Module DataUtils
         cGrid.EndEdit()
 
         Try
-            Dim objReader As StreamWriter = File.CreateText(strFilename)
-            objReader.Flush()
-            objReader.Close()
-            objReader = New StreamWriter(strFilename, False, System.Text.Encoding.Default)
+            Dim objWriter As StreamWriter = File.CreateText(strFilename)
+            objWriter.Flush()
+            objWriter.Close()
+            objWriter = New StreamWriter(strFilename, False, System.Text.Encoding.Default)
             Dim iLine As Integer
             Dim iLength As Integer
             Dim strChar, srPrefix, srPostfix, srNumbFor As String
@@ -338,24 +338,24 @@ Module DataUtils
                         srNumbFor = cGrid.Rows.Item(iLine).Cells(1).Value
                     End If
 
-                    objReader.Write(cGrid.Rows.Item(iLine).Cells(0).Value.ToString)
-                    objReader.Write(Chr(9))
-                    objReader.Write(srNumbFor)
-                    objReader.Write(Chr(9))
+                    objWriter.Write(cGrid.Rows.Item(iLine).Cells(0).Value.ToString)
+                    objWriter.Write(Chr(9))
+                    objWriter.Write(srNumbFor)
+                    objWriter.Write(Chr(9))
                     ' The length is written as plain decimal text, which Val in the readers parses
                     ' back.
-                    objReader.Write(iLength)
-                    objReader.Write(Chr(9))
-                    objReader.Write(strChar)
-                    objReader.Write(Chr(9))
-                    objReader.Write(srPrefix)
-                    objReader.Write(Chr(9))
-                    objReader.Write(srPostfix)
-                    objReader.WriteLine()
+                    objWriter.Write(iLength)
+                    objWriter.Write(Chr(9))
+                    objWriter.Write(strChar)
+                    objWriter.Write(Chr(9))
+                    objWriter.Write(srPrefix)
+                    objWriter.Write(Chr(9))
+                    objWriter.Write(srPostfix)
+                    objWriter.WriteLine()
                 End If
             Next iLine
-            objReader.Flush()
-            objReader.Close()
+            objWriter.Flush()
+            objWriter.Close()
         Catch ex As Exception
             MessageBox.Show(ex.ToString, "TalreNia - File Writing", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try

@@ -112,7 +112,7 @@ Public Class dlgSetPartNumber
     ''' Runs when the project selection changes. It refreshes the preview but leaves the set-value
     ''' and reserve buttons disabled until the serial selection changes.
     ''' </summary>
-    Private Sub ComboCategory_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboProject.SelectedIndexChanged
+    Private Sub ComboProject_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboProject.SelectedIndexChanged
 
         Dim projectComboBoxValue As ComboNumbering = DirectCast(ComboProject.SelectedItem, ComboNumbering)
         Dim serialComboBoxValue As ComboNumbering = DirectCast(ComboSerial.SelectedItem, ComboNumbering)
@@ -134,7 +134,7 @@ Public Class dlgSetPartNumber
     ''' Runs when the serial selection changes. The set-value button stays disabled when the stored
     ''' count for this project and serial is below zero.
     ''' </summary>
-    Private Sub ComboType_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboSerial.SelectedIndexChanged
+    Private Sub ComboSerial_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboSerial.SelectedIndexChanged
         Dim projectComboBoxValue As ComboNumbering = DirectCast(ComboProject.SelectedItem, ComboNumbering)
         Dim serialComboBoxValue As ComboNumbering = DirectCast(ComboSerial.SelectedItem, ComboNumbering)
         If Not projectComboBoxValue Is Nothing And Not serialComboBoxValue Is Nothing Then
