@@ -85,19 +85,15 @@ Public Class IPROPrintDWG
 
             'Calculate the transformation matrix
             m_cGDIGraphics3D.Draw(e.Graphics, e.MarginBounds, CalculateTo2DTransform(e.PageSettings))
-            Dim strTmp As String
 
-            strTmp = m_strStatus & CStr(Now()) & "      Print Completed   of :" & m_strFileToPrint & vbCrLf
-            m_strStatus = strTmp
+            m_strStatus = m_strStatus & CStr(Now()) & "      Print Completed   of :" & m_strFileToPrint & vbCrLf
 
 
             ' The whole drawing fits on one page.
             e.HasMorePages = False
 
         Catch ex As Exception
-            Dim strTmp As String
-            strTmp = m_strStatus & CStr(Now()) & "      Error during print of :" & m_strFileToPrint & "Error: " & ex.Message & vbCrLf
-            m_strStatus = strTmp
+            m_strStatus = m_strStatus & CStr(Now()) & "      Error during print of :" & m_strFileToPrint & "Error: " & ex.Message & vbCrLf
         End Try
 
     End Sub
