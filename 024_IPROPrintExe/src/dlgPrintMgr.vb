@@ -483,10 +483,10 @@ Public Class dlgPrintMgr
         Dim strFilePath As String
         Dim strInfo As String
         Dim iSheet As Integer
-        Dim objIPROPrintManager As Object
+        Dim objSheet As Object
         Dim objPrinterControl As Object
         Dim strSheetName As String
-        Dim ipozzy As interop.ICApiIronCAD.IZDrawingDoc
+        Dim objDrawingDoc As interop.ICApiIronCAD.IZDrawingDoc
 
 
         If (worker.CancellationPending) Then
@@ -528,14 +528,14 @@ Public Class dlgPrintMgr
             End If
             ' Sheets are indexed from 1 up to Count.
             For iSheet = 1 To objDoc.Sheets.Count
-                objIPROPrintManager = objDoc.Sheets(iSheet)
-                If (Not objIPROPrintManager Is Nothing) Then
+                objSheet = objDoc.Sheets(iSheet)
+                If (Not objSheet Is Nothing) Then
                     strSheetName = objDoc.Sheets(iSheet).Name
                     If (Not objIron Is Nothing) Then
-                        ipozzy = objIron.ActiveDoc()
-                        ipozzy.ActiveSheet().ZeroWidthLines = m_bUseZeroWidhtLine
+                        objDrawingDoc = objIron.ActiveDoc()
+                        objDrawingDoc.ActiveSheet().ZeroWidthLines = m_bUseZeroWidhtLine
                     End If
-                    objPrinterControl = objIPROPrintManager.PrinterControl
+                    objPrinterControl = objSheet.PrinterControl
                     If (Not objPrinterControl Is Nothing) Then
                         Dim strPDFOutputFlag As String
                         Dim strPDFOutput As String 'Initial file name saved by BullZip
@@ -593,7 +593,7 @@ Public Class dlgPrintMgr
                             Dim strFileName As String
                             strPath = System.IO.Path.GetDirectoryName(strFilePath)
                             strFileName = System.IO.Path.GetFileNameWithoutExtension(strFilePath)
-                            obj = objIPROPrintManager.ExportDrawingControl()
+                            obj = objSheet.ExportDrawingControl()
                             obj.CurveRepresentation = 1
                             obj.DPI = 80 'okay if goes lower wrt default
                             obj.Export(strPath & "\" & strFileName & "_" & objDoc.Sheets(iSheet).Name & ".pdf", 19)
