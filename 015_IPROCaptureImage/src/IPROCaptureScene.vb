@@ -411,7 +411,7 @@ Public Class IPROCaptureScene
     Private Sub ManageSelectionElements(ByVal cIZElem As ICApiIronCAD.IZElement, ByVal cIZsceneDoc As ICApiIronCAD.IZSceneDoc)
         Try
             'If the selected element is an assembly, or the child of an assembly
-            'we need to deselect the parent (JIRA 1978)
+            'we need to deselect the parent
             SetParentSelectionStatus(cIZElem, cIZsceneDoc)
             'Also ensure children are also properly selected.
             Dim objInternalElements As Object
