@@ -357,14 +357,14 @@ Public Class IPROCaptureScene
                     cScene.Update()
 
                     Dim objInternalElements1 As Object
-                    Dim iCam As Object, iPos As Object, dblFOV As Double
-                    iPos = cScene.CameraMgr.ActiveCamera.Position
-                    iCam = cScene.CameraMgr.ActiveCamera.CenterOfInterest
+                    Dim objCOI As Object, objCamPos As Object, dblFOV As Double
+                    objCamPos = cScene.CameraMgr.ActiveCamera.Position
+                    objCOI = cScene.CameraMgr.ActiveCamera.CenterOfInterest
 
                     dblFOV = cScene.CameraMgr.ActiveCamera.FieldOfView
                     cScene.ExportImage2(strImageFile, ICApiIronCAD.eZImageFormat.Z_IMAGE_JPG, width, height, True, Nothing)
-                    cScene.CameraMgr.ActiveCamera.Position = iPos
-                    cScene.CameraMgr.ActiveCamera.CenterOfInterest = iCam
+                    cScene.CameraMgr.ActiveCamera.Position = objCamPos
+                    cScene.CameraMgr.ActiveCamera.CenterOfInterest = objCOI
                     cScene.CameraMgr.ActiveCamera.FieldOfView = dblFOV
                     'Show the linked elements back
                     For iCtr As Integer = 0 To iArray - 1
@@ -508,7 +508,7 @@ Public Class IPROCaptureScene
 
         End Try
 
-        Dim hWnd As Integer
+        Dim x1 As Integer
         Dim y1 As Integer
         Dim x2 As Integer
         Dim y2 As Integer
@@ -517,15 +517,15 @@ Public Class IPROCaptureScene
 
             Cursor.Current = Cursors.WaitCursor
 
-            ' GetWindowRect fills left, top, right and bottom. hWnd receives the left edge.
-            m_cIZBase.Frame.GetWindowRect(hWnd, y1, x2, y2)
+            ' GetWindowRect fills left, top, right and bottom.
+            m_cIZBase.Frame.GetWindowRect(x1, y1, x2, y2)
             ' Size is right minus left and bottom minus top. For example, a frame from x=100 to
             ' x=1380 is 1280 wide. A zero or negative size makes the Bitmap constructor throw, and
             ' the function returns False.
-            Dim MyBitmap As New Bitmap(x2 - hWnd, y2 - y1, Drawing.Imaging.PixelFormat.Format32bppArgb)
+            Dim MyBitmap As New Bitmap(x2 - x1, y2 - y1, Drawing.Imaging.PixelFormat.Format32bppArgb)
 
             Using g As Graphics = Graphics.FromImage(MyBitmap)
-                g.CopyFromScreen(hWnd, y1, 0, 0, New Size(x2 - hWnd, y2 - y1))
+                g.CopyFromScreen(x1, y1, 0, 0, New Size(x2 - x1, y2 - y1))
             End Using
 
             Cursor.Current = System.Windows.Forms.Cursors.Default

@@ -271,7 +271,7 @@ Public Class dlgImageMgr
         End If
     End Sub
 
-    Private Sub PictureBox1_MouseDown(sender As Object,
+    Private Sub PicBox_MouseDown(sender As Object,
         e As System.Windows.Forms.MouseEventArgs) Handles PicBox.MouseDown
         If Makeselection = True Then
             Try
@@ -302,7 +302,7 @@ Public Class dlgImageMgr
         End If
     End Sub
 
-    Private Sub PictureBox1_MouseUp(sender As Object,
+    Private Sub PicBox_MouseUp(sender As Object,
         e As System.Windows.Forms.MouseEventArgs) Handles PicBox.MouseUp
 
 
@@ -323,7 +323,7 @@ Public Class dlgImageMgr
         End If
     End Sub
 
-    Private Sub PictureBox1_MouseMove(sender As Object,
+    Private Sub PicBox_MouseMove(sender As Object,
         e As System.Windows.Forms.MouseEventArgs) Handles PicBox.MouseMove
         If Makeselection = True Then
             Try
