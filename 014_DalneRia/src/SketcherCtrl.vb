@@ -739,7 +739,7 @@ Public Class SketcherCtrl
                 m_cImageRef.ImageDisplayFlags = WW.Cad.Model.Entities.ImageDisplayFlags.ShowImage
                 m_cImageRef.SetDefaultBoundaryVertices()
 
-                m_cModel.Entities.Add(CType(m_cImageRef, WW.Cad.Model.Entities.DxfEntity))
+                m_cModel.Entities.Add(m_cImageRef)
 
                 m_cVecTranslation = WW.Math.Vector3D.Zero
                 m_dZoomFactor = 1.0F
@@ -783,7 +783,7 @@ Public Class SketcherCtrl
                 m_cImageRef.SetDefaultBoundaryVertices()
                 ' The front and right images start hidden so only the top image shows.
                 m_cImageRef.Visible = False
-                m_cModel.Entities.Add(CType(m_cImageRef, WW.Cad.Model.Entities.DxfEntity))
+                m_cModel.Entities.Add(m_cImageRef)
 
                 m_cVecTranslation = WW.Math.Vector3D.Zero
                 m_dZoomFactor = 1.0F
@@ -825,7 +825,7 @@ Public Class SketcherCtrl
                 m_cImageRef.ImageDisplayFlags = WW.Cad.Model.Entities.ImageDisplayFlags.ShowImage
                 m_cImageRef.SetDefaultBoundaryVertices()
                 m_cImageRef.Visible = False
-                m_cModel.Entities.Add(CType(m_cImageRef, WW.Cad.Model.Entities.DxfEntity))
+                m_cModel.Entities.Add(m_cImageRef)
 
                 m_cVecTranslation = WW.Math.Vector3D.Zero
                 m_dZoomFactor = 1.0F
@@ -876,7 +876,7 @@ Public Class SketcherCtrl
                 m_cImageRef.ImageDisplayFlags = WW.Cad.Model.Entities.ImageDisplayFlags.ShowImage
                 m_cImageRef.SetDefaultBoundaryVertices()
 
-                m_cModel.Entities.Add(CType(m_cImageRef, WW.Cad.Model.Entities.DxfEntity))
+                m_cModel.Entities.Add(m_cImageRef)
 
                 m_cVecTranslation = WW.Math.Vector3D.Zero
                 m_dZoomFactor = 1.0F
@@ -931,7 +931,7 @@ Public Class SketcherCtrl
                 m_cImageRef.SetDefaultBoundaryVertices()
 
 
-                m_cModel.Entities.Add(CType(m_cImageRef, WW.Cad.Model.Entities.DxfEntity))
+                m_cModel.Entities.Add(m_cImageRef)
 
                 ' Add Rectangle Bound
                 Dim BoundPoly As New WW.Cad.Model.Entities.DxfLwPolyline
@@ -941,7 +941,7 @@ Public Class SketcherCtrl
                 BoundPoly.Vertices.Add(New WW.Math.Point2D(SceneBoundingBox.BoundPoint2.X, SceneBoundingBox.BoundPoint1.Y))
                 BoundPoly.Vertices.Add(New WW.Math.Point2D(SceneBoundingBox.BoundPoint2.X, SceneBoundingBox.BoundPoint2.Y))
                 BoundPoly.Vertices.Add(New WW.Math.Point2D(SceneBoundingBox.BoundPoint1.X, SceneBoundingBox.BoundPoint2.Y))
-                m_cModel.Entities.Add(CType(BoundPoly, WW.Cad.Model.Entities.DxfEntity))
+                m_cModel.Entities.Add(BoundPoly)
 
                 m_cVecTranslation = WW.Math.Vector3D.Zero
                 m_dZoomFactor = 1.0F

@@ -494,7 +494,7 @@ Public Class dlgViewCameras
         m_bOnInit = True
 
         ' The default new-camera angle is 45 when no value is stored.
-        ComboNewCameraAngle.Text = Val(GetSetting("DalneRia", "Camera", "FocusAngle", CStr(45)))
+        ComboNewCameraAngle.Text = Val(GetSetting("DalneRia", "Camera", "FocusAngle", "45"))
         ' Saved heights are kept per drawing unit, so mm and inch values do not mix.
         ComboNewCameraHeight.Text = GetSetting("DalneRia", "Camera", "Height_" & CStr(Me.SketcherCtrl.Units), ComboNewCameraHeight.Text)
 
