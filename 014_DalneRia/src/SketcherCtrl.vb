@@ -298,8 +298,7 @@ Public Class SketcherCtrl
         Return cInverseMatrix.TransformTo2D(cScreenSpaceCoordinates)
     End Function
     Public Function ConvertModelPoint2Video(ByVal cModelPoint As WW.Math.Point2D) As System.Drawing.Point
-        Dim cPoint As System.Drawing.Point = m_cGDIGraphics3D.To2DTransform.Transform(cModelPoint)
-        Return cPoint
+        Return m_cGDIGraphics3D.To2DTransform.Transform(cModelPoint)
     End Function
     Public Function NewDoc() As Boolean
 
@@ -1154,8 +1153,7 @@ Public Class SketcherCtrl
             cMinBound.X = cMinBound.X - 20
             cMinBound.Y = cMinBound.Y - 20
         End If
-        Dim cResBoundXY As New WW.Math.Bounds3D(cMinBound, cMaxBound)
-        Return cResBoundXY
+        Return New WW.Math.Bounds3D(cMinBound, cMaxBound)
     End Function
 #End Region
 
