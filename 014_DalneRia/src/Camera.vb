@@ -333,10 +333,10 @@ Public Class Camera
             cPositionName.Y = CInt(cPositionName.Y - (m_iDimSymbol + m_iDimSymbol / 2))
         End If
 
-        Dim strPositionName As New Font("Verdana", 10, GraphicsUnit.Point)
+        Dim cNameFont As New Font("Verdana", 10, GraphicsUnit.Point)
         ' The name is drawn with the reset transform, so it is never rotated with the symbol.
-        g.DrawString(m_strName, strPositionName, Brushes.DarkBlue, cPositionName, StringFormat.GenericTypographic)
-        strPositionName.Dispose()
+        g.DrawString(m_strName, cNameFont, Brushes.DarkBlue, cPositionName, StringFormat.GenericTypographic)
+        cNameFont.Dispose()
 
         If m_bIsSelected Then
 

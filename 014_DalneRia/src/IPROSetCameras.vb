@@ -465,7 +465,7 @@ Public Class IPROSetCameras
     Private Function CreateSceneTopImage() As String
         'Setup the top view.
 
-        Dim testValue As String = ""
+        Dim sImageFile As String = ""
 
         Try
             Dim sTempFolder As String
@@ -565,13 +565,13 @@ Public Class IPROSetCameras
             ' Model units per pixel. For example, 2000 units across a 500-pixel view gives 4.
             m_dScaleTop = dFitWidth / (iWidth * iScale)
 
-            testValue = sCadViewFilename
+            sImageFile = sCadViewFilename
 
         Catch ex As Exception
-            testValue = ""
+            sImageFile = ""
         End Try
 
-        Return testValue
+        Return sImageFile
 
     End Function
     ''' <summary>
@@ -581,7 +581,7 @@ Public Class IPROSetCameras
     Private Function CreateSceneRigthImage() As String
         'Setup the right view.
 
-        Dim testValue As String = ""
+        Dim sImageFile As String = ""
 
         Try
             Dim sTempFolder As String
@@ -663,13 +663,13 @@ Public Class IPROSetCameras
             dFitWidth = Abs(dY2 - dY1)
             m_dScaleRight = dFitWidth / (iWidth * iScale)
 
-            testValue = sCadViewFilename
+            sImageFile = sCadViewFilename
 
         Catch ex As Exception
-            testValue = ""
+            sImageFile = ""
         End Try
 
-        Return testValue
+        Return sImageFile
 
     End Function
 
@@ -680,7 +680,7 @@ Public Class IPROSetCameras
     Private Function CreateSceneFrontImage() As String
         'Setup the front view.
 
-        Dim testValue As String = ""
+        Dim sImageFile As String = ""
 
         Try
             Dim sTempFolder As String
@@ -764,13 +764,13 @@ Public Class IPROSetCameras
             m_dZMin = dZ2
             m_dZMax = dZ1
 
-            testValue = sCadViewFilename
+            sImageFile = sCadViewFilename
 
         Catch ex As Exception
-            testValue = ""
+            sImageFile = ""
         End Try
 
-        Return testValue
+        Return sImageFile
 
     End Function
 
