@@ -474,10 +474,10 @@ dblSphericalRollerEllipticalRatio:=dblArcRatio, dblSphericalRollerRotationAngle:
     Private Sub PositionRoller(ByVal Shape As Object, ByVal RadianAngle As Double, Optional ByVal bAngleSpecified As Boolean = False, Optional ByVal dblRotationAngle As Double = 0)
         Shape.Rotate(EyePositionAndAnchorComponentVariables.triZ, RadianAngle)
         If bAngleSpecified Then
-            Shape.Rotate(CType(2, EyePositionAndAnchorComponentVariables), dblRotationAngle)
+            Shape.Rotate(EyePositionAndAnchorComponentVariables.triY, dblRotationAngle)
         Else
             ' Without an explicit angle the roller is tilted a quarter turn.
-            Shape.Rotate(CType(2, EyePositionAndAnchorComponentVariables), (Math.PI / 2))
+            Shape.Rotate(EyePositionAndAnchorComponentVariables.triY, (Math.PI / 2))
         End If
     End Sub
 

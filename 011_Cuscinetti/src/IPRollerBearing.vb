@@ -552,8 +552,8 @@ Public Class IPRollerBearing
             Dim cConv As New ICAOCommon.UnitUtils
             Dim dblNewMovDist As Double
             ' Lifts the component by the bearing thickness. The thickness is in millimetres, so it
-            ' is converted to the unit with code 7 before the TriBall moves along Z.
-            dblNewMovDist = cConv.ConvertUnits(m_objShapeMain.page, m_dblThickness, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, CType(7, ICAOCommon.UnitUtils.ICUnit))
+            ' is converted to page units before the TriBall moves along Z.
+            dblNewMovDist = cConv.ConvertUnits(m_objShapeMain.page, m_dblThickness, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
             Utils.SetTriBallPosition(m_objShapeMain, 0, 0, dblNewMovDist)
 
             ' Reached only when the row was found. Otherwise the function returns False and
@@ -625,7 +625,7 @@ Public Class IPRollerBearing
             'Sposta in alto la componente
             Dim cConv As New ICAOCommon.UnitUtils
             Dim dblNewMovDist As Double
-            dblNewMovDist = cConv.ConvertUnits(m_objShapeMain.page, m_dblThickness, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, CType(7, ICAOCommon.UnitUtils.ICUnit))
+            dblNewMovDist = cConv.ConvertUnits(m_objShapeMain.page, m_dblThickness, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS)
             Utils.SetTriBallPosition(m_objShapeMain, 0, 0, dblNewMovDist)
 
             Return setBOMInformations(m_objShapeMain)
