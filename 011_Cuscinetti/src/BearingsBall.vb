@@ -681,7 +681,7 @@ Module BearingsBall
         ShapeRoot.Zero(1 + 2)
         ShapeRoot.SetShapePosition()
 
-        BallSketch = BallSection.Component(15, True)
+        BallSketch = BallSection.Component(EyeShapeComponentTypes.triProfile, True)
         BallProfile = BallSketch.Profile
         BallLayer = BallProfile.Components.Add(EyeShapeComponentTypes.triPath)
         BallLayer.SetStartPoint(0, 0)

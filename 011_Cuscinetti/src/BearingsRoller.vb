@@ -977,7 +977,7 @@ Module BearingsRoller
 		SecRollerPos.Zero()
 		SecRollerPos.SetShapePosition()
 
-		objProfile = SecRollerCpt.Component(15, True)
+		objProfile = SecRollerCpt.Component(DordaTra.EyeShapeComponentTypes.triProfile, True)
 		objAxisComponents = objProfile.Profile
 		objProfileComponents = objAxisComponents.Components(DordaTra.EyeShapeComponentTypes.triPath).Add()
 

@@ -396,7 +396,7 @@ dblSphericalRollerEllipticalRatio:=dblArcRatio, dblSphericalRollerRotationAngle:
         icpBearing.Zero(3)
         icpBearing.SetShapePosition()
 
-        objComponent = icsSingleBearing.Component(15, True)
+        objComponent = icsSingleBearing.Component(EyeShapeComponentTypes.triProfile, True)
         objProfile = objComponent.Profile
         objComponent = objProfile.Components.Add(EyeShapeComponentTypes.triPath)
         If bIsCylindricalRoller Then
