@@ -326,7 +326,6 @@ Module Utils
 
   Public Sub ResetShapeBehavior(ByVal objShape As Object)
 
-    'IRONINN-377
     Dim oCmpBehaviors As Object
     Dim oCmpAddOns As Object
 
