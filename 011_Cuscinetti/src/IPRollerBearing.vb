@@ -136,14 +136,14 @@ Public Class IPRollerBearing
     End Property
     Public ReadOnly Property DiameterInternal() As Double
         Get
-            Return CType(m_dblBoreDiameter, Double)
+            Return m_dblBoreDiameter
         End Get
     End Property
 
     'Property DiamExt
     Public ReadOnly Property DiameterExternal() As Double
         Get
-            Return CType(m_dblOutsideDiameter, Double)
+            Return m_dblOutsideDiameter
         End Get
     End Property
 
@@ -801,7 +801,7 @@ Public Class IPRollerBearing
                     ' added, so the name never carries the prefix.
                     If Not bUseMatMacro Then strGeneralDescr = m_strPartNumber
 
-                    If m_bUsePNPrefix Then m_strPartNumber = CStr(m_strPNPrefix & m_strPartNumber)
+                    If m_bUsePNPrefix Then m_strPartNumber = m_strPNPrefix & m_strPartNumber
                 End If
 
                 ' Modes 0 and 3 rebuild the description; mode 2 keeps the existing one.
@@ -1349,25 +1349,25 @@ Public Class IPRollerBearing
         ShpVarIns.Value = 1
 
         ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 1)
-        ShpVarIns.Value = CType(m_iBearingType, Integer)
+        ShpVarIns.Value = m_iBearingType
         ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 2)
         ' The ID is stored as a Double, so Long values above 2^53 would not survive the round trip
         ' through CLng.
         ShpVarIns.Value = CDbl(m_lngCompID)
 
         ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 4)
-        ShpVarIns.Value = CType(m_iAutoPartNumber, Integer)
+        ShpVarIns.Value = m_iAutoPartNumber
 
         ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 5)
-        ShpVarIns.Value = CType(m_iIDNorma, Integer)
+        ShpVarIns.Value = m_iIDNorma
 
         ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triName, 7)
         ' A comma becomes a dot so that Val in GetData reads the number back whatever the decimal
         ' separator is. Example: "47,5" is stored as "47.5".
-        ShpVarIns.value = CType(m_dblBoreDiameter, Double).ToString().Replace(",", ".")
+        ShpVarIns.value = m_dblBoreDiameter.ToString().Replace(",", ".")
 
         ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triName, 8)
-        ShpVarIns.value = CType(m_dblOutsideDiameter, Double).ToString().Replace(",", ".")
+        ShpVarIns.value = m_dblOutsideDiameter.ToString().Replace(",", ".")
 
         ShpVarIns = ShpVar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10)
         ' CInt(True) is -1; CBool in GetData turns any non-zero value back into True.
