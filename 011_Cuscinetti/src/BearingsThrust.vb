@@ -11,12 +11,12 @@ Module BearingsThrust
         Dim tSSD As tSpinShapeData
         Dim objPath As Object
         Dim intCount As Long
-        Dim dblMeanDiameter As Double
+        Dim dblMeanRadius As Double
         Dim dblRingThickness, dblArcRatio, dblLineLength, dblRingHeight As Double
 
-        ' Despite its name, this is the radius halfway across the bottom ring, and callers pass
-        ' twice it as a diameter. Example: inside 20, outside 60 gives 10 + 10 = 20.
-        dblMeanDiameter = dblBottomRingInsideDiameter / 2 + (dblOutsideDiameter - dblBottomRingInsideDiameter) / 4
+        ' The radius halfway across the bottom ring; callers pass twice it as a diameter.
+        ' Example: inside 20, outside 60 gives 10 + 10 = 20.
+        dblMeanRadius = dblBottomRingInsideDiameter / 2 + (dblOutsideDiameter - dblBottomRingInsideDiameter) / 4
         ' This is a quarter of the radial ring width, giving the groove half-width. With a width
         ' of 20 it is 5, so the groove spans mean ± 5.
         dblRingThickness = (dblOutsideDiameter - dblBottomRingInsideDiameter) / 2 * (SURFACE_INTERSECTION / 2)
@@ -38,8 +38,8 @@ Module BearingsThrust
         objPath.SetStartPoint((dblBottomRingInsideDiameter / 2), 0)
         objPath.AddLineTo((dblOutsideDiameter / 2), 0)
         objPath.AddLineTo((dblOutsideDiameter / 2), dblRingHeight)
-        objPath.AddLineTo(dblMeanDiameter + dblRingThickness, dblRingHeight)
-        objPath.AddArcTo(dblMeanDiameter - dblRingThickness, dblRingHeight, dblArcRatio)
+        objPath.AddLineTo(dblMeanRadius + dblRingThickness, dblRingHeight)
+        objPath.AddArcTo(dblMeanRadius - dblRingThickness, dblRingHeight, dblArcRatio)
         objPath.AddLineTo((dblBottomRingInsideDiameter / 2), dblRingHeight)
         objPath.AddLineTo((dblBottomRingInsideDiameter / 2), 0)
 
@@ -56,8 +56,8 @@ Module BearingsThrust
         objPath.AddLineTo((dblBoreDiameter / 2), dblHeight)
         objPath.AddLineTo((dblTopRingOutsideDiameter / 2), dblHeight)
         objPath.AddLineTo((dblTopRingOutsideDiameter / 2), dblHeight - dblRingHeight)
-        objPath.AddLineTo(dblMeanDiameter + dblRingThickness, dblHeight - dblRingHeight)
-        objPath.AddArcTo(dblMeanDiameter - dblRingThickness, dblHeight - dblRingHeight, -dblArcRatio)
+        objPath.AddLineTo(dblMeanRadius + dblRingThickness, dblHeight - dblRingHeight)
+        objPath.AddArcTo(dblMeanRadius - dblRingThickness, dblHeight - dblRingHeight, -dblArcRatio)
         objPath.AddLineTo((dblBoreDiameter / 2), dblHeight - dblRingHeight)
         objPath.AddFilletAt(2, dblRadius1)
         objPath.AddFilletAt(4, dblRadius1)
@@ -70,10 +70,10 @@ Module BearingsThrust
             If (iBallNumber >= 4) Then
                 intCount = iBallNumber
             Else
-                intCount = Utils.GetBallBearingCount(dblBallDiameter, (dblMeanDiameter * 2))
+                intCount = Utils.GetBallBearingCount(dblBallDiameter, (dblMeanRadius * 2))
             End If
             ' Ball bottom = ring face - groove depth = H/2 - r, for example 6.683 - 2.683 = 4.
-            CreateThrustBearings(Parent, intCount, (dblRingHeight - dblLineLength), dblBallDiameter, (dblMeanDiameter * 2), iShapeType)
+            CreateThrustBearings(Parent, intCount, (dblRingHeight - dblLineLength), dblBallDiameter, (dblMeanRadius * 2), iShapeType)
         End If
 
         Utils.DestructSpinShapeData(tSSD)
@@ -245,7 +245,7 @@ dblSphericalRollerEllipticalRatio:=dblArcRatio, dblSphericalRollerRotationAngle:
         Dim intCount As Long
         Dim dblPercentageHeight As Double
         Dim dblMeanHeight, dblMeanRingThickness, dblArcRatio, dblLineLength As Double
-        Dim dblMeanDiameter, dblMeanRingDiff, dblMeanDistance, dblMeanArcRatio As Double
+        Dim dblMeanRadius, dblMeanRingDiff, dblMeanDistance, dblMeanArcRatio As Double
         Dim dblBallOffset As Double
 
         ' The space left after two ball diameters is split into thirds. One third goes below the
@@ -263,7 +263,7 @@ dblSphericalRollerEllipticalRatio:=dblArcRatio, dblSphericalRollerRotationAngle:
 
         ' This is the radius midway between dblBottomRingInsideDiameter and dblOutsideDiameter,
         ' and it is passed doubled as the ball pitch diameter.
-        dblMeanDiameter = (dblOutsideDiameter + dblBottomRingInsideDiameter) / 4
+        dblMeanRadius = (dblOutsideDiameter + dblBottomRingInsideDiameter) / 4
 
         tSSD = Utils.AddSpinShape(Parent)
         tSSD.cPart.Shape.Name = "BottomRing"
@@ -272,8 +272,8 @@ dblSphericalRollerEllipticalRatio:=dblArcRatio, dblSphericalRollerRotationAngle:
         objPath.SetStartPoint((dblBottomRingInsideDiameter / 2), 0)
         objPath.AddLineTo((dblOutsideDiameter / 2), 0)
         objPath.AddLineTo((dblOutsideDiameter / 2), dblMeanHeight)
-        objPath.AddLineTo(dblMeanDiameter + dblMeanRingThickness, dblMeanHeight)
-        objPath.AddArcTo(dblMeanDiameter - dblMeanRingThickness, dblMeanHeight, dblArcRatio)
+        objPath.AddLineTo(dblMeanRadius + dblMeanRingThickness, dblMeanHeight)
+        objPath.AddArcTo(dblMeanRadius - dblMeanRingThickness, dblMeanHeight, dblArcRatio)
         objPath.AddLineTo((dblBottomRingInsideDiameter / 2), dblMeanHeight)
         objPath.AddLineTo((dblBottomRingInsideDiameter / 2), 0)
 
@@ -291,12 +291,12 @@ dblSphericalRollerEllipticalRatio:=dblArcRatio, dblSphericalRollerRotationAngle:
         objPath = tSSD.objPath
 
         objPath.SetStartPoint((dblBoreDiameter / 2), (dblHeight / 2) - (dblMiddleRingThickness / 2))
-        objPath.AddLineTo(dblMeanDiameter - dblMeanRingDiff, (dblHeight / 2) - (dblMiddleRingThickness / 2))
-        objPath.AddArcTo(dblMeanDiameter + dblMeanRingDiff, (dblHeight / 2) - (dblMiddleRingThickness / 2), dblMeanArcRatio)
+        objPath.AddLineTo(dblMeanRadius - dblMeanRingDiff, (dblHeight / 2) - (dblMiddleRingThickness / 2))
+        objPath.AddArcTo(dblMeanRadius + dblMeanRingDiff, (dblHeight / 2) - (dblMiddleRingThickness / 2), dblMeanArcRatio)
         objPath.AddLineTo((dblOutsideDiameter / 2), (dblHeight / 2) - (dblMiddleRingThickness / 2))
         objPath.AddLineTo((dblOutsideDiameter / 2), (dblHeight / 2) + (dblMiddleRingThickness / 2))
-        objPath.AddLineTo(dblMeanDiameter + dblMeanRingDiff, (dblHeight / 2) + (dblMiddleRingThickness / 2))
-        objPath.AddArcTo(dblMeanDiameter - dblMeanRingDiff, (dblHeight / 2) + (dblMiddleRingThickness / 2), dblMeanArcRatio)
+        objPath.AddLineTo(dblMeanRadius + dblMeanRingDiff, (dblHeight / 2) + (dblMiddleRingThickness / 2))
+        objPath.AddArcTo(dblMeanRadius - dblMeanRingDiff, (dblHeight / 2) + (dblMiddleRingThickness / 2), dblMeanArcRatio)
         objPath.AddLineTo((dblBoreDiameter / 2), (dblHeight / 2) + (dblMiddleRingThickness / 2))
         objPath.AddLineTo((dblBoreDiameter / 2), (dblHeight / 2) - (dblMiddleRingThickness / 2))
 
@@ -310,8 +310,8 @@ dblSphericalRollerEllipticalRatio:=dblArcRatio, dblSphericalRollerRotationAngle:
         objPath = tSSD.objPath
 
         objPath.SetStartPoint((dblBottomRingInsideDiameter / 2), dblHeight - dblMeanHeight)
-        objPath.AddLineTo(dblMeanDiameter - dblMeanRingThickness, dblHeight - dblMeanHeight)
-        objPath.AddArcTo(dblMeanDiameter + dblMeanRingThickness, dblHeight - dblMeanHeight, dblArcRatio)
+        objPath.AddLineTo(dblMeanRadius - dblMeanRingThickness, dblHeight - dblMeanHeight)
+        objPath.AddArcTo(dblMeanRadius + dblMeanRingThickness, dblHeight - dblMeanHeight, dblArcRatio)
         objPath.AddLineTo((dblOutsideDiameter / 2), dblHeight - dblMeanHeight)
         objPath.AddLineTo((dblOutsideDiameter / 2), dblHeight)
         objPath.AddLineTo((dblBottomRingInsideDiameter / 2), dblHeight)
@@ -327,11 +327,11 @@ dblSphericalRollerEllipticalRatio:=dblArcRatio, dblSphericalRollerRotationAngle:
             If (iBallNumber >= 4) Then
                 intCount = iBallNumber
             Else
-                intCount = Utils.GetBallBearingCount(dblBallDiameter, (dblMeanDiameter * 2))
+                intCount = Utils.GetBallBearingCount(dblBallDiameter, (dblMeanRadius * 2))
             End If
-            CreateThrustBearings(Parent, intCount, dblBallOffset, dblBallDiameter, (dblMeanDiameter * 2), iShapeType)
+            CreateThrustBearings(Parent, intCount, dblBallOffset, dblBallDiameter, (dblMeanRadius * 2), iShapeType)
             ' The upper row mirrors the lower one, with its top dblBallOffset below the top face.
-            CreateThrustBearings(Parent, intCount, (dblHeight) - (dblBallOffset) - dblBallDiameter, dblBallDiameter, (dblMeanDiameter * 2), iShapeType)
+            CreateThrustBearings(Parent, intCount, (dblHeight) - (dblBallOffset) - dblBallDiameter, dblBallDiameter, (dblMeanRadius * 2), iShapeType)
         End If
 
         Utils.DestructSpinShapeData(tSSD)
