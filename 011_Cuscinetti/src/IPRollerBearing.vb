@@ -408,7 +408,7 @@ Public Class IPRollerBearing
             ' GetBOMInformation returns False on any exception, and then no dialog opens.
             If GetBOMInformation() Then
 
-                Dim objTrave As New dlgBearings
+                Dim frmBearings As New dlgBearings
 
                 objMainApp = objPart.application
                 Dim lngHwnd As Integer = objMainApp.hwnd
@@ -418,12 +418,12 @@ Public Class IPRollerBearing
 
                 ' The dialog opens even without a licence and receives that state through
                 ' LicenseExpired.
-                objTrave.LicenseExpired = Not (bLic)
-                objTrave.OnEdit = True
-                objTrave.ComponentToEdit = Me
-                objTrave.PartToEdit = objPart
+                frmBearings.LicenseExpired = Not (bLic)
+                frmBearings.OnEdit = True
+                frmBearings.ComponentToEdit = Me
+                frmBearings.PartToEdit = objPart
 
-                objTrave.Show(winOffset)
+                frmBearings.Show(winOffset)
 
             End If
         End If
