@@ -15,7 +15,6 @@ Module IPROInstallation
 
 
     <STAThread()> Public Function main(ByVal cmdArgs As String()) As Integer
-        Dim iRet As Integer = 0
         Dim strICList As String() = Nothing
         Dim strICListIV As String() = Nothing
         Dim strICListSP As String() = Nothing
@@ -310,8 +309,7 @@ Module IPROInstallation
         setUserRegisters()
 
 
-        iRet = 0
-        Return iRet
+        Return 0
     End Function
 
     '=====================================
