@@ -966,15 +966,9 @@ next_file:
         Return astrIronCAD
     End Function
     Private Function GetSelectedApplication() As Integer
-        Dim iReturn As Integer
-
-        iReturn = -1
-
         ' -1 means no version was chosen. PrintICDFIles then uses getLatestIronCADInstalled
         ' instead of a combo index.
-        iReturn = Val(GetSetting("IronPROXT", "ProductToRun", "SelectedVersion", -1))
-
-        Return iReturn
+        Return Val(GetSetting("IronPROXT", "ProductToRun", "SelectedVersion", -1))
 
     End Function
     Private Sub SetSelectedApplication(ByVal iIndex As Integer)
