@@ -272,15 +272,12 @@ Module Utils
 
   Function PageUnitsToCent(ByVal objPage As Object, ByVal dblValue As Double) As Double
     'converte l'unita' di massura usata nel page document in centimetri
-    Dim dblTemp As Double
     Dim oUtils As New ICAOCommon.UnitUtils
     ' Converts scene units to centimetres; InchesToPageUnits and ConvertMMtoScene convert the
     ' other way.
-    dblTemp = oUtils.ConvertUnits(objPage, dblValue, _
+    PageUnitsToCent = oUtils.ConvertUnits(objPage, dblValue, _
                                        ICAOCommon.UnitUtils.ICUnit.UNIT_PAGEUNITS, _
                                        ICAOCommon.UnitUtils.ICUnit.UNIT_CENTIMETERS)
-
-    PageUnitsToCent = dblTemp
     oUtils = Nothing
   End Function
 
