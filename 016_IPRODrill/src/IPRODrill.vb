@@ -207,7 +207,7 @@ Public Class IPRODrill
                                 objHoleVariables = pChildShapes.Item(i).InstanceShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
                                 If objHoleVariables.Variable(DordaTra.EyeVariableComponentVariables.triName, 1).Value = "PRODrillHole" Then
 
-                                    If objHoleVariables.Variable(CType(1, DordaTra.EyeVariableComponentVariables), 0).Value = lID Then
+                                    If objHoleVariables.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 0).Value = lID Then
                                         objHoleCollection.Add(pChildShapes.Item(i).InstanceShape, Nothing, Nothing, Nothing)
                                     End If
                                 End If

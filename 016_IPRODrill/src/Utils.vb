@@ -307,7 +307,7 @@ ERROR_IN_SIZEBOXTOPARENTTRANSFORM:
     Dim objVariable As Object
     ' The same seven variables are unlocked on two component types, type 5 and the
     ' position-and-anchor component.
-    objVariable = shape.Components(CType(5, DordaTra.EyeShapeComponentTypes)).Item(1)
+    objVariable = shape.Components(DordaTra.EyeShapeComponentTypes.triAnchor).Item(1)
     objVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triX).Lock = False   ' Position X
     objVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triY).Lock = False   ' Position Y
     objVariable.Variable(DordaTra.EyePositionAndAnchorComponentVariables.triZ).Lock = False   ' Position Z
@@ -355,10 +355,10 @@ ERROR_IN_SIZEBOXTOPARENTTRANSFORM:
     End If
     ' Three string entries and one number entry are written; anything reading this tag must use
     ' the same slots.
-    objIDVariable.Variable(CType(2, DordaTra.EyeVariableComponentVariables), 0).Value = "IPRODrill"
-    objIDVariable.Variable(CType(2, DordaTra.EyeVariableComponentVariables), 1).Value = "PRODrillHole"
-    objIDVariable.Variable(CType(2, DordaTra.EyeVariableComponentVariables), 2).Value = strParentPath
-    objIDVariable.Variable(CType(1, DordaTra.EyeVariableComponentVariables), 0).Value = iShapeTSID
+    objIDVariable.Variable(DordaTra.EyeVariableComponentVariables.triName, 0).Value = "IPRODrill"
+    objIDVariable.Variable(DordaTra.EyeVariableComponentVariables.triName, 1).Value = "PRODrillHole"
+    objIDVariable.Variable(DordaTra.EyeVariableComponentVariables.triName, 2).Value = strParentPath
+    objIDVariable.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 0).Value = iShapeTSID
   End Sub
 
     Public Sub mirrorTheMatrix(ByVal pMatrix As CX.ICMatrix4d, ByVal iMode As Long)
