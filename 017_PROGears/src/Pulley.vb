@@ -1177,7 +1177,7 @@ Err_Sub:
         If objHollowShape Is Nothing Then
             'Creo la shape e sketch posizionandolo sul piano XY
             objParamList = objParent.Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1)
-            objHollowShape = objParamList.Shapes(CType(6, DordaTra.EyeShapeTypes)).Add
+            objHollowShape = objParamList.Shapes(DordaTra.EyeShapeTypes.triTurnShape).Add
             objHollowShape.Name = "Hollows"
 
             objHollowProfile = objHollowShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Add
@@ -1277,7 +1277,7 @@ Err_Sub:
                 Dim objParamList, objFlanges2 As Object
 
                 objParamList = objParent.Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1)
-                objFlanges = objParamList.Shapes(CType(6, DordaTra.EyeShapeTypes)).Add
+                objFlanges = objParamList.Shapes(DordaTra.EyeShapeTypes.triTurnShape).Add
                 objFlanges.Name = "Flanges"
 
                 objFlanges2 = objFlanges.Components(DordaTra.EyeShapeComponentTypes.triVariable).Add

@@ -302,7 +302,7 @@ Partial Public Class dlgGears
                 ' steps. If every step interferes, the part stays at the last rotation.
                 For Angolo As Double = 0 To 360 / m_cBevel.NumeroDenti / 3 Step 0.5
                     If m_objShapePart.Page.CheckInterference(objTreeShape, objTreeShape1) Then
-                        m_objShapePart1.Rotate(CType(3, DordaTra.EyePositionAndAnchorComponentVariables), 0.5 * (Math.PI / 180))
+                        m_objShapePart1.Rotate(DordaTra.EyePositionAndAnchorComponentVariables.triZ, 0.5 * (Math.PI / 180))
                     Else
                         Exit For
                     End If
