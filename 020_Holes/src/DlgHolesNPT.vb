@@ -171,7 +171,7 @@ Public Class dlgHolesNPT
 
 
             If m_objPage.SelectedItems(EyeSelectedItemsTypes.triShape).Count > 0 Then
-                objSelectedFeature = m_objPage.SelectedItems(CType(32, EyeSelectedItemsTypes)).Item(1)
+                objSelectedFeature = m_objPage.SelectedItems(EyeSelectedItemsTypes.triTreeShape).Item(1)
                 oTempFeature = objSelectedFeature.instanceshape
 
                 'la testa oTempFeature deve essere un foro 

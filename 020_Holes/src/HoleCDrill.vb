@@ -690,10 +690,10 @@ Public Class HoleCDrill
         ' Returns Nothing when no part is given. Otherwise the new shape is built from the current
         ' field values, so those must be set before the call.
         If objPart Is Nothing = False Then
-            objIComponent = objPart.Components(CType(23, EyeShapeComponentTypes)).Item(1)
-            objIShape = objIComponent.Shapes(CType(6, EyeShapeTypes)).Add
-            objICompSketch = objIShape.Components(CType(14, EyeShapeComponentTypes)).Item(1)
-            objICompSketch.Variable(CType(1, EyeSolidComponentVariables)).Value = CType(1, EyeShapeOperationTypes)
+            objIComponent = objPart.Components(EyeShapeComponentTypes.triHistory).Item(1)
+            objIShape = objIComponent.Shapes(EyeShapeTypes.triTurnShape).Add
+            objICompSketch = objIShape.Components(EyeShapeComponentTypes.triSweep).Item(1)
+            objICompSketch.Variable(EyeSolidComponentVariables.triOperationType).Value = EyeShapeOperationTypes.triSubtract
             Me.UpdateShape(objIShape)
             CreateInPart = objIShape
         End If
@@ -786,16 +786,16 @@ Public Class HoleCDrill
         Dim ObjComp, ObjCompFolder As Object
         Dim ObjLink As Object = Nothing
         Dim iCurve As Integer
-        ObjComp = objShape.Components(CType(15, EyeShapeComponentTypes)).Item(1)
+        ObjComp = objShape.Components(EyeShapeComponentTypes.triProfile).Item(1)
         ObjCompFolder = ObjComp.Profile
-        For iCurve = 1 To ObjCompFolder.Components(CType(3, EyeShapeComponentTypes)).Count
-            ObjLink = ObjCompFolder.Components(CType(3, EyeShapeComponentTypes)).Item(iCurve)
+        For iCurve = 1 To ObjCompFolder.Components(EyeShapeComponentTypes.triPath).Count
+            ObjLink = ObjCompFolder.Components(EyeShapeComponentTypes.triPath).Item(iCurve)
             ' And binds tighter than Or. The loop stops at the first curve link whose Construction
             ' is none of 2, 4 or 8, or that has more than six curves. If no link matches, ObjLink
             ' is the last one visited.
-            If ObjLink.Construction <> CType(2, EyeScalarBTypes) And
-            ObjLink.Construction <> CType(4, EyeScalarBTypes) And
-            ObjLink.Construction <> CType(8, EyeScalarBTypes) Or
+            If ObjLink.Construction <> EyeScalarBTypes.triConstructionGeometry And
+            ObjLink.Construction <> EyeScalarBTypes.triInfiniteConstruction And
+            ObjLink.Construction <> EyeScalarBTypes.triReferencePath Or
             ObjLink.NumberOfCurves > 6 Then
                 Exit For
             End If
@@ -903,76 +903,76 @@ Public Class HoleCDrill
         Dim objCompVariables As Object
         ' Integer slot 1 holds 4 as a type marker. GetHoleData reads the component only when this
         ' slot is 4, so the two must change together.
-        If objShape.Components(CType(34, EyeShapeComponentTypes)).Count = 0 Then
-            objCompVariables = objShape.Components(CType(34, EyeShapeComponentTypes)).Add
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count = 0 Then
+            objCompVariables = objShape.Components(EyeShapeComponentTypes.triVariable).Add
         Else
-            objCompVariables = objShape.Components(CType(34, EyeShapeComponentTypes)).Item(1)
+            objCompVariables = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
         End If
         ' The ID is kept once known. A zero field falls back to the stored ID, and only when that
         ' is also zero is a new one generated. This keeps the ID stable across repeated saves of
         ' the same shape.
         If Me.m_lngCompID = 0 Then 'This is a new object
-            m_lngCompID = objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 2).Value
+            m_lngCompID = objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 2).Value
             If m_lngCompID = 0 Then  'Really a new object
                 m_lngCompID = Utils.GenerateUniqueID()
             End If
 
         End If
-        objCompVariables.Variable(CType(2, EyeVariableComponentVariables), 0).Value = "IronPRO"
-        objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 0).Value = 2009
-        objCompVariables.Variable(CType(2, EyeVariableComponentVariables), 1).Value = "HoleCounterDrill"
-        objCompVariables.Variable(CType(2, EyeVariableComponentVariables), 2).Value = ""
-        objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 0).Value = 2009
-        objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 1).Value = 4
-        objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 2).Value = CDbl(m_lngCompID)
+        objCompVariables.Variable(EyeVariableComponentVariables.triName, 0).Value = "IronPRO"
+        objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 0).Value = 2009
+        objCompVariables.Variable(EyeVariableComponentVariables.triName, 1).Value = "HoleCounterDrill"
+        objCompVariables.Variable(EyeVariableComponentVariables.triName, 2).Value = ""
+        objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 0).Value = 2009
+        objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 1).Value = 4
+        objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 2).Value = CDbl(m_lngCompID)
         ' CInt(True) is -1. GetHoleData reads any nonzero value back as True, so -1 round-trips.
-        objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 3).Value = CInt(m_bTypeGAS)
-        objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 4).Value = m_iTypeThread
-        objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 5).Value = m_iTypeToll
-        objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 19).Value = m_dblTaperAngle
+        objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 3).Value = CInt(m_bTypeGAS)
+        objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 4).Value = m_iTypeThread
+        objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 5).Value = m_iTypeToll
+        objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 19).Value = m_dblTaperAngle
         ' Slots 11 and 12 mean different things by hole type. For a thread they hold thread depth
         ' and pitch, with the depth in slot 9. For a plain hole they hold depth and HToll.
         ' GetHoleData mirrors this split, so both methods must change together.
         If m_bIsThread Then
             If m_bCallout Then
-                objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 6).Value = 3
+                objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 6).Value = 3
             Else
-                objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 6).Value = 1
+                objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 6).Value = 1
             End If
-            objCompVariables.Variable(CType(2, EyeVariableComponentVariables), 6).Value = m_strCallout
-            objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 11).Value = m_dblLF
-            objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 12).Value = m_dblP
-            objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 9).Value = m_dblL
+            objCompVariables.Variable(EyeVariableComponentVariables.triName, 6).Value = m_strCallout
+            objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 11).Value = m_dblLF
+            objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 12).Value = m_dblP
+            objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 9).Value = m_dblL
         Else
-            objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 6).Value = 0
-            objCompVariables.Variable(CType(2, EyeVariableComponentVariables), 6).Value = ""
-            objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 11).Value = Me.m_dblL
-            objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 12).Value = Me.m_dblHToll
+            objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 6).Value = 0
+            objCompVariables.Variable(EyeVariableComponentVariables.triName, 6).Value = ""
+            objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 11).Value = Me.m_dblL
+            objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 12).Value = Me.m_dblHToll
         End If
         If m_bIsThrough Then
-            objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 7).Value = 1
+            objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 7).Value = 1
             ' Str adds a leading space for positive numbers. Val in GetHoleData skips it and reads
             ' an empty string as 0.
-            objCompVariables.Variable(CType(2, EyeVariableComponentVariables), 7).Value = Str(m_MaxHitNumberInRayTest)
+            objCompVariables.Variable(EyeVariableComponentVariables.triName, 7).Value = Str(m_MaxHitNumberInRayTest)
         Else
-            objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 7).Value = 0
-            objCompVariables.Variable(CType(2, EyeVariableComponentVariables), 7).Value = ""
+            objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 7).Value = 0
+            objCompVariables.Variable(EyeVariableComponentVariables.triName, 7).Value = ""
         End If
-        objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 8).Value = m_dblAngPunta
-        objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 10).Value = m_dblD
-        objCompVariables.Variable(CType(2, EyeVariableComponentVariables), 13).Value = m_strNorma
-        objCompVariables.Variable(CType(2, EyeVariableComponentVariables), 14).Value = m_strCodice
-        objCompVariables.Variable(CType(2, EyeVariableComponentVariables), 15).Value = m_strDataFile 'No Longer Used
-        objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 16).Value = m_dblDInc
-        objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 17).Value = m_dblLInc
-        objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 18).Value = m_dblAInc
-        objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 25).Value = CInt(m_bCallP)
-        objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 26).Value = CInt(m_bCallTd)
-        objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 27).Value = CInt(m_bCallH)
-        objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 28).Value = CInt(m_bCallD1)
-        objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 29).Value = CInt(m_bCallC)
-        objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 50).Value = CInt(m_bIsImperial)
-        objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 51).Value = m_iThreadPerInch
+        objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 8).Value = m_dblAngPunta
+        objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 10).Value = m_dblD
+        objCompVariables.Variable(EyeVariableComponentVariables.triName, 13).Value = m_strNorma
+        objCompVariables.Variable(EyeVariableComponentVariables.triName, 14).Value = m_strCodice
+        objCompVariables.Variable(EyeVariableComponentVariables.triName, 15).Value = m_strDataFile 'No Longer Used
+        objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 16).Value = m_dblDInc
+        objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 17).Value = m_dblLInc
+        objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 18).Value = m_dblAInc
+        objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 25).Value = CInt(m_bCallP)
+        objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 26).Value = CInt(m_bCallTd)
+        objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 27).Value = CInt(m_bCallH)
+        objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 28).Value = CInt(m_bCallD1)
+        objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 29).Value = CInt(m_bCallC)
+        objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 50).Value = CInt(m_bIsImperial)
+        objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 51).Value = m_iThreadPerInch
     End Sub
 
     'Retrieves the custom attributes from variable form into the class instance
@@ -980,56 +980,56 @@ Public Class HoleCDrill
         Dim objCompVariables As Object
         ' Returns False, leaving fields untouched, when there is no variable component or the
         ' marker in slot 1 is not 4.
-        If objShape.Components(CType(34, EyeShapeComponentTypes)).Count > 0 Then
-            objCompVariables = objShape.Components(CType(34, EyeShapeComponentTypes)).Item(1)
-            If objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 1).Value = 4 Then
-                m_lngCompID = objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 2).Value
-                m_bTypeGAS = objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 3).Value
-                m_iTypeThread = objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 4).Value
-                m_iTypeToll = objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 5).Value
-                m_dblTaperAngle = objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 19).Value
+        If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
+            objCompVariables = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
+            If objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 1).Value = 4 Then
+                m_lngCompID = objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 2).Value
+                m_bTypeGAS = objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 3).Value
+                m_iTypeThread = objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 4).Value
+                m_iTypeToll = objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 5).Value
+                m_dblTaperAngle = objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 19).Value
                 ' Slot 6 holds 0 for a plain hole, 1 for a thread without callout and 3 for a
                 ' thread with callout. The same value becomes m_lDwgTransferFlags, so a threaded
                 ' hole read back has transfer flags of 1 or 3 and bit 2 set only when the callout
                 ' is on.
-                If objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 6).Value > 0 Then
+                If objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 6).Value > 0 Then
                     Me.m_bIsThread = True
-                    m_lDwgTransferFlags = objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 6).Value
-                    If objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 6).Value = 3 Then
+                    m_lDwgTransferFlags = objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 6).Value
+                    If objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 6).Value = 3 Then
                         m_bCallout = True
                     Else : m_bCallout = False
                     End If
-                    m_strCallout = objCompVariables.Variable(CType(2, EyeVariableComponentVariables), 6).Value
-                    m_dblLF = objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 11).Value
-                    m_dblP = objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 12).Value
-                    m_dblL = objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 9).Value
+                    m_strCallout = objCompVariables.Variable(EyeVariableComponentVariables.triName, 6).Value
+                    m_dblLF = objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 11).Value
+                    m_dblP = objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 12).Value
+                    m_dblL = objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 9).Value
                 Else
                     m_bIsThread = False
                     m_bCallout = False
                     m_strCallout = ""
-                    m_dblL = objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 11).Value
-                    m_dblP = objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 12).Value
+                    m_dblL = objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 11).Value
+                    m_dblP = objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 12).Value
                     ' Plain holes keep HToll in the pitch slot. The threaded branch does not read
                     ' HToll.
                     m_dblHToll = m_dblP
                 End If
-                Me.m_bIsThrough = objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 7).Value
-                Me.m_MaxHitNumberInRayTest = Val(objCompVariables.Variable(CType(2, EyeVariableComponentVariables), 7).Value)
-                Me.m_dblAngPunta = objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 8).Value
-                Me.m_dblD = objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 10).Value
-                Me.m_strNorma = objCompVariables.Variable(CType(2, EyeVariableComponentVariables), 13).Value
-                Me.m_strCodice = objCompVariables.Variable(CType(2, EyeVariableComponentVariables), 14).Value
-                Me.m_strDataFile = objCompVariables.Variable(CType(2, EyeVariableComponentVariables), 15).Value
-                Me.m_dblDInc = objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 16).Value
-                Me.m_dblLInc = objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 17).Value
-                Me.m_dblAInc = objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 18).Value
-                Me.m_bCallP = objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 25).Value
-                Me.m_bCallTd = objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 26).Value
-                Me.m_bCallH = objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 27).Value
-                Me.m_bCallD1 = objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 28).Value
-                Me.m_bCallC = objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 29).Value
-                m_bIsImperial = objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 50).Value
-                m_iThreadPerInch = objCompVariables.Variable(CType(1, EyeVariableComponentVariables), 51).Value
+                Me.m_bIsThrough = objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 7).Value
+                Me.m_MaxHitNumberInRayTest = Val(objCompVariables.Variable(EyeVariableComponentVariables.triName, 7).Value)
+                Me.m_dblAngPunta = objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 8).Value
+                Me.m_dblD = objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 10).Value
+                Me.m_strNorma = objCompVariables.Variable(EyeVariableComponentVariables.triName, 13).Value
+                Me.m_strCodice = objCompVariables.Variable(EyeVariableComponentVariables.triName, 14).Value
+                Me.m_strDataFile = objCompVariables.Variable(EyeVariableComponentVariables.triName, 15).Value
+                Me.m_dblDInc = objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 16).Value
+                Me.m_dblLInc = objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 17).Value
+                Me.m_dblAInc = objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 18).Value
+                Me.m_bCallP = objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 25).Value
+                Me.m_bCallTd = objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 26).Value
+                Me.m_bCallH = objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 27).Value
+                Me.m_bCallD1 = objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 28).Value
+                Me.m_bCallC = objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 29).Value
+                m_bIsImperial = objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 50).Value
+                m_iThreadPerInch = objCompVariables.Variable(EyeVariableComponentVariables.triNumber, 51).Value
                 GetHoleData = True
             End If
         End If

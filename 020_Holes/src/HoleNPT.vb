@@ -362,9 +362,9 @@ Public Class HoleNPT
         Dim DC As New ICAOCommon.UnitUtils
 
         If bIsImperial = False Then
-            ConvertUserToSystem = DC.ConvertUnits(Nothing, Value, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, CType(11, ICAOCommon.UnitUtils.ICUnit))
+            ConvertUserToSystem = DC.ConvertUnits(Nothing, Value, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
         Else
-            ConvertUserToSystem = DC.ConvertUnits(Nothing, Value, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, CType(11, ICAOCommon.UnitUtils.ICUnit))
+            ConvertUserToSystem = DC.ConvertUnits(Nothing, Value, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_SYSTEM_LENGTH_UNITS)
         End If
 
         DC = Nothing
@@ -601,7 +601,7 @@ Public Class HoleNPT
             objComp = objPart.Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1)
             objIShapeTmp = objComp.Shapes(DordaTra.EyeShapeTypes.triTurnShape).Add
             objVarComp = objIShapeTmp.Components(DordaTra.EyeShapeComponentTypes.triSweep).Item(1)
-            objVarComp.Variable(CType(1, DordaTra.EyeSolidComponentVariables)).Value = DordaTra.EyeShapeOperationTypes.triSubtract
+            objVarComp.Variable(DordaTra.EyeSolidComponentVariables.triOperationType).Value = DordaTra.EyeShapeOperationTypes.triSubtract
             ' Crea l'elemento Hole scrivendo le variabili standard e i valori di proprieta utente
             UpdateShape(objIShapeTmp)
             objIShape = objIShapeTmp
@@ -820,52 +820,52 @@ Public Class HoleNPT
         ' An ID already in memory is kept. Otherwise the one stored on the shape is reused, and
         ' only a shape without one gets a new ID, so editing never renumbers a hole.
         If m_lngCompID = 0 Then
-            m_lngCompID = btf.Variable(CType(1, DordaTra.EyeVariableComponentVariables), 2).Value
+            m_lngCompID = btf.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 2).Value
             If m_lngCompID = 0 Then
                 m_lngCompID = Utils.GenerateUniqueID()
             End If
         End If
-        btf.Variable(CType(2, DordaTra.EyeVariableComponentVariables), 0).Value = "IronPRO"
-        btf.Variable(CType(1, DordaTra.EyeVariableComponentVariables), 0).Value = 2009
+        btf.Variable(DordaTra.EyeVariableComponentVariables.triName, 0).Value = "IronPRO"
+        btf.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 0).Value = 2009
 
-        btf.Variable(CType(2, DordaTra.EyeVariableComponentVariables), 1).Value = "HoleNPT"
-        btf.Variable(CType(2, DordaTra.EyeVariableComponentVariables), 2).Value = ""
-        btf.Variable(CType(1, DordaTra.EyeVariableComponentVariables), 0).Value = 2009
+        btf.Variable(DordaTra.EyeVariableComponentVariables.triName, 1).Value = "HoleNPT"
+        btf.Variable(DordaTra.EyeVariableComponentVariables.triName, 2).Value = ""
+        btf.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 0).Value = 2009
 
 
         ' This marker is what GetHoleData checks before reading anything else.
-        btf.Variable(CType(1, DordaTra.EyeVariableComponentVariables), 1).Value = 1
+        btf.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 1).Value = 1
         ' The ID is stored as a Double, and Long values above 2^53 would not read back exactly.
-        btf.Variable(CType(1, DordaTra.EyeVariableComponentVariables), 2).Value = CDbl(m_lngCompID)
+        btf.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 2).Value = CDbl(m_lngCompID)
 
-        btf.Variable(CType(1, DordaTra.EyeVariableComponentVariables), 19).Value = m_dblTaperAngle
+        btf.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 19).Value = m_dblTaperAngle
 
         ' Flusso dati
         If m_bCallout Then
             ' 3 marks the callout as shown and 1 as hidden. GetHoleData reads this slot back into
             ' both TransferFlags and isCallout.
-            btf.Variable(CType(1, DordaTra.EyeVariableComponentVariables), 6).Value = 3
+            btf.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 6).Value = 3
         Else
-            btf.Variable(CType(1, DordaTra.EyeVariableComponentVariables), 6).Value = 1
+            btf.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 6).Value = 1
         End If
-        btf.Variable(CType(2, DordaTra.EyeVariableComponentVariables), 6).Value = m_strCallout
-        btf.Variable(CType(1, DordaTra.EyeVariableComponentVariables), 11).Value = m_dblLF ' Profondit filettatura
-        btf.Variable(CType(1, DordaTra.EyeVariableComponentVariables), 12).Value = m_dblP ' Passo filettatura
+        btf.Variable(DordaTra.EyeVariableComponentVariables.triName, 6).Value = m_strCallout
+        btf.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 11).Value = m_dblLF ' Profondit filettatura
+        btf.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 12).Value = m_dblP ' Passo filettatura
 
-        btf.Variable(CType(1, DordaTra.EyeVariableComponentVariables), 9).Value = m_dblL ' Profondit foro
-        btf.Variable(CType(1, DordaTra.EyeVariableComponentVariables), 7).Value = 0
-        btf.Variable(CType(2, DordaTra.EyeVariableComponentVariables), 7).Value = ""
-        btf.Variable(CType(1, DordaTra.EyeVariableComponentVariables), 8).Value = 0
-        btf.Variable(CType(1, DordaTra.EyeVariableComponentVariables), 10).Value = m_dblD ' Torna il diametro senza dover fare la somma
-        btf.Variable(CType(2, DordaTra.EyeVariableComponentVariables), 13).Value = m_strNorma  ' Normativa
-        btf.Variable(CType(2, DordaTra.EyeVariableComponentVariables), 14).Value = m_strCodice ' sigla della sezione
-        btf.Variable(CType(2, DordaTra.EyeVariableComponentVariables), 15).Value = m_strDataFile
+        btf.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 9).Value = m_dblL ' Profondit foro
+        btf.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 7).Value = 0
+        btf.Variable(DordaTra.EyeVariableComponentVariables.triName, 7).Value = ""
+        btf.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 8).Value = 0
+        btf.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10).Value = m_dblD ' Torna il diametro senza dover fare la somma
+        btf.Variable(DordaTra.EyeVariableComponentVariables.triName, 13).Value = m_strNorma  ' Normativa
+        btf.Variable(DordaTra.EyeVariableComponentVariables.triName, 14).Value = m_strCodice ' sigla della sezione
+        btf.Variable(DordaTra.EyeVariableComponentVariables.triName, 15).Value = m_strDataFile
 
         ' IsImperial selects the unit of diameter and pitch. UnitLenght, in the next slot, selects
         ' the unit of depth and thread depth.
-        btf.Variable(CType(1, DordaTra.EyeVariableComponentVariables), 20).Value = CInt(m_bIsImperial)
-        btf.Variable(CType(1, DordaTra.EyeVariableComponentVariables), 21).Value = m_iUnitLenght
-        btf.Variable(CType(1, DordaTra.EyeVariableComponentVariables), 22).Value = m_iThreadType
+        btf.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 20).Value = CInt(m_bIsImperial)
+        btf.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 21).Value = m_iUnitLenght
+        btf.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 22).Value = m_iThreadType
     End Sub
 
     ''' <summary>
@@ -877,32 +877,32 @@ Public Class HoleNPT
         If objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
             Dim compTablevar As Object
             compTablevar = objShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Item(1)
-            If compTablevar.Variable(CType(1, DordaTra.EyeVariableComponentVariables), 1).value = 1 Then
-                m_lngCompID = compTablevar.Variable(CType(1, DordaTra.EyeVariableComponentVariables), 2).Value
-                m_dblTaperAngle = compTablevar.Variable(CType(1, DordaTra.EyeVariableComponentVariables), 19).Value
+            If compTablevar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 1).value = 1 Then
+                m_lngCompID = compTablevar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 2).Value
+                m_dblTaperAngle = compTablevar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 19).Value
                 ' A zero or negative value in slot 6 keeps the previous TransferFlags and
                 ' isCallout. Only the value 3 turns the callout on.
-                If compTablevar.Variable(CType(1, DordaTra.EyeVariableComponentVariables), 6).Value > 0 Then
-                    m_lDwgTransferFlags = compTablevar.Variable(CType(1, DordaTra.EyeVariableComponentVariables), 6).Value
-                    If compTablevar.Variable(CType(1, DordaTra.EyeVariableComponentVariables), 6).Value = 3 Then
+                If compTablevar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 6).Value > 0 Then
+                    m_lDwgTransferFlags = compTablevar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 6).Value
+                    If compTablevar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 6).Value = 3 Then
                         m_bCallout = True
                     Else
                         m_bCallout = False
                     End If
                 End If
-                m_strCallout = compTablevar.Variable(CType(2, DordaTra.EyeVariableComponentVariables), 6).Value
-                m_dblLF = compTablevar.Variable(CType(1, DordaTra.EyeVariableComponentVariables), 11).Value ' Profondit filettatura
-                m_dblP = compTablevar.Variable(CType(1, DordaTra.EyeVariableComponentVariables), 12).Value ' Passo filettatura
-                m_dblL = compTablevar.Variable(CType(1, DordaTra.EyeVariableComponentVariables), 9).Value ' Profondit foro
-                m_dblD = compTablevar.Variable(CType(1, DordaTra.EyeVariableComponentVariables), 10).Value ' Torna il diametro senza dover fare la somma
-                m_strNorma = compTablevar.Variable(CType(2, DordaTra.EyeVariableComponentVariables), 13).Value ' Normativa
-                m_strCodice = compTablevar.Variable(CType(2, DordaTra.EyeVariableComponentVariables), 14).Value ' sigla della sezione
-                m_strDataFile = compTablevar.Variable(CType(2, DordaTra.EyeVariableComponentVariables), 15).Value
+                m_strCallout = compTablevar.Variable(DordaTra.EyeVariableComponentVariables.triName, 6).Value
+                m_dblLF = compTablevar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 11).Value ' Profondit filettatura
+                m_dblP = compTablevar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 12).Value ' Passo filettatura
+                m_dblL = compTablevar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 9).Value ' Profondit foro
+                m_dblD = compTablevar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10).Value ' Torna il diametro senza dover fare la somma
+                m_strNorma = compTablevar.Variable(DordaTra.EyeVariableComponentVariables.triName, 13).Value ' Normativa
+                m_strCodice = compTablevar.Variable(DordaTra.EyeVariableComponentVariables.triName, 14).Value ' sigla della sezione
+                m_strDataFile = compTablevar.Variable(DordaTra.EyeVariableComponentVariables.triName, 15).Value
                 ' SetHoleData stores True as -1 through CInt, and any non-zero value reads back as
                 ' True.
-                m_bIsImperial = compTablevar.Variable(CType(1, DordaTra.EyeVariableComponentVariables), 20).Value
-                m_iUnitLenght = compTablevar.Variable(CType(1, DordaTra.EyeVariableComponentVariables), 21).Value
-                m_iThreadType = compTablevar.Variable(CType(1, DordaTra.EyeVariableComponentVariables), 22).Value
+                m_bIsImperial = compTablevar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 20).Value
+                m_iUnitLenght = compTablevar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 21).Value
+                m_iThreadType = compTablevar.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 22).Value
 
                 Dim dblR As Double = 0.0
                 Dim objProfileCyl

@@ -370,7 +370,7 @@ Module MultiHoles
         getHoleRotation(objPart.Page, cIZPoint, cIZDir, drx, dry, drz, daxisangle)
         Utils.SetShapeRotation(objNewHole, drx, dry, drz, daxisangle)
         objNewHole.update()
-        objPart.Components(CType(23, DordaTra.EyeShapeComponentTypes)).Item(1).Shapes.Item(1).Update()
+        objPart.Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1).Shapes.Item(1).Update()
         objPart.Page.Update()
         SetHoleMoveBehavior(objNewHole)
     End Sub
@@ -526,7 +526,7 @@ Module MultiHoles
                     Exit For
                 ElseIf result IsNot Nothing Then
                     Exit For
-                ElseIf pChildShapes.Item(index).InstanceShape.Type = CType(1, DordaTra.EyeShapeTypes) Then
+                ElseIf pChildShapes.Item(index).InstanceShape.Type = DordaTra.EyeShapeTypes.triGroupShape Then
                     result = findTShapeInScene(pChildShapes.Item(index).ChildShapes, lId)
                 End If
                 If result IsNot Nothing Then Exit For
@@ -591,13 +591,13 @@ Module MultiHoles
         Dim fmrule As Object
         ' Reuses the existing component of this type if there is one, so repeated calls do not
         ' stack components.
-        If objShape.Components(CType(25, DordaTra.EyeShapeComponentTypes)).Count = 0 Then
-            fmrule = objShape.Components(CType(25, DordaTra.EyeShapeComponentTypes)).Add
+        If objShape.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Count = 0 Then
+            fmrule = objShape.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Add
         Else
-            fmrule = objShape.Components(CType(25, DordaTra.EyeShapeComponentTypes)).Item(1)
+            fmrule = objShape.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Item(1)
         End If
 
-        fmrule.Variable(CType(1, DordaTra.EyeBehaviorComponentVariables)).Value = 4
+        fmrule.Variable(DordaTra.EyeBehaviorComponentVariables.triMoveControl).Value = 4
         ' The two shifts cancel, so the hole ends where it was placed. Dropping only one would
         ' move it one unit along X.
         objShape.Shift(1, 0, 0, True)

@@ -610,16 +610,16 @@ Partial Public Class dlgHoles
             Dim objFeatures As Object
             Dim objHoleLoop As Object
 
-            objComponents = m_objPartToDrill.Components(CType(23, EyeShapeComponentTypes))
+            objComponents = m_objPartToDrill.Components(EyeShapeComponentTypes.triHistory)
             ' Only the shapes of the first item in the component collection are scanned. The
             ' collection is 1-based.
             For iCD As Integer = 1 To objComponents.Item(1).Shapes.Count
                 objFeatures = objComponents.Item(1).Shapes.Item(iCD)
-                If objFeatures.Type = CType(6, EyeShapeTypes) Then
-                    objHoleLoop = objFeatures.Components(CType(14, EyeShapeComponentTypes)).Item(1)
+                If objFeatures.Type = EyeShapeTypes.triTurnShape Then
+                    objHoleLoop = objFeatures.Components(EyeShapeComponentTypes.triSweep).Item(1)
                     ' Only shapes whose first component meets this operation test become tree
                     ' entries. All others are skipped without affecting the list.
-                    If objHoleLoop.Variable(CType(1, EyeSolidComponentVariables)).value = CType(1, EyeShapeOperationTypes) Then
+                    If objHoleLoop.Variable(EyeSolidComponentVariables.triOperationType).value = EyeShapeOperationTypes.triSubtract Then
                         iHoleType = Utils.GetHoleType(objFeatures)
                         ' A threaded hole adds 4 to its type. For example, type 2 threaded becomes
                         ' 6, and its image and tag become 5.
