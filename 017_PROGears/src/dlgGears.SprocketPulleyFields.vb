@@ -384,7 +384,7 @@ Partial Public Class dlgGears
         ' Cleared here because only the bevel case sets a second shape.
         m_objShapePart1 = Nothing
         Select Case i
-            Case 0 ' Spur
+            Case FamilyType.fcSpur ' Spur
                 TabTypes.Tabs(0).Visible = True
                 TabTypes.SelectedTab = TabTypes.Tabs(0)
                 TabTypes.Tabs(1).Visible = False
@@ -410,7 +410,7 @@ Partial Public Class dlgGears
 
                 dialogSpurUpdate()
                 m_bDontUpdate = False
-            Case 1 ' Rack
+            Case FamilyType.fcRack ' Rack
                 TabTypes.Tabs(0).Visible = False
                 TabTypes.Tabs(1).Visible = True
                 TabTypes.SelectedTab = TabTypes.Tabs(1)
@@ -433,7 +433,7 @@ Partial Public Class dlgGears
 
                 dialogRackUpdate()
                 m_bDontUpdate = False
-            Case 2 ' Bevel 
+            Case FamilyType.fcBevel ' Bevel 
                 TabTypes.Tabs(0).Visible = False
                 TabTypes.Tabs(1).Visible = False
                 TabTypes.Tabs(2).Visible = True
@@ -483,7 +483,7 @@ Partial Public Class dlgGears
 
                 dialogBevelUpdate()
                 m_bDontUpdate = False
-            Case 3 ' Sprocket
+            Case FamilyType.fcSprocket ' Sprocket
                 TabTypes.Tabs(0).Visible = False
                 TabTypes.Tabs(1).Visible = False
                 TabTypes.Tabs(2).Visible = False
@@ -510,7 +510,7 @@ Partial Public Class dlgGears
 
                 dialogSprocketUpdate()
                 m_bDontUpdate = False
-            Case 4 ' Pulley
+            Case FamilyType.fcPulley ' Pulley
                 TabTypes.Tabs(0).Visible = False
                 TabTypes.Tabs(1).Visible = False
                 TabTypes.Tabs(2).Visible = False

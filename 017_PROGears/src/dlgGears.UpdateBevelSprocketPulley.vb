@@ -526,20 +526,20 @@ Partial Public Class dlgGears
         If NormeFolder.EndsWith("\") = False Then NormeFolder = NormeFolder & "\"
         Dim IniFile As String = NormeFolder
         Select Case TabTypes.SelectedTab.Index
-            Case 0
+            Case UNIType.UNI_SPUR
                 IniFile = IniFile & "Norme\Gears\Spurs\Main_Spurs.ini"
-            Case 1
+            Case UNIType.UNI_RACK
                 IniFile = IniFile & "Norme\Gears\Racks\Main_Racks.ini"
-            Case 2
+            Case UNIType.UNI_BEVEL
                 IniFile = IniFile & "Norme\Gears\Bevels\Main_Bevels.ini"
-            Case 3
+            Case UNIType.UNI_SPROCHET
                 ' Sprocket model 0 is the pinion set; any other index uses the plate wheel set.
                 If ComboSprocketModel.SelectedIndex = 0 Then
                     IniFile = IniFile & "Norme\Gears\Sprockets\Pinion\Main_Sprockets.ini"
                 Else
                     IniFile = IniFile & "Norme\Gears\Sprockets\Wheel\Main_PlateWheels.ini"
                 End If
-            Case 4
+            Case UNIType.UNI_PULLEY
                 Dim sFamily As String
 
                 ' With no family selected, the path has an empty folder segment and the file check
@@ -573,19 +573,19 @@ Partial Public Class dlgGears
         If NormeFolder.EndsWith("\") = False Then NormeFolder = NormeFolder & "\"
         Dim IniFile As String = NormeFolder
         Select Case TabTypes.SelectedTab.Index
-            Case 0
+            Case UNIType.UNI_SPUR
                 IniFile = IniFile & "Norme\Gears\Spurs\" & m_cSpur.FileData
-            Case 1
+            Case UNIType.UNI_RACK
                 IniFile = IniFile & "Norme\Gears\Racks\" & m_cRack.FileData
-            Case 2
+            Case UNIType.UNI_BEVEL
                 IniFile = IniFile & "Norme\Gears\Bevels\" & m_cBevel.FileData
-            Case 3
+            Case UNIType.UNI_SPROCHET
                 If ComboSprocketModel.SelectedIndex = 0 Then
                     IniFile = IniFile & "Norme\Gears\Sprockets\Pinion\" & m_cSprocket.FileData
                 Else
                     IniFile = IniFile & "Norme\Gears\Sprockets\Wheel\" & m_cSprocket.FileData
                 End If
-            Case 4
+            Case UNIType.UNI_PULLEY
                 ' The pulley folder here comes from m_cPulley.Type, not from the family combo used
                 ' for the main file.
                 IniFile = IniFile & "Norme\Gears\Pulleys\" & m_cPulley.Type & "\" & m_cPulley.FileData
