@@ -228,7 +228,7 @@ Public Class IPRODrill
 
         m_objPage = objTShapeDrilling.instanceshape.page
         ' An empty array makes no calls. Nothing entries are skipped.
-        For iDrill As Integer = 0 To CType(objTShapesToDrill.Length - 1, Integer)
+        For iDrill As Integer = 0 To objTShapesToDrill.Length - 1
             Dim objPartToDrill As Object = objTShapesToDrill(iDrill)
             If Not objPartToDrill Is Nothing Then
                 ' When this runs without a status dialog having been set up, ApplyHolesToElement
