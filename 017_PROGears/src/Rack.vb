@@ -780,7 +780,7 @@ Public Class Rack
                         objICADPartCustom.GetAt(lCount, strData, strTitle)
                         m_tDCustoms(lCount) = New tCustomData With {
                             .strTitle = strData,
-                            .strValue = CStr(strTitle)
+                            .strValue = strTitle
                         }
                     Catch ex As Exception
                     End Try
