@@ -63,7 +63,7 @@ Public Class dlgHolesNPT
 
     Private Sub dlgHolesNPT_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         ' Defaults to on. Any nonzero stored value checks the toggle.
-        ToggleTriBall.Checked = CBool(CDbl(Val(GetSetting("IronPROXT-HolesNPT", "Dialog", "TriBall", 1))))
+        ToggleTriBall.Checked = CBool(Val(GetSetting("IronPROXT-HolesNPT", "Dialog", "TriBall", 1)))
 
         Me.Top = CInt(Val(GetSetting("IronPROXT-HolesNPT", "Dialog", "Top", CStr(Me.Top))))
         Me.Left = CInt(Val(GetSetting("IronPROXT-HolesNPT", "Dialog", "Left", CStr(Me.Left))))

@@ -12,7 +12,7 @@ Partial Public Class dlgHoles
 
         ' The default "1" turns TriBall on at first run; any nonzero saved value counts as
         ' checked.
-        ToggleTriBall.Checked = Val(GetSetting("IronPROXT-Holes", "Dialog", "TriBall", CStr(1))) <> 0
+        ToggleTriBall.Checked = Val(GetSetting("IronPROXT-Holes", "Dialog", "TriBall", "1")) <> 0
 
         Me.Top = Val(GetSetting("IronPROXT-Holes", "Dialog", "Top", CStr(Me.Top)))
         Me.Left = Val(GetSetting("IronPROXT-Holes", "Dialog", "Left", CStr(Me.Left)))
@@ -61,7 +61,7 @@ Partial Public Class dlgHoles
         m_bOnInit = True
         m_bOnStartup = True
 
-        ComboUOM.SelectedIndex = CInt(GetSetting("IronPROXT-Holes", "Holes", "UOM", CStr(0)))
+        ComboUOM.SelectedIndex = CInt(GetSetting("IronPROXT-Holes", "Holes", "UOM", "0"))
 
 
         'Populate the diameter combobox

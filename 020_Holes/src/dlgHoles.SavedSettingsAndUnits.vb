@@ -162,7 +162,7 @@ Partial Public Class dlgHoles
         ' Val reads only "." as a decimal point and stops at the first other character, so commas
         ' are turned into dots first. Without this, "8,5" would read as 8. Text that is not
         ' numeric gives 0.
-        Dim dRealDiam As Double = CDbl(Val(Me.ComboSTDDim.Text.Replace(",", ".")))
+        Dim dRealDiam As Double = Val(Me.ComboSTDDim.Text.Replace(",", "."))
 
         If Me.TabType.SelectedIndex = 0 Then
             If Me.ToggleToll.Checked Then
@@ -174,12 +174,12 @@ Partial Public Class dlgHoles
             End If
         Else
             ''on threads it's better to remove the  pitch to the nomial diameter
-            dRealDiam = dRealDiam - CDbl(Val(Me.txtPitch.Text.Replace(",", ".")))
+            dRealDiam = dRealDiam - Val(Me.txtPitch.Text.Replace(",", "."))
         End If
 
         ' The label is filled through an implicit conversion that uses the current culture, so it
         ' may show a comma.
-        Me.lblDReal.Text = CDbl(dRealDiam)
+        Me.lblDReal.Text = dRealDiam
     End Sub
 
     Private Sub btnLoadSettings_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLoadSettings.Click
@@ -193,7 +193,7 @@ Partial Public Class dlgHoles
 
         ' The counterbore size is looked up from the nominal diameter. Depth is written only for
         ' counterbores.
-        If (DataUtils.getIncassoValue(CDbl(Val(Me.ComboSTDDim.Text.Replace(",", "."))), dCBoreDiameter, dCBoreDepth, Me.ComboUOM.SelectedIndex)) Then
+        If (DataUtils.getIncassoValue(Val(Me.ComboSTDDim.Text.Replace(",", ".")), dCBoreDiameter, dCBoreDepth, Me.ComboUOM.SelectedIndex)) Then
 
             Me.ComboCounterDiameter.Text = dCBoreDiameter.ToString.Replace(",", ".")
 
