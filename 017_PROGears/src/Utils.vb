@@ -377,7 +377,7 @@ Module Utils
                     Exit Function
                 End If
 
-                'issue3054 - group shapes may be applied for compound shapes- In such case we need to check for 'eyeShapeFlag_IsMultiShape'  flag in compound shapes
+                'Group shapes may be applied for compound shapes- In such case we need to check for 'eyeShapeFlag_IsMultiShape'  flag in compound shapes
                 If (pChildShapes.Item(ii).InstanceShape.Type = DordaTra.EyeShapeTypes.triGroupShape Or pChildShapes.Item(ii).InstanceShape.Type = DordaTra.EyeShapeTypes.triCompoundShape) Then
                     'if shape is a subpart or a multishape then dig deeper in the heirarchy.
                     XFormShapeToTreeShape = XFormShapeToTreeShape(pChildShapes.Item(ii).ChildShapes, pShape)
@@ -412,7 +412,7 @@ Module Utils
                     Exit Function
                 End If
 
-                'issue3054 - group shapes may be applied for compound shapes- In such case we need to check for 'eyeShapeFlag_IsMultiShape'  flag in compound shapes
+                'Group shapes may be applied for compound shapes- In such case we need to check for 'eyeShapeFlag_IsMultiShape'  flag in compound shapes
                 If (pChildShapes.Item(ii).InstanceShape.Type = DordaTra.EyeShapeTypes.triGroupShape) Then
                     findTShapeInScene = findTShapeInScene(pChildShapes.Item(ii).ChildShapes, lID)
                 End If
@@ -675,7 +675,6 @@ Module Utils
             sProgGearFolder = sProgGearFolder + "\"
         End If
 
-        '/ << issue 2023 >>
         Select Case itype
             Case 1
                 searchImage = sProgGearFolder + "Images\vGearTeeth.jpg"
