@@ -1,4 +1,0 @@
-Partial Class dlgGears
-    Inherits System.Windows.Forms.Form
-
-End Class
