@@ -170,7 +170,7 @@ Partial Public Class dlgGears
             If ComboRackDIM.SelectedIndex >= 0 Then SaveSetting("IronPROXT-Gears", "Gears", "RackDim", ComboRackDIM.SelectedIndex)
             ' The raw text is saved, not the number. Empty text passes because Val("") is 0, and
             ' it reads back as 0. Text that starts with a minus sign is not saved.
-            If Val(txtRackLength.Text) >= 0 Then SaveSetting("IronPROXT-Gears", "Gears", "RackLength", CStr(txtRackLength.Text))
+            If Val(txtRackLength.Text) >= 0 Then SaveSetting("IronPROXT-Gears", "Gears", "RackLength", txtRackLength.Text)
             If ComboBevelType.SelectedIndex >= 0 Then SaveSetting("IronPROXT-Gears", "Gears", "BevelType", ComboBevelType.SelectedIndex)
             If ComboBevelRate.SelectedIndex >= 0 Then SaveSetting("IronPROXT-Gears", "Gears", "BevelRate", CStr(ComboBevelRate.SelectedIndex))
             If ComboNumCorone.SelectedIndex >= 0 Then SaveSetting("IronPROXT-Gears", "Gears", "ComboNumCorone", ComboNumCorone.SelectedIndex)
