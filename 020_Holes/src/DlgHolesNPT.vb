@@ -243,7 +243,7 @@ Public Class dlgHolesNPT
         Dim oTN As ThreadNormative = Nothing
 
         oTN = CType(ComboNormative.SelectedItem, ThreadNormative)
-        populateComboNPT(comboNPTDim, CStr(oTN.FileName))
+        populateComboNPT(comboNPTDim, oTN.FileName)
         ComboLength.Items.Clear()
 
         For i As Integer = 0 To comboNPTDim.Items.Count - 1

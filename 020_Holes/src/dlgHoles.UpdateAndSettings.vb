@@ -32,7 +32,7 @@ Partial Public Class dlgHoles
             ' first character it cannot parse. Swapping commas first makes "12,5" give 12.5
             ' instead of 12. Empty text gives 0.
             dblDiameter = Val(ComboSTDDim.Text.Replace(",", "."))
-            objHole.Code = CStr(ComboSTDDim.Text)
+            objHole.Code = ComboSTDDim.Text
         End If
 
 
@@ -153,7 +153,7 @@ Partial Public Class dlgHoles
             objHole.Code = strMisura
         Else
             dblDiameter = Val(ComboSTDDim.Text.Replace(",", "."))
-            objHole.Code = CStr(ComboSTDDim.Text)
+            objHole.Code = ComboSTDDim.Text
         End If
         If ComboUOM.SelectedIndex = 0 Then
             'Mili 
@@ -277,7 +277,7 @@ Partial Public Class dlgHoles
         ' Empty text is not saved, so the last non-empty value stays stored and is restored next
         ' time.
         If ComboSTDDim.Text <> "" Then
-            SaveSetting("IronPROXT-Holes", "Holes", "Misura", CStr(ComboSTDDim.Text))
+            SaveSetting("IronPROXT-Holes", "Holes", "Misura", ComboSTDDim.Text)
         End If
         If comboGasDim.SelectedIndex >= 0 Then
             SaveSetting("IronPROXT-Holes", "Holes", "MisuraGAS", comboGasDim.SelectedItem)
@@ -312,16 +312,16 @@ Partial Public Class dlgHoles
             SaveSetting("IronPROXT-Holes", "Holes", "AngCsink", ComboCounterAngle.Text)
         End If
         If txtThreadDepth.Text <> "" Then
-            SaveSetting("IronPROXT-Holes", "Holes", "ThreadDepth", CStr(txtThreadDepth.Text))
+            SaveSetting("IronPROXT-Holes", "Holes", "ThreadDepth", txtThreadDepth.Text)
         End If
         SaveSetting("IronPROXT-Holes", "Holes", "PitchID", CStr(ComboPitch.SelectedIndex))
         If txtPitch.Text <> "" Then
-            SaveSetting("IronPROXT-Holes", "Holes", "Pitch", CStr(txtPitch.Text))
+            SaveSetting("IronPROXT-Holes", "Holes", "Pitch", txtPitch.Text)
         End If
 
         SaveSetting("IronPROXT-Holes", "Holes", "Callout", CStr(ToggleCallout.Checked))
         If txtCallout.Text <> "" Then
-            SaveSetting("IronPROXT-Holes", "Holes", "CalloutString", CStr(txtCallout.Text))
+            SaveSetting("IronPROXT-Holes", "Holes", "CalloutString", txtCallout.Text)
         End If
 
         SaveSetting("IronPROXT-Holes", "Holes", "LenInCallout", ToggleCalloutH.Checked)
@@ -332,7 +332,7 @@ Partial Public Class dlgHoles
 
         SaveSetting("IronPROXT-Holes", "Holes", "ApplyAngSformo", ToggleApplyTaper.Checked)
         If ComboTaperAngle.Text <> "" Then
-            SaveSetting("IronPROXT-Holes", "Holes", "AngSformoValue", CStr(ComboTaperAngle.Text))
+            SaveSetting("IronPROXT-Holes", "Holes", "AngSformoValue", ComboTaperAngle.Text)
         End If
         SaveSetting("IronPROXT-Holes", "Holes", "SetC", CStr(ToggleSetC.Checked))
 
