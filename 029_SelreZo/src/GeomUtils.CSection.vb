@@ -15,8 +15,8 @@ Partial Module GeomUtils
         Dim oBehavior As Object
         Dim dblX As Double, dblY As Double, dblZ As Double
 
-        rootPart = Parent.Components(CType(23, EyeShapeComponentTypes)).Item(1)
-        rootPart = Parent.Components(CType(23, EyeShapeComponentTypes)).Item(1)
+        rootPart = Parent.Components(EyeShapeComponentTypes.triHistory).Item(1)
+        rootPart = Parent.Components(EyeShapeComponentTypes.triHistory).Item(1)
 
         ' The first existing shape is reused, so calling this again on the same parent redraws
         ' that shape.

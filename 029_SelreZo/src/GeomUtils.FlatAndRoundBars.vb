@@ -21,8 +21,8 @@ Partial Module GeomUtils
         Dim dblZ As Double
         Dim varDepth As Object
 
-        sbParentBox = Parent.Components(CType(23, EyeShapeComponentTypes)).Item(1)
-        sbParentBox = Parent.Components(CType(23, EyeShapeComponentTypes)).Item(1)
+        sbParentBox = Parent.Components(EyeShapeComponentTypes.triHistory).Item(1)
+        sbParentBox = Parent.Components(EyeShapeComponentTypes.triHistory).Item(1)
 
         ''The regular section bar will be created in its own sizebox.
         If sbParentBox.Shapes.Count = 0 Then
@@ -115,8 +115,8 @@ Partial Module GeomUtils
         Dim varDepth As Object
 
         ''2^ LEVEL
-        sbParentBox = Parent.Components(CType(23, EyeShapeComponentTypes)).Item(1)
-        sbParentBox = Parent.Components(CType(23, EyeShapeComponentTypes)).Item(1)
+        sbParentBox = Parent.Components(EyeShapeComponentTypes.triHistory).Item(1)
+        sbParentBox = Parent.Components(EyeShapeComponentTypes.triHistory).Item(1)
 
         ''The regular section bar will be created in its own sizebox.
         If sbParentBox.Shapes.Count = 0 Then

@@ -25,8 +25,8 @@ Partial Friend Module GeomUtils
         Dim objSbxVar As Object
         Dim objBehaviorComp As Object
 
-        objTempSB = Parent.Components(CType(23, EyeShapeComponentTypes)).Item(1)
-        objTempSB = Parent.Components(CType(23, EyeShapeComponentTypes)).Item(1)
+        objTempSB = Parent.Components(EyeShapeComponentTypes.triHistory).Item(1)
+        objTempSB = Parent.Components(EyeShapeComponentTypes.triHistory).Item(1)
 
         ' An existing shape is reused, so repeated calls rebuild the same part instead of adding
         ' another.

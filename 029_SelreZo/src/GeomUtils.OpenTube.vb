@@ -75,7 +75,7 @@ Partial Module GeomUtils
 
         mSizebox = mBox.Components(DesignCAD.EyeShapeComponentTypes.triSizeBox).Item(1)
         mSizebox.Variable(DesignCAD.EyeSizeboxComponentVariables.triHideHeightHandles).Value = 0
-        mSizebox.Variable(DesignCAD.EyeSizeboxComponentVariables.triDisplayType).Value = CType(2, DesignCAD.EyeSizeboxDisplayTypes)
+        mSizebox.Variable(DesignCAD.EyeSizeboxComponentVariables.triDisplayType).Value = DesignCAD.EyeSizeboxDisplayTypes.triHandles
 
         If mBox.Components(DesignCAD.EyeShapeComponentTypes.triUIBehavior).Count = 0 Then
             mBehavior = mBox.Components(DesignCAD.EyeShapeComponentTypes.triUIBehavior).Add
@@ -83,7 +83,7 @@ Partial Module GeomUtils
             mBehavior = mBox.Components(DesignCAD.EyeShapeComponentTypes.triUIBehavior).Item(1)
         End If
 
-        mBehavior.Variable(DesignCAD.EyeBehaviorComponentVariables.triMoveControl).Value = CType(1, DesignCAD.EyeMoveBehaviorTypes)
+        mBehavior.Variable(DesignCAD.EyeBehaviorComponentVariables.triMoveControl).Value = DesignCAD.EyeMoveBehaviorTypes.triNoMove
 
         mBox.Update()
         mBox.ResetSizeBox()

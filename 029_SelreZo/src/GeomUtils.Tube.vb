@@ -97,9 +97,9 @@ Partial Module GeomUtils
         Dim Sizebox As Object
         Dim bevel As Object
 
-        Steel = Parent.Components(CType(23, EyeShapeComponentTypes)).Item(1)
+        Steel = Parent.Components(EyeShapeComponentTypes.triHistory).Item(1)
 
-        Comp = Parent.Components(CType(23, EyeShapeComponentTypes)).Item(1)
+        Comp = Parent.Components(EyeShapeComponentTypes.triHistory).Item(1)
 
         ' An existing first shape is reused, so calling this again on the same parent reshapes
         ' that tube instead of adding a second one.
@@ -120,7 +120,7 @@ Partial Module GeomUtils
 
         Sizebox.name = "Steel"
 
-        ShapeComps = Sizebox.Components(CType(15, EyeShapeComponentTypes)).Item(1)
+        ShapeComps = Sizebox.Components(EyeShapeComponentTypes.triProfile).Item(1)
 
         ShapeComp = ShapeComps.Profile
 
@@ -129,22 +129,22 @@ Partial Module GeomUtils
         SetShapePosition(ShapeComp, dblD / 2, dblD / 2, 0#)
 
         'remove first region in profile
-        For i = 1 To ShapeComp.Components(CType(3, EyeShapeComponentTypes)).Count
+        For i = 1 To ShapeComp.Components(EyeShapeComponentTypes.triPath).Count
             ' Item(1) is removed each time because the collection shrinks. The For bound is
             ' evaluated once, so every region present at the start is removed.
-            ShapeComp.Components(CType(3, EyeShapeComponentTypes)).Remove(ShapeComp.Components(CType(3, EyeShapeComponentTypes)).Item(1))
+            ShapeComp.Components(EyeShapeComponentTypes.triPath).Remove(ShapeComp.Components(EyeShapeComponentTypes.triPath).Item(1))
         Next i
 
         ' The inner circle is added as its own region before the outer one, which leaves the ring
         ' between them as the wall.
-        bevel = ShapeComp.Components(CType(3, EyeShapeComponentTypes)).Add
+        bevel = ShapeComp.Components(EyeShapeComponentTypes.triPath).Add
 
         bevel.SetStartPoint(0, 0)
         ' Inner radius = dblD / 2 - dblS, e.g. dblD = 60, dblS = 5 gives 25 against an outer
         ' radius of 30.
         bevel.AddEllipse(0, 0, dblD / 2 - dblS)
 
-        bevel = ShapeComp.Components(CType(3, EyeShapeComponentTypes)).Add
+        bevel = ShapeComp.Components(EyeShapeComponentTypes.triPath).Add
 
         bevel.AddEllipse(0, 0, dblD / 2)
 

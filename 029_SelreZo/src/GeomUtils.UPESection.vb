@@ -18,13 +18,13 @@ Partial Friend Module GeomUtils
         Dim dblx As Double, dBLY As Double, dblZ As Double
 
         ' Creation de l'assemblage dans le parent
-        gAssembly = Parent.Components(CType(23, EyeShapeComponentTypes)).Item(1)
-        gAssembly = Parent.Components(CType(23, EyeShapeComponentTypes)).Item(1)
+        gAssembly = Parent.Components(EyeShapeComponentTypes.triHistory).Item(1)
+        gAssembly = Parent.Components(EyeShapeComponentTypes.triHistory).Item(1)
 
         ' Reuses the first existing shape, so calling again edits that part instead of adding
         ' another.
         If gAssembly.Shapes.Count = 0 Then
-            gPart = gAssembly.Shapes(CType(5, EyeShapeTypes)).Add
+            gPart = gAssembly.Shapes(EyeShapeTypes.triExtrudeShape).Add
         Else
             gPart = gAssembly.Shapes.Item(1)
         End If
@@ -39,16 +39,16 @@ Partial Friend Module GeomUtils
         gPart.name = "Steel"
 
         ' Set the profile
-        gSizeBOx = gPart.Components(CType(15, EyeShapeComponentTypes)).Item(1)
+        gSizeBOx = gPart.Components(EyeShapeComponentTypes.triProfile).Item(1)
         gProfile = gSizeBOx.Profile
         Utils.SetShapePosition(gProfile, dblH, dblB, 0.0)
 
         ' The count is read once and Item(1) is removed on every pass, which empties the list
         ' before the new outline is added.
-        For j = 1 To gProfile.Components(CType(3, EyeShapeComponentTypes)).Count
-            gProfile.Components(CType(3, EyeShapeComponentTypes)).Remove(gProfile.Components(CType(3, EyeShapeComponentTypes)).Item(1))
+        For j = 1 To gProfile.Components(EyeShapeComponentTypes.triPath).Count
+            gProfile.Components(EyeShapeComponentTypes.triPath).Remove(gProfile.Components(EyeShapeComponentTypes.triPath).Item(1))
         Next j
-        lPofilecomp = gProfile.Components(CType(3, EyeShapeComponentTypes)).Add
+        lPofilecomp = gProfile.Components(EyeShapeComponentTypes.triPath).Add
         With lPofilecomp
             ' The outline is centred on y = 0 and closes at its start point; with H = 100, B = 55,
             ' E = 8.5 the flanges span y 50 to 41.5 and -41.5 to -50, and the web runs from x = 0
@@ -69,18 +69,18 @@ Partial Friend Module GeomUtils
             .AddFilletAt(9, dblR1)
             '
         End With
-        With gPart.Components(CType(1, EyeShapeComponentTypes)).Item(1)
-            .Variable(CType(6, EyeSizeboxComponentVariables)).Value = 0
-            .Variable(CType(14, EyeSizeboxComponentVariables)).Value = CType(2, EyeSizeboxDisplayTypes)
+        With gPart.Components(EyeShapeComponentTypes.triSizeBox).Item(1)
+            .Variable(EyeSizeboxComponentVariables.triHideHeightHandles).Value = 0
+            .Variable(EyeSizeboxComponentVariables.triDisplayType).Value = EyeSizeboxDisplayTypes.triHandles
         End With
 
-        If gPart.Components(CType(25, EyeShapeComponentTypes)).Count = 0 Then
-            objPart = gPart.Components(CType(25, EyeShapeComponentTypes)).Add
+        If gPart.Components(EyeShapeComponentTypes.triUIBehavior).Count = 0 Then
+            objPart = gPart.Components(EyeShapeComponentTypes.triUIBehavior).Add
         Else
-            objPart = gPart.Components(CType(25, EyeShapeComponentTypes)).Item(1)
+            objPart = gPart.Components(EyeShapeComponentTypes.triUIBehavior).Item(1)
         End If
 
-        objPart.Variable(CType(1, EyeBehaviorComponentVariables)).Value = CType(1, EyeMoveBehaviorTypes)
+        objPart.Variable(EyeBehaviorComponentVariables.triMoveControl).Value = EyeMoveBehaviorTypes.triNoMove
 
         'Update the shape
         gPart.Update()

@@ -77,7 +77,7 @@ Partial Module GeomUtils
         oLine.AddFilletAt(7, dblR)
         oLine.AddFilletAt(9, dblR1)
 
-        oComp = oShape.Components(CType(1, DordaTra.EyeShapeComponentTypes)).Item(1)
+        oComp = oShape.Components(DordaTra.EyeShapeComponentTypes.triSizeBox).Item(1)
         oComp.Variable(DordaTra.EyeSizeboxComponentVariables.triHideHeightHandles).Value = 0
         oComp.Variable(DordaTra.EyeSizeboxComponentVariables.triDisplayType).Value = DordaTra.EyeSizeboxDisplayTypes.triHandles
         ' An existing output component is reused, not duplicated.

@@ -38,13 +38,13 @@ Partial Module GeomUtils
 
 
 
-        lMainSizeBox = Parent.Components(CType(23, EyeShapeComponentTypes)).Item(1)
+        lMainSizeBox = Parent.Components(EyeShapeComponentTypes.triHistory).Item(1)
 
-        lMainGroup = Parent.Components(CType(23, EyeShapeComponentTypes)).Item(1)
+        lMainGroup = Parent.Components(EyeShapeComponentTypes.triHistory).Item(1)
 
         ' If the group already has a shape, the first one is reused instead of adding another.
         If lMainGroup.Shapes.Count = 0 Then
-            cmpNewShape = lMainGroup.Shapes(CType(5, EyeShapeTypes)).Add
+            cmpNewShape = lMainGroup.Shapes(EyeShapeTypes.triExtrudeShape).Add
         Else
             cmpNewShape = lMainGroup.Shapes.Item(1)
         End If
@@ -62,18 +62,18 @@ Partial Module GeomUtils
 
         '        /* begin <Profilo ....>                                  */
 
-        cmpProfileShape = cmpNewShape.Components(CType(15, EyeShapeComponentTypes)).Item(1)
+        cmpProfileShape = cmpNewShape.Components(EyeShapeComponentTypes.triProfile).Item(1)
 
         prof_rot = cmpProfileShape.Profile
         Call SetShapePosition(prof_rot, 0, 0, 0)
         ' Count is read once when the loop starts and Item(1) is removed on each pass, so every
         ' existing profile element is cleared; indexing by a would skip elements as the list
         ' shrinks.
-        For a = 1 To prof_rot.Components(CType(3, EyeShapeComponentTypes)).Count
-            prof_rot.Components(CType(3, EyeShapeComponentTypes)).Remove(prof_rot.Components(CType(3, EyeShapeComponentTypes)).Item(1))
+        For a = 1 To prof_rot.Components(EyeShapeComponentTypes.triPath).Count
+            prof_rot.Components(EyeShapeComponentTypes.triPath).Remove(prof_rot.Components(EyeShapeComponentTypes.triPath).Item(1))
         Next a
 
-        With prof_rot.Components(CType(3, EyeShapeComponentTypes)).Add
+        With prof_rot.Components(EyeShapeComponentTypes.triPath).Add
             ' The web lies on x = 0 and the flanges run to x = dblA, centred on y = 0. For
             ' example, dblA 50, dblB 100 and dblSpess 5 give outer flanges at y = ±50 and inner
             ' faces at y = ±45, with the inner web at x = 5.
@@ -97,20 +97,20 @@ Partial Module GeomUtils
         '
         '       /* end <Profilo ...>                                  */
         '
-        cmpBBSizeBox = cmpNewShape.Components(CType(1, EyeShapeComponentTypes)).Item(1)
-        cmpBBSizeBox.Variable(CType(6, EyeSizeboxComponentVariables)).Value = 0
-        cmpBBSizeBox.Variable(CType(14, EyeSizeboxComponentVariables)).Value = CType(2, EyeSizeboxDisplayTypes)
+        cmpBBSizeBox = cmpNewShape.Components(EyeShapeComponentTypes.triSizeBox).Item(1)
+        cmpBBSizeBox.Variable(EyeSizeboxComponentVariables.triHideHeightHandles).Value = 0
+        cmpBBSizeBox.Variable(EyeSizeboxComponentVariables.triDisplayType).Value = EyeSizeboxDisplayTypes.triHandles
         '
         '       /* creo BOUNDING BOX Group                          */
         '
-        If cmpNewShape.Components(CType(25, EyeShapeComponentTypes)).Count = 0 Then
-            cmpBB = cmpNewShape.Components(CType(25, EyeShapeComponentTypes)).Add
+        If cmpNewShape.Components(EyeShapeComponentTypes.triUIBehavior).Count = 0 Then
+            cmpBB = cmpNewShape.Components(EyeShapeComponentTypes.triUIBehavior).Add
         Else
-            cmpBB = cmpNewShape.Components(CType(25, EyeShapeComponentTypes)).Item(1)
+            cmpBB = cmpNewShape.Components(EyeShapeComponentTypes.triUIBehavior).Item(1)
         End If
 
         With cmpBB
-            .Variable(CType(1, EyeBehaviorComponentVariables)).Value = CType(1, EyeMoveBehaviorTypes)
+            .Variable(EyeBehaviorComponentVariables.triMoveControl).Value = EyeMoveBehaviorTypes.triNoMove
         End With
         '
         cmpNewShape.Update()

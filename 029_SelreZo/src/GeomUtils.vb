@@ -25,7 +25,7 @@ Module GeomUtils
 		SetShapeAnchorPosition(objShape, dblH, dblB, 0)
 
 		objShape.name = "Steel"
-		objSld = objShape.Components(CType(15, DordaTra.EyeShapeComponentTypes)).Item(1)
+		objSld = objShape.Components(DordaTra.EyeShapeComponentTypes.triProfile).Item(1)
 		objSzc = objSld.Profile
 
 		SetShapePosition(objSzc, dblH, dblB, 0)
@@ -61,7 +61,7 @@ Module GeomUtils
 		objBehC.AddFilletAt(12, dblR)
 		objBehC.AddFilletAt(14, dblR)
 
-		objSld = objShape.Components(CType(14, DordaTra.EyeShapeComponentTypes)).Item(1)
+		objSld = objShape.Components(DordaTra.EyeShapeComponentTypes.triSweep).Item(1)
 		objSld.Variable(DordaTra.EyeSolidComponentVariables.triXsectAlign).Value = DordaTra.EyeActivatedEditHandles.triNoEditHandles
 
 		objT = objShape.Components(DordaTra.EyeShapeComponentTypes.triSizeBox).Item(1)

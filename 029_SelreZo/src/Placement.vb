@@ -494,7 +494,7 @@ Public Class Placement
         '***************************************************************************
         '   find first hosting shape
         '***************************************************************************
-        If hook.HitElement.part(False).Components(CType(34, EyeShapeComponentTypes)).Count > 0 Then
+        If hook.HitElement.part(False).Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
 
             ' Only parts carrying component type 34 and recognised by isAnIronPROSteel are
             ' searched for a hosting sizebox.
@@ -520,7 +520,7 @@ Public Class Placement
                         objHost = m_objTPartOverDrop.instanceshape.components(EyeShapeComponentTypes.triHistory).Item(1).Shapes.item(iHostsCount)
                         ' dVarSBVAL keeps the host depth. It later offsets the end point from the
                         ' start point.
-                        If objHost.suppressed = False And objHost.type = CType(5, EyeShapeTypes) Then
+                        If objHost.suppressed = False And objHost.type = EyeShapeTypes.triExtrudeShape Then
                             'found hosting shape !!!
                             objSizeBox = objHost.Components(EyeShapeComponentTypes.triSizeBox).Item(1)
                             dVarSBVAL = objSizeBox.Variable(EyeSizeboxComponentVariables.triHeight).Value

@@ -160,8 +160,8 @@ Partial Public Class dlgCustomSteels
             'verifico in che fase sono
             If m_bOnEdit = True Then
                 ' faccio la verifica solo se esiste una selezione
-                If pag.SelectedItems(CType(1, DordaTra.EyeSelectedItemsTypes)).Count > 0 Then
-                    shp = pag.SelectedItems(CType(1, DordaTra.EyeSelectedItemsTypes)).Item(1)
+                If pag.SelectedItems(DordaTra.EyeSelectedItemsTypes.triShape).Count > 0 Then
+                    shp = pag.SelectedItems(DordaTra.EyeSelectedItemsTypes.triShape).Item(1)
 
                     'controllo che lo shape seleionato sia diverso da quello corrente
                     If shp Is m_objShapePart = False Then
@@ -198,9 +198,9 @@ Partial Public Class dlgCustomSteels
                 Try
                     ' Outside edit mode the part being placed must stay selected, so any other
                     ' selection is overridden.
-                    If pag.SelectedItems(CType(1, DordaTra.EyeSelectedItemsTypes)).Count = 0 Then
+                    If pag.SelectedItems(DordaTra.EyeSelectedItemsTypes.triShape).Count = 0 Then
                         Utils.SelectShapeInScene(m_objShapePart)
-                    ElseIf pag.SelectedItems(CType(1, DordaTra.EyeSelectedItemsTypes)).Item(1) Is m_objShapePart = False Then
+                    ElseIf pag.SelectedItems(DordaTra.EyeSelectedItemsTypes.triShape).Item(1) Is m_objShapePart = False Then
                         'seleziono lo shape tornando in edit
                         Utils.SelectShapeInScene(m_objShapePart)
                     End If

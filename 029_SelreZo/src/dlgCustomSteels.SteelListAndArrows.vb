@@ -147,12 +147,12 @@ Partial Public Class dlgCustomSteels
             Dim objComponents As Object
             Dim objSurfaceFinish As Object
 
-            m_objShapeArrowDrop = objDropScene.Shapes(CType(3, DordaTra.EyeShapeTypes)).Add()
+            m_objShapeArrowDrop = objDropScene.Shapes(DordaTra.EyeShapeTypes.triCompoundShape).Add()
             m_objShapeArrowDrop.Name = "TMPShapeArrow"
 
             CreateIShapeArrow(m_objShapeArrowDrop, dHeight, dLength)
 
-            objComponents = m_objShapeArrowDrop.Components(CType(7, DordaTra.EyeShapeComponentTypes))
+            objComponents = m_objShapeArrowDrop.Components(DordaTra.EyeShapeComponentTypes.triShapeFinish)
             objproperty = objComponents.item(1)
             objSurfaceFinish = objproperty.SurfaceFinish
             ' Magenta marks the drop arrow, green marks the land arrow, so both can be told apart
@@ -191,12 +191,12 @@ Partial Public Class dlgCustomSteels
             Dim objComponents As Object
             Dim objSurfaceFinish As Object
 
-            m_objShapeArrowLand = objNutLScene.Shapes(CType(3, DordaTra.EyeShapeTypes)).Add()
+            m_objShapeArrowLand = objNutLScene.Shapes(DordaTra.EyeShapeTypes.triCompoundShape).Add()
             m_objShapeArrowLand.Name = "TMPShapeArrow"
 
             CreateIShapeArrow(m_objShapeArrowLand, dHeight, dLength)
 
-            objComponents = m_objShapeArrowLand.Components(CType(7, DordaTra.EyeShapeComponentTypes))
+            objComponents = m_objShapeArrowLand.Components(DordaTra.EyeShapeComponentTypes.triShapeFinish)
             objproperty = objComponents.item(1)
             objSurfaceFinish = objproperty.SurfaceFinish
             objSurfaceFinish.SurfaceColor = RGB(0, 255, 0)
@@ -218,15 +218,15 @@ Partial Public Class dlgCustomSteels
         Dim objPartScene As Object, objSolidShape As Object, objSketchComp As Object
         Dim objSizeBoxLengthComp As Object, objDim As Object
 
-        objComponent = objPart.Components(CType(23, DordaTra.EyeShapeComponentTypes)).Item(1)
-        objPartScene = objComponent.Shapes(CType(6, DordaTra.EyeShapeTypes)).Add()
+        objComponent = objPart.Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1)
+        objPartScene = objComponent.Shapes(DordaTra.EyeShapeTypes.triTurnShape).Add()
         objPartScene.Name = "TMPShape-Arrow"
         SetShapePosition(objPartScene, 0.0, 0.0, 0.0)
         SetShapeAnchorPosition(objPartScene, 0.0, 0.0, 0.0)
-        objSizeBoxLengthComp = objPartScene.Components(CType(15, DordaTra.EyeShapeComponentTypes)).[Item](1)
+        objSizeBoxLengthComp = objPartScene.Components(DordaTra.EyeShapeComponentTypes.triProfile).[Item](1)
         objSketchComp = objSizeBoxLengthComp.Profile
         SetShapePosition(objSketchComp, 0.0, 0.0, 0.0)
-        objSolidShape = objSketchComp.Components(CType(3, DordaTra.EyeShapeComponentTypes)).Add()
+        objSolidShape = objSketchComp.Components(DordaTra.EyeShapeComponentTypes.triPath).Add()
         ' Closed outline of half an arrow on the x >= 0 side, tip at the origin. With H = 25 and L
         ' = 100 the head runs up to y = 75 and is 25 wide, then the shaft is 12.5 wide up to y =
         ' 325.
@@ -237,8 +237,8 @@ Partial Public Class dlgCustomSteels
         objSolidShape.AddLineTo(0, dblL * 3 + dblH)
         objSolidShape.AddLineTo(0, 0)
 
-        objDim = objPartScene.Components(CType(14, DordaTra.EyeShapeComponentTypes)).[Item](1)
-        objDim.Variable(CType(62, DordaTra.EyeSolidComponentVariables)).Value = CType(0, DordaTra.EyeActivatedEditHandles)
+        objDim = objPartScene.Components(DordaTra.EyeShapeComponentTypes.triSweep).[Item](1)
+        objDim.Variable(DordaTra.EyeSolidComponentVariables.triActivatedEditHandles).Value = DordaTra.EyeActivatedEditHandles.triNoEditHandles
         objPartScene.Update()
         Call objPartScene.ResetSizeBox()
 
@@ -283,10 +283,10 @@ Partial Public Class dlgCustomSteels
 
                 m_cCompToEdit.ActiveIShapeName = objIShape.name.ToString
 
-                objSizeBoxLengthComp = objIShape.Components(CType(1, DordaTra.EyeShapeComponentTypes)).Item(1)
+                objSizeBoxLengthComp = objIShape.Components(DordaTra.EyeShapeComponentTypes.triSizeBox).Item(1)
                 ' Val only accepts a dot as decimal separator and stops at the first comma, so
                 ' "12,5" would give 12 without the Replace; with it the size box gets 12.5.
-                objSizeBoxLengthComp.Variable(CType(3, DordaTra.EyeSizeboxComponentVariables)).Value = Val(txtLength.Text.Replace(",", "."))
+                objSizeBoxLengthComp.Variable(DordaTra.EyeSizeboxComponentVariables.triHeight).Value = Val(txtLength.Text.Replace(",", "."))
                 objIShape.update()
 
             Else
