@@ -217,7 +217,7 @@ Module CalcDistance
                                 ' Distances that round to 0.000 mm are dropped, so a hit at the
                                 ' start point never counts, and 0 can serve as the "nothing kept
                                 ' yet" mark.
-                                If Math.Round(CDbl(dDistance), 3) > 0 Then
+                                If Math.Round(dDistance, 3) > 0 Then
                                     If dDistanceBefore = 0 Then
                                         dDistanceBefore = dDistance
                                     Else
@@ -386,7 +386,7 @@ Module CalcDistance
 
                             dDistance = Math.Sqrt((x - dGLX) ^ 2 + (y - dGLy) ^ 2 + (z - dGLZ) ^ 2)
 
-                            If Math.Round(CDbl(dDistance), 3) > 0 Then
+                            If Math.Round(dDistance, 3) > 0 Then
                                 If dDistanceBefore = 0 Then
                                     dDistanceBefore = dDistance
 

@@ -822,16 +822,16 @@ Public Class Placement
 
             cCompToEdit.ProfilGroup = GetSetting("IronPROXT-CustomSteels", "Steels", "Group", "")
             cCompToEdit.ProfilModelName = GetSetting("IronPROXT-CustomSteels", "Steels", "Element", "")
-            cCompToEdit.AddPrefixTOPartNumber = Val(GetSetting("IronPROXT-CustomSteels", "Steels", "AddPrefix", CStr(0)))
-            cCompToEdit.AddToBOM = Val(GetSetting("IronPROXT-CustomSteels", "Steels", "AddToBOM", CStr(1)))
-            cCompToEdit.PartNumberAuto = Val(GetSetting("IronPROXT-CustomSteels", "Steels", "PNMode", CStr(0)))
+            cCompToEdit.AddPrefixTOPartNumber = Val(GetSetting("IronPROXT-CustomSteels", "Steels", "AddPrefix", "0"))
+            cCompToEdit.AddToBOM = Val(GetSetting("IronPROXT-CustomSteels", "Steels", "AddToBOM", "1"))
+            cCompToEdit.PartNumberAuto = Val(GetSetting("IronPROXT-CustomSteels", "Steels", "PNMode", "0"))
             cCompToEdit.PrefixPartNumber = GetSetting("IronPROXT-CustomSteels", "Steels", "PNPrefix", "")
 
             lenTemp = Val(GetSetting("IronPROXT-CustomSteels", "Steels", "Length", "100"))
             ' Decimals 7 keeps the length unrounded. Any other value rounds the length, for
             ' example 123.456 with 1 decimal gives 123.5. Non-numeric text or a digit count
             ' outside what Math.Round accepts throws here, and the exception is caught.
-            decTemp = GetSetting("IronPROXT-CustomSteels", "Steels", "Decimals", CStr(0))
+            decTemp = GetSetting("IronPROXT-CustomSteels", "Steels", "Decimals", "0")
             If decTemp = 7 Then
                 decTemp = -1
                 cCompToEdit.Length = lenTemp
@@ -842,26 +842,26 @@ Public Class Placement
 
             ' A taper flag of 0 forces both the angle and the orientation to 0. When the taper is
             ' on, the angle defaults to 45.
-            If Val(GetSetting("IronPROXT-CustomSteels", "Steels", "StartTaperOn", CStr(0))) <> 0 Then
+            If Val(GetSetting("IronPROXT-CustomSteels", "Steels", "StartTaperOn", "0")) <> 0 Then
                 cCompToEdit.StartTaperAngle = GetSetting("IronPROXT-CustomSteels", "Steels", "StartTaperAngle", "45")
-                cCompToEdit.StartTaperOrientation = Val(GetSetting("IronPROXT-CustomSteels", "Steels", "IDStartTaperOrient", CStr(0)))
+                cCompToEdit.StartTaperOrientation = Val(GetSetting("IronPROXT-CustomSteels", "Steels", "IDStartTaperOrient", "0"))
             Else
                 cCompToEdit.StartTaperOrientation = 0
                 cCompToEdit.StartTaperAngle = 0
 
             End If
 
-            If Val(GetSetting("IronPROXT-CustomSteels", "Steels", "EndTaperOn", CStr(0))) <> 0 Then
+            If Val(GetSetting("IronPROXT-CustomSteels", "Steels", "EndTaperOn", "0")) <> 0 Then
                 cCompToEdit.EndTaperAngle = GetSetting("IronPROXT-CustomSteels", "Steels", "EndTaperAngle", "45")
-                cCompToEdit.EndTaperOrientation = Val(GetSetting("IronPROXT-CustomSteels", "Steels", "IDEndTaperOrient", CStr(0)))
+                cCompToEdit.EndTaperOrientation = Val(GetSetting("IronPROXT-CustomSteels", "Steels", "IDEndTaperOrient", "0"))
             Else
                 cCompToEdit.EndTaperOrientation = 0
                 cCompToEdit.EndTaperAngle = 0
 
             End If
 
-            cCompToEdit.CreateConnectors = Val(GetSetting("IronPROXT-CustomSteels", "Steels", "CreateJTAttach", CStr(0)))
-            cCompToEdit.PartNameUsingDescr = GetSetting("IronPROXT-CustomSteels", "Steels", "PartNameUsingDescr", CStr(0))
+            cCompToEdit.CreateConnectors = Val(GetSetting("IronPROXT-CustomSteels", "Steels", "CreateJTAttach", "0"))
+            cCompToEdit.PartNameUsingDescr = GetSetting("IronPROXT-CustomSteels", "Steels", "PartNameUsingDescr", "0")
             ' The trailing backslash is ensured so the data file name can be appended directly.
             sPath = GetMaterialFolder()
             If Not sPath.EndsWith("\") Then
