@@ -15,7 +15,7 @@ Partial Module GeomUtils
                  ByVal dblR As Double, _
                  ByVal dblR1 As Double, _
                  ByVal dblLen As Double)
-        '3/15/2012 issue 4094 - allow fillet on outboard corner for each leg of L section
+        '3/15/2012 - allow fillet on outboard corner for each leg of L section
         Dim oShape As Object
         Dim oSizebox As Object
         Dim oPart As Object
