@@ -14,10 +14,10 @@ Partial Module GeomUtils
         Dim y As Double
         Dim z As Double
 
-        shp = Parent.Components(23).Item(1)
-        shp = Parent.Components(23).Item(1)
+        shp = Parent.Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1)
+        shp = Parent.Components(DordaTra.EyeShapeComponentTypes.triHistory).Item(1)
         If shp.Shapes.Count = 0 Then
-            bldrShp = shp.Shapes(5).Add
+            bldrShp = shp.Shapes(DordaTra.EyeShapeTypes.triExtrudeShape).Add
         Else : bldrShp = shp.Shapes.Item(1)
         End If
         ' Width is passed before height.
@@ -27,15 +27,15 @@ Partial Module GeomUtils
         SetShapePosition(bldrShp, 0, 0, z)
         SetShapeAnchorPosition(bldrShp, 0, 0, 0)
         bldrShp.name = "Steel"
-        nwSizebox = bldrShp.Components(15).Item(1)
+        nwSizebox = bldrShp.Components(DordaTra.EyeShapeComponentTypes.triProfile).Item(1)
         profShp = nwSizebox.Profile
         SetShapePosition(profShp, 0, 0, 0)
         ' The count is read once when the loop starts and the first item is removed each pass,
         ' so every existing profile is cleared before the new one is added.
-        For i = 1 To profShp.Components(3).Count
-            profShp.Components(3).Remove(profShp.Components(3).Item(1))
+        For i = 1 To profShp.Components(DordaTra.EyeShapeComponentTypes.triPath).Count
+            profShp.Components(DordaTra.EyeShapeComponentTypes.triPath).Remove(profShp.Components(DordaTra.EyeShapeComponentTypes.triPath).Item(1))
         Next
-        prof = profShp.Components(3).Add
+        prof = profShp.Components(DordaTra.EyeShapeComponentTypes.triPath).Add
         ' The outline is a closed loop that ends back at this start point; flange C lies on
         ' the +y side and flange D on the -y side. With A=50, B=40, C=20, D=20 and a 3 mm
         ' wall, it starts at (47, 37).
@@ -63,15 +63,15 @@ Partial Module GeomUtils
         prof.AddFilletAt(16, dblSpess / 2)
         prof.AddFilletAt(18, dblSpess / 2)
 
-        varcarrier = bldrShp.Components(1).Item(1)
-        varcarrier.Variable(6).Value = 0
-        varcarrier.Variable(14).Value = 2
+        varcarrier = bldrShp.Components(DordaTra.EyeShapeComponentTypes.triSizeBox).Item(1)
+        varcarrier.Variable(DordaTra.EyeSizeboxComponentVariables.triHideHeightHandles).Value = 0
+        varcarrier.Variable(DordaTra.EyeSizeboxComponentVariables.triDisplayType).Value = 2
 
-        If bldrShp.Components(25).Count = 0 Then
-            eqn = bldrShp.Components(25).Add
-        Else : eqn = bldrShp.Components(25).Item(1)
+        If bldrShp.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Count = 0 Then
+            eqn = bldrShp.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Add
+        Else : eqn = bldrShp.Components(DordaTra.EyeShapeComponentTypes.triUIBehavior).Item(1)
         End If
-        eqn.Variable(1).Value = 1
+        eqn.Variable(DordaTra.EyeBehaviorComponentVariables.triMoveControl).Value = 1
 
         bldrShp.Update()
         bldrShp.ResetSizeBox()
