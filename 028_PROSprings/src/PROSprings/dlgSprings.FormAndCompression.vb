@@ -226,8 +226,8 @@ Partial Public Class dlgSprings
         ' In edit mode, picking another spring switches the dialog to it, while any other
         ' selection is replaced by the edited spring. If reselecting fails, the dialog closes.
         If (m_bOnEdit) Then
-            If (objPage.SelectedItems(1).Count > 0) Then
-                objSelected = objPage.SelectedItems(1).Item(1)
+            If (objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.triShape).Count > 0) Then
+                objSelected = objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.triShape).Item(1)
                 If (objSelected IsNot m_objShapePart) Then
                     If (Utils.isAnIronPROSpring(objSelected)) Then
                         m_objShapePart = objSelected
@@ -251,10 +251,10 @@ Partial Public Class dlgSprings
             ' In create mode the new shape is always forced back into the selection. If that
             ' fails, the dialog closes.
             Try
-                If (objPage.SelectedItems(1).Count = 0) Then
+                If (objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.triShape).Count = 0) Then
                     SelectShapeInScene(m_objShapePart)
                 Else
-                    If (objPage.SelectedItems(1).Item(1) IsNot m_objShapePart) Then
+                    If (objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.triShape).Item(1) IsNot m_objShapePart) Then
                         SelectShapeInScene(m_objShapePart)
                     End If
                 End If
