@@ -110,12 +110,12 @@ Public Class dlgViewCameras
 
             Dim aColor() As String = Split(sColor, ";")
 
-            Dim iR As Integer = Val(aColor(0))
-            Dim iG As Integer = Val(aColor(1))
-            Dim iB As Integer = Val(aColor(2))
-            Dim iA As Integer = Val(aColor(3))
+            Dim iA As Integer = Val(aColor(0))
+            Dim iR As Integer = Val(aColor(1))
+            Dim iG As Integer = Val(aColor(2))
+            Dim iB As Integer = Val(aColor(3))
 
-            cColor = Color.FromArgb(iR, iG, iB, iA)
+            cColor = Color.FromArgb(iA, iR, iG, iB)
 
             Me.SketcherCtrl.BackColor = cColor
 
