@@ -8,10 +8,10 @@ using System.Windows.Forms;
 
 namespace Infragistics.Win.UltraWinListView
 {
-    public enum UltraListViewStyle { Details, List, Icons, Tiles, Thumbnails }
+    public enum UltraListViewStyle { Details, Tiles, List, Icons, Thumbnails }
     public enum SelectionType { Default, None, Single, Extended }
-    public enum AutoFitColumns { None, ResizeAllColumns }
-    public enum ColumnAutoSizeMode { None, Header, VisibleItems, AllItems }
+    public enum AutoFitColumns { None, ResizeAllColumns = 2 }
+    public enum ColumnAutoSizeMode { None, Header, VisibleItems, AllItems = 8 }
 
     public class ItemActivatedEventArgs : EventArgs
     {
