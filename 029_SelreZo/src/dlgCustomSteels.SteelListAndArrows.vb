@@ -249,18 +249,18 @@ Partial Public Class dlgCustomSteels
 
     Private Sub tsListDetails_Click(sender As Object, e As EventArgs) Handles tsListDetails.Click
 
-        Me.UltraListViewSteels.View = CType(0, Infragistics.Win.UltraWinListView.UltraListViewStyle)
-        Me.UltraListViewSteels.ViewSettingsDetails.AutoFitColumns = CType(2, Infragistics.Win.UltraWinListView.AutoFitColumns)
-        Me.UltraListViewSteels.ViewSettingsDetails.ColumnAutoSizeMode = CType(8, Infragistics.Win.UltraWinListView.ColumnAutoSizeMode)
+        Me.UltraListViewSteels.View = Infragistics.Win.UltraWinListView.UltraListViewStyle.Details
+        Me.UltraListViewSteels.ViewSettingsDetails.AutoFitColumns = Infragistics.Win.UltraWinListView.AutoFitColumns.ResizeAllColumns
+        Me.UltraListViewSteels.ViewSettingsDetails.ColumnAutoSizeMode = Infragistics.Win.UltraWinListView.ColumnAutoSizeMode.AllItems
         Me.UltraListViewSteels.ViewSettingsDetails.ColumnsShowSortIndicators = True
     End Sub
 
     Private Sub tsListIcons_Click(sender As Object, e As EventArgs) Handles tsListIcons.Click
-        Me.UltraListViewSteels.View = CType(3, Infragistics.Win.UltraWinListView.UltraListViewStyle)
+        Me.UltraListViewSteels.View = Infragistics.Win.UltraWinListView.UltraListViewStyle.Icons
     End Sub
 
     Private Sub tsListTiles_Click(sender As Object, e As EventArgs) Handles tsListTiles.Click
-        Me.UltraListViewSteels.View = CType(1, Infragistics.Win.UltraWinListView.UltraListViewStyle)
+        Me.UltraListViewSteels.View = Infragistics.Win.UltraWinListView.UltraListViewStyle.Tiles
     End Sub
 
     Private Sub ComboIShapeActive_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboIShapeActive.SelectedIndexChanged
