@@ -6,12 +6,12 @@ Namespace interop.ICApiIronCAD
 
     Public Enum eZElementType
         Z_ELEMENT_UNKNOWN = 0
-        Z_ELEMENT_ASSEMBLY = 1
-        Z_ELEMENT_PART = 2
-        Z_ELEMENT_SHEETMETAL_PART = 3
+        Z_ELEMENT_ASSEMBLY = 2
+        Z_ELEMENT_PART = 1
+        Z_ELEMENT_SHEETMETAL_PART = 20
         Z_ELEMENT_PROFILE_PART = 4
-        Z_ELEMENT_FACET_PART = 5
-        Z_ELEMENT_WIRE = 6
+        Z_ELEMENT_FACET_PART = 25
+        Z_ELEMENT_WIRE = 18
         Z_ELEMENT_FEATURE_COMPOUND = 7
     End Enum
     Public Enum eZDocType
