@@ -160,11 +160,11 @@ Public Class dlgMgrSuppressed
                         Dim index As Integer = 0
                         ' Maps the stored type to its normal icon, one below the suppressed index
                         ' set in PopulateTreeView. Any other type keeps index 0, the root icon.
-                        If type = 2 Then index = 1
-                        If type = 1 Then index = 3
-                        If type = 20 Then index = 5
-                        If type = 18 Then index = 7
-                        If type = 25 Then index = 9
+                        If type = interop.ICApiIronCAD.eZElementType.Z_ELEMENT_ASSEMBLY Then index = 1
+                        If type = interop.ICApiIronCAD.eZElementType.Z_ELEMENT_PART Then index = 3
+                        If type = interop.ICApiIronCAD.eZElementType.Z_ELEMENT_SHEETMETAL_PART Then index = 5
+                        If type = interop.ICApiIronCAD.eZElementType.Z_ELEMENT_WIRE Then index = 7
+                        If type = interop.ICApiIronCAD.eZElementType.Z_ELEMENT_FACET_PART Then index = 9
                         child.LeftImages(0) = ImageListTree.Images(index)
                     End If
                 Catch ex As Exception
@@ -182,11 +182,11 @@ Public Class dlgMgrSuppressed
                         cIZElem.SetSuppressState(False)
                         Dim type As Integer = TreeSuppressed.SelectedNodes(i).DataKey
                         Dim index As Integer = 0
-                        If type = 2 Then index = 1
-                        If type = 1 Then index = 3
-                        If type = 20 Then index = 5
-                        If type = 18 Then index = 7
-                        If type = 25 Then index = 9
+                        If type = interop.ICApiIronCAD.eZElementType.Z_ELEMENT_ASSEMBLY Then index = 1
+                        If type = interop.ICApiIronCAD.eZElementType.Z_ELEMENT_PART Then index = 3
+                        If type = interop.ICApiIronCAD.eZElementType.Z_ELEMENT_SHEETMETAL_PART Then index = 5
+                        If type = interop.ICApiIronCAD.eZElementType.Z_ELEMENT_WIRE Then index = 7
+                        If type = interop.ICApiIronCAD.eZElementType.Z_ELEMENT_FACET_PART Then index = 9
                         TreeSuppressed.SelectedNodes(i).LeftImages(0) = ImageListTree.Images(index)
                     End If
                 Catch ex As Exception
@@ -219,11 +219,11 @@ Public Class dlgMgrSuppressed
                         Dim index As Integer = 0
                         ' Same mapping as PopulateTreeView uses for suppressed icons. Any other
                         ' type keeps index 0.
-                        If type = 2 Then index = 2
-                        If type = 1 Then index = 4
-                        If type = 20 Then index = 6
-                        If type = 18 Then index = 8
-                        If type = 25 Then index = 10
+                        If type = interop.ICApiIronCAD.eZElementType.Z_ELEMENT_ASSEMBLY Then index = 2
+                        If type = interop.ICApiIronCAD.eZElementType.Z_ELEMENT_PART Then index = 4
+                        If type = interop.ICApiIronCAD.eZElementType.Z_ELEMENT_SHEETMETAL_PART Then index = 6
+                        If type = interop.ICApiIronCAD.eZElementType.Z_ELEMENT_WIRE Then index = 8
+                        If type = interop.ICApiIronCAD.eZElementType.Z_ELEMENT_FACET_PART Then index = 10
                         child.LeftImages(0) = ImageListTree.Images(index)
                     End If
                 Catch ex As Exception
@@ -241,11 +241,11 @@ Public Class dlgMgrSuppressed
                         cIZElem.SetSuppressState(True)
                         Dim type As Integer = TreeSuppressed.SelectedNodes(i).DataKey
                         Dim index As Integer = 0
-                        If type = 2 Then index = 2
-                        If type = 1 Then index = 4
-                        If type = 20 Then index = 6
-                        If type = 18 Then index = 8
-                        If type = 25 Then index = 10
+                        If type = interop.ICApiIronCAD.eZElementType.Z_ELEMENT_ASSEMBLY Then index = 2
+                        If type = interop.ICApiIronCAD.eZElementType.Z_ELEMENT_PART Then index = 4
+                        If type = interop.ICApiIronCAD.eZElementType.Z_ELEMENT_SHEETMETAL_PART Then index = 6
+                        If type = interop.ICApiIronCAD.eZElementType.Z_ELEMENT_WIRE Then index = 8
+                        If type = interop.ICApiIronCAD.eZElementType.Z_ELEMENT_FACET_PART Then index = 10
                         TreeSuppressed.SelectedNodes(i).LeftImages(0) = ImageListTree.Images(index)
                     End If
                 Catch ex As Exception
