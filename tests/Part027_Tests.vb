@@ -55,6 +55,16 @@ Public Class Part027_Tests
     End Sub
 
     <Fact>
+    Public Sub SplitShapes_LeavesASelectedShapeItCannotMoveInItsPart()
+        Dim asm = Doc.AddAssembly("Asm")
+        Dim a = PartWithBlock("A", {0, 0, 0, 1, 1, 1}, asm)
+        Dim bevel = Doc.AddShape(a, 10, "Bevel")                                ' an edge bevel: not moved
+        Behind("SplitIntelliShapes", New ItemList({a.Children(0), bevel}), False)
+        Assert.Equal({"Bevel"}, a.Children.Select(Function(c) c.Name).ToArray())
+        Assert.Equal("ABlock", asm.Children.Single(Function(c) c IsNot a).Children.Single().Name)
+    End Sub
+
+    <Fact>
     Public Sub RemoveAddOn_RemovesTheShapesAddOn()
         Dim p = Doc.AddPart("P")
         p.Components(43).Item(1).Variable(1).Value = "Some.AddOn"

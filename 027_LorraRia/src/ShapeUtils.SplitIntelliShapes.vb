@@ -39,7 +39,7 @@ Partial Public Class ShapeUtils
         If Not bCopy Then
 
             For iIndex = 1 To objShapesSelected.Count
-                objSceneUtils.DeleteShape(objShapesSelected.item(iIndex))
+                If (isThisIShapeValid(objShapesSelected.Item(iIndex))) Then objSceneUtils.DeleteShape(objShapesSelected.item(iIndex))
             Next
 
             ' The parent is removed only when its sweep component holds no shapes.
