@@ -425,7 +425,6 @@ Module Utils
         Dim UnitUtilsObject As UnitUtils
         UnitUtilsObject = New UnitUtils
 
-        ' Unlike the other converters here, the second unit passed is meters, not centimeters.
         PageUnitsToCent = UnitUtilsObject.ConvertUnits(objPage, dblValue, UNIT_PAGEUNITS, UNIT_CENTIMETERS)
 
         UnitUtilsObject = Nothing
