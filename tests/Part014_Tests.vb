@@ -171,6 +171,21 @@ Public Class Part014_Tests
         dlg.Close()
     End Sub
 
+    ''' <summary>The front image is taken from -Y and the side image from +X of the host camera's target, wherever it
+    ''' stands: each starts at the block's low corner (X 250 / Y -120 across, Z 32.5 / 47.5 up), not mirrored.</summary>
+    <Fact>
+    Public Sub FrontAndSideImagesStartAtTheLowCornerWhereverTheHostCameraLooks()
+        Dim doc = NewScene()
+        doc.CameraMgr.ActiveCamera.CenterOfInterest = New Double() {5, -10, 0}     ' metres, far from the origin
+        doc.CameraMgr.ActiveCamera.Position = New Double() {5, -11, 0}
+        Dim dlg = Open(doc)
+        For Each v In {(1, 250.0, 32.5), (2, -120.0, 47.5)}
+            Dim img = CType(Sk(dlg).DxfModel.Entities(v.Item1), WW.Cad.Model.Entities.DxfImage)
+            Assert.Equal({v.Item2, v.Item3}, {img.InsertionPoint.X, img.InsertionPoint.Y}.Select(Function(x) Math.Round(x, 6)))
+        Next
+        dlg.Close()
+    End Sub
+
     <Fact>
     Public Sub DeleteKeyRemovesTheSelectedCamera()
         Dim doc = NewScene()

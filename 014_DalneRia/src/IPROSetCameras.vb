@@ -609,7 +609,7 @@ Public Class IPROSetCameras
             dVertFOV = zSceneDoc.CameraMgr.ActiveCamera.FieldOfView
 
             dDistance = Sqrt((sCameraTarget(0) - sCameraEye(0)) ^ 2 + (sCameraTarget(1) - sCameraEye(1)) ^ 2 + (sCameraTarget(2) - sCameraEye(2)) ^ 2)
-            dDistance = sCameraTarget(2) + dDistance
+            dDistance = sCameraTarget(0) + dDistance
 
             sCameraEyeNew = New Double(2) {}
             sCameraEyeNew(0) = dDistance
@@ -708,7 +708,7 @@ Public Class IPROSetCameras
             dVertFOV = zSceneDoc.CameraMgr.ActiveCamera.FieldOfView
 
             dDistance = Sqrt((sCameraTarget(0) - sCameraEye(0)) ^ 2 + (sCameraTarget(1) - sCameraEye(1)) ^ 2 + (sCameraTarget(2) - sCameraEye(2)) ^ 2)
-            dDistance = sCameraTarget(0) + dDistance
+            dDistance = dDistance - sCameraTarget(1)
 
             sCameraEyeNew = New Double(2) {}
             sCameraEyeNew(0) = sCameraTarget(0)
