@@ -334,6 +334,7 @@ Public Class IPRODrill
                         Call elaborateDrill(m_objPage.SelectedItems(DordaTra.EyeSelectedItemsTypes.triTreeShape).item(i))
                         If m_bInterruptRequest Then
                             m_dlgDrillStatus.Close()
+                            Exit For
                         End If
 
                     Else
