@@ -344,6 +344,7 @@ Public Class IPRODrill
                         m_bPRODrillIsWorking = False
                         m_dlgDrillStatus.Close()
                         System.Windows.Forms.MessageBox.Show(My.Resources.SN_BADSELECTION, "IPRODrill", Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Exclamation)
+                        Exit For
 
                     End If
                 Next
