@@ -1189,7 +1189,7 @@ Public Class IPRollerBearing
             dblDimensions(5) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.K, bFound)
             dblDimensions(6) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.R2, bFound)
             dblDimensions(7) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.SR, bFound)
-            If Not bFound Then dblDimensions(6) = 0.0
+            If Not bFound Then dblDimensions(7) = 0.0
 
             dblDimensions(8) = cBearingStandard.GetDimension(ICAOStandard.BearingStandards.BearingDimensions.J5, bFound)
             ' A J5 not found in the table is passed as 0.
