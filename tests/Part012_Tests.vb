@@ -127,6 +127,20 @@ Public Class Part012_Tests
     End Sub
 
     <Fact>
+    Public Sub ABossWhoseSizeBoxWidthIsParametricIsNotEditedAndOneWithOnlyAParametricLengthIs()
+        Dim b = DropBoss("20")
+        Dim box As Object = b.Components(1).Item(1)
+        box.Variable(1).Expression = "Shaft_L"
+        HostDrops.DblClick(b)
+        Dialog(Of BossThread.dlgBossThread)().Close()
+
+        box.Variable(1).Expression = ""
+        box.Variable(2).Expression = "Shaft_D"
+        HostDrops.DblClick(b)
+        Assert.DoesNotContain(Application.OpenForms.OfType(Of BossThread.dlgBossThread)(), Function(f) f.Visible)
+    End Sub
+
+    <Fact>
     Public Sub PresetsAreSavedLoadedAndDeleted()
         HostDrops.Drop(App, "BossThread.PShape", "OnDragDropCreateBossThread", HostDrops.CylinderEdge(Cyl))
         Dim dlg = Dialog(Of BossThread.dlgBossThread)()

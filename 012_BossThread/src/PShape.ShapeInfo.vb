@@ -155,8 +155,8 @@ Partial Public Class PShape
         Dim objComps As Object
         objComps = objIShape.Components(EyeShapeComponentTypes.triSizeBox).Item(1)
 
-        ' Goes by the length variable's expression; any non-empty expression counts as parametric.
-        If objComps.Variable(EyeSizeboxComponentVariables.triLength).Expression <> "" Then
+        ' Goes by the width variable's expression; any non-empty expression counts as parametric.
+        If objComps.Variable(EyeSizeboxComponentVariables.triWidth).Expression <> "" Then
             IsSizeBoxWidthParametric = True
         Else
             Return False
