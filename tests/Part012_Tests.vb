@@ -141,6 +141,26 @@ Public Class Part012_Tests
     End Sub
 
     <Fact>
+    Public Sub BaseChamferFillsTheStepToTheEdge()
+        HostDrops.Drop(App, "BossThread.PShape", "OnDragDropCreateBossThread", HostDrops.CylinderEdge(Cyl))
+        Dim dlg = Dialog(Of BossThread.dlgBossThread)()
+        dlg.txtDiameter.Text = "8"
+        dlg.ComboPitch.Text = "1.25"
+        dlg.ComboLength.Text = "20"
+        dlg.ComboChamfer.SelectedIndex = 2
+        dlg.btnOK.PerformClick()
+        Dim sweep As Object = Boss().Components(14).Item(1)
+        Assert.Equal({0.0, 0.0, -0.5, -1.0}, {23, 24, 25, 26}.Select(Function(i) CDbl(sweep.Variable(i).Value)))
+
+        HostDrops.DblClick(Boss())
+        dlg = Dialog(Of BossThread.dlgBossThread)()
+        dlg.ComboChamfer.SelectedIndex = 3
+        dlg.btnOK.PerformClick()
+        sweep = Boss().Components(14).Item(1)
+        Assert.Equal({0.625, 0.625, -0.5, -1.0}, {23, 24, 25, 26}.Select(Function(i) CDbl(sweep.Variable(i).Value)))
+    End Sub
+
+    <Fact>
     Public Sub PresetsAreSavedLoadedAndDeleted()
         HostDrops.Drop(App, "BossThread.PShape", "OnDragDropCreateBossThread", HostDrops.CylinderEdge(Cyl))
         Dim dlg = Dialog(Of BossThread.dlgBossThread)()

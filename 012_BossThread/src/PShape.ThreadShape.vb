@@ -169,9 +169,9 @@ Partial Public Class PShape
             Case 2  ' daC_lam_su
                 objShapeSolid.Variable(EyeSolidComponentVariables.triChamferTopLeft).Value() = 0
                 objShapeSolid.Variable(EyeSolidComponentVariables.triChamferTopRight).Value() = 0
-                ' For example, dp = 2 and dEdge = 0.4 give 0.4 and 0.8.
-                objShapeSolid.Variable(EyeSolidComponentVariables.triChamferBotLeft).Value() = (dp - dEdge) / 4
-                objShapeSolid.Variable(EyeSolidComponentVariables.triChamferBotRight).Value() = (dp - dEdge) / 2
+                ' For example, dd = 8 on an edge dEdge = 10 gives -0.5 and -1.
+                objShapeSolid.Variable(EyeSolidComponentVariables.triChamferBotLeft).Value() = (dd - dEdge) / 4
+                objShapeSolid.Variable(EyeSolidComponentVariables.triChamferBotRight).Value() = (dd - dEdge) / 2
             Case 3  'C.Lam_su
                 objShapeSolid.Variable(EyeSolidComponentVariables.triChamferTopLeft).Value() = dp / 2
                 objShapeSolid.Variable(EyeSolidComponentVariables.triChamferTopRight).Value() = dp / 2
