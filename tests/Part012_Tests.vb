@@ -141,7 +141,7 @@ Public Class Part012_Tests
     End Sub
 
     <Fact>
-    Public Sub BaseChamferFillsTheStepToTheEdge()
+    Public Sub BaseChamferFillsTheStepToTheEdgeAndBothChamfersShortenTheProjectedThread()
         HostDrops.Drop(App, "BossThread.PShape", "OnDragDropCreateBossThread", HostDrops.CylinderEdge(Cyl))
         Dim dlg = Dialog(Of BossThread.dlgBossThread)()
         dlg.txtDiameter.Text = "8"
@@ -158,6 +158,10 @@ Public Class Part012_Tests
         dlg.btnOK.PerformClick()
         sweep = Boss().Components(14).Item(1)
         Assert.Equal({0.625, 0.625, -0.5, -1.0}, {23, 24, 25, 26}.Select(Function(i) CDbl(sweep.Variable(i).Value)))
+        Dim p As ICAOCommon.IC2DProjectedThreads = New BossThread.PShape()
+        Dim inner, outer, taper, len, offset, x, y, z As Double, isHole, taperProj As Boolean
+        Assert.True(p.GetProjectedThreadInformation(Boss(), inner, outer, taper, len, offset, x, y, z, isHole, taperProj))
+        Assert.Equal(19.375, len)
     End Sub
 
     <Fact>

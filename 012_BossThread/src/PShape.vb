@@ -491,9 +491,9 @@ Imports Microsoft.Win32
 
         If m_bIsImperial Then dblLen = oUnit.ConvertUnits(m_objIShape.page, dblLen, ICAOCommon.UnitUtils.ICUnit.UNIT_INCHES, ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS)
 
-        ' Chamfer type 1 on a plain boss (iBossThreadType = 0) shortens the thread by half a
-        ' pitch, e.g. 20 - 1.5 / 2 = 19.25.
-        If m_intSm = 1 And iBossThreadType = 0 Then dblLen -= m_dblP / 2
+        ' Chamfer type 1 or 3 (the thread end chamfer) on a plain boss (iBossThreadType = 0)
+        ' shortens the thread by half a pitch, e.g. 20 - 1.5 / 2 = 19.25.
+        If (m_intSm = 1 Or m_intSm = 3) And iBossThreadType = 0 Then dblLen -= m_dblP / 2
 
         Length = GetValueInSystemUnits(m_objIShape.page, dblLen)
         OffsetDistance = GetValueInSystemUnits(m_objIShape.page, dblOffset)
