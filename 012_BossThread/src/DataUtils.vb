@@ -684,7 +684,7 @@ Module DataUtils
 
 
     ''' <summary>
-    ''' Appends the current state of cDlg to BossThread1Settings.dat as a new preset named strName.
+    ''' Appends the current state of cDlg to BossThread1Settings.dat (BossThread1Settings_ENG.dat in imperial units) as a new preset named strName.
     ''' </summary>
     Public Function SaveBossThread1Settings(ByVal strName As String, ByVal cDlg As dlgBossThread1, Optional ByVal bEnglishUnit As Boolean = False) As Boolean
         Dim bAppend As Boolean
