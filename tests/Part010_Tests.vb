@@ -155,6 +155,17 @@ Public Class Part010_Tests
     End Sub
 
     <Fact>
+    Public Sub ExcelFilesAreListedPastALinkThatDoesNotRead()
+        Dim s As New Scene(20)
+        Dim dir = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "p010_" & Guid.NewGuid().ToString("N"))).FullName
+        IO.File.WriteAllText(IO.Path.Combine(dir, "sizes.xls"), "")
+        Dim links = s.P.AttributeMgr.CreateAttributeSet("IPROActivePart_DrivedFields")
+        links.Add("Field1", "W|Parameter", False)                                  ' a link of too few parts
+        links.Add("Field2", "H|Parameter|" & dir & "|sizes.xls|Sizes|B2", False)
+        Assert.Equal({dir & "\sizes.xls"}, NorveNix.IPROActivePart.GetDefinedExcelFiles(s.P))
+    End Sub
+
+    <Fact>
     Public Sub ExcelLinkToAMissingFileIsReported()
         Dim s As New Scene(20)
         s.P.AttributeMgr.CreateAttributeSet("IPROActivePart_DrivedFields").Add("Field1", "W|Parameter|/nowhere|none.xls|Sizes|B2", False)

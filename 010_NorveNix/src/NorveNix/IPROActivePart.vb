@@ -798,7 +798,7 @@ Public Class IPROActivePart
         iCount = 0
         If strReturn Is Nothing = False Then
             For i = 0 To strReturn.Length - 1
-                Dim strParameter() As String = strReturn(i).Split("|")
+                Dim strParameter() As String
                 Dim strDir As String
                 Dim strFile As String
                 Dim strSheetName As String
@@ -810,6 +810,7 @@ Public Class IPROActivePart
                 ' In VB a Nothing string compares equal to "", so slots GetExcelFile left empty
                 ' are skipped here.
                 If strReturn(i) <> "" Then
+                    strParameter = strReturn(i).Split("|")
                     strCellName = strParameter(0)
                     strKey = strParameter(1)
                     ' Entries come from GetExcelFile, so index 2 holds the folder and index 3 the
