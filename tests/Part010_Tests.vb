@@ -188,11 +188,7 @@ Public Class Part010_Tests
     <Fact>
     Public Sub ReopenedSizingDialogAppliesTheChosenRowAndMaterial()
         Dim s As New Scene(20)
-        Dim mat = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "p010_" & Guid.NewGuid().ToString("N"))).FullName
-        IO.File.WriteAllText(IO.Path.Combine(mat, "Metals.dat"), "Steel|7,85|steel.bmp" & vbLf & "Aluminium|2,7|alu.bmp" & vbLf)
-        Using k = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\\Prirevo\\IronPROXT\\")
-            k.SetValue("MaterialDir", mat) : k.Flush()
-        End Using
+        MaterialFolder()
         ' DblClick's work behind its licence check
         Dim dlg As New NorveNix.dlgSelectData With {.Shape = s.P, .OnEdit = True}
         dlg.Show()
@@ -202,6 +198,49 @@ Public Class Part010_Tests
         CType(Ctl(dlg, "btnOK"), Windows.Forms.Button).PerformClick()
         Assert.Equal({"1", "PN10", "Small", "Aluminium", "2700"}, {CStr(s.H()), s.P.BOMPartNumber, s.P.BOMDescription, s.P.MaterialName, CStr(s.P.MassDensity)})
         Assert.Same(s.P, s.Doc.Root.Children.Single())
+    End Sub
+
+    ''' <summary>A material folder of steel (7,85) and aluminium (2,7) g/cm3.</summary>
+    Private Shared Sub MaterialFolder()
+        Dim mat = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "p010_" & Guid.NewGuid().ToString("N"))).FullName
+        IO.File.WriteAllText(IO.Path.Combine(mat, "Metals.dat"), "Steel|7,85|steel.bmp" & vbLf & "Aluminium|2,7|alu.bmp" & vbLf)
+        Using k = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\\Prirevo\\IronPROXT\\")
+            k.SetValue("MaterialDir", mat) : k.Flush()
+        End Using
+    End Sub
+
+    ''' <summary>A table-driven assembly A whose first child is a sub-assembly holding C, a sized part at the sizes of the row PN20.</summary>
+    Private Shared Function AssemblyWithSubAssembly(ByRef c As Element) As Scene
+        Dim doc = New StandInApp().NewScene()
+        Dim a As New Scene(20, doc.AddAssembly("A"))
+        c = New Scene(20, doc.AddPart("C", doc.AddAssembly("S", a.P))).P
+        c.Parameters(1).Value = 2                                                   ' H: the row PN20
+        Return a
+    End Function
+
+    <Fact>
+    Public Sub AssemblySizedInTheDialogGivesItsMaterialToTheSubAssemblyParts()
+        MaterialFolder()
+        Dim c As Element = Nothing, s = AssemblyWithSubAssembly(c)
+        Dim dlg As New NorveNix.dlgSelectData With {.Shape = s.P, .OnEdit = True}
+        dlg.Show()
+        Ctl(dlg, "ComboCode").SelectedIndex = 1
+        Ctl(dlg, "txtMaterial").ButtonsRight(0).DropDown()
+        CType(Ctl(dlg, "TreeMaterial"), Infragistics.Win.UltraWinTree.UltraTree).Nodes(0).Nodes(1).Selected = True
+        CType(Ctl(dlg, "btnOK"), Windows.Forms.Button).PerformClick()
+        Assert.Equal({"PN10", "2700"}, {s.P.BOMPartNumber, CStr(c.MassDensity)})
+    End Sub
+
+    <Fact>
+    Public Sub TableEditorGivesAnAssemblysMaterialToItsParts()
+        MaterialFolder()
+        Dim c As Element = Nothing, s = AssemblyWithSubAssembly(c)
+        Dim dlg As New NorveNix.dlgSetData With {.Shape = s.P}
+        dlg.Show()
+        Ctl(dlg, "txtMaterial").ButtonsRight(0).DropDown()
+        CType(Ctl(dlg, "TreeMaterial"), Infragistics.Win.UltraWinTree.UltraTree).Nodes(0).Nodes(1).Selected = True
+        Assert.Equal(2700.0, c.MassDensity)
+        dlg.Close()
     End Sub
 
     <Fact>

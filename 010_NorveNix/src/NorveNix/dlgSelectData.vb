@@ -1074,7 +1074,7 @@ Public Class dlgSelectData
                     End Try
 
                 Else
-                    SetDensityInChildrenParts(m_cIZElement, Val(e.NewSelections(0).DataKey.ToString.Replace(",", ".")) * 1000, txtMaterial.Text)
+                    SetDensityInChildrenParts(m_cIZElement, Val(e.NewSelections(0).DataKey.ToString.Replace(",", ".")), txtMaterial.Text)
                 End If
                 ' The list closes only after a valid material was taken.
                 btnDrop.CloseUp()

@@ -313,7 +313,7 @@ Partial Public Class dlgSetData
                     Catch ex As Exception
                     End Try
                 Else
-                    SetDensityInChildrenParts(m_cIZElement, Val(e.NewSelections(0).DataKey.ToString.Replace(",", ".")) * 1000, txtMaterial.Text)
+                    SetDensityInChildrenParts(m_cIZElement, Val(e.NewSelections(0).DataKey.ToString.Replace(",", ".")), txtMaterial.Text)
                 End If
 
                 ' The list closes only after a material with a positive density is chosen.
