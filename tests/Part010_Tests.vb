@@ -219,7 +219,7 @@ Public Class Part010_Tests
     End Function
 
     <Fact>
-    Public Sub AssemblySizedInTheDialogGivesItsMaterialToTheSubAssemblyParts()
+    Public Sub AssemblySizedInTheDialogGivesItsMaterialAndRowsToTheSubAssemblyParts()
         MaterialFolder()
         Dim c As Element = Nothing, s = AssemblyWithSubAssembly(c)
         Dim dlg As New NorveNix.dlgSelectData With {.Shape = s.P, .OnEdit = True}
@@ -228,7 +228,7 @@ Public Class Part010_Tests
         Ctl(dlg, "txtMaterial").ButtonsRight(0).DropDown()
         CType(Ctl(dlg, "TreeMaterial"), Infragistics.Win.UltraWinTree.UltraTree).Nodes(0).Nodes(1).Selected = True
         CType(Ctl(dlg, "btnOK"), Windows.Forms.Button).PerformClick()
-        Assert.Equal({"PN10", "2700"}, {s.P.BOMPartNumber, CStr(c.MassDensity)})
+        Assert.Equal({"PN10", "2700", "PN20"}, {s.P.BOMPartNumber, CStr(c.MassDensity), c.BOMPartNumber})
     End Sub
 
     <Fact>

@@ -558,14 +558,14 @@ Public Class dlgSelectData
     Private Sub EvaluatePROActiveAssembly(ByVal cIZParent As IZElement)
 
         ' Walks the children of cIZParent with its GetFirstChild/GetNextChild cursor. It updates
-        ' the BOM and custom properties of each child and recurses into sub-assemblies returned by
-        ' GetNextChild.
+        ' the BOM and custom properties of each child and recurses into its sub-assemblies.
         Dim cIZChild As IZElement = cIZParent.GetFirstChild()
 
         Dim bUseBOMNameAndDescr As Boolean = False
         ' Children take BOM values from their parameters only in mode 0.
         If ComboPNMode.SelectedIndex = 0 Then bUseBOMNameAndDescr = True
         UpdateBOMAndCustomsUsingParameters(m_objShape.page, cIZChild, bUseBOMNameAndDescr, TogglePartNameUsingDescr.Checked)
+        If Not cIZChild Is Nothing AndAlso cIZChild.Type = eZElementType.Z_ELEMENT_ASSEMBLY Then EvaluatePROActiveAssembly(cIZChild)
 
         Do Until cIZChild Is Nothing
 
