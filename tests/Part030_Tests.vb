@@ -724,4 +724,24 @@ Public Class Part030_Tests
         Assert.Equal(d.Position.X / 10, b(0), 6)
         Assert.Equal(d.Position.X / 10 + 90, b(3), 6)
     End Sub
+
+    ''' <summary>A wall with a door built, opened again and made 3 m high in its dialog, built again: the wall part's one
+    ''' wall solid (beside the door's opening) is 3 m high.</summary>
+    <Fact>
+    Public Sub WallWithADoorRebuiltTaller()
+        Dim doc = m_app.NewScene()
+        Dim dlg = Open(doc)
+        WallWithDoor(dlg)
+        C(dlg, "tsBtnCrea3D").PerformClick()
+        Dim again = Reopen(doc)
+        Dim r = EditAt(Of dlgWall)(again, New WW.Math.Point2D(4000, 400), Sub(f)
+                                                                             C(f, "ComboWallH").Text = "3000"
+                                                                             C(f, "btnOk").PerformClick()
+                                                                         End Sub)
+        Assert.Null(r.err)
+        C(again, "tsBtnCrea3D").PerformClick()
+        Dim solids = Assert.Single(Tagged(doc, "WALL")).Children.Where(Function(e) e.Components(34).Count > 0 AndAlso e.Components(34).item(1).Variable(1, 10).Value = "WALL")
+        Assert.Equal(3000.0, CDbl(Assert.Single(solids).Components(14).item(1).Variable(55).Value))
+    End Sub
+
 End Class

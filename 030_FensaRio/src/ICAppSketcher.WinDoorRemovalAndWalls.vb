@@ -136,7 +136,7 @@ Partial Public Class ICAppSketcher
             objPartIShape = objPart.Components(DordaTra.EyeShapeComponentTypes.triGroup)(1).shapes.item(k)
             objVarIShape = Nothing
             If objPartIShape.Components(DordaTra.EyeShapeComponentTypes.triVariable).Count > 0 Then
-                objVarIShape = objPart.Components(DordaTra.EyeShapeComponentTypes.triVariable)(1)
+                objVarIShape = objPartIShape.Components(DordaTra.EyeShapeComponentTypes.triVariable)(1)
                 If objVarIShape.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 10).Value = "WALL" Then
 
                     If strKey = objVarIShape.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 11).Value Then
