@@ -744,4 +744,20 @@ Public Class Part030_Tests
         Assert.Equal(3000.0, CDbl(Assert.Single(solids).Components(14).item(1).Variable(55).Value))
     End Sub
 
+    ''' <summary>A room built in the host's viewer variant, opened again and built in the host: its wall is the host's own
+    ''' part with its wall solid, not the viewer's mesh left in place.</summary>
+    <Fact>
+    Public Sub RoomBuiltInTheViewerIsRebuiltInTheHost()
+        m_app.Title = "IRONCAD COMPOSE"
+        Dim doc = m_app.NewScene()
+        Dim dlg = Open(doc)
+        WallWithDoor(dlg)
+        C(dlg, "tsBtnCrea3D").PerformClick()
+        Assert.Equal("GARDENIAWall", Assert.Single(Tagged(doc, "WALL")).Name)
+        m_app.Title = "CAD host stand-in"
+        C(Reopen(doc), "tsBtnCrea3D").PerformClick()
+        Dim wall = Assert.Single(Tagged(doc, "WALL"))
+        Assert.Equal("Wall", wall.Name)
+        Assert.Single(wall.Children, Function(e) e.Name = "Wall")
+    End Sub
 End Class

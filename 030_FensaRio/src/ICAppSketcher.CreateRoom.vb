@@ -82,7 +82,6 @@ Partial Public Class ICAppSketcher
 
                 ' begin update
                 Dim objvar As Object = m_objArchAssembly.Components(EyeShapeComponentTypes.triVariable).item(1)
-                objvar.Variable(EyeVariableComponentVariables.triNumber, 3).Value = 0
 
                 Dim i As Integer = 0
 
@@ -105,6 +104,7 @@ Partial Public Class ICAppSketcher
                     'Remove Room
                     RemoveRoom()
                 End If
+                objvar.Variable(EyeVariableComponentVariables.triNumber, 3).Value = 0
 
                 ' remove deleted walls
                 RemoveDeletedWalls(cWallList)
