@@ -760,4 +760,49 @@ Public Class Part030_Tests
         Assert.Equal("Wall", wall.Name)
         Assert.Single(wall.Children, Function(e) e.Name = "Wall")
     End Sub
+
+    ''' <summary>The viewer as a double-click on the room opens it behind its licence check: the room's text as a sketch
+    ''' file, shown.</summary>
+    Private Shared Function View(doc As SceneDoc) As dlgView
+        Dim room = doc.Root.Children.Single(Function(e) e.Name = "Room")
+        Dim arch As New ICAppSketcher()
+        SetField(arch, "m_objICAppl", room.application)
+        SetField(arch, "m_objICPage", room.page)
+        SetField(arch, "m_objArchAssembly", room)
+        Dim file = IO.Path.GetTempFileName(), text = room.Components(34).item(1)
+        IO.File.WriteAllLines(file, Enumerable.Range(10, 100000).Select(Function(i) CStr(text.Variable(1, i).Value)).TakeWhile(Function(s) s <> ""))
+        Dim dlg As New dlgView With {.ICAppSketcher = arch, .ICPage = room.page}
+        Assert.True(CType(C(dlg, "SketcherCtrl"), SketcherCtrl).OpenFile(file))
+        dlg.Show()
+        Return dlg
+    End Function
+
+    ''' <summary>A sketch in yards with a wall and a camera 1.5 yd high, built, shown in the viewer and the camera picked
+    ''' there: the viewer's height slider (in mm) stands at the camera's 1372 mm, and moved to 1829 mm it sets 2 yd.</summary>
+    <Fact>
+    Public Sub ViewerHeightSliderInYards()
+        Dim doc = m_app.NewScene()
+        Dim dlg = Open(doc)
+        Assert.True(Answer(Of dlgSettings)(Sub(f)
+                                               CType(C(f, "OptUnitOfMeasure"), ComboBox).SelectedIndex = 5
+                                               CType(C(f, "btnOk"), Button).PerformClick()
+                                           End Sub, Sub() C(dlg, "tsBtnSettings").PerformClick()))
+        C(dlg, "btnWall").PerformClick()
+        Click(dlg, 1000, 500) : Click(dlg, 5000, 500) : Click(dlg, 5000, 500, MouseButtons.Right)
+        C(dlg, "btnCamera").PerformClick()
+        C(dlg, "ComboCameraHeight").Text = "1.5"
+        Click(dlg, 2000, 3000) : Click(dlg, 4000, 3000)
+        Dim at = CType(Assert.Single(Sk(dlg).CamerasList), FensaRio.Camera).Position
+        C(dlg, "tsBtnCrea3D").PerformClick()
+        Dim v = View(doc)
+        Dim s = CType(C(v, "SketcherCtrl"), SketcherCtrl), track = CType(C(v, "TrackHeight"), TrackBar)
+        Dim p = s.ConvertModelPoint2Video(at)
+        Mouse(s, "Down", p) : Mouse(s, "Up", p)
+        Dim shown = track.Value
+        track.Value = 1829
+        v.GetType().GetMethod("TrackHeight_Scroll", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(v, {track, EventArgs.Empty})
+        Dim set2 = Math.Round(CType(s.CamerasList(0), FensaRio.Camera).Height, 3)
+        v.Close()
+        Assert.Equal((1372, 2.0), (shown, set2))
+    End Sub
 End Class

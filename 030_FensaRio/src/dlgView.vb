@@ -153,7 +153,7 @@ Public Class dlgView
                 Case WW.Cad.Model.DrawingUnits.Feet
                     eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_FEET
                 Case WW.Cad.Model.DrawingUnits.Yards
-                    eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_UNDEFINED
+                    eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_YARDS
                 Case WW.Cad.Model.DrawingUnits.Unitless
                     eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS
                 Case Else
@@ -189,7 +189,7 @@ Public Class dlgView
             Case WW.Cad.Model.DrawingUnits.Feet
                 eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_FEET
             Case WW.Cad.Model.DrawingUnits.Yards
-                eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_UNDEFINED
+                eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_YARDS
             Case WW.Cad.Model.DrawingUnits.Unitless
                 eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS
             Case Else
@@ -242,7 +242,7 @@ Public Class dlgView
                 Case WW.Cad.Model.DrawingUnits.Feet
                     eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_FEET
                 Case WW.Cad.Model.DrawingUnits.Yards
-                    eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_UNDEFINED
+                    eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_YARDS
                 Case WW.Cad.Model.DrawingUnits.Unitless
                     eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS
                 Case Else
@@ -285,7 +285,7 @@ Public Class dlgView
             Case WW.Cad.Model.DrawingUnits.Feet
                 eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_FEET
             Case WW.Cad.Model.DrawingUnits.Yards
-                eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_UNDEFINED
+                eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_YARDS
             Case WW.Cad.Model.DrawingUnits.Unitless
                 eUnit = ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS
             Case Else
