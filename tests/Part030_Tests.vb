@@ -805,4 +805,31 @@ Public Class Part030_Tests
         v.Close()
         Assert.Equal((1372, 2.0), (shown, set2))
     End Sub
+
+    ''' <summary>A polygon built, opened again, its corner at (5000, 3500) dragged to (6000, 4000) and built again: the
+    ''' polygon part holds the moved corner and its one polygon solid.</summary>
+    <Fact>
+    Public Sub PolygonCornerMovedIsRebuilt()
+        Dim doc = m_app.NewScene()
+        Dim dlg = Open(doc)
+        C(dlg, "btnPoly").PerformClick()
+        For Each p In {(1000, 500), (5000, 500), (5000, 3500), (1000, 3500), (1000, 500)}
+            Click(dlg, p.Item1, p.Item2)
+        Next
+        C(dlg, "tsBtnCrea3D").PerformClick()
+        Dim again = Reopen(doc)
+        C(again, "btnSelect").PerformClick()
+        Click(again, 3000, 500)
+        Dim poly = CType(Assert.Single(Sk(again).PolyList), Polyline)
+        Assert.True(poly.IsSelected)
+        Mouse(Sk(again), "Down", Sk(again).ConvertModelPoint2Video(New WW.Math.Point2D(5000, 3500)))
+        Mouse(Sk(again), "Move", Sk(again).ConvertModelPoint2Video(New WW.Math.Point2D(6000, 4000)))
+        Dim moved = poly.Elements(2).PStart
+        Assert.InRange(moved.X, 5950.0, 6050.0)
+        C(again, "tsBtnCrea3D").PerformClick()
+        Dim part = Assert.Single(Tagged(doc, "POLYGONAL"))
+        Dim corner = CStr(part.Components(34).item(1).Variable(1, 21).Value).Split(";"c).Select(Function(s) Math.Round(Val(s), 3))
+        Assert.Equal({Math.Round(moved.X, 3), Math.Round(moved.Y, 3)}, corner)
+        Assert.Single(part.Children, Function(e) e.Components(34).Count > 0 AndAlso CStr(e.Components(34).item(1).Variable(1, 10).Value) = "POLYGONAL")
+    End Sub
 End Class

@@ -38,10 +38,10 @@ Partial Public Class ICAppSketcher
             Dim dZ2 As Double
             Dim objPolyPart As Object
 
-            ' Parts without a solid extrusion component are left untouched.
-            If objPart.Components(EyeShapeComponentTypes.triSweep).Count Then
+            ' Parts without a variable component are left untouched.
+            If objPart.Components(EyeShapeComponentTypes.triVariable).Count Then
                 bEditPoly = False
-                objVariable = objPart.Components(EyeShapeComponentTypes.triSweep).Item(1)
+                objVariable = objPart.Components(EyeShapeComponentTypes.triVariable).Item(1)
                 ' Stored layout: slot 10 type tag, 11 key, 12 Z, 13 height, 14 element count,
                 ' then three slots per element from 15 (start, end, ratio). For example, 4
                 ' elements fill slots 15 to 26.
@@ -87,7 +87,7 @@ Partial Public Class ICAppSketcher
 
                     If Not objPolyPart Is Nothing Then
                         iZType = cUnits.GetPageLengthUnits(m_objICPage)
-                        Dim part As Object = objPolyPart.Components(EyeShapeComponentTypes.triVariable).Item(1)
+                        Dim part As Object = objPolyPart.Components(EyeShapeComponentTypes.triSweep).Item(1)
                         dZ2 = cUnits.ConvertUnits(m_objICPage, cPoly.Height, m_iUnits, iZType)
                         part.Variable(EyeSolidComponentVariables.triExtrudeDistUp).Value = dZ2
                         bExtrusion = True
