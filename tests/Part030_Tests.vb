@@ -832,4 +832,26 @@ Public Class Part030_Tests
         Assert.Equal({Math.Round(moved.X, 3), Math.Round(moved.Y, 3)}, corner)
         Assert.Single(part.Children, Function(e) e.Components(34).Count > 0 AndAlso CStr(e.Components(34).item(1).Variable(1, 10).Value) = "POLYGONAL")
     End Sub
+
+    ''' <summary>A page in centimetres, the sketch in millimetres with a camera at (2000, 3000), 1500 high, looking along
+    ''' +X: picked in the viewer, the scene's camera (in metres) stands at (2, 3, 1.5).</summary>
+    <Fact>
+    Public Sub ViewerPutsTheCameraInMetres()
+        Dim doc = m_app.NewScene()
+        doc.Page.LengthUnits = 1
+        Dim dlg = Open(doc)
+        C(dlg, "btnWall").PerformClick()
+        Click(dlg, 1000, 500) : Click(dlg, 5000, 500) : Click(dlg, 5000, 500, MouseButtons.Right)
+        C(dlg, "btnCamera").PerformClick()
+        C(dlg, "ComboCameraHeight").Text = "1500"
+        Click(dlg, 2000, 3000) : Click(dlg, 4000, 3000)
+        Dim at = CType(Assert.Single(Sk(dlg).CamerasList), FensaRio.Camera).Position
+        C(dlg, "tsBtnCrea3D").PerformClick()
+        Dim v = View(doc)
+        Dim s = CType(C(v, "SketcherCtrl"), SketcherCtrl), p = s.ConvertModelPoint2Video(at)
+        Mouse(s, "Down", p) : Mouse(s, "Up", p)
+        v.Close()
+        Dim cam = CType(doc.Page.ActivePane.Camera.Position, Double())
+        Assert.Equal({Math.Round(at.X / 1000, 6), Math.Round(at.Y / 1000, 6), 1.5}, cam.Select(Function(d) Math.Round(d, 6)))
+    End Sub
 End Class

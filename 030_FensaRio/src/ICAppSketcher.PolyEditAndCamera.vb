@@ -165,10 +165,10 @@ Partial Public Class ICAppSketcher
                 m_iUnits = ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS
         End Select
         vExt = New ICAOCommon.UnitUtils
-        iType = vExt.GetPageLengthUnits(m_objICPage)
+        iType = ICAOCommon.UnitUtils.ICUnit.UNIT_MILLIMETERS
 
-        ' Sketch coordinates are divided by 1000 before conversion. For example, 2500 becomes
-        ' 2.5 in m_iUnits.
+        ' The camera takes metres: sketch lengths are divided by 1000 and converted to
+        ' millimetres, whatever the page's units. For example, 2500 mm or 250 cm become 2.5.
         dX = vExt.ConvertUnits(m_objICPage, cActiveCamera.Position.X / 1000, m_iUnits, iType)
         dY = vExt.ConvertUnits(m_objICPage, cActiveCamera.Position.Y / 1000, m_iUnits, iType)
         dz = vExt.ConvertUnits(m_objICPage, cActiveCamera.Height / 1000, m_iUnits, iType)
