@@ -778,7 +778,8 @@ Public Class Part030_Tests
     End Function
 
     ''' <summary>A sketch in yards with a wall and a camera 1.5 yd high, built, shown in the viewer and the camera picked
-    ''' there: the viewer's height slider (in mm) stands at the camera's 1372 mm, and moved to 1829 mm it sets 2 yd.</summary>
+    ''' there: the scene's camera is 1.3716 m high, the viewer's height slider (in mm) stands at 1372, and moved to 1829
+    ''' it sets 2 yd.</summary>
     <Fact>
     Public Sub ViewerHeightSliderInYards()
         Dim doc = m_app.NewScene()
@@ -798,12 +799,12 @@ Public Class Part030_Tests
         Dim s = CType(C(v, "SketcherCtrl"), SketcherCtrl), track = CType(C(v, "TrackHeight"), TrackBar)
         Dim p = s.ConvertModelPoint2Video(at)
         Mouse(s, "Down", p) : Mouse(s, "Up", p)
-        Dim shown = track.Value
+        Dim shown = track.Value, high = CType(doc.Page.ActivePane.Camera.Position, Double())(2)
         track.Value = 1829
         v.GetType().GetMethod("TrackHeight_Scroll", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(v, {track, EventArgs.Empty})
         Dim set2 = Math.Round(CType(s.CamerasList(0), FensaRio.Camera).Height, 3)
         v.Close()
-        Assert.Equal((1372, 2.0), (shown, set2))
+        Assert.Equal((1372, 1.3716, 2.0), (shown, Math.Round(high, 6), set2))
     End Sub
 
     ''' <summary>A polygon built, opened again, its corner at (5000, 3500) dragged to (6000, 4000) and built again: the
