@@ -408,9 +408,9 @@ Namespace PROSprings
       S1 = m_S1
     End Get
     Set(ByVal Value As Double)
-      If Value > m_L0 Then
+      If Value > 0 Then
         m_S1 = Value
-        m_L1 = m_S1 - m_L0
+        m_L1 = m_L0 + m_S1
       End If
     End Set
   End Property
@@ -421,9 +421,9 @@ Namespace PROSprings
       S2 = m_S2
     End Get
     Set(ByVal Value As Double)
-      If Value > m_L0 Then
+      If Value > 0 Then
         m_S2 = Value
-        m_L2 = m_S2 - m_L0
+        m_L2 = m_L0 + m_S2
       End If
     End Set
   End Property
@@ -441,9 +441,9 @@ Namespace PROSprings
       Sn = m_Sn
     End Get
     Set(ByVal Value As Double)
-      If Value > m_L0 Then
+      If Value >= 0 Then
         m_Sn = Value
-        m_Ln = m_Sn - m_L0
+        m_Ln = m_L0 + m_Sn
       End If
     End Set
   End Property
