@@ -129,6 +129,22 @@ Public Class Part028_Tests
         Assert.Equal(69, Sections(s, "SpringBody"))             ' was 72 at the 5 mm pitch
     End Sub
 
+    ''' <summary>While one spring is edited the user picks another in the scene: back on the dialog, it edits the picked one.</summary>
+    <Fact>
+    Public Sub Edit_PickingAnotherSpring_SwitchesTheDialogToIt()
+        Press(Drop(0), "btnOk")
+        Dim f = Drop(0)
+        Dim dw = Fld(Of ComboBox)(f, "ComboDWCompression")
+        dw.SelectedIndex = dw.FindStringExact("1.5")
+        Press(f, "btnOk")
+        Dim a = Springs()(0), b = Springs()(1)
+        f = Shown(New dlgSprings With {.OnEdit = True, .PartToEdit = a})
+        App.ActiveScene.Page.SelectItem(b)
+        GetType(Control).GetMethod("OnMouseEnter", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {EventArgs.Empty})   ' the mouse back on the dialog
+        Assert.Equal("12", Fld(Of ComboBox)(f, "ComboDCompression").Text)
+        Assert.Same(b, App.ActiveScene.Page.SelectedItems().Item(1))
+    End Sub
+
     <Theory>
     <InlineData(0, "ComboDWCompression"), InlineData(1, "ComboDWExtension")>
     Public Sub Edit_KeepsTheUsersCustomProperties(kind As Integer, wireCombo As String)

@@ -825,9 +825,9 @@ Done:
 
         isAnIronPROSpring = False
 
-        ' Only assemblies qualify. A part that carries the same variable is reported as not a
-        ' spring.
-        If objShape.Type = EyeShapeTypes.triGroupShape Then
+        ' Only parts qualify, as the springs are built as parts. An assembly that carries the same
+        ' variable is reported as not a spring.
+        If objShape.Type = EyeShapeTypes.triCompoundShape Then
 
             If objShape.Components(EyeShapeComponentTypes.triVariable).Count > 0 Then
                 obj = objShape.Components(EyeShapeComponentTypes.triVariable).Item(1)
@@ -840,7 +840,7 @@ Done:
                 'Unknown or untriggered component
             End If
         Else
-            'Not an assembly
+            'Not a part
         End If
 
     End Function
