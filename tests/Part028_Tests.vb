@@ -158,6 +158,24 @@ Public Class Part028_Tests
         Assert.Equal({"Works", "12"}, {CStr(s.CustomProps.GetValueByName("Supplier")), CStr(s.CustomProps.GetValueByName("Stock"))})
     End Sub
 
+    ''' <summary>An endless spring stays endless when opened for edit and rebuilt at another wire.</summary>
+    <Theory>
+    <InlineData(0, "ComboTypeCompression", "ComboDWCompression"), InlineData(1, "ComboTypeExtension", "ComboDWExtension")>
+    Public Sub Edit_KeepsAnEndlessSpringEndless(kind As Integer, typeCombo As String, wireCombo As String)
+        Dim f = Drop(kind)
+        Fld(Of ComboBox)(f, typeCombo).SelectedIndex = 1                    ' endless
+        Press(f, "btnOk")
+        Dim s = Springs().Single()
+        Assert.NotEqual(0.0, Num(s, 32))
+        f = Shown(New dlgSprings With {.OnEdit = True, .PartToEdit = s})
+        Assert.Equal(1, Fld(Of ComboBox)(f, typeCombo).SelectedIndex)
+        Dim dw = Fld(Of ComboBox)(f, wireCombo)
+        dw.SelectedIndex = dw.FindStringExact("1.5")
+        Press(f, "btnOk")
+        Assert.Equal(1.5, Num(s, 1))
+        Assert.NotEqual(0.0, Num(s, 32))
+    End Sub
+
     <Fact>
     Public Sub ClosingWithoutApply_DeletesThePreview()
         Dim f = Drop(1)

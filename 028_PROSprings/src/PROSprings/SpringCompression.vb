@@ -1618,6 +1618,8 @@ Public Class SpringCompression
             m_bFastMode = objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 30).Value
             m_bReverseDir = objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 31).Value
             m_bEndLess = objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 32).Value
+            ' The type is not stored: it is the dialog's type index, 1 for an endless spring.
+            m_lIDType = If(m_bEndLess, 1, 0)
             m_bApplyCompression = objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 33).Value
 
             m_iAutoPartNumber = objComp.Variable(DordaTra.EyeVariableComponentVariables.triNumber, 34).Value

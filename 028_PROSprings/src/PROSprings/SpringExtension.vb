@@ -1807,6 +1807,8 @@ End Try
       m_bReverseDir = otmp.Variable(triNumber, 31).Value
       ' Get EndLess Boolean Flag Variable
       m_bEndLess = otmp.Variable(triNumber, 32).Value
+      ' The type is not stored: it is the dialog's type index, 1 for an endless spring.
+      m_lIDType = If(m_bEndLess, 1, 0)
       ' Get ApplyExtension Boolean Flag Variable
       m_bApplyExtension = otmp.Variable(triNumber, 33).Value
       ' Get AutoPartnumber Flag Variable
