@@ -132,16 +132,18 @@ Public Class Part028_Tests
     ''' <summary>While one spring is edited the user picks another in the scene: back on the dialog, it edits the picked one.</summary>
     <Fact>
     Public Sub Edit_PickingAnotherSpring_SwitchesTheDialogToIt()
-        Press(Drop(0), "btnOk")
-        Dim f = Drop(0)
-        Dim dw = Fld(Of ComboBox)(f, "ComboDWCompression")
-        dw.SelectedIndex = dw.FindStringExact("1.5")
-        Press(f, "btnOk")
+        For Each size In {({"1.5", "12"}), ({"2", "16"})}                   ' a 1.5 wire spring, then the table's second 2 mm row
+            Dim f0 = Drop(0)
+            Dim dw = Fld(Of ComboBox)(f0, "ComboDWCompression"), dc = Fld(Of ComboBox)(f0, "ComboDCompression")
+            dw.SelectedIndex = dw.FindStringExact(size(0))
+            dc.SelectedIndex = dc.FindStringExact(size(1))
+            Press(f0, "btnOk")
+        Next
         Dim a = Springs()(0), b = Springs()(1)
-        f = Shown(New dlgSprings With {.OnEdit = True, .PartToEdit = a})
+        Dim f = Shown(New dlgSprings With {.OnEdit = True, .PartToEdit = a})
         App.ActiveScene.Page.SelectItem(b)
         GetType(Control).GetMethod("OnMouseEnter", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {EventArgs.Empty})   ' the mouse back on the dialog
-        Assert.Equal("12", Fld(Of ComboBox)(f, "ComboDCompression").Text)
+        Assert.Equal({"16", "40"}, {Fld(Of ComboBox)(f, "ComboDCompression").Text, Fld(Of ComboBox)(f, "ComboL0Compression").Text})
         Assert.Same(b, App.ActiveScene.Page.SelectedItems().Item(1))
     End Sub
 
@@ -174,6 +176,25 @@ Public Class Part028_Tests
         Press(f, "btnOk")
         Assert.Equal(1.5, Num(s, 1))
         Assert.NotEqual(0.0, Num(s, 32))
+    End Sub
+
+    ''' <summary>A spring given its own length (compression L0, extension spiral delta, torsion body length) keeps it when
+    ''' opened for edit and applied: the dialog shows the spring's value, not the table's.</summary>
+    <Theory>
+    <InlineData(0, "ComboL0Compression", "60", 5, "ToggleAuthoredCompression")>
+    <InlineData(1, "ComboMExtension", "3", 7, "ToggleAuthoredExtension")>
+    <InlineData(2, "ComboLk0Torsion", "25", 5, "ToggleAuthoredTorsion")>
+    Public Sub Edit_KeepsTheSpringsOwnLength(kind As Integer, field As String, value As String, slot As Integer, authored As String)
+        Dim f = Drop(kind)
+        Fld(Of ComboBox)(f, field).Text = value
+        Press(f, "btnOk")
+        Dim s = Springs().Single()
+        Assert.Equal(CDbl(value), Num(s, slot))
+        f = Shown(New dlgSprings With {.OnEdit = True, .PartToEdit = s})
+        Assert.Equal(value, Fld(Of ComboBox)(f, field).Text)
+        Fld(Of CheckBox)(f, authored).Checked = Not Fld(Of CheckBox)(f, authored).Checked
+        Press(f, "btnOk")
+        Assert.Equal(CDbl(value), Num(s, slot))
     End Sub
 
     <Fact>

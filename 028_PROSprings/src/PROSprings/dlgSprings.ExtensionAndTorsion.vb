@@ -52,8 +52,9 @@ Partial Public Class dlgSprings
         Else
             DataUtils.populateComboD(ComboDExtension, strFolder & "\Norme\Springs\Extension_ENG.dat", Val(dW.Replace(",", ".")))
         End If
-        ' Guarded because setting SelectedIndex to 0 on an empty list throws.
-        If ComboDExtension.Items.Count > 0 Then ComboDExtension.SelectedIndex = 0
+        ' Guarded because setting SelectedIndex to 0 on an empty list throws. While the dialog is
+        ' filled from an edited spring, its coil diameter, written before, stays.
+        If ComboDExtension.Items.Count > 0 And Not (m_bOnInit And m_bOnEdit) Then ComboDExtension.SelectedIndex = 0
     End Sub
 
     Private Sub ComboDWExtension_Validated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboDWExtension.Validated
@@ -84,6 +85,8 @@ Partial Public Class dlgSprings
     End Sub
 
     Private Sub ComboDExtension_Validated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboDExtension.Validated
+        ' While the dialog is filled from an edited spring, the spring's own values stay, not the table's.
+        If m_bOnInit And m_bOnEdit Then Exit Sub
         Dim D = Val(ComboDExtension.Text.Replace(",", "."))
         Dim dW = Val(ComboDWExtension.Text.Replace(",", "."))
         ' The coil diameter must be positive and larger than the wire diameter. Otherwise the
@@ -302,6 +305,8 @@ Partial Public Class dlgSprings
     End Sub
 
     Private Sub ComboDTorsion_validated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboDTorsion.Validated
+        ' While the dialog is filled from an edited spring, the spring's own values stay, not the table's.
+        If m_bOnInit And m_bOnEdit Then Exit Sub
         ' The angle is taken from the selected list item, not the typed text, and without the
         ' comma-to-dot step used for the diameters.
         Dim alfa As Double = Val(ComboLegRotTorsion.SelectedItem)

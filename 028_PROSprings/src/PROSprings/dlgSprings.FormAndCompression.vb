@@ -231,7 +231,9 @@ Partial Public Class dlgSprings
                 If (objSelected IsNot m_objShapePart) Then
                     If (Utils.isAnIronPROSpring(objSelected)) Then
                         m_objShapePart = objSelected
+                        m_bOnInit = True
                         UpdateDialog()
+                        m_bOnInit = False
                     Else
                         Try
                             SelectShapeInScene(m_objShapePart)
@@ -378,6 +380,8 @@ Partial Public Class dlgSprings
         ComboDCompression_Validated(Nothing, Nothing)
     End Sub
     Private Sub ComboDCompression_Validated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboDCompression.Validated
+        ' While the dialog is filled from an edited spring, the spring's own values stay, not the table's.
+        If m_bOnInit And m_bOnEdit Then Exit Sub
         Dim L0 As Double
         Dim Ln As Double
         Dim S As Double
