@@ -197,6 +197,20 @@ Public Class Part028_Tests
         Assert.Equal(CDbl(value), Num(s, slot))
     End Sub
 
+    ''' <summary>A spring placed with "add to BOM" on (the default) is in the BOM; unticked in the edit, it leaves it.</summary>
+    <Theory>
+    <InlineData(0)> <InlineData(1)> <InlineData(2)>
+    Public Sub AddToBOM_PlacedInTheBOM_EditTakesItOut(kind As Integer)
+        Press(Drop(kind), "btnOk")
+        Dim s = Springs().Single()
+        Assert.True(s.IncludedInBOM)
+        Dim f = Shown(New dlgSprings With {.OnEdit = True, .PartToEdit = s})
+        Assert.True(Fld(Of CheckBox)(f, "ToggleBOM").Checked)
+        Fld(Of CheckBox)(f, "ToggleBOM").Checked = False
+        Press(f, "btnOk")
+        Assert.False(s.IncludedInBOM)
+    End Sub
+
     <Fact>
     Public Sub ClosingWithoutApply_DeletesThePreview()
         Dim f = Drop(1)

@@ -465,6 +465,7 @@ Partial Public Class dlgSprings
         Dim cIZPart As interop.ICApiIronCAD.IZPart = m_cIZElement
         txtPN.Text = cIZPart.BOMPartNumber
         txtDescr.Text = cIZPart.BOMDescription
+        ToggleBOM.Checked = cIZPart.IncludedInBOM
     End Sub
     Private Sub initGridCustom()
         With GridCustom

@@ -205,6 +205,10 @@ Partial Public Class dlgSprings
                     GetUpdateMode = 2
                     Exit Function
                 End If
+                If Not m_cCompression.AddToBOM = ToggleBOM.Checked Then
+                    GetUpdateMode = 2
+                    Exit Function
+                End If
                 If m_cCompression.PrefixPartNumber <> txtBOMPrefix.Text Then
                     GetUpdateMode = 2
                     Exit Function
@@ -303,6 +307,10 @@ Partial Public Class dlgSprings
                     GetUpdateMode = 2
                     Exit Function
                 End If
+                If Not m_cExtension.AddToBOM = ToggleBOM.Checked Then
+                    GetUpdateMode = 2
+                    Exit Function
+                End If
                 If m_cExtension.PrefixPartNumber <> txtBOMPrefix.Text Then
                     GetUpdateMode = 2
                     Exit Function
@@ -391,6 +399,10 @@ Partial Public Class dlgSprings
                     Exit Function
                 End If
                 If m_cTorsion.Description <> txtDescr.Text Then
+                    GetUpdateMode = 2
+                    Exit Function
+                End If
+                If Not m_cTorsion.AddToBOM = ToggleBOM.Checked Then
                     GetUpdateMode = 2
                     Exit Function
                 End If

@@ -96,6 +96,7 @@ Partial Public Class dlgSprings
         m_cCompression.PartNumberAuto = ComboPNMode.SelectedIndex
         m_cCompression.PartNumber = txtPN.Text
         m_cCompression.Description = txtDescr.Text
+        m_cCompression.AddToBOM = ToggleBOM.Checked
 
         'in inserimento o se ha già inserito una geometria nella parte
         If m_objShapePart Is Nothing Then
@@ -206,6 +207,7 @@ Partial Public Class dlgSprings
 
         m_cExtension.PartNumber = txtPN.Text
         m_cExtension.Description = txtDescr.Text
+        m_cExtension.AddToBOM = ToggleBOM.Checked
         m_cExtension.PartNumberAuto = ComboPNMode.SelectedIndex
 
         If (m_objShapePart Is Nothing) Then
@@ -302,6 +304,7 @@ Partial Public Class dlgSprings
         m_cTorsion.PartNumberAuto = ComboPNMode.SelectedIndex
         m_cTorsion.PartNumber = txtPN.Text
         m_cTorsion.Description = txtDescr.Text
+        m_cTorsion.AddToBOM = ToggleBOM.Checked
 
         If (m_objShapePart Is Nothing) Then
 
