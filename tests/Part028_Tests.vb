@@ -211,6 +211,19 @@ Public Class Part028_Tests
         Assert.False(s.IncludedInBOM)
     End Sub
 
+    ''' <summary>An edit that only turns the winding to the left rebuilds the spring left-handed.</summary>
+    <Theory>
+    <InlineData(0, "ComboDirCompression")> <InlineData(1, "ComboDirExtension")> <InlineData(2, "ComboDirTorsion")>
+    Public Sub Edit_OfTheDirectionAlone_IsApplied(kind As Integer, dirCombo As String)
+        Press(Drop(kind), "btnOk")
+        Dim s = Springs().Single()
+        Assert.Equal(0.0, Num(s, 31))
+        Dim f = Shown(New dlgSprings With {.OnEdit = True, .PartToEdit = s})
+        Fld(Of ComboBox)(f, dirCombo).SelectedIndex = 1                     ' left
+        Press(f, "btnOk")
+        Assert.NotEqual(0.0, Num(s, 31))
+    End Sub
+
     <Fact>
     Public Sub ClosingWithoutApply_DeletesThePreview()
         Dim f = Drop(1)

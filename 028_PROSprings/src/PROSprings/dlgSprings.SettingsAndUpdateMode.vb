@@ -145,6 +145,10 @@ Partial Public Class dlgSprings
                     GetUpdateMode = 1
                     Exit Function
                 End If
+                If Not m_cCompression.LeftDirection = (ComboDirCompression.SelectedIndex = 1) Then
+                    GetUpdateMode = 1
+                    Exit Function
+                End If
                 'FAST CAD MODE
                 If Not ToggleFastCompression.Checked = m_cCompression.FastMode Then
                     GetUpdateMode = 1
