@@ -191,13 +191,18 @@ Public Class Part010_Tests
         MaterialFolder()
         ' DblClick's work behind its licence check
         Dim dlg As New NorveNix.dlgSelectData With {.Shape = s.P, .OnEdit = True}
+        RowTwoInAluminiumOk(dlg)
+        Assert.Equal({"1", "PN10", "Small", "Aluminium", "2700"}, {CStr(s.H()), s.P.BOMPartNumber, s.P.BOMDescription, s.P.MaterialName, CStr(s.P.MassDensity)})
+        Assert.Same(s.P, s.Doc.Root.Children.Single())
+    End Sub
+
+    ''' <summary>Shows the sizing dialog, picks its second row and aluminium, and presses OK.</summary>
+    Private Shared Sub RowTwoInAluminiumOk(dlg As NorveNix.dlgSelectData)
         dlg.Show()
         Ctl(dlg, "ComboCode").SelectedIndex = 1
         Ctl(dlg, "txtMaterial").ButtonsRight(0).DropDown()
         CType(Ctl(dlg, "TreeMaterial"), Infragistics.Win.UltraWinTree.UltraTree).Nodes(0).Nodes(1).Selected = True
         CType(Ctl(dlg, "btnOK"), Windows.Forms.Button).PerformClick()
-        Assert.Equal({"1", "PN10", "Small", "Aluminium", "2700"}, {CStr(s.H()), s.P.BOMPartNumber, s.P.BOMDescription, s.P.MaterialName, CStr(s.P.MassDensity)})
-        Assert.Same(s.P, s.Doc.Root.Children.Single())
     End Sub
 
     ''' <summary>A material folder of steel (7,85) and aluminium (2,7) g/cm3.</summary>
@@ -223,11 +228,7 @@ Public Class Part010_Tests
         MaterialFolder()
         Dim c As Element = Nothing, s = AssemblyWithSubAssembly(c)
         Dim dlg As New NorveNix.dlgSelectData With {.Shape = s.P, .OnEdit = True}
-        dlg.Show()
-        Ctl(dlg, "ComboCode").SelectedIndex = 1
-        Ctl(dlg, "txtMaterial").ButtonsRight(0).DropDown()
-        CType(Ctl(dlg, "TreeMaterial"), Infragistics.Win.UltraWinTree.UltraTree).Nodes(0).Nodes(1).Selected = True
-        CType(Ctl(dlg, "btnOK"), Windows.Forms.Button).PerformClick()
+        RowTwoInAluminiumOk(dlg)
         Assert.Equal({"PN10", "2700", "PN20"}, {s.P.BOMPartNumber, CStr(c.MassDensity), c.BOMPartNumber})
     End Sub
 
