@@ -127,6 +127,32 @@ Public Class Part019_Tests
         Assert.Equal(3, Outline(ring).Segments.Where(Function(s) s.StartsWith("Arc")).Count())
     End Sub
 
+    ''' <summary>A custom-property file of 30 lines (more than the ring's free slots): the ring takes every line, also when
+    ''' edited by double-click and rebuilt.</summary>
+    <Fact>
+    Public Sub LongCustomPropertyFile_EveryLineReachesTheRing()
+        Dim data = IO.Path.Combine(IO.Path.GetTempPath(), "p019-" & Guid.NewGuid().ToString("N"))
+        My.Computer.FileSystem.CopyDirectory(IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "data")), data)
+        IO.File.AppendAllLines(IO.Path.Combine(data, "Norme", "UNI", "SealRing.prp"), Enumerable.Range(1, 28).Select(Function(i) "P" & i & "=v" & i))
+        Using k = Registry.CurrentUser.CreateSubKey(Key)
+            k.SetValue("NormeDir", data) : k.Flush()
+        End Using
+        Try
+            Ctl(Of Button)(Drop(), "btnOk").PerformClick()
+            Dim props = Rings().Single().CustomProps.Items.ToDictionary(Function(p) p.Key, Function(p) CStr(p.Value))
+            Assert.Equal("Generic seals", props("Supplier"))
+            Assert.Equal(Enumerable.Range(1, 28).Select(Function(i) "v" & i), Enumerable.Range(1, 28).Select(Function(i) If(props.ContainsKey("P" & i), props("P" & i), Nothing)))
+            HostDrops.DblClick(Rings().Single())
+            Dim f = Application.OpenForms.OfType(Of dlgHolderRings).Single()
+            ChooseType(f, 2)
+            Ctl(Of Button)(f, "btnOk").PerformClick()   ' rebuilt, and the grid takes every line again
+            props = Rings().Single().CustomProps.Items.ToDictionary(Function(p) p.Key, Function(p) CStr(p.Value))
+            Assert.Equal("v28", props("P28"))
+        Finally
+            IO.Directory.Delete(data, True)
+        End Try
+    End Sub
+
     ''' <summary>An edit just behind DblClick's licence check: part number and description from IPRO_BOM.INI.</summary>
     <Fact>
     Public Sub Bom_FromTheCatalogueTemplates_WithPrefixAndCustomProperties()

@@ -127,7 +127,7 @@ Module DataUtils
         End If
     End Function
 
-    Public Function GetCustomDefined(strPathINIFile As String, strINIFile As String, iIDComp As Integer, tCustoms() As tCustomData, iStartIndex As Integer) As Boolean
+    Public Function GetCustomDefined(strPathINIFile As String, strINIFile As String, iIDComp As Integer, ByRef tCustoms() As tCustomData, iStartIndex As Integer) As Boolean
         If My.Computer.FileSystem.FileExists(strPathINIFile & "IPRO_BOM.INI") = True Then
             Dim strCustomFile As String = ""
             Try

@@ -1065,6 +1065,7 @@ ErrorHandler:
                 For i = 0 To cData.Length - 1
                     ' Entries missing a title or a value are not written back to the grid.
                     If cData(i).strTitle <> "" And cData(i).strValue <> "" Then
+                        If i >= GridCustom.RowCount - 1 Then GridCustom.Rows.Add(5)
                         GridCustom.Rows(i).Cells(0).Value = cData(i).strTitle
                         GridCustom.Rows(i).Cells(1).Value = cData(i).strValue
                     End If
