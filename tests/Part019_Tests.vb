@@ -127,6 +127,16 @@ Public Class Part019_Tests
         Assert.Equal(3, Outline(ring).Segments.Where(Function(s) s.StartsWith("Arc")).Count())
     End Sub
 
+    ''' <summary>A ring holding a custom property of the user's without a value still opens for edit on double-click.</summary>
+    <Fact>
+    Public Sub DoubleClick_OnARingWithAnEmptyCustomProperty_OpensTheDialog()
+        Ctl(Of Button)(Drop(), "btnOk").PerformClick()
+        Dim ring = Rings().Single()
+        ring.CustomProps.AddCustomProp("Empty", Nothing, True)
+        HostDrops.DblClick(ring)
+        Assert.Single(Application.OpenForms.OfType(Of dlgHolderRings)())
+    End Sub
+
     ''' <summary>A custom-property file of 30 lines (more than the ring's free slots): the ring takes every line, also when
     ''' edited by double-click and rebuilt.</summary>
     <Fact>

@@ -818,7 +818,7 @@ Public Class AnTenuta
                 vVals = Nothing
                 CIZProp.GetAt(iCount, sTitle, vVals)
                 m_tDCustoms(iCount).strTitle = sTitle
-                m_tDCustoms(iCount).strValue = vVals.ToString
+                m_tDCustoms(iCount).strValue = Convert.ToString(vVals)
             Next
             Return True
         Catch ex As Exception
