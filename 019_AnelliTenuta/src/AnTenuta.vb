@@ -962,7 +962,8 @@ Public Class AnTenuta
     End Function
 
     ''' <summary>
-    ''' Allocates Count + 1 slots so that the 1-based indexes fit. Slot 0 stays empty.
+    ''' Allocates Count + 1 slots so that the 1-based indexes fit. Slot 0 stays empty; slot i takes
+    ''' property i - 1, as GetAt counts from 0.
     ''' </summary>
     Private Function GetCustomData(ByVal cIZElem As IZElement) As Boolean
         Dim CIZProp As IZCustomPropMgr
@@ -977,7 +978,7 @@ Public Class AnTenuta
         For iCount = 1 To CIZProp.Count
             sTitle = ""
             sValue = ""
-            CIZProp.GetAt(iCount, sTitle, sValue)
+            CIZProp.GetAt(iCount - 1, sTitle, sValue)
             m_tDCustoms(iCount).strTitle = sTitle
             m_tDCustoms(iCount).strValue = sValue
         Next
