@@ -168,6 +168,18 @@ Public Class Part017_Tests
         Assert.Equal(4 * 15 + 4, Curves(rack, "SpurGear Rack"))   ' 15 whole pitches (2 pi) in 100
     End Sub
 
+    ''' <summary>DblClick's work behind its licence check on a rack: the material list holds Gears.dat's materials, and
+    ''' another one picked alone + Apply goes to the rack.</summary>
+    <Fact>
+    Public Sub Rack_EditedByDoubleClick_TakesAnotherMaterial()
+        Dim rack = Place(1, "ToggleFastRack", "Rack")
+        Dim f = Shown(New dlgGears With {.OnEdit = True, .PartToEdit = rack})
+        Dim mat = Ctl(Of ComboBox)(f, "ComboRackMaterial")
+        mat.SelectedIndex = mat.FindStringExact("Cast iron")
+        Ctl(Of Button)(f, "btnApply").PerformClick()
+        Assert.Equal("Cast iron", rack.CustomProps.GetValueByName("Material"))
+    End Sub
+
     <Fact>
     Public Sub BevelPair_CrownAndPinionPlacedAndLinked()
         Dim f = Drop(2, HostDrops.EmptySpace(App, 0, 0, 0))

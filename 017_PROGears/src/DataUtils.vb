@@ -725,7 +725,7 @@ Friend Module DataUtils
 					If (Not (objRow Is Nothing)) Then
 						' This row is not trimmed before the "#" test, so here an indented "#"
 						' line is read as data.
-						objRow = objRow = objRow.Replace(Chr(9), "")
+						objRow = objRow.Replace(Chr(9), "")
 						If (Not (objRow Is Nothing)) Then
 							If (Not (objRow.StartsWith("#"))) Then
 								objFields = objRow.Split(splitterRow, StringSplitOptions.None)
