@@ -102,6 +102,24 @@ Public Class Part029_Tests
         Assert.Equal("C, a=30", Steel("IPE100").CustomProps.GetValueByName("Cut type"))
     End Sub
 
+    ''' <summary>A group whose BOM row names a custom data file of 30 lines: the part carries every one, the last too.</summary>
+    <Fact>
+    Public Sub DropGivesThePartEveryLineOfALongCustomFile()
+        Dim folder = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "p029_" & Guid.NewGuid().ToString("N"))).FullName
+        Dim prof = IO.Path.Combine(folder, "Profiles")
+        My.Computer.FileSystem.CopyDirectory(IO.Path.Combine(Registry.CurrentUser.OpenSubKey(Key).GetValue("IPROLibraryDir"), "Profiles"), prof)
+        Dim bom = IO.Path.Combine(prof, "GARSAVIKLib_BOM.ini")
+        IO.File.WriteAllText(bom, IO.File.ReadAllText(bom).Replace("IPE;<DEFAULT>;<C>;IPE beam", "IPE;<DEFAULT>;<C>;IPE beam;IPE.cst"))
+        IO.File.WriteAllLines(IO.Path.Combine(prof, "IPE.cst"), Enumerable.Range(1, 30).Select(Function(i) "K" & i & "=v" & i))
+        Using k = Registry.CurrentUser.CreateSubKey(Key)
+            k.SetValue("IPROLibraryDir", folder & IO.Path.DirectorySeparatorChar)
+        End Using
+        Dim dlg = DropOn(HostDrops.EmptySpace(App, 100, 50, 0))
+        Pick(dlg, "IPE", "IPE100", "750")
+        Ctl(Of Button)(dlg, "btnOk").PerformClick()
+        Assert.Equal("v30", Steel("IPE100").CustomProps.GetValueByName("K30"))
+    End Sub
+
     Private Function Create(model As String, target As DragDropHook, Optional length As String = "1000") As Element
         Dim dlg = DropOn(target)
         Pick(dlg, "IPE", model, length)

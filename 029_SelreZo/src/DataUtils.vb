@@ -458,7 +458,7 @@ Module DataUtils
 	''' <summary>
 	''' Reads the file custom defined and populates the data array with the values.
 	''' </summary>
-	Public Function GetCustomDefined(strFolderName As String, strComponent As String, ByVal tCustoms() As tCustomData, iStartIndex As Integer) As Boolean
+	Public Function GetCustomDefined(strFolderName As String, strComponent As String, ByRef tCustoms() As tCustomData, iStartIndex As Integer) As Boolean
 		Dim strFile As String = GetLibraryFolder() + "Profiles\GARSAVIKLib_BOM.ini"
 		Dim bFound As Boolean
 		If My.Computer.FileSystem.FileExists(strFile) Then
