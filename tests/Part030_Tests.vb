@@ -777,6 +777,22 @@ Public Class Part030_Tests
         Return dlg
     End Function
 
+    ''' <summary>A wall drawn with a camera of the given height at (2000, 3000) looking along +X, built, and the viewer
+    ''' opened with the camera picked there: the viewer, and the camera's sketch position in at.</summary>
+    Private Shared Function CameraPickedInTheViewer(doc As SceneDoc, dlg As dlgSketch, height As String, ByRef at As WW.Math.Point2D) As dlgView
+        C(dlg, "btnWall").PerformClick()
+        Click(dlg, 1000, 500) : Click(dlg, 5000, 500) : Click(dlg, 5000, 500, MouseButtons.Right)
+        C(dlg, "btnCamera").PerformClick()
+        C(dlg, "ComboCameraHeight").Text = height
+        Click(dlg, 2000, 3000) : Click(dlg, 4000, 3000)
+        at = CType(Assert.Single(Sk(dlg).CamerasList), FensaRio.Camera).Position
+        C(dlg, "tsBtnCrea3D").PerformClick()
+        Dim v = View(doc)
+        Dim s = CType(C(v, "SketcherCtrl"), SketcherCtrl), p = s.ConvertModelPoint2Video(at)
+        Mouse(s, "Down", p) : Mouse(s, "Up", p)
+        Return v
+    End Function
+
     ''' <summary>A sketch in yards with a wall and a camera 1.5 yd high, built, shown in the viewer and the camera picked
     ''' there: the scene's camera is 1.3716 m high, the viewer's height slider (in mm) stands at 1372, and moved to 1829
     ''' it sets 2 yd.</summary>
@@ -788,17 +804,8 @@ Public Class Part030_Tests
                                                CType(C(f, "OptUnitOfMeasure"), ComboBox).SelectedIndex = 5
                                                CType(C(f, "btnOk"), Button).PerformClick()
                                            End Sub, Sub() C(dlg, "tsBtnSettings").PerformClick()))
-        C(dlg, "btnWall").PerformClick()
-        Click(dlg, 1000, 500) : Click(dlg, 5000, 500) : Click(dlg, 5000, 500, MouseButtons.Right)
-        C(dlg, "btnCamera").PerformClick()
-        C(dlg, "ComboCameraHeight").Text = "1.5"
-        Click(dlg, 2000, 3000) : Click(dlg, 4000, 3000)
-        Dim at = CType(Assert.Single(Sk(dlg).CamerasList), FensaRio.Camera).Position
-        C(dlg, "tsBtnCrea3D").PerformClick()
-        Dim v = View(doc)
+        Dim at As WW.Math.Point2D, v = CameraPickedInTheViewer(doc, dlg, "1.5", at)
         Dim s = CType(C(v, "SketcherCtrl"), SketcherCtrl), track = CType(C(v, "TrackHeight"), TrackBar)
-        Dim p = s.ConvertModelPoint2Video(at)
-        Mouse(s, "Down", p) : Mouse(s, "Up", p)
         Dim shown = track.Value, high = CType(doc.Page.ActivePane.Camera.Position, Double())(2)
         track.Value = 1829
         v.GetType().GetMethod("TrackHeight_Scroll", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(v, {track, EventArgs.Empty})
@@ -841,17 +848,8 @@ Public Class Part030_Tests
         Dim doc = m_app.NewScene()
         doc.Page.LengthUnits = 1
         Dim dlg = Open(doc)
-        C(dlg, "btnWall").PerformClick()
-        Click(dlg, 1000, 500) : Click(dlg, 5000, 500) : Click(dlg, 5000, 500, MouseButtons.Right)
-        C(dlg, "btnCamera").PerformClick()
-        C(dlg, "ComboCameraHeight").Text = "1500"
-        Click(dlg, 2000, 3000) : Click(dlg, 4000, 3000)
-        Dim at = CType(Assert.Single(Sk(dlg).CamerasList), FensaRio.Camera).Position
-        C(dlg, "tsBtnCrea3D").PerformClick()
-        Dim v = View(doc)
-        Dim s = CType(C(v, "SketcherCtrl"), SketcherCtrl), p = s.ConvertModelPoint2Video(at)
-        Mouse(s, "Down", p) : Mouse(s, "Up", p)
-        v.Close()
+        Dim at As WW.Math.Point2D
+        CameraPickedInTheViewer(doc, dlg, "1500", at).Close()
         Dim cam = CType(doc.Page.ActivePane.Camera.Position, Double())
         Assert.Equal({Math.Round(at.X / 1000, 6), Math.Round(at.Y / 1000, 6), 1.5}, cam.Select(Function(d) Math.Round(d, 6)))
     End Sub
