@@ -70,10 +70,12 @@ Public Class Part021_Tests
     Public Sub UninstallRemovesTheAddIn()
         For Each v In m_Versions
             Registry.LocalMachine.CreateSubKey(NUS & v & "\Applications\IronPROXT").Close()
+            Registry.CurrentUser.CreateSubKey("Software\IronCAD\" & v & "\Applications\IronPROXT").Close()   ' the user's start entry install writes
         Next
         Assert.Equal(0, RunMain("Uninstall"))
         For Each v In m_Versions
             Assert.Null(Registry.LocalMachine.OpenSubKey(NUS & v & "\Applications\IronPROXT"))
+            Assert.Null(Registry.CurrentUser.OpenSubKey("Software\IronCAD\" & v & "\Applications\IronPROXT"))
         Next
     End Sub
 

@@ -806,6 +806,16 @@ Module IPROInstallation
 
         End Try
 
+        Try
+            Dim strSubKey As String = "Software\\IronCAD\\" & strICVersion & "\\Applications"
+
+            regKey = My.Computer.Registry.CurrentUser.OpenSubKey(strSubKey, True)
+            regKey.DeleteSubKey(strAddInName, False)
+            regKey.DeleteSubKey("IronPROXT_BAM", False)
+        Catch ex As Exception
+
+        End Try
+
 
     End Sub
 
