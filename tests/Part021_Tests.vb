@@ -86,12 +86,12 @@ Public Class Part021_Tests
         Assert.Equal("", GetSetting("IronPROT21", "Section", "Key", ""))
     End Sub
 
-    <Fact>
-    Public Sub CatalogSetKeepsTheFourthCatalogAndAddsTheNextAfterIt()
+    ''' <summary>AddCatalogSet for m_Versions(0) on an application folder whose Catalogs hold the given .icc names; returns the folder.</summary>
+    Private Function AddCatalogSet(names As String()) As String
         Dim appl = IO.Path.Combine(IO.Path.GetTempPath(), "p021_" & Guid.NewGuid().ToString("N")) & "/"
         IO.Directory.CreateDirectory(appl & "Catalogs")
-        For Each name In {"Mech", "Tools", "Utils", "Arch", "Extra"}
-            IO.File.WriteAllText(appl & "Catalogs/IronPRO_XT " & name & ".icc", "")
+        For Each name In names
+            IO.File.WriteAllText(appl & "Catalogs/" & name & ".icc", "")
         Next
         Using k = Registry.LocalMachine.CreateSubKey("Software\Prirevo\IronPROXT")
             Dim oldAppl = k.GetValue("ApplDir")
@@ -102,9 +102,31 @@ Public Class Part021_Tests
                 If oldAppl Is Nothing Then k.DeleteValue("ApplDir") Else k.SetValue("ApplDir", oldAppl)
             End Try
         End Using
+        Return appl
+    End Function
+
+    <Fact>
+    Public Sub CatalogSetKeepsTheFourthCatalogAndAddsTheNextAfterIt()
+        Dim appl = AddCatalogSet({"IronPRO_XT Mech", "IronPRO_XT Tools", "IronPRO_XT Utils", "IronPRO_XT Arch", "IronPRO_XT Extra"})
         Dim setKey = "Software\IronCAD\" & m_Versions(0) & "\LangDependent\En\CatalogSets\IronPRO"
         Assert.EndsWith("IronPRO_XT Arch.icc", CStr(ReadKey(Registry.CurrentUser, setKey, "Cat0004", 3500)))
         Assert.EndsWith("IronPRO_XT Extra.icc", CStr(ReadKey(Registry.CurrentUser, setKey, "Cat0005")))
+        IO.Directory.Delete(appl, True)
+    End Sub
+
+    <Fact>
+    Public Sub CatalogSetOfTheICMechVersionIsItsOwnOnly()
+        Const KeyNV As String = "Software\\Prirevo\\IronPROXT\\"   ' spelled as IsICMechanical reads it
+        Registry.LocalMachine.CreateSubKey(KeyNV).SetValue("NameVersion", "IronPRO XT ICM")
+        Dim appl As String
+        Try
+            appl = AddCatalogSet({"ICMech Mech", "ICMech Tools", "ICMech Utils", "ICMech Arch"})
+        Finally
+            Registry.LocalMachine.CreateSubKey(KeyNV).DeleteValue("NameVersion", False)
+        End Try
+        Dim sets = "Software\IronCAD\" & m_Versions(0) & "\LangDependent\En\CatalogSets\"
+        Assert.EndsWith("ICMech Arch.icc", CStr(ReadKey(Registry.CurrentUser, sets & "IC-Mechanical", "Cat0004", 3500)))
+        Assert.Null(Registry.CurrentUser.OpenSubKey(sets & "IronPRO"))   ' no set of the IronPRO catalogues, which this version has not
         IO.Directory.Delete(appl, True)
     End Sub
 

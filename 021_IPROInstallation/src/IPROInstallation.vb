@@ -861,6 +861,7 @@ Module IPROInstallation
         ' Set catalog set for ICMech
         If IsICMechanical() Then
             AddCatalogSetICMechanical(strICVersion, iIC)
+            Exit Sub
         End If
 
         ' Set catalog set for IC-Narzedzia
