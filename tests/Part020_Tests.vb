@@ -167,6 +167,17 @@ Public Class Part020_Tests
         Assert.Equal("Hole M6x0.75", hole.Name)
     End Sub
 
+    ''' <summary>A counterdrilled hole reports its counter diameter (18 of CDiameters.dat) as the countersink's.</summary>
+    <Fact>
+    Public Sub CounterdrilledHoleReportsItsCountersinkDiameter()
+        Dim hole = HoleOfKind("OptHoleCDrill")
+        Dim p As ICAOCommon.IC2DProjectedThreads = New Holes.HoleCDrill()
+        Dim finite As Boolean, depth, cbDepth, cbDiam, csDiam, csAngle, bottom As Double
+        Assert.True(p.Initialize(hole))
+        Assert.True(p.GetHoleInformation(True, finite, depth, cbDepth, cbDiam, csDiam, csAngle, bottom))
+        Assert.Equal({0.02, 0.004, 0.018, 0.018, 90.0}, {depth, cbDepth, cbDiam, csDiam, csAngle}.Select(Function(v) Math.Round(v, 6)))
+    End Sub
+
     <Fact>
     Public Sub NptHoleTakesTheStandardsTableAndIsEdited()
         Dim dlg As New Holes.dlgHolesNPT

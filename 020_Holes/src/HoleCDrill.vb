@@ -374,12 +374,12 @@ Public Class HoleCDrill
             dHoleDepth = myUnits.ConvertUnits(Nothing, m_dblL, UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_METERS)
             dCounterboreDepth = myUnits.ConvertUnits(Nothing, m_dblLInc, UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_METERS)
             dCounterboreDiameter = myUnits.ConvertUnits(Nothing, m_dblDInc, UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_METERS)
-            dCountersinkDiameter = myUnits.ConvertUnits(Nothing, m_dblLInc, UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_METERS)
+            dCountersinkDiameter = myUnits.ConvertUnits(Nothing, m_dblDInc, UnitUtils.ICUnit.UNIT_MILLIMETERS, UnitUtils.ICUnit.UNIT_METERS)
         Else
             dHoleDepth = myUnits.ConvertUnits(Nothing, m_dblL, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_METERS)
             dCounterboreDepth = myUnits.ConvertUnits(Nothing, m_dblLInc, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_METERS)
             dCounterboreDiameter = myUnits.ConvertUnits(Nothing, m_dblDInc, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_METERS)
-            dCountersinkDiameter = myUnits.ConvertUnits(Nothing, m_dblLInc, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_METERS)
+            dCountersinkDiameter = myUnits.ConvertUnits(Nothing, m_dblDInc, UnitUtils.ICUnit.UNIT_INCHES, UnitUtils.ICUnit.UNIT_METERS)
         End If
         dCountersinkAngle = m_dblAInc
         dBottomAngle = m_dblAngPunta
