@@ -178,6 +178,28 @@ Public Class Part020_Tests
         Assert.Equal({0.02, 0.004, 0.018, 0.018, 90.0}, {depth, cbDepth, cbDiam, csDiam, csAngle}.Select(Function(v) Math.Round(v, 6)))
     End Sub
 
+    ''' <summary>A threaded countersunk M10, 20 deep with 15 of thread, double-clicked and confirmed keeps its thread
+    ''' depth.</summary>
+    <Fact>
+    Public Sub CountersunkThreadKeepsItsThreadDepthWhenEdited()
+        Dim dlg As New Holes.dlgHoles
+        Dim hole = NewHole(dlg)
+        Ctl(Of RadioButton)(dlg, "OptHoleCSink").Checked = True
+        Ctl(Of TabControl)(dlg, "TabType").SelectedIndex = 1
+        Pick(dlg, "ComboSTDDim", "10")
+        Pick(dlg, "ComboLength", "20")
+        Ctl(Of TextBox)(dlg, "txtThreadDepth").Text = "15"
+        Ctl(Of Button)(dlg, "btnOk").PerformClick()
+        EditUnchanged(hole)
+        Assert.Equal({20.0, 15.0}, {Num(hole, 9), Num(hole, 11)})
+    End Sub
+
+    ''' <summary>Double-clicks the hole and confirms its dialog as it opens.</summary>
+    Private Shared Sub EditUnchanged(hole As Element)
+        HostDrops.DblClick(hole)
+        Ctl(Of Button)(Application.OpenForms.OfType(Of Holes.dlgHoles)().Last(), "btnOk").PerformClick()
+    End Sub
+
     <Fact>
     Public Sub NptHoleTakesTheStandardsTableAndIsEdited()
         Dim dlg As New Holes.dlgHolesNPT

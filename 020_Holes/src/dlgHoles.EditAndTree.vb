@@ -415,10 +415,10 @@ Partial Public Class dlgHoles
                 End If
             End If
 
-            ' This sets both the length and the thread depth text from Depth, so it replaces the
-            ' ThreadDepth value written in the thread branch.
+            ' The thread depth text follows Depth only for an unthreaded hole; a threaded one keeps
+            ' the ThreadDepth value written in the thread branch.
             ComboLength.Text = FormatNumber(cHoleCSink.Depth, m_iPrecision)
-            txtThreadDepth.Text = FormatNumber(cHoleCSink.Depth, m_iPrecision)
+            If Not cHoleCSink.isThread Then txtThreadDepth.Text = FormatNumber(cHoleCSink.Depth, m_iPrecision)
             ToggleThrough.Checked = cHoleCSink.isThrough
             ComboCounterDiameter.Text = cHoleCSink.CounterDiameter.ToString.Replace(",", ".")
             ComboCounterAngle.Text = cHoleCSink.CounterAngle.ToString.Replace(",", ".")
