@@ -200,6 +200,22 @@ Public Class Part020_Tests
         Ctl(Of Button)(Application.OpenForms.OfType(Of Holes.dlgHoles)().Last(), "btnOk").PerformClick()
     End Sub
 
+    ''' <summary>A gas-threaded hole 1/4" on its fine pitch (entry 0, 1.337 in GASThreadDiameters.dat), double-clicked
+    ''' and confirmed, stays on entry 0.</summary>
+    <Fact>
+    Public Sub GasThreadKeepsItsPitchEntryWhenEdited()
+        Dim dlg As New Holes.dlgHoles
+        Dim hole = NewHole(dlg)
+        Pick(dlg, "ComboLength", "20")
+        Ctl(Of TabControl)(dlg, "TabType").SelectedIndex = 1
+        Ctl(Of CheckBox)(dlg, "ToggleGas").Checked = True
+        Pick(dlg, "comboGasDim", "1/4""")
+        Ctl(Of ComboBox)(dlg, "ComboPitch").SelectedIndex = 0
+        Ctl(Of Button)(dlg, "btnOk").PerformClick()
+        EditUnchanged(hole)
+        Assert.Equal({-1.0, 0.0, 1.337}, {Num(hole, 3), Num(hole, 4), Num(hole, 12)})
+    End Sub
+
     <Fact>
     Public Sub NptHoleTakesTheStandardsTableAndIsEdited()
         Dim dlg As New Holes.dlgHolesNPT

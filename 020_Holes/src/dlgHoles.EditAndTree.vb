@@ -79,8 +79,8 @@ Partial Public Class dlgHoles
                         End If
                     Else
 
-                        Dim sPassoFilettoMin As String : sPassoFilettoMin = DataUtils.getPassoFilettoGasValue(comboGasDim.SelectedText.ToString, 0)
-                        Dim sPassoFilettoMax As String : sPassoFilettoMax = DataUtils.getPassoFilettoGasValue(comboGasDim.SelectedText.ToString, 0)
+                        Dim sPassoFilettoMin As String : sPassoFilettoMin = DataUtils.getPassoFilettoGasValue(comboGasDim.Text, 0)
+                        Dim sPassoFilettoMax As String : sPassoFilettoMax = DataUtils.getPassoFilettoGasValue(comboGasDim.Text, 0)
 
                         If cHoleSimple.ThreadPitch <= Val(sPassoFilettoMin.Replace(",", ".")) Then
                             ComboPitch.SelectedIndex = 0
@@ -240,8 +240,8 @@ Partial Public Class dlgHoles
                         End If
                     Else
 
-                        Dim sPassoFilettoMin As String : sPassoFilettoMin = DataUtils.getPassoFilettoGasValue(comboGasDim.SelectedText.ToString, 0)
-                        Dim sPassoFilettoMax As String : sPassoFilettoMax = DataUtils.getPassoFilettoGasValue(comboGasDim.SelectedText.ToString, 0)
+                        Dim sPassoFilettoMin As String : sPassoFilettoMin = DataUtils.getPassoFilettoGasValue(comboGasDim.Text, 0)
+                        Dim sPassoFilettoMax As String : sPassoFilettoMax = DataUtils.getPassoFilettoGasValue(comboGasDim.Text, 0)
 
                         If cHoleCBore.ThreadPitch <= Val(sPassoFilettoMin.Replace(",", ".")) Then
                             ComboPitch.SelectedIndex = 0
@@ -366,8 +366,8 @@ Partial Public Class dlgHoles
                         End If
                     Else
 
-                        Dim sPassoFilettoMin As String : sPassoFilettoMin = DataUtils.getPassoFilettoGasValue(comboGasDim.SelectedText.ToString, 0)
-                        Dim sPassoFilettoMax As String : sPassoFilettoMax = DataUtils.getPassoFilettoGasValue(comboGasDim.SelectedText.ToString, 0)
+                        Dim sPassoFilettoMin As String : sPassoFilettoMin = DataUtils.getPassoFilettoGasValue(comboGasDim.Text, 0)
+                        Dim sPassoFilettoMax As String : sPassoFilettoMax = DataUtils.getPassoFilettoGasValue(comboGasDim.Text, 0)
 
                         If cHoleCSink.ThreadPitch <= Val(sPassoFilettoMin.Replace(",", ".")) Then
                             ComboPitch.SelectedIndex = 0
@@ -510,8 +510,8 @@ Partial Public Class dlgHoles
                         End If
                     Else
 
-                        Dim sPassoFilettoMin As String : sPassoFilettoMin = DataUtils.getPassoFilettoGasValue(comboGasDim.SelectedText.ToString, 0)
-                        Dim sPassoFilettoMax As String : sPassoFilettoMax = DataUtils.getPassoFilettoGasValue(comboGasDim.SelectedText.ToString, 0)
+                        Dim sPassoFilettoMin As String : sPassoFilettoMin = DataUtils.getPassoFilettoGasValue(comboGasDim.Text, 0)
+                        Dim sPassoFilettoMax As String : sPassoFilettoMax = DataUtils.getPassoFilettoGasValue(comboGasDim.Text, 0)
 
                         If cHoleCDrill.ThreadPitch <= Val(sPassoFilettoMin.Replace(",", ".")) Then
                             ComboPitch.SelectedIndex = 0
