@@ -415,6 +415,8 @@ Namespace IronCADStandIn
         Public Sub Update(Optional redraw As Object = Nothing)
             UpdateCount += 1
         End Sub
+        Public Sub UpdateDisplay()
+        End Sub
         ''' <summary>The page's units (EyeUnits): length (type 2) 0 mm .. 5 yard, angle (type 1) 6 degrees, 7 radians.</summary>
         Public Property LengthUnits As Integer = 0
         Public Property AngleUnits As Integer = 6
