@@ -851,8 +851,8 @@ Public Class IPRODrill
 
         m_mirror = m_mirror Xor isShapeMirrored(objTreeShape.InstanceShape)
         parent = objTreeShape
-        ' The walk ends at the first parent with tsid 0. A failing Parent or tsid call also leaves
-        ' parentID at 0 and ends the walk.
+        ' The walk ends at the first parent with tsid 0. A failing Parent or tsid call also ends
+        ' the walk.
         On Error Resume Next
         Do
             parentID = 0
@@ -867,7 +867,7 @@ Public Class IPRODrill
                 Exit Do
             End If
 
-        Loop Until parentID = 0 And Err.Number = 0
+        Loop Until parentID = 0 Or Err.Number <> 0
 
         On Error GoTo 0
         Return m_mirror
