@@ -28,7 +28,7 @@ Public Class Part016_Tests
     End Function
 
     ''' <summary>The drop's work behind its licence check: the fields the entry sets, then the drill run on target.</summary>
-    Private Shared Function Drop(s As Scene, target As Object) As IPRODrill.dlgDrillStatus
+    Private Shared Function Drop(s As Scene, target As Object, Optional onShown As Action(Of IPRODrill.dlgDrillStatus) = Nothing) As IPRODrill.dlgDrillStatus
         Dim d As New IPRODrill.IPRODrill()
         Dim dlg As New IPRODrill.dlgDrillStatus With {.IPRODrill = d}
         Dim values As New Dictionary(Of String, Object) From {
@@ -39,6 +39,7 @@ Public Class Part016_Tests
             GetType(IPRODrill.IPRODrill).GetField(kv.Key, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(d, kv.Value)
         Next
         dlg.Show()
+        onShown?.Invoke(dlg)
         Invoke(d, "elaborateDrill", target)
         Return dlg
     End Function
@@ -71,6 +72,17 @@ Public Class Part016_Tests
         Invoke(d, "RemoveDrillHoles", s.Doc.Page.Shape)
         Assert.Empty(Holes(s.B))
         Assert.Empty(Holes(s.C))
+    End Sub
+
+    <Fact>
+    Public Sub CancelAfterTheFirstHoleRestoresTheFeaturesTheRunSuppressed()
+        Dim s As New Scene()
+        Dim fillet = s.Doc.AddElement(s.C, interop.ICApiIronCAD.eZElementType.Z_ELEMENT_FEATURE_COMPOUND, "Fillet") : fillet.Type = 5
+        Drop(s, s.G, Sub(dlg) AddHandler dlg.lblHoles.TextChanged, Sub() dlg.btnCancel.PerformClick())   ' the user cancels once the first hole is counted
+        Assert.Single(Holes(s.B))
+        Assert.Empty(Holes(s.C))
+        Assert.False(fillet.Suppressed)
+        Assert.Equal("Fillet", fillet.Name)
     End Sub
 
     <Fact>

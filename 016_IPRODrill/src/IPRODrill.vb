@@ -439,8 +439,9 @@ Public Class IPRODrill
                     System.Windows.Forms.Application.DoEvents()
 
                     If m_bInterruptRequest Then
-                        ' On cancel the drill shapes are suppressed again before leaving, so the
-                        ' model is not left with them visible.
+                        ' On cancel the suppressed features are restored and the drill shapes are
+                        ' suppressed again before leaving, so the model is not left with them visible.
+                        UnsuppressInvalidElements(m_objPage.shape.ChildShapes)
                         suppressAllHWDrills(cColHWTShapesDrill)
                         Exit Sub
                     End If
@@ -450,6 +451,7 @@ Public Class IPRODrill
                         System.Windows.Forms.Application.DoEvents()
 
                         If m_bInterruptRequest Then
+                            UnsuppressInvalidElements(m_objPage.shape.ChildShapes)
                             suppressAllHWDrills(cColHWTShapesDrill)
                             Exit Sub
                         End If
