@@ -129,6 +129,9 @@ Public Class Part016_Tests
         Call New IPRODrill.IPRODrill().ApplyDrillHoles(s.A, {s.B})
         Assert.Single(Holes(s.B))
         Assert.False(s.Drill.Suppressed)           ' a "#" name keeps the drill shown
+        s = New Scene(drillName:="#DRILL#2")
+        Call New IPRODrill.IPRODrill().ApplyDrillHoles(s.A, {s.B})
+        Assert.Empty(Holes(s.B))
     End Sub
 
 End Class

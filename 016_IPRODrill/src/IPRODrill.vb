@@ -1518,14 +1518,14 @@ Public Class IPRODrill
         Debug.Print("")
     End Sub
 
-    'Returns the number that follows "#" in the shape name, 0 if there is none
+    'Returns the number that follows the last "#" in the shape name, 0 if there is none
     Private Function getDrillType(ByVal objTDrillShape As Object) As Integer
         Dim iRetVal As Integer = 0
         Dim strDrillname As String = objTDrillShape.instanceshape.name
         If strDrillname.Contains("#") Then
-            Dim arPos As Integer = strDrillname.IndexOf("#")
-            ' Val reads only the leading digits after the first "#". Example: "HWDRILL#2a" gives
-            ' 2, and "#DRILL" gives 0.
+            Dim arPos As Integer = strDrillname.LastIndexOf("#")
+            ' Val reads only the leading digits after the last "#". Example: "HWDRILL#2a" and
+            ' "#HWDRILL#2" give 2, and "#DRILL" gives 0.
             Dim iVall As Integer = Val(strDrillname.Substring(arPos + 1))
             iRetVal = iVall
         Else
