@@ -106,4 +106,23 @@ Public Class Part024_Tests
         dlg.Close()
     End Sub
 
+    <Fact>
+    Public Sub ASavedVersionPastTheInstalledListFallsBackToTheLastOne()
+        InstallHost()
+        Environment.SetEnvironmentVariable("TEMP", IO.Path.GetTempPath().TrimEnd("/"c))
+        Dim dxf = IO.Path.GetTempFileName() & ".dxf"
+        IO.File.WriteAllText(dxf, "")
+        IO.File.WriteAllLines(IO.Path.Combine(IO.Path.GetTempPath(), "PrintList.log"), {"# list", dxf})
+        Interaction.SaveSetting("IronPROXT", "ProductToRun", "SelectedVersion", "7")   ' picked before a version was uninstalled
+        Dim dlg As New IPROPrintExe.dlgPrintMgr
+        Using New ModalCloser()
+            dlg.Show()
+            Application.DoEvents()
+        End Using
+        Dim apps = CType(Ctl(dlg, "ComboApplications"), ComboBox)
+        Assert.Equal(apps.Items.Count - 1, apps.SelectedIndex)
+        Assert.Equal(dxf, CType(Ctl(dlg, "LvFilesToPrint"), ListView).Items(0).Text)   ' the saved list is loaded
+        dlg.Close()
+    End Sub
+
 End Class

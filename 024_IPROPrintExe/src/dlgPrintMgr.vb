@@ -133,10 +133,10 @@ Public Class dlgPrintMgr
         If ComboApplications.Items.Count > 0 Then
             Dim iIndex As Integer
             iIndex = GetSelectedApplication()
-            ' No saved choice (-1) selects the last listed version. Setting SelectedIndex raises
-            ' SelectedIndexChanged, which saves the index, so later runs no longer fall back to
-            ' the last entry.
-            If iIndex < 0 Then
+            ' No saved choice (-1), or one past the list after a version was uninstalled, selects
+            ' the last listed version. Setting SelectedIndex raises SelectedIndexChanged, which
+            ' saves the index, so later runs no longer fall back to the last entry.
+            If iIndex < 0 Or iIndex >= ComboApplications.Items.Count Then
                 ComboApplications.SelectedIndex = ComboApplications.Items.Count - 1
             Else
                 ComboApplications.SelectedIndex = iIndex
