@@ -7,8 +7,8 @@ Partial Public Class ICAppSketcher
     ''' <summary>
     ''' Builds the door or window as a solid in Eyeshot, writes it to a temporary OBJ file and
     ''' imports that file into the given assembly. It then tags the part with catalog values,
-    ''' texture and move behaviour. Any exception is swallowed, so a failed step leaves the part
-    ''' half set up or not added at all, with no error raised.
+    ''' texture and move behaviour. Any exception is shown in a message box; a failed step leaves
+    ''' the part half set up or not added at all.
     ''' </summary>
     Private Sub CreateWinDoorPart_DevDept(ByVal cIZElmAss As ICAPIIRONCADLib.IZElement, ByVal cWinDoor As WinDoor)
 
@@ -111,7 +111,7 @@ Partial Public Class ICAppSketcher
             wobj.DoWork()
 
             ' cIZElmAss must be an assembly, or this cast throws and the whole method ends in the
-            ' empty Catch.
+            ' Catch.
             Dim cIZAssembly As ICAPIIRONCADLib.IZAssembly = cIZElmAss
 
             Dim cIZElement As ICAPIIRONCADLib.IZElement = cIZAssembly.AddChildFromExternalFile(strExportOBJPath, False)
@@ -187,10 +187,10 @@ Partial Public Class ICAppSketcher
             objShape.page.update()
 
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
 
-        ' Runs after success and after a swallowed exception alike, so the viewport is always left
+        ' Runs after success and after a shown exception alike, so the viewport is always left
         ' empty.
         m_cDlgDevDeptCreator.ViewportLayout.Entities.Clear()
 
