@@ -160,6 +160,21 @@ Public Class Part028_Tests
         Assert.Equal({"Works", "12"}, {CStr(s.CustomProps.GetValueByName("Supplier")), CStr(s.CustomProps.GetValueByName("Stock"))})
     End Sub
 
+    ''' <summary>A spring holding 25 custom properties, its own and the user's, opens for edit with a grid of 30 rows;
+    ''' Apply and OK with nothing changed close the dialog and leave the spring as it was.</summary>
+    <Theory>
+    <InlineData(0)> <InlineData(2)>
+    Public Sub Edit_OfASpringWith25CustomProperties_ClosesOnApplyAndOk(kind As Integer)
+        Press(Drop(kind), "btnOk")
+        Dim s = Springs().Single()
+        For i = s.CustomProps.Count To 24 : s.CustomProps.AddCustomProp("Note " & i, "x", True) : Next
+        Dim f = Shown(New dlgSprings With {.OnEdit = True, .PartToEdit = s})
+        Press(f, "btnApply")
+        Press(f, "btnOk")
+        Assert.True(f.IsDisposed)
+        Assert.Equal(25, s.CustomProps.Count)
+    End Sub
+
     ''' <summary>An endless spring stays endless when opened for edit and rebuilt at another wire.</summary>
     <Theory>
     <InlineData(0, "ComboTypeCompression", "ComboDWCompression"), InlineData(1, "ComboTypeExtension", "ComboDWExtension")>

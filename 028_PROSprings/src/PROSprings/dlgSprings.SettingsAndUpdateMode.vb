@@ -221,13 +221,15 @@ Partial Public Class dlgSprings
                     GetUpdateMode = 2
                     Exit Function
                 End If
-                ' Each grid row is compared with the CustomData entry at the same index, so
-                ' CustomData must hold at least as many entries in the same order as the grid
-                ' rows. When no custom data was stored, the grid is not compared at all.
+                ' Each grid row is compared with the CustomData entry at the same index; a row past
+                ' the stored entries (the grid grows by 5 rows at a time, so a part with 25
+                ' properties shows 30 rows for 26 entries) is compared with an empty entry. When no
+                ' custom data was stored, the grid is not compared at all.
                 If Not m_cCompression.CustomData Is Nothing Then
                     For index As Integer = 0 To GridCustom.Rows.Count - 1
-                        If GridCustom.Rows(index).Cells(0).Value <> m_cCompression.CustomData(index).strTitle _
-                        Or GridCustom.Rows(index).Cells(1).Value <> m_cCompression.CustomData(index).strValue Then
+                        Dim cEntry As tCustomData = If(index < m_cCompression.CustomData.Length, m_cCompression.CustomData(index), New tCustomData)
+                        If GridCustom.Rows(index).Cells(0).Value <> cEntry.strTitle _
+                        Or GridCustom.Rows(index).Cells(1).Value <> cEntry.strValue Then
                             GetUpdateMode = 2
                             Exit Function
                         End If
@@ -325,8 +327,9 @@ Partial Public Class dlgSprings
                 End If
                 If Not m_cExtension.CustomData Is Nothing Then
                     For index As Integer = 0 To GridCustom.Rows.Count - 1
-                        If GridCustom.Rows(index).Cells(0).Value <> m_cExtension.CustomData(index).strTitle _
-                        Or GridCustom.Rows(index).Cells(1).Value <> m_cExtension.CustomData(index).strValue Then
+                        Dim cEntry As tCustomData = If(index < m_cExtension.CustomData.Length, m_cExtension.CustomData(index), New tCustomData)
+                        If GridCustom.Rows(index).Cells(0).Value <> cEntry.strTitle _
+                        Or GridCustom.Rows(index).Cells(1).Value <> cEntry.strValue Then
                             GetUpdateMode = 2
                             Exit Function
                         End If
@@ -420,8 +423,9 @@ Partial Public Class dlgSprings
                 End If
                 If Not m_cTorsion.CustomData Is Nothing Then
                     For index As Integer = 0 To GridCustom.Rows.Count - 1
-                        If GridCustom.Rows(index).Cells(0).Value <> m_cTorsion.CustomData(index).strTitle _
-                        Or GridCustom.Rows(index).Cells(1).Value <> m_cTorsion.CustomData(index).strValue Then
+                        Dim cEntry As tCustomData = If(index < m_cTorsion.CustomData.Length, m_cTorsion.CustomData(index), New tCustomData)
+                        If GridCustom.Rows(index).Cells(0).Value <> cEntry.strTitle _
+                        Or GridCustom.Rows(index).Cells(1).Value <> cEntry.strValue Then
                             GetUpdateMode = 2
                             Exit Function
                         End If
