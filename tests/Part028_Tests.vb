@@ -105,6 +105,18 @@ Public Class Part028_Tests
         Assert.Equal(22 * 8 + 1, Sections(s, "SpringBody"))     ' the 44 mm body wound closed (pitch 2.01): 22 turns
     End Sub
 
+    ''' <summary>An extension spring's loops and cuts are built in the part's own units: on a page in inches they sit in
+    ''' the spring where they sit on a page in millimetres.</summary>
+    <Fact>
+    Public Sub Extension_LoopsSitTheSameOnAPageInInches()
+        Press(Drop(1), "btnOk")
+        App.ActiveScene.Page.LengthUnits = 3
+        Press(Drop(1), "btnOk")
+        Dim ends = Springs().Select(Function(s) s.Children.Where(Function(c) c.Name = "Loop" OrElse c.Name = "Cut").SelectMany(Function(c) c.Transform.M.Skip(12).Take(3)).ToArray()).ToList()
+        Assert.Equal(12, ends(0).Length)
+        Assert.Equal(ends(0), ends(1))
+    End Sub
+
     <Fact>
     Public Sub Torsion_PlacedFromTheTable_WithItsCoilsAndLegs()
         Press(Drop(2), "btnOk")

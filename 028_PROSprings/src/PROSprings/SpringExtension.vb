@@ -1827,16 +1827,16 @@ End Try
 
   End Sub
   ''' <summary>
-  ''' Values are converted from the page's working length unit to centimeters for Shift.
+  ''' Values for Shift: the callers pass meters, as this builder sets every position, size and profile, and Shift
+  ''' moves a shape in the same system length units its positions are set in (as the gap passed beside them is), so
+  ''' the value is taken from meters to the system length units, whatever the page's working unit.
   ''' </summary>
   Private Function convertToCentimeters(ByVal dblValue As Double) As Double
     Dim oSceneUtils As New ICAOCommon.UnitUtils
-    Dim m_dWorkingUnits As Long
 
-    m_dWorkingUnits = oSceneUtils.GetPageLengthUnits(m_objShapePart.Page)
-    ' Convert from whatever to centimeters using the
+    ' Convert from meters to the system length units using the
     ' SceneUtils object
-    convertToCentimeters = oSceneUtils.ConvertUnits(m_objShapePart.Page, dblValue, m_dWorkingUnits, UNIT_CENTIMETERS)
+    convertToCentimeters = oSceneUtils.ConvertUnits(m_objShapePart.Page, dblValue, UNIT_METERS, UNIT_SYSTEM_LENGTH_UNITS)
   End Function
 
   ''' <summary>
