@@ -172,6 +172,19 @@ Public Class Part028_Tests
         Assert.Equal({"Works", "12"}, {CStr(s.CustomProps.GetValueByName("Supplier")), CStr(s.CustomProps.GetValueByName("Stock"))})
     End Sub
 
+    ''' <summary>A custom property the user types in the dialog's grid below the spring's own reaches the spring on OK.</summary>
+    <Theory>
+    <InlineData(0)> <InlineData(1)> <InlineData(2)>
+    Public Sub Edit_ACustomPropertyTypedInTheGrid_ReachesTheSpring(kind As Integer)
+        Press(Drop(kind), "btnOk")
+        Dim s = Springs().Single()
+        Dim f = Shown(New dlgSprings With {.OnEdit = True, .PartToEdit = s})
+        Dim row = Fld(Of DataGridView)(f, "GridCustom").Rows(s.CustomProps.Count)
+        row.Cells(0).Value = "Supplier" : row.Cells(1).Value = "Works"
+        Press(f, "btnOk")
+        Assert.Equal("Works", CStr(s.CustomProps.GetValueByName("Supplier")))
+    End Sub
+
     ''' <summary>A spring holding 25 custom properties, its own and the user's, opens for edit with a grid of 30 rows;
     ''' Apply and OK with nothing changed close the dialog and leave the spring as it was.</summary>
     <Theory>

@@ -11,6 +11,19 @@ Partial Public Class dlgSprings
 
 #End Region
 
+    ''' <summary>
+    ''' The custom grid's rows as custom data, one entry a row, for the spring to write to its part
+    ''' after its own properties, as GetUpdateMode compares them.
+    ''' </summary>
+    Private Function GridCustomData() As tCustomData()
+        Dim cGrid(GridCustom.Rows.Count - 1) As tCustomData
+        For i As Integer = 0 To GridCustom.Rows.Count - 1
+            cGrid(i).strTitle = Convert.ToString(GridCustom.Rows(i).Cells(0).Value)
+            cGrid(i).strValue = Convert.ToString(GridCustom.Rows(i).Cells(1).Value)
+        Next
+        Return cGrid
+    End Function
+
     Private Sub UpdateCompression(ByVal iUpdateMode As Integer)
 
         m_cCompression.Material = ComboMaterialCompression.SelectedItem
@@ -97,6 +110,7 @@ Partial Public Class dlgSprings
         m_cCompression.PartNumber = txtPN.Text
         m_cCompression.Description = txtDescr.Text
         m_cCompression.AddToBOM = ToggleBOM.Checked
+        m_cCompression.CustomData = GridCustomData()
 
         'in inserimento o se ha già inserito una geometria nella parte
         If m_objShapePart Is Nothing Then
@@ -208,6 +222,7 @@ Partial Public Class dlgSprings
         m_cExtension.PartNumber = txtPN.Text
         m_cExtension.Description = txtDescr.Text
         m_cExtension.AddToBOM = ToggleBOM.Checked
+        m_cExtension.CustomData = GridCustomData()
         m_cExtension.PartNumberAuto = ComboPNMode.SelectedIndex
 
         If (m_objShapePart Is Nothing) Then
@@ -305,6 +320,7 @@ Partial Public Class dlgSprings
         m_cTorsion.PartNumber = txtPN.Text
         m_cTorsion.Description = txtDescr.Text
         m_cTorsion.AddToBOM = ToggleBOM.Checked
+        m_cTorsion.CustomData = GridCustomData()
 
         If (m_objShapePart Is Nothing) Then
 
