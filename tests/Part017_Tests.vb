@@ -124,6 +124,35 @@ Public Class Part017_Tests
         Next
     End Sub
 
+    ''' <summary>A spur dropped on a module 3 spur at (250,-120,60) with a ratio the table lacks (no M3 Z40: the message shown)
+    ''' takes the target's module and sits m (z1 + z2) / 2 from it.</summary>
+    <Fact>
+    Public Sub Spur_DroppedOnAModule3Spur_TakesItsModule()
+        Dim gear, driven As Element
+        Using New ModalCloser()
+            Dim s = ShaftTargets.Shaft(App, 0, 10)
+            Dim f = Drop(0, HostDrops.CylinderEdge(s)), m = Ctl(Of ComboBox)(f, "ComboSpurM")
+            m.SelectedIndex = m.FindStringExact("3")
+            Ctl(Of Button)(f, "btnOk").PerformClick()
+            gear = ShaftTargets.Placed(s)
+            Dim hook = HostDrops.BlockTopFace(gear)
+            hook.HitElement.PickPointX = 100 : hook.HitElement.PickPointY = 0
+            f = Drop(0, hook)
+            Ctl(Of CheckBox)(f, "ToggleFastSpur").Checked = True
+            Ctl(Of TextBox)(f, "txtSpurI").Text = "2"
+            GetType(dlgGears).GetMethod("txtSpurI_Validating", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, {Nothing, New ComponentModel.CancelEventArgs()})
+            Ctl(Of Button)(f, "btnOk").PerformClick()
+            driven = gear.ParentElement.Children.Last()
+            Ctl(Of TextBox)(f, "txtSpurI").Text = "1"   ' a ratio the table holds (M3 Z20) lets the dialog close
+            f.Close()
+        End Using
+        Dim g = gear.Transform.M, t = driven.Transform.M
+        Assert.Equal({3.0, 40}, {Num(driven, 2), Num(driven, 1)})
+        For k = 0 To 2
+            Assert.Equal(3 * (20 + 40) / 2 * g(k) + g(12 + k), t(12 + k), 3)
+        Next
+    End Sub
+
     ''' <summary>On a moved, a turned or an assembled shaft a spur of either size sits on the shaft's edge.</summary>
     <Theory>
     <InlineData(0, "20")> <InlineData(1, "20")> <InlineData(2, "20")> <InlineData(0, "40")> <InlineData(1, "40")> <InlineData(2, "40")>

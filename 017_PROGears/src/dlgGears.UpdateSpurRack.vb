@@ -114,6 +114,7 @@ Partial Public Class dlgGears
                     ' Recupero il numero dei denti della ruota condotta
                     N_Den = m_cSpur.GetTeethNumbers(m_cPlacement.PartOverDrop.instanceshape)
                     Dist = m_cSpur.GetModule(m_cPlacement.PartOverDrop.instanceshape)
+                    m_cSpur.Modulo = Dist
                     ' The tooth count of the new gear is derived from the target's count. It is
                     ' set before CreateInPart so the rebuilt geometry uses it.
                     m_cSpur.NumeroDenti = m_cSpur.CalcDentiRuotaCondotta(N_Den)
