@@ -189,6 +189,23 @@ Public Class Part017_Tests
         ShaftTargets.PlacedAt(rack, 40, 18 + 20, 0)   ' Ho 18 + Dp 40 / 2 (m 2, z 20)
     End Sub
 
+    ''' <summary>In an inch page a spur without hub height (A 0) cuts hollows from the hub (DM 25) to the root circle (Df 35)
+    ''' of its millimetre table: the cut reaches (25 / 2 + (35 - 25) / 4) mm, in inches.</summary>
+    <Fact>
+    Public Sub Spur_InAnInchPage_HollowsReachTheRootCircle()
+        App.ActiveScene.Page.LengthUnits = 3
+        Dim f = Drop(0, HostDrops.EmptySpace(App, 0, 0, 0))
+        Ctl(Of TextBox)(f, "txtSpurA").Text = "0"
+        Ctl(Of Button)(f, "btnOk").PerformClick()
+        Dim all As New List(Of Element) From {Gears("Spur").Single()}
+        For i = 0 To Integer.MaxValue
+            If i >= all.Count Then Exit For
+            all.AddRange(all(i).Children)
+        Next
+        Dim path = CType(all.Single(Function(e) e.Name = "Hollows").Components(15).Item(1), Node).Profile.Components(3).Items.Cast(Of Node).First()
+        Assert.Equal(15 / 25.4, path.Points(1)(0), 6)
+    End Sub
+
     <Fact>
     Public Sub Rack_PlacedFromTheTable()
         Dim rack = Place(1, "ToggleFastRack", "Rack")

@@ -1140,7 +1140,7 @@ Public Class Spur
         '          |
         '          |
 
-        dr = ((m_dblDf / 2) - (dblDHub / 2)) / 2
+        dr = ((Utils.ConvertToSceneUnit(m_objShapePart.page, m_dblDf, m_iUnit) / 2) - (dblDHub / 2)) / 2
 
         Dim objProfileComp As Object
 
