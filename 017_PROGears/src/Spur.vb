@@ -1479,7 +1479,7 @@ Public Class Spur
         m_tDCustoms(2).strTitle = My.Resources.CUSTOM_PDIAM
         m_tDCustoms(2).strValue = m_dblD
         m_tDCustoms(3).strTitle = My.Resources.CUSTOM_ODIAM
-        m_tDCustoms(3).strValue = m_dblA
+        m_tDCustoms(3).strValue = DiamTesta
         m_tDCustoms(4).strTitle = My.Resources.CUSTOM_THICKNESS
         m_tDCustoms(4).strValue = m_dblLen
         m_tDCustoms(5).strTitle = My.Resources.CUSTOM_MATERIAL
