@@ -220,10 +220,7 @@ Public Class Part030_Tests
     Public Sub SettingsOkKeepsUnitsRoofAndFloor()
         Dim doc = m_app.NewScene()
         Dim dlg = Open(doc)
-        Assert.True(Answer(Of dlgSettings)(Sub(f)
-                                               CType(C(f, "OptUnitOfMeasure"), ComboBox).SelectedIndex = 1
-                                               CType(C(f, "btnOk"), Button).PerformClick()
-                                           End Sub, Sub() C(dlg, "tsBtnSettings").PerformClick()))
+        UnitsSetInSettings(dlg, 1)
         Assert.Equal(WW.Cad.Model.DrawingUnits.Centimeters, Sk(dlg).Units)
         DrawRoom(dlg)
         C(dlg, "tsBtnCrea3D").PerformClick()
@@ -315,6 +312,14 @@ Public Class Part030_Tests
         Next
         CType(Sk(dlg).PolyList(0), Polyline).Elements(0).EllipticalRatio = 0.5
         Assert.Equal((4000 * 3000 - Math.PI * 2000 ^ 2 / 2) * 150 / 1000000000.0, Built3DVolume(dlg, "GARDENIAPoly.obj") / 1000000000.0, 1)
+    End Sub
+
+    ''' <summary>Opens the settings dialog from the sketch, chooses the units at index (OptUnitOfMeasure) and presses OK.</summary>
+    Private Shared Sub UnitsSetInSettings(dlg As dlgSketch, index As Integer)
+        Assert.True(Answer(Of dlgSettings)(Sub(f)
+                                               CType(C(f, "OptUnitOfMeasure"), ComboBox).SelectedIndex = index
+                                               CType(C(f, "btnOk"), Button).PerformClick()
+                                           End Sub, Sub() C(dlg, "tsBtnSettings").PerformClick()))
     End Sub
 
     ''' <summary>Runs act; the first visible form of type T it opens is answered by reply, as the user does.</summary>
@@ -800,10 +805,7 @@ Public Class Part030_Tests
     Public Sub ViewerHeightSliderInYards()
         Dim doc = m_app.NewScene()
         Dim dlg = Open(doc)
-        Assert.True(Answer(Of dlgSettings)(Sub(f)
-                                               CType(C(f, "OptUnitOfMeasure"), ComboBox).SelectedIndex = 5
-                                               CType(C(f, "btnOk"), Button).PerformClick()
-                                           End Sub, Sub() C(dlg, "tsBtnSettings").PerformClick()))
+        UnitsSetInSettings(dlg, 5)
         Dim at As WW.Math.Point2D, v = CameraPickedInTheViewer(doc, dlg, "1.5", at)
         Dim s = CType(C(v, "SketcherCtrl"), SketcherCtrl), track = CType(C(v, "TrackHeight"), TrackBar)
         Dim shown = track.Value, high = CType(doc.Page.ActivePane.Camera.Position, Double())(2)
