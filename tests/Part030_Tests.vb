@@ -129,13 +129,19 @@ Public Class Part030_Tests
         Return room.Children.Where(Function(e) e.Components(34).Count > 0 AndAlso e.Components(34).item(1).Variable(1, 10).Value = tag).ToList()
     End Function
 
-    ''' <summary>DblClick behind its licence check: the room assembly kept as the sketch, its text re-opened in the sketcher.</summary>
-    Private Shared Function Reopen(doc As SceneDoc) As dlgSketch
-        Dim room = doc.Root.Children.Single(Function(e) e.Name = "Room")
+    ''' <summary>The add-in as DblClick sets it up behind its licence check, on the room assembly.</summary>
+    Private Shared Function ArchOf(room As Element) As ICAppSketcher
         Dim arch As New ICAppSketcher()
         SetField(arch, "m_objICAppl", room.application)
         SetField(arch, "m_objICPage", room.page)
         SetField(arch, "m_objArchAssembly", room)
+        Return arch
+    End Function
+
+    ''' <summary>DblClick behind its licence check: the room assembly kept as the sketch, its text re-opened in the sketcher.</summary>
+    Private Shared Function Reopen(doc As SceneDoc) As dlgSketch
+        Dim room = doc.Root.Children.Single(Function(e) e.Name = "Room")
+        Dim arch = ArchOf(room)
         arch.StartSketcher()
         Return Application.OpenForms.OfType(Of dlgSketch)().Single()
     End Function
@@ -770,10 +776,7 @@ Public Class Part030_Tests
     ''' file, shown.</summary>
     Private Shared Function View(doc As SceneDoc) As dlgView
         Dim room = doc.Root.Children.Single(Function(e) e.Name = "Room")
-        Dim arch As New ICAppSketcher()
-        SetField(arch, "m_objICAppl", room.application)
-        SetField(arch, "m_objICPage", room.page)
-        SetField(arch, "m_objArchAssembly", room)
+        Dim arch = ArchOf(room)
         Dim file = IO.Path.GetTempFileName(), text = room.Components(34).item(1)
         IO.File.WriteAllLines(file, Enumerable.Range(10, 100000).Select(Function(i) CStr(text.Variable(1, i).Value)).TakeWhile(Function(s) s <> ""))
         Dim dlg As New dlgView With {.ICAppSketcher = arch, .ICPage = room.page}
